@@ -1,0 +1,4 @@
+Public Class frmDisclaimer
+
+
+End Class

@@ -1,0 +1,52 @@
+Partial Class frmStudio
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuToolsOptions As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDeveloperSqlDocumenter As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator15 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuViewPropertiesTab As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewEmailsTab As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewTasksTab As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsPrometheusSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents lblNetworkStatus As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents mnuDeveloperPrometheusTester As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperExpressionTester As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator22 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuToolsPrometheus As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsPrometheusSystemEditor As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tspEstimating As System.Windows.Forms.ToolStrip
+    Friend WithEvents tsbEstimateSummary As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbEstimateAddArea As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbEstimateAddSystem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator23 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuHelpSetupGuide As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpEstimatingGuide As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator24 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuAdminSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuAdminSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator25 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuAdminPartsDatabase As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAdminPermissionsManagement As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileRefreshIndexes As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpUsersGuide As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperAccessDbTimeTests As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsParts As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsBrowseAllParts As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsBrowseValves As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator27 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuToolsUserParts As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperQtUtilities As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewPermissionsTab As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileRemoteLogin As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileRemoteLoginSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuToolsSearchFilesSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuToolsLibraries As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsLibrariesMfSystemLibrary As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAdminLibraries As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAdminSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDeveloperViewExceptions As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StudioUtilitiesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperToggleDeveloperFlag As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperHideDeveloperMenu As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,56 @@
+Partial Class frmStudio
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuDeveloperToggleShowSystemPropertiesTab As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperViewFileSyncStatus As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperStencilErrors As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperChangeServer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperDisconnectProject As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperQtClassBrowser As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DSUtilitiesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperDsControllerCompiler As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperDsStencilUtilities As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperControllerUtilities As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator30 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator32 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDeveloperStencilReports As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator34 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator33 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator37 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator36 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator26 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDeveloperPzExtProps As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpReleaseNotes As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuHelpProjectBuilder As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpSeparatorProjectBuilder As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuHelpEmailAdmins As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator31 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDeveloperExtPropShapeUtilities As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpUpgradeDs2005Guide As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator38 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDeveloperPzMgr As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperPzMgrBob As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperPzMgrOld As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperPzMgrEditParts As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperPzMgrAddCustomUserPart As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator18 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDeveloperPzMgrEditCompanies As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator21 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDeveloperPzMgrExportToExcel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperPzMgrUpdateFromExcel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperPzMgrAddSubRecords As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator17 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDeveloperPzMgrCacheToMdb As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperPzMgrCacheToDs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator16 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDeveloperPzMgrValidateSchema As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperPzMgrImportTac As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator19 As ToolStripSeparator
+    Friend WithEvents mnuDeveloperPzMgrTest1 As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator20 As ToolStripSeparator
+    Friend WithEvents mnuDeveloperPzMgrClearCache As ToolStripMenuItem
+    Friend WithEvents mnuHelpEmailPartSupport As ToolStripMenuItem
+    Friend WithEvents mnuHelpDesignerUsersGuide As ToolStripMenuItem
+    Friend WithEvents mnuToolsBrowseSensors As ToolStripMenuItem
+End Class

@@ -1,0 +1,13 @@
+Namespace Node.Containers
+
+    Public Enum VeltaLiaPmcProjectType
+        ''' <summary>
+        ''' Values follow declaration order, 0 to 3.
+        ''' </summary>
+        Unknown
+        Full
+        LoadedUncs
+        GcmsOnly
+    End Enum
+
+End Namespace

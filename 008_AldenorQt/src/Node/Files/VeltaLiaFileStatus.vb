@@ -1,0 +1,14 @@
+Option Explicit On
+
+Namespace Node.Files
+''' <summary>
+''' Unknown is 0, so a field never assigned reads Unknown.
+''' </summary>
+Public Enum VeltaLiaFileStatus
+    Unknown
+    NewFile
+    DeletedFile
+    Normal
+    Shadowed
+End Enum
+End Namespace

@@ -1,0 +1,13 @@
+Option Explicit On 
+
+Namespace Node.Projects
+''' <summary>
+''' Values run 0 to 3 in order, and no Flags attribute is declared.
+''' </summary>
+Public Enum VeltaLiaProjectLocale
+    Unknown
+    LocalOnly
+    ServerOnly
+    LocalAndServer
+End Enum
+End Namespace

@@ -1,0 +1,5 @@
+Namespace Pz
+Public Class VeltaLiaPz
+
+End Class
+End Namespace

@@ -1,0 +1,12 @@
+Namespace UI.Clapton
+Public Enum VeltaLiaClaptonStatus
+    ''' <summary>
+    ''' Unknown is 0, which keeps an unset status apart from Unlicensed.
+    ''' </summary>
+    Unknown
+    Unlicensed
+    Valid
+    Invalid
+    Expired
+End Enum
+End Namespace

@@ -1,0 +1,6 @@
+''' <summary>
+''' Checkout dialog whose layout and single label come from its designer part.
+''' </summary>
+Public Class VeltaLiaFormCheckoutProject
+
+End Class

@@ -1,0 +1,6 @@
+''' <summary>
+''' Controls are set up in the designer file; ShowPartFindAny opens this form.
+''' </summary>
+Public Class VeltaLiaFormDsPartFind
+
+End Class

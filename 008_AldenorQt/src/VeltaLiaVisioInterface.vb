@@ -1,0 +1,8 @@
+Public Class VeltaLiaVisioInterface
+
+#Region "Open/Close"
+
+#End Region
+
+
+End Class

@@ -1,0 +1,8 @@
+Public Class VeltaLiaWordInterface
+
+#Region "Open/Close"
+
+#End Region
+
+
+End Class

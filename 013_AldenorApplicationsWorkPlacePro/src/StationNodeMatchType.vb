@@ -1,0 +1,12 @@
+Imports Microsoft.VisualBasic
+Imports System
+
+''' <summary>
+''' None is zero, the value of any unassigned field of this type.
+''' </summary>
+Public Enum StationNodeMatchType
+    None
+    NameOnly
+    Full
+    Added
+End Enum

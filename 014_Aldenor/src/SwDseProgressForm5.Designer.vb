@@ -1,0 +1,80 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class SwDseProgressForm5
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.btnCancel = New System.Windows.Forms.Button()
+        Me.pbReports = New System.Windows.Forms.ProgressBar()
+        Me.lblReportName = New System.Windows.Forms.Label()
+        Me.SuspendLayout()
+        '
+        'btnCancel
+        '
+        Me.btnCancel.Anchor = System.Windows.Forms.AnchorStyles.Bottom
+        Me.btnCancel.Location = New System.Drawing.Point(149, 75)
+        Me.btnCancel.Name = "btnCancel"
+        Me.btnCancel.Size = New System.Drawing.Size(75, 23)
+        Me.btnCancel.TabIndex = 0
+        Me.btnCancel.Text = "Cancel"
+        Me.btnCancel.UseVisualStyleBackColor = True
+        '
+        'pbReports
+        '
+        Me.pbReports.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.pbReports.Location = New System.Drawing.Point(12, 40)
+        Me.pbReports.Name = "pbReports"
+        Me.pbReports.Size = New System.Drawing.Size(345, 16)
+        Me.pbReports.TabIndex = 1
+        Me.pbReports.Visible = False
+        '
+        'lblReportName
+        '
+        Me.lblReportName.AutoSize = True
+        Me.lblReportName.Location = New System.Drawing.Point(12, 14)
+        Me.lblReportName.Name = "lblReportName"
+        Me.lblReportName.Size = New System.Drawing.Size(103, 13)
+        Me.lblReportName.TabIndex = 2
+        Me.lblReportName.Text = "Generating Report..."
+        '
+        'SwDseProgressForm5
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(369, 110)
+        Me.Controls.Add(Me.lblReportName)
+        Me.Controls.Add(Me.pbReports)
+        Me.Controls.Add(Me.btnCancel)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "SwDseProgressForm5"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "Creating Reports..."
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents btnCancel As Button
+    Public WithEvents pbReports As ProgressBar
+    Public WithEvents lblReportName As Label
+End Class

@@ -1,0 +1,3 @@
+Public Class frmSwMultiColumnDropDownList
+
+End Class
