@@ -54,7 +54,7 @@ Public Class frmMain
         ' Until an install succeeds, ask before quitting. Answering Cancel in the dialog keeps the
         ' form open; OK falls through to End.
         If btnCancel.Text = "Cancel" Then
-            If MessageBox.Show("The files have not been completely installed.  Are you sure you want to exit?", APP_NAME, MessageBoxButtons.OKCancel, MessageBoxIcon.Warning) = Windows.Forms.DialogResult.Cancel Then
+            If MessageBox.Show("The files have not been completely installed.  Are you sure you want to exit?", APP_NAME, MessageBoxButtons.OKCancel, MessageBoxIcon.Warning) = System.Windows.Forms.DialogResult.Cancel Then
                 Exit Sub
             End If
         End If

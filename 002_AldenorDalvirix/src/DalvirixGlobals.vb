@@ -533,13 +533,13 @@ Public Class DalvirixGlobals
         ' When the file is not found, strError stays empty, so only this one message box is
         ' shown.
         If strPdfFullName = String.Empty Then
-            System.Windows.Forms.MessageBox.Show("Unable to find or download '" & strPdfFileName & "'", Current.ApplicationTitle, Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
+            System.Windows.Forms.MessageBox.Show("Unable to find or download '" & strPdfFileName & "'", Current.ApplicationTitle, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
         Else
             strError = SwFile.ShowPdfFile(strPdfFullName)
         End If
 
         ' This box appears only when the viewer reported an error.
-        If strError <> String.Empty Then System.Windows.Forms.MessageBox.Show("Unable to find or download '" & strPdfFileName & "': " & strError, Current.ApplicationTitle, Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
+        If strError <> String.Empty Then System.Windows.Forms.MessageBox.Show("Unable to find or download '" & strPdfFileName & "': " & strError, Current.ApplicationTitle, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
     End Function
 
     Public Function PrintPdf(ByVal strPdfFileName As String) As String

@@ -20,12 +20,12 @@ Public Class DalvirixMessageBox
     Public Shared Sub Show(ByVal strMessage As String, ByVal intMessageType As SwMessageType)
         ' Information uses no icon. Any message type not listed here shows nothing.
         Select Case intMessageType
-            Case SwMessageType.Information
-                Windows.Forms.MessageBox.Show(strMessage, Title, Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.None)
+            Case SwMessageType.Message
+                System.Windows.Forms.MessageBox.Show(strMessage, Title, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.None)
             Case SwMessageType.Warning
-                Windows.Forms.MessageBox.Show(strMessage, Title, Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Warning)
-            Case SwMessageType.Errorr
-                Windows.Forms.MessageBox.Show(strMessage, Title, Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
+                System.Windows.Forms.MessageBox.Show(strMessage, Title, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Warning)
+            Case SwMessageType.[Error]
+                System.Windows.Forms.MessageBox.Show(strMessage, Title, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
         End Select
     End Sub
 
@@ -36,7 +36,7 @@ Public Class DalvirixMessageBox
         ' An empty message shows no box, so a result that is empty on success, such as the one
         ' from PrintPdf, can be passed straight in.
         If strMessage = String.Empty Then Return
-        Show(strMessage, SwMessageType.Information)
+        Show(strMessage, SwMessageType.Message)
     End Sub
 
     '-------------------------------------------------------------------------------------------------------
@@ -52,16 +52,16 @@ Public Class DalvirixMessageBox
     '-------------------------------------------------------------------------------------------------------
     Public Shared Sub ShowError(ByVal strError As String)
         If strError = String.Empty Then Return
-        Show(strError, SwMessageType.Errorr)
+        Show(strError, SwMessageType.[Error])
     End Sub
 
     '-------------------------------------------------------------------------------------------------------
     '   Shows a local message (no resource needed)
     '-------------------------------------------------------------------------------------------------------
-    Public Shared Function ShowConfirmMessage(ByVal strMessage As String, Optional ByVal buttons As Windows.Forms.MessageBoxButtons = Windows.Forms.MessageBoxButtons.YesNo, Optional ByVal icon As Windows.Forms.MessageBoxIcon = Windows.Forms.MessageBoxIcon.Question) As Windows.Forms.DialogResult
+    Public Shared Function ShowConfirmMessage(ByVal strMessage As String, Optional ByVal buttons As System.Windows.Forms.MessageBoxButtons = System.Windows.Forms.MessageBoxButtons.YesNo, Optional ByVal icon As System.Windows.Forms.MessageBoxIcon = System.Windows.Forms.MessageBoxIcon.Question) As System.Windows.Forms.DialogResult
         ' This does not skip empty text. By default it shows Yes/No buttons with a question icon
         ' and returns the button that was pressed.
-        Return Windows.Forms.MessageBox.Show(strMessage, Title, buttons, icon)
+        Return System.Windows.Forms.MessageBox.Show(strMessage, Title, buttons, icon)
     End Function
 
 End Class

@@ -117,7 +117,7 @@ Public Class DalvirixPartSelector : Inherits UserControl
                 ' the file is missing, the picture column stays empty.
                 Dim strFileSpec As String = String.Concat(strImagePath, enumLookupValue.DefaultDisplayText, ".png")
                 If FileExists(strFileSpec) Then
-                    picPicture.Image = Image.FromFile(strFileSpec)
+                    picPicture.Image = Image.FromFile(strFileSpec.Replace("\", "/"))
                     picPicture.Location = New Point(0, 0)
                     picPicture.Height = picPicture.Image.Height
                     ' The extra 35 pixels leave a gap between the picture and the next button.

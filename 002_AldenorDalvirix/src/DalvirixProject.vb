@@ -294,19 +294,19 @@ Public Class DalvirixProject
    Public Function GetScheduleDataTable(ByVal intScheduleTableName As ScheduleTableName) As DataTable
 
       Dim obj As Object
-      Dim jsArrayProjects As JavaScriptArray
-      Dim jsArrayRows As JavaScriptArray
-      Dim jsObjProjectRows As JavaScriptObject = Nothing
-      Dim jsObjProjectRow As JavaScriptObject
+      Dim jsArrayProjects As Newtonsoft.Json.Linq.JArray
+      Dim jsArrayRows As Newtonsoft.Json.Linq.JArray
+      Dim jsObjProjectRows As Newtonsoft.Json.Linq.JObject = Nothing
+      Dim jsObjProjectRow As Newtonsoft.Json.Linq.JObject
       Dim jsStr As String
       Dim dr As DataRow
-      Dim jsObjRow As JavaScriptObject
+      Dim jsObjRow As Newtonsoft.Json.Linq.JObject
       Dim dt As DataTable
       Dim col As DataColumn
 
-      jsArrayProjects = JavaScriptConvert.DeserializeObject(ScheduleData)
+      jsArrayProjects = JsonConvert.DeserializeObject(ScheduleData)
 
-      ' Find the JavaScriptObject for this schedule
+      ' Find the JObject for this schedule
       For Each obj In jsArrayProjects
          jsObjProjectRow = obj
          If jsObjProjectRow("Name").ToString = intScheduleTableName.ToString Then
@@ -328,7 +328,7 @@ Public Class DalvirixProject
       ' that appear only in later rows are dropped.
       If jsArrayRows.Count > 0 Then
          ' use the first row to create the columns
-         For Each jsStr In CType(jsArrayRows(0), JavaScriptObject).Keys
+         For Each jsStr In CType(jsArrayRows(0), IDictionary(Of String, Newtonsoft.Json.Linq.JToken)).Keys
             dt.Columns.Add(jsStr)
          Next
       End If
@@ -387,10 +387,10 @@ Public Class DalvirixProject
       Dim xmlDoc As XmlDocument
       Dim xmlRootNode As XmlElement
       Dim xmlSchedulesNode As XmlElement
-      Dim jsArrayProjects As JavaScriptArray
-      Dim jsObjProjectRow As JavaScriptObject
-      Dim jsObjScheduleRow As JavaScriptObject
-      Dim jsArrayRows As JavaScriptArray
+      Dim jsArrayProjects As Newtonsoft.Json.Linq.JArray
+      Dim jsObjProjectRow As Newtonsoft.Json.Linq.JObject
+      Dim jsObjScheduleRow As Newtonsoft.Json.Linq.JObject
+      Dim jsArrayRows As Newtonsoft.Json.Linq.JArray
       Dim xmlSchedule As XmlElement
       Dim xmlScheduleRows As XmlElement
       Dim xmlScheduleRow As XmlElement
@@ -403,7 +403,7 @@ Public Class DalvirixProject
       xmlSchedulesNode = Aldenor.Xml.SwXml.CreateChildElementNode(xmlRootNode, "Schedules")
 
       ' Add each Schedule element
-      jsArrayProjects = JavaScriptConvert.DeserializeObject(ScheduleData)
+      jsArrayProjects = JsonConvert.DeserializeObject(ScheduleData)
 
       For Each jsObjProjectRow In jsArrayProjects
 
@@ -416,12 +416,12 @@ Public Class DalvirixProject
          For Each jsObjScheduleRow In jsArrayRows
             xmlScheduleRow = Aldenor.Xml.SwXml.CreateChildElementNode(xmlScheduleRows, "ScheduleRow")
 
-            For Each propertyName In jsObjScheduleRow.Keys
+            For Each propertyName In CType(jsObjScheduleRow, IDictionary(Of String, Newtonsoft.Json.Linq.JToken)).Keys
                ' Empty values and nested objects get no child element, so a reader sees them as
                ' absent rather than blank.
                If jsObjScheduleRow(propertyName).ToString <> String.Empty Then
                   ' skip nested objects
-                  If Not TypeOf jsObjScheduleRow(propertyName) Is JavaScriptObject Then
+                  If Not TypeOf jsObjScheduleRow(propertyName) Is Newtonsoft.Json.Linq.JObject Then
                      Aldenor.Xml.SwXml.SetChildNodeText(xmlScheduleRow, propertyName, jsObjScheduleRow(propertyName).ToString)
                   End If
                End If
@@ -887,7 +887,7 @@ Public Class DalvirixProject
                Case "ListPrice", _
                     "NetPrice", _
                     "ExtendedPrice"
-                  dblNumber = Data.SwDataRow.GetDoubleValue(dr, col.Datasource)
+                  dblNumber = Aldenor.Data.SwDataRow.GetDoubleValue(dr, col.Datasource)
                   ' "C2" uses the current culture's currency symbol and separators.
                   cellText = Format(dblNumber, "C2")
                   cellAlignment = "right"
@@ -896,19 +896,19 @@ Public Class DalvirixProject
                     "InletPressure", _
                     "OutletPressure"
 
-                  dblNumber = Data.SwDataRow.GetDoubleValue(dr, col.Datasource)
+                  dblNumber = Aldenor.Data.SwDataRow.GetDoubleValue(dr, col.Datasource)
                   ' Pressure and flow are converted to display units before rounding to two
                   ' decimals.
                   dblNumber = DalvirixCalculations.ConvertPressureForDisplay(dblNumber)
                   cellText = dblNumber.ToString("F2")
 
                Case "Flow"
-                  dblNumber = Data.SwDataRow.GetDoubleValue(dr, col.Datasource)
+                  dblNumber = Aldenor.Data.SwDataRow.GetDoubleValue(dr, col.Datasource)
                   dblNumber = DalvirixCalculations.ConvertFlowForDisplay(dblNumber, pg.Application)
                   cellText = dblNumber.ToString("F2")
 
                Case "RowMfgPartNumber"
-                  cellText = Data.SwDataRow.GetStringValue(dr, col.Datasource)
+                  cellText = Aldenor.Data.SwDataRow.GetStringValue(dr, col.Datasource)
                   ' Part-number cells still holding text that starts with "Configure " print
                   ' blank. The same goes for code cells starting with "Select".
                   If cellText.StartsWith("Configure ") Then
@@ -917,13 +917,13 @@ Public Class DalvirixProject
 
                Case "SetupCode", _
                     "PCode"
-                  cellText = Data.SwDataRow.GetStringValue(dr, col.Datasource)
+                  cellText = Aldenor.Data.SwDataRow.GetStringValue(dr, col.Datasource)
                   If cellText.StartsWith("Select") Then
                      cellText = String.Empty
                   End If
 
                Case Else
-                  cellText = Data.SwDataRow.GetStringValue(dr, col.Datasource)
+                  cellText = Aldenor.Data.SwDataRow.GetStringValue(dr, col.Datasource)
 
             End Select
 
@@ -944,7 +944,7 @@ Public Class DalvirixProject
          ' The subtotal sums ExtendedPrice over every row of the schedule, not just the rows on
          ' this page.
          For Each dr In dataRows
-            total += Data.SwDataRow.GetDoubleValue(dr, "ExtendedPrice")
+            total += Aldenor.Data.SwDataRow.GetDoubleValue(dr, "ExtendedPrice")
          Next
          html.Append("<p style='text-align:right; margin-right:30px'><b>" & DalvirixTextTranslations.GetText("lblTotal") & ":</b> " & total.ToString("c2") & "</p>")
       End If
@@ -958,7 +958,7 @@ Public Class DalvirixProject
          For Each tblName As ScheduleTableName In New ScheduleTableName() {ScheduleTableName.Water, ScheduleTableName.Steam, ScheduleTableName.PressureIndependent, ScheduleTableName.DamperActuator, ScheduleTableName.Retrofit}
             dataRows = GetDataRows(tblName)
             For Each dr In dataRows
-               total += Data.SwDataRow.GetDoubleValue(dr, "ExtendedPrice")
+               total += Aldenor.Data.SwDataRow.GetDoubleValue(dr, "ExtendedPrice")
             Next
          Next
          html.Append("<p style='text-align:right; margin-right:30px'><b>" & DalvirixTextTranslations.GetText("lblGrandTotal") & ":</b> " & total.ToString("c2") & "</p>")
@@ -1116,18 +1116,18 @@ Public Class DalvirixProject
                Case "ListPrice", _
                     "NetPrice", _
                     "ExtendedPrice"
-                  dblNumber = Data.SwDataRow.GetDoubleValue(dr, col.Datasource)
+                  dblNumber = Aldenor.Data.SwDataRow.GetDoubleValue(dr, col.Datasource)
                   strCellText = Format(dblNumber, "C2")
 
                Case "RowMfgPartNumber"
-                  strCellText = Data.SwDataRow.GetStringValue(dr, col.Datasource)
+                  strCellText = Aldenor.Data.SwDataRow.GetStringValue(dr, col.Datasource)
                   If strCellText.StartsWith("Configure ") Then
                      strCellText = String.Empty
                   End If
 
                Case "SetupCode", _
                     "PCode"
-                  strCellText = Data.SwDataRow.GetStringValue(dr, col.Datasource)
+                  strCellText = Aldenor.Data.SwDataRow.GetStringValue(dr, col.Datasource)
                   If strCellText.StartsWith("Select") Then
                      strCellText = String.Empty
                   End If
@@ -1135,7 +1135,7 @@ Public Class DalvirixProject
                ' Pressure and flow fall through to here, so the CSV holds the stored values
                ' without display conversion.
                Case Else
-                  strCellText = Data.SwDataRow.GetStringValue(dr, col.Datasource)
+                  strCellText = Aldenor.Data.SwDataRow.GetStringValue(dr, col.Datasource)
 
             End Select
 
@@ -1324,7 +1324,7 @@ Public Class DalvirixProject
                        "OutletPressure"
                      ' Accessory rows leave pressure and flow blank.
                      If Not scheduleRow.IsAccessory Then
-                        dblNumber = DalvirixCalculations.ConvertPressureForDisplay(Data.SwDataRow.GetDoubleValue(dr, col.Datasource))
+                        dblNumber = DalvirixCalculations.ConvertPressureForDisplay(Aldenor.Data.SwDataRow.GetDoubleValue(dr, col.Datasource))
                         strCellText = dblNumber.ToString("F2")
                      End If
 
@@ -1336,9 +1336,9 @@ Public Class DalvirixProject
                         ' Only the Water table's flow is converted for display. Other tables
                         ' write the stored text unchanged.
                         If Not dt.TableName = "Water" Then
-                           strCellText = Data.SwDataRow.GetStringValue(dr, col.Datasource)
+                           strCellText = Aldenor.Data.SwDataRow.GetStringValue(dr, col.Datasource)
                         Else
-                           dblNumber = DalvirixCalculations.ConvertFlowForDisplay(Data.SwDataRow.GetDoubleValue(dr, col.Datasource), ValveApplicationMode.Water)
+                           dblNumber = DalvirixCalculations.ConvertFlowForDisplay(Aldenor.Data.SwDataRow.GetDoubleValue(dr, col.Datasource), ValveApplicationMode.Water)
                            strCellText = dblNumber.ToString("F2")
                         End If
                      End If
@@ -1346,11 +1346,11 @@ Public Class DalvirixProject
                   Case "ListPrice", _
                        "NetPrice", _
                        "ExtendedPrice"
-                     dblNumber = Data.SwDataRow.GetDoubleValue(dr, col.Datasource)
+                     dblNumber = Aldenor.Data.SwDataRow.GetDoubleValue(dr, col.Datasource)
                      strCellText = Format(dblNumber, "C2")
 
                   Case "RowMfgPartNumber"
-                     strCellText = Data.SwDataRow.GetStringValue(dr, col.Datasource)
+                     strCellText = Aldenor.Data.SwDataRow.GetStringValue(dr, col.Datasource)
                      If strCellText.StartsWith("Configure ") Then
                         strCellText = String.Empty
                      End If
@@ -1360,13 +1360,13 @@ Public Class DalvirixProject
                   Case "SetupCode", _
                        "PCode", _
                        "PCodeDescription"
-                     strCellText = Data.SwDataRow.GetStringValue(dr, col.Datasource)
+                     strCellText = Aldenor.Data.SwDataRow.GetStringValue(dr, col.Datasource)
                      If strCellText.StartsWith("Select") Then
                         strCellText = String.Empty
                      End If
 
                   Case Else
-                     strCellText = Data.SwDataRow.GetStringValue(dr, col.Datasource)
+                     strCellText = Aldenor.Data.SwDataRow.GetStringValue(dr, col.Datasource)
                End Select
 
                arryData(intColumnNumber + 1) = strCellText

@@ -28,7 +28,7 @@ Public Class frmDownloadLatestVersion
     End Property
 
     Public Function CheckForUpdates() As Boolean
-        pbIcon.Image = Image.FromFile(IO.SwFile.ApplicationPathWithTrailingSlash & "Resources\dalvirixIcon.png")
+        pbIcon.Image = Image.FromFile((IO.SwFile.ApplicationPathWithTrailingSlash & "Resources\dalvirixIcon.png").Replace("\", "/"))
 
         Dim fileName As String = String.Empty
 
@@ -91,13 +91,13 @@ Public Class frmDownloadLatestVersion
         Dim arguments As String = """" & HttpFilePath & """ " & FileInfo.FileSize & " """ & IO.SwFile.ApplicationPath(2) & """ """ & DalvirixGlobals.Current.ProxyHost & """ " & DalvirixGlobals.Current.ProxyPort
         Dim errorText As String = IO.SwFile.FileLaunch(updater, arguments)
 
-        DialogResult = Windows.Forms.DialogResult.OK
+        DialogResult = System.Windows.Forms.DialogResult.OK
         DalvirixGlobals.Current.IniFile.WriteEntry("Download", "NewVersionDownloaded", "true")
         Me.Close()
     End Sub
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
-        DialogResult = Windows.Forms.DialogResult.Cancel
+        DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
 

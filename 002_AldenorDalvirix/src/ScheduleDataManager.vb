@@ -203,6 +203,8 @@ Public Class ScheduleDataManager
         ' ScheduleTables receives the tables in creation order: Water, Steam, PressureIndependent,
         ' DamperActuator, Retrofit.
         Me.ScheduleTables.Add(dt)
+        AddHandler dt.RowChanged, Sub(sender, e) DalvirixGlobals.Current.ProjectIsDirty = True
+        AddHandler dt.RowDeleted, Sub(sender, e) DalvirixGlobals.Current.ProjectIsDirty = True
     End Sub
 
     Public Sub ClearScheduleTables()

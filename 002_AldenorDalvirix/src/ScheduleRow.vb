@@ -564,7 +564,7 @@ Public Class ScheduleRow
         End If
 
         ' The multiplier depends on Application, which is parsed from the table name.
-        Me.NetPrice = Me.ListPrice() * DalvirixGlobals.Current.Multiplier(Me.Application)
+        Me.NetPrice = Me.ListPrice() * DalvirixGlobals.Current.DiscountMultiplier(Me.Application)
         Me.ExtendedPrice = Me.NetPrice * Me.Qty
 
     End Sub
@@ -614,7 +614,7 @@ Public Class ScheduleRow
         Dim sqlStatement As String = ""
 
         Select Case Me.ScheduleName
-            Case ScheduleTableName.Water, ScheduleTableName.Steam, ScheduleTableName.ORF
+            Case ScheduleTableName.Water, ScheduleTableName.Steam, ScheduleTableName.PressureIndependent
                 ' The "2*" prefix is removed from the actuator part number before lookup.
                 ' Pressure independent valves are limited to PICCV program codes.
                 sqlStatement = String.Format("SELECT DISTINCT ProgramCodes.* FROM ProgramCodes INNER JOIN ProgramToActuators ON ProgramCodes.ProgramCode = ProgramToActuators.ProgramCode WHERE ActuatorMfgPartNumber = '{0}' ", SqlText(Me.ActuatorMfgPartNumber.Replace("2*", "")))
@@ -623,7 +623,7 @@ Public Class ScheduleRow
                 End If
                 sqlStatement = sqlStatement + " ORDER BY ProgramCodes.ProgramCode"
                 Return sqlStatement
-            Case ScheduleTableName.BOA
+            Case ScheduleTableName.DamperActuator
                 ' ActuatorFamilies is a pipe-delimited list. The pattern needs a pipe on both
                 ' sides so that one family does not match inside a longer one.
                 sqlStatement = String.Format("SELECT DISTINCT ProgramCodes.* FROM ProgramCodes INNER JOIN ProgramToDamperActuators ON ProgramCodes.ProgramCode = ProgramToDamperActuators.ProgramCode WHERE ActuatorFamilies Like '%|" & SqlText(Me.ActuatorProductLine) & "|%'")
@@ -1033,7 +1033,7 @@ Public Class ScheduleRow
             If DalvirixGlobals.Current.Region = DalvirixRegion.AM Then
                 sRow.ListPrice = SwDataRow.GetDoubleValue(drAccessory, "ListPrice")
                 sRow.BaseListPrice = sRow.ListPrice
-                sRow.NetPrice = SwDataRow.GetDoubleValue(newScheduleRow, "ListPrice") * DalvirixGlobals.Current.Multiplier()
+                sRow.NetPrice = SwDataRow.GetDoubleValue(newScheduleRow, "ListPrice") * DalvirixGlobals.Current.DiscountMultiplier(Me.Application)
             End If
 
             sRow.Pos = Me.Pos & "." & intPos

@@ -76,7 +76,7 @@ Public Class frmAddAccessory
     End Sub
 
     Private Sub btnAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAdd.Click
-        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
         UpdateAccessories()
         Me.Close()
     End Sub
@@ -89,7 +89,7 @@ Public Class frmAddAccessory
         SRow.UpdateAccessoriesList(lstAccessoriesSelected)
     End Sub
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
 

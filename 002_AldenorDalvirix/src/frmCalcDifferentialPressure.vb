@@ -16,7 +16,7 @@ Public Class frmCalcDifferentialPressure
     End Property
 
     Public Sub Initialize(ByVal dblDifferentialPressure As Double)
-        Dim tbDA As New SwTextboxWrapper(Me.txtFtHead, SwTextboxWrapper.SwTextboxValidationType.Number, -1)
+        Dim tbDA As New SwTextboxWrapper(Me.txtFtHead, SwTextboxWrapper.SwTextboxValidationType.ValidateReal, -1)
 
         ' Inverse of ConvertedPsi: 10 psi shows as 23.1 ft.
         Me.txtFtHead.Text = Math.Round(CDbl(2.31R * dblDifferentialPressure), 2).ToString

@@ -35,13 +35,13 @@ Public Class frmCalculations
         lblCalcPower.Text &= " [kW]"
         lblCalcDeltaT.Text &= " [°K]"
         Dim TW As SwTextboxWrapper
-        TW = New SwTextboxWrapper(txtCfm, SwTextboxWrapper.SwTextboxValidationType.Whole, -1)
-        TW = New SwTextboxWrapper(txtDeltaTAir, SwTextboxWrapper.SwTextboxValidationType.Whole, -1)
-        TW = New SwTextboxWrapper(txtDeltaTWater, SwTextboxWrapper.SwTextboxValidationType.Whole, -1)
-        TW = New SwTextboxWrapper(txtBtuh, SwTextboxWrapper.SwTextboxValidationType.Whole, -1)
-        TW = New SwTextboxWrapper(txtDeltaTAm, SwTextboxWrapper.SwTextboxValidationType.Whole, -1)
-        TW = New SwTextboxWrapper(txtPower, SwTextboxWrapper.SwTextboxValidationType.Whole, -1)
-        TW = New SwTextboxWrapper(txtDeltaTEu, SwTextboxWrapper.SwTextboxValidationType.Whole, -1)
+        TW = New SwTextboxWrapper(txtCfm, SwTextboxWrapper.SwTextboxValidationType.ValidatePositiveInteger, -1)
+        TW = New SwTextboxWrapper(txtDeltaTAir, SwTextboxWrapper.SwTextboxValidationType.ValidatePositiveInteger, -1)
+        TW = New SwTextboxWrapper(txtDeltaTWater, SwTextboxWrapper.SwTextboxValidationType.ValidatePositiveInteger, -1)
+        TW = New SwTextboxWrapper(txtBtuh, SwTextboxWrapper.SwTextboxValidationType.ValidatePositiveInteger, -1)
+        TW = New SwTextboxWrapper(txtDeltaTAm, SwTextboxWrapper.SwTextboxValidationType.ValidatePositiveInteger, -1)
+        TW = New SwTextboxWrapper(txtPower, SwTextboxWrapper.SwTextboxValidationType.ValidatePositiveInteger, -1)
+        TW = New SwTextboxWrapper(txtDeltaTEu, SwTextboxWrapper.SwTextboxValidationType.ValidatePositiveInteger, -1)
         If intRegion = DalvirixRegion.AM Then
             myPanel = pnlAm
             myOtherPanel = pnlEu

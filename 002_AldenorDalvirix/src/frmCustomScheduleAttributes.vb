@@ -57,7 +57,7 @@ Public Class frmCustomScheduleAttributes
             AddHandler btnUp.Click, AddressOf btnUp_Click
 
             ' Image.FromFile throws if the gif is missing from the Resources folder.
-            Dim imageUp As Image = System.Drawing.Bitmap.FromFile(Aldenor.IO.SwFile.ApplicationPathWithTrailingSlash & "Resources\UpArrow.gif")
+            Dim imageUp As Image = System.Drawing.Bitmap.FromFile((Aldenor.IO.SwFile.ApplicationPathWithTrailingSlash & "Resources\UpArrow.gif").Replace("\", "/"))
             btnUp.Text = String.Empty
             btnUp.Image = imageUp
         End If
@@ -66,7 +66,7 @@ Public Class frmCustomScheduleAttributes
         If btnDown IsNot Nothing Then
             AddHandler btnDown.Click, AddressOf btnDown_Click
 
-            Dim imgDown As Image = System.Drawing.Bitmap.FromFile(Aldenor.IO.SwFile.ApplicationPathWithTrailingSlash & "Resources\DownArrow.gif")
+            Dim imgDown As Image = System.Drawing.Bitmap.FromFile((Aldenor.IO.SwFile.ApplicationPathWithTrailingSlash & "Resources\DownArrow.gif").Replace("\", "/"))
             btnDown.Text = String.Empty
             btnDown.Image = imgDown
         End If
@@ -114,7 +114,7 @@ Public Class frmCustomScheduleAttributes
 
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        DialogResult = Windows.Forms.DialogResult.Cancel
+        DialogResult = System.Windows.Forms.DialogResult.Cancel
         Close()
     End Sub
 
@@ -129,7 +129,7 @@ Public Class frmCustomScheduleAttributes
         ' Runs only after all five lists have been rewritten from the dialog.
         Schedule.SaveCustomColumns()
 
-        DialogResult = Windows.Forms.DialogResult.OK
+        DialogResult = System.Windows.Forms.DialogResult.OK
         Close()
     End Sub
 

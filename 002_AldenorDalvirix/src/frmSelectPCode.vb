@@ -210,7 +210,7 @@ Public Class frmSelectPCode
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
 
@@ -220,7 +220,7 @@ Public Class frmSelectPCode
             DalvirixMessageBox.ShowMessage("Please Select a Programming Code.")
             Exit Sub
         End If
-        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
 

@@ -169,7 +169,7 @@ Public Class frmSetupCode
 
         Dim pb As New PictureBox
         Dim img As Image
-        img = Image.FromFile(Aldenor.IO.SwFile.ApplicationPathWithTrailingSlash() & "Resources\" & infoSheetName)
+        img = Image.FromFile((Aldenor.IO.SwFile.ApplicationPathWithTrailingSlash() & "Resources\" & infoSheetName).Replace("\", "/"))
         pb.Image = img
         pb.Width = pb.Image.Width
         pb.Height = pb.Image.Height

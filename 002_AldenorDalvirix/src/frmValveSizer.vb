@@ -263,6 +263,10 @@ Public Class frmValveSizer
         ActivePartSelector.CancelEditScheduleRow()
     End Sub
 
+    Private Sub txtProject_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtProjectName.TextChanged, txtProjectReference.TextChanged, txtProjectCreatedBy.TextChanged
+        DalvirixGlobals.Current.ProjectIsDirty = True
+    End Sub
+
     Private Sub btnClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClearForm.Click
         ClearFormFilters()
     End Sub
@@ -971,7 +975,7 @@ FunctionExit:
 
 #End Region
 
-    Private Sub mnuPartsDamperActuatorRetrofit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPartsDamperActuatorRetrofit.CheckedChanged
+    Private Sub mnuPartsDamperActuatorRetrofit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If CType(sender, ToolStripMenuItem).Checked Then
             Me.mnuPartsWaterAssembly.Checked = False
             Me.mnuPartsDamperActuator.Checked = False

@@ -181,7 +181,7 @@ Public Class uctDalvirixSchedule
             .HeaderText = ""
             .UseColumnTextForButtonValue = False
             .MinimumWidth = 25
-            .Image = Image.FromFile(Aldenor.IO.SwFile.ApplicationPathWithTrailingSlash & "Resources/arrow.bmp")
+            .Image = Image.FromFile((Aldenor.IO.SwFile.ApplicationPathWithTrailingSlash & "Resources/arrow.bmp").Replace("\", "/"))
         End With
         dgv.Columns.Add(dgvButtonColumn)
 
@@ -192,7 +192,7 @@ Public Class uctDalvirixSchedule
             .HeaderText = ""
             .UseColumnTextForButtonValue = False
             .MinimumWidth = 25
-            .Image = Image.FromFile(Aldenor.IO.SwFile.ApplicationPathWithTrailingSlash & "Resources/delete.bmp")
+            .Image = Image.FromFile((Aldenor.IO.SwFile.ApplicationPathWithTrailingSlash & "Resources/delete.bmp").Replace("\", "/"))
         End With
         dgv.Columns.Add(dgvButtonColumn)
 
@@ -990,7 +990,7 @@ Public Class uctDalvirixSchedule
         Return DataManager.ValidateAssembliesForSaving()
     End Function
 
-    Public Function LoadSchedulesFromXml(valves As ValveTable, xmlDoc As Xml.XmlDocument, intRegion As DalvirixRegion) As String
+    Public Function LoadSchedulesFromXml(valves As ValveTable, xmlDoc As System.Xml.XmlDocument, intRegion As DalvirixRegion) As String
         Return DataManager.LoadSchedulesFromXml(valves, xmlDoc, intRegion)
     End Function
 
@@ -999,9 +999,9 @@ Public Class uctDalvirixSchedule
         UpdatePrices()
     End Sub
 
-    Public Function CreateBelXmlDocument() As Xml.XmlDocument
+    Public Function CreateBelXmlDocument() As System.Xml.XmlDocument
         Dim beProj As DalvirixProject
-        Dim xmlDoc As Xml.XmlDocument
+        Dim xmlDoc As System.Xml.XmlDocument
 
         beProj = New DalvirixProject(ValveSizer, DataManager)
         xmlDoc = beProj.CreateBelXmlDocument

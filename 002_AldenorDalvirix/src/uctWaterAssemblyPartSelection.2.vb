@@ -20,7 +20,6 @@ Partial Public Class uctWaterAssemblyPartSelection
     LoadDropDownFromEnumeration(cbxPipeSize, "ValveBodySize", True, False)
 
     AddHandler cbxMedium.SelectedIndexChanged, AddressOf cbxValves_SelectedIndexChanged
-    AddHandler cbxApplication.SelectedIndexChanged, AddressOf cbxValves_SelectedIndexChanged
     AddHandler cbxControl.SelectedIndexChanged, AddressOf cbxActuators_SelectedIndexChanged
     AddHandler cbxPipeSize.SelectedIndexChanged, AddressOf cbxPipeSize_SelectedIndexChanged
 
@@ -571,7 +570,7 @@ Partial Public Class uctWaterAssemblyPartSelection
       ' Numbers joined with & use the current culture, while RowFilter expects "." as the decimal
       ' point. Every occurrence of the separator in the clause is replaced, so a clause containing
       ' other commas must pass boolIgnoreDecimalSeperator.
-      Return strFilter & strClause.Replace(SwCulture.DecimalSeperator, ".") & " "
+      Return strFilter & strClause.Replace(Global.Globalization.SwCulture.DecimalSeparator, ".") & " "
     End If
 
   End Function

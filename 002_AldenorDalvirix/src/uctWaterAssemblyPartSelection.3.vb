@@ -333,9 +333,7 @@ Partial Public Class uctWaterAssemblyPartSelection
         For Each cvtControl As Control In dgvValves.Controls
             If TypeOf cvtControl Is ScrollBar Then
                 objScrollBar = CType(cvtControl, ScrollBar)
-                ' The vertical scroll bar is told apart from the horizontal one only by its
-                ' AccessibleName.
-                If objScrollBar.AccessibleName.Contains("Vertical") Then Exit For
+                If TypeOf objScrollBar Is VScrollBar Then Exit For
                 objScrollBar = Nothing
             End If
         Next
@@ -386,6 +384,7 @@ Partial Public Class uctWaterAssemblyPartSelection
         Me.IgnoreEffectiveDpv += 1
 
         'Clear grid view source before changing column count
+        dgvValvesEffectiveDpv.DataSource = Nothing
         dgvValvesEffectiveDpv.Columns.Clear()
 
         Dim boolResetEffectiveDpv As Boolean = Me.IsButterflyValveTypeOnlyAm

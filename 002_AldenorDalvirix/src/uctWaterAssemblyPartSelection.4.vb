@@ -425,7 +425,7 @@ Partial Public Class uctWaterAssemblyPartSelection
         ConfigureApplicationMode(True)
     End Sub
 
-    Private Sub cbxPipeSize_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbxApplication.SelectedIndexChanged
+    Private Sub cbxPipeSize_SelectedIndexChanged(sender As Object, e As EventArgs)
         ' Cv values are adjusted with group updates suppressed, then the valves are filtered
         ' once.
         IgnoreValveGroup += 1
@@ -534,7 +534,7 @@ Partial Public Class uctWaterAssemblyPartSelection
                     ' is saved as True, this warning is skipped on later adds.
                     DalvirixGlobals.Current.IniFile.WriteEntry("Application", "IgnoreNoDiscWarning", frmWarning.chkConfirmAsk.Checked.ToString)
                     ' Cancel aborts the add. Any other result continues to the schedule.
-                    If dr = Windows.Forms.DialogResult.Cancel Then
+                    If dr = System.Windows.Forms.DialogResult.Cancel Then
                         Exit Sub
                     End If
                 End If

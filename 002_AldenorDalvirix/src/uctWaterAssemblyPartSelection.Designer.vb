@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class uctWaterAssemblyPartSelection
     Inherits DalvirixPartSelector
 
@@ -552,7 +553,6 @@ Partial Class uctWaterAssemblyPartSelection
         Me.dgvValvesGroup.RowHeadersDefaultCellStyle = DataGridViewCellStyle7
         Me.dgvValvesGroup.RowHeadersVisible = False
         Me.dgvValvesGroup.ScrollBars = System.Windows.Forms.ScrollBars.None
-        Me.dgvValvesGroup.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.ColumnHeaderSelect
         Me.dgvValvesGroup.Size = New System.Drawing.Size(305, 155)
         Me.dgvValvesGroup.TabIndex = 15
         '
@@ -611,6 +611,7 @@ Partial Class uctWaterAssemblyPartSelection
         Me.dgcTrim.ReadOnly = True
         Me.dgcTrim.Resizable = System.Windows.Forms.DataGridViewTriState.[True]
         Me.dgcTrim.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
+        Me.dgvValvesGroup.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.ColumnHeaderSelect
         '
         'cbxBodyRating
         '

@@ -22,6 +22,27 @@ Partial Public Class uctWaterAssemblyPartSelection
     Friend WithEvents dgcProtection As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents dgcDatasheet As System.Windows.Forms.DataGridViewTextBoxColumn
 
+    Private mvarWaterText As String
+    Private mvarSteamText As String
+    Private mvarIgnoreValveFilter As Integer
+    Private mvarIgnoreValveGroup As Integer
+    Private mvarIgnoreActuatorFilter As Integer
+    Private mvarIgnoreEffectiveDpv As Integer
+    Private mvarIgnoreCvInputChanges As Boolean
+    Private mvarValveComboBoxes As New Dictionary(Of String, ComboBox)
+    Private mvarActuatorComboBoxes As New Dictionary(Of String, ComboBox)
+    Private mvarAutoSelectedComboBoxes As New List(Of String)
+    Private mvarValves As ValveTable
+    Private mvarValvesDataView As DataView
+    Private mvarActuatorsDataView As DataView
+    Private mvarWasPressureIndependent As Boolean
+    Private mvarWasNotSteam As Boolean
+    Private mvarCalculationsForm As frmCalculations
+    Private mvarCountOfSelectedValveTypes As Integer
+    Private mvarButterflyValveTypeSelected As Boolean
+    Private mvarPiccvTypeSelected As Boolean
+    Private mvarPreviouslySelectedActuator As String = String.Empty
+
 #Region " Properties "
     ''' <summary>
     ''' This selector serves water, pressure independent water and steam assemblies; ApplicationMode
@@ -445,7 +466,7 @@ Partial Public Class uctWaterAssemblyPartSelection
 #Region " Methods "
 
 #Region " Form Events "
-    Private Sub uctWaterValveSelection_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub uctWaterValveSelection_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ' Region settings from DalvirixGlobals are only available at run time, so the designer
         ' skips loading.
         If Me.DesignMode Then Return
@@ -474,14 +495,14 @@ Partial Public Class uctWaterAssemblyPartSelection
 
         ' The datasheet column keeps its blue underlined look when selected, so it stays
         ' recognizable as a link.
-        dgcDatasheet.DefaultCellStyle.ForeColor = Drawing.Color.Blue
-        dgcDatasheet.DefaultCellStyle.SelectionForeColor = Drawing.Color.Blue
-        dgcDatasheet.DefaultCellStyle.Font = New Drawing.Font(dgvActuators.DefaultCellStyle.Font, FontStyle.Underline)
+        dgcDatasheet.DefaultCellStyle.ForeColor = System.Drawing.Color.Blue
+        dgcDatasheet.DefaultCellStyle.SelectionForeColor = System.Drawing.Color.Blue
+        dgcDatasheet.DefaultCellStyle.Font = New System.Drawing.Font(dgvActuators.DefaultCellStyle.Font, FontStyle.Underline)
 
-        Dim w_txtFlow As New SwTextboxWrapper(Me.txtFlow, SwTextboxWrapper.SwTextboxValidationType.DoubleType, -1)
-        Dim w_txtDifferentialPressure As New SwTextboxWrapper(Me.txtDiffPressure, SwTextboxWrapper.SwTextboxValidationType.DoubleType, -1)
-        Dim w_txtOutletPressure As New SwTextboxWrapper(Me.txtOutletPressure, SwTextboxWrapper.SwTextboxValidationType.DoubleType, -1)
-        Dim w_txtCvKvs As New SwTextboxWrapper(Me.txtCv, SwTextboxWrapper.SwTextboxValidationType.DoubleType, -1)
+        Dim w_txtFlow As New SwTextboxWrapper(Me.txtFlow, SwTextboxWrapper.SwTextboxValidationType.ValidateReal, -1)
+        Dim w_txtDifferentialPressure As New SwTextboxWrapper(Me.txtDiffPressure, SwTextboxWrapper.SwTextboxValidationType.ValidateReal, -1)
+        Dim w_txtOutletPressure As New SwTextboxWrapper(Me.txtOutletPressure, SwTextboxWrapper.SwTextboxValidationType.ValidateReal, -1)
+        Dim w_txtCvKvs As New SwTextboxWrapper(Me.txtCv, SwTextboxWrapper.SwTextboxValidationType.ValidateReal, -1)
 
         Me.ValveSizer.AdjustControlPositioning(Me.btnUpdateSchedule, btnAddToSchedule)
 
@@ -520,19 +541,19 @@ Partial Public Class uctWaterAssemblyPartSelection
                 Me.ValveSizer.SetControlsVisible(New Control() {lblTrim, cbxTrim, lblLimits, cbxLimitsDiffPressure, lblPipeSize, cbxPipeSize}, False)
 
                 'Need to make the Body Size and Body Rating boxes align with the Pattern and Connection boxes
-                lblBodyRating.Location = New Drawing.Point(lblPattern.Location.X, lblBodyRating.Location.Y)
+                lblBodyRating.Location = New System.Drawing.Point(lblPattern.Location.X, lblBodyRating.Location.Y)
                 lblBodyRating.Width = lblPattern.Width
-                cbxBodyRating.Location = New Drawing.Point(cbxPattern.Location.X, cbxBodyRating.Location.Y)
+                cbxBodyRating.Location = New System.Drawing.Point(cbxPattern.Location.X, cbxBodyRating.Location.Y)
                 cbxBodyRating.Width = cbxPattern.Width
 
-                lblBodySize.Location = New Drawing.Point(lblValveConnection.Location.X, lblBodySize.Location.Y)
+                lblBodySize.Location = New System.Drawing.Point(lblValveConnection.Location.X, lblBodySize.Location.Y)
                 lblBodySize.Width = lblValveConnection.Width
-                cbxBodySize.Location = New Drawing.Point(cbxConnection.Location.X, cbxBodySize.Location.Y)
+                cbxBodySize.Location = New System.Drawing.Point(cbxConnection.Location.X, cbxBodySize.Location.Y)
                 cbxBodySize.Width = cbxConnection.Width
 
                 'Move Leakage Rate to the line of Limits
-                lblLeakageRate.Location = New Drawing.Point(lblLeakageRate.Location.X, lblLimits.Location.Y)
-                cbxLeakageRate.Location = New Drawing.Point(cbxLeakageRate.Location.X, cbxLimitsDiffPressure.Location.Y)
+                lblLeakageRate.Location = New System.Drawing.Point(lblLeakageRate.Location.X, lblLimits.Location.Y)
+                cbxLeakageRate.Location = New System.Drawing.Point(cbxLeakageRate.Location.X, cbxLimitsDiffPressure.Location.Y)
 
         End Select
 

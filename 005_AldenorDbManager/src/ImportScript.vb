@@ -919,7 +919,7 @@ ErrorExit:
                 ' Manufacturer is tested first, so a property flagged as both manufacturer and
                 ' vendor filters on IsMfg only.
                 If (qLibProp.CompanyTypes <> QLibPropertyCompanyTypes.None) Then
-                    If ((qLibProp.CompanyTypes And QLibPropertyCompanyTypes.Manufacturer) > 0) Then
+                    If ((qLibProp.CompanyTypes And QLibPropertyCompanyTypes.Mfg) > 0) Then
                         strQuery &= " WHERE [Companies].IsMfg = True"
                     ElseIf ((qLibProp.CompanyTypes And QLibPropertyCompanyTypes.Vendor) > 0) Then
                         strQuery &= " WHERE [Companies].IsVendor = True"

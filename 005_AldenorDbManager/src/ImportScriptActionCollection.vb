@@ -64,7 +64,7 @@ Public Class ImportScriptActionCollection
   Public Shadows Function GetEnumerator() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
     Return mcoll.GetEnumerator
   End Function
-  Public ReadOnly Property Item(ByVal intIndex As Integer) As ImportScriptAction
+  Default Public ReadOnly Property Item(ByVal intIndex As Integer) As ImportScriptAction
     Get
       If intIndex <= 0 Or intIndex > mcoll.Count Then
         Return Nothing
@@ -73,7 +73,7 @@ Public Class ImportScriptActionCollection
       End If
     End Get
   End Property
-  Public ReadOnly Property Item(ByVal strKey As String) As ImportScriptAction
+  Default Public ReadOnly Property Item(ByVal strKey As String) As ImportScriptAction
     Get
       Try
         Dim objItem As ImportScriptAction

@@ -21,7 +21,7 @@ Public Class ImportWizard
     ''' read tries again.
     ''' </summary>
     Private mvarQLib As QLibrary
-    Private mvarApplicationIcon As Drawing.Icon
+    Private mvarApplicationIcon As System.Drawing.Icon
     Private mvarApplicationTitle As String
     Private mvarDbManagerPath As String
     Private mvarCurrentDatabaseFile As String
@@ -48,39 +48,39 @@ Public Class ImportWizard
         Dim listImportWizardActionType As New List(Of ImportWizardActionType)
 
         Select Case intActionGroup
-            Case ImportWizardActionTypeGroup.AddNewRecords
+            Case ImportWizardActionTypeGroup.AddingBasicParts
                 listImportWizardActionType.Add(ImportWizardActionType.AddCompanies)
                 listImportWizardActionType.Add(ImportWizardActionType.AddDiscountMultipliers)
                 listImportWizardActionType.Add(ImportWizardActionType.AddNewParts)
                 listImportWizardActionType.Add(ImportWizardActionType.AddNewPartsExtended)
             ' Detail actions exist only as Add variants; no Update or Delete detail action is
             ' listed.
-            Case ImportWizardActionTypeGroup.AddDetailRecords
+            Case ImportWizardActionTypeGroup.AddingComplexParts
                 listImportWizardActionType.Add(ImportWizardActionType.AddSensorDetail)
                 listImportWizardActionType.Add(ImportWizardActionType.AddActuatorDetail)
                 listImportWizardActionType.Add(ImportWizardActionType.AddValveBodyDetail)
                 listImportWizardActionType.Add(ImportWizardActionType.AddValveAssemblyDetail)
             ' DeleteExistingParts sits in this group, and ActionTypeIsUpdateOrDeleteAction
             ' treats it like the Update actions.
-            Case ImportWizardActionTypeGroup.UpdateExistingRecords
+            Case ImportWizardActionTypeGroup.UpdatingParts
                 listImportWizardActionType.Add(ImportWizardActionType.UpdateCompanies)
                 listImportWizardActionType.Add(ImportWizardActionType.UpdateDiscountMultipliers)
                 listImportWizardActionType.Add(ImportWizardActionType.UpdateExistingParts)
                 listImportWizardActionType.Add(ImportWizardActionType.UpdateExistingPartsExtended)
                 listImportWizardActionType.Add(ImportWizardActionType.DeleteExistingParts)
-            Case ImportWizardActionTypeGroup.UpdatePartItemCodes
+            Case ImportWizardActionTypeGroup.SystemTables
                 listImportWizardActionType.Add(ImportWizardActionType.AddPartItemCodes)
                 listImportWizardActionType.Add(ImportWizardActionType.AddItemCodePoints)
                 listImportWizardActionType.Add(ImportWizardActionType.AddItemCodePointTypes)
                 listImportWizardActionType.Add(ImportWizardActionType.UpdatePartItemCodes)
                 listImportWizardActionType.Add(ImportWizardActionType.UpdateItemCodePoints)
                 listImportWizardActionType.Add(ImportWizardActionType.UpdateItemCodePointTypes)
-            Case ImportWizardActionTypeGroup.UpdateWireParts
+            Case ImportWizardActionTypeGroup.WireTagParts
                 listImportWizardActionType.Add(ImportWizardActionType.AddWireParts)
                 listImportWizardActionType.Add(ImportWizardActionType.AddWireTypes)
                 listImportWizardActionType.Add(ImportWizardActionType.UpdateWireParts)
                 listImportWizardActionType.Add(ImportWizardActionType.UpdateWireTypes)
-            Case ImportWizardActionTypeGroup.UpdateLookupTables
+            Case ImportWizardActionTypeGroup.AdditionalActions
                 listImportWizardActionType.Add(ImportWizardActionType.LoadLookupTable)
         End Select
         Return listImportWizardActionType
@@ -89,7 +89,7 @@ Public Class ImportWizard
     ''' Only stores the arguments; nothing is opened or checked here. The database file is first
     ''' used when QLib is read.
     ''' </summary>
-    Public Sub New(ByVal strApplicationTitle As String, ByVal iconApplicationIcon As Drawing.Icon, _
+    Public Sub New(ByVal strApplicationTitle As String, ByVal iconApplicationIcon As System.Drawing.Icon, _
                    ByVal strCurrentDatabaseFile As String, ByVal iniFile As SwIniFile, _
                    ByVal strIniFileSection As String, ByVal strDbManagerPath As String)
         Me.ApplicationTitle = strApplicationTitle
@@ -101,11 +101,11 @@ Public Class ImportWizard
     End Sub
 #Region " Imported Properties "
 
-    Public Property ApplicationIcon() As Drawing.Icon
+    Public Property ApplicationIcon() As System.Drawing.Icon
         Get
             Return mvarApplicationIcon
         End Get
-        Set(ByVal Value As Drawing.Icon)
+        Set(ByVal Value As System.Drawing.Icon)
             mvarApplicationIcon = Value
         End Set
     End Property

@@ -152,8 +152,8 @@ Public Class QLibrary
     ''' </summary>
     Public Shared Function ParseXml(ByVal xmlLibrary As System.Xml.XmlElement, ByRef strError As String) As QLibrary
         Dim qlib As New QLibrary
-        qlib.LibraryName = xmlLibrary.GetAttributeValue("name", "qlibrary")
-        qlib.Version = xmlLibrary.GetAttributeInteger("version", 2)
+        qlib.LibraryName = SwXml.GetAttributeValue(xmlLibrary, "name", "qlibrary")
+        qlib.Version = SwXml.GetAttributeInteger(xmlLibrary, "version", 2)
 
         Dim xmlChild As System.Xml.XmlElement
         Dim strName As String
@@ -327,9 +327,9 @@ Public Class QLibrary
             Select Case qlPropertyValue.PvTable
                 Case "", "E"
                     strSql = "INSERT INTO _PropertyValues_Enum (PropertyID, PropertyValue, PropertyDisplayValue) " & _
-                            qlProperty.PropertyID.StrSqlParam(False) & _
-                            qlPropertyValue.PropertyValue.StrSqlParam(False) & _
-                            qlPropertyValue.PropertyDisplayValue.StrSqlParam(True) & ")"
+                            SwString.StrSqlParam(qlProperty.PropertyID, False) & _
+                            SwString.StrSqlParam(qlPropertyValue.PropertyValue, False) & _
+                            SwString.StrSqlParam(qlPropertyValue.PropertyDisplayValue, True) & ")"
                     ' A blank table code is stored as "E", so the object records which table
                     ' received its row.
                     qlPropertyValue.PvTable = "E"
@@ -338,8 +338,8 @@ Public Class QLibrary
                     strSqlSelect = "SELECT MAX(PVID) AS MaxPVID FROM _PropertyValues_Enum"
                 Case "S"
                     strSql = "INSERT INTO _PropertyValues_String32 (PropertyID, PropertyValue) " & _
-                            qlProperty.PropertyID.StrSqlParam(False) & _
-                            qlPropertyValue.PropertyValue.StrSqlParam(True) & ")"
+                            SwString.StrSqlParam(qlProperty.PropertyID, False) & _
+                            SwString.StrSqlParam(qlPropertyValue.PropertyValue, True) & ")"
                     strSqlSelect = "SELECT MAX(PVID) AS MaxPVID FROM _PropertyValues_String32"
                 Case "I"
                     Exit Do

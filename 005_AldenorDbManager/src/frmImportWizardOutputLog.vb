@@ -12,7 +12,7 @@ Partial Public Class frmImportWizardOutputLog
   End Sub
 
   Public Sub Initialize(ByVal mlResults As Types.SwMessageCollection, _
-                        ByVal icon As Drawing.Icon)
+                        ByVal icon As System.Drawing.Icon)
     Me.Icon = icon
     Me.rtfResults.Text = mlResults.GetMessageLog(False, vbCrLf)
 

@@ -523,7 +523,7 @@ Public Class frmImportWizardSet
         For Each anAction As ImportWizardAction In Actions
             If anAction.IsEnabled Then
                 Select Case anAction.ActionType
-                    Case ImportWizardActionType.AddCompanyRecords
+                    Case ImportWizardActionType.AddCompanies
                         Dim xmlFields As System.Xml.XmlElement = Nothing
                         xmlAction = GenerateImportScriptActionDeleteRecords(xmlDoc, anAction, "Companies", "Removing old Companies in Database '" + DatabaseName + "'")
                         xmlActions.AppendChild(xmlAction)
@@ -546,10 +546,10 @@ Public Class frmImportWizardSet
 
                         xmlAction = GenerateImportScriptActionImportRecords(xmlDoc, anAction, "DiscountMultipliers", "Adding New Discount Multipliers to Database '" + DatabaseName + "'", xmlFields)
                         xmlActions.AppendChild(xmlAction)
-                    Case ImportWizardActionType.AddSensorDetail, ImportWizardActionType.AddActuatorDetail
+                    Case ImportWizardActionType.AddNewParts, ImportWizardActionType.AddNewPartsExtended
                         Dim xmlFields As System.Xml.XmlElement = Nothing
 
-                        ' If we are importing both, we only want to delete the parts once before adding Sensor and Actuator, otherwise we would end up with 'part added', 'part deleted by actuator add', 
+                        ' If we are importing both, we only want to delete the parts once before adding both, otherwise the second add would delete the parts the first one added
                         If PartsDeleted = False Then
                             xmlAction = GenerateImportScriptActionDeleteRecords(xmlDoc, anAction, "Parts", "Removing old Parts in Database '" + DatabaseName + "'")
                             xmlActions.AppendChild(xmlAction)
@@ -558,7 +558,7 @@ Public Class frmImportWizardSet
 
                         xmlAction = GenerateImportScriptActionImportRecords(xmlDoc, anAction, "Parts", "Adding New Parts to Database '" + DatabaseName + "'", xmlFields)
                         xmlActions.AppendChild(xmlAction)
-                    Case ImportWizardActionType.UpdateCompanyRecords
+                    Case ImportWizardActionType.UpdateCompanies
                         Dim xmlKeyField, xmlFields As System.Xml.XmlElement
                         Dim keyFields As String = "PartDbCompanyCode"
                         xmlAction = GenerateImportScriptActionUpdateRecords(xmlDoc, anAction, "Companies", keyFields, "Updating Company Records in Database '" + DatabaseName + "'", xmlFields)
@@ -575,14 +575,14 @@ Public Class frmImportWizardSet
                         xmlActions.AppendChild(xmlAction)
                         xmlKeyField = SwXml.FindChildElementByAttributeValue(xmlFields, "name", "DatabaseName")
                         xmlFields.RemoveChild(xmlKeyField)
-                    Case ImportWizardActionType.UpdateSensorDetail, ImportWizardActionType.UpdateActuatorDetail
+                    Case ImportWizardActionType.UpdateExistingParts, ImportWizardActionType.UpdateExistingPartsExtended
                         Dim xmlFields As System.Xml.XmlElement = Nothing
                         ' Parts keep the DatabaseName field because it is part of the key, so only
                         ' rows of this database name are matched.
                         Dim keyFields As String = "DatabaseName;MfgID;MfgPartNumber"
                         xmlAction = GenerateImportScriptActionUpdateRecords(xmlDoc, anAction, "Parts", keyFields, "Updating Parts in Database '" + DatabaseName + "'", xmlFields)
                         xmlActions.AppendChild(xmlAction)
-                    Case ImportWizardActionType.DeleteSensorDetail
+                    Case ImportWizardActionType.DeleteExistingParts
                         Dim xmlFields As System.Xml.XmlElement = Nothing
                         Dim keyFields As String = "DatabaseName;MfgID;MfgPartNumber"
                         ' This reuses the import element with querytype "delete", so only source
@@ -601,15 +601,15 @@ Public Class frmImportWizardSet
                         GenerateImportScriptActionAddPartPropsRecords(xmlDoc, anAction, xmlActions, "PartProps_ItemCodePointTypes", "Item Code Point Types")
                     Case ImportWizardActionType.UpdateItemCodePointTypes
                         GenerateImportScriptActionUpdatePartPropsRecords(xmlDoc, anAction, xmlActions, "PartProps_ItemCodePointTypes", "Item Code Point Types", "ItemCode;PointName")
-                    Case ImportWizardActionType.AddWirePartTypeData
+                    Case ImportWizardActionType.AddWireParts
                         GenerateImportScriptActionAddPartPropsRecords(xmlDoc, anAction, xmlActions, "PartProps_WireParts", "Wire Parts")
-                    Case ImportWizardActionType.UpdateWirePartTypeData
+                    Case ImportWizardActionType.UpdateWireParts
                         GenerateImportScriptActionUpdatePartPropsRecords(xmlDoc, anAction, xmlActions, "PartProps_WireParts", "Wire Parts", "MfgID;MfgPartNumber")
-                    Case ImportWizardActionType.AddWireTypeData
+                    Case ImportWizardActionType.AddWireTypes
                         GenerateImportScriptActionAddPartPropsRecords(xmlDoc, anAction, xmlActions, "PartProps_WireTypes", "Wire Types")
-                    Case ImportWizardActionType.UpdateWireTypeData
+                    Case ImportWizardActionType.UpdateWireTypes
                         GenerateImportScriptActionUpdatePartPropsRecords(xmlDoc, anAction, xmlActions, "PartProps_WireTypes", "Wire Types", "WireType")
-                    Case ImportWizardActionType.AddSensorTypeData
+                    Case ImportWizardActionType.AddSensorDetail
                         Dim xmlFields As System.Xml.XmlElement = Nothing
                         If SensorsDeleted = False Then
                             xmlAction = GenerateImportScriptActionDeleteRecords(xmlDoc, anAction, "Parts_Sensors", "Removing old Sensor Records in Database '" + DatabaseName + "'")
@@ -625,7 +625,7 @@ Public Class frmImportWizardSet
 
                         ' Remove the temp fields
                         anAction.Fields.RemoveTemporaryFields()
-                    Case ImportWizardActionType.AddValveBodyTypeData
+                    Case ImportWizardActionType.AddValveBodyDetail
                         Dim xmlFields As System.Xml.XmlElement = Nothing
                         If ValveBodiesDeleted = False Then
                             xmlAction = GenerateImportScriptActionDeleteRecords(xmlDoc, anAction, "Parts_ValveBodies", "Removing old Valve Body Records in Database '" + DatabaseName + "'")
@@ -635,7 +635,7 @@ Public Class frmImportWizardSet
 
                         xmlAction = GenerateImportScriptActionImportRecords(xmlDoc, anAction, "Parts_ValveBodies", "Adding New Valve Body Records for the Parts to Database '" + DatabaseName + "'", xmlFields)
                         xmlActions.AppendChild(xmlAction)
-                    Case ImportWizardActionType.AddActuatorTypeData
+                    Case ImportWizardActionType.AddActuatorDetail
                         Dim xmlFields As System.Xml.XmlElement = Nothing
                         If ActuatorsDeleted = False Then
                             xmlAction = GenerateImportScriptActionDeleteRecords(xmlDoc, anAction, "Parts_Actuators", "Removing old Actuator Records in Database '" + DatabaseName + "'")
@@ -650,7 +650,7 @@ Public Class frmImportWizardSet
                         xmlActions.AppendChild(xmlAction)
 
                         anAction.Fields.RemoveTemporaryFields()
-                    Case ImportWizardActionType.AddValveAssemblyTypeData
+                    Case ImportWizardActionType.AddValveAssemblyDetail
                         Dim xmlFields As System.Xml.XmlElement = Nothing
                         If ValveAssembliesDeleted = False Then
                             xmlAction = GenerateImportScriptActionDeleteRecords(xmlDoc, anAction, "Parts_ValveAssemblies", "Removing old Valve Assembly Records in Database '" + DatabaseName + "'")

@@ -87,7 +87,7 @@ CleanUp:
                 GoTo CleanUp
             End If
             Dim visShape As Microsoft.Office.Interop.Visio.Shape = visPage.Drop(visMaster, xPos, yPos)
-            Dim dsShp As New VeltaLiaDsShape(visShape)
+            Dim dsShp As New DsShape(visShape)
             Dim shpWidth As Double = dsShp.Width
             Dim shpHeight As Double = dsShp.Height
             ' The shape is dropped first so its size can be read, then moved. 17 is the ledger
@@ -124,7 +124,7 @@ CleanUp:
 CleanUp:
         Return [error]
     End Function
-    Private Sub FillInShapeValues(ByVal dsShp As VeltaLiaDsShape)
+    Private Sub FillInShapeValues(ByVal dsShp As DsShape)
         Dim [ERROR] As String = String.Empty
         Dim dsCtrlr As DsUcController = DsUcControllerDictionary.GetController(dsShp, [ERROR])
         If [ERROR] <> String.Empty Then
@@ -319,7 +319,7 @@ CleanUp:
             [error] = "Unable to find Pz Connection string in Aldenor Studio.ini file"
             GoTo CleanUp
         End If
-        Dim db As New SwDbConnection(SwDbNetProvider.SQLServer, connectionString)
+        Dim db As New SwDbConnection(SwDbNetProvider.Sql, connectionString)
 
         ' Rows carrying this TempCode are deleted first, so a rerun replaces the earlier upload
         ' instead of adding to it.

@@ -195,7 +195,7 @@ Public Class frmMain
                             ' The file is opened through the node's Files tab first. If that
                             ' throws, the shell opens the path directly. Either path can leave pr
                             ' as Nothing, which falls back to polling the file lock.
-                            Dim pr As Diagnostics.Process = Nothing
+                            Dim pr As System.Diagnostics.Process = Nothing
                             Try
                                 Dim tb As VeltaLiaTabPageUctFiles = qtNode.GetTabPageUctFiles()
                                 tb.QtNode = qtNode
@@ -217,7 +217,7 @@ Public Class frmMain
                             If pr Is Nothing Then
                                 Do
                                     Try
-                                        Dim f As IO.FileStream = System.IO.File.Open(qtFile.FileFullPath, System.IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.None)
+                                        Dim f As System.IO.FileStream = System.IO.File.Open(qtFile.FileFullPath, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.None)
                                         f.Close()
                                     Catch ex As Exception
                                         Threading.Thread.Sleep(5000)

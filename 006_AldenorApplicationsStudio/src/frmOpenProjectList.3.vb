@@ -402,7 +402,7 @@ Partial Public Class frmOpenProjectList
         End Get
     End Property
 
-    Private Sub btnNew_Click(sender As Object, e As EventArgs)
+    Private Sub btnNew_Click(sender As Object, e As EventArgs) Handles btnNew.Click
         ShowNewProjectForm()
     End Sub
 
@@ -465,7 +465,7 @@ ErrorDisplay:
         Return dr
     End Function
 
-    Private Sub btnImportDs2005_Click(sender As Object, e As EventArgs)
+    Private Sub btnImportDs2005_Click(sender As Object, e As EventArgs) Handles btnImportDs2005.Click
 
         ' Hover is suppressed while the import dialog is open.
         DisableHover = True
@@ -483,7 +483,7 @@ ErrorDisplay:
 
     End Sub
 
-    Private Sub btnOpenLocalProject_Click(sender As Object, e As EventArgs)
+    Private Sub btnOpenLocalProject_Click(sender As Object, e As EventArgs) Handles btnOpenLocalProject.Click
         OpenSelectedLocalProject(Nothing, Nothing)
     End Sub
 
@@ -532,7 +532,7 @@ ErrorDisplay:
         frmMain.LoadProject(qtProject)
     End Sub
 
-    Private Sub btnAddToServer_Click(sender As Object, e As EventArgs)
+    Private Sub btnAddToServer_Click(sender As Object, e As EventArgs) Handles btnAddToServer.Click
         AddProjectToServer(Nothing, Nothing)
     End Sub
 
@@ -552,7 +552,7 @@ ErrorDisplay:
         PopulateListViews()
     End Sub
 
-    Private Sub btnDeleteLocalProject_Click(sender As Object, e As EventArgs)
+    Private Sub btnDeleteLocalProject_Click(sender As Object, e As EventArgs) Handles btnDeleteLocalProject.Click
         DeleteLocalProject(Nothing, Nothing)
     End Sub
 
@@ -578,7 +578,7 @@ ErrorDisplay:
         LoadLocalProjetsListView()
     End Sub
 
-    Private Sub lvLocalProjects_DoubleClick(sender As Object, e As EventArgs)
+    Private Sub lvLocalProjects_DoubleClick(sender As Object, e As EventArgs) Handles lvLocalProjects.DoubleClick
         OpenSelectedLocalProject(Nothing, Nothing)
     End Sub
 
@@ -586,7 +586,7 @@ ErrorDisplay:
     ''' A click on an already-selected item raises no SelectedIndexChanged, so this rebuilds the
     ''' context menu anyway.
     ''' </summary>
-    Private Sub lvLocalProjects_Click(sender As Object, e As EventArgs)
+    Private Sub lvLocalProjects_Click(sender As Object, e As EventArgs) Handles lvLocalProjects.Click
         lvLocalProjects_SelectedIndexChanged(Nothing, Nothing)
     End Sub
 
@@ -605,12 +605,12 @@ ErrorDisplay:
 
     End Sub
 
-    Private Sub btnHideLocalProjects_Click(sender As Object, e As EventArgs)
+    Private Sub btnHideLocalProjects_Click(sender As Object, e As EventArgs) Handles btnHideLocalProjects.Click
         scLists.Panel1Collapsed = True
         btnViewLocalProjects.Visible = True
     End Sub
 
-    Private Sub btnViewLocalProjects_Click(sender As Object, e As EventArgs)
+    Private Sub btnViewLocalProjects_Click(sender As Object, e As EventArgs) Handles btnViewLocalProjects.Click
         scLists.Panel1Collapsed = False
         btnViewLocalProjects.Visible = False
     End Sub
@@ -757,11 +757,11 @@ ErrorDisplay:
         End Get
     End Property
 
-    Private Sub btnOpenNetworkProject_Click(sender As Object, e As EventArgs)
+    Private Sub btnOpenNetworkProject_Click(sender As Object, e As EventArgs) Handles btnOpenNetworkProject.Click
         OpenServerProject()
     End Sub
 
-    Private Sub lvlvServerProjects_DoubleClick(sender As Object, e As EventArgs)
+    Private Sub lvlvServerProjects_DoubleClick(sender As Object, e As EventArgs) Handles lvServerProjects.DoubleClick
         OpenServerProject()
     End Sub
 
@@ -770,19 +770,19 @@ ErrorDisplay:
         CreateServerProjectContextMenu()
     End Sub
 
-    Private Sub lvServerProjects_Click(sender As Object, e As EventArgs)
+    Private Sub lvServerProjects_Click(sender As Object, e As EventArgs) Handles lvServerProjects.Click
         lvServerProjects_SelectedIndexChanged(Nothing, Nothing)
     End Sub
 
-    Private Sub btnUploadAll_Click(sender As Object, e As EventArgs)
+    Private Sub btnUploadAll_Click(sender As Object, e As EventArgs) Handles btnUploadAll.Click
         UploadAll()
     End Sub
 
-    Private Sub btnCleanupAllServerProjects_Click(sender As Object, e As EventArgs)
+    Private Sub btnCleanupAllServerProjects_Click(sender As Object, e As EventArgs) Handles btnCleanupAllServerProjects.Click
         CleanupLocalFiles(True)
     End Sub
 
-    Private Sub lvServerProjects_KeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub lvServerProjects_KeyDown(sender As Object, e As KeyEventArgs) Handles lvServerProjects.KeyDown
         If e.KeyCode = Keys.Enter Then
             OpenServerProject()
         End If

@@ -309,7 +309,7 @@ Cleanup:
         SaveProjectShortcutToFolder(qtProject, ShortcutFolder.Recent)
 
         Dim intNum As Integer
-        Dim lstFileNames As List(Of IO.FileInfo) = SwDirectory.DirectoryGetFileInfo(strRecentDir, "*.stcmd", False, "")
+        Dim lstFileNames As List(Of System.IO.FileInfo) = SwDirectory.DirectoryGetFileInfo(strRecentDir, "*.stcmd", False, "")
 
         ' With no file list nothing is pruned.
         If lstFileNames Is Nothing Then Exit Sub
@@ -322,7 +322,7 @@ Cleanup:
         ' Get a list and sort it by last saved date, then delete 
         ' everything over a certain existing file count. 
         For intNum = 50 To lstFileNames.Count - 1
-            Dim fiInfo As IO.FileInfo = lstFileNames(intNum)
+            Dim fiInfo As System.IO.FileInfo = lstFileNames(intNum)
             SwFile.FileDelete(fiInfo.FullName, False, "")
         Next
 
@@ -491,7 +491,7 @@ Cleanup:
         VeltaLiaMessageBox.ShowError(strError, "", False, "")
     End Sub
 
-    Private Sub btnOpenParentProject_Click(sender As Object, e As EventArgs)
+    Private Sub btnOpenParentProject_Click(sender As Object, e As EventArgs) Handles btnOpenParentProject.Click
         DisableHover = True
         If SelectedServerProject IsNot Nothing _
             AndAlso SelectedServerProject.ParentProjects IsNot Nothing _

@@ -13,7 +13,6 @@ Imports Aldenor.Qt.Node.Graph
 
 Imports System.Diagnostics.Process
 Imports System.IO
-Imports System.Windows
 Imports System.Collections.Generic
 
 #End Region
@@ -267,7 +266,7 @@ CleanupExit:
 
 #End Region
 
-  Private Sub txtFilterServerProjects_TextChanged(sender As Object, e As EventArgs)
+  Private Sub txtFilterServerProjects_TextChanged(sender As Object, e As EventArgs) Handles txtFilterServerProjects.TextChanged
     FilterServerProjects()
   End Sub
 
@@ -315,7 +314,7 @@ CleanupExit:
 
   End Sub
 
-  Private Sub txtFilterServerProjects_KeyDown(sender As Object, e As KeyEventArgs)
+  Private Sub txtFilterServerProjects_KeyDown(sender As Object, e As KeyEventArgs) Handles txtFilterServerProjects.KeyDown
     If e.KeyCode = Keys.Enter Then
       If lvServerProjects.Items.Count > 0 Then
         ' Enter opens the first visible project when none is selected.
@@ -364,7 +363,7 @@ CleanupExit:
     FilterServerProjects()
   End Sub
 
-  Private Sub btnClearFilters_Click(sender As Object, e As EventArgs)
+  Private Sub btnClearFilters_Click(sender As Object, e As EventArgs) Handles btnClearFilters.Click
     ' Suppresses every control's change handler, so the list reloads once below instead of once
     ' per control.
     mvarIgnoreFilterServerProjects = True
@@ -383,7 +382,7 @@ CleanupExit:
 
 #Region " Project Groups "
 
-  Private Sub btnProjectGroups_Click(sender As Object, e As EventArgs)
+  Private Sub btnProjectGroups_Click(sender As Object, e As EventArgs) Handles btnProjectGroups.Click
 
     Dim strResult As String = String.Empty
     ' Suppresses hover summaries while the modal dialog is open. Timer_Tick checks this flag.
@@ -444,7 +443,7 @@ CleanupExit:
 
 #Region " Project Summary Timer "
 
-  Public Sub lvServerProjects_MouseMove(sender As Object, e As EventArgs)
+  Public Sub lvServerProjects_MouseMove(sender As Object, e As EventArgs) Handles lvServerProjects.MouseMove
 
     If Not SwType.IsSameClassOrSubclass(sender, GetType(ListView)) Then Exit Sub
     Dim lvChanged As ListView = sender
@@ -482,7 +481,7 @@ CleanupExit:
 
   End Sub
 
-  Public Sub lvServerProjects_ItemMouseLeave(sender As Object, e As EventArgs)
+  Public Sub lvServerProjects_ItemMouseLeave(sender As Object, e As EventArgs) Handles lvServerProjects.MouseLeave
     HoverTimer.Stop()
     HoverItem = Nothing
     VeltaLiaProjectSummaryDisplay.CloseForm()
@@ -515,7 +514,7 @@ CleanupExit:
 
   End Sub
 
-  Private Sub btnCancel_Click(sender As Object, e As EventArgs)
+  Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
 
     Me.Close()
 
@@ -628,15 +627,15 @@ CleanupExit:
 
   End Sub
 
-  Private Sub optShowDiskFreeSpace_CheckedChanged(sender As Object, e As EventArgs)
+  Private Sub optShowDiskFreeSpace_CheckedChanged(sender As Object, e As EventArgs) Handles optShowDiskFreeSpace.CheckedChanged
     UpdateLocalFileSizeControls()
   End Sub
 
-  Private Sub optShowQuotaUsage_CheckedChanged(sender As Object, e As EventArgs)
+  Private Sub optShowQuotaUsage_CheckedChanged(sender As Object, e As EventArgs) Handles optShowQuotaUsage.CheckedChanged
     UpdateLocalFileSizeControls()
   End Sub
 
-  Private Sub btnSetQuota_Click(sender As Object, e As EventArgs)
+  Private Sub btnSetQuota_Click(sender As Object, e As EventArgs) Handles btnSetQuota.Click
 
     '** Bring up the options window
 
@@ -664,7 +663,7 @@ CleanupExit:
     If Not VeltaLiaGlobals.Current.LaunchCommands.FileId = 0 Then
       If Not VeltaLiaGlobals.Current.LaunchCommands.SelectFileOnly Then Exit Function
     End If
-    For Each studioProcess As Diagnostics.Process In VeltaLiaIpc.GetStudioProcesses()
+    For Each studioProcess As System.Diagnostics.Process In VeltaLiaIpc.GetStudioProcesses()
       ' The running instance is skipped, or it would always report its own open project.
       If GetCurrentProcess.Id = studioProcess.Id Then Continue For
       Dim params As SwParameterCollection = VeltaLiaIpc.CheckOpenProject(studioProcess.Id, ipcResponse)

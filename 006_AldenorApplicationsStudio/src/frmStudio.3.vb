@@ -16,7 +16,7 @@ Partial Public Class frmStudio
 
     Friend WithEvents mnuDeveloperSteveCalendar As ToolStripMenuItem
 
-    Public Property TreeHistoryManager As VeltaLiaTreeHistoryManager Implements IVeltaLiaStudioForm.TreeHistoryManager
+    Public Property TreeHistoryManager As New VeltaLiaTreeHistoryManager Implements IVeltaLiaStudioForm.TreeHistoryManager
 
     Public ReadOnly Property CurrentProject As VeltaLiaProject Implements IVeltaLiaStudioForm.CurrentProject
         Get

@@ -341,15 +341,15 @@ Partial Public Class frmStudio
         ToggleShowFileSynchStatus()
     End Sub
 
-    Private Sub mnuViewFileVersionNumber_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuViewFileVersionNumber_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuViewFileVersionNumber.Click
         ToggleShowFileVersionNumber()
     End Sub
 
-    Private Sub mnuViewFileDocumentState_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuViewFileDocumentState_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuViewFileDocumentState.Click
         ToggleShowFileDocumentState()
     End Sub
 
-    Private Sub mnuViewQtnid_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuViewQtnid_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuViewIdNumbers.Click
         ToggleShowIdNumbers()
     End Sub
 
@@ -438,11 +438,11 @@ Partial Public Class frmStudio
     End Sub
 
 #Region " Clipboard "
-    Private Sub tsbClipboard_Click(sender As Object, e As EventArgs)
+    Private Sub tsbClipboard_Click(sender As Object, e As EventArgs) Handles tsbClipboard.Click
         ShowClipboard()
     End Sub
 
-    Private Sub mnuViewClipboard_Click(sender As Object, e As EventArgs)
+    Private Sub mnuViewClipboard_Click(sender As Object, e As EventArgs) Handles mnuViewClipboard.Click
         ShowClipboard()
     End Sub
 

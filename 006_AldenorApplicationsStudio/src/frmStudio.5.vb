@@ -26,7 +26,7 @@ Partial Public Class frmStudio
 	''' <summary>
 	''' Only the display text of project nodes is recomputed; the tree structure isn't rebuilt.
 	''' </summary>
-	Public Sub RefereshNetworkTree()
+	Public Sub RefereshNetworkTree() Implements IVeltaLiaStudioForm.RefereshNetworkTree
 		If (NetworkTreeView Is Nothing) OrElse (NetworkTreeView.RootNode Is Nothing) Then Return
 
 		SwForm.HourglassOn(Me)
@@ -318,7 +318,7 @@ Partial Public Class frmStudio
 		VeltaLiaMessageBox.ShowError(strMsg)
 	End Sub
 
-	Private Sub mnuToolsUserPackages_Click(ByVal sender As Object, ByVal e As EventArgs)
+	Private Sub mnuToolsUserPackages_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuToolsUserPackages.Click
 		Dim form As VeltaLiaFormPzMgrPackageList2
 
 		form = New VeltaLiaFormPzMgrPackageList2
@@ -342,7 +342,7 @@ Partial Public Class frmStudio
 		VeltaLiaMessageBox.ShowError(strMsg)
 	End Sub
 
-	Private Sub mnuToolsReportsSignatures_Click(ByVal sender As Object, ByVal e As EventArgs)
+	Private Sub mnuToolsReportsSignatures_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuToolsReportsSignatures.Click
 		Dim projectConn As SwDbConnection
 		Dim strProjectId As String
 		Dim strSQL As String
@@ -410,21 +410,21 @@ Partial Public Class frmStudio
 
 #Region "Tools Menu Diagnostic Submenu"
 
-	Private Sub mnuToolsDiagnosticConstellationUtilities_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub mnuToolsDiagnosticConstellationUtilities_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolsDiagnosticConstellationShapeUtilities.Click
 		Dim objForm As New VeltaLiaDsConstellationShapeUtilities()
 
 		objForm.Initialize()
 		objForm.Show()
 	End Sub
 
-	Private Sub mnuToolsDiagnosticExtPropShapeUtilities_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub mnuToolsDiagnosticExtPropShapeUtilities_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolsDiagnosticExtPropShapeUtilities.Click
 		Dim objForm As New VeltaLiaDsExtPropShapeUtilities()
 
 		objForm.Initialize()
 		objForm.Show()
 	End Sub
 
-	Private Sub mnuToolsDiagnosticActuatorShapeUtilities_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub mnuToolsDiagnosticActuatorShapeUtilities_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolsDiagnosticActuatorShapeUtilities.Click
 		Dim objForm As New VeltaLiaDsActuatorShapeUtilities()
 
 		objForm.Initialize()
@@ -436,7 +436,7 @@ Partial Public Class frmStudio
 	''' Each query runs only if the one before returned a table, so the first failure's message is
 	''' the one shown.
 	''' </summary>
-	Private Sub mnuToolsDiagnosticMfPropertiesExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub mnuToolsDiagnosticMfPropertiesExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolsDiagnosticMfPropertiesExport.Click
 		Dim strMsg As String = String.Empty
 		Dim strDbFileName As String = VeltaLiaGlobals.Current.DatabaseFilesPath(True) & "MF Library Properties.mdb"
 		Dim dbConnection As SwDbConnection = New SwDbConnection(strDbFileName)
@@ -480,7 +480,7 @@ Partial Public Class frmStudio
 	''' IsUpdater is True only while the updater dialog is open. The updates start from the form's
 	''' Shown event, after the dialog is displayed.
 	''' </summary>
-	Private Sub mnuToolsCheckForUpdates_Click(ByVal sender As Object, ByVal e As EventArgs)
+	Private Sub mnuToolsCheckForUpdates_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuToolsCheckForUpdates.Click
 		Dim form As VeltaLiaFormBackgroundUpdater = New VeltaLiaFormBackgroundUpdater
 		Dim strMsg As String = String.Empty
 
@@ -515,7 +515,7 @@ Partial Public Class frmStudio
 
 #End Region
 
-	Private Sub mnuToolsSearchFiles_Click(ByVal sender As Object, ByVal e As EventArgs)
+	Private Sub mnuToolsSearchFiles_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuToolsSearchFiles.Click
 		Aldenor.Qt.UI.Configuration.VeltaLiaFormServerConfiguration.ShowSearchFilesDialog()
 	End Sub
 

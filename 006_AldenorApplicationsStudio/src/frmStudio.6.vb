@@ -347,7 +347,7 @@ Partial Public Class frmStudio
     Dim dbConnection As SwDbConnection = VeltaLiaDatabase.GetConnection()
 
     Dim editor As New VeltaLiaFormCloudAccountList()
-    msg = editor.Initialize(dbConnection, SwCloudAccountType.Admin)
+    msg = editor.Initialize(dbConnection, SwCloudAccountType.Box)
 
     If Not msg = "" Then
     Else
@@ -433,7 +433,7 @@ Partial Public Class frmStudio
 
   Private Sub mnuAdminEmergencyRecover_Click(sender As System.Object, e As System.EventArgs) Handles mnuAdminEmergencyRecover.Click
 
-    Dim form As New VeltaLiaFormServerEmergencyRecover2()
+    Dim form As New frmEmergencyRecover()
     form.Initialize()
     form.ShowDialog()
 
@@ -481,7 +481,7 @@ Partial Public Class frmStudio
 
   End Sub
 
-  Private Sub mnuDeveloperBuildTools_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub mnuDeveloperBuildTools_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDeveloperBuildTools.Click
 
     Dim f As New frmDevBuildUtilities
     f.Initialize()
@@ -505,7 +505,7 @@ Partial Public Class frmStudio
 
   End Sub
 
-  Private Sub mnuDeveloperSteveTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub mnuDeveloperSteveTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDeveloperSteveTest.Click
 
     Dim f As New frmSteve3
     MsgBox("Hello, World!  AAA")
@@ -513,7 +513,7 @@ Partial Public Class frmStudio
 
   End Sub
 
-  Private Sub mnuDeveloperEldefen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub mnuDeveloperEldefen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDeveloperEldefen.Click
 
     Dim form As New frmDevEldefen
     form.ShowDialog()
@@ -586,7 +586,7 @@ Partial Public Class frmStudio
 
             For Each task As VeltaLiaTaskNode In taskList
 
-              graphNode.TaskManager.AssignNegativeTaskId(task)
+              graphNode.TaskManager.AssignerNegativeTaskId(task)
 
             Next
 
@@ -702,7 +702,7 @@ ExitOnError:
 
   End Sub
 
-  Private Sub mnuDeveloperDsUcTestBench_Click(sender As Object, e As EventArgs)
+  Private Sub mnuDeveloperDsUcTestBench_Click(sender As Object, e As EventArgs) Handles mnuDeveloperDsUcTestBench.Click
 
     Dim form As New DsUcFormTestbench
     form.Show()
@@ -711,7 +711,7 @@ ExitOnError:
 
   Private Sub mnuDeveloperDsControllerCompiler_Click(sender As System.Object, e As System.EventArgs) Handles mnuDeveloperDsControllerCompiler.Click
 
-    Dim form As New DsUcFormCompiler()
+    Dim form As New DsUcCompilerForm()
     form.Show()
 
   End Sub
@@ -770,7 +770,7 @@ ExitOnError:
 
   End Sub
 
-  Private Sub mnuDeveloperBobTest_Click(sender As System.Object, e As System.EventArgs)
+  Private Sub mnuDeveloperBobTest_Click(sender As System.Object, e As System.EventArgs) Handles mnuDeveloperBobTest.Click
 
     Dim form As New frmBob
     form.Initialize()
@@ -778,7 +778,7 @@ ExitOnError:
 
   End Sub
 
-  Private Sub mnuDeveloperBobPromethiusTestbench_Click(sender As System.Object, e As System.EventArgs)
+  Private Sub mnuDeveloperBobPromethiusTestbench_Click(sender As System.Object, e As System.EventArgs) Handles mnuDeveloperBobPromethiusTestbench.Click
 
     Dim form As New frmBobTestbench
     form.Initialize()
@@ -846,19 +846,19 @@ ExitOnError:
 
   End Sub
 
-  Private Sub mnuDeveloperBobRevenueForcastReport_Click(sender As System.Object, e As System.EventArgs) Handles mnuDeveloperBobSalesForcastReport.Click
+  Private Sub mnuDeveloperBobRevenueForcastReport_Click(sender As System.Object, e As System.EventArgs) Handles mnuDeveloperBobRevenueForcastReport.Click
 
     frmRevenueForecastReport.ShowForm()
 
   End Sub
 
-  Private Sub mnuDeveloperBobSalesForcastReport_Click(sender As System.Object, e As System.EventArgs) Handles mnuDeveloperBobLaborForcastReport.Click
+  Private Sub mnuDeveloperBobSalesForcastReport_Click(sender As System.Object, e As System.EventArgs) Handles mnuDeveloperBobSalesForcastReport.Click
 
     frmSalesForecastReport.ShowForm()
 
   End Sub
 
-  Private Sub mnuDeveloperConstellationTestbench_Click(sender As Object, e As EventArgs)
+  Private Sub mnuDeveloperConstellationTestbench_Click(sender As Object, e As EventArgs) Handles mnuDeveloperConstellationTestbench.Click
 
     Dim f As New VeltaLiaFormConstellationTestBench
     f.Icon = Icon

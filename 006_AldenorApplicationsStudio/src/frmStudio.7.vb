@@ -13,13 +13,13 @@ Partial Public Class frmStudio
 
 #Region "Dev-Project Node Code"
 
-    Private Sub mnuDeveloperActuatorShapeUtilities_Click(sender As Object, e As EventArgs)
+    Private Sub mnuDeveloperActuatorShapeUtilities_Click(sender As Object, e As EventArgs) Handles mnuDeveloperActuatorShapeUtilities.Click
         Dim frmAU As New VeltaLiaDsActuatorShapeUtilities()
         frmAU.Initialize()
         frmAU.Show()
     End Sub
 
-    Private Sub mnuDeveloperConstellationShapeUtilities_Click(sender As Object, e As EventArgs)
+    Private Sub mnuDeveloperConstellationShapeUtilities_Click(sender As Object, e As EventArgs) Handles mnuDeveloperConstellationShapeUtilities.Click
         Dim frmCU As New VeltaLiaDsConstellationShapeUtilities()
         frmCU.Initialize()
         frmCU.Show()
@@ -31,7 +31,7 @@ Partial Public Class frmStudio
         frmQTU.Close()
     End Sub
 
-    Private Sub mnuDevGcCollect_Click(sender As Object, e As EventArgs)
+    Private Sub mnuDevGcCollect_Click(sender As Object, e As EventArgs) Handles mnuDevGcCollect.Click
         GC.Collect()
     End Sub
 
@@ -41,11 +41,11 @@ Partial Public Class frmStudio
         frmCPU.Close()
     End Sub
 
-    Private Sub mnuDeveloperClearTreeHistory_Click(sender As Object, e As EventArgs)
+    Private Sub mnuDeveloperClearTreeHistory_Click(sender As Object, e As EventArgs) Handles mnuDeveloperClearTreeHistory.Click
         Current.IStudioForm.TreeHistoryManager.Clear()
     End Sub
 
-    Private Sub mnuDeveloperJesseTest_Click(sender As Object, e As EventArgs)
+    Private Sub mnuDeveloperJesseTest_Click(sender As Object, e As EventArgs) Handles mnuDeveloperJesseTest.Click
         Dim strErrMsg As String = String.Empty
         Dim fsc As New VeltaLiaFormServiceConfigurationMultiServer
         Dim boolCurrentCursor = SwForm.HourglassOn(Me)
@@ -133,7 +133,7 @@ Partial Public Class frmStudio
         SwForm.HourglassOff(Me, False)
         VeltaLiaMessageBox.ShowError(strErrMsg, "", False, "")
     End Sub
-    Private Sub mnuDeveloperAustinTest_Click(sender As Object, e As EventArgs)
+    Private Sub mnuDeveloperAustinTest_Click(sender As Object, e As EventArgs) Handles mnuDeveloperAustinTest.Click
         Dim frmAW As New frmAustin
         frmAW.Initialize()
         frmAW.Show()
@@ -166,7 +166,7 @@ ExitThisMethod:
         mdl.Initialize(False)
     End Sub
 
-    Private Sub mnuDeveloperPzMgrExportToExcel_Click(sender As Object, e As EventArgs)
+    Private Sub mnuDeveloperPzMgrExportToExcel_Click(sender As Object, e As EventArgs) Handles mnuDeveloperPzMgrExportToExcel.Click
         ' Everything is handled in the form
         Dim strErrMsg As String = String.Empty
         Dim frmMgr As New VeltaLiaFormPzMgrDevExportToExcel
@@ -178,7 +178,7 @@ ExitThisMethod:
         End If
     End Sub
 
-    Private Sub mnuDeveloperPzMgrAddSubRecords_Click(sender As Object, e As EventArgs)
+    Private Sub mnuDeveloperPzMgrAddSubRecords_Click(sender As Object, e As EventArgs) Handles mnuDeveloperPzMgrAddSubRecords.Click
         ' Everything is handled in the form
         Dim strErrMsg As String = String.Empty
         Dim frmMgr As New VeltaLiaFormPzMgrAddRecords
@@ -190,7 +190,7 @@ ExitThisMethod:
         End If
     End Sub
 
-    Private Sub mnuDeveloperPzMgrUpdateFromExcel_Click(sender As Object, e As EventArgs)
+    Private Sub mnuDeveloperPzMgrUpdateFromExcel_Click(sender As Object, e As EventArgs) Handles mnuDeveloperPzMgrUpdateFromExcel.Click
         ' Everything is handled in the form
         Dim strErrMsg As String = String.Empty
         Dim frmMgr As New VeltaLiaFormPzMgrDevUpdateFromExcel
@@ -202,7 +202,7 @@ ExitThisMethod:
         End If
     End Sub
 
-    Private Sub mnuDeveloperPzMgrCacheToMdb_Click(sender As Object, e As EventArgs)
+    Private Sub mnuDeveloperPzMgrCacheToMdb_Click(sender As Object, e As EventArgs) Handles mnuDeveloperPzMgrCacheToMdb.Click
         ' Everything is handled in the form
         Dim strErrMsg As String = String.Empty
         Dim frmMgr As New VeltaLiaFormPzMgrCacheToPzMdb
@@ -214,7 +214,7 @@ ExitThisMethod:
         End If
     End Sub
 
-    Private Sub mnuDeveloperPzMgrCacheToDs_Click(sender As Object, e As EventArgs)
+    Private Sub mnuDeveloperPzMgrCacheToDs_Click(sender As Object, e As EventArgs) Handles mnuDeveloperPzMgrCacheToDs.Click
         ' Everything is handled in the form
         Dim strErrMsg As String = String.Empty
         Dim frmMgr As New VeltaLiaFormPzMgrCacheToDsMdb
@@ -226,7 +226,7 @@ ExitThisMethod:
         End If
     End Sub
 
-    Private Sub mnuDeveloperPzMgrValidateSchema_Click(sender As Object, e As EventArgs)
+    Private Sub mnuDeveloperPzMgrValidateSchema_Click(sender As Object, e As EventArgs) Handles mnuDeveloperPzMgrValidateSchema.Click
         ' Everything is handled in the form
         Dim strErrMsg As String = String.Empty
         Dim frmMgr As New VeltaLiaFormPzMgrValveParts
@@ -238,7 +238,7 @@ ExitThisMethod:
         End If
     End Sub
 
-    Private Sub mnuDeveloperPzMgrImportTac_Click(sender As Object, e As EventArgs)
+    Private Sub mnuDeveloperPzMgrImportTac_Click(sender As Object, e As EventArgs) Handles mnuDeveloperPzMgrImportTac.Click
         ' Everything is handled in the form
         Dim strErrMsg As String = String.Empty
         Dim frmMgr As New VeltaLiaFormPzMgrImportTac
@@ -250,7 +250,7 @@ ExitThisMethod:
         End If
     End Sub
 
-    Private Sub mnuDevClearPzCache_Click(sender As Object, e As EventArgs)
+    Private Sub mnuDevClearPzCache_Click(sender As Object, e As EventArgs) Handles mnuDeveloperClearPzCache.Click
         Pz.VeltaLiaPzCacheData.ClearCache()
     End Sub
 

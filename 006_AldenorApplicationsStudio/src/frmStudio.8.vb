@@ -61,7 +61,7 @@ Partial Public Class frmStudio
             If VeltaLiaGlobals.Current.NetworkAvailable(False) = False Then
                 If VeltaLiaMessageBox.ShowConfirmMessage("You are currently disconnected from the network." _
                                 + ControlChars.NewLine _
-                                + "Would you like to attempt to reconnect?", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
+                                + "Would you like to attempt to reconnect?", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                     Project.WorkConnected = VeltaLiaGlobals.Current.NetworkAvailable(True)
                     If Project IsNot Nothing Then
                         VeltaLiaMessageBox.ShowMessage("Reconnection " & If(Project.WorkConnected, "succeeded.", "failed."))
@@ -75,7 +75,7 @@ Partial Public Class frmStudio
 
         If Project.ProjectLocale = VeltaLiaProjectLocale.Local Then
             If boolDontPromptForConfirmClose = False Then
-                If VeltaLiaMessageBox.ShowConfirmMessage("Do you want to close the current project?", MessageBoxButtons.OKCancel, Windows.Forms.MessageBoxIcon.Question) = Windows.Forms.DialogResult.Cancel Then
+                If VeltaLiaMessageBox.ShowConfirmMessage("Do you want to close the current project?", MessageBoxButtons.OKCancel, System.Windows.Forms.MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Cancel Then
                     Project.ProjectIsBusy = False
                     Return False
                 End If
@@ -93,7 +93,7 @@ Partial Public Class frmStudio
                     VeltaLiaMessageBox.ShowMessage(strMessage)
                 Else
                     strMessage += ControlChars.NewLine + ControlChars.NewLine + "Do you want to close the current project?"
-                    If VeltaLiaMessageBox.ShowConfirmMessage(strMessage, MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Cancel Then
+                    If VeltaLiaMessageBox.ShowConfirmMessage(strMessage, MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Cancel Then
                         Project.ProjectIsBusy = False
                         Return False
                     End If
@@ -103,7 +103,7 @@ Partial Public Class frmStudio
                 ' happens only if the current user holds the checkout.
                 Dim fm As New frmCloseProjectOptions
                 Call fm.Initialize(Project)
-                If fm.ShowDialog() = Windows.Forms.DialogResult.Cancel Then
+                If fm.ShowDialog() = System.Windows.Forms.DialogResult.Cancel Then
                     Project.ProjectIsBusy = False
                     Return False
                 End If
@@ -559,7 +559,7 @@ Partial Public Class frmStudio
         graphNode.TreeNode.TreeManager.CreateNewNode(graphNode.TreeNode, stencilMaster, VeltaLiaNodeMovePosition.Child, Nothing)
     End Sub
 
-    Private Sub tspIncludeExcludeInEstimate_Click(sender As Object, e As EventArgs)
+    Private Sub tspIncludeExcludeInEstimate_Click(sender As Object, e As EventArgs) Handles tspIncludeExcludeInEstimate.Click
         If TabManager.CurrentNode Is Nothing Then Exit Sub
         Dim graphNode As VeltaLiaGraphNode = TabManager.CurrentNode.CastToGraphNode
         If graphNode.IsEngineeringNode = False Then Exit Sub

@@ -55,7 +55,7 @@ Partial Public Class frmStudio
                                                               End Sub)
                 TaskCheckConnectivity.ContinueWith(Sub()
                                                        Me.UpdateNetworkStatusMessage()
-                                                   End Sub, TaskScheduler.FromCurrentSynchronizationContext)
+                                                   End Sub, System.Threading.Tasks.TaskScheduler.FromCurrentSynchronizationContext)
             End If
 
             ' The next run is scheduled only after the call returns, so a call that throws is
@@ -158,7 +158,7 @@ Partial Public Class frmStudio
     ''' is checked on its parent strip. If the label has no parent, the call is silently
     ''' ignored.
     ''' </summary>
-    Public Sub SetStatusBackgroundLabel(ByVal strMessage As String)
+    Public Sub SetStatusBackgroundLabel(ByVal strMessage As String) Implements IVeltaLiaStudioForm.SetStatusBackgroundLabel
         Dim setLabelAction As Action
 
         Try
@@ -181,7 +181,7 @@ Partial Public Class frmStudio
         End Try
     End Sub
 
-    Private Sub btnReconnect_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub btnReconnect_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnConnection.Click
         Dim s As New VeltaLiaFormConnectivity
 
         s.Initialize()
@@ -230,10 +230,26 @@ Partial Public Class frmStudio
         Me.HideNewsFeedWindow()
     End Sub
 
-    ''' <summary>
-    ''' Does nothing if the news-feed panel was never created.
-    ''' </summary>
-    Public Sub HideNewsFeedWindow()
+    Public Sub ShowNewsFeedWindow()
+        If Me.BackgroundNewsFeedNavigationError Then Exit Sub
+
+        If Me.BackgroundNewsFeedPanel Is Nothing Then
+            Me.BackgroundNewsFeedPanel = New Panel
+            Me.BackgroundNewsFeedPanel.Location = New Point(40, 40)
+            Me.BackgroundNewsFeedWebBrowser = New WebBrowser
+            Me.BackgroundNewsFeedWebBrowser.Dock = DockStyle.Fill
+            AddHandler Me.BackgroundNewsFeedWebBrowser.PreviewKeyDown, AddressOf BackgroundNewsFeedWebBrowser_PreviewKeyDown
+            AddHandler Me.BackgroundNewsFeedWebBrowser.DocumentCompleted, AddressOf BackgroundNewsFeedWebBrowser_DocumentCompleted
+            Me.BackgroundNewsFeedPanel.Controls.Add(Me.BackgroundNewsFeedWebBrowser)
+            Me.ToolStripContainer.ContentPanel.Controls.Add(Me.BackgroundNewsFeedPanel)
+        End If
+
+        ResizeNewsFeedWindow()
+        Me.BackgroundNewsFeedPanel.Visible = True
+        Me.BackgroundNewsFeedPanel.BringToFront()
+    End Sub
+
+    Public Sub HideNewsFeedWindow() Implements IVeltaLiaStudioForm.HideNewsFeedWindow
         If Me.BackgroundNewsFeedPanel Is Nothing Then
             Exit Sub
         End If
@@ -259,7 +275,7 @@ Partial Public Class frmStudio
         Me.OpenTaskScheduler()
     End Sub
 
-    Private Sub mnuDeveloperLorvezaCalendar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuDeveloperLorvezaCalendar.Click
+    Private Sub mnuDeveloperLorvezaCalendar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuDeveloperSteveCalendar.Click
         Dim str As String
         Dim cn As SwDbConnection
         Dim connections As VeltaLiaTzConnections

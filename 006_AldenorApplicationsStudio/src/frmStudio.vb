@@ -100,12 +100,12 @@ Partial Public Class frmStudio
     Friend WithEvents mnuViewFileDocumentState As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuDeveloperToggleEstCalcFlag As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuSpecialCase As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mnuDeveloperLorveza As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mnuDeveloperLorvezaTest As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperSteve As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperSteveTest As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuDeveloperBob As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuDeveloperBobPromethiusTestbench As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mnuDeveloperLanrolix As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mnuDeveloperLanrolixTest As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperJesse As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperJesseTest As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents TestbenchesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuDeveloperDsUcTestBench As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuDeveloperConstellationTestbench As System.Windows.Forms.ToolStripMenuItem
@@ -113,10 +113,6 @@ Partial Public Class frmStudio
     Friend WithEvents mnuToolsCheckForUpdates As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuViewClipboard As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents tsbClipboard As System.Windows.Forms.ToolStripButton
-    ''' <summary>
-    ''' This is a drop-down button, so its actions come from its own drop-down items rather than
-    ''' a single click target.
-    ''' </summary>
     Friend WithEvents btnConnection As System.Windows.Forms.ToolStripDropDownButton
     Friend WithEvents mnuDeveloperConstellationShapeUtilities As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuToolsDiagnosticConstellationShapeUtilities As System.Windows.Forms.ToolStripMenuItem
@@ -128,22 +124,12 @@ Partial Public Class frmStudio
     Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents mnuToolsSearchFiles As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuDeveloperBobTest As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mnuDeveloperAlnenix As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mnuDeveloperAlnenixTest As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperAustin As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDeveloperAustinTest As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuToolsReports As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents mnuToolsReportsSignatures As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mnuDeveloperGardadex As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents QuavivoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mnuDeveloperQuavivoTest As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mnuDeveloperTalvebexBrowserActuators As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mnuDeveloperTalvebexTest As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mnuDeveloperTalvebexBrowseActuators As ToolStripMenuItem
-    Friend WithEvents mnuDeveloperTalvebexBrowseActuators2 As ToolStripMenuItem
-    Friend WithEvents DordevanToolStripMenuItem As ToolStripMenuItem
-    Friend WithEvents mnuDeveloperDordevanVSTProject As ToolStripMenuItem
     Friend WithEvents mnuDeveloperTaskScheduler As ToolStripMenuItem
-    Friend WithEvents mnuDeveloperLorvezaCalendar As ToolStripMenuItem
 
     'Added To Accomadate IVeltaLiaStudioForm Interface
     Public Event ProjectClosing As IVeltaLiaStudioForm.ProjectClosingEventHandler Implements IVeltaLiaStudioForm.ProjectClosing

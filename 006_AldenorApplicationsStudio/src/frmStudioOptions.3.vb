@@ -13,7 +13,7 @@ Imports System.Runtime.InteropServices
 Partial Public Class frmStudioOptions
     Inherits System.Windows.Forms.Form
 
-    Private Sub btnOK_Click(sender As Object, e As EventArgs)
+    Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
 
         Dim strValue As String
         ' This is the same object as VeltaLiaGlobals.Current.IniFile. Writes through either name go to
@@ -114,13 +114,13 @@ Partial Public Class frmStudioOptions
     End Sub
 
 
-    Private Sub btnCancel_Click(sender As Object, e As EventArgs)
+    Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
         ' Closing here writes nothing, so none of the changes made on the dialog are kept.
         Me.Close()
     End Sub
 
 
-    Private Sub tcOptions_DrawItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DrawItemEventArgs)
+    Private Sub tcOptions_DrawItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DrawItemEventArgs) Handles tcOptions.DrawItem
 
         Dim oRectangle As RectangleF = New RectangleF(e.Bounds.X, e.Bounds.Y + 2, e.Bounds.Width, e.Bounds.Height - 2)
 
@@ -148,7 +148,7 @@ Partial Public Class frmStudioOptions
     End Sub
 
 
-    Private Sub btnClipboardApply_Click(sender As Object, e As EventArgs)
+    Private Sub btnClipboardApply_Click(sender As Object, e As EventArgs) Handles btnClipboardApply.Click
         Dim strReport As String = String.Empty
 
         ' The colon is stripped, so "F:" is stored as "F". An empty selection is still written and
@@ -166,12 +166,12 @@ Partial Public Class frmStudioOptions
     End Sub
 
 
-    Private Sub chkAutoSynchFilesTab_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkAutoSynchFilesTab_CheckedChanged(sender As Object, e As EventArgs) Handles chkAutoSyncFilesTab.CheckedChanged
         nudAutoSyncFilesTabFrequency.Enabled = chkAutoSyncFilesTab.Checked
     End Sub
 
 
-    Private Sub btnTestSqlConnection_Click(sender As Object, e As EventArgs)
+    Private Sub btnTestSqlConnection_Click(sender As Object, e As EventArgs) Handles btnTestSqlConnection.Click
         Dim oDbConnection = VeltaLiaDatabase.GetConnection
         Dim strError As String = String.Empty
 
@@ -186,7 +186,7 @@ Partial Public Class frmStudioOptions
     End Sub
 
 
-    Private Sub btnRecoverFileInfo_Click(sender As Object, e As EventArgs)
+    Private Sub btnRecoverFileInfo_Click(sender As Object, e As EventArgs) Handles btnRecoverFileInfo.Click
         SwForm.HourglassOn(Me)
         VeltaLiaFormServerEmergencyRecover.LocalFileListToCsv(Me.pbStatusCollectServerFiles)
         SwForm.HourglassOff(Me)
@@ -205,13 +205,13 @@ Partial Public Class frmStudioOptions
     End Sub
 
 
-    Private Sub chkEnableProxy_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkEnableProxy_CheckedChanged(sender As Object, e As EventArgs) Handles chkEnableProxy.CheckedChanged
         txtProxyHost.Enabled = chkEnableProxy.Checked
         nudProxyPort.Enabled = chkEnableProxy.Checked
     End Sub
 
 
-    Private Sub btnCheckConnectivity_Click(sender As Object, e As EventArgs)
+    Private Sub btnCheckConnectivity_Click(sender As Object, e As EventArgs) Handles btnCheckConnectivity.Click
         Dim oForm As VeltaLiaFormConnectivity
 
         ' Timeouts are saved first and reloaded afterward, so the controls show whatever the
@@ -225,19 +225,19 @@ Partial Public Class frmStudioOptions
 
     End Sub
 
-    Private Sub chkCustomProjectUploadTimeout_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkCustomProjectUploadTimeout_CheckedChanged(sender As Object, e As EventArgs) Handles chkCustomProjectUploadTimeout.CheckedChanged
         nudProjectUploadTimeoutSeconds.Enabled = chkCustomProjectUploadTimeout.Checked
     End Sub
 
 
-    Private Sub txtLocalProjectPath_Resize(sender As Object, e As EventArgs)
+    Private Sub txtLocalProjectPath_Resize(sender As Object, e As EventArgs) Handles txtLocalProjectPath.Resize
         ' The full path is kept in mvarLocalProjectPath. The text box only shows a version fitted
         ' to its current width, so it is refitted on every resize.
         txtLocalProjectPath.Text = SwFile.FileSpecFitControlWidth(mvarLocalProjectPath, txtLocalProjectPath)
     End Sub
 
 
-    Private Sub btnMoveLocalFilesFolder_Click(sender As Object, e As EventArgs)
+    Private Sub btnMoveLocalFilesFolder_Click(sender As Object, e As EventArgs) Handles btnMoveLocalFilesFolder.Click
         Dim oForm As New VeltaLiaFormChangeLocalFolderPath()
         Dim strDestinationPath As String
         Dim boolMoveFiles As Boolean
@@ -309,11 +309,11 @@ Partial Public Class frmStudioOptions
     End Sub
 
 
-    Private Sub lblApplicationDataFolder_Click(ByVal sender As Object, e As EventArgs)
+    Private Sub lblApplicationDataFolder_Click(ByVal sender As Object, e As EventArgs) Handles lblApplicationDataFolder.Click
         OpenFolder(VeltaLiaGlobals.Current.AppDataPath(True))
     End Sub
 
-    Private Sub btnOptions_Click(sender As Object, e As EventArgs)
+    Private Sub btnOptions_Click(sender As Object, e As EventArgs) Handles btnDownloadOptions.Click
         Dim oForm = New VeltaLiaFormBackgroundUpdaterOptions
         oForm.Initialize()
         oForm.ShowDialog()
@@ -332,7 +332,7 @@ Partial Public Class frmStudioOptions
         End Try
     End Sub
 
-    Private Sub lnkLocalLibrary_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs)
+    Private Sub lnkLocalLibrary_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lnkLocalLibrary.LinkClicked
         OpenFolder(VeltaLiaGlobals.Current.SystemLibraryPath(True))
     End Sub
 
@@ -341,7 +341,7 @@ Partial Public Class frmStudioOptions
         btnPdfDownloadLatest.Enabled = VeltaLiaGlobals.Current.FileServerAvailable(False)
     End Sub
 
-    Private Sub lnkLocalPdfFolder_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs)
+    Private Sub lnkLocalPdfFolder_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lnkLocalPdfFolder.LinkClicked
         OpenFolder(VeltaLiaGlobals.Current.PdfFilesPath(True))
     End Sub
 
@@ -361,7 +361,7 @@ Partial Public Class frmStudioOptions
         Return listFiles.Count
     End Function
 
-    Private Sub btnPdfDownloadLatest_Click(sender As Object, e As EventArgs)
+    Private Sub btnPdfDownloadLatest_Click(sender As Object, e As EventArgs) Handles btnPdfDownloadLatest.Click
         Dim strErrorMessage As String = String.Empty
         Dim oForm As VeltaLiaFormPzPdfFileSychToCompanyServer
 

@@ -58,7 +58,7 @@ Partial Public Class frmStudioOptions
         DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).IniFile.WriteEntry("Designer Suite", "DsAutoUpdatesScheduleShapes", chkDsAutoUpdatesScheduleShapes.Checked.ToString)
     End Sub
 
-    Private Sub lblAppDataCustomTemplates_Click(sender As Object, e As EventArgs)
+    Private Sub lblAppDataCustomTemplates_Click(sender As Object, e As EventArgs) Handles lblAppDataCustomTemplates.Click
         OpenFolder(VeltaLiaGlobals.Current.CustomTemplatesPath(True))
     End Sub
 
@@ -68,7 +68,7 @@ Partial Public Class frmStudioOptions
         Next cbx
     End Sub
 
-    Private Sub chkDsTemplateOverrideCompany_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkDsTemplateOverrideCompany_CheckedChanged(sender As Object, e As EventArgs) Handles chkDsTemplateOverrideCompany.CheckedChanged
         EnableDisableDsComboBoxes(chkDsTemplateOverrideCompany.Checked)
         If Not chkDsTemplateOverrideCompany.Checked Then
             For Each cbx In DsTemplatesComboboxes
@@ -77,7 +77,7 @@ Partial Public Class frmStudioOptions
         End If
     End Sub
 
-    Private Sub lnkCustomTemplates_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs)
+    Private Sub lnkCustomTemplates_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lnkCustomTemplates.LinkClicked
 
         Dim strFolder As String = VeltaLiaGlobals.Current.CustomTemplatesPath(True)
         SwDirectory.DirectoryEnsureExists(strFolder)
@@ -118,14 +118,14 @@ Partial Public Class frmStudioOptions
         Next printer
     End Sub
 
-    Private Sub btnGhostscriptInstall_Click(sender As Object, e As EventArgs)
+    Private Sub btnGhostscriptInstall_Click(sender As Object, e As EventArgs) Handles btnGhostscriptInstall.Click
         Dim frmInstall As New frmGhostscriptInstall
         Call frmInstall.Initialize(VeltaLiaGlobals.Current.TempFilePath(False))
         Call frmInstall.ShowDialog()
         UpdateGhostscriptSettings()
     End Sub
 
-    Private Sub btnCutePdfInstall_Click(sender As Object, e As EventArgs)
+    Private Sub btnCutePdfInstall_Click(sender As Object, e As EventArgs) Handles btnCutePdfInstall.Click
 
         Dim nmsMessage As String = String.Empty
         Dim strUri As String = "https://downloads.example/Public/CuteWriter.exe"
@@ -168,7 +168,7 @@ _Exit_Sub:
 
     End Sub
 
-    Private Sub btnAddPrinter_Click(sender As Object, e As EventArgs)
+    Private Sub btnAddPrinter_Click(sender As Object, e As EventArgs) Handles btnAddPrinter.Click
         Dim frmAddPrinter As New frmStudioOptionsAddPrinter
         frmAddPrinter.Show()
         SwForm.SetAlwaysOnTop(frmAddPrinter, True)
@@ -182,7 +182,7 @@ _Exit_Sub:
         End Try
     End Sub
 
-    Private Sub btnPostscriptPrinterRefreshList_Click(sender As Object, e As EventArgs)
+    Private Sub btnPostscriptPrinterRefreshList_Click(sender As Object, e As EventArgs) Handles btnPostscriptPrinterRefreshList.Click
         PopulatePostscriptPrinterDrivers()
     End Sub
 
@@ -211,11 +211,11 @@ _Exit_Sub:
 
     End Sub
 
-    Private Sub lblReportsServiceTasks_Click(sender As Object, e As EventArgs)
+    Private Sub lblReportsServiceTasks_Click(sender As Object, e As EventArgs) Handles lblReportsServiceTasks.Click
         OpenFolder(VeltaLiaGlobals.Current.ReportsPath(True) & "Service Tasks")
     End Sub
 
-    Private Sub lblRecommedPdfEditorLink_Click(sender As Object, e As EventArgs)
+    Private Sub lblRecommedPdfEditorLink_Click(sender As Object, e As EventArgs) Handles lblRecommedPdfEditorLink.Click
         Try
             Process.Start(lblRecommedPdfEditorLink.Text)
 
@@ -224,7 +224,7 @@ _Exit_Sub:
         End Try
     End Sub
 
-    Private Sub btnWptCleanTempFiles_Click(sender As Object, e As EventArgs)
+    Private Sub btnWptCleanTempFiles_Click(sender As Object, e As EventArgs) Handles btnWptCleanTempFiles.Click
         Dim error_ As String = String.Empty
 
         If VeltaLiaMessageBox.ShowConfirmMessage("Do you want to delete all temporary WorkPlace Tech files stored with your local files?" & vbNewLine & vbNewLine & _
@@ -264,7 +264,7 @@ _Exit_Sub:
         VeltaLiaMessageBox.ShowError(error_, "", False, "")
     End Sub
 
-    Private Sub btnLoadOfficeDefaults_Click(sender As Object, e As EventArgs)
+    Private Sub btnLoadOfficeDefaults_Click(sender As Object, e As EventArgs) Handles btnLoadOfficeDefaults.Click
         Dim strUserSettingsPath As String
         strUserSettingsPath = VeltaLiaGlobals.Current.NetworkSystemConfigPath & "\User Settings.ini"
 
@@ -276,7 +276,7 @@ _Exit_Sub:
         ImportSettings(strUserSettingsPath)
     End Sub
 
-    Private Sub btnImportOptions_Click(sender As Object, e As EventArgs)
+    Private Sub btnImportOptions_Click(sender As Object, e As EventArgs) Handles btnImportOptions.Click
         Dim name As String = SwFile.GetFileOpen(VeltaLiaGlobals.Current.TempFilePath(False), _
                                            "User Settings.ini", "Load User Settings", _
                                            "INI Files (*.ini)|*.ini", True)
@@ -360,7 +360,7 @@ _Exit_Sub:
         End If
     End Sub
 
-    Private Sub btnExportOptions_Click(sender As Object, e As EventArgs)
+    Private Sub btnExportOptions_Click(sender As Object, e As EventArgs) Handles btnExportOptions.Click
         Dim name As String = SwFile.GetFileSave(VeltaLiaGlobals.Current.TempFilePath(False), "User Settings",
                                                 "Save User Settings", "INI Files (*.ini)|*.ini", ".ini")
         If name = String.Empty Then

@@ -67,7 +67,7 @@ Friend Module modMain
                 ' Shutdown then rethrows it when the launch came from the service.
                 ProcessEmail()
                 GoTo ExitMain
-            ElseIf VeltaLiaGlobals.Current.LaunchCommands.CloudFunction <> LaunchCommands.FunctionCode.None Then
+            ElseIf VeltaLiaGlobals.Current.LaunchCommands.CloudFunction <> VeltaLiaLaunchCommands.CloudFunctionType.None Then
                 Dim helper As VeltaLiaStudioAutomationHelper = New VeltaLiaStudioAutomationHelper(VeltaLiaGlobals.Current.LaunchCommands)
                 helper.ProcessCloudCommand()
                 GoTo ExitMain

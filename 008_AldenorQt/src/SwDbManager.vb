@@ -46,9 +46,9 @@ Public Class SwDbManager
     Dim strSql As String = ""
     Dim bReturn As Boolean = True
     If System.IO.File.Exists(".\\DatabaseScripts\\" & strFileName) Then
-      Dim varSr As IO.FileStream
-      varSr = IO.File.OpenRead(".\\DatabaseScripts\\" & strFileName)
-      Dim varStReader As New IO.StreamReader(varSr)
+      Dim varSr As Global.System.IO.FileStream
+      varSr = Global.System.IO.File.OpenRead(".\\DatabaseScripts\\" & strFileName)
+      Dim varStReader As New Global.System.IO.StreamReader(varSr)
       strSql = varStReader.ReadToEnd
 
       ' aplica el comando Go del Sql Server

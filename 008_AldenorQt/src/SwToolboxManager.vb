@@ -119,7 +119,7 @@ Public Class SwToolboxManager
        End Sub
 
        Protected Overridable Sub tvToolbox_ItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles tvToolbox.ItemDrag
-           If e.Button = Windows.Forms.MouseButtons.Left Then
+           If e.Button = Global.System.Windows.Forms.MouseButtons.Left Then
                If TypeOf e.Item Is SwToolboxItem Then
                    Dim tboxSelected As SwToolboxItem
 

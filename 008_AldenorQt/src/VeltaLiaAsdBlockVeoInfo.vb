@@ -26,7 +26,7 @@ Public Class VeltaLiaAsdBlockVeoInfo
     Public Function PreLoadFromBlockAttributeTable(ByVal strDatabaseFileName As String) As String
         Dim strError As String = ""
         Dim dbConnection As SwDbConnection
-        dbConnection = New SwDbConnection(SwDbClassConstants.SWDB_DBNET_OLEDB, "")
+        dbConnection = New SwDbConnection(SwDbNetProvider.AccessOleDb, "")
         dbConnection.FileName = strDatabaseFileName
         Dim strSql As String = "SELECT BlockTNA, AttributeValue FROM qryBlockAttributes WHERE BlockType = 'LABEL'"
         Dim dtAttributes As DataTable = dbConnection.ExecuteDataTable(strSql, "BlockAttributes", strError)
@@ -56,7 +56,7 @@ Public Class VeltaLiaAsdBlockVeoInfo
     Public Function LoadFromDatabaseVeoTables(ByVal strDatabaseFileName As String, ByVal boolValidateAgainstCurrentValues As Boolean) As String
         Dim strError As String = ""
         Dim dbConnection As SwDbConnection
-        dbConnection = New SwDbConnection(SwDbClassConstants.SWDB_DBNET_OLEDB, "")
+        dbConnection = New SwDbConnection(SwDbNetProvider.AccessOleDb, "")
         dbConnection.FileName = strDatabaseFileName
         Dim dbCommand As SwDbCommand = dbConnection.Open(strError)
 
@@ -164,19 +164,19 @@ Public Class VeoGroupInfo
         Dim drRow As DataRow
         ' Group 3 gives "LABEL:VEO03:VWLVL". A missing row is not an error and leaves the value
         ' unchanged.
-        Dim strTna As String = "LABEL:VEO" & Types.SwString.StrFormatVB6(Me.VeoGroupNumber, "00") & ":VWLVL"
+        Dim strTna As String = "LABEL:VEO" & Global.Aldenor.Types.SwString.StrFormatVB6(Me.VeoGroupNumber, "00") & ":VWLVL"
         drRow = ltBlockAttributes.FindRow("BlockTNA", strTna, strError)
         If strError <> "" Then Return strError
 
-        If Not drRow Is Nothing Then Me.ViewLevel = Types.SwInteger.Parse(SwDataRow.GetStringValue(drRow, "AttributeValue", "", ""), 0, "")
+        If Not drRow Is Nothing Then Me.ViewLevel = Global.Aldenor.Types.SwInteger.Parse(SwDataRow.GetStringValue(drRow, "AttributeValue", "", ""), 0, "")
 
-        strTna = "LABEL:VEO" & Types.SwString.StrFormatVB6(Me.VeoGroupNumber, "00") & ":CHLVL"
+        strTna = "LABEL:VEO" & Global.Aldenor.Types.SwString.StrFormatVB6(Me.VeoGroupNumber, "00") & ":CHLVL"
         drRow = ltBlockAttributes.FindRow("BlockTNA", strTna, strError)
         If strError <> "" Then Return strError
 
-        If Not drRow Is Nothing Then Me.ChangeLevel = Types.SwInteger.Parse(SwDataRow.GetStringValue(drRow, "AttributeValue", "", ""), 0, "")
+        If Not drRow Is Nothing Then Me.ChangeLevel = Global.Aldenor.Types.SwInteger.Parse(SwDataRow.GetStringValue(drRow, "AttributeValue", "", ""), 0, "")
 
-        strTna = "LABEL:VEO" & Types.SwString.StrFormatVB6(Me.VeoGroupNumber, "00") & ":TITLE"
+        strTna = "LABEL:VEO" & Global.Aldenor.Types.SwString.StrFormatVB6(Me.VeoGroupNumber, "00") & ":TITLE"
         drRow = ltBlockAttributes.FindRow("BlockTNA", strTna, strError)
         If strError <> "" Then Return strError
 
@@ -214,7 +214,7 @@ Public Class VeoGroupAttributeInfo
         Dim strError As String = ""
         Dim drRow As DataRow
         ' The attribute number is not padded: "LABEL:VEO03:ATT7", "LABEL:VEO03:ATT12".
-        Dim strTna As String = "LABEL:VEO" & Types.SwString.StrFormatVB6(Me.VeoBlock.VeoGroupNumber, "00") & ":ATT" & Me.AttributeNumber.ToString
+        Dim strTna As String = "LABEL:VEO" & Global.Aldenor.Types.SwString.StrFormatVB6(Me.VeoBlock.VeoGroupNumber, "00") & ":ATT" & Me.AttributeNumber.ToString
         drRow = ltBlockAttributes.FindRow("BlockTNA", strTna, strError)
         If strError <> "" Then Return strError
 

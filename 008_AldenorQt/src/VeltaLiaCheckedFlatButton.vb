@@ -36,7 +36,7 @@ Public Class VeltaLiaCheckedFlatButton
         Get
             ' Pressed (hovering with the left button down) takes priority over Checked, so a
             ' checked button still flashes the press colour.
-            If IsMouseIn AndAlso Control.MouseButtons = Windows.Forms.MouseButtons.Left Then
+            If IsMouseIn AndAlso Control.MouseButtons = Global.System.Windows.Forms.MouseButtons.Left Then
                 Return Color.DodgerBlue
             ElseIf Checked Then
                 Return Color.PowderBlue
@@ -85,6 +85,7 @@ Public Class VeltaLiaCheckedFlatButton
     End Sub
 
     Protected Overrides Sub OnClick(ByVal e As EventArgs)
+        If ActAsRadioButton AndAlso Checked Then Exit Sub
         Checked = Not Checked
     End Sub
 

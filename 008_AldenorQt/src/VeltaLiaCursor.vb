@@ -97,7 +97,7 @@ Public Class VeltaLiaCursor
         gfxTrim = Graphics.FromImage(bmpReturn)
 
         ' Copies the source area starting at intLeft,intTop to 0,0 of the trimmed bitmap.
-        gfxTrim.DrawImage(baseBitmap, rectTrim, intLeft, intTop, intWidth, intHeight, Drawing.GraphicsUnit.Pixel)
+        gfxTrim.DrawImage(baseBitmap, rectTrim, intLeft, intTop, intWidth, intHeight, Global.System.Drawing.GraphicsUnit.Pixel)
 
         gfxTrim.Dispose()
         gfxBitmap.Dispose()

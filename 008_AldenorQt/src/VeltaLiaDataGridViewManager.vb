@@ -201,11 +201,11 @@ Public Class VeltaLiaDataGridViewManager
 
             For Each qtn As VeltaLiaNode In listNodes
                 Select Case listInterfaces.PropertySheetFilterType
-                    Case VeltaLiaNodeInterfaceList.PropertySheetFilterTypes.AllInterfaces
+                    Case VeltaLiaNodeInterfaceList.PropertySheetFilterTypes.And
                         If qtn.ImplementsAllInterfaces(listInterfaces) Then
                             listFilteredNodes.Add(qtn)
                         End If
-                    Case VeltaLiaNodeInterfaceList.PropertySheetFilterTypes.AnyInterface
+                    Case VeltaLiaNodeInterfaceList.PropertySheetFilterTypes.Or
                         If qtn.ImplementsAnyInterface(listInterfaces) Then
                             listFilteredNodes.Add(qtn)
                         End If
@@ -348,21 +348,21 @@ Public Class VeltaLiaDataGridViewManager
                 dgvtcSpecial = New DataGridViewTextBoxColumn()
                 dgvtcSpecial.Name = strColumnName
                 dgvtcSpecial.DataPropertyName = strColumnName
-                dgvtcSpecial.HeaderText = Types.SwString.StrUncram(strColumnName)
+                dgvtcSpecial.HeaderText = Global.Aldenor.Types.SwString.StrUncram(strColumnName)
 
                 dgv.Columns.Add(dgvtcSpecial)
                 dgvtcSpecial.ReadOnly = True
                 dgvtcSpecial.CellTemplate.Style.BackColor = Color.LightGray
             ElseIf strColumnName.Contains(".") Then
                 ' it is a subnodeproperty
-                strSubNodeName = Types.SwString.StrLeftBeforeString(strColumnName, ".", "")
+                strSubNodeName = Global.Aldenor.Types.SwString.StrLeftBeforeString(strColumnName, ".", "")
                 ' The text before the dot names the sub-node and the text after it names the
                 ' property.
                 qtsn = qtSample.CreateSubNodeList(True)(strSubNodeName)
                 If qtsn Is Nothing Then
                     Continue For
                 End If
-                strPropertyName = Types.SwString.StrRightAfterString(strColumnName, ".")
+                strPropertyName = Global.Aldenor.Types.SwString.StrRightAfterString(strColumnName, ".")
                 qtp = qtsn.QtNode.NodeProperties.FindPropertyByName(strPropertyName)
                 If qtp Is Nothing Then
                     Continue For

@@ -156,7 +156,7 @@ Done:
         mvarCategoriesInitialized = True
         Return strError
     End Function
-    Public Shared Sub GetLaborFactorsFromCategoryClass(ByVal qtPart As VeltaLiaPartNode, ByVal strCategoryClass As String)
+    Public Shared Sub GetLaborFactorsFromCategoryClass(ByVal qtPart As Node.Parts.VeltaLiaPartNode, ByVal strCategoryClass As String)
         ' This relies on CategoryList already being filled, for example by
         ' LoadCategoriesAndLaborCodes.
         Dim objCategory As VeltaLiaDsPartsCategory = CategoryList.FindBestCategory(strCategoryClass)
@@ -175,7 +175,7 @@ Done:
         ' requested class.
         qtPart.LaborFactors.SourceDescription = "Based on Part Category '" + objCategory.CategoryNameFullPath(".") + "'"
     End Sub
-    Public Shared Function GetLaborFactorsFromPartNumber(ByVal qtPart As VeltaLiaPartNode, ByVal strPartNumber As String) As String
+    Public Shared Function GetLaborFactorsFromPartNumber(ByVal qtPart As Node.Parts.VeltaLiaPartNode, ByVal strPartNumber As String) As String
         Dim strError As String = String.Empty
         Dim drPart As DataRow = VeltaLiaDsPartsDbInterface.GetPartRecord(strPartNumber, strError)
         ' This message replaces whatever error GetPartRecord put in strError.

@@ -42,7 +42,7 @@ Public Class VeltaLiaEstimateTaxRates
         Clear()
 
         For Each xmlTaxRate In xmlTaxRates.SelectNodes("TaxRate")
-            taxRateCategory = Enumeration.SwEnum.Parse( _
+            taxRateCategory = SwEnum.Parse( _
                                                Of VeltaLiaEstimateTaxRateCategory)(SwXml.GetChildNodeText(xmlTaxRate, _
                                                                                                       "TaxRateCategory", _
                                                                                                       ""), _

@@ -21,12 +21,12 @@ Partial Public Class VeltaLiaFormEditPart
         End Set
     End Property
 
-    Private mvarQtPart As VeltaLiaPartNode
-    Public Property QtPart() As VeltaLiaPartNode
+    Private mvarQtPart As Node.Parts.VeltaLiaPartNode
+    Public Property QtPart() As Node.Parts.VeltaLiaPartNode
         Get
             Return Me.mvarQtPart
         End Get
-        Set(ByVal value As VeltaLiaPartNode)
+        Set(ByVal value As Node.Parts.VeltaLiaPartNode)
             Me.mvarQtPart = value
         End Set
     End Property
@@ -66,7 +66,7 @@ Partial Public Class VeltaLiaFormEditPart
 
         ' A new part is always built from the fields, whatever the edit mode. Net cost and sell
         ' price are not stored, only the list price and the two multipliers.
-        Dim newPart As New VeltaLiaPartNode
+        Dim newPart As New Node.Parts.VeltaLiaPartNode
         newPart.PartNumber.Value = Me.txtPartNumber.Text
         newPart.Quantity.Value = CDbl(Me.nudQuantity.Value)
         newPart.BomTag.Value = Me.txtBomTag.Text
@@ -74,9 +74,9 @@ Partial Public Class VeltaLiaFormEditPart
         newPart.ShowOnBom.Value = Me.chkShowOnBom.Checked
         newPart.IsNotTypical.Value = Me.chkIsNotTypical.Checked
         ' Blank fields are stored as 0, the same way RecalcPartPrices reads them.
-        newPart.ListPrice.Value = Types.SwDouble.Parse(Me.txtListPrice.Text, 0)
-        newPart.CostMultiplier.Value = Types.SwDouble.Parse(Me.txtCostMultiplier.Text, 0)
-        newPart.SellPriceMultiplier.Value = Types.SwDouble.Parse(Me.txtSellPriceMultiplier.Text, 0)
+        newPart.ListPrice.Value = Global.Aldenor.Types.SwDouble.Parse(Me.txtListPrice.Text, 0)
+        newPart.CostMultiplier.Value = Global.Aldenor.Types.SwDouble.Parse(Me.txtCostMultiplier.Text, 0)
+        newPart.SellPriceMultiplier.Value = Global.Aldenor.Types.SwDouble.Parse(Me.txtSellPriceMultiplier.Text, 0)
         newPart.LaborFactors = Me.uctLaborDataGridView.GetLaborFactorList()
 
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
@@ -114,7 +114,7 @@ Partial Public Class VeltaLiaFormEditPart
         Dim listPrice As Double
         ' Double.MinValue is the failure marker, so text that cannot be parsed keeps focus here; a
         ' real entry equal to Double.MinValue would be rejected too.
-        listPrice = Types.SwDouble.Parse(Me.txtListPrice.Text, Double.MinValue)
+        listPrice = Global.Aldenor.Types.SwDouble.Parse(Me.txtListPrice.Text, Double.MinValue)
         If listPrice = Double.MinValue Then e.Cancel = True
 
     End Sub
@@ -131,7 +131,7 @@ Partial Public Class VeltaLiaFormEditPart
         If Me.txtCostMultiplier.Text.Trim = String.Empty Then Exit Sub
 
         Dim costMultiplier As Double
-        costMultiplier = Types.SwDouble.Parse(Me.txtCostMultiplier.Text, Double.MinValue)
+        costMultiplier = Global.Aldenor.Types.SwDouble.Parse(Me.txtCostMultiplier.Text, Double.MinValue)
         If costMultiplier = Double.MinValue Then e.Cancel = True
 
     End Sub
@@ -148,7 +148,7 @@ Partial Public Class VeltaLiaFormEditPart
         If Me.txtSellPriceMultiplier.Text.Trim = String.Empty Then Exit Sub
 
         Dim sellPriceMultiplier As Double
-        sellPriceMultiplier = Types.SwDouble.Parse(Me.txtSellPriceMultiplier.Text, Double.MinValue)
+        sellPriceMultiplier = Global.Aldenor.Types.SwDouble.Parse(Me.txtSellPriceMultiplier.Text, Double.MinValue)
         If sellPriceMultiplier = Double.MinValue Then e.Cancel = True
 
     End Sub
@@ -165,9 +165,9 @@ Partial Public Class VeltaLiaFormEditPart
 
         ' Text that fails to parse becomes 0 here, so prices show as zero instead of raising an
         ' error.
-        Dim listPrice As Double = Types.SwDouble.Parse(Me.txtListPrice.Text, 0)
-        Dim costMultiplier As Double = Types.SwDouble.Parse(Me.txtCostMultiplier.Text, 0)
-        Dim sellPriceMultiplier As Double = Types.SwDouble.Parse(Me.txtSellPriceMultiplier.Text, 0)
+        Dim listPrice As Double = Global.Aldenor.Types.SwDouble.Parse(Me.txtListPrice.Text, 0)
+        Dim costMultiplier As Double = Global.Aldenor.Types.SwDouble.Parse(Me.txtCostMultiplier.Text, 0)
+        Dim sellPriceMultiplier As Double = Global.Aldenor.Types.SwDouble.Parse(Me.txtSellPriceMultiplier.Text, 0)
 
         ' The fields are rewritten in display format, so the next recalculation parses this
         ' formatted text back.

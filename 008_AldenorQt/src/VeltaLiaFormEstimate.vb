@@ -69,7 +69,7 @@ Public Class VeltaLiaFormEstimate
             If qtf = VeltaLiaLaborCodeFields.Unknown Then Continue For
 
             Dim li As New Aldenor.Windows.Forms.SwListBoxItem( _
-                Types.SwString.StrUncram(qtf.ToString), CInt(qtf))
+                Global.Aldenor.Types.SwString.StrUncram(qtf.ToString), CInt(qtf))
             lstItems.Add(li)
         Next
 
@@ -116,7 +116,7 @@ Public Class VeltaLiaFormEstimate
                 cl.ReadOnly = True
             Else
                 cl.ReadOnly = False
-                cl.DefaultCellStyle.BackColor = Drawing.Color.LightGreen
+                cl.DefaultCellStyle.BackColor = Global.System.Drawing.Color.LightGreen
             End If
         Next
 
@@ -190,7 +190,7 @@ Public Class VeltaLiaFormEstimate
             ' names.
             col = cbcColInit.AddColumnDouble(lc.LaborCode, lc.LaborCode, "n2")
             col.ReadOnly = False
-            col.DefaultCellStyle.BackColor = Drawing.Color.LightGreen
+            col.DefaultCellStyle.BackColor = Global.System.Drawing.Color.LightGreen
         Next
 
         dtb = EstimateNode.EstimateModel.PointLaborFactors.ToDataTable(LaborCodes)
@@ -204,7 +204,7 @@ Public Class VeltaLiaFormEstimate
 
         Dim lcfn As VeltaLiaLaborCodeFactorNode
         lcfn = lcf.GetLaborFactor(dgvPointLaborFactors.Columns(e.ColumnIndex).DataPropertyName)
-        lcfn.LaborFactor.Value = Types.SwDouble.Parse(dgvPointLaborFactors.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString, 0D)
+        lcfn.LaborFactor.Value = Global.Aldenor.Types.SwDouble.Parse(dgvPointLaborFactors.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString, 0D)
     End Sub
 
 

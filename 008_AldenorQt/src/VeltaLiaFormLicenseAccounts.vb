@@ -69,7 +69,7 @@ Public Class VeltaLiaFormLicenseAccounts
     ''' Returns the first fetch error, or an empty string when the list was loaded.
     ''' </summary>
     Public Function PopulateListView() As String
-        Dim clients As Clapton.VeltaLiaClaptonAccountList
+        Dim clients As UI.Clapton.VeltaLiaClaptonAccountList
         Dim users As VeltaLiaUserList
         Dim strError As String = String.Empty
         Dim imgList As System.Windows.Forms.ImageList
@@ -111,7 +111,7 @@ Public Class VeltaLiaFormLicenseAccounts
         End If
 
 
-        Dim client As Clapton.VeltaLiaClaptonAccount
+        Dim client As UI.Clapton.VeltaLiaClaptonAccount
         Dim row As ListViewItem
         Dim user As VeltaLiaUserNode
 
@@ -160,26 +160,26 @@ Public Class VeltaLiaFormLicenseAccounts
         Return strError
     End Function
 
-    Private Function SelectedAccount() As Clapton.VeltaLiaClaptonAccount
+    Private Function SelectedAccount() As UI.Clapton.VeltaLiaClaptonAccount
 
         If lvLicenseAccounts.SelectedItems.Count = 0 Then Return Nothing
 
         Dim row As ListViewItem = lvLicenseAccounts.SelectedItems(0)
-        Return CType(row.Tag, Clapton.VeltaLiaClaptonAccount)
+        Return CType(row.Tag, UI.Clapton.VeltaLiaClaptonAccount)
 
     End Function
 
     Private Sub lvLicenseAccounts_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvLicenseAccounts.DoubleClick
         Dim strError As String = String.Empty
 
-        Dim frm As New Clapton.VeltaLiaFormLicenseAccount
-        Dim client As Clapton.VeltaLiaClaptonAccount
+        Dim frm As New UI.Clapton.VeltaLiaFormLicenseAccount
+        Dim client As UI.Clapton.VeltaLiaClaptonAccount
 
         client = SelectedAccount()
 
         ' The same client instance is sent to UpdatePmLicenseAccount after OK.
         frm.Initialize(client, CanAddAccounts)
-        If frm.ShowDialog = Windows.Forms.DialogResult.Cancel Then
+        If frm.ShowDialog = Global.System.Windows.Forms.DialogResult.Cancel Then
             Exit Sub
         End If
 
@@ -198,11 +198,11 @@ Public Class VeltaLiaFormLicenseAccounts
         Dim strError As String = String.Empty
         Dim intAccountsCreated As Integer = 0
 
-        Dim frm As New Clapton.VeltaLiaFormLicenseAccount
-        Dim client As Clapton.VeltaLiaClaptonAccount
+        Dim frm As New UI.Clapton.VeltaLiaFormLicenseAccount
+        Dim client As UI.Clapton.VeltaLiaClaptonAccount
 
         frm.Initialize(Nothing, CanAddAccounts)
-        If frm.ShowDialog = Windows.Forms.DialogResult.Cancel Then
+        If frm.ShowDialog = Global.System.Windows.Forms.DialogResult.Cancel Then
             Exit Sub
         End If
 
@@ -215,7 +215,7 @@ Public Class VeltaLiaFormLicenseAccounts
         ' One client instance is reused for every account, with only its passcode replaced each
         ' time. The loop stops at the first error, and accounts already sent are not undone here.
         For i As Integer = 1 To intAccountsCreated
-            client.Passcode = Clapton.VeltaLiaClaptonAccount.GetRandomPasscode
+            client.Passcode = UI.Clapton.VeltaLiaClaptonAccount.GetRandomPasscode
 
             strError = SwtClient.CreatePmLicenseAccount(client)
             If strError <> String.Empty Then

@@ -189,11 +189,11 @@ Partial Public Class VeltaLiaFormPartsDatabaseTest1
                                     ' Compute average and std dev
                                     For i As Integer = 1 To 19
                                         taskAvg(i) = taskSum(i) / count
-                                        taskStdDev(i) = Types.SwDouble.StandardDeviation(taskList(i), taskAvg(i))
+                                        taskStdDev(i) = Global.Aldenor.Types.SwDouble.StandardDeviation(taskList(i), taskAvg(i))
                                     Next
                                     For i As Integer = 1 To 8
                                         categoryAvg(i) = categorySum(i) / count
-                                        categoryStdDev(i) = Types.SwDouble.StandardDeviation(categoryList2(i), categoryAvg(i))
+                                        categoryStdDev(i) = Global.Aldenor.Types.SwDouble.StandardDeviation(categoryList2(i), categoryAvg(i))
                                     Next
 
                                     ' Output summary data

@@ -236,7 +236,7 @@ ExitProc:
 
         ' Any key type ordered before Numeric stops the preview here, carrying whatever Result
         ' holds from GetPrimaryKeyDataType.
-        If previewParams.PrimaryKeyDataType < VeltaLiaPzMgr.PrimaryKeyDataType.Numeric Then GoTo ExitProc
+        If previewParams.PrimaryKeyDataType < VeltaLiaPzMgr.PrimaryKeyDataType.Integer Then GoTo ExitProc
 
         Dim dtImport As DataTable = ImportedDataTable
         Dim dtPreview As DataTable = New DataTable
@@ -316,7 +316,7 @@ ExitProc:
         Dim drPzRecord As DataRow = Nothing
 
         Select Case previewParams.PrimaryKeyDataType
-            Case VeltaLiaPzMgr.PrimaryKeyDataType.Numeric
+            Case VeltaLiaPzMgr.PrimaryKeyDataType.Integer
                 intRecordID = SwDataRow.GetIntegerValue(drImport, previewParams.PrimaryKeyColumnName)
                 ' Rows whose key is 0 or empty are dropped entirely, with no preview row and no
                 ' error, so blank sheet rows do not become errors.
@@ -334,7 +334,7 @@ ExitProc:
                         intRecordID.ToString)
                     GoTo ExitProc
                 End If
-            Case VeltaLiaPzMgr.PrimaryKeyDataType.Text
+            Case VeltaLiaPzMgr.PrimaryKeyDataType.String
                 strPzNumber = SwDataRow.GetStringValue(drImport, previewParams.PrimaryKeyColumnName)
                 If strPzNumber = String.Empty Then Exit Sub
                 previewParams.ExcelRow += 1
@@ -593,10 +593,10 @@ ExitProc:
             Next strLookupColumnName
             strSql += " WHERE " & previewParams.PrimaryKeyColumnName & " = "
             Select Case previewParams.PrimaryKeyDataType
-                Case VeltaLiaPzMgr.PrimaryKeyDataType.Numeric
+                Case VeltaLiaPzMgr.PrimaryKeyDataType.Integer
                     strSql += SwString.StrSqlParam( _
                         SwDataRow.GetIntegerValue(drPreview, previewParams.PrimaryKeyColumnName))
-                Case VeltaLiaPzMgr.PrimaryKeyDataType.Text
+                Case VeltaLiaPzMgr.PrimaryKeyDataType.String
                     strSql += SwString.StrSqlParam( _
                         SwDataRow.GetStringValue(drPreview, previewParams.PrimaryKeyColumnName))
             End Select
@@ -641,7 +641,7 @@ ExitProc:
         Dim strFileSpec As String = SwFile.GetFileSave(VeltaLiaPzMgr.SavedTasksFolder, _
                 "Update from Excel Task.dbtask", _
                 "Save Database Task As", "Database Tasks (*.dbtask)|*.dbtask", _
-                DefaultExt:=".dbtask")
+                ".dbtask")
         If strFileSpec = String.Empty Then Exit Sub
 
         Dim IniFile As New SwIniFile(strFileSpec)

@@ -142,7 +142,7 @@ Public Class VeltaLiaFormTaskListReorder
             Return False
         End If
         ' A non-empty result is the ready-made message naming the forbidden character found.
-        s = Types.SwString.StrContainsBadCharMessage(newSetName, ":=,;'" & Chr(34) & "[]{}|\/", "The Task Set Name cannot contain the character '%c'")
+        s = Global.Aldenor.Types.SwString.StrContainsBadCharMessage(newSetName, ":=,;'" & Chr(34) & "[]{}|\/", "The Task Set Name cannot contain the character '%c'")
         If s <> String.Empty Then
             UI.Application.VeltaLiaMessageBox.ShowMessage(s)
             Me.txtSetName.Focus()

@@ -249,14 +249,14 @@ Public Class VeltaLiaFormUserEdit
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         If ValidateForm() Then
             If SaveForm() Then
-                DialogResult = Windows.Forms.DialogResult.OK
+                DialogResult = Global.System.Windows.Forms.DialogResult.OK
                 Me.Close()
             End If
         End If
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        DialogResult = Windows.Forms.DialogResult.Cancel
+        DialogResult = Global.System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
 

@@ -13,7 +13,7 @@ Imports Aldenor.Qt.UI.Application
 
 Public Class VeltaLiaMessageCollectionViewer
 
-    Private mvarMessageCollection As Types.SwMessageCollection
+    Private mvarMessageCollection As Global.Aldenor.Types.SwMessageCollection
     ''' <summary>
     ''' Holds indexes 0 to 3, and HeadingMessage indexes it by the numeric value of the message
     ''' type, so any type outside that range throws IndexOutOfRangeException.
@@ -29,9 +29,9 @@ Public Class VeltaLiaMessageCollectionViewer
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        Me.HeadingMessage(Types.SwMessageType.Information) = "Completed Successfully"
-        Me.HeadingMessage(Types.SwMessageType.Warning) = "There are Warnings"
-        Me.HeadingMessage(Types.SwMessageType.Failure) = "There are Errors"
+        Me.HeadingMessage(Global.Aldenor.Types.SwMessageType.Information) = "Completed Successfully"
+        Me.HeadingMessage(Global.Aldenor.Types.SwMessageType.Warning) = "There are Warnings"
+        Me.HeadingMessage(Global.Aldenor.Types.SwMessageType.Failure) = "There are Errors"
 
         ' The details button sits where the Notepad button is, because the brief view hides
         ' the display buttons and shows this one in their place.
@@ -39,18 +39,18 @@ Public Class VeltaLiaMessageCollectionViewer
         btnShowDetails.Top = btnDisplayInNotepad.Top
     End Sub
 
-    Public Property MessageCollection() As Types.SwMessageCollection
+    Public Property MessageCollection() As Global.Aldenor.Types.SwMessageCollection
         Get
             Return mvarMessageCollection
         End Get
-        Set(ByVal value As Types.SwMessageCollection)
+        Set(ByVal value As Global.Aldenor.Types.SwMessageCollection)
             mvarMessageCollection = value
         End Set
     End Property
     ''' <summary>
     ''' Default property, so viewer(type) reads or sets the heading for that type.
     ''' </summary>
-    Default Public Property HeadingMessage(ByVal intMessageType As Types.SwMessageType) As String
+    Default Public Property HeadingMessage(ByVal intMessageType As Global.Aldenor.Types.SwMessageType) As String
         Get
             Return mvarHeadingMessages(intMessageType)
         End Get
@@ -72,7 +72,7 @@ Public Class VeltaLiaMessageCollectionViewer
         End Set
     End Property
 
-    Public Sub Initialize(ByVal ml As Types.SwMessageCollection, ByVal strTitleBarText As String, Optional ByVal icon As System.Drawing.Icon = Nothing, Optional ByVal boolAsDialog As Boolean = False, Optional ByVal boolBriefView As Boolean = False)
+    Public Sub Initialize(ByVal ml As Global.Aldenor.Types.SwMessageCollection, ByVal strTitleBarText As String, Optional ByVal icon As System.Drawing.Icon = Nothing, Optional ByVal boolAsDialog As Boolean = False, Optional ByVal boolBriefView As Boolean = False)
 
         Me.Text = strTitleBarText
         If icon IsNot Nothing Then
@@ -84,14 +84,14 @@ Public Class VeltaLiaMessageCollectionViewer
 
         'change heading color
         If ml.ErrorCount() > 0 Then
-            lblResultHeader.Text = Me.HeadingMessage(Types.SwMessageType.Failure)
+            lblResultHeader.Text = Me.HeadingMessage(Global.Aldenor.Types.SwMessageType.Failure)
             lblResultHeader.ForeColor = System.Drawing.Color.Red
         ElseIf ml.WarningCount > 0 Then
-            lblResultHeader.Text = Me.HeadingMessage(Types.SwMessageType.Warning)
+            lblResultHeader.Text = Me.HeadingMessage(Global.Aldenor.Types.SwMessageType.Warning)
             lblResultHeader.ForeColor = System.Drawing.Color.Red
         Else
 
-            lblResultHeader.Text = Me.HeadingMessage(Types.SwMessageType.Information)
+            lblResultHeader.Text = Me.HeadingMessage(Global.Aldenor.Types.SwMessageType.Information)
 
             'don't change the color if an alert is displayed
             If boolBriefView = False Then
@@ -189,7 +189,7 @@ Public Class VeltaLiaMessageCollectionViewer
 
     Public Sub SetBriefView()
 
-        MyBase.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedDialog
+        MyBase.FormBorderStyle = Global.System.Windows.Forms.FormBorderStyle.FixedDialog
         ' 130 matches the form's minimum height.
         Me.Height = 130
 
@@ -198,7 +198,7 @@ Public Class VeltaLiaMessageCollectionViewer
         rtfResults.Visible = False
     End Sub
     Public Sub SetDetailsView()
-        Me.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
+        Me.FormBorderStyle = Global.System.Windows.Forms.FormBorderStyle.Sizable
         Me.Height = 460
         Me.ShowDisplayButtons = mvarShowDisplayButtons
         btnShowDetails.Visible = False

@@ -227,7 +227,7 @@ Public Class VeltaLiaNiagaraUncBusSlotList
             strPortDescs = New String() {"", "RS-485 Port"}
             qtnSlotList.FindBusSlot(VeltaLiaBusType.Modem).PortDescription = "Modem (COM2)"
         End Select
-      Case VeltaLiaNiagaraUncType.UNC510
+      Case VeltaLiaNiagaraUncType.UNC510_1
         Select Case intUncPortConfiguration
           Case VeltaLiaNiagaraUncPortConfiguration.UNC510_1_Option1
             intMaxPortCount = 2

@@ -81,7 +81,7 @@ Public Class VeltaLiaProgressForm
         End If
     End Sub
 
-    Public Sub Initialize(ByVal boolShowSecondaryProgress As Boolean)
+    Public Sub Initialize(Optional ByVal boolShowSecondaryProgress As Boolean = False)
         lblSubMessage.Visible = boolShowSecondaryProgress
         pbSubProgress.Visible = boolShowSecondaryProgress
 
@@ -101,7 +101,7 @@ Public Class VeltaLiaProgressForm
     ''' <summary>
     ''' Returns "abort" once Cancel has been pressed, otherwise an empty string.
     ''' </summary>
-    Public Function SubProgresCallback(ByVal intValue As Integer) As String
+    Public Function SubProgresCallback(ByVal intValue As Long) As String
         If Me.Abort Then
             Return "abort"
         Else

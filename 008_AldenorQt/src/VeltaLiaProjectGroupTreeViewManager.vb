@@ -186,7 +186,7 @@ Public Class VeltaLiaProjectGroupTreeViewManager
 
         If VeltaLiaMessageBox.ShowConfirmMessage(String.Format("Are you sure you want to permanently delete the Project Group '{0}'?  " & _
                     "This will not delete any of the projects from the server.", tn.Text) _
-                 , MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then
+                 , MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Global.System.Windows.Forms.DialogResult.No Then
             Return False
         End If
 

@@ -39,7 +39,7 @@ Partial Public Class VeltaLiaPzDataTable
         For Each oDefinition As Aldenor.Qt.Node.Base.VeltaLiaNodePropertyDefinition In Me.NodePropertyDefinitions
             ' Only Unknown types are filled, so a type already set in a definition wins over the
             ' property's own.
-            If oDefinition.PzInfo.VariantType <> Types.SwVariantType.Unknown Then
+            If oDefinition.PzInfo.VariantType <> Global.Aldenor.Types.SwVariantType.Unknown Then
                 ' Already set
                 Continue For
             End If
@@ -63,16 +63,16 @@ Partial Public Class VeltaLiaPzDataTable
     ''' </summary>
     Public Overridable Function CalculateValues( ByVal dr As DataRow ) As String
         For Each oProperty As Node.Base.VeltaLiaNodePropertyDefinition In Me.NodePropertyDefinitions
-            If ( CInt( oProperty.PzInfo.CalcFunction ) And CInt( Node.Base.VeltaLiaNodeEnumPzPropertyCalcFunction.CalculateFlagsValue ) ) > 0 Then
+            If ( CInt( oProperty.PzInfo.CalcFunction ) And CInt( Node.Base.VeltaLiaNodePropertyPzCalcFunction.FlagsString ) ) > 0 Then
                 dr( oProperty.PropertyName ) = CalculateFlagsValue( dr, oProperty )
             End If
-            If ( CInt( oProperty.PzInfo.CalcFunction ) And CInt( Node.Base.VeltaLiaNodeEnumPzPropertyCalcFunction.CalculateFlagsDisplayText ) ) > 0 Then
+            If ( CInt( oProperty.PzInfo.CalcFunction ) And CInt( Node.Base.VeltaLiaNodePropertyPzCalcFunction.FlagsDisplayText ) ) > 0 Then
                 dr( oProperty.PropertyName ) = CalculateFlagsDisplayText( dr, oProperty )
             End If
-            If ( CInt( oProperty.PzInfo.CalcFunction ) And CInt( Node.Base.VeltaLiaNodeEnumPzPropertyCalcFunction.CalculateFilterValue ) ) > 0 Then
+            If ( CInt( oProperty.PzInfo.CalcFunction ) And CInt( Node.Base.VeltaLiaNodePropertyPzCalcFunction.FilterString ) ) > 0 Then
                 dr( oProperty.PropertyName ) = CalculateFilterValue( dr, oProperty )
             End If
-            If ( CInt( oProperty.PzInfo.CalcFunction ) And CInt( Node.Base.VeltaLiaNodeEnumPzPropertyCalcFunction.MapListOfPropertyValuesFromText ) ) > 0 Then
+            If ( CInt( oProperty.PzInfo.CalcFunction ) And CInt( Node.Base.VeltaLiaNodePropertyPzCalcFunction.PropertyValueCodeList ) ) > 0 Then
                 Dim strError As String = String.Empty
                 dr( oProperty.PropertyName ) = CalculatePropertyValueCodeList( dr, oProperty, ",", "|", strError )
                 If strError <> String.Empty Then
@@ -94,7 +94,7 @@ Partial Public Class VeltaLiaPzDataTable
             ' Reordering the list moves every bit.
             intFlagPropertyIndex += 1
             Dim bFlagValue As Boolean = Aldenor.Data.SwDataRow.GetBooleanValue( dr, oContainedProperty.PropertyName )
-            intValue = Types.SwInteger.SetBit( intValue, intFlagPropertyIndex, bFlagValue )
+            intValue = Global.Aldenor.Types.SwInteger.SetBit( intValue, intFlagPropertyIndex, bFlagValue )
         Next
         Return intValue
     End Function
@@ -134,12 +134,12 @@ Partial Public Class VeltaLiaPzDataTable
         Dim intFlagPropertyIndex As Integer = 0
         For Each oContainedProperty As Node.Base.VeltaLiaNodePropertyDefinition In qlProperty.PzInfo.ContainedProperties
             Select Case oContainedProperty.PzInfo.VariantType
-                Case Types.SwVariantType.Integer
+                Case Global.Aldenor.Types.SwVariantType.Integer
                     Dim intValue As Integer = Aldenor.Data.SwDataRow.GetIntegerValue( dr, oContainedProperty.PropertyName, 0, 0 )
-                    strValue &= Types.SwString.StrHex36( intValue )
-                Case Types.SwVariantType.Boolean
+                    strValue &= Global.Aldenor.Types.SwString.StrHex36( intValue )
+                Case Global.Aldenor.Types.SwVariantType.Boolean
                     Dim bValue As Boolean = Aldenor.Data.SwDataRow.GetBooleanValue( dr, oContainedProperty.PropertyName )
-                    strValue &= Types.SwString.IIf( bValue = True, "1", "0" )
+                    strValue &= Global.Aldenor.Types.SwString.IIf( bValue = True, "1", "0" )
                 Case Else
                     strValue &= "#"
                     Stop

@@ -112,7 +112,7 @@ Public Class VeltaLiaReflectionClass
             If props Is Nothing Then Exit While
             For Each prop As VeltaLiaReflectionProperty In props
                 lvi = lv.Items.Add(prop.PropertyDefinition.PropertyName)
-                lvi.SubItems.Add(Types.SwString.StrEnsureNoPrefix(prop.DxType.Name, "VeltaLiaDx"))
+                lvi.SubItems.Add(Global.Aldenor.Types.SwString.StrEnsureNoPrefix(prop.DxType.Name, "VeltaLiaDx"))
                 lvi.SubItems.Add(prop.PropertyDefinition.PropertyLabel)
             Next
             c = c.ParentClass
@@ -214,7 +214,7 @@ Public Class VeltaLiaReflectionClass
     Public Function CreateHtmlReport(ByVal intFlags As CreateReportFlags) As String
         Dim strIgnore As String = String.Empty
         Dim sb As New System.Text.StringBuilder
-        sb.Append("<h1>" & Types.SwString.StrEnsureNoPrefix(Type.Name, "VeltaLia") & "</h1>")
+        sb.Append("<h1>" & Global.Aldenor.Types.SwString.StrEnsureNoPrefix(Type.Name, "VeltaLia") & "</h1>")
         sb.Append("<div style='margin-left:20px'><b>Class</b></div>")
         Dim intMargin As Integer = 40
         Dim c As VeltaLiaReflectionClass = Me
@@ -237,7 +237,7 @@ Public Class VeltaLiaReflectionClass
                 For Each p As VeltaLiaReflectionProperty In props
                     sb.Append("<tr>")
                     sb.Append("<td>" & p.PropertyDefinition.PropertyName & "</td>")
-                    sb.Append("<td>" & Types.SwString.StrEnsureNoPrefix(p.DxType.Name, "VeltaLiaDx") & "</td>")
+                    sb.Append("<td>" & Global.Aldenor.Types.SwString.StrEnsureNoPrefix(p.DxType.Name, "VeltaLiaDx") & "</td>")
                     sb.Append("<td>" & p.PropertyDefinition.PropertyLabel & "</td>")
                     sb.Append("</tr>")
                 Next

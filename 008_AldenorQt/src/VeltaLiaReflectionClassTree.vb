@@ -11,13 +11,13 @@ Public Class VeltaLiaReflectionClassTree
     ''' <summary>
     ''' Only the base type's own assembly is searched.
     ''' </summary>
-    Public Shared Function CreateClassTree(ByVal typeBase As Type, ByVal mlExceptions As Types.SwMessageCollection) As VeltaLiaReflectionClassTree
+    Public Shared Function CreateClassTree(ByVal typeBase As Type, ByVal mlExceptions As Global.Aldenor.Types.SwMessageCollection) As VeltaLiaReflectionClassTree
         Dim listAssemblies As New List(Of Assembly)
         listAssemblies.Add(typeBase.Assembly)
         Return CreateClassTree(typeBase, listAssemblies, mlExceptions)
     End Function
 
-    Public Shared Function CreateClassTree(ByVal typeBase As Type, ByVal listAssemblies As List(Of System.Reflection.Assembly), ByVal mlExceptions As Types.SwMessageCollection) As VeltaLiaReflectionClassTree
+    Public Shared Function CreateClassTree(ByVal typeBase As Type, ByVal listAssemblies As List(Of System.Reflection.Assembly), ByVal mlExceptions As Global.Aldenor.Types.SwMessageCollection) As VeltaLiaReflectionClassTree
         Dim tree As New VeltaLiaReflectionClassTree()
 
         tree.BaseClass = New VeltaLiaReflectionClass(typeBase)
@@ -44,7 +44,7 @@ Public Class VeltaLiaReflectionClassTree
             ' assembly, is reported and this class is left detached. Any descendants attached to
             ' it are then unreachable from the root.
             If classParent Is Nothing Then
-                mlExceptions.AddMessage("Unable to find class '" & typeParent.FullName & "', parent of '" & classx.Type.FullName & "'", Types.SwMessageType.Exception, 0, 0)
+                mlExceptions.AddMessage("Unable to find class '" & typeParent.FullName & "', parent of '" & classx.Type.FullName & "'", Global.Aldenor.Types.SwMessageType.Exception, 0, 0)
                 Continue For
             End If
             classParent.ChildClasses.Add(classx)

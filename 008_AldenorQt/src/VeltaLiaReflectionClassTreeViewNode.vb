@@ -9,7 +9,7 @@ Public Class VeltaLiaReflectionClassTreeViewNode
     Public Sub New(ByVal c As VeltaLiaReflectionClass)
         MyBase.New()
         ReflectionClass = c
-        Text = Types.SwString.StrEnsureNoPrefix(c.Type.Name, "VeltaLia")
+        Text = Global.Aldenor.Types.SwString.StrEnsureNoPrefix(c.Type.Name, "VeltaLia")
     End Sub
 
 End Class

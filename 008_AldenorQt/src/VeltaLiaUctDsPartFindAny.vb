@@ -58,8 +58,8 @@ Public Class VeltaLiaUctDsPartFindAny
             Exit Sub
         End If
 
-        Dim part As VeltaLiaPartNode
-        part = New VeltaLiaPartNode
+        Dim part As Node.Parts.VeltaLiaPartNode
+        part = New Node.Parts.VeltaLiaPartNode
 
         part.PartNumber.Value = SwDataRow.GetStringValue(dataRow, "MfgPartNumber", "", "")
         part.ManufacturerID.Value = SwDataRow.GetStringValue(dataRow, "MfgID", "", "")
@@ -241,9 +241,9 @@ Public Class VeltaLiaUctDsPartFindAny
     ''' </summary>
     Public Class AddPartEventArgs
         Inherits EventArgs
-        Public Part As VeltaLiaPartNode
+        Public Part As Node.Parts.VeltaLiaPartNode
 
-        Public Sub New(ByVal qtPart As VeltaLiaPartNode)
+        Public Sub New(ByVal qtPart As Node.Parts.VeltaLiaPartNode)
             Part = qtPart
         End Sub
     End Class

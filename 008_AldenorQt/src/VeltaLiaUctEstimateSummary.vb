@@ -82,7 +82,7 @@ Public Class VeltaLiaUctEstimateSummary
             Me.txtMargin.Text = String.Empty
         End If
 
-        typicalOf = Me.PartManager.QtNode.TypicalOf
+        typicalOf = Me.PartManager.QtNode.TypicalOf.Value
         ' A count of 1 or less hides the multiplied group.
         If typicalOf > 1 Then
             Me.grpMultipliedByTypical.Visible = True

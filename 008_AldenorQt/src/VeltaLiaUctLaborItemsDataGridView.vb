@@ -153,9 +153,9 @@ Public Class VeltaLiaUctLaborItemsDataGridView
     If column.DataPropertyName = "Name" Then
       qtLaborItem.Name.Value = value.ToString()
     ElseIf column.DataPropertyName = "IsNotTypical" Then
-      qtLaborItem.IsNotTypical.Value = Types.SwBoolean.Parse(value.ToString())
+      qtLaborItem.IsNotTypical.Value = Global.Aldenor.Types.SwBoolean.Parse(value.ToString())
     Else
-      Dim lf As Double = Types.SwDouble.Parse(value.ToString, 0.0)
+      Dim lf As Double = Global.Aldenor.Types.SwDouble.Parse(value.ToString, 0.0)
       qtLaborItem.LaborFactors.SetLaborFactorValue(column.DataPropertyName, lf, True)
     End If
 

@@ -49,18 +49,18 @@ Public Class VeltaLiaUctPartsSummary
 
     Public Sub RefreshSummary()
         Dim typicalOf As Integer
-        Dim this As VeltaLiaPartTotals = Me.PartManager.QtNode.GetPartTotals(Me.IncludeChildParts, False)
+        Dim this As VeltaLiaSystemTotals = Me.PartManager.QtNode.GetSystemTotals(Me.IncludeChildParts, False)
         grpThisSystemAndSubsystems.Text = SwString.IIf(Me.IncludeChildParts, "This System and Sub Systems", "This System")
 
-        Me.txtTotalListPrice.Text = this.TotalListPrice.ToString("C2")
-        Me.txtTotalNetCost.Text = this.TotalNetCost.ToString("C2")
-        Me.txtTotalEstimatePrice.Text = this.TotalEstimatePrice.ToString("C2")
+        Me.txtTotalListPrice.Text = this.MaterialListPrice.ToString("C2")
+        Me.txtTotalNetCost.Text = this.MaterialNetCost.ToString("C2")
+        Me.txtTotalEstimatePrice.Text = this.MaterialSellPrice.ToString("C2")
         Me.txtTotalPartCount.Text = this.TotalPartCount.ToString("N0")
 
         ' Margin is (estimate - net) / estimate, e.g. estimate 200 and net 150 give 25.00%. A zero
         ' or negative estimate leaves the box blank rather than dividing by zero.
-        If this.TotalEstimatePrice > 0 Then
-            Me.txtMaterialMargin.Text = ((this.TotalEstimatePrice - this.TotalNetCost) / this.TotalEstimatePrice).ToString("P2")
+        If this.MaterialSellPrice > 0 Then
+            Me.txtMaterialMargin.Text = ((this.MaterialSellPrice - this.MaterialNetCost) / this.MaterialSellPrice).ToString("P2")
         Else
             Me.txtMaterialMargin.Text = String.Empty
         End If
@@ -76,15 +76,15 @@ Public Class VeltaLiaUctPartsSummary
 
             ' The same variable is reused for the multiplied totals, so the single-system boxes
             ' must be filled before this call.
-            this = Me.PartManager.QtNode.GetPartTotals(Me.IncludeChildParts, True)
+            this = Me.PartManager.QtNode.GetSystemTotals(Me.IncludeChildParts, True)
 
-            Me.txtTypicalOfListPrice.Text = this.TotalListPrice.ToString("C2")
-            Me.txtTypicalOfNetCost.Text = this.TotalNetCost.ToString("C2")
-            Me.txtTypicalOfEstimatePrice.Text = this.TotalEstimatePrice.ToString("C2")
+            Me.txtTypicalOfListPrice.Text = this.MaterialListPrice.ToString("C2")
+            Me.txtTypicalOfNetCost.Text = this.MaterialNetCost.ToString("C2")
+            Me.txtTypicalOfEstimatePrice.Text = this.MaterialSellPrice.ToString("C2")
             Me.txtTypicalOfPartCount.Text = this.TotalPartCount.ToString("N0")
 
-            If this.TotalEstimatePrice > 0 Then
-                Me.txtTypicalOfMaterialMargin.Text = ((this.TotalEstimatePrice - this.TotalNetCost) / this.TotalEstimatePrice).ToString("P2")
+            If this.MaterialSellPrice > 0 Then
+                Me.txtTypicalOfMaterialMargin.Text = ((this.MaterialSellPrice - this.MaterialNetCost) / this.MaterialSellPrice).ToString("P2")
             Else
                 Me.txtTypicalOfMaterialMargin.Text = String.Empty
             End If

@@ -261,14 +261,14 @@ Friend Class frmLicenseDS
 		Dim retval As String
 		' The path is the Windows machine-environment folder plus DsGiveBack.txt. LoadGiveBackCode
 		' builds the same path, so the two must change together.
-		retval = SwFile.FileWriteAll(SwFile.FileSpecWithTrailingSlash(SwFile.ApplicationPath(SwFile.AppPathTypeCollection.AppPathMachineEnvironmentWindows)) & "DsGiveBack.txt", strGiveBackCode)
+		retval = SwFile.FileWriteAll(SwFile.FileSpecWithTrailingSlash(SwFile.ApplicationPath(SwFile.ApplicationPathType.AppPathMachineEnvironmentWindows)) & "DsGiveBack.txt", strGiveBackCode)
 
 	End Sub
 
 	Private Function LoadGiveBackCode() As String
 		Dim FilePath As String
 		Dim retval As String
-		FilePath = SwFile.FileSpecWithTrailingSlash(SwFile.ApplicationPath(SwFile.AppPathTypeCollection.AppPathMachineEnvironmentWindows)) & "DsGiveBack.txt"
+		FilePath = SwFile.FileSpecWithTrailingSlash(SwFile.ApplicationPath(SwFile.ApplicationPathType.AppPathMachineEnvironmentWindows)) & "DsGiveBack.txt"
 		retval = ""
 		Return SwFile.FileReadAll(FilePath, retval)
 

@@ -15,7 +15,7 @@ Module modMain
 
 		'Create the dalvirix global object
         Dim conn As New SwDbConnection(SwFile.ApplicationPathWithTrailingSlash & "Resources\Dalvirix.mdb")
-		DalvirixGlobals.Current = New DalvirixGlobals(DalvirixGlobals.ApplicationLocale.de, True, "Dalvirix PSST.ini", conn)
+		DalvirixGlobals.Current = New DalvirixGlobals(DalvirixGlobals.ApplicationLocale.Windows, True, "Dalvirix PSST.ini", conn)
         SwMessageBox.Title = "Dalvirix SelectPro"
 
 		'----------------------------------------------------------------
@@ -49,7 +49,7 @@ Module modMain
         '----------------------------------------------------------------
         ' Check for the region to see if this is first invocation
         '----------------------------------------------------------------
-        If DalvirixGlobals.Current.Region = DalvirixRegion.None Then
+        If DalvirixGlobals.Current.Region = DalvirixRegion.Unknown Then
             ' First run after installation -- select region
             Dim fRegion As New frmSelectRegionLanguage
             fRegion.Initialize(False)
@@ -59,7 +59,7 @@ Module modMain
 		'----------------------------------------------------------------
 		' Accept EULA from the United States
 		'----------------------------------------------------------------
-		If DalvirixGlobals.Current.Region = DalvirixRegion.NorthAmerica Then
+		If DalvirixGlobals.Current.Region = DalvirixRegion.AM Then
 			' Only North America without a stored acceptance reaches the disclaimer. Every other
 			' case jumps straight to EULA_ACCEPTED.
 			If Not DalvirixGlobals.Current.IniFile.ReadBoolean("Application", "EULAAccepted", False) Then GoTo EULA_NOT_ACCEPTED
@@ -97,7 +97,7 @@ EULA_ACCEPTED:
         '----------------------------------------------------------------
         ' Display the readme
         '----------------------------------------------------------------
-        If DalvirixGlobals.Current.Region = DalvirixRegion.NorthAmerica AndAlso Not bEULAAccepted Then
+        If DalvirixGlobals.Current.Region = DalvirixRegion.AM AndAlso Not bEULAAccepted Then
             ' LastVersionRun is written only after the main window is initialised, so this reads
             ' the previous run's value.
             Dim strPrevRunVersion As String = DalvirixGlobals.Current.IniFile.ReadEntry("Application", "LastVersionRun", "", False)

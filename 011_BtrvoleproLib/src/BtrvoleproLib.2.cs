@@ -105,6 +105,23 @@ namespace BtrvoleproLib
         [DispId(-606)]
         void MouseMove(short Button, short Shift, [ComAliasName("stdole.OLE_XPOS_PIXELS")] int x, [ComAliasName("stdole.OLE_YPOS_PIXELS")] int y);
     }
+    public delegate void _DBtrvmacEvents_RepositionEventHandler();
+    public delegate void _DBtrvmacEvents_ValidateEventHandler(ref short Action, ref short Save);
+    public delegate void _DBtrvmacEvents_DataErrorEventHandler(short DataError, ref short Response);
+    public delegate void _DBtrvmacEvents_OpenRecordSourceEventHandler(short OpenStatus);
+    public delegate void _DBtrvmacEvents_WriteToDatabaseEventHandler(ref short fCancel);
+    public delegate void _DBtrvmacEvents_ExportRecordEventHandler(int CurrentRecordNum, ref short fCancel);
+    public delegate void _DBtrvmacEvents_ExportFieldEventHandler(string FieldName, short FieldOrdinal, int CurrentRecordNum, ref object FieldValue);
+    public delegate void _DBtrvmacEvents_ExportErrorEventHandler(int CurrentRecordNum, short DBError, ref short fCancel);
+    public delegate void _DBtrvmacEvents_ExportFieldErrorEventHandler(string FieldName, short FieldOrdinal, int CurrentRecordNum, short DBError, ref short fCancel);
+    public delegate void _DBtrvmacEvents_ImportRecordEventHandler(int CurrentRecordNum, ref short fCancel);
+    public delegate void _DBtrvmacEvents_ImportFieldEventHandler(string FieldName, short FieldOrdinal, int CurrentRecordNum, ref object FieldValue);
+    public delegate void _DBtrvmacEvents_ImportErrorEventHandler(int CurrentRecordNum, short DBError, ref short fCancel);
+    public delegate void _DBtrvmacEvents_ImportFieldErrorEventHandler(string FieldName, short FieldOrdinal, int CurrentRecordNum, short DBError, ref short fCancel);
+    public delegate void _DBtrvmacEvents_ExportDataErrorEventHandler(int CurrentRecordNum, int ExpError, string strError, ref short Response);
+    public delegate void _DBtrvmacEvents_MouseUpEventHandler(short Button, short Shift, int x, int y);
+    public delegate void _DBtrvmacEvents_MouseDownEventHandler(short Button, short Shift, int x, int y);
+    public delegate void _DBtrvmacEvents_MouseMoveEventHandler(short Button, short Shift, int x, int y);
     [TypeLibType(TypeLibTypeFlags.FHidden)]
     [ClassInterface(ClassInterfaceType.None)]
     public sealed partial class _DBtrvmacEvents_SinkHelper : _DBtrvmacEvents
@@ -295,6 +312,24 @@ namespace BtrvoleproLib
             }
             return;
         }
+        public int m_dwCookie;
+        public _DBtrvmacEvents_RepositionEventHandler m_RepositionDelegate;
+        public _DBtrvmacEvents_ValidateEventHandler m_ValidateDelegate;
+        public _DBtrvmacEvents_DataErrorEventHandler m_DataErrorDelegate;
+        public _DBtrvmacEvents_OpenRecordSourceEventHandler m_OpenRecordSourceDelegate;
+        public _DBtrvmacEvents_WriteToDatabaseEventHandler m_WriteToDatabaseDelegate;
+        public _DBtrvmacEvents_ExportRecordEventHandler m_ExportRecordDelegate;
+        public _DBtrvmacEvents_ExportFieldEventHandler m_ExportFieldDelegate;
+        public _DBtrvmacEvents_ExportErrorEventHandler m_ExportErrorDelegate;
+        public _DBtrvmacEvents_ExportFieldErrorEventHandler m_ExportFieldErrorDelegate;
+        public _DBtrvmacEvents_ImportRecordEventHandler m_ImportRecordDelegate;
+        public _DBtrvmacEvents_ImportFieldEventHandler m_ImportFieldDelegate;
+        public _DBtrvmacEvents_ImportErrorEventHandler m_ImportErrorDelegate;
+        public _DBtrvmacEvents_ImportFieldErrorEventHandler m_ImportFieldErrorDelegate;
+        public _DBtrvmacEvents_ExportDataErrorEventHandler m_ExportDataErrorDelegate;
+        public _DBtrvmacEvents_MouseUpEventHandler m_MouseUpDelegate;
+        public _DBtrvmacEvents_MouseDownEventHandler m_MouseDownDelegate;
+        public _DBtrvmacEvents_MouseMoveEventHandler m_MouseMoveDelegate;
         #region .ctor
         /// <summary>
         /// Every handler starts null, so an event fired before any handler is attached falls

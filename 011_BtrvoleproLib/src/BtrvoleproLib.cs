@@ -33,6 +33,7 @@ namespace BtrvoleproLib
 	{
 		btrEnhancedTable = 0,
 		btrExtendedTable = 1,
+		btrTable = 2,
 	}
 	
 	public enum BTRV_CONTMODE
@@ -62,6 +63,7 @@ namespace BtrvoleproLib
 		btrOpenModeAccell = 3,
 		btrOpenModeNone = 4,
 		btrOpenModeNormal = 5,
+		btrBoxedFields = 6,
 	}
 	
 	public enum BTRV_APPEARANCE

@@ -8,6 +8,10 @@ namespace BtrvoleproLib
     [ComVisible(false)]
     internal sealed partial class _DBtrvmacEvents_EventProvider : System.IDisposable
     {
+        private System.Runtime.InteropServices.ComTypes.IConnectionPointContainer m_ConnectionPointContainer;
+        private System.Collections.ArrayList m_aEventSinkHelpers;
+        private System.Runtime.InteropServices.ComTypes.IConnectionPoint m_ConnectionPoint;
+        
         /// <summary>
         /// Looks up the control's event connection point and starts an empty helper list. Add calls
         /// invoke it while holding the instance lock.
@@ -1127,13 +1131,42 @@ namespace BtrvoleproLib
         }
         
         /// <summary>
-        /// Finalize is run directly here, and SuppressFinalize then keeps the garbage collector
-        /// from calling it a second time.
+        /// The finalizer's unadvise is run directly here, and SuppressFinalize then keeps the
+        /// garbage collector from running it a second time.
         /// </summary>
         public void Dispose()
         {
-            this.Finalize();
+            this.UnadviseAll();
             System.GC.SuppressFinalize(this);
+        }
+        
+        ~_DBtrvmacEvents_EventProvider()
+        {
+            this.UnadviseAll();
+        }
+        
+        private void UnadviseAll()
+        {
+            System.Threading.Monitor.Enter(this);
+            try
+            {
+                if ((this.m_ConnectionPoint != null))
+                {
+                    foreach (_DBtrvmacEvents_SinkHelper helper in this.m_aEventSinkHelpers)
+                    {
+                        this.m_ConnectionPoint.Unadvise(helper.m_dwCookie);
+                    }
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(this.m_ConnectionPoint);
+                    this.m_ConnectionPoint = null;
+                }
+            }
+            catch (System.Exception)
+            {
+            }
+            finally
+            {
+                System.Threading.Monitor.Exit(this);
+            }
         }
     }
 }

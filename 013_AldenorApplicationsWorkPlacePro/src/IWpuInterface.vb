@@ -42,3 +42,10 @@ End Interface
 Public Interface IWpuInterfaceEvents
     Sub Progress()
 End Interface
+
+''' <summary>
+''' The Progress event alone, for .NET clients that hold the interface rather than the class.
+''' </summary>
+Public Interface IWpuInterfaceNotify
+    Event Progress As WpuInterface_ProgressEventDelegate
+End Interface

@@ -13,4 +13,5 @@ Public Enum LogType
     [Event] = 128
     Alert = 256
     App = 512
+    Binary = 1024
 End Enum

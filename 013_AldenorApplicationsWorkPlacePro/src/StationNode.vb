@@ -330,16 +330,16 @@ Public Class StationNode
             ' Match types not listed here leave the color and tooltip as they were.
             Select Case value
                 Case StationNodeMatchType.Deleted
-                    Me.ForeColor = Drawing.Color.Red
+                    Me.ForeColor = System.Drawing.Color.Red
                     Me.ToolTipText = "This node was not found in the new version of the station"
                 Case StationNodeMatchType.Added
-                    Me.ForeColor = Drawing.Color.MediumBlue
+                    Me.ForeColor = System.Drawing.Color.MediumBlue
                     Me.ToolTipText = "This node was added in the new version of the station"
                 Case StationNodeMatchType.Unchanged
-                    Me.ForeColor = Drawing.Color.Black
+                    Me.ForeColor = System.Drawing.Color.Black
                     Me.ToolTipText = ""
                 Case StationNodeMatchType.Warning
-                    Me.ForeColor = Drawing.Color.Yellow
+                    Me.ForeColor = System.Drawing.Color.Yellow
                     Me.ToolTipText = "This node has warnings"
             End Select
         End Set
@@ -379,9 +379,9 @@ Public Class StationNode
         'Initialize the node from the current top node in the XmlReader
 
         Select Case fileType
-            Case XmlFileType.NiagaraXml
+            Case XmlFileType.Niagara
                 Me.LoadFromNiagaraXml(xmlTreeNode)
-            Case XmlFileType.WpuXml
+            Case XmlFileType.Wpu
                 Me.LoadFromWpuXml(xmlTreeNode)
         End Select
 

@@ -9,4 +9,9 @@ Public Enum StationNodeMatchType
     NameOnly
     Full
     Added
+    SwidOnly
+    NameAndClassOnly
+    Deleted
+    Unchanged
+    Warning
 End Enum

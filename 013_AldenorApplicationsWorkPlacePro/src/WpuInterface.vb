@@ -151,9 +151,9 @@ Implements IWpuInterfaceNotify
 
    Private Function ParseMailFormatType(ByVal strMailFormat As String) As System.Web.Mail.MailFormat
       If Left(strMailFormat, 1).ToLower = "h" Then
-         Return Web.Mail.MailFormat.Html
+         Return System.Web.Mail.MailFormat.Html
       Else
-         Return Web.Mail.MailFormat.Text
+         Return System.Web.Mail.MailFormat.Text
       End If
    End Function
 
@@ -238,7 +238,7 @@ Implements IWpuInterfaceNotify
             ' Upload the file to the Ftp service
             objSwFtp = New SwFtp(strMfr.FtpUrl, strMfr.FtpUserId, strMfr.FtpPassword)
             Try
-               SendEmail = objSwFtp.UploadFile(strMfr.UploadFileName, eInfo.AttachmentFileName, Nothing, 250000)
+               SendEmail = objSwFtp.UploadFile(strMfr.UploadFileName, eInfo.AttachmentFileName, CType(Nothing, SwFile.BinaryFileSaveCallback), 250000)
             Catch ex
                SendEmail = ex.Message()
             End Try
@@ -254,9 +254,9 @@ Implements IWpuInterfaceNotify
          objMfa.From = SwString.IIf(eInfo.From = "", "MailForward@mailforward.example", eInfo.From)
          objMfa.Body = eInfo.Body
          Select Case ParseMailFormatType(eInfo.MailFormat)
-         Case Web.Mail.MailFormat.Text
+         Case System.Web.Mail.MailFormat.Text
             objMfa.BodyFormat = MailForwardRef.MailFormat.Text
-         Case Web.Mail.MailFormat.Html
+         Case System.Web.Mail.MailFormat.Html
             objMfa.BodyFormat = MailForwardRef.MailFormat.Html
          End Select
          objMfa.Subject = eInfo.Subject

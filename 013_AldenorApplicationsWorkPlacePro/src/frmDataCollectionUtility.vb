@@ -1030,7 +1030,7 @@ NotSaved:
             Next
 
             ' Compaction runs after the loop whether it completed or was aborted.
-            If swDb.NetProvider = SwDbNetProvider.Access Then
+            If swDb.NetProvider = SwDbNetProvider.AccessOleDb Then
                 frmStatus.AppendMessage(New SwMessage("Compacting database...", SwMessageType.Info, 0))
                 strError = swDb.Compact(intOldSize, intNewSize)
                 If strError <> "" Then

@@ -553,7 +553,7 @@ Public Class frmReportGeneratorUtility
         ofd.FileName = WpxFileName
         ofd.Title = "Open " & gOemEdition.ApplicationTitle & " File"
         ofd.Filter = gOemEdition.ApplicationTitle & " File (*.wpr)|*.wpr"
-        If ofd.ShowDialog = Windows.Forms.DialogResult.OK Then
+        If ofd.ShowDialog = System.Windows.Forms.DialogResult.OK Then
             Dim strError As String
             strError = OpenWpxFile(ofd.FileName)
 
@@ -601,7 +601,7 @@ Public Class frmReportGeneratorUtility
         sfd.Filter = gOemEdition.ApplicationTitle & " File (*.wpr)|*.wpr"
         sfd.Title = "Save " & gOemEdition.ApplicationTitle & " File"
         sfd.FileName = WpxFileName
-        If sfd.ShowDialog = Windows.Forms.DialogResult.OK Then
+        If sfd.ShowDialog = System.Windows.Forms.DialogResult.OK Then
             strError = SaveWpxFile(sfd.FileName)
             If Not strError = "" Then GoTo CleanUp
 
@@ -1008,8 +1008,8 @@ Cleanup2:
 
                 ' Include WHERE clause for specific tables
                 sql &= " WHERE " & taby(0) & ".TStamp " & _
-                    " >= " & SwString.StrSqlDate(dateFrom, DbConnection.NetProvider = SwDbNetProvider.SqlClient) & _
-                    " AND " & taby(0) & ".TStamp <= " & SwString.StrSqlDate(dateTo, DbConnection.NetProvider = SwDbNetProvider.SqlClient)
+                    " >= " & SwString.StrSqlDate(dateFrom, DbConnection.NetProvider = SwDbNetProvider.AccessOleDb) & _
+                    " AND " & taby(0) & ".TStamp <= " & SwString.StrSqlDate(dateTo, DbConnection.NetProvider = SwDbNetProvider.AccessOleDb)
 
                 Dim datStart As Date
                 datStart = Now
@@ -1259,8 +1259,9 @@ Cleanup3:
     ''' afterwards.
     ''' </summary>
     Private Sub txtSqlQuery_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtSqlQuery.TextChanged, _
-        txtTemplateFilename.TextChanged, txtOutputFilename.TextChanged, txtOutputFilename.TextChanged, txtEmailSubject.TextChanged, txtEmailFrom.TextChanged, _
-        txtEmailAttachmentFilename.TextChanged, txtEmailTo.TextChanged
+        txtTemplateFilename.TextChanged, txtOutputFilename.TextChanged, txtEmailSubject.TextChanged, txtEmailFrom.TextChanged, _
+        txtEmailAttachmentFilename.TextChanged, txtEmailTo.TextChanged, chkAutoPrintReport.CheckedChanged, cbxJoinType.TextChanged, _
+        dtpFrom.ValueChanged, dtpTo.ValueChanged, txtReportSetDatesNDays.TextChanged, txtReportSetJoinNSeconds.TextChanged
         IsDirty = True
     End Sub
 
@@ -1279,7 +1280,7 @@ Cleanup3:
         End If
         ' The dialog edits a clone, so Cancel leaves the current set untouched.
         mfrmReportSets.ReportSet = mfrmReportSets.CloneReportSet(ReportSet)
-        If mfrmReportSets.ShowDialog() = Windows.Forms.DialogResult.OK Then
+        If mfrmReportSets.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             ReportSet = mfrmReportSets.ReportSet
         End If
     End Sub

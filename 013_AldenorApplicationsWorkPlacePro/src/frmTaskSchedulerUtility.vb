@@ -117,7 +117,7 @@ Public Class frmTaskSchedulerUtility
         Dim objScheduler As ScheduledTasks
         Dim strError As String
 
-        If (frmNewTask.ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel) Then
+        If (frmNewTask.ShowDialog(Me) <> System.Windows.Forms.DialogResult.Cancel) Then
             objScheduler = New ScheduledTasks
             Try
                 objTask = objScheduler.CreateTask(FormatTaskNameForScheduler(frmNewTask.TaskName))
@@ -175,7 +175,7 @@ Public Class frmTaskSchedulerUtility
 
         objScheduler = New ScheduledTasks
         ' Cancel leaves the method before objScheduler and objTask are disposed.
-        If (MessageBox.Show("Are you sure you want to delete this Scheduled Task?", "Confirm Delete", MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Cancel) Then
+        If (MessageBox.Show("Are you sure you want to delete this Scheduled Task?", "Confirm Delete", MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Cancel) Then
             Exit Sub
         End If
 
@@ -206,7 +206,7 @@ Public Class frmTaskSchedulerUtility
         strTaskName = Mid(objTask.Name, 5)
         frmRename = New frmTaskSchedulerRename
         frmRename.TaskName = strTaskName
-        If (frmRename.ShowDialog(Me) = Windows.Forms.DialogResult.OK) Then
+        If (frmRename.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK) Then
             ' Saves under the new name before deleting the old one, so a failed save leaves the
             ' original task in place. A failed delete of the old name is ignored.
             objTask.Save(FormatTaskNameForScheduler(frmRename.TaskName))

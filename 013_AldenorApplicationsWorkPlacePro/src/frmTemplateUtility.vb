@@ -221,7 +221,7 @@ Partial Public Class frmTemplateUtility
         ofdFileOpen.Filter = gOemEdition.ApplicationTitle & " File (*.Wpx)|*.Wpx"
 
         ' See if the user wants to open
-        If ofdFileOpen.ShowDialog() = Windows.Forms.DialogResult.OK Then strError = OpenWpxFile(ofdFileOpen.FileName)
+        If ofdFileOpen.ShowDialog() = System.Windows.Forms.DialogResult.OK Then strError = OpenWpxFile(ofdFileOpen.FileName)
 
         ' If an error was generated, inform the user and exit
         If strError <> "" Then MessageBox.Show(strError, "Unable to Load File", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -263,7 +263,7 @@ Partial Public Class frmTemplateUtility
         sfdFileSave.Title = "Save " & gOemEdition.ApplicationTitle & " File"
 
         ' See if the user wants to save
-        If sfdFileSave.ShowDialog() = Windows.Forms.DialogResult.OK Then
+        If sfdFileSave.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             strError = SaveWpxFile(sfdFileSave.FileName)
 
             ' If no error was generated, remember the file name

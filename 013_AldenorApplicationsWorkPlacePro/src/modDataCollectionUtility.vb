@@ -554,7 +554,7 @@ EarlyExit:
                     snode.LogType,
                     node_e,
                     boolNewRecord,
-                    dbconnLocal.NetProvider = SwDbNetProvider.ADODB_MSACCESS
+                    dbconnLocal.NetProvider = SwDbNetProvider.AccessOleDb
                 )
 
                 ' An empty statement means the log type has no insert form. It is skipped and not
@@ -599,7 +599,7 @@ EarlyExit:
 
                 strSql = "DELETE FROM [" + snode.TableNameLocal + "]" & _
                          " WHERE TStamp < " & _
-                         SwString.StrSqlDate(dtmNewestArchiveRecord, (dbconnLocal.NetProvider = SwDbNetProvider.ADODB_MSACCESS))
+                         SwString.StrSqlDate(dtmNewestArchiveRecord, (dbconnLocal.NetProvider = SwDbNetProvider.AccessOleDb))
                 intNewRecordsRequested = dbcmdLocal.ExecuteNonQuery(strSql, strError)
                 If strError <> "" Then
                     colMessages.Add(new SwMessage("Unable to purge older records from local database: " & strError, SwMessageType.Error, 0))

@@ -693,7 +693,7 @@ Public Class SwBox
     ''' <param name="strETag">The ETag. Optional</param>
     ''' <returns>The updated file information</returns>
     ''' <remarks></remarks>
-    Public Function UpdateFileInformation(strFileId As String, fileParams As SwBoxFileUpdateParameters, ByRef strError As String, Optional strETag As String = "") As SwBoxFile
+    Public Function UpdateFileInformation(strFileId As String, fileParams As SwBoxUpdateParameters, ByRef strError As String, Optional strETag As String = "") As SwBoxFile
 
         Dim theFile As SwBoxFile = Nothing
         Dim uploadString As String = SwJson.SerializeJson(fileParams, strError)

@@ -28,7 +28,7 @@ Public MustInherit Class SwDataGridViewComboDialogCell
             ctl.RemoveExistingHandlers()
             AddHandler ctl.ButtonClicked, AddressOf OnEditorButtonClicked
             AddHandler ctl.TextChanged, AddressOf OnEditorTextChanged
-            ctl.SetEditorValue(value:=Me.Value, invokeValueEditing:=False)
+            ctl.SetEditorValue(objValue:=Me.Value, boolWithEvents:=False)
         End If
     End Sub
 

@@ -329,9 +329,9 @@ NotFound:
                 ' Any value other than ToString and UncramToString returns String.Empty.
                 Select Case intIfNotFound
                     Case EnumDescriptionDefaultOptions.ToString
-                        Return tValue.ToString
+                        Return CObj(tValue).ToString
                     Case EnumDescriptionDefaultOptions.UncramToString
-                        Return SwString.StrUncram(tValue.ToString)
+                        Return SwString.StrUncram(CObj(tValue).ToString)
                     Case Else
                         Return String.Empty
                 End Select
@@ -412,7 +412,7 @@ NotFound:
             ' Checked before creating the instance, so an incompatible mapping reports both type
             ' names rather than failing inside the cast.
             If Not returnType.IsAssignableFrom(mappedType) Then
-                Throw New ApplicationException(String.Concat("The type mapped to """, enumType.Name, ".", value.ToString, """ is """, mappedType.Name, """ which is not assignment compatible with the requested return type """, returnType.Name, """"))
+                Throw New ApplicationException(String.Concat("The type mapped to """, enumType.Name, ".", CObj(value).ToString, """ is """, mappedType.Name, """ which is not assignment compatible with the requested return type """, returnType.Name, """"))
             End If
 
             ' Activator.CreateInstance needs a public parameterless constructor on mappedType.
@@ -460,7 +460,7 @@ NotFound:
             ' An undefined value also ends here, because GetAttributeForEnumValue returns Nothing
             ' for it.
             If sma Is Nothing Then
-                Throw New ApplicationException(String.Concat("No mapped type specified for value: ", value.ToString))
+                Throw New ApplicationException(String.Concat("No mapped type specified for value: ", CObj(value).ToString))
             End If
 
             Return sma.MappedType
@@ -760,11 +760,11 @@ ErrorExit:
                     ' Integer.MinValue means no exclusion, so a member with that value can never
                     ' be excluded. A value that does not fit in Integer throws, and the whole call
                     ' then returns Nothing.
-                    If Not intExclude = Integer.MinValue AndAlso CType(eValue, Integer) = intExclude Then Continue For
+                    If Not intExclude = Integer.MinValue AndAlso CInt(CObj(eValue)) = intExclude Then Continue For
 
                     ' Items follow the Enum.GetValues order. Neither SwEnumSortOrderAttribute nor
                     ' the developer-mode flags are applied here.
-                    Dim lbItem As New Aldenor.Windows.Forms.SwListBoxItem(GetEnumDescription(eValue), CType(eValue, Integer))
+                    Dim lbItem As New Aldenor.Windows.Forms.SwListBoxItem(GetEnumDescription(eValue), CInt(CObj(eValue)))
                     listKeyValuePair.Add(lbItem)
                 Catch ex As Exception
                     strError = ex.Message

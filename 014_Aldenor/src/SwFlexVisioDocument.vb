@@ -217,7 +217,7 @@ Public Class SwFlexVisioDocument
 
         ' The stencil is opened read-only and closed at the end of the block. Edits to its
         ' in-memory XML are never written back.
-        Using extPkgExt = Packaging.Package.Open(strStencilFullPath, IO.FileMode.Open, IO.FileAccess.Read)
+        Using extPkgExt = Packaging.Package.Open(strStencilFullPath, Global.System.IO.FileMode.Open, Global.System.IO.FileAccess.Read)
             Dim partDocument As Packaging.PackagePart = GetPackagePart(extPkgExt, Me.ParentFile.Schema.VisioRelationshipDocument)
             Dim partMasters As Packaging.PackagePart = GetPackagePart(extPkgExt, partDocument, Me.ParentFile.Schema.VisioRelationshipMasters)
             Dim xmlMasters As XDocument = GetXMLFromPart(partMasters)
@@ -663,8 +663,8 @@ Public Class SwFlexVisioDocument
             If Not ParentFile.FilePackage.PartExists(uriSourceImage) Then
                 Dim pkgDestImage As Packaging.PackagePart = ParentFile.FilePackage.CreatePart(uriSourceImage, pkgSourceImage.ContentType)
 
-                Dim stSource As IO.Stream = pkgSourceImage.GetStream()
-                Dim stDest As IO.Stream = pkgDestImage.GetStream()
+                Dim stSource As Global.System.IO.Stream = pkgSourceImage.GetStream()
+                Dim stDest As Global.System.IO.Stream = pkgDestImage.GetStream()
 
                 stSource.CopyTo(stDest)
                 stDest.Flush()

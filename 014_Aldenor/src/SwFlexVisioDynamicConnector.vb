@@ -26,18 +26,18 @@ Public Class SwFlexVisioDynamicConnector
     Dim objGeoSect = shpConn.GetShapeSheet.GetGeometrySection(0, True)
     Dim intCurrentRow = 2
     For Each pt In listPoints
-      Dim objPt = objGeoSect.GetRowByIndex(intCurrentRow, boolMakeIfNotExist:=True)
+      Dim objPt = objGeoSect.GetRowByIndex(intCurrentRow, boolCreateIfNotExist:=True)
       objPt.Type = SwFlexVisioRowType.LineTo
       ' Points are in page units but rows are stored relative to BeginX/BeginY, e.g. XPos 5 with
       ' BeginX 2 places the vertex at 3.
-      objPt("X", True).SetFormula($"{pt.XPos} - BeginX", SetResults:=False)
-      objPt("Y", True).SetFormula($"{pt.YPos} - BeginY", SetResults:=False)
+      objPt("X", True).SetFormula($"{pt.XPos} - BeginX")
+      objPt("Y", True).SetFormula($"{pt.YPos} - BeginY")
       intCurrentRow += 1
     Next
-    Dim objEndPt = objGeoSect.GetRowByIndex(intCurrentRow, boolMakeIfNotExist:=True)
+    Dim objEndPt = objGeoSect.GetRowByIndex(intCurrentRow, boolCreateIfNotExist:=True)
     objEndPt.Type = SwFlexVisioRowType.LineTo
-    objEndPt("X", True).SetFormula($"EndX - BeginX", SetResults:=False)
-    objEndPt("Y", True).SetFormula($"EndY - BeginY", SetResults:=False)
+    objEndPt("X", True).SetFormula($"EndX - BeginX")
+    objEndPt("Y", True).SetFormula($"EndY - BeginY")
     ' With an empty list the end point lands on row 2, and row 3 is marked deleted.
     If intCurrentRow = 2 Then
       Dim objToDelete = objGeoSect.GetRowByIndex(3, True)

@@ -741,7 +741,7 @@ Done:
         ' wide, both sides take the same factor: the ratio rounded to three places, less 0.005, so
         ' the result stays just inside the text width. A ratio of 0.52 gives a factor of 0.515.
         If newSize.Width > pageWidth.Value Then
-            Dim s As Double = Math.Round((pageWidth.Value / newSize.Width), 3)
+            Dim s As Double = Global.System.Math.Round((pageWidth.Value / newSize.Width), 3)
             newSize.Width = newSize.Width * (s - 0.005)
             newSize.Height = newSize.Height * (s - 0.005)
         End If
@@ -806,8 +806,8 @@ Done:
 
         Next
 
-        imageNumber += CType(1, UInt32)
-        pictureNumber += CType(1, UInt32)
+        imageNumber = imageNumber.Value + 1UI
+        pictureNumber = pictureNumber.Value + 1UI
 
         Dim newSize As System.Drawing.Size = GetImageScaledSize(imgObject, documentObject)
 

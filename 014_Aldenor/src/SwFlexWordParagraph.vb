@@ -512,7 +512,7 @@ Public Class SwFlexWordParagraph
         If n = 0 Then Return False
 
         ' Look for a match on styleid.
-        Dim style As Style = s.Elements(Of Style)().Where(Function(st) (st.StyleId = styleid) AndAlso (st.Type = StyleValues.Paragraph)).FirstOrDefault
+        Dim style As Style = s.Elements(Of Style)().Where(Function(st) (st.StyleId = styleid) AndAlso (st.Type.Value = StyleValues.Paragraph)).FirstOrDefault
 
         If style Is Nothing Then Return False
 
@@ -526,7 +526,7 @@ Public Class SwFlexWordParagraph
         ' carries the name.
         Dim styleId As String =
         doc.MainDocumentPart.StyleDefinitionsPart.Styles.Descendants(Of StyleName)().Where(Function(s) s.Val.Value.Equals(styleName) AndAlso
-        (CType(s.Parent, Style)).Type = StyleValues.Paragraph).Select(Of String)(Function(n) CType(n.Parent, Style).StyleId).FirstOrDefault()
+        (CType(s.Parent, Style)).Type.Value = StyleValues.Paragraph).Select(Of String)(Function(n) CType(n.Parent, Style).StyleId).FirstOrDefault()
 
         Return styleId
 

@@ -88,7 +88,7 @@ Public Class SwIpc
         Inherits MarshalByRefObject
         Implements ISwIpcService
 
-        Public MustOverride Function IpcCalled(
+        Public MustOverride Function CallIpc(
             strCommand As String,
             strParameters As String) As String Implements ISwIpcService.IpcCalled
 

@@ -369,7 +369,7 @@ Public Class SwParameterCollection
         End If
         Dim dt As Date = Nothing
 
-        Dim cultureInfo As Globalization.CultureInfo = Globalization.CultureInfo.CreateSpecificCulture("en-US")
+        Dim cultureInfo As Global.System.Globalization.CultureInfo = Global.System.Globalization.CultureInfo.CreateSpecificCulture("en-US")
         cultureInfo.DateTimeFormat.DateSeparator = "/"
         cultureInfo.DateTimeFormat.TimeSeparator = ":"
         cultureInfo.DateTimeFormat.ShortDatePattern = "M/d/yyyy"
@@ -377,7 +377,7 @@ Public Class SwParameterCollection
         cultureInfo.DateTimeFormat.FullDateTimePattern = "M/d/yyyy h:mm:ss tt"
 
         ' The lenient parse goes first; the exact full pattern is tried only if it fails.
-        If Date.TryParse(strTimestamp, cultureInfo, Globalization.DateTimeStyles.None, dt) Then
+        If Date.TryParse(strTimestamp, cultureInfo, Global.System.Globalization.DateTimeStyles.None, dt) Then
             Return dt
         ElseIf Date.TryParseExact(strTimestamp, "M/d/yyyy h:mm:ss tt", cultureInfo, System.Globalization.DateTimeStyles.None, dt) Then
             Return dt

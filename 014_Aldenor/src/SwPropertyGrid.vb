@@ -283,7 +283,7 @@ Public Class SwPropertyGrid
             Return IsSupportedType(sourceType)
         End Function
 
-        Public Overrides Function ConvertFrom(context As ITypeDescriptorContext, culture As Globalization.CultureInfo, value As Object) As Object
+        Public Overrides Function ConvertFrom(context As ITypeDescriptorContext, culture As Global.System.Globalization.CultureInfo, value As Object) As Object
             ' Blank text and text CType cannot parse both become DefaultValue, so bad input never
             ' raises an error here. The culture argument is not used for parsing.
             If value IsNot Nothing Then
@@ -310,7 +310,7 @@ Public Class SwPropertyGrid
             Return IsSupportedType(destinationType)
         End Function
 
-        Public Overrides Function ConvertTo(context As ITypeDescriptorContext, culture As Globalization.CultureInfo, value As Object, destinationType As Type) As Object
+        Public Overrides Function ConvertTo(context As ITypeDescriptorContext, culture As Global.System.Globalization.CultureInfo, value As Object, destinationType As Type) As Object
             If value IsNot Nothing Then
                 If value.GetType() Is GetType(String) Then
                     If destinationType Is GetType(String) Then
@@ -392,7 +392,7 @@ Public Class SwPropertyGrid
         ''' Same rules as the Double converter. VB conversion rounds fractional text, so "2.7"
         ''' becomes 3, while text beyond the Integer range becomes the default.
         ''' </summary>
-        Public Overrides Function ConvertFrom(context As ITypeDescriptorContext, culture As Globalization.CultureInfo, value As Object) As Object
+        Public Overrides Function ConvertFrom(context As ITypeDescriptorContext, culture As Global.System.Globalization.CultureInfo, value As Object) As Object
             If value IsNot Nothing Then
                 If value.GetType() Is GetType(String) Then
                     Try
@@ -415,7 +415,7 @@ Public Class SwPropertyGrid
             Return IsSupportedType(destinationType)
         End Function
 
-        Public Overrides Function ConvertTo(context As ITypeDescriptorContext, culture As Globalization.CultureInfo, value As Object, destinationType As Type) As Object
+        Public Overrides Function ConvertTo(context As ITypeDescriptorContext, culture As Global.System.Globalization.CultureInfo, value As Object, destinationType As Type) As Object
             If value IsNot Nothing Then
                 If value.GetType() Is GetType(String) Then
                     If destinationType Is GetType(String) Then
@@ -489,7 +489,7 @@ Public Class SwPropertyGrid
         ''' <summary>
         ''' Same rules as the Double converter, with Decimal parsing.
         ''' </summary>
-        Public Overrides Function ConvertFrom(context As ITypeDescriptorContext, culture As Globalization.CultureInfo, value As Object) As Object
+        Public Overrides Function ConvertFrom(context As ITypeDescriptorContext, culture As Global.System.Globalization.CultureInfo, value As Object) As Object
             If value IsNot Nothing Then
                 If value.GetType() Is GetType(String) Then
                     Try
@@ -512,7 +512,7 @@ Public Class SwPropertyGrid
             Return IsSupportedType(destinationType)
         End Function
 
-        Public Overrides Function ConvertTo(context As ITypeDescriptorContext, culture As Globalization.CultureInfo, value As Object, destinationType As Type) As Object
+        Public Overrides Function ConvertTo(context As ITypeDescriptorContext, culture As Global.System.Globalization.CultureInfo, value As Object, destinationType As Type) As Object
             If value IsNot Nothing Then
                 If value.GetType() Is GetType(String) Then
                     If destinationType Is GetType(String) Then
@@ -595,7 +595,7 @@ Public Class SwPropertyGrid
             Return destinationType = GetType(String)
         End Function
 
-        Public Overrides Function ConvertTo(context As ITypeDescriptorContext, culture As Globalization.CultureInfo, value As Object, destinationType As Type) As Object
+        Public Overrides Function ConvertTo(context As ITypeDescriptorContext, culture As Global.System.Globalization.CultureInfo, value As Object, destinationType As Type) As Object
             ' value must be a named member of the enum. The DescriptionAttribute text is shown
             ' when present, else the member name.
             Dim fi As Reflection.FieldInfo = Type.GetField([Enum].GetName(Type, value))
@@ -609,7 +609,7 @@ Public Class SwPropertyGrid
             Return sourceType = GetType(String)
         End Function
 
-        Public Overrides Function ConvertFrom(context As ITypeDescriptorContext, culture As Globalization.CultureInfo, value As Object) As Object
+        Public Overrides Function ConvertFrom(context As ITypeDescriptorContext, culture As Global.System.Globalization.CultureInfo, value As Object) As Object
             ' Description text is matched exactly and before member names, so a description equal
             ' to another member's name selects the described member.
             For Each fld As Reflection.FieldInfo In Type.GetFields()

@@ -48,7 +48,7 @@ Public Class SwReportDataSource
 
 	Public TempDataTable As DataTable
 	Public TempDseReport As SwDseReport
-	Public TempDseSection As SwDseSection
+	Public TempDseSection As DseSection
 
 	Public Tag As Object = Nothing
 

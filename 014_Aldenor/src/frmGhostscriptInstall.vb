@@ -38,11 +38,11 @@ Public Class frmGhostscriptInstall
 	End Sub
 
 	Private Sub btnDownloadFromSwWebSite_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDownloadFromSwWebSite.Click
-		InstallGhostscript(SwGhostscript.GhostScriptDownloadFromSwtUrl, "www.ralvinix.example", TempPath)
+		InstallGhostscript(Aldenor.SwGhostscript.GhostScriptDownloadFromSwtUrl, "www.ralvinix.example", TempPath)
 	End Sub
 
 	Private Sub btnDownloadFromGsWebSite_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDownloadFromGsWebSite.Click
-		InstallGhostscript(SwGhostscript.GhostScriptDownloadFromGsUrl, SwGhostscript.GhostScriptDownloadFromGsUrl, TempPath)
+		InstallGhostscript(Aldenor.SwGhostscript.GhostScriptDownloadFromGsUrl, Aldenor.SwGhostscript.GhostScriptDownloadFromGsUrl, TempPath)
 	End Sub
 
 	''' <summary>
@@ -58,7 +58,7 @@ Public Class frmGhostscriptInstall
 		Me.txtOutput.Clear()
 		Me.txtOutput.AppendText("Downloading Ghostscript 8.64 from " & strUrlDisplay & "..." & vbNewLine)
 
-		Dim gs As New SwGhostscript
+		Dim gs As New Aldenor.SwGhostscript
 
 		Dim strError As String = InstallGhostscript(txtStatus, strUrl, strTempPath)
 		If strError <> String.Empty Then

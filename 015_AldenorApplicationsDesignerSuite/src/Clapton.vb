@@ -86,10 +86,13 @@ End Function
 Public Shared Function QueryLicenseInfo() As Integer
     Return ClaptonW.QueryLicenseInfo()
 End Function
-Public Shared ReadOnly Property IsReusableRef() As Boolean
+Public Shared Property IsReusableRef() As Boolean
     Get
         Return ClaptonW.IsReusableRef
     End Get
+    Set(ByVal value As Boolean)
+        ClaptonW.IsReusableRef = value
+    End Set
 End Property
 Public Shared Function RequestLicence(ByRef lngAccessKey As Integer, Optional ByVal intSetNum As Int16 = 0) As Integer
     Return ClaptonW.RequestLicence(lngAccessKey, intSetNum)

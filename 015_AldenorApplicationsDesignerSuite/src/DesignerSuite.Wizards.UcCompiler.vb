@@ -104,7 +104,7 @@ Public Class DsUcCompilerForm
             strError = "Unable to find Pz Connection string in DS INI file"
             GoTo Exit_Sub
         End If
-        Dim db As New SwDbConnection(SwDbNetProvider.SqlSever, strConnection)
+        Dim db As New SwDbConnection(SwDbNetProvider.Sql, strConnection)
 
         ' Only rows tagged 'DsUc' are removed, and they are removed for every class, not just the
         ' checked ones. Rows entered with any other TempCode are kept.

@@ -66,7 +66,7 @@ Public Class DsGlobals
     ''' </summary>
     Public Function GetDs2Connection() As SwDbConnection
         Dim connDs2 As SwDbConnection = New SwDbConnection(Project.Ds2FileFullPath)
-        connDs2.NetProvider = SwDbNetProvider.AdoNet
+        connDs2.NetProvider = SwDbNetProvider.AccessOleDb
         Return connDs2
     End Function
 

@@ -57,7 +57,7 @@ Public Class DsSchedule
 			Exit Function
 		End If
 
-		Dim rcUsed As Drawing.Rectangle = Office.SwExcel.Worksheet.GetUsedArea(xlSheet)
+		Dim rcUsed As System.Drawing.Rectangle = Office.SwExcel.Worksheet.GetUsedArea(xlSheet)
 		Dim l As Integer
 		Dim lMaxEmptyRows As Integer
 		' Rows run from DataFirstRowNumber to the bottom of the sheet's used area.

@@ -119,4 +119,32 @@ Public Class DsShape
     End Enum
 #End Region
 
+    ''' <summary>
+    ''' What kind of drawing shape this is, read from its cells: a title-block frame (Prop.B99),
+    ''' a Smart Clone, a component of another shape, a part (Prop.P13), else by Visio type a
+    ''' plain shape (LineItem) or a group (DeviceAssembly).
+    ''' </summary>
+    Public Shadows Function ShapeType() As ShapeTypes
+        If Not ShapeIsAvailable() Then Return ShapeTypes.Unknown
+        If CellExists(DsCellNames.TitleBlock.Flag) Then Return ShapeTypes.CaliperFrame
+        If GetShapeClassName().StartsWith("Ds.Shape.SmartClone") Then Return ShapeTypes.SmartClone
+        If IsDsComponent(False) Then Return ShapeTypes.Accessory
+        If IsDsShape() Then Return ShapeTypes.Part
+        Select Case MyBase.ShapeType()
+            Case Aldenor.Office.SwVisioConstants.ShapeTypes.visTypeShape : Return ShapeTypes.LineItem
+            Case Aldenor.Office.SwVisioConstants.ShapeTypes.visTypeGroup : Return ShapeTypes.DeviceAssembly
+        End Select
+        Return ShapeTypes.Unknown
+    End Function
+
 End Class
+
+Public Enum ShapeTypes
+    Unknown
+    CaliperFrame
+    LineItem
+    DeviceAssembly
+    Part
+    SmartClone
+    Accessory
+End Enum

@@ -10,4 +10,8 @@ Public Enum DsUcColumnControlTypes
     Radiobuttons = 5
     TextBox = 6
     ListBox = 7
+    ValueCombobox = Combobox
+    NameValueCombobox = 8
+    ValueTextbox = TextBox
+    NameValueTextbox = 9
 End Enum

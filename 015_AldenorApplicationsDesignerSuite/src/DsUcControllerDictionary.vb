@@ -230,6 +230,18 @@ Public Class DsUcControllerDictionary
         Next
     End Sub
 
+    ''' <summary>
+    ''' Value lists a column control can name as "{FromMethod:Name}". No such list is known in this
+    ''' checkout, so only None exists and it gives an empty list.
+    ''' </summary>
+    Public Enum DsUcListControlValueType
+        None
+    End Enum
+
+    Public Shared Function GetListControlValues(ByVal intValueType As DsUcListControlValueType) As List(Of String)
+        Return New List(Of String)
+    End Function
+
     Private Shared Sub PopulateFromToDeviceComboBox(ByVal cbx As System.Windows.Forms.ComboBox, ByVal shp As Visio.Shape)
         Dim vsdFile As DsVsdDeviceCollection = DsVsdDeviceCollection.LoadFromDocumentSheet(shp.Document)
         ' Prop.P99 is read as a bit mask; an unparsable value gives 0, which matches no

@@ -49,7 +49,7 @@ Public Class DsUcDecorationsList
             Select Case enmDecorationType
                 Case DsUcDecorationType.Bubble
                     objDecoration = New DecorationBubble
-                Case DsUcDecorationType.BroomIcon
+                Case DsUcDecorationType.Broom
                     objDecoration = New DecorationBroom
                 Case DsUcDecorationType.ControlPanel
                     objDecoration = New DecorationControlPanel

@@ -79,7 +79,7 @@ Public Class DsUcListBox
                     .SelectionMode = SelectionMode.One
 
                 ' MultiSimple toggles each clicked item without modifier keys.
-                Case DsUcPointAltSelectType.MultiSimpleSelect
+                Case DsUcPointAltSelectType.MultiSelect
                     .SelectionMode = SelectionMode.MultiSimple
             End Select
         End With

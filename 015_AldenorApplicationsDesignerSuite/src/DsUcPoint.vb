@@ -303,12 +303,12 @@ Public Class DsUcPoint
         ' No need to return wire ends
         ' Verision 1 Procedures
         Select Case eAddOnType
-            Case DsUcPointTerminalAddOn.NoText
+            Case DsUcPointTerminalAddOn.None
             Case DsUcPointTerminalAddOn.Text
             Case DsUcPointTerminalAddOn.GroundInCircle
                 shpAddOn = shpParent.Drop(visStencil.Masters(eAddOnType.ToString), dblPinX, dblPinY)
                 Call DrawAddOnGroundInCircle(shpParent, shpAddOn, Letter)
-            Case DsUcPointTerminalAddOn.DblPowerBlock
+            Case DsUcPointTerminalAddOn.DoublePowerBlock
                 shpAddOn = shpParent.Drop(visStencil.Masters(eAddOnType.ToString), dblPinX, dblPinY)
                 Call DrawAddOnDoublePowerBlock(shpParent, shpAddOn, Letter)
             Case DsUcPointTerminalAddOn.GroundWithShield

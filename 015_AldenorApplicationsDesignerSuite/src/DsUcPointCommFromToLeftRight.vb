@@ -30,7 +30,7 @@ Public Class DsUcPointCommFromToLeftRight
         MyBase.LoadFromXml(xmlPoint, ptPrevious)
 
         'Load shielding parameters
-        Me.ShieldTerminalID = Xml.SwXml.GetAttributeString(xmlPoint, "ShieldTerminal", "")
+        Me.ShieldTerminalID = Aldenor.Xml.SwXml.GetAttributeString(xmlPoint, "ShieldTerminal", "")
         Me.FromTextFormula = Me.GetAttributeFormula(xmlPoint, "FromTextFormula", "")
         Me.ToTextFormula = Me.GetAttributeFormula(xmlPoint, "ToTextFormula", "")
         Me.FromShowFormula = Me.GetAttributeFormula(xmlPoint, "FromShowFormula", "")

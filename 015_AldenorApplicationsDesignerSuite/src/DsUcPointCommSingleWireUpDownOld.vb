@@ -10,8 +10,8 @@ Public Class DsUcPointCommSingleWireUpDownOld
         ' Without terminal A, the X and Side attributes are the only source for the point's
         ' position.
         If TerminalA Is Nothing Then
-            PinX = Xml.SwXml.GetAttributeDouble(xmlPoint, "X")
-            Side = Xml.SwXml.GetAttributeEnum(Of DsUcTerminalSide)(xmlPoint, "Side")
+            PinX = Aldenor.Xml.SwXml.GetAttributeDouble(xmlPoint, "X")
+            Side = Aldenor.Xml.SwXml.GetAttributeEnum(Of DsUcTerminalSide)(xmlPoint, "Side", DsUcTerminalSide.Unknown)
         End If
     End Sub
     ''' <summary>

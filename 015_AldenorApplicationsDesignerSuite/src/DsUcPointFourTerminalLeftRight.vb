@@ -23,8 +23,8 @@ Public Class DsUcPointFourTerminalLeftRight
     Public Overrides Sub LoadFromXml(ByVal xmlPoint As System.Xml.XmlElement, ByVal ptPrevious As DsUcPoint)
         MyBase.LoadFromXml(xmlPoint, ptPrevious)
 
-        TerminalCID = Xml.SwXml.GetAttributeString(xmlPoint, "TerminalC", "")
-        TerminalDID = Xml.SwXml.GetAttributeString(xmlPoint, "TerminalD", "")
+        TerminalCID = Aldenor.Xml.SwXml.GetAttributeString(xmlPoint, "TerminalC", "")
+        TerminalDID = Aldenor.Xml.SwXml.GetAttributeString(xmlPoint, "TerminalD", "")
     End Sub
     Public Overrides Sub DrawLines(ByVal shpParent As Microsoft.Office.Interop.Visio.Shape, ByVal visStencil As Microsoft.Office.Interop.Visio.Document)
         ' The topmost and bottommost of the four terminals are found by pairwise comparison.

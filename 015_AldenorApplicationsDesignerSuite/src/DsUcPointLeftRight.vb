@@ -35,6 +35,15 @@ Partial Public Class DsUcPointLeftRight : Inherits DsUcPoint
     End Property
 
     ''' <summary>
+    ''' PinX with that offset, so Me(0.5) is the X half an inch out from the point's edge.
+    ''' </summary>
+    Default Public ReadOnly Property Item(ByVal dblOffsetX As Double) As Double
+        Get
+            Return PinX(dblOffsetX)
+        End Get
+    End Property
+
+    ''' <summary>
     ''' While terminal A exists, PinY follows that terminal's center and the stored mvarY is not
     ''' used.
     ''' </summary>

@@ -58,7 +58,7 @@ Public Class DsUcPointManyTerminalUpDown
     Public Overrides Sub LoadFromXml(ByVal xmlPoint As System.Xml.XmlElement, ByVal ptPrevious As DsUcPoint)
 
         ' Terminal IDs come as one semicolon-separated attribute.
-        Dim strTerminals As String = Xml.SwXml.GetAttributeString(xmlPoint, "Terminals", "")
+        Dim strTerminals As String = Aldenor.Xml.SwXml.GetAttributeString(xmlPoint, "Terminals", "")
 
         If strTerminals = String.Empty Then Stop
 

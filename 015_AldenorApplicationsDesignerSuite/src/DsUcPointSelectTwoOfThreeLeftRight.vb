@@ -8,7 +8,6 @@ Imports Aldenor.Security
 Imports Aldenor.Converters
 Imports Visio = Microsoft.Office.Interop.Visio
 
-Imports SwMenuItem = Aldenor.Windows.Forms.SwMenuItem
 Imports SwMenuItemCollection = Aldenor.Windows.Forms.SwMenuItemCollection
 Imports System.Windows.Forms
 
@@ -72,39 +71,39 @@ Public Class DsUcPointSelectTwoOfThreeLeftRight
         Dim visShape2 = shpParent.Drop(visMaster, Me(0.0), BottomTerminal(TerminalB, TerminalC).TerminalCenterY)
 
         For Each shpThis In {visShape1, visShape2}
-            SetCellBooleanValue(shpThis, "FlipX", FlipX())
-            SetCellBooleanValue(shpThis, "FlipY", FlipY())
-            SetCellFormula(shpThis, "User.ShowShield", shpParent.NameID & "!User.ShowShield_" & PointID)
-            SetCellDoubleValue(shpThis, "User.ShowShieldWire", 0)
+            SwVisioShape.SetCellBooleanValue(shpThis, "FlipX", FlipX())
+            SwVisioShape.SetCellBooleanValue(shpThis, "FlipY", FlipY())
+            SwVisioShape.SetCellFormula(shpThis, "User.ShowShield", shpParent.NameID & "!User.ShowShield_" & PointID)
+            SwVisioShape.SetCellDoubleValue(shpThis, "User.ShowShieldWire", 0)
             ' The last formula written to a cell wins, so a non-empty ShowShieldWire on this point
             ' replaces the link to the parent's cell.
-            SetCellFormula(shpThis, "User.ShowShieldWire", shpParent.NameID & "!User.ShowShieldWire_" & PointID)
-            If ShowShieldWire <> String.Empty Then SetCellFormula(shpThis, "User.ShowShieldWire", ResolveFormula(ShowShieldWire, shpParent))
-            SetCellDoubleValue(shpThis, "User.ShieldXMargin", ShieldXMargin)
-            SetCellDoubleValue(shpThis, "User.TopWireRise", 0)
-            SetCellDoubleValue(shpThis, "User.TopWireRun", 0)
-            SetCellDoubleValue(shpThis, "User.TotalWidth", 0.5)
+            SwVisioShape.SetCellFormula(shpThis, "User.ShowShieldWire", shpParent.NameID & "!User.ShowShieldWire_" & PointID)
+            If ShowShieldWire <> String.Empty Then SwVisioShape.SetCellFormula(shpThis, "User.ShowShieldWire", ResolveFormula(ShowShieldWire, shpParent))
+            SwVisioShape.SetCellDoubleValue(shpThis, "User.ShieldXMargin", ShieldXMargin)
+            SwVisioShape.SetCellDoubleValue(shpThis, "User.TopWireRise", 0)
+            SwVisioShape.SetCellDoubleValue(shpThis, "User.TopWireRun", 0)
+            SwVisioShape.SetCellDoubleValue(shpThis, "User.TotalWidth", 0.5)
             AddTwoTagIoPointTextFormulaToShape(shpParent, shpThis)
         Next
 
         ' This is zero when C is the bottom terminal of the pair.
-        SetCellDoubleValue(visShape1, "User.ShieldWireYPosition", (Me.TerminalC.TerminalTop - BottomTerminal(TerminalA, TerminalC).TerminalTop))
-        SetCellDoubleValue(visShape2, "User.ShieldWireYPosition", (Me.TerminalC.TerminalTop - BottomTerminal(TerminalB, TerminalC).TerminalTop))
+        SwVisioShape.SetCellDoubleValue(visShape1, "User.ShieldWireYPosition", (Me.TerminalC.TerminalTop - BottomTerminal(TerminalA, TerminalC).TerminalTop))
+        SwVisioShape.SetCellDoubleValue(visShape2, "User.ShieldWireYPosition", (Me.TerminalC.TerminalTop - BottomTerminal(TerminalB, TerminalC).TerminalTop))
 
         Dim nLen As Double
         ' Math.Abs makes the length independent of which terminal is higher: A top 4.5 and C top
         ' 3.0 give 1.5.
         nLen = Math.Abs(Me.TerminalA.TerminalTop - Me.TerminalC.TerminalTop)
-        SetCellDoubleValue(visShape1, "User.RightWireDistance", nLen)
-        SetCellDoubleValue(visShape1, "User.LeftWireDistance", nLen)
+        SwVisioShape.SetCellDoubleValue(visShape1, "User.RightWireDistance", nLen)
+        SwVisioShape.SetCellDoubleValue(visShape1, "User.LeftWireDistance", nLen)
         nLen = Math.Abs(Me.TerminalB.TerminalTop - Me.TerminalC.TerminalTop)
-        SetCellDoubleValue(visShape2, "User.RightWireDistance", nLen)
-        SetCellDoubleValue(visShape2, "User.LeftWireDistance", nLen)
+        SwVisioShape.SetCellDoubleValue(visShape2, "User.RightWireDistance", nLen)
+        SwVisioShape.SetCellDoubleValue(visShape2, "User.LeftWireDistance", nLen)
 
         ' ValueA and ValueB sit inside double quotes and are compared as literal text. If they are
         ' equal, both wires show. If neither matches, neither wire shows.
-        SetCellFormula(visShape1, "User.Show", "AND(" & shpParent.NameID & "!User.Active_" & PointID & ", STRSAME(" & shpParent.NameID & "!User." & ValueID & "_" & PointID & ",""" & ValueA & """))")
-        SetCellFormula(visShape2, "User.Show", "AND(" & shpParent.NameID & "!User.Active_" & PointID & ", STRSAME(" & shpParent.NameID & "!User." & ValueID & "_" & PointID & ",""" & ValueB & """))")
+        SwVisioShape.SetCellFormula(visShape1, "User.Show", "AND(" & shpParent.NameID & "!User.Active_" & PointID & ", STRSAME(" & shpParent.NameID & "!User." & ValueID & "_" & PointID & ",""" & ValueA & """))")
+        SwVisioShape.SetCellFormula(visShape2, "User.Show", "AND(" & shpParent.NameID & "!User.Active_" & PointID & ", STRSAME(" & shpParent.NameID & "!User." & ValueID & "_" & PointID & ",""" & ValueB & """))")
 
         DrawAddOn(shpParent, visStencil, Me(0.5), TerminalA.TerminalCenterY, "A")
         DrawAddOn(shpParent, visStencil, Me(0.5), TerminalB.TerminalCenterY, "B")

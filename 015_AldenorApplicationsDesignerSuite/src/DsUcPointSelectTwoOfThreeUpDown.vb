@@ -54,17 +54,17 @@ Public Class DsUcPointSelectTwoOfThreeUpDown
 
     For Each shpSignal As Visio.Shape In {shpSignalA, shpSignalB}
       With shpSignal
-        SetCellBooleanValue(shpSignal, "FlipX", FlipX)
-        SetCellBooleanValue(shpSignal, "FlipY", FlipY)
-        SetCellDoubleValue(shpSignal, "User.OuterWireHeight", Me.TotalAlfacodeBlockHeight + Controller.TerminalHeight)
-        SetCellDoubleValue(shpSignal, "User.DiagonalShift", DiagonalShift)
+        SwVisioShape.SetCellBooleanValue(shpSignal, "FlipX", FlipX)
+        SwVisioShape.SetCellBooleanValue(shpSignal, "FlipY", FlipY)
+        SwVisioShape.SetCellDoubleValue(shpSignal, "User.OuterWireHeight", Me.TotalAlfacodeBlockHeight + Controller.TerminalHeight)
+        SwVisioShape.SetCellDoubleValue(shpSignal, "User.DiagonalShift", DiagonalShift)
         ' Shield cells are formulas on the parent's per-point cells, so changing them there
         ' updates both wires.
-        SetCellFormula(shpSignal, "User.ShowShield", shpParent.NameID & "!User.ShowShield_" & PointID)
+        SwVisioShape.SetCellFormula(shpSignal, "User.ShowShield", shpParent.NameID & "!User.ShowShield_" & PointID)
 
-        SetCellDoubleValue(shpSignal, "User.ShowShieldWire", 0)
-        SetCellFormula(shpSignal, "User.ShowShieldWire", shpParent.NameID & "!User.ShowShieldWire_" & PointID)
-        SetCellDoubleValue(shpSignal, "User.ShieldXMargin", ShieldXMargin)
+        SwVisioShape.SetCellDoubleValue(shpSignal, "User.ShowShieldWire", 0)
+        SwVisioShape.SetCellFormula(shpSignal, "User.ShowShieldWire", shpParent.NameID & "!User.ShowShieldWire_" & PointID)
+        SwVisioShape.SetCellDoubleValue(shpSignal, "User.ShieldXMargin", ShieldXMargin)
 
         AddTwoTagIoPointTextFormulaToShape(shpParent, shpSignal)
       End With
@@ -72,21 +72,21 @@ Public Class DsUcPointSelectTwoOfThreeUpDown
 
     ' A shows only while the point is active and the parent's ValueID cell matches ValueA
     ' exactly. B works the same way with ValueB.
-    SetCellFormula(shpSignalA, "User.Show", "AND(" & shpParent.NameID & "!User.Active_" & PointID & ", STRSAME(" & shpParent.NameID & "!User." & ValueID & "_" & PointID & ",""" & ValueA & """))")
-    SetCellFormula(shpSignalB, "User.Show", "AND(" & shpParent.NameID & "!User.Active_" & PointID & ", STRSAME(" & shpParent.NameID & "!User." & ValueID & "_" & PointID & ",""" & ValueB & """))")
+    SwVisioShape.SetCellFormula(shpSignalA, "User.Show", "AND(" & shpParent.NameID & "!User.Active_" & PointID & ", STRSAME(" & shpParent.NameID & "!User." & ValueID & "_" & PointID & ",""" & ValueA & """))")
+    SwVisioShape.SetCellFormula(shpSignalB, "User.Show", "AND(" & shpParent.NameID & "!User.Active_" & PointID & ", STRSAME(" & shpParent.NameID & "!User." & ValueID & "_" & PointID & ",""" & ValueB & """))")
     ' Offset of C from the wire's terminal, negated when FlipX. For example, C left 2.0 and A
     ' left 0.5 give 1.5, or -1.5 when flipped.
-    SetCellDoubleValue(shpSignalA, "User.ShieldWireXPosition", (TerminalC.TerminalLeft - TerminalA.TerminalLeft) * SwDouble.IIf(FlipX, -1, 1))
-    SetCellDoubleValue(shpSignalB, "User.ShieldWireXPosition", (TerminalC.TerminalLeft - TerminalB.TerminalLeft) * SwDouble.IIf(FlipX, -1, 1))
-    SetCellDoubleValue(shpSignalA, "User.SideWireDistance", Controller.TerminalHeight)
-    SetCellDoubleValue(shpSignalB, "User.SideWireDistance", Controller.TerminalHeight)
+    SwVisioShape.SetCellDoubleValue(shpSignalA, "User.ShieldWireXPosition", (TerminalC.TerminalLeft - TerminalA.TerminalLeft) * SwDouble.IIf(FlipX, -1, 1))
+    SwVisioShape.SetCellDoubleValue(shpSignalB, "User.ShieldWireXPosition", (TerminalC.TerminalLeft - TerminalB.TerminalLeft) * SwDouble.IIf(FlipX, -1, 1))
+    SwVisioShape.SetCellDoubleValue(shpSignalA, "User.SideWireDistance", Controller.TerminalHeight)
+    SwVisioShape.SetCellDoubleValue(shpSignalB, "User.SideWireDistance", Controller.TerminalHeight)
 
     'Chage bend wire to outer wire width
-    SetCellDoubleValue(shpSignalA, "User.OuterWireWidth", Math.Abs(LeftTerminal(TerminalA, TerminalC, LineBend).TerminalCenterX - EdgeX(BENT_WIRE_OFFSET_FROM_EDGE)))
-    SetCellDoubleValue(shpSignalB, "User.OuterWireWidth", Math.Abs(LeftTerminal(TerminalB, TerminalC, LineBend).TerminalCenterX - EdgeX(BENT_WIRE_OFFSET_FROM_EDGE)))
+    SwVisioShape.SetCellDoubleValue(shpSignalA, "User.OuterWireWidth", Math.Abs(LeftTerminal(TerminalA, TerminalC, LineBend).TerminalCenterX - EdgeX(BENT_WIRE_OFFSET_FROM_EDGE)))
+    SwVisioShape.SetCellDoubleValue(shpSignalB, "User.OuterWireWidth", Math.Abs(LeftTerminal(TerminalB, TerminalC, LineBend).TerminalCenterX - EdgeX(BENT_WIRE_OFFSET_FROM_EDGE)))
     ' Horizontal gap between the wire's terminal and C, never negative.
-    SetCellDoubleValue(shpSignalA, "User.BottomWireDistance", Math.Abs(TerminalA.TerminalLeft - TerminalC.TerminalLeft))
-    SetCellDoubleValue(shpSignalB, "User.BottomWireDistance", Math.Abs(TerminalB.TerminalLeft - TerminalC.TerminalLeft))
+    SwVisioShape.SetCellDoubleValue(shpSignalA, "User.BottomWireDistance", Math.Abs(TerminalA.TerminalLeft - TerminalC.TerminalLeft))
+    SwVisioShape.SetCellDoubleValue(shpSignalB, "User.BottomWireDistance", Math.Abs(TerminalB.TerminalLeft - TerminalC.TerminalLeft))
 
     ' Add-on kinds are read from the point's XML at draw time and default to None.
     Dim AddOnA As DsUcPointTerminalAddOn = SwXml.GetAttributeEnum(Of DsUcPointTerminalAddOn)(xml, "AddOnA", DsUcPointTerminalAddOn.None)
@@ -105,8 +105,8 @@ Public Class DsUcPointSelectTwoOfThreeUpDown
     DrawAddOn(shpParent, visStencil, EdgeX(BENT_WIRE_OFFSET_FROM_EDGE), PinY(Me(False) + SwDouble.IIf(TerminalA.Equals(LeftTerminal(TerminalA, TerminalC, LineBend)), Controller.TerminalHeight, 0)), "A")
     DrawAddOn(shpParent, visStencil, EdgeX(BENT_WIRE_OFFSET_FROM_EDGE), PinY(Me(False) + SwDouble.IIf(TerminalB.Equals(LeftTerminal(TerminalB, TerminalC, LineBend)), Controller.TerminalHeight, 0)), "B")
 
-    SetCellFormula(shpSignalA, "User.TextPosition", CStr(TextPositionA) & "*" & ResolveFormula(GetAttributeFormula(xml, "AddOnAShowFormulaB", ""), shpParent))
-    SetCellFormula(shpSignalB, "User.TextPosition", CStr(TextPositionB) & "*" & ResolveFormula(GetAttributeFormula(xml, "AddOnBShowFormulaB", ""), shpParent))
+    SwVisioShape.SetCellFormula(shpSignalA, "User.TextPosition", CStr(TextPositionA) & "*" & ResolveFormula(GetAttributeFormula(xml, "AddOnAShowFormulaB", ""), shpParent))
+    SwVisioShape.SetCellFormula(shpSignalB, "User.TextPosition", CStr(TextPositionB) & "*" & ResolveFormula(GetAttributeFormula(xml, "AddOnBShowFormulaB", ""), shpParent))
 
   End Sub
 
@@ -116,7 +116,7 @@ Public Class DsUcPointSelectTwoOfThreeUpDown
 
     ' The add-on shows when its own AddOn<Letter>ShowFormula holds, or the point's ShowFormula
     ' if that attribute is empty. The parent's value cell must also equal Value<Letter>.
-    SetCellFormula(shpAddOn, "User.Show", "AND(" & _
+    SwVisioShape.SetCellFormula(shpAddOn, "User.Show", "AND(" & _
                    ResolveFormula(SwString.IIf(SwXml.GetAttributeString(xml, "AddOn" & Letter & "ShowFormula", "") = String.Empty, ShowFormula, GetAttributeFormula(xml, "AddOn" & Letter & "ShowFormula", "")), shpParent) & ",STRSAME(" & shpParent.NameID & "!User." & ValueID & "_" & PointID & ",""" & SwXml.GetAttributeString(xml, "Value" & Letter, "") & """))")
   End Sub
 End Class

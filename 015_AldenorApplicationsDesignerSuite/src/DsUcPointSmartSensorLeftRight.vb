@@ -8,7 +8,6 @@ Imports Aldenor.Security
 Imports Aldenor.Converters
 Imports Visio = Microsoft.Office.Interop.Visio
 
-Imports SwMenuItem = Aldenor.Windows.Forms.SwMenuItem
 Imports SwMenuItemCollection = Aldenor.Windows.Forms.SwMenuItemCollection
 Imports System.Windows.Forms
 
@@ -49,15 +48,15 @@ Public Class DsUcPointSmartSensorLeftRight
         Dim visShape2 = shpParent.Drop(visMaster, Me(0.0), BottomTerminal(TerminalB, TerminalC).TerminalCenterY)
 
         For Each shpThis In {visShape1, visShape2}
-            SetCellBooleanValue(shpThis, "FlipX", FlipX())
-            SetCellBooleanValue(shpThis, "FlipY", FlipY())
-            SetCellFormula(shpThis, "User.ShowShield", shpParent.NameID & "!User.ShowShield_" & PointID)
-            SetCellDoubleValue(shpThis, "User.ShowShieldWire", 0)
+            SwVisioShape.SetCellBooleanValue(shpThis, "FlipX", FlipX())
+            SwVisioShape.SetCellBooleanValue(shpThis, "FlipY", FlipY())
+            SwVisioShape.SetCellFormula(shpThis, "User.ShowShield", shpParent.NameID & "!User.ShowShield_" & PointID)
+            SwVisioShape.SetCellDoubleValue(shpThis, "User.ShowShieldWire", 0)
             ' Unlike the select-two-of-three point, ShowShieldWire stays 0 and gets no formula.
-            SetCellDoubleValue(shpThis, "User.ShieldXMargin", ShieldXMargin)
-            SetCellDoubleValue(shpThis, "User.TopWireRise", 0)
-            SetCellDoubleValue(shpThis, "User.TopWireRun", 0)
-            SetCellDoubleValue(shpThis, "User.TotalWidth", 0.5)
+            SwVisioShape.SetCellDoubleValue(shpThis, "User.ShieldXMargin", ShieldXMargin)
+            SwVisioShape.SetCellDoubleValue(shpThis, "User.TopWireRise", 0)
+            SwVisioShape.SetCellDoubleValue(shpThis, "User.TopWireRun", 0)
+            SwVisioShape.SetCellDoubleValue(shpThis, "User.TotalWidth", 0.5)
             AddTwoTagIoPointTextFormulaToShape(shpParent, shpThis)
         Next
 
@@ -65,21 +64,21 @@ Public Class DsUcPointSmartSensorLeftRight
         ' There is no Math.Abs here, so the length is only non-negative when the top terminal's
         ' TerminalTop is at least the bottom one's.
         nLen = TopTerminal(TerminalA, TopTerminal(TerminalB, TerminalC, DsUcPointLineBend.Unknown), DsUcPointLineBend.Unknown).TerminalTop - BottomTerminal(TerminalA, BottomTerminal(TerminalB, TerminalC)).TerminalTop
-        SetCellDoubleValue(visShape1, "User.RightWireDistance", nLen)
-        SetCellDoubleValue(visShape1, "User.LeftWireDistance", nLen)
+        SwVisioShape.SetCellDoubleValue(visShape1, "User.RightWireDistance", nLen)
+        SwVisioShape.SetCellDoubleValue(visShape1, "User.LeftWireDistance", nLen)
         nLen = Math.Abs(Me.TerminalB.TerminalTop - Me.TerminalC.TerminalTop)
-        SetCellDoubleValue(visShape2, "User.RightWireDistance", nLen)
-        SetCellDoubleValue(visShape2, "User.LeftWireDistance", nLen)
+        SwVisioShape.SetCellDoubleValue(visShape2, "User.RightWireDistance", nLen)
+        SwVisioShape.SetCellDoubleValue(visShape2, "User.LeftWireDistance", nLen)
 
-        SetCellFormula(visShape1, "User.Show", "AND(" & shpParent.NameID & "!User.Active_" & PointID & ", STRSAME(" & shpParent.NameID & "!User.PointType_" & PointID & ",""Smart Sensor""))")
-        SetCellFormula(visShape2, "User.Show", shpParent.NameID & "!User.Active_" & PointID & "")
+        SwVisioShape.SetCellFormula(visShape1, "User.Show", "AND(" & shpParent.NameID & "!User.Active_" & PointID & ", STRSAME(" & shpParent.NameID & "!User.PointType_" & PointID & ",""Smart Sensor""))")
+        SwVisioShape.SetCellFormula(visShape2, "User.Show", shpParent.NameID & "!User.Active_" & PointID & "")
 
         ' For smart sensors the B–C wire's shield is hidden, leaving the shield to the wire that
         ' spans all three terminals.
-        SetCellFormula(visShape2, "User.ShowShield", "AND(" & shpParent.NameID & "!User.ShowShield_" & PointID & ", NOT(STRSAME(" & shpParent.NameID & "!User.PointType_" & PointID & ",""Smart Sensor"")))")
+        SwVisioShape.SetCellFormula(visShape2, "User.ShowShield", "AND(" & shpParent.NameID & "!User.ShowShield_" & PointID & ", NOT(STRSAME(" & shpParent.NameID & "!User.PointType_" & PointID & ",""Smart Sensor"")))")
         ' STRSAME yields 1 or 0 in arithmetic, so the text position is 3 for a smart sensor and 0
         ' otherwise.
-        SetCellFormula(visShape2, "User.TextPosition", "3*STRSAME(" & shpParent.NameID & "!User.PointType_" & PointID & ",""Smart Sensor"")")
+        SwVisioShape.SetCellFormula(visShape2, "User.TextPosition", "3*STRSAME(" & shpParent.NameID & "!User.PointType_" & PointID & ",""Smart Sensor"")")
 
     End Sub
 

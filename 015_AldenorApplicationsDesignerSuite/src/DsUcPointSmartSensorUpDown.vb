@@ -21,7 +21,7 @@ Public Class DsUcPointSmartSensorUpDown
   Public Overrides Sub LoadFromXml(ByVal xmlPoint As System.Xml.XmlElement, ByVal ptPrevious As DsUcPoint)
     MyBase.LoadFromXml(xmlPoint, ptPrevious)
 
-    TerminalCID = Xml.SwXml.GetAttributeString(xmlPoint, "TerminalC", "")
+    TerminalCID = Aldenor.Xml.SwXml.GetAttributeString(xmlPoint, "TerminalC", "")
   End Sub
 
 
@@ -39,35 +39,35 @@ Public Class DsUcPointSmartSensorUpDown
 
     For Each shpSignal As Visio.Shape In {shpSignalA, shpSignalB}
       With shpSignal
-        SetCellBooleanValue(shpSignal, "FlipX", FlipX)
-        SetCellBooleanValue(shpSignal, "FlipY", FlipY)
-        SetCellFormula(shpSignal, "User.ShowShield", shpParent.NameID & "!User.ShowShield_" & PointID)
-        SetCellDoubleValue(shpSignal, "User.ShowShieldWire", 0)
-        SetCellDoubleValue(shpSignal, "User.ShieldXMargin", ShieldXMargin)
-        SetCellDoubleValue(shpSignal, "User.DiagonalShift", DiagonalShift)
+        SwVisioShape.SetCellBooleanValue(shpSignal, "FlipX", FlipX)
+        SwVisioShape.SetCellBooleanValue(shpSignal, "FlipY", FlipY)
+        SwVisioShape.SetCellFormula(shpSignal, "User.ShowShield", shpParent.NameID & "!User.ShowShield_" & PointID)
+        SwVisioShape.SetCellDoubleValue(shpSignal, "User.ShowShieldWire", 0)
+        SwVisioShape.SetCellDoubleValue(shpSignal, "User.ShieldXMargin", ShieldXMargin)
+        SwVisioShape.SetCellDoubleValue(shpSignal, "User.DiagonalShift", DiagonalShift)
         AddTwoTagIoPointTextFormulaToShape(shpParent, shpSignal)
 
-        SetCellIntegerValue(shpSignalB, "User.TextPosition", 0)
+        SwVisioShape.SetCellIntegerValue(shpSignalB, "User.TextPosition", 0)
       End With
     Next shpSignal
 
     ' Span from the leftmost to the rightmost of all three terminals, never negative.
-    SetCellDoubleValue(shpSignalA, "User.BottomWireDistance", RightTerminal(TerminalA, RightTerminal(TerminalB, TerminalC, DsUcPointLineBend.Unknown), DsUcPointLineBend.Unknown).TerminalLeft - LeftTerminal(TerminalA, LeftTerminal(TerminalB, TerminalC, DsUcPointLineBend.Unknown), DsUcPointLineBend.Unknown).TerminalLeft)
+    SwVisioShape.SetCellDoubleValue(shpSignalA, "User.BottomWireDistance", RightTerminal(TerminalA, RightTerminal(TerminalB, TerminalC, DsUcPointLineBend.Unknown), DsUcPointLineBend.Unknown).TerminalLeft - LeftTerminal(TerminalA, LeftTerminal(TerminalB, TerminalC, DsUcPointLineBend.Unknown), DsUcPointLineBend.Unknown).TerminalLeft)
     ' Wire A runs two terminal heights out and wire B one, so their side wires stay apart.
-    SetCellDoubleValue(shpSignalA, "User.SideWireDistance", Controller.TerminalHeight * 2)
-    SetCellDoubleValue(shpSignalA, "User.OuterWireHeight", Me.TotalAlfacodeBlockHeight + Controller.TerminalHeight * 2)
-    SetCellDoubleValue(shpSignalA, "User.OuterWireWidth", Math.Abs(X1 - EdgeX(BENT_WIRE_OFFSET_FROM_EDGE)))
-    SetCellDoubleValue(shpSignalB, "User.BottomWireDistance", RightTerminal(TerminalB, TerminalC, DsUcPointLineBend.Unknown).TerminalLeft - LeftTerminal(TerminalB, TerminalC, DsUcPointLineBend.Unknown).TerminalLeft)
-    SetCellDoubleValue(shpSignalB, "User.SideWireDistance", Controller.TerminalHeight)
+    SwVisioShape.SetCellDoubleValue(shpSignalA, "User.SideWireDistance", Controller.TerminalHeight * 2)
+    SwVisioShape.SetCellDoubleValue(shpSignalA, "User.OuterWireHeight", Me.TotalAlfacodeBlockHeight + Controller.TerminalHeight * 2)
+    SwVisioShape.SetCellDoubleValue(shpSignalA, "User.OuterWireWidth", Math.Abs(X1 - EdgeX(BENT_WIRE_OFFSET_FROM_EDGE)))
+    SwVisioShape.SetCellDoubleValue(shpSignalB, "User.BottomWireDistance", RightTerminal(TerminalB, TerminalC, DsUcPointLineBend.Unknown).TerminalLeft - LeftTerminal(TerminalB, TerminalC, DsUcPointLineBend.Unknown).TerminalLeft)
+    SwVisioShape.SetCellDoubleValue(shpSignalB, "User.SideWireDistance", Controller.TerminalHeight)
     ' When B and C share the overall outer terminal, X2 equals X1 and B takes A's double height.
-    SetCellDoubleValue(shpSignalB, "User.OuterWireHeight", Me.TotalAlfacodeBlockHeight + Controller.TerminalHeight * SwDouble.IIf(X2 = X1, 2, 1))
-    SetCellDoubleValue(shpSignalB, "User.OuterWireWidth", Math.Abs(X2 - EdgeX(BENT_WIRE_OFFSET_FROM_EDGE)))
+    SwVisioShape.SetCellDoubleValue(shpSignalB, "User.OuterWireHeight", Me.TotalAlfacodeBlockHeight + Controller.TerminalHeight * SwDouble.IIf(X2 = X1, 2, 1))
+    SwVisioShape.SetCellDoubleValue(shpSignalB, "User.OuterWireWidth", Math.Abs(X2 - EdgeX(BENT_WIRE_OFFSET_FROM_EDGE)))
 
-    SetCellFormula(shpSignalA, "User.Show", "AND(" & shpParent.NameID & "!User.Active_" & PointID & ", STRSAME(" & shpParent.NameID & "!User.PointType_" & PointID & ",""Smart Sensor""))")
-    SetCellFormula(shpSignalB, "User.Show", shpParent.NameID & "!User.Active_" & PointID)
+    SwVisioShape.SetCellFormula(shpSignalA, "User.Show", "AND(" & shpParent.NameID & "!User.Active_" & PointID & ", STRSAME(" & shpParent.NameID & "!User.PointType_" & PointID & ",""Smart Sensor""))")
+    SwVisioShape.SetCellFormula(shpSignalB, "User.Show", shpParent.NameID & "!User.Active_" & PointID)
     ' B's shield shows only for other point types, so a smart sensor never shows a shield on B.
-    SetCellFormula(shpSignalB, "User.ShowShield", "AND(" & shpParent.NameID & "!User.ShowShield_" & PointID & ", NOT(STRSAME(" & shpParent.NameID & "!User.PointType_" & PointID & ",""Smart Sensor"")))")
+    SwVisioShape.SetCellFormula(shpSignalB, "User.ShowShield", "AND(" & shpParent.NameID & "!User.ShowShield_" & PointID & ", NOT(STRSAME(" & shpParent.NameID & "!User.PointType_" & PointID & ",""Smart Sensor"")))")
     ' STRSAME gives 1 or 0, so text position is 3 for a smart sensor and 0 otherwise.
-    SetCellFormula(shpSignalB, "User.TextPosition", "3*STRSAME(" & shpParent.NameID & "!User.PointType_" & PointID & ",""Smart Sensor"")")
+    SwVisioShape.SetCellFormula(shpSignalB, "User.TextPosition", "3*STRSAME(" & shpParent.NameID & "!User.PointType_" & PointID & ",""Smart Sensor"")")
   End Sub
 End Class

@@ -39,7 +39,7 @@ Public Class DsUcPointTwoTerminalLeftRight
 
         ' The default comes from the controller's terminal height at load time, not at draw
         ' time.
-        Me.RightWireDistance = Aldenor.Xml.SwXml.GetAttributeDouble(xmlPoint, "RightWireDistance", DsUcPoint.Controller.TerminalHeight)
+        Me.RightWireDistance = Aldenor.Xml.SwXml.GetAttributeDouble(xmlPoint, "RightWireDistance", Me.Controller.TerminalHeight)
         Me.TopWireRise = Aldenor.Xml.SwXml.GetAttributeDouble(xmlPoint, "TopWireRise", 0.0)
         Me.TopWireRun = Aldenor.Xml.SwXml.GetAttributeDouble(xmlPoint, "TopWireRun", DsUcPoint.BENT_WIRE_OFFSET_FROM_EDGE)
 

@@ -4,7 +4,7 @@ Public Class DsUcPointTwoTerminalOld
     Public Overrides Sub LoadFromXml(ByVal xmlPoint As System.Xml.XmlElement, ByVal ptPrevious As DsUcPoint)
         MyBase.LoadFromXml(xmlPoint, ptPrevious)
 
-        TerminalBID = Xml.SwXml.GetAttributeString(xmlPoint, "TerminalB", "")
+        TerminalBID = Aldenor.Xml.SwXml.GetAttributeString(xmlPoint, "TerminalB", "")
     End Sub
     ''' <summary>
     ''' True when any terminal ID of this point equals any of the other's. An empty TerminalB on

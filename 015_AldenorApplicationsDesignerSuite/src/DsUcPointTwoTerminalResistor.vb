@@ -97,4 +97,34 @@ Partial Public Class DsUcPointTwoTerminalResistor
         End If
     End Sub
 
+    ''' <summary>
+    ''' The sideways layout: the resistor is turned a quarter from the vertical layout, dropped
+    ''' midway between the two terminal centers and as long as their distance; TextOnTop puts the
+    ''' text above it, else below.
+    ''' </summary>
+    Private Sub DrawLines2(ByVal shpParent As Microsoft.Office.Interop.Visio.Shape, ByVal visStencil As Microsoft.Office.Interop.Visio.Document)
+        Dim dblAngle As Double
+        Select Case TerminalA.TerminalSide
+            Case DsUcTerminalSide.Top : dblAngle = 90
+            Case DsUcTerminalSide.Bottom : dblAngle = -90
+            Case DsUcTerminalSide.Left : dblAngle = 0
+            Case DsUcTerminalSide.Right : dblAngle = 180
+        End Select
+        Dim dblResistorWidth As Double = System.Math.Sqrt((TerminalA.TerminalCenterX - TerminalB.TerminalCenterX) ^ 2 + (TerminalA.TerminalCenterY - TerminalB.TerminalCenterY) ^ 2)
+        Dim visShape As Microsoft.Office.Interop.Visio.Shape = shpParent.Drop(visStencil.Masters("Resistor3"), _
+            TerminalA.TerminalCenterX / 2 + TerminalB.TerminalCenterX / 2, TerminalA.TerminalCenterY / 2 + TerminalB.TerminalCenterY / 2)
+        SetCellDoubleValue(visShape, "Angle", SwMath.DegreesToRadians(dblAngle))
+        If TextFormula = String.Empty Then
+            SetCellStringValue(visShape, "User.Text", PointText)
+        Else
+            SetCellFormula(visShape, "User.Text", ResolveFormula(TextFormula, shpParent))
+        End If
+        SetCellDoubleValue(visShape, "User.TextXOffset", TextXOffset)
+        SetCellDoubleValue(visShape, "User.TextYOffset", If(TextOnTop, 1, -1) * (System.Math.Abs(TextYOffset) + PNEUMATIC_LINE_THICKNESS))
+        SetCellDoubleValue(visShape, "User.ResistorHeight", ResistorHeight)
+        SetCellDoubleValue(visShape, "User.ResistorWidth", dblResistorWidth)
+        SetCellDoubleValue(visShape, "User.ResistorXOffset", ResistorXOffset)
+        SetCellFormula(visShape, "User.Show", ResolveFormula(ShowFormula, shpParent))
+    End Sub
+
 End Class

@@ -5,4 +5,5 @@ Public Enum DsUcPointWireType
   Standard
   Analog
   Multiple
+  Impulse
 End Enum

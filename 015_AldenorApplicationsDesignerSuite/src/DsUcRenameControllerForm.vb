@@ -26,7 +26,7 @@ Public Class DsUcRenameControllerForm
     End Sub
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles btnCancel.Click
-        DialogResult = Windows.Forms.DialogResult.Cancel
+        DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
 
@@ -40,14 +40,14 @@ Public Class DsUcRenameControllerForm
             UpdateDevices(ControllerShape, OldBomTag, NewBomTag, pageNumber, pageNumber)
         End If
         ' Yes is reported only after every page in the range has been rewritten.
-        DialogResult = Windows.Forms.DialogResult.Yes
+        DialogResult = System.Windows.Forms.DialogResult.Yes
         Me.Close()
     End Sub
 
     Private Sub btnNo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNo.Click
         ' No and Cancel both leave the devices untouched; the caller tells them apart only by
         ' DialogResult.
-        DialogResult = Windows.Forms.DialogResult.No
+        DialogResult = System.Windows.Forms.DialogResult.No
         Me.Close()
     End Sub
 
@@ -66,7 +66,7 @@ Public Class DsUcRenameControllerForm
                     MessageBox.Show("There is already a controller named '" & strNewBomTag _
                         & "' in System '" & strSystem & "'. ", "BOM Tag Is Not Unique", _
                         MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                    Me.DialogResult = Windows.Forms.DialogResult.Cancel
+                    Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
                     Me.Close()
                 End If
 

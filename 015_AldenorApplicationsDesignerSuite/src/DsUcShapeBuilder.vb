@@ -212,7 +212,7 @@ Public Class DsUcShapeBuilder
 
             ' Any result other than OK leaves the shape cells untouched. DrawShape below still
             ' runs.
-            If PartInfoForm.DialogResult = Windows.Forms.DialogResult.OK Then
+            If PartInfoForm.DialogResult = System.Windows.Forms.DialogResult.OK Then
                 DsUcControllerDictionary.SaveFormValuesToShape(ParentShape, PartInfoForm, boolUseDiagnosticValues, False)
             End If
         End If
@@ -374,7 +374,7 @@ Public Class DsUcShapeBuilder
                 ' The database values overwrite the Description, Manufacturer and Vendor
                 ' placeholders set above, but only when the part is found.
                 PopulatePartDatabaseCells(shp, strPartNumber)
-                shp.SetCellIntegerValue(Prop.DsPartFilterType, PartFilterType.NotAssigned)
+                shp.SetCellIntegerValue(Prop.DsPartFilterType, DsPartFilterTypeE.NotAssigned)
                 ' Get rid of any page tabs on the back of the shape
                 While shp.Shape.RowCount(Visio.VisSectionIndices.visSectionUser) > 0
                     shp.Shape.DeleteRow(Visio.VisSectionIndices.visSectionUser, 0)
@@ -564,6 +564,51 @@ Public Class DsUcShapeBuilder
 
 
     End Sub
+
+#Region " Cell names and values written by AddSmartShapeProperties (short names of DsCellNames) "
+    Private Const C_U51 As String = DsCellNames.Part.HidePartNumber, C_U52 As String = DsCellNames.Part.HideDescription, C_U54 As String = DsCellNames.Part.HideRange
+    Private Const C_U55 As String = DsCellNames.Part.ShowOnBom, C_U60 As String = DsCellNames.Part.HideNote, C_U66 As String = DsCellNames.Part.HidePanel
+    Private Const C_U67 As String = DsCellNames.Part.HideLocation, C_Unique As String = DsCellNames.Part.IsNotTypical, U_TermAmt As String = DsCellNames.Part.TermAmt
+    Private Const C_P10 As String = DsCellNames.Part.Description, C_P11 As String = DsCellNames.Part.BomTag, C_P12 As String = DsCellNames.Part.PartNumber
+    Private Const C_P13 As String = DsCellNames.Part.Quantity, C_P14 As String = DsCellNames.Part.System, C_P20 As String = DsCellNames.Part.Trade
+    Private Const C_P21 As String = DsCellNames.Part.Footage, C_P35 As String = DsCellNames.Part.Note, C_P36 As String = DsCellNames.Part.Vendor
+    Private Const C_P37 As String = DsCellNames.Part.Range, C_P38 As String = DsCellNames.Part.CableType, C_P46 As String = DsCellNames.Part.Mfg
+    Private Const C_P66 As String = DsCellNames.Part.Panel, C_P67 As String = DsCellNames.Part.Location, C_PDF As String = DsCellNames.Part.Pdf
+    Private Const C_P99 As String = DsCellNames.PartDevice.BusType, U_MountedIn As String = DsCellNames.PanelDevice.MountedIn
+    Private Const U_MountedOn As String = DsCellNames.PanelDevice.MountedOn, U_Type As String = DsCellNames.PanelDevice.Type
+    Private Const NoObjHandles As String = DsCellNames.Shape.NoObjHandles, NoCtlHandles As String = DsCellNames.Shape.NoCtlHandles
+    Private Const NoAlignBox As String = DsCellNames.Shape.NoAlignBox, SelectMode As String = DsCellNames.Shape.SelectMode
+    Private Const C_FillPattern As String = DsCellNames.Shape.FillPattern, C_FillFgTrans As String = "FillForegndTrans", C_FillBgTrans As String = "FillBkgndTrans"
+    Private Const C_EventDblClick As String = DsCellNames.Events.EventDblClick, C_EventDrop As String = DsCellNames.Events.EventDrop
+    Private Const UID As Short = Visio.VisUniqueIDArgs.visGetOrMakeGUID
+    ''' <summary>Accessory slots of a part shape (Accessory.* 1 to 4).</summary>
+    Private Const Accmax As Integer = 4
+
+    Private Class Prop
+        Public Const DsShapeClassName As String = DsCellNames.Admin.ShapeClassName, DsShapeVersion As String = DsCellNames.Admin.ShapeVersion
+        Public Const DsPartFilterType As String = DsCellNames.Admin.PartNumberFilter.FilterType, P1A As String = DsCellNames.PartDevice.NetworkAddress
+        Public Const P11 As String = DsCellNames.Part.BomTag, P12 As String = DsCellNames.Part.PartNumber, P15 As String = DsCellNames.PartPoint.Device
+    End Class
+
+    ''' <summary>Shape class names of the built-in labels: the first label, and the others.</summary>
+    Private Class Library
+        Public Const BuiltIn As String = "Ds.Component.BuiltInLabel", LabelBuiltIn As String = "Ds.Component.Label.BuiltInLabel"
+    End Class
+
+    Private Enum HyperlinkUniqueCheck
+        No = 0
+    End Enum
+
+    Private Enum PartsDbPartType
+        Device = 0
+    End Enum
+
+    ''' <summary>A folder by key: "RM" is the Resources folder under the application path.</summary>
+    Private Shared Function FileSpec(ByVal strKey As String) As String
+        If strKey = "RM" Then Return SwFile.ApplicationPathWithTrailingSlash & "Resources"
+        Return SwFile.ApplicationPath()
+    End Function
+#End Region
 
     ''' <summary>
     ''' Only Part is used by StartShapeBuildProcess. The values are fixed at 1 to 4.

@@ -63,7 +63,7 @@ Public Class DsUcTabPageControlList
 
 	Public Sub CreateCheckboxEnablerEvents(listOverridingEnablerIDs As List(Of String), intRow As Integer)
 
-		Dim setControlChecked As New List(Of Windows.Forms.CheckBox)
+		Dim setControlChecked As New List(Of System.Windows.Forms.CheckBox)
 		For Each destControl As DsUcTabPageControl In Me
 			' A control spanning several rows is wired only on rows that are multiples of its
 			' RowSpan, unless it uses OrRowSpan. With RowSpan 3 it is wired on rows 0, 3 and
@@ -100,7 +100,7 @@ Public Class DsUcTabPageControlList
 					inverseLogic = True
 					s = Mid(s, 2)
 				End If
-				Dim enablerCheckbox As Windows.Forms.CheckBox = Me.FindWinFormControlByTabPageControlID(s)
+				Dim enablerCheckbox As System.Windows.Forms.CheckBox = Me.FindWinFormControlByTabPageControlID(s)
 				If enablerCheckbox Is Nothing Then Continue For
 				setControlChecked.Add(enablerCheckbox)
 				With CType(destControl.Control.Tag, DsUcTabPageControlTagInfo)
@@ -119,7 +119,7 @@ Public Class DsUcTabPageControlList
 		' dependent control gets its initial state. Every enabler ends unchecked, whatever its
 		' earlier state.
 		setControlChecked = UniqueValues(setControlChecked)
-		For Each c As Windows.Forms.CheckBox In setControlChecked
+		For Each c As System.Windows.Forms.CheckBox In setControlChecked
 			c.Checked = True
 			c.Checked = False
 		Next

@@ -136,19 +136,19 @@ Public MustInherit Class DsUcTerminalBase
         Dim dblHeight As Double = TerminalHeight
         Select Case intTerminalSection
             ' All comes from the top left point...top or left...whatever...
-            Case DsUcTerminalSection.OutterY : dblItem = TerminalTop - dblHeight
+            Case DsUcTerminalSection.Bottom : dblItem = TerminalTop - dblHeight
             ' Y sections are measured downward from TerminalTop and X sections rightward from
             ' TerminalLeft.
-            Case DsUcTerminalSection.MiddleY : dblItem = TerminalTop - (dblHeight * 0.5)
-            Case DsUcTerminalSection.InnerY : dblItem = TerminalTop
-            Case DsUcTerminalSection.InnerX : dblItem = TerminalLeft
-            Case DsUcTerminalSection.MiddleX : dblItem = TerminalLeft + (dblWidth * 0.5)
-            Case DsUcTerminalSection.OutterX : dblItem = TerminalLeft + dblWidth
-            Case DsUcTerminalSection.LeftOrRight : If TerminalSide = DsUcTerminalSide.Right Then dblItem = TerminalLeft + TerminalWidth Else dblItem = TerminalLeft
-            Case DsUcTerminalSection.BottomOrTop : If TerminalSide = DsUcTerminalSide.Bottom Then dblItem = TerminalTop - dblHeight Else dblItem = TerminalTop
-            Case DsUcTerminalSection.RightOrLeft : If TerminalSide = DsUcTerminalSide.Left Then dblItem = TerminalLeft + TerminalWidth Else dblItem = TerminalLeft
-            Case DsUcTerminalSection.TopOrBottom : If TerminalSide = DsUcTerminalSide.Top Then dblItem = TerminalTop - dblHeight Else dblItem = TerminalTop
-            Case DsUcTerminalSection.OutsideX
+            Case DsUcTerminalSection.MidY : dblItem = TerminalTop - (dblHeight * 0.5)
+            Case DsUcTerminalSection.Top : dblItem = TerminalTop
+            Case DsUcTerminalSection.Left : dblItem = TerminalLeft
+            Case DsUcTerminalSection.MidX : dblItem = TerminalLeft + (dblWidth * 0.5)
+            Case DsUcTerminalSection.Right : dblItem = TerminalLeft + dblWidth
+            Case DsUcTerminalSection.OutsideX : If TerminalSide = DsUcTerminalSide.Right Then dblItem = TerminalLeft + TerminalWidth Else dblItem = TerminalLeft
+            Case DsUcTerminalSection.OutsideY : If TerminalSide = DsUcTerminalSide.Bottom Then dblItem = TerminalTop - dblHeight Else dblItem = TerminalTop
+            Case DsUcTerminalSection.InsideX : If TerminalSide = DsUcTerminalSide.Left Then dblItem = TerminalLeft + TerminalWidth Else dblItem = TerminalLeft
+            Case DsUcTerminalSection.InsideY : If TerminalSide = DsUcTerminalSide.Top Then dblItem = TerminalTop - dblHeight Else dblItem = TerminalTop
+            Case DsUcTerminalSection.OutsideDifferential
                 Select Case TerminalSide
                     Case DsUcTerminalSide.Left : dblItem = GetTerminalCoordinate(DsUcTerminalSection.OutsideX)
                     Case DsUcTerminalSide.Right : dblItem = ControlWidth - GetTerminalCoordinate(DsUcTerminalSection.OutsideX)

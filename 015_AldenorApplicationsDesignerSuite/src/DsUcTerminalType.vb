@@ -52,5 +52,7 @@ Public Enum DsUcTerminalType
   ''' Characters representing the terminal network shield in the name
   ''' </summary>
   NetworkShld = 52
+  Common5V = 13
+  Power = 34
 
 End Enum

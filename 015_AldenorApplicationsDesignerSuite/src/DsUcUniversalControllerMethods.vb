@@ -110,7 +110,7 @@ Public Class DsUcUniversalControllerMethods
         GLBL.Project.IsProjectOpen = True
         ' Puts back the application path read before DsGlobals was built.
         SwFile.ApplicationPathSet(strAppPath)
-        PartInfoForm.Initialize(ParentShape, GLBL)
+        PartInfoForm.Initialize(ParentShape, GLBL, UseAutoValues)
         LoadFormValues(ParentShape)
         ' Set after LoadFormValues, so the shape name replaces any loaded BOM tag. Throws if the
         ' form has no txtBOMTag control.
@@ -166,7 +166,7 @@ Public Class DsUcUniversalControllerMethods
 
     Private Function DrawShape(ByVal WatchIt As DsUcWatchIt) As Microsoft.Office.Interop.Visio.Shape
 
-        DrawShape = DsUcControllerDictionary.RedrawShape(ParentShape, CTLR, False, Nothing)
+        DrawShape = CTLR.DrawShape(ParentShape)
 
     End Function
 
@@ -202,15 +202,15 @@ Public Class DsUcUniversalControllerMethods
     End Sub
 
     Public Sub AddTabPages(ByVal frmPartInfo As frmDsPartPropertiesController)
-        DsUcControllerDictionary.AddTabPages(frmPartInfo, mvarCTLR)
+        mvarCTLR.AddTabPages(frmPartInfo, False)
     End Sub
 
     Private Sub LoadFormValues(ByVal shp As Microsoft.Office.Interop.Visio.Shape)
-        DsUcControllerDictionary.LoadFormValues(shp, PartInfoForm)
+        DsUcControllerDictionary.LoadFormValuesFromShape(shp, PartInfoForm, False)
     End Sub
 
     Private Sub SaveFormValues(ByVal shp As Microsoft.Office.Interop.Visio.Shape,
                                Optional ByVal boolUseAutoValues As Boolean = False)
-        DsUcControllerDictionary.SaveFormValues(shp, PartInfoForm, boolUseAutoValues)
+        DsUcControllerDictionary.SaveFormValuesToShape(shp, PartInfoForm, boolUseAutoValues)
     End Sub
 End Class

@@ -894,6 +894,7 @@ Cleanup:
         Dim frmStatus As New frmScanVsdStatus()
         frmStatus.pdbProjectDb = Me
         frmStatus.tblFolderTypeTable = tblFolderTypeTable
+        frmStatus.boolUpdateShapes = boolUpdateShapes
         frmStatus.Owner = frmOwnerOfStatus
         frmStatus.ShowDialog()
         Dim strError2 As String = frmStatus.strError

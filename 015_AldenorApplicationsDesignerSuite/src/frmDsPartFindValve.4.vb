@@ -13,6 +13,7 @@ Partial Public Class frmDsPartFindValve
         ValveBodies = 1
         ValveAssemblies = 2
         Actuators = 3
+        ValveBodyAndActuatorAssemblies = 4
     End Enum
 
 #Region " MergedFieldListEntry and MergedFieldList classes "

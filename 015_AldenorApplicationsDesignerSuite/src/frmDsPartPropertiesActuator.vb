@@ -356,7 +356,7 @@ Public Class frmDsPartPropertiesActuator
         ' A non-empty message means Initialize failed and has already shown its own error.
         If msg <> "" Then
             ' do nothing - error already displayed
-        ElseIf frm.ShowDialog = Windows.Forms.DialogResult.OK Then
+        ElseIf frm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
             ' A missing or zero value maps to Generic, which reports that no specific shape could
             ' be chosen.
             subClass = SwDataRow.GetIntegerValue(frm.SelectedDataRow, "ActuatorShapeClass", 0, 0)

@@ -156,7 +156,7 @@ Public Class frmDsPartPropertiesController
         Dim dlg As New DsUcRenameControllerForm
         dlg.Initialize(Me.Shape.Shape, strCurrentBomTag, strNewBomTag)
         ' Cancelling the rename returns False, which keeps the properties dialog open.
-        If dlg.ShowDialog = Windows.Forms.DialogResult.Cancel Then Return False
+        If dlg.ShowDialog = System.Windows.Forms.DialogResult.Cancel Then Return False
 
         Return True
     End Function

@@ -306,7 +306,7 @@ Public Class frmDsPartPropertiesSensor
         ' Only the first NumberOfTerminals texts go to the drawing, though all 20 are saved to
         ' the shape cells.
         For i As Integer = 1 To NumberOfTerminals
-            sensorNew.ShapeTermText(i) = Me.ShapeTermText(i)
+            sensorNew.CText(i) = Me.ShapeTermText(i)
         Next
 
         sensorNew.Configuration = Me.Configuration

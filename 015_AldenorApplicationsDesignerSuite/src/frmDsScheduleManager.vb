@@ -685,7 +685,7 @@
 
             ' DoEvents lets the wait cursor paint before the worksheet scan.
             PartFindForm.Cursor = Cursors.WaitCursor
-            Windows.Forms.Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             ' Find the first row with a blank MfgPartNumber
             Dim dr As DataRow, field As DsScheduleField, intRowIndex As Integer
 
@@ -716,7 +716,7 @@
                         PopulateRowWithPartFields(dr, intRowIndex)
                         TargetRowNumber = intRowIndex + 1
                         PartFindForm.Cursor = Cursors.Default
-                        Windows.Forms.Application.DoEvents()
+                        System.Windows.Forms.Application.DoEvents()
                         If SwitchToExcelWhenAddPart Then
                             Aldenor.Office.SwExcel.Application.BringToFront(Workbook.Application)
                             ' After switching to Excel, the BomTag cell of the new row is
@@ -733,7 +733,7 @@
                 End If
             End If
             PartFindForm.Cursor = Cursors.Default
-            Windows.Forms.Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         End Sub
         ''' <summary>
         ''' The base returns Nothing, so without an override a typed part number blanks the
@@ -988,6 +988,31 @@
             btnCreateSchedule.Enabled = False
             btnOpenSchedule.Enabled = True
         End Sub
+        ''' <summary>
+        ''' Opens the schedule workbook in Excel (the file chosen in the file-name browser when
+        ''' strFileName is empty) and reads its DsScheduleProperties sheet. Returns an error
+        ''' message, or an empty string on success.
+        ''' </summary>
+        Public Function OpenSchedule(ByVal strFileName As String) As String
+            Dim strError As String = String.Empty
+            If strFileName = String.Empty Then strFileName = fnbFileName.FileName
+            Dim xlBook As ExcelInterop.Workbook = Aldenor.Office.SwExcel.Application.OpenWorkbook(strFileName, False, strError)
+            If strError <> String.Empty Then Return strError
+            Dim props As New DsScheduleProperties
+            strError = props.LoadPropertyTable(xlBook)
+            If strError <> String.Empty Then Return strError
+
+            FileName = strFileName
+            Workbook = xlBook
+            ScheduleProperties = props
+            PropertiesWorksheet = Aldenor.Office.SwExcel.Workbook.GetWorksheetByName(xlBook, "DsScheduleProperties")
+            DataWorksheet = CType(xlBook.Worksheets(1), ExcelInterop.Worksheet)
+            SetupToolsMenu()
+            SetupContextMenu()
+            ScheduleOpened = True
+            RaiseEvent AfterScheduleOpened(Me, New System.EventArgs)
+            Return String.Empty
+        End Function
         Private Sub btnOpenSchedule_Click(ByVal sender As Object, ByVal e As System.EventArgs) _
                 Handles btnOpenSchedule.Click
             Dim strError As String

@@ -684,6 +684,19 @@ Partial Public Class frmDsSmartClone
 
 #Region "Group Edit"
 
+    ''' <summary>
+    ''' Opens the shape in Visio's group edit window with its components unlocked; closing that
+    ''' window locks them again (mvarVisioGroupEditWindow_BeforeWindowClosed).
+    ''' </summary>
+    Private Sub btnOpenShape_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        VisioGroupEditWindow = Shape.Shape.OpenDrawWindow()
+        VisioGroupEditWindowCaption = VisioGroupEditWindow.Caption
+        btnUnlockComponents_Click(Nothing, Nothing)
+        grpComponents.Enabled = True
+        btnOpenShape.Enabled = False
+        Me.TopMost = True
+    End Sub
+
     'This is for the group edit mode window close event (when user closes group edit window)
     Private Sub mvarVisioGroupEditWindow_BeforeWindowClosed(ByVal Window As Microsoft.Office.Interop.Visio.Window) Handles mvarVisioGroupEditWindow.BeforeWindowClosed
 

@@ -44,10 +44,13 @@ Public Class uctDsPartFind
     Public Enum QueryPartsFromTable
         PartsTable = 1
         SubTable = 2
+        Part = PartsTable
     End Enum
     Public Enum QueryPartsDisplay
         Display = 0
         DoNotDisplay = 1
+        Column = Display
+        Hidden = DoNotDisplay
     End Enum
     Public Enum QueryPartsJoinType
         None = 0

@@ -190,6 +190,9 @@ Public Interface ISwZipFileCcw
   Property ProgressMessage() As String
 End Interface
 
+Public Interface ISwZipFileCcwNotify
+End Interface
+
 <ClassInterface(ClassInterfaceType.None)> _
 <ComSourceInterfaces("Aldenor.Interop.ISwZipFileCcwEvents")> _
 Public Class SwZipFileCcw
@@ -317,6 +320,9 @@ Public Interface ISwFtpCcw
   Event Progress As SwFtpCcw_ProgressEventDelegate
 End Interface
 
+Public Interface ISwFtpCcwNotify
+End Interface
+
 <ClassInterface(ClassInterfaceType.None)> _
 <ComSourceInterfaces("Aldenor.Interop.ISwFtpCcwEvents")> _
 Public Class SwFtpCcw
@@ -418,7 +424,7 @@ Public Class SwFtpCcw
     Dim oSwFtp As New SwFtp(Url, UserID, Password)
     Try
       ' No callback is passed here, so downloads raise no Progress events.
-      Return oSwFtp.DownloadFile(strRemoteFileName, strLocalFileName, Nothing)
+      Return oSwFtp.DownloadFile(strRemoteFileName, strLocalFileName, CType(Nothing, SwFile.BinaryFileSaveCallback))
     Catch ex As Exception
       ' Exceptions come back as message text, so COM callers check the returned string rather than
       ' trapping errors.
@@ -484,7 +490,7 @@ Public Class SwMailCcw
 
     Try
       ' SmtpServer is shared, so setting it affects every SmtpMail send in the process.
-      SmtpMail.SmtpServer = "smtp.mailrelay.example"
+      SmtpMail.SmtpServer = SwFile.AppSetting("SmtpServer")
       SmtpMail.Send(oMailMessage)
     Catch ex As HttpException
       Return "Unable to send e-mail: " & ex.Message
@@ -498,6 +504,9 @@ End Class
 
 
 #Region "SwTypeName"
+Public Interface ISwTypeNameCcw
+End Interface
+
 <ClassInterface(ClassInterfaceType.None)> _
 Public Class SwTypeNameCcw
   Implements ISwTypeNameCcw

@@ -237,8 +237,8 @@ Public Class MzPemDocumenter
             ' VEO tables are loaded only for pages that draw an index. A load failure is logged as
             ' an error, but the page is still laid out.
             If (HasVeoGroupsPage AndAlso (tempPage.PageType = MzPemPage.MzPemPageType.BlockIndexPage OrElse tempPage.PageType = MzPemPage.MzPemPageType.BlockMiscAndIndexPage)) Then
-                layoutvisoiearameters.VeoInfo = New PmToBeMoved.VeoInfo(PmToBeMoved.VeoInfo.VeoConstraints.NoConstraints)
-                ErrorMessage = layoutvisoiearameters.VeoInfo.LoadFromDatabaseVeoTables(params.DatabaseFileName)
+                layoutvisoiearameters.VeoInfo = New PmToBeMoved.VeoInfo(10)
+                ErrorMessage = layoutvisoiearameters.VeoInfo.LoadFromDatabaseVeoTables(params.DatabaseFileName, False)
                 If (ErrorMessage <> String.Empty) Then
                     m.AddMessage("Unable to Load VEO Tables from database: " & ErrorMessage, SwMessageType.Error)
                 End If

@@ -170,7 +170,7 @@ Public Class PmAsdBlockParser
             OriginalFileName = strOriginalFileName
             DatabaseFileName = strDatabaseFileName
             PbStatus = pbStatusBar
-            FileType = PmConstants.CustomerOrderFileType.Undetermined
+            FileType = PmConstants.CustomerOrderFileType.Unknown
         End Sub
     End Class
 
@@ -195,12 +195,12 @@ Public Class PmAsdBlockParser
             Case "LOG"
                 blnReturn = ParseGcmLogTextFile(params)
             Case "MZ2"
-                blnReturn = ParseMzPemBinaryFile(params, PmConstants.CustomerOrderFileType.Mz2)
+                blnReturn = ParseMzPemBinaryFile(params, PmConstants.CustomerOrderFileType.MzBinary)
                 If blnReturn Then
                     blnReturn = ParseMzPemTextFile(params)
                 End If
             Case "PEM"
-                blnReturn = ParseMzPemBinaryFile(params, PmConstants.CustomerOrderFileType.Pem)
+                blnReturn = ParseMzPemBinaryFile(params, PmConstants.CustomerOrderFileType.PemBinary)
                 If blnReturn Then
                     blnReturn = ParseMzPemTextFile(params)
                 End If
@@ -252,8 +252,8 @@ Public Class PmAsdBlockParser
             ' Set Controller Flag
             '---------------------------------
 
-            If params.FileType = PmConstants.CustomerOrderFileType.GcmBlkFile _
-                    OrElse params.FileType = PmConstants.CustomerOrderFileType.GcmLogFile Then
+            If params.FileType = PmConstants.CustomerOrderFileType.GcmBlk _
+                    OrElse params.FileType = PmConstants.CustomerOrderFileType.GcmText Then
                 strSql = "SELECT BlockType, Count(BlockID) AS CountOfBlockID FROM Blocks GROUP BY BlockType"
                 Dim dtBt As DataTable = db.ExecuteDataTable(strSql, "BlockCounts", strError2)
                 If Not dtBt Is Nothing Then
@@ -268,7 +268,7 @@ Public Class PmAsdBlockParser
                     If blnGcmFound = False Then
                         strSql = "UPDATE [Parameters] SET DeviceType = 'LCM'"
                         db.ExecuteNonQuery(strSql, strError2)
-                        params.FileType = PmConstants.CustomerOrderFileType.LcmBlkFile
+                        params.FileType = PmConstants.CustomerOrderFileType.LcmBlk
                     End If
                 End If
             End If
@@ -378,7 +378,7 @@ Public Class PmAsdBlockParser
                 GoTo EndParse
             End If
         End If
-        strLines = SwString.SplitLines(params.FileContents)
+        strLines = SwString.SplitLines(params.FileContents, False)
 
         strBlockType = String.Empty
         strBlockName = String.Empty
@@ -394,7 +394,7 @@ Public Class PmAsdBlockParser
 
         For intLineNbr As Integer = 0 To strLines.Length - 1
             If Not params.PbStatus Is Nothing Then params.PbStatus.Value = intLineNbr
-            Windows.Forms.Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             strLine = strLines(intLineNbr).Trim
 StartOfParserLoop:
@@ -418,13 +418,13 @@ StartOfParserLoop:
                         strBlockName = "ATTRIB"
                         intReadState = MzPemParseState.LookingForPropertiesHeading
                     Else
-                        If params.FileType = PmConstants.CustomerOrderFileType.Undetermined Then
+                        If params.FileType = PmConstants.CustomerOrderFileType.Unknown Then
                             If blnInsideUsrAccessBlock Then
                                 Select Case intCountOfAttributesWithInvalidNamesAtBeginningOfUsrAccessBlock
                                     Case 3
-                                        params.FileType = PmConstants.CustomerOrderFileType.PemTextFile
+                                        params.FileType = PmConstants.CustomerOrderFileType.PemText
                                     Case 8
-                                        params.FileType = PmConstants.CustomerOrderFileType.Mz2TextFile
+                                        params.FileType = PmConstants.CustomerOrderFileType.MzText
                                     Case Else
                                         params.FileFormatError = "There were " & intCountOfAttributesWithInvalidNamesAtBeginningOfUsrAccessBlock.ToString & " USR attributes in the -ACCESS- section.  This is not valid."
                                         GoTo EndParse
@@ -471,9 +471,9 @@ StartOfParserLoop:
 
                         ' For each output attribute, insert a row in the Block Attributes table
                         arlBlockOutputAttributes = Nothing
-                        If params.FileType = PmConstants.CustomerOrderFileType.Mz2TextFile Then
+                        If params.FileType = PmConstants.CustomerOrderFileType.MzText Then
                             arlBlockOutputAttributes = MzOutputAttributesByBlockType(strBlockType)
-                        ElseIf params.FileType = PmConstants.CustomerOrderFileType.PemTextFile Then
+                        ElseIf params.FileType = PmConstants.CustomerOrderFileType.PemText Then
                             arlBlockOutputAttributes = PemOutputAttributesByBlockType(strBlockType)
                         Else
                             params.FileFormatError = "Unable to determine file type"
@@ -636,9 +636,9 @@ EndParse:
         End If
 
         If intBlockFormat = VeltaLiaAsdBlockFormat.LcmLogFile Then
-            params.FileType = PmConstants.CustomerOrderFileType.LcmLogFile
+            params.FileType = PmConstants.CustomerOrderFileType.LcmText
         Else
-            params.FileType = PmConstants.CustomerOrderFileType.GcmLogFile
+            params.FileType = PmConstants.CustomerOrderFileType.GcmText
         End If
 
         strSql = "SELECT COUNT(*) FROM Blocks"
@@ -673,7 +673,7 @@ EndTry:
             GoTo EndTry
         End If
 
-        Dim strLines() As String = SwString.SplitLines(strContents)
+        Dim strLines() As String = SwString.SplitLines(strContents, False)
 
         Dim strType = String.Empty
         Dim strName As String
@@ -695,7 +695,7 @@ EndTry:
         Dim intReadState As GcmParseState = GcmParseState.LookingForBlockDataHeading
         For intLineNbr As Integer = 0 To strLines.Length - 1
             If Not pbStatus Is Nothing Then pbStatus.Value = intLineNbr
-            Windows.Forms.Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             strLine = strLines(intLineNbr).Trim
 
@@ -961,15 +961,15 @@ EndTry:
                 strDeviceType = SwDataRow.GetStringValue(drParams, "DeviceType")
                 Select Case strDeviceType
                     Case "GCM"
-                        params.FileType = PmConstants.CustomerOrderFileType.GcmBlkFile
+                        params.FileType = PmConstants.CustomerOrderFileType.GcmBlk
                     Case "LCM"
-                        params.FileType = PmConstants.CustomerOrderFileType.LcmBlkFile
+                        params.FileType = PmConstants.CustomerOrderFileType.LcmBlk
                     Case "MZ2"
-                        params.FileType = PmConstants.CustomerOrderFileType.Mz2
+                        params.FileType = PmConstants.CustomerOrderFileType.MzBinary
                     Case "PEM"
-                        params.FileType = PmConstants.CustomerOrderFileType.Pem
+                        params.FileType = PmConstants.CustomerOrderFileType.PemBinary
                     Case "LNC"
-                        params.FileType = PmConstants.CustomerOrderFileType.LncBlkFile
+                        params.FileType = PmConstants.CustomerOrderFileType.LncBlk
                     Case Else
                         strError = "Unrecognized Device Type '" & strDeviceType & "'"
                         GoTo EndTryBlk
@@ -1042,10 +1042,10 @@ EndTryBlk:
     Private Shared Function ParseMzPemBinaryFile(ByVal params As BlockParserParameters, ByVal intFileType As PmConstants.CustomerOrderFileType) As Boolean
         Dim strType As String
         Dim intFileSizeExpected As Integer
-        If intFileType = PmConstants.CustomerOrderFileType.Mz2 Then
+        If intFileType = PmConstants.CustomerOrderFileType.MzBinary Then
             strType = "MZ2"
             intFileSizeExpected = 2072
-        ElseIf intFileType = PmConstants.CustomerOrderFileType.Pem Then
+        ElseIf intFileType = PmConstants.CustomerOrderFileType.PemBinary Then
             strType = "PEM"
             intFileSizeExpected = 578
         Else
@@ -1064,7 +1064,7 @@ EndTryBlk:
         ' -------------------------------------
 
         Dim strFiles() As String
-        strFiles = SwDirectory.DirectoryGetFiles("C:\PSI\" & strType, "*." & strType)
+        strFiles = SwDirectory.DirectoryGetFiles_DEPRECATED("C:\PSI\" & strType, "*." & strType)
         For Each strFile In strFiles
             SwFile.FileDelete(strFile)
         Next
@@ -1073,7 +1073,7 @@ EndTryBlk:
         ' Kill any .TXT files in the C:\PSI\MZ or C:\PSI\PEM directory
         ' -------------------------------------
 
-        strFiles = SwDirectory.DirectoryGetFiles("C:\PSI\" & strType, "*.TXT")
+        strFiles = SwDirectory.DirectoryGetFiles_DEPRECATED("C:\PSI\" & strType, "*.TXT")
         For Each strFile In strFiles
             SwFile.FileDelete(strFile)
         Next
@@ -1095,13 +1095,13 @@ EndTryBlk:
 
         Dim timeout As Date = Now.AddSeconds(60)
         Do While Now < timeout AndAlso Not SwFile.FileExists(strResults)
-            Windows.Forms.Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         Loop
         Threading.Thread.Sleep(2000)
 
         timeout = Now.AddSeconds(20)
         Do While Now < timeout AndAlso Not pConv.HasExited
-            Windows.Forms.Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         Loop
         If Not SwFile.FileExists(strResults) Then
             Dim intDeadKilled As Integer = KillDeadXpsi()

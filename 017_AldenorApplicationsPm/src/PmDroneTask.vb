@@ -150,18 +150,18 @@ Public Class PmDroneTask
   Dim sb As New Text.StringBuilder
   sb.Append("Task ID: " & Me.TaskID & " ")
   sb.Append("[" & Me.TaskUserFullName & " @ " & Me.TaskCompany & "] ")
-  ' With TaskName CustAnalyzeSourceFile, TaskParamInteger1 = 7 and TaskParamInteger2 = 42, this
+  ' With TaskName AnalyzeSourceFile, TaskParamInteger1 = 7 and TaskParamInteger2 = 42, this
   ' appends "102:Analyze Source File(FileNumber=7, OrderNumber=42); ".
   Select Case Me.TaskName
    Case DroneTaskNames.Unknown
     sb.Append("0: Unknown; ")
-   Case DroneTaskNames.TacAddNewCustomerAccount
+   Case DroneTaskNames.NewCustomerAccountAck
     sb.Append("101:New Customer Account Ack(CustAcctNumber=" & Me.TaskParamInteger1.ToString() & "); ")
-   Case DroneTaskNames.CustAnalyzeSourceFile
+   Case DroneTaskNames.AnalyzeSourceFile
     With Me
      sb.Append("102:Analyze Source File(FileNumber=" & .TaskParamInteger1.ToString() & ", OrderNumber=" & .TaskParamInteger2.ToString() & "); ")
     End With
-   Case DroneTaskNames.TacCompleteOrder
+   Case DroneTaskNames.CompleteOrder
     With Me
      sb.Append("103:Complete Order(OrderNumber=" & .TaskParamInteger1.ToString() & "); ")
     End With

@@ -23,7 +23,7 @@ Public Class PmSessionInfo
   Public OrderStatus As CustomerOrderStatus
   Public DataView As DataView
   Public SortColumn As String
-  Public SortDirection As Web.UI.WebControls.SortDirection
+  Public SortDirection As System.Web.UI.WebControls.SortDirection
   Public PageIndex As Integer
   ''' <summary>
   ''' The bound is an upper index, so this array has 5001 flags, indexes 0 to 5000. A row index
@@ -40,7 +40,7 @@ Public Class PmSessionInfo
    OrderStatus = 0
    PageIndex = 0
    SortColumn = "FileOriginalName"
-   SortDirection = Web.UI.WebControls.SortDirection.Ascending
+   SortDirection = System.Web.UI.WebControls.SortDirection.Ascending
    For I As Integer = 0 To IsEditingRow.Length - 1
     IsEditingRow(I) = False
    Next
@@ -51,13 +51,13 @@ Public Class PmSessionInfo
  Public Class ManageOrdersPageInfoClass
   Public DataView As DataView
   Public SortColumn As String
-  Public SortDirection As Web.UI.WebControls.SortDirection
+  Public SortDirection As System.Web.UI.WebControls.SortDirection
  End Class
 
  Public Class ManageUsersPageInfoClass
   Public DataView As DataView
   Public SortColumn As String
-  Public SortDirection As Web.UI.WebControls.SortDirection
+  Public SortDirection As System.Web.UI.WebControls.SortDirection
  End Class
 
  Public Class AddEditUserPageInfoClass

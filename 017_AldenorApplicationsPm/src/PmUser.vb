@@ -101,13 +101,13 @@ Public Class PmUser
 
 #Region " Request "
 
- Public Shared Function GetLoggedInUser(ByVal page As Web.UI.MasterPage) As PmUser
+ Public Shared Function GetLoggedInUser(ByVal page As System.Web.UI.MasterPage) As PmUser
   ' Returns Nothing when no user has been stored in this session or the user was cleared, so
   ' callers must check before use.
   Return page.Session("LoggedInUser")
  End Function
 
- Public Shared Function GetLoggedInUser(ByVal page As Web.UI.Page) As PmUser
+ Public Shared Function GetLoggedInUser(ByVal page As System.Web.UI.Page) As PmUser
   Return page.Session("LoggedInUser")
  End Function
 
@@ -115,7 +115,7 @@ Public Class PmUser
 
 #Region " Request "
 
- Public Shared Sub SetLoggedInUser(ByVal page As Web.UI.MasterPage, ByVal usr As PmUser)
+ Public Shared Sub SetLoggedInUser(ByVal page As System.Web.UI.MasterPage, ByVal usr As PmUser)
   ' Passing Nothing signs the user out of this session. Otherwise Add replaces any user already
   ' stored.
   If usr Is Nothing Then
@@ -125,7 +125,7 @@ Public Class PmUser
   End If
  End Sub
 
- Public Shared Sub SetLoggedInUser(ByVal page As Web.UI.Page, ByVal usr As PmUser)
+ Public Shared Sub SetLoggedInUser(ByVal page As System.Web.UI.Page, ByVal usr As PmUser)
   ' Same rules as the MasterPage overload: Nothing removes the entry, and any other value
   ' replaces it.
   If usr Is Nothing Then

@@ -46,7 +46,7 @@ Public Class PmUtilities
     ''' </summary>
     Public Shared Function GetDatabaseConnection() As SwDbConnection
         Dim dbConnection As SwDbConnection
-        dbConnection = New SwDbConnection(SwDbNetProvider.SqlClient)
+        dbConnection = New SwDbConnection(SwDbNetProvider.Sql)
         dbConnection.ConnectionString = ConfigurationManager.ConnectionStrings("GcmServices").ConnectionString
 
         Return dbConnection

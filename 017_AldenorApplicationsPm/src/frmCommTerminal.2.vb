@@ -60,7 +60,7 @@ Partial Public Class frmCommTerminal
         Dim objSettings As New SwIniFile(SwFile.ApplicationPathWithTrailingSlash & "Settings.ini")
         AdminMode = objSettings.ReadBoolean("Misc", "AdminMode", False)
 
-        SerialPort1 = New System.IO.Ports.SerialPort
+        SerialPort1 = New TcpSerialPort
 
         lvVt100.Initialize()
         lvVt100.DebugLog = txtCaptureLog
@@ -140,7 +140,7 @@ Partial Public Class frmCommTerminal
         ' This sets the dial button from the connection type. Further down, the flag is combined
         ' with Not IsRunning. Reversing the two steps would let a running collection re-enable
         ' dialing.
-        btnModemDial.Enabled = (SerialPortParameters.ConnectionType = SwSerialPortParameters.SerialConnectionType.DirectViaModem)
+        btnModemDial.Enabled = (SerialPortParameters.ConnectionType = SwSerialPortParameters.SerialConnectionType.Modem)
 
         ' A found count of zero means the total is not known yet, so "TBD" is shown instead of 0.
         If BlockLogInfo.BlockCountFound > 0 Then
@@ -705,6 +705,47 @@ Partial Public Class frmCommTerminal
         Return True
 
     End Function
+
+    Private Sub btnSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSend.Click
+        SendLine(txtSend.Text)
+    End Sub
+
+    Private Sub btnSendByte_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSendByte.Click
+        SendByte(SwInteger.Parse(txtByteToSend.Text))
+    End Sub
+
+    Private Sub btnSendCR_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSendCR.Click
+        SendByte(13)
+    End Sub
+
+    Private Sub btnSendEsc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSendEsc.Click
+        SendByte(27)
+    End Sub
+
+    Private Sub btnSendPlus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSendPlus.Click
+        SendByte(43)
+    End Sub
+
+    ' The arrow keys go out as VT100 cursor sequences: ESC[A up, ESC[B down, ESC[C right, ESC[D left.
+    Private Sub btnSendUpArrow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSendUpArrow.Click
+        SendBytes(ChrW(27) & "[A")
+    End Sub
+
+    Private Sub btnSendDownArrow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSendDownArrow.Click
+        SendBytes(ChrW(27) & "[B")
+    End Sub
+
+    Private Sub btnSendRightArrow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSendRightArrow.Click
+        SendBytes(ChrW(27) & "[C")
+    End Sub
+
+    Private Sub btnSendLeftArrow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSendLeftArrow.Click
+        SendBytes(ChrW(27) & "[D")
+    End Sub
+
+    Private Sub btnClearTerminalLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClearTerminalLog.Click
+        txtTerminal.Clear()
+    End Sub
 
 #End Region
 

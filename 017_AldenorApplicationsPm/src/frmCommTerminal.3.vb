@@ -348,7 +348,7 @@ WaitOneSecond:
         logInfoDetail = AnalyzeBlockList()
 
         If logInfoDetail.IsValid Then
-            smCnProject = New SwDbConnection(SwDbConnection.SwDbNetProvider.Jet, "<JET_DATABASE_PASSWORD>")
+            smCnProject = New SwDbConnection(SwDbNetProvider.AccessOleDb, "<JET_DATABASE_PASSWORD>")
             smCnProject.FileName = Me.SaveFileFullPath
             Dim smCmProject As SwDbCommand
             Dim strSql As String
@@ -513,7 +513,7 @@ DisplayError:
                         End If
 
                     Loop
-                Case AnalyzeBlockListState.Complete
+                Case AnalyzeBlockListState.Done
                     'Intentionally ignored
             End Select
         Next
@@ -553,7 +553,7 @@ DisplayError:
         AppendText(txtCaptureLog, "Starting Collection..." & vbCrLf)
 
         Dim smCn As SwDbConnection
-        smCn = New SwDbConnection(SwDbConnection.SwDbNetProvider.Jet, "<JET_DATABASE_PASSWORD>")
+        smCn = New SwDbConnection(SwDbNetProvider.AccessOleDb, "<JET_DATABASE_PASSWORD>")
         smCn.FileName = Me.SaveFileFullPath
 
         strSql = "UPDATE [Parameters] SET VersionCommUtility = " & VersionCommUtility.ToString
@@ -731,6 +731,32 @@ DoneLooping:
 
         Return strError
     End Function
+
+    ''' <summary>
+    ''' Every wait loop of a run checks Abort, so the run stops at its next wait.
+    ''' </summary>
+    Private Sub btnStopMain_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnStopMain.Click, btnStopTerminal.Click
+        Abort = True
+    End Sub
+
+    ''' <summary>
+    ''' Logs in with the user name and password when the controller asks for them, and stops at the
+    ''' main menu.
+    ''' </summary>
+    Private Sub btnReturnToMainMenu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReturnToMainMenu.Click, btnGetUserPass.Click
+        Abort = False
+        ReturnToMainMenu()
+    End Sub
+
+    Private Sub btnLogOff_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLogOff.Click
+        Abort = False
+        If Not ReturnToMainMenu() Then Exit Sub
+        If Not SendLine("LOG OFF") Then Exit Sub
+        If Not WaitForTerminalState(TerminalStateValue.LoggedOff, 10) AndAlso Not Abort Then
+            MessageBox.Show("Unable to Log Off.  See Terminal Output for more detail.", ApplicationName, MessageBoxButtons.OK, _
+                MessageBoxIcon.Exclamation)
+        End If
+    End Sub
 
 #End Region
 

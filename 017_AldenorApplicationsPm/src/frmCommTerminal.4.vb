@@ -73,7 +73,7 @@ Partial Public Class frmCommTerminal
 
         '=== Save the Data
         'Open Database Connection
-        cn = New SwDbConnection(SwDbNetProvider.Oledb, "")
+        cn = New SwDbConnection(SwDbNetProvider.AccessOleDb, "")
         cn.FileName = SaveFileFullPath
         cmd = cn.Open(strError)
         If strError <> String.Empty Then
@@ -126,18 +126,6 @@ Done:
         Return strError
     End Function
 
-
-    ''' <summary>
-    ''' The states are visited in order: heading, device name, block name, attributes. Numbering
-    ''' starts at 1.
-    ''' </summary>
-    Private Enum AnalyzeBlockDataState
-        LookingForBlockDataHeading = 1
-        LookingForDeviceNameHeading
-        LookingForBlockName
-        ReadingAttributes
-        Done
-    End Enum
 
     Private Function AnalyzeBlockData(ByVal block As VeltaLiaAsdBlockNode, ByVal logInfo As PmAsdBlockLogInfo) As String
         Dim strError As String = String.Empty
@@ -625,7 +613,7 @@ Done:
         End If
 
         'Open Database Connection
-        cn = New SwDbConnection(SwDbNetProvider.Oledb, "")
+        cn = New SwDbConnection(SwDbNetProvider.AccessOleDb, "")
         cn.FileName = SaveFileFullPath
         cmd = cn.Open(errormsg)
         If errormsg <> String.Empty Then
@@ -700,6 +688,29 @@ LeaveScreen:
         SendByte(27)
         SendByte(27)
         GoTo Done
+    End Function
+
+    ''' <summary>
+    ''' A controller of an older revision answers VIEW/EDIT/OVRD DATA with "WHAT?". It has no VEO
+    ''' group screens to read, so the groups stay unread and the file keeps its block data only.
+    ''' </summary>
+    Private Function GetOlderRevVeoData(ByVal logInfo As PmAsdBlockLogInfo) As String
+        SendByte(27)
+        Return "The controller has no VIEW/EDIT/OVRD DATA screen, so the VEO Group data of " & logInfo.NetworkName & " cannot be collected"
+    End Function
+
+    ''' <summary>
+    ''' The current status is the attribute values just read from the VEO group screens. Every group
+    ''' must have been read; the controller is then left at its main menu.
+    ''' </summary>
+    Private Function GetCurrentStatusData(ByVal logInfo As PmAsdBlockLogInfo) As String
+        For intVeoCounter As Integer = 1 To logInfo.VeoInfo.VeoGroupCount
+            If Not logInfo.VeoInfo.VeoGroups(intVeoCounter).WasReadComplete Then
+                Return "VEO Group #" & intVeoCounter.ToString & " was not read"
+            End If
+        Next
+        If Not ReturnToMainMenu() AndAlso Not Abort Then Return "Unable to return to Main Menu"
+        Return String.Empty
     End Function
 
 

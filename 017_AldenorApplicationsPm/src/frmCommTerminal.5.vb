@@ -50,9 +50,103 @@ Partial Public Class frmCommTerminal
         VeoGroupAttribute
         LcmViewEditDataPrompt
         WhatPrompt
+        LcmPgUpPrompt
+        LcmPgDownPrompt
     End Enum
 
+#Region "File Menu"
+
+    ''' <summary>
+    ''' Makes a new collection file from the template and starts it with no block list.
+    ''' </summary>
+    Private Sub mnuFileNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileNew.Click
+        Dim dlg As New SaveFileDialog
+        Dim strError As String
+
+        dlg.InitialDirectory = SavePath
+        dlg.Filter = "Block Files (*.blk)|*.blk"
+        If dlg.ShowDialog() <> DialogResult.OK Then Exit Sub
+
+        strError = IO.SwFile.FileCopy(IO.SwFile.ApplicationPathWithTrailingSlash & "Resources\PM Comm Utility Collection Template.mdb", dlg.FileName, True)
+        If strError <> String.Empty Then
+            MessageBox.Show("Unable to create '" & dlg.FileName & "': " & strError, ApplicationName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
+
+        SaveFileFullPath = dlg.FileName
+        BlockLogInfo = New PmAsdBlockLogInfo
+        IsComplete = False
+        IsBlocksComplete = False
+        IsVeoGroupsComplete = False
+        UpdateControls()
+    End Sub
+
+    ''' <summary>
+    ''' Opens a collection file with its parameters and block list, so a run goes on where it stopped:
+    ''' blocks already complete are not read again.
+    ''' </summary>
+    Private Sub mnuFileOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileOpen.Click
+        Dim dlg As New OpenFileDialog
+        Dim strError As String = String.Empty
+        Dim dbc As SwDbConnection
+        Dim logInfo As New PmAsdBlockLogInfo
+        Dim drParameters As DataRow
+        Dim dtBlocks As DataTable = Nothing
+
+        dlg.InitialDirectory = SavePath
+        dlg.Filter = "Block Files (*.blk)|*.blk"
+        If dlg.ShowDialog() <> DialogResult.OK Then Exit Sub
+
+        dbc = New SwDbConnection(SwDbNetProvider.AccessOleDb, String.Empty)
+        dbc.FileName = dlg.FileName
+        drParameters = dbc.ExecuteDataRow("SELECT * FROM [Parameters]", strError)
+        If strError = String.Empty Then dtBlocks = dbc.ExecuteDataTable("SELECT * FROM Blocks ORDER BY BlockID", strError)
+        If strError = String.Empty AndAlso drParameters Is Nothing Then strError = "The Parameters table is empty"
+        If strError <> String.Empty Then
+            MessageBox.Show("Unable to open '" & dlg.FileName & "': " & strError, ApplicationName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
+
+        If SwDataRow.GetStringValue(drParameters, "SerialPortParameters") <> String.Empty Then
+            SerialPortParameters = IO.SwSerialPortParameters.FromString(SwDataRow.GetStringValue(drParameters, "SerialPortParameters"))
+        End If
+        logInfo.DeviceType = SwDataRow.GetStringValue(drParameters, "DeviceType")
+        logInfo.DeviceNumber = SwDataRow.GetIntegerValue(drParameters, "DeviceNumber")
+        logInfo.NetworkName = SwDataRow.GetStringValue(drParameters, "NetworkName")
+        For Each drBlock As DataRow In dtBlocks.Rows
+            Dim block As New Node.Devices.Asd.AsdBlocks.VeltaLiaAsdBlockNode
+            block.BlockID.Value = SwDataRow.GetIntegerValue(drBlock, "BlockID")
+            block.BlockType.Value = SwDataRow.GetStringValue(drBlock, "BlockType")
+            block.BlockName.Value = SwDataRow.GetStringValue(drBlock, "BlockName")
+            block.LayoutFlag = SwDataRow.GetBooleanValue(drBlock, "IsComplete")
+            logInfo.Blocks.Add(block)
+            logInfo.BlockCountFound += 1
+            If block.LayoutFlag Then logInfo.BlockCountScanned += 1
+        Next
+        logInfo.BlockCountExpected = logInfo.BlockCountFound
+        logInfo.IsValid = (logInfo.BlockCountFound > 0)
+
+        SaveFileFullPath = dlg.FileName
+        BlockLogInfo = logInfo
+        IsComplete = SwDataRow.GetBooleanValue(drParameters, "IsComplete")
+        IsBlocksComplete = SwDataRow.GetBooleanValue(drParameters, "IsBlocksComplete")
+        IsVeoGroupsComplete = SwDataRow.GetBooleanValue(drParameters, "IsVeoGroupsComplete")
+        UpdateControls()
+    End Sub
+
+    Private Sub mnuFileExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileExit.Click
+        Me.Close()
+    End Sub
+
+#End Region
+
 #Region "Communications Terminal Options"
+
+    Private Sub mnuOptions_DropDownOpening(ByVal sender As Object, ByVal e As EventArgs) Handles mnuOptions.DropDownOpening
+        ' The admin items are offered only when Settings.ini sets AdminMode.
+        mnuOptionsSepAdmin.Visible = AdminMode
+        mnuOptionsAdmin.Visible = AdminMode
+    End Sub
 
     ''' <summary>
     ''' The UPDATE below runs whether or not OK was pressed. On Cancel it writes the current
@@ -73,7 +167,7 @@ Partial Public Class frmCommTerminal
         If fOk Then SerialPortParameters = frm.SerialPortParameters
         frm.Close()
 
-        dbc = New SwDbConnection(SwDbNetProvider.MSAccess, String.Empty)
+        dbc = New SwDbConnection(SwDbNetProvider.AccessOleDb, String.Empty)
         dbc.FileName = SaveFileFullPath
         ' There is no WHERE clause, so every row of Parameters receives the value.
         strSql = "UPDATE [Parameters] SET SerialPortParameters = " _

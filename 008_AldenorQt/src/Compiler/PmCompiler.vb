@@ -25,8 +25,8 @@ Namespace Compiler
             ' The key is the first five characters of the block type and of the attribute, joined
             ' by a dot. For example, SUPPLYFAN and STATUS give SUPPL.STATU. Longer names that
             ' agree in those characters share one record.
-            strKey = Types.SwString.StrLeft(strBlockType, 5) + "." + _
-                     Types.SwString.StrLeft(strBlockAttribute, 5)
+            strKey = Global.Aldenor.Types.SwString.StrLeft(strBlockType, 5) + "." + _
+                     Global.Aldenor.Types.SwString.StrLeft(strBlockAttribute, 5)
 
             ' FindRow may write to strError. When no row comes back, that text is replaced below,
             ' so callers see only the lookup message.
@@ -53,8 +53,8 @@ Namespace Compiler
             Dim dr As DataRow
             Dim strKey As String
 
-            strKey = Types.SwString.StrLeft(attr.ParentBlock.BlockType.Value, 5) + "." + _
-                     Types.SwString.StrLeft(attr.AttributeName.Value, 5)
+            strKey = Global.Aldenor.Types.SwString.StrLeft(attr.ParentBlock.BlockType.Value, 5) + "." + _
+                     Global.Aldenor.Types.SwString.StrLeft(attr.AttributeName.Value, 5)
 
             dr = ltLookupTable.FindRow("GcmBlockAndAttribute", strKey, strError)
             If dr Is Nothing Then
@@ -78,8 +78,8 @@ Namespace Compiler
             Dim dr As DataRow
             Dim strKey As String
 
-            strKey = Types.SwString.StrLeft(ptInfo.BlockType, 5) + "." + _
-                     Types.SwString.StrLeft(ptInfo.BlockAttribute, 5)
+            strKey = Global.Aldenor.Types.SwString.StrLeft(ptInfo.BlockType, 5) + "." + _
+                     Global.Aldenor.Types.SwString.StrLeft(ptInfo.BlockAttribute, 5)
 
             dr = ltLookupTable.FindRow("GcmBlockAndAttribute", strKey, strError)
             If dr Is Nothing Then
@@ -101,8 +101,8 @@ Namespace Compiler
             Dim dr As DataRow
             Dim strKey As String
 
-            strKey = Types.SwString.StrLeft(strBlockType, 5) + "." + _
-                     Types.SwString.StrLeft(strBlockAttribute, 5)
+            strKey = Global.Aldenor.Types.SwString.StrLeft(strBlockType, 5) + "." + _
+                     Global.Aldenor.Types.SwString.StrLeft(strBlockAttribute, 5)
 
             dr = ltLookupTable.FindRow("GcmBlockAndAttribute", strKey, strError)
             If dr Is Nothing Then

@@ -250,8 +250,8 @@ Namespace Compiler
       For Each qtSchedule As VeltaLiaScheduleNode In pmcParams.Schedules.SortByEsDisplayOrder
         Dim intGcmIndex As Integer = SwInteger.IIf(pmcParams.SeparateSchedulesInEsByGcm, pmcParams.Gcms.FindIndexByGcmName(qtSchedule.GcmName.Value), 0)
         Select Case qtSchedule.ScheduleType.Value
-          Case VeltaLiaScheduleType.Standard
-            ' Standard schedules keep whatever OssParameters they already hold; only their block
+          Case VeltaLiaScheduleType.Gcm
+            ' Gcm schedules keep whatever OssParameters they already hold; only their block
             ' is checked here.
             If qtSchedule.AsdBlock IsNot Nothing AndAlso qtSchedule.AsdBlock.GraphPageRootBlock IsNot Nothing Then
               ' We're good
@@ -409,7 +409,7 @@ ExitSub:
         Dim intGcmIndex As Integer = SwInteger.IIf(pmcParams.SeparateSchedulesInEsByGcm, qtGcms.FindIndexByGcmName(qtSchedule.GcmName.Value), 0)
 
         Select Case qtSchedule.ScheduleType.Value
-          Case VeltaLiaScheduleType.Standard
+          Case VeltaLiaScheduleType.Gcm
             If qtSchedule.AsdBlock IsNot Nothing AndAlso qtSchedule.AsdBlock.GraphPageRootBlock IsNot Nothing Then
               ' We're good
 
@@ -523,8 +523,8 @@ ExitSub:
         Dim strCalendarName As String = VeltaLiaNiagaraXmlFile.Node.CleanNodeName(qtCalendar.CalendarName, "X_")
         xmlCalendar = Nothing
         Select Case qtCalendar.CalendarType.Value
-          Case VeltaLiaCalendarType.Standard
-            ' Only Standard calendars of this GCM are placed, and the name test ignores case.
+          Case VeltaLiaCalendarType.Gcm
+            ' Only Gcm calendars of this GCM are placed, and the name test ignores case.
             If qtCalendar.GcmName.Value.ToLower <> qtGcm.GcmName.ToLower Then Continue For
 
             Dim qtAsdBlock As VeltaLiaAsdBlockNode = qtCalendar.AsdBlock
@@ -582,7 +582,7 @@ ExitSub:
         Dim strScheduleName As String = VeltaLiaNiagaraXmlFile.Node.CleanNodeName(qtSchedule.ScheduleName, "X_")
         xmlSchedule = Nothing
         Select Case qtSchedule.ScheduleType.Value
-          Case VeltaLiaScheduleType.Standard
+          Case VeltaLiaScheduleType.Gcm
             If qtSchedule.GcmName.Value.ToLower <> qtGcm.GcmName.ToLower Then Continue For
 
             Dim qtAsdBlock As VeltaLiaAsdBlockNode = qtSchedule.AsdBlock

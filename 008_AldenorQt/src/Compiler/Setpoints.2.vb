@@ -133,7 +133,7 @@ Namespace Compiler
                             Select Case setpoint.SetpointType.Value
                                 Case VeltaLiaSetpointType.SetpointOverride, VeltaLiaSetpointType.SetpointGx, VeltaLiaSetpointType.SetpointCommand, VeltaLiaSetpointType.SetpointVariable
                                     'find corresponding UNC
-                                    setpoint.Gcm = pmcParams.Gcms().FindByGcmName(setpoint.GcmName)
+                                    setpoint.Gcm = pmcParams.Gcms.FindByGcmName(setpoint.GcmName)
                                     If setpoint.Gcm Is Nothing Then
                                         setpoint.PmGenSetpointReportCode = VeltaLiaCompilerReportCodes.SetpointReportCode.ErrorDataNotFound
                                         setpoint.PmGenSetpointReportNote = "Unable to find GCM " & setpoint.GcmName

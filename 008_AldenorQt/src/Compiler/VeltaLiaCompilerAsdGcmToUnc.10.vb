@@ -141,7 +141,7 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
                 Dim ptUncElement As System.Xml.XmlElement = block.PmGenXmlElement
 
                 Select Case setpoint.DataType.Value
-                    Case VeltaLiaGcm.SetpointDataType.SpdtNumeric
+                    Case VeltaLiaEngineeringPointDataType.Analog
 
                         Dim aptPropertiesElement As System.Xml.XmlElement = Nothing
                         ' The node name is "OVR_" plus the block's Niagara type and name plus the
@@ -273,7 +273,7 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
 
                             Case VeltaLiaSetpointType.ByPassParDiscrete
                                 Stop
-                            Case VeltaLiaSetpointType.None, Nothing, VeltaLiaSetpointType.Parameter
+                            Case VeltaLiaSetpointType.Unknown, Nothing, VeltaLiaSetpointType.GcmParameter
 
                                 If ate.PmGenSubSwid() <> String.Empty Then
                                     VeltaLiaNiagaraXmlFile.Links.AddSmartLink(aptUncElement, _
@@ -306,7 +306,7 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
                             PmCompilerAncillaryObject.AncillaryObjectTypes.Apt, _
                             aptUncElement, 0, attribute.ParentBlock.PmGenAncillaryObjects.TopCursorYOffset, 112))
 
-                    Case VeltaLiaGcm.SetpointDataType.SpdtDiscrete
+                    Case VeltaLiaEngineeringPointDataType.Digital
 
                         Dim dptPropertiesElement As System.Xml.XmlElement = Nothing
                         Dim dptParams As New VeltaLiaNiagaraXmlFile.Node.NodeParams( _
@@ -398,7 +398,7 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
 
                             Case VeltaLiaSetpointType.ByPassParDiscrete
                                 Stop
-                            Case VeltaLiaSetpointType.None, Nothing, VeltaLiaSetpointType.Parameter
+                            Case VeltaLiaSetpointType.Unknown, Nothing, VeltaLiaSetpointType.GcmParameter
 
                                 If ate.PmGenSubSwid() <> String.Empty Then
                                     VeltaLiaNiagaraXmlFile.Links.AddSmartLink(dptUncElement, _

@@ -434,7 +434,7 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
 			link.SignalPointInfo = ptInfo
 
 			If ptInfo Is Nothing Then
-				link(pmcParams) = VeltaLiaEngineeringPointDataType.Analog
+				link.DataType(pmcParams) = VeltaLiaEngineeringPointDataType.Analog
 				link.PmGenReportCode = VeltaLiaCompilerReportCodes.LinkablePointReportCode.ErrorSignalPointInfoNotFound
 				link.PmGenReportNote = "Point Descriptor '" + block.PointDescriptor + "' not found"
 			Else

@@ -24,11 +24,11 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
     ''' Logging starts from the global signal-screen setting, and later steps can only turn it off.
     ''' </summary>
     Public Shared Function CreateGxTextForStandardTextPoint(ByVal pmcParams As VeltaLiaCompilerParameters, _
-                                                            ByVal xmlGxPage As Xml.XmlElement, _
+                                                            ByVal xmlGxPage As Global.System.Xml.XmlElement, _
                                                             ByVal strGxTextName As String, _
                                                             ByVal block As VeltaLiaSignalSsfBlock, _
                                                             ByVal sigMonitorFile As VeltaLiaSignalMonitorScreen, _
-                                                            ByVal xmlEsLogic As Xml.XmlElement, _
+                                                            ByVal xmlEsLogic As Global.System.Xml.XmlElement, _
                                                             ByVal stationEs As VeltaLiaNiagaraDeviceNode) _
                                               As VeltaLiaCompilerLinkablePoints.LinkablePoint
       Dim linkPoint As VeltaLiaCompilerLinkablePoints.LinkablePoint = GetLinkablePointFromSignalSsfBlock(pmcParams, _
@@ -115,11 +115,11 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
     ''' report code is returned.
     ''' </summary>
     Public Shared Function CreateGxBooleanForDigitalBitmap(ByVal pmcParams As VeltaLiaCompilerParameters, _
-                                                           ByVal xmlGxPage As Xml.XmlElement, _
+                                                           ByVal xmlGxPage As Global.System.Xml.XmlElement, _
                                                            ByVal strGxBooleanName As String, _
                                                            ByVal block As VeltaLiaSignalSsfBlock, _
                                                            ByVal sigMonitorScreen As VeltaLiaSignalMonitorScreen, _
-                                                           ByVal xmlEsLogic As Xml.XmlElement, _
+                                                           ByVal xmlEsLogic As Global.System.Xml.XmlElement, _
                                                            ByVal stationEs As VeltaLiaNiagaraDeviceNode, _
                                                            ByVal listDigitalBitmaps As VeltaLiaSignalDigitalBitmapImageList) _
                             As VeltaLiaCompilerLinkablePoints.LinkablePoint
@@ -185,19 +185,19 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
       ' kept even when an OFF bitmap exists. Other scale types also keep the scaled size.
       If bitmapOn IsNot Nothing Then
         Select Case block.ScaleType
-          Case VeltaLiaSignalSsfBlock.SsfBitmapScaleType.CenterOnZoomOut
+          Case VeltaLiaSignalSsfBlock.SsfBitmapScaleType.OneToOneCentered
             intWidth = bitmapOn.SourceBitmapWidth
             intHeight = bitmapOn.SourceBitmapHeight
             intX += (block.WidthScaled - bitmapOn.SourceBitmapWidth)
             intY += (block.HeightScaled - bitmapOn.SourceBitmapHeight)
 
-          Case VeltaLiaSignalSsfBlock.SsfBitmapScaleType.StretchOnZoomOut
+          Case VeltaLiaSignalSsfBlock.SsfBitmapScaleType.OneToOneTopLeft
             intWidth = bitmapOn.SourceBitmapWidth
             intHeight = bitmapOn.SourceBitmapHeight
         End Select
       End If
-      Dim xmlGxBooleanBinding As Xml.XmlElement = Nothing
-      Dim xmlGxBoolean As Xml.XmlElement = VeltaLiaNiagaraXmlFile.Gx.CreateGxBooleanObject(xmlGxPage, _
+      Dim xmlGxBooleanBinding As Global.System.Xml.XmlElement = Nothing
+      Dim xmlGxBoolean As Global.System.Xml.XmlElement = VeltaLiaNiagaraXmlFile.Gx.CreateGxBooleanObject(xmlGxPage, _
                                                                             strGxBooleanName, _
                                                                             intX, _
                                                                             intY, _
@@ -216,14 +216,14 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
                                                      sigMonitorScreen)
 
       Select Case linkPoint.LinkType
-        Case VeltaLiaCompilerLinkablePoints.LinkablePointLinkTypes.SignalSetpointObjectRef
+        Case VeltaLiaCompilerLinkablePoints.LinkablePointLinkTypes.Setpoint
           VeltaLiaNiagaraXmlFile.Links.AddUiLink(linkPoint.Setpoint.PmGenXmlSwSetpointEs, _
                                              "statusOutput", _
                                              xmlGxBoolean, _
                                              "binding")
 
         Case VeltaLiaCompilerLinkablePoints.LinkablePointLinkTypes.Device, _
-             VeltaLiaCompilerLinkablePoints.LinkablePointLinkTypes.SignalPointObject
+             VeltaLiaCompilerLinkablePoints.LinkablePointLinkTypes.SignalSsfBlock
           ' Here CreateLog is reset to the global setting only. The per-point LCM and serial-GCM
           ' suppression used for text points is not applied.
           linkPoint.CreateLog = pmcParams.CreateLogsForSignalScreens
@@ -248,11 +248,11 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
     ''' maximum to NaN). NaN marks an open end. Only ranges with a file name are added.
     ''' </summary>
     Public Shared Function CreateGxFloatForAnalogBitmap(ByVal pmcParams As VeltaLiaCompilerParameters, _
-                                                        ByVal xmlGxPage As Xml.XmlElement, _
+                                                        ByVal xmlGxPage As Global.System.Xml.XmlElement, _
                                                         ByVal strGxFloatName As String, _
                                                         ByVal block As VeltaLiaSignalSsfBlock, _
                                                         ByVal sigMonitorScreen As VeltaLiaSignalMonitorScreen, _
-                                                        ByVal xmlEsLogic As Xml.XmlElement, _
+                                                        ByVal xmlEsLogic As Global.System.Xml.XmlElement, _
                                                         ByVal stationEs As VeltaLiaNiagaraDeviceNode, _
                                                         ByVal listDigitalBitmaps As VeltaLiaSignalDigitalBitmapImageList) _
                             As VeltaLiaCompilerLinkablePoints.LinkablePoint
@@ -324,21 +324,21 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
       ' and intHeight, which still hold the scaled block size.
       If bitmap IsNot Nothing Then
         Select Case block.ScaleType
-          Case VeltaLiaSignalSsfBlock.SsfBitmapScaleType.CenterOnZoomOut
+          Case VeltaLiaSignalSsfBlock.SsfBitmapScaleType.OneToOneCentered
             gxFloatParams.Width = bitmap.SourceBitmapWidth
             gxFloatParams.Height = bitmap.SourceBitmapHeight
             gxFloatParams.X += (intWidth - bitmap.SourceBitmapWidth)
             gxFloatParams.Y += (intHeight - bitmap.SourceBitmapHeight)
 
-          Case VeltaLiaSignalSsfBlock.SsfBitmapScaleType.StretchOnZoomOut
+          Case VeltaLiaSignalSsfBlock.SsfBitmapScaleType.OneToOneTopLeft
             gxFloatParams.Width = bitmap.SourceBitmapWidth
             gxFloatParams.Height = bitmap.SourceBitmapHeight
         End Select
       End If
 
 
-      Dim xmlGxFloatBinding As Xml.XmlElement = Nothing
-      Dim xmlGxFloat As Xml.XmlElement = VeltaLiaNiagaraXmlFile.Gx.CreateGxFloatObject(xmlGxPage, _
+      Dim xmlGxFloatBinding As Global.System.Xml.XmlElement = Nothing
+      Dim xmlGxFloat As Global.System.Xml.XmlElement = VeltaLiaNiagaraXmlFile.Gx.CreateGxFloatObject(xmlGxPage, _
                                                                                    gxFloatParams, _
                                                                                    xmlGxFloatBinding)
 
@@ -348,20 +348,20 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
                                                      sigMonitorScreen)
 
       Select Case linkPoint.LinkType
-        Case VeltaLiaCompilerLinkablePoints.LinkablePointLinkTypes.SignalSetpointObjectRef
+        Case VeltaLiaCompilerLinkablePoints.LinkablePointLinkTypes.Setpoint
           VeltaLiaNiagaraXmlFile.Links.AddUiLink(linkPoint.Setpoint.PmGenXmlSwSetpointEs, _
                                              "statusOutput", _
                                              xmlGxFloat, _
                                              "binding")
         Case VeltaLiaCompilerLinkablePoints.LinkablePointLinkTypes.Device, _
-             VeltaLiaCompilerLinkablePoints.LinkablePointLinkTypes.SignalPointObject
+             VeltaLiaCompilerLinkablePoints.LinkablePointLinkTypes.SignalSsfBlock
           linkPoint.CreateLog = pmcParams.CreateLogsForSignalScreens
           ' This result is kept apart from linkPoint. On success the original linkPoint is
           ' returned, not linkPointLinkable.
           Dim linkPointLinkable As VeltaLiaCompilerLinkablePoints.LinkablePoint = linkPoint.MakePointLinkableFromEs(pmcParams, _
                                                                                                                 stationEs, _
                                                                                                                 xmlEsLogic)
-          Dim linkableType As VeltaLiaEngineeringPointDataType = linkPointLinkable.GetEngineeringPointDataType(pmcParams)
+          Dim linkableType As VeltaLiaEngineeringPointDataType = linkPointLinkable.DataType(pmcParams)
           ' Only analog values are bound. Any other type replaces linkPoint with an error point,
           ' and the float object stays on the page unbound.
           If linkableType = VeltaLiaEngineeringPointDataType.Analog Then
@@ -387,11 +387,11 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
     ''' fill minimum and maximum, and there is no bitmap sizing.
     ''' </summary>
     Public Shared Function CreateGxBarGraphForGraduatedFill(ByVal pmcParams As VeltaLiaCompilerParameters, _
-                                                            ByVal xmlGxPage As Xml.XmlElement, _
+                                                            ByVal xmlGxPage As Global.System.Xml.XmlElement, _
                                                             ByVal strGxBarGraphName As String, _
                                                             ByVal block As VeltaLiaSignalSsfBlock, _
                                                             ByVal sigMonitorScreen As VeltaLiaSignalMonitorScreen, _
-                                                            ByVal xmlEsLogic As Xml.XmlElement, _
+                                                            ByVal xmlEsLogic As Global.System.Xml.XmlElement, _
                                                             ByVal stationEs As VeltaLiaNiagaraDeviceNode) _
                             As VeltaLiaCompilerLinkablePoints.LinkablePoint
       Dim dataRowFound As DataRow
@@ -427,8 +427,8 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
       gxBarGraphParams.BackgroundColor = block.BackColor
       gxBarGraphParams.ForegroundColor = block.GraduatedFillValueColor
 
-      Dim xmlGxBarGraphBinding As Xml.XmlElement = Nothing
-      Dim xmlGxBarGraph As Xml.XmlElement = VeltaLiaNiagaraXmlFile.Gx.CreateGxBarGraphObject(xmlGxPage, _
+      Dim xmlGxBarGraphBinding As Global.System.Xml.XmlElement = Nothing
+      Dim xmlGxBarGraph As Global.System.Xml.XmlElement = VeltaLiaNiagaraXmlFile.Gx.CreateGxBarGraphObject(xmlGxPage, _
                                                                                          gxBarGraphParams, _
                                                                                          xmlGxBarGraphBinding)
 
@@ -438,13 +438,13 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
                                                      sigMonitorScreen)
 
       Select Case linkPoint.LinkType
-        Case VeltaLiaCompilerLinkablePoints.LinkablePointLinkTypes.SignalSetpointObjectRef
+        Case VeltaLiaCompilerLinkablePoints.LinkablePointLinkTypes.Setpoint
           VeltaLiaNiagaraXmlFile.Links.AddUiLink(linkPoint.Setpoint.PmGenXmlSwSetpointEs, _
                                              "statusOutput", _
                                              xmlGxBarGraph, _
                                              "binding")
         Case VeltaLiaCompilerLinkablePoints.LinkablePointLinkTypes.Device, _
-             VeltaLiaCompilerLinkablePoints.LinkablePointLinkTypes.SignalPointObject
+             VeltaLiaCompilerLinkablePoints.LinkablePointLinkTypes.SignalSsfBlock
           linkPoint.CreateLog = pmcParams.CreateLogsForSignalScreens
           linkPoint = linkPoint.MakePointLinkableFromEs(pmcParams, _
                                                         stationEs, _
@@ -477,7 +477,7 @@ End Class
       Public Cursor As SwCursor
       Public Flags As BuildGcmAsdLogicInUncStationFlags
       Public GenerateLcmBlocks As Boolean
-      Public DisableOssBoXml As Xml.XmlElement
+      Public DisableOssBoXml As Global.System.Xml.XmlElement
     End Class
 
     ''' <summary>
@@ -515,7 +515,7 @@ End Class
       Public AttributeTableEntry As PmCompilerAsdBlockAttributeTableEntry
       Public Gcm As VeltaLiaGcmDeviceNode
       Public LcmNumber As Integer
-      Public XmlLcmBlock As Xml.XmlElement
+      Public XmlLcmBlock As Global.System.Xml.XmlElement
       Public LinkToProperty As String = String.Empty
       Public PollType As VeltaLiaPollType = VeltaLiaPollType.PollOnDemand
       Public CreateLog As Boolean = False

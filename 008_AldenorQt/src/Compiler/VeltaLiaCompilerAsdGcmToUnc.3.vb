@@ -74,7 +74,7 @@ Namespace Compiler
                     If intColumnHeightWithoutMoves > 0 Then
                         If intWarningLevel >= 3 Then
                             ml.Add(New SwMessage("Need to adjust column " & i & " (height = " & intColumnHeight.ToString() & ")",
-                                                 SwMessageType.Warning, 0), TraceLevel.Detailed)
+                                                 SwMessageType.Warning, 0), SwMessageLevel.First)
                         End If
                         ' A lone block is left in place even over budget, since there is nothing
                         ' beside it to move.
@@ -103,14 +103,14 @@ Namespace Compiler
 
                             If intWarningLevel >= 3 Then
                                 ml.Add(New SwMessage("Need to move " & intStartBlockToMove.ToString() & " blocks to the right",
-                                                     SwMessageType.Warning, 0), TraceLevel.Detailed2)
+                                                     SwMessageType.Warning, 0), SwMessageLevel.Second)
                             End If
 
                             For j As Integer = 0 To intStartBlockToMove - 1
                                 Dim xEntry As PmAsdBlockLayoutEntry = CType(lstCopy(j), PmAsdBlockLayoutEntry)
                                 If intWarningLevel >= 3 Then
                                     ml.Add(New SwMessage("Moving #" & (j + 1).ToString() & " (" & xEntry.ToString() & ") from col " & i &
-                                                         " to " & (i + 1).ToString(), SwMessageType.Warning, 0), TraceLevel.Detailed3)
+                                                         " to " & (i + 1).ToString(), SwMessageType.Warning, 0), SwMessageLevel.Third)
                                 End If
                                 tblLayout.MoveEntry(xEntry, i, i + 1)
                             Next
@@ -132,7 +132,7 @@ Namespace Compiler
                     If intColumnHeightWithoutMoves > 0 Then
                         If intWarningLevel >= 3 Then
                             ml.Add(New SwMessage("Need to adjust column " & i & " (height = " & intColumnHeight.ToString() & ")",
-                                                 SwMessageType.Warning, 0), TraceLevel.Detailed)
+                                                 SwMessageType.Warning, 0), SwMessageLevel.First)
                         End If
                         If col.Entries.Count = 1 Then
                             ' intColumnHeight will alway be > 1500 (when col count>1) but the block height 
@@ -156,14 +156,14 @@ Namespace Compiler
 
                             If intWarningLevel >= 3 Then
                                 ml.Add(New SwMessage("Need to move " & intStartBlockToMove.ToString() & " blocks to the left",
-                                                     SwMessageType.Warning, 0), TraceLevel.Detailed2)
+                                                     SwMessageType.Warning, 0), SwMessageLevel.Second)
                             End If
 
                             For j As Integer = 0 To intStartBlockToMove - 1
                                 Dim xEntry As PmAsdBlockLayoutEntry = CType(lstCopy(j), PmAsdBlockLayoutEntry)
                                 If intWarningLevel >= 3 Then
                                     ml.Add(New SwMessage("Moving #" & (j + 1).ToString() & " (" & xEntry.ToString() & ") from col " & i &
-                                                         " to " & (i - 1).ToString(), SwMessageType.Warning, 0), TraceLevel.Detailed3)
+                                                         " to " & (i - 1).ToString(), SwMessageType.Warning, 0), SwMessageLevel.Third)
                                 End If
                                 tblLayout.MoveEntry(xEntry, i, i - 1)
                             Next
@@ -175,7 +175,7 @@ Namespace Compiler
                 ' Combine columns (pull left) if needed (in the interest of vertical space)
                 If tblLayout.ColumnCount() > 8 Then
                     If intWarningLevel >= 2 Then
-                        ml.AddMessage("Merging Back Columns", SwMessageType.Warning, TraceLevel.Detailed, 0)
+                        ml.AddMessage("Merging Back Columns", SwMessageType.Warning, SwMessageLevel.First, 0)
                     End If
                     Dim j As Integer = 0
                     Do While j < tblLayout.ColumnMax
@@ -232,7 +232,7 @@ Namespace Compiler
 
                 If intWarningLevel >= 3 Then
                     ml.AddMessage("Column Range: " & tblLayout.ColumnMin.ToString() & " to " & tblLayout.ColumnMax.ToString(),
-                                  SwMessageType.Warning, TraceLevel.Detailed, 0)
+                                  SwMessageType.Warning, SwMessageLevel.First, 0)
                 End If
 
                 boolComplete = True

@@ -377,19 +377,19 @@ ExitFunction:
 			 pmcParams.SupersedeTables.FindByGcmBlock(gcm.GcmName, blockDevice, "*")
 
 			If gcmSupersedeActionEntry IsNot Nothing Then
-				' Ignore Block is rejected for device blocks. Ignore Page and unknown actions drop
-				' the page. Ignore Device Logic keeps the page and only flags the logic to be
+				' Ignore Block is rejected for device blocks. Omit Device Page and unknown actions drop
+				' the page. Omit Device Logic keeps the page and only flags the logic to be
 				' omitted.
 				Select Case gcmSupersedeActionEntry.Action()
 					Case PmToBeMoved.Supersedes.SupersedeAction.IgnoreBlock
 						blockDevice.PmGenBlockReportCode = AsdBlockReportCode.ErrorSupersedeActionUnexpected
 						blockDevice.PmGenBlockReportNote = "'Ignore Block' Supersede Action not allowed for Device Blocks; use 'Omit Device Page' or 'Omit Device Logic' instead"
 						Continue For
-					Case PmToBeMoved.Supersedes.SupersedeAction.IgnorePage
+					Case PmToBeMoved.Supersedes.SupersedeAction.OmitDevicePage
 						blockDevice.PmGenBlockReportCode = AsdBlockReportCode.ReviewNotGeneratingBlockByRequest
 						blockDevice.PmGenBlockReportNote = "NOT generating entire Device Page based on Supersede Table (" & gcmSupersedeActionEntry.Note & ")"
 						Continue For
-					Case PmToBeMoved.Supersedes.SupersedeAction.IgnoreDeviceLogic
+					Case PmToBeMoved.Supersedes.SupersedeAction.OmitDeviceLogic
 						blockDevice.PmGenOmitDeviceLogic = True
 
 					Case Else

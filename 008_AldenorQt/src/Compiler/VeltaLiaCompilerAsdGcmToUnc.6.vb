@@ -149,8 +149,8 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
 
         ' This gets or creates the service, so later calls reuse the same service and network. The
         ' next line reads lcmInfo.serviceId after this call, so the service must be fetched first.
-        Dim xLcmService As XmlElement = VeltaLiaNiagaraXmlFile.Lcm.GetOrCreateLcmService(stationMgr.XmlStation(), lcmInfo)
-        Dim xLcmNetwork As XmlElement = VeltaLiaNiagaraXmlFile.Lcm.GetOrCreateLcmBusNetwork(stationMgr.XmlStation(), lcmInfo.serviceId)
+        Dim xLcmService As XmlElement = VeltaLiaNiagaraXmlFile.Lcm.GetOrCreateLcmService(stationMgr.XmlStation, lcmInfo)
+        Dim xLcmNetwork As XmlElement = VeltaLiaNiagaraXmlFile.Lcm.GetOrCreateLcmBusNetwork(stationMgr.XmlStation, lcmInfo.serviceId)
         ' This seeds the layout cursor of the network. Build_SGCM and GenerateLcmDevices fetch the
         ' cursor of the same element, so the SGCM container and the LCM devices share one run of
         ' positions.

@@ -35,9 +35,9 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
       ' The poll type decides which container of the point's LCM device receives the block. Any
       ' other poll type leaves the container as Nothing, and Nothing is passed on.
       Select Case ptLcm.PollType
-        Case VeltaLiaPollType.AlwaysPoll
+        Case VeltaLiaPollType.PollAlways
           xmlPollContainer = genParams.Unc.StationManager.LcmDeviceNodes(ptLcm.LcmNumber).XmlLcmPollAlways
-        Case VeltaLiaPollType.DemandPoll
+        Case VeltaLiaPollType.PollOnDemand
           xmlPollContainer = genParams.Unc.StationManager.LcmDeviceNodes(ptLcm.LcmNumber).XmlLcmPollOnDemand
         Case Else
           Debugger.Break()
@@ -157,10 +157,10 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
     ' position.
     logicCursor.MoveNext()
 
-    Dim xmlBlockName As XmlElement = CreateChildElementNode(ignore, "blockName")
-    SetChildNodeText(xmlBlockName, "type", ptLcm.PointInfo.PointType, True)
-    SetChildNodeText(xmlBlockName, "name", ptLcm.PointInfo.PointPhysicalName, True)
-    SetChildNodeText(xmlBlockName, "attribute", ptLcm.PointInfo.BlockAttribute, True)
+    Dim xmlBlockName As XmlElement = SwXml.CreateChildElementNode(ignore, "blockName")
+    SwXml.SetChildNodeText(xmlBlockName, "type", ptLcm.PointInfo.PointType, True)
+    SwXml.SetChildNodeText(xmlBlockName, "name", ptLcm.PointInfo.PointPhysicalName, True)
+    SwXml.SetChildNodeText(xmlBlockName, "attribute", ptLcm.PointInfo.BlockAttribute, True)
 
 
     ' The caller also stores the returned element in XmlLcmBlock, so both assignments hold the
@@ -181,11 +181,11 @@ Public Shared Function GenerateLcmSiOutputAttributeBlock(ByVal genParams As Buil
     Dim valueProperty As String = String.Empty
 
     Select Case block.RlcmPollDataType
-      Case VeltaLiaRevEngPointDataType.Analog
+      Case VeltaLiaEngineeringPointDataType.Analog
         logicObjectName = "tridiumx.ibsLcm.blocks.LcmGenericAI"
         valueProperty = "anaValue"
 
-      Case VeltaLiaRevEngPointDataType.Binary
+      Case VeltaLiaEngineeringPointDataType.Binary
         logicObjectName = "tridiumx.ibsLcm.blocks.LcmGenericBI"
         valueProperty = "binaryValue"
 
@@ -220,10 +220,10 @@ Public Shared Function GenerateLcmSiOutputAttributeBlock(ByVal genParams As Buil
       ret = VeltaLiaNiagaraXmlFile.Node.CreateNode(xmlPollContainer, params, ignore)
       logicCursor.MoveNext()
 
-      Dim xmlBlockName As XmlElement = CreateChildElementNode(ignore, "blockName")
-      SetChildNodeText(xmlBlockName, "type", splitstring(0), True)
-      SetChildNodeText(xmlBlockName, "name", splitstring(1), True)
-      SetChildNodeText(xmlBlockName, "attribute", splitstring(2), True)
+      Dim xmlBlockName As XmlElement = SwXml.CreateChildElementNode(ignore, "blockName")
+      SwXml.SetChildNodeText(xmlBlockName, "type", splitstring(0), True)
+      SwXml.SetChildNodeText(xmlBlockName, "name", splitstring(1), True)
+      SwXml.SetChildNodeText(xmlBlockName, "attribute", splitstring(2), True)
 
 
       ' The property name is stored beside the poll object so later links know which property to
@@ -267,18 +267,18 @@ Public Shared Function GenerateLcmSiOutputAttributeBlock(ByVal genParams As Buil
     Dim xmlNewBlock As XmlElement = VeltaLiaNiagaraXmlFile.Node.CreateNode(xmlPollContainer, params, ignore)
     logicCursor.MoveNext()
 
-    Dim xmlBlockName As XmlElement = CreateChildElementNode(ignore, "blockName")
-    SetChildNodeText(xmlBlockName, "type", ptLcm.PointInfo.PointType, True)
-    SetChildNodeText(xmlBlockName, "name", ptLcm.PointInfo.PointPhysicalName, True)
-    SetChildNodeText(xmlBlockName, "attribute", ptLcm.PointInfo.BlockAttribute, True)
+    Dim xmlBlockName As XmlElement = SwXml.CreateChildElementNode(ignore, "blockName")
+    SwXml.SetChildNodeText(xmlBlockName, "type", ptLcm.PointInfo.PointType, True)
+    SwXml.SetChildNodeText(xmlBlockName, "name", ptLcm.PointInfo.PointPhysicalName, True)
+    SwXml.SetChildNodeText(xmlBlockName, "attribute", ptLcm.PointInfo.BlockAttribute, True)
 
 
     ' Only analog commands get the maximum value and the auto and manual commands from the PMC
     ' style. Binary commands keep their defaults.
     If ptLcm.AttributeTableEntry.EngineeringPointDataType = VeltaLiaEngineeringPointDataType.Analog Then
-      SetChildNodeText(ignore, "maxValue", genParams.PmcParams.PmcStyle.PmcLcmAnalogCmdMaxValue.ToString, True)
-      SetChildNodeText(ignore, "autoCmd", genParams.PmcParams.PmcStyle.PmcLcmAnalogCmdAutoCmd, True)
-      SetChildNodeText(ignore, "manualCmd", genParams.PmcParams.PmcStyle.PmcLcmAnalogCmdManualCmd, True)
+      SwXml.SetChildNodeText(ignore, "maxValue", genParams.PmcParams.PmcStyle.PmcLcmAnalogCmdMaxValue.ToString, True)
+      SwXml.SetChildNodeText(ignore, "autoCmd", genParams.PmcParams.PmcStyle.PmcLcmAnalogCmdAutoCmd, True)
+      SwXml.SetChildNodeText(ignore, "manualCmd", genParams.PmcParams.PmcStyle.PmcLcmAnalogCmdManualCmd, True)
     End If
     ptLcm.XmlLcmBlock = xmlNewBlock
     ptLcm.LinkToProperty = valueProperty
@@ -322,10 +322,10 @@ Public Shared Function GenerateLcmSiOutputAttributeBlock(ByVal genParams As Buil
     Dim xmlNewBlock As XmlElement = VeltaLiaNiagaraXmlFile.Node.CreateNode(xmlPollContainer, params, ignore)
     logicCursor.MoveNext()
 
-    Dim xmlBlockName As XmlElement = CreateChildElementNode(ignore, "blockName")
-    SetChildNodeText(xmlBlockName, "type", ptLcm.PointInfo.PointType, True)
-    SetChildNodeText(xmlBlockName, "name", ptLcm.PointInfo.PointPhysicalName, True)
-    SetChildNodeText(xmlBlockName, "attribute", ptLcm.PointInfo.BlockAttribute, True)
+    Dim xmlBlockName As XmlElement = SwXml.CreateChildElementNode(ignore, "blockName")
+    SwXml.SetChildNodeText(xmlBlockName, "type", ptLcm.PointInfo.PointType, True)
+    SwXml.SetChildNodeText(xmlBlockName, "name", ptLcm.PointInfo.PointPhysicalName, True)
+    SwXml.SetChildNodeText(xmlBlockName, "attribute", ptLcm.PointInfo.BlockAttribute, True)
 
 
     ptLcm.XmlLcmBlock = xmlNewBlock
@@ -371,29 +371,29 @@ Public Shared Function GenerateLcmSiOutputAttributeBlock(ByVal genParams As Buil
         ' blocks, since they need references to the rgcm object that is created with the
         ' logic container.
         Case "APT"
-          If CBool(genParams.Flags And VeltaLiaCompilerAsdGcmToUnc.BuildGcmAsdLogicInUncStationParameters.eCreateGcmLogicBlockType.BuildNetwork) Then
+          If CBool(genParams.Flags And VeltaLiaCompilerAsdGcmToUnc.BuildGcmAsdLogicInUncStationFlags.GenerateSetpoints) Then
             Build_APT(genParams, block)
           End If
 
         Case "DPT"
-          If CBool(genParams.Flags And VeltaLiaCompilerAsdGcmToUnc.BuildGcmAsdLogicInUncStationParameters.eCreateGcmLogicBlockType.BuildNetwork) Then
+          If CBool(genParams.Flags And VeltaLiaCompilerAsdGcmToUnc.BuildGcmAsdLogicInUncStationFlags.GenerateSetpoints) Then
             Build_DPT(genParams, block)
           End If
 
         Case "OSS"
-          ' Schedule blocks are built only in the pass that carries BuildMainSchedules, so they
+          ' Schedule blocks are built only in the pass that carries GenerateSchedules, so they
           ' are not created twice across passes.
-          If CBool(genParams.Flags And VeltaLiaCompilerAsdGcmToUnc.BuildGcmAsdLogicInUncStationParameters.eCreateGcmLogicBlockType.BuildMainSchedules) Then
+          If CBool(genParams.Flags And VeltaLiaCompilerAsdGcmToUnc.BuildGcmAsdLogicInUncStationFlags.GenerateSchedules) Then
             Build_OSS(genParams, block)
           End If
 
         Case "HOLI"
-          If CBool(genParams.Flags And VeltaLiaCompilerAsdGcmToUnc.BuildGcmAsdLogicInUncStationParameters.eCreateGcmLogicBlockType.BuildMainSchedules) Then
+          If CBool(genParams.Flags And VeltaLiaCompilerAsdGcmToUnc.BuildGcmAsdLogicInUncStationFlags.GenerateSchedules) Then
             Build_HOLI(genParams, block)
           End If
 
         Case "WEEK"
-          If CBool(genParams.Flags And VeltaLiaCompilerAsdGcmToUnc.BuildGcmAsdLogicInUncStationParameters.eCreateGcmLogicBlockType.BuildMainSchedules) Then
+          If CBool(genParams.Flags And VeltaLiaCompilerAsdGcmToUnc.BuildGcmAsdLogicInUncStationFlags.GenerateSchedules) Then
             Build_WEEK(genParams, block)
           End If
 
@@ -424,9 +424,9 @@ Public Shared Function GenerateLcmSiOutputAttributeBlock(ByVal genParams As Buil
 
         Case "ALARM", "AO", "BTUH", "CALEN", "COS", "DCC", "DEGDA", "DELAY", "DO", "EDL", "ENTHL", "FLOW", _
           "HILO", "LIMIT", "LOGIC", "LOOP", "MATH", "MTR", "PWM", "RAMP", "RESET", "SEQ", "SLECT", "TOTAL", "TSTAT"
-          ' Logic blocks are built only when BuildGcmLogicBlocks is set, after the network pass
+          ' Logic blocks are built only when GenerateLogic is set, after the network pass
           ' has created the logic container.
-          If CBool(genParams.Flags And VeltaLiaCompilerAsdGcmToUnc.BuildGcmAsdLogicInUncStationParameters.eCreateGcmLogicBlockType.BuildGcmLogicBlocks) Then
+          If CBool(genParams.Flags And VeltaLiaCompilerAsdGcmToUnc.BuildGcmAsdLogicInUncStationFlags.GenerateLogic) Then
             Build_GcmLogicBlock(genParams, block, Nothing)
           End If
 

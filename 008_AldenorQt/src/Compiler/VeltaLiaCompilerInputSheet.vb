@@ -122,7 +122,7 @@ End Class
 #Region " VeltaLiaXmlElementByUncDictionary "
 
 Public Class VeltaLiaXmlElementByUncDictionary
-  Inherits Dictionary(Of VeltaLiaNiagaraDeviceNode, Xml.XmlElement)
+  Inherits Dictionary(Of VeltaLiaNiagaraDeviceNode, Global.System.Xml.XmlElement)
 
 End Class
 

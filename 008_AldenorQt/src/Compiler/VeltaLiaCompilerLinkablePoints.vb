@@ -214,12 +214,12 @@ Public Class VeltaLiaCompilerLinkablePoints
             ' free name. For example, if "Boiler" and "Boiler_1" both exist, the node becomes
             ' "Boiler_2". After 1000 failed tries the loop gives up and strNodeName keeps its
             ' original value.
-            Dim xmlExisting As System.Xml.XmlElement = VeltaLiaNiagaraXmlFile.Node.FindChildByAttributeValue(xmlEsLogic, "name", strNodeName)
+            Dim xmlExisting As System.Xml.XmlElement = Aldenor.Xml.SwXml.FindChildElementByAttributeValue(xmlEsLogic, "name", strNodeName)
             If Not xmlExisting Is Nothing Then
 
                 Dim i As Integer = 1
                 While True
-                    Dim xmlCandidate As System.Xml.XmlElement = VeltaLiaNiagaraXmlFile.Node.FindChildByAttributeValue(xmlEsLogic, "name", strNodeName & "_" & i.ToString)
+                    Dim xmlCandidate As System.Xml.XmlElement = Aldenor.Xml.SwXml.FindChildElementByAttributeValue(xmlEsLogic, "name", strNodeName & "_" & i.ToString)
                     If xmlCandidate Is Nothing Then
                         strNodeName &= "_" & i.ToString
                         Exit While
@@ -1301,6 +1301,7 @@ Public Class VeltaLiaCompilerLinkablePoints
         Schedule = 7
         LogicBlock = 8
         Screen = 9
+        Device = 11
     End Enum
     ''' <summary>
     ''' Create a linkable point which carries an error

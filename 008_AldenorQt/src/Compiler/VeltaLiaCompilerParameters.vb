@@ -318,6 +318,10 @@ Namespace Compiler
         Public StaticTextInBackground As Boolean = True
         Public GraduatedFillScaleTextInBackground As Boolean = True
         Public GenerateIndexSheet As Boolean = False
+        Public GenerateMicroPointImage As Boolean = False
+        Public IsVectorImage As Boolean = False
+        Public SignalColorScreen As Boolean = False
+        Public SignalGreyScaleScreen As Boolean = False
 
         Public GxTextFontSize As Integer = 12
         Public GxTextFontName As String = "SansSerif"
@@ -332,7 +336,7 @@ Namespace Compiler
 
         Public XmlEsLogic As System.Xml.XmlElement = Nothing
 
-        Public Sub New(ByVal boolTextPointsAsBlockNumbers As Boolean, ByVal boolStaticTextInBackground As Boolean, ByVal boolGraduatedFillScaleTextInBackground As Boolean, Optional ByVal boolGenerateIndexSheet As Boolean = False)
+        Public Sub New(Optional ByVal boolTextPointsAsBlockNumbers As Boolean = False, Optional ByVal boolStaticTextInBackground As Boolean = True, Optional ByVal boolGraduatedFillScaleTextInBackground As Boolean = True, Optional ByVal boolGenerateIndexSheet As Boolean = False)
             Me.TextPointsAsBlockNumbers = boolTextPointsAsBlockNumbers
             Me.StaticTextInBackground = boolStaticTextInBackground
             Me.GraduatedFillScaleTextInBackground = boolGraduatedFillScaleTextInBackground

@@ -163,9 +163,9 @@ Namespace Compiler
                 Dim qtGcm As VeltaLiaGcmDeviceNode
                 For Each qtGcm In qtGcmDevList
                     Select Case qtGcm.GcmDeviceType.Value
-                        ' Only NORMAL, BCM and VCM GCMs become sources.
+                        ' Only GCM, BCM and VCM types become sources.
                         ' PopulateGcmReportDeviceList uses the same filter.
-                        Case VeltaLiaGcmDeviceType.NORMAL, VeltaLiaGcmDeviceType.BCM, VeltaLiaGcmDeviceType.VCM
+                        Case VeltaLiaGcmDeviceType.GCM, VeltaLiaGcmDeviceType.BCM, VeltaLiaGcmDeviceType.VCM
                             FlowchartAddSourceDevice(qtGcm)
                     End Select
                 Next
@@ -437,7 +437,7 @@ Namespace Compiler
             Dim qtGcm As VeltaLiaGcmDeviceNode
             For Each qtGcm In qtDevList
                 Select Case qtGcm.GcmDeviceType.Value
-                    Case VeltaLiaGcmDeviceType.NORMAL, VeltaLiaGcmDeviceType.BCM, VeltaLiaGcmDeviceType.VCM
+                    Case VeltaLiaGcmDeviceType.GCM, VeltaLiaGcmDeviceType.BCM, VeltaLiaGcmDeviceType.VCM
                         lbxGcmReportDevices.Items.Add(qtGcm)
                 End Select
             Next
@@ -462,11 +462,11 @@ Namespace Compiler
         End Sub
         Private Sub btnRunGcmExceptionReport_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGcmExceptionReportRun.Click
             Dim strReturn As String = String.Empty
-            SwForm.HourglassOn(Me)
+            Windows.Forms.SwForm.HourglassOn(Me)
             GcmReportAbort = False
             btnGcmExceptionReportCancel.Enabled = True
             Dim intCheckedDeviceCount As Integer = lbxGcmReportDevices.CheckedIndices.Count
-            SwProgressBar.Reset(pbGcmExceptionReport, intCheckedDeviceCount)
+            Windows.Forms.SwProgressBar.Reset(pbGcmExceptionReport, intCheckedDeviceCount)
             ' Each report option writes to its own file name. Brief and All Blocks each get a
             ' separate file, and the default name is used otherwise.
             Dim strFnResults As String = "GCM Exception Report (Aggregate).xls"
@@ -514,15 +514,15 @@ Namespace Compiler
                 ' Leaves a gap before the next device's rows.
                 intRow += 2
                 lblBlockErrorCount.Text = "Block Errors: " & intGcmBlockErrorCount
-                lblBlockErrorCount.ForeColor = IIf(intGcmBlockErrorCount > 0, Color.Red, Color.Black)
+                lblBlockErrorCount.ForeColor = SwColor.IIf(intGcmBlockErrorCount > 0, Color.Red, Color.Black)
                 lblAttributeErrorCount.Text = "Attribute Errors: " & intGcmAttributeErrorCount
-                lblAttributeErrorCount.ForeColor = IIf(intGcmAttributeErrorCount > 0, Color.Red, Color.Black)
+                lblAttributeErrorCount.ForeColor = SwColor.IIf(intGcmAttributeErrorCount > 0, Color.Red, Color.Black)
                 txtGcmExceptionReportSummary.Text = strSummary.ToString
                 txtGcmExceptionReportStatus.ScrollToCaret()
-                SwProgressBar.IncrementValue(pbGcmExceptionReport)
+                Windows.Forms.SwProgressBar.IncrementValue(pbGcmExceptionReport)
             Next
             txtGcmExceptionReportStatus.Text = String.Empty
-            Call SwForm.HourglassOff(Me)
+            Call Windows.Forms.SwForm.HourglassOff(Me)
             btnGcmExceptionReportCancel.Enabled = False
             If GcmReportAbort = True Then
                 ' After a cancel, the last device was never reached, so the workbook was not
@@ -548,7 +548,7 @@ Namespace Compiler
                 qtGcm.BlockManager("").BlockList.RestoreBlockGraphFromDataRow()
             End If
             qtBlockReportPageRootList = qtGcm.BlockManager("").BlockList.GetPageRootBlocks()
-            Dim ebgeFlags As VeltaLiaGcmDeviceNode.GenerateBlockGraphReportFlags = VeltaLiaGcmDeviceNode.GenerateBlockGraphReportFlags.ShowAttributeExceptions Or VeltaLiaGcmDeviceNode.GenerateBlockGraphReportFlags.ShowBlockExceptions
+            Dim ebgeFlags As VeltaLiaGcmDeviceNode.GenerateBlockGraphReportFlags = VeltaLiaGcmDeviceNode.GenerateBlockGraphReportFlags.ShowAttributeReportCodeErrors Or VeltaLiaGcmDeviceNode.GenerateBlockGraphReportFlags.ShowBlockExceptions
             If optGcmExceptionReportBrief.Checked Then
                 ' Block and attribute exceptions are always included. Brief mode also limits the
                 ' report to blocks with attribute exceptions.

@@ -4,6 +4,6 @@ Namespace Dx
 ''' </summary>
 Public Interface VeltaLiaDxAreaInterface
 
-    Property CurrentAreaNode() As Area.VeltaLiaAreaNode
+    Property CurrentAreaNode() As Node.Engineering.VeltaLiaAreaNode
 End Interface
 End Namespace

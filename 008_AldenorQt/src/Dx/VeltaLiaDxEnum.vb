@@ -200,7 +200,7 @@ Namespace Dx
                     Me.Value = objValue
                 Else
                     Dim strValue As String = objValue.ToString
-                    Dim enumValue As T = SwEnum(Of T).Parse(strValue, Nothing)
+                    Dim enumValue As T = CType(CObj(SwEnum.Parse(GetType(T), strValue, 0)), T)
                     If enumValue Is Nothing Then enumValue = ParseDescription(strValue)
                     If enumValue Is Nothing Then
                         Return "Unable to convert value " + dr(strFieldName).ToString + " to " + GetType(T).Name
@@ -235,7 +235,7 @@ Namespace Dx
                     strValue = da.Description
                 End If
                 If strValue.ToLower = strDescription.ToLower Then
-                    Return SwEnum.Parse(GetType(T), strName, 0)
+                    Return CType(CObj(SwEnum.Parse(GetType(T), strName, 0)), T)
                 End If
             Next
             Return Nothing

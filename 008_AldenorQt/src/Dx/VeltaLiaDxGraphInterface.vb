@@ -4,7 +4,7 @@ Namespace Dx
 ''' </summary>
 Public Interface VeltaLiaDxGraphInterface
 
-    Property CurrentGraphNode() As Graph.VeltaLiaGraphNode
+    Property CurrentGraphNode() As Node.Graph.VeltaLiaGraphNode
 
 End Interface
 End Namespace

@@ -274,27 +274,27 @@ Public Class BacnetObject
     End Function
 
     Public Function NiagaraPollInOutFolder() As String
-        ' The folder depends on both the poll type and the in/out type. For example, PollAverage
-        ' with Input gives "PA_Ins". Every other combination gives an empty string.
+        ' The folder depends on both the poll type and the in/out type. For example, Always
+        ' with In gives "PA_Ins". Every other combination gives an empty string.
         Select Case PollType
             Case BacnetObjectPollType.Unknown
                 Return String.Empty
-            Case BacnetObjectPollType.PollAverage
+            Case BacnetObjectPollType.Always
                 Select Case InOutType
                     Case BacnetObjectInOutType.None
                         Return String.Empty
-                    Case BacnetObjectInOutType.Input
+                    Case BacnetObjectInOutType.In
                         Return "PA_Ins"
-                    Case BacnetObjectInOutType.Output
+                    Case BacnetObjectInOutType.Out
                         Return "PA_Outs"
                 End Select
-            Case BacnetObjectPollType.POrDelta
+            Case BacnetObjectPollType.OnDemand
                 Select Case InOutType
                     Case BacnetObjectInOutType.None
                         Return String.Empty
-                    Case BacnetObjectInOutType.Input
+                    Case BacnetObjectInOutType.In
                         Return "POD_Ins"
-                    Case BacnetObjectInOutType.Output
+                    Case BacnetObjectInOutType.Out
                         Return "POD_Outs"
                 End Select
         End Select

@@ -24,6 +24,9 @@ Public Enum BacnetObjectType
     MultistateOutput
     MultistateValue
     MultistateValuePriority
+    AnalogInputLite
+    BinaryInputLite
+    MultistateInputLite
 End Enum
 
 Public Enum BacnetObjectPollType

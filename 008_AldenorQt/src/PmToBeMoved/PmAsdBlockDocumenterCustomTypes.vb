@@ -24,7 +24,7 @@ Public Class VeoInfo
     Dim strErrorMessages As String = String.Empty
 
     ' read vader block attribute table
-    Dim conn As New Data.SwDbConnection(Aldenor.Data.SwDbNetProvider.MsAccess, "")
+    Dim conn As New Data.SwDbConnection(SwDbNetProvider.AccessOleDb, "")
     conn.FileName = strDatabaseFileName
     Dim strSql As String = "SELECT BlockTNA, AttributeValue FROM qryBlockAttributes WHERE BlockType = 'LABEL'"
     Dim tblBlockAttributes As DataTable = conn.ExecuteDataTable(strSql, "BlockAttributes", strErrorMessages)
@@ -59,7 +59,7 @@ Public Class VeoInfo
   Public Function LoadFromDatabaseVeoTables(strDatabaseFileName As String, _
                                             boolValidateAgainstCurrentValues As Boolean) As String
     ' create connection
-    Dim Conn As New Data.SwDbConnection(Aldenor.Data.SwDbNetProvider.MsAccess, "")
+    Dim Conn As New Data.SwDbConnection(SwDbNetProvider.AccessOleDb, "")
     Conn.FileName = strDatabaseFileName
 
     Return LoadFromDatabaseVeoTables(Conn, boolValidateAgainstCurrentValues)
@@ -197,19 +197,19 @@ Public Class VeoGroupInfo
     Dim drBlockAttribute As DataRow
 
     ' find veo group view level
-    strTextMessage = "LABEL:VEO" & Types.SwString.StrFormatVB6(VeoGroupNumber, "00") & ":VWLVL"
+    strTextMessage = "LABEL:VEO" & Aldenor.Types.SwString.StrFormatVB6(VeoGroupNumber, "00") & ":VWLVL"
     drBlockAttribute = ltBlockAttributes.FindRow("BlockTNA", strTextMessage, strErrorMessages)
     If strErrorMessages <> String.Empty Then Return strErrorMessages
-    If drBlockAttribute IsNot Nothing Then Me.ViewLevel = Types.SwInteger.Parse(Data.SwDataRow.GetStringValue(drBlockAttribute, "AttributeValue", "", ""), 0, "")
+    If drBlockAttribute IsNot Nothing Then Me.ViewLevel = Aldenor.Types.SwInteger.Parse(Data.SwDataRow.GetStringValue(drBlockAttribute, "AttributeValue", "", ""), 0, "")
 
     ' find veo group change level
-    strTextMessage = "LABEL:VEO" & Types.SwString.StrFormatVB6(VeoGroupNumber, "00") & ":CHLVL"
+    strTextMessage = "LABEL:VEO" & Aldenor.Types.SwString.StrFormatVB6(VeoGroupNumber, "00") & ":CHLVL"
     drBlockAttribute = ltBlockAttributes.FindRow("BlockTNA", strTextMessage, strErrorMessages)
     If strErrorMessages <> String.Empty Then Return strErrorMessages
-    If drBlockAttribute IsNot Nothing Then Me.ChangeLevel = Types.SwInteger.Parse(Data.SwDataRow.GetStringValue(drBlockAttribute, "AttributeValue", "", ""), 0, "")
+    If drBlockAttribute IsNot Nothing Then Me.ChangeLevel = Aldenor.Types.SwInteger.Parse(Data.SwDataRow.GetStringValue(drBlockAttribute, "AttributeValue", "", ""), 0, "")
 
     ' find veo group title
-    strTextMessage = "LABEL:VEO" & Types.SwString.StrFormatVB6(VeoGroupNumber, "00") & ":TITLE"
+    strTextMessage = "LABEL:VEO" & Aldenor.Types.SwString.StrFormatVB6(VeoGroupNumber, "00") & ":TITLE"
     drBlockAttribute = ltBlockAttributes.FindRow("BlockTNA", strTextMessage, strErrorMessages)
     If strErrorMessages <> String.Empty Then Return strErrorMessages
     If drBlockAttribute IsNot Nothing Then Me.Title = Data.SwDataRow.GetStringValue(drBlockAttribute, "AttributeValue", "", "")
@@ -252,7 +252,7 @@ Public Class VeoGroupAttributeInfo
     Dim drBlockAttribute As DataRow
 
     ' find veo attribute description
-    strTextMessage = "LABEL:VEO" & Types.SwString.StrFormatVB6(VeoBlock.VeoGroupNumber, "00") & ":ATT" & AttributeNumber.ToString
+    strTextMessage = "LABEL:VEO" & Aldenor.Types.SwString.StrFormatVB6(VeoBlock.VeoGroupNumber, "00") & ":ATT" & AttributeNumber.ToString
     drBlockAttribute = ltBlockAttributes.FindRow("BlockTNA", strTextMessage, strErrorMessages)
     If strErrorMessages <> String.Empty Then Return strErrorMessages
     If drBlockAttribute IsNot Nothing Then Description = Data.SwDataRow.GetStringValue(drBlockAttribute, "AttributeValue", "", "")
@@ -284,10 +284,10 @@ Public Class PmAsdBlockDocumenterVisioPagePropertiesList
   Overloads Sub Add(strPagePropertiesList As String)
     Dim arrPropertiesList As String() = strPagePropertiesList.Split(","c)
     For intToken As Integer = 0 To arrPropertiesList.Length \ 4 - 1
-      Add(New PmAsdBlockDocumenterVisioPageProperties(Types.SwInteger.Parse(arrPropertiesList(intToken * 4), 0, ""), _
-                                                      Types.SwInteger.Parse(arrPropertiesList(intToken * 4 + 1), 0, ""), _
-                                                      Types.SwInteger.Parse(arrPropertiesList(intToken * 4 + 2), 0, ""), _
-                                                      Types.SwInteger.Parse(arrPropertiesList(intToken * 4 + 3), 0, "")))
+      Add(New PmAsdBlockDocumenterVisioPageProperties(Aldenor.Types.SwInteger.Parse(arrPropertiesList(intToken * 4), 0, ""), _
+                                                      Aldenor.Types.SwInteger.Parse(arrPropertiesList(intToken * 4 + 1), 0, ""), _
+                                                      Aldenor.Types.SwInteger.Parse(arrPropertiesList(intToken * 4 + 2), 0, ""), _
+                                                      Aldenor.Types.SwInteger.Parse(arrPropertiesList(intToken * 4 + 3), 0, "")))
     Next
   End Sub
 End Class
@@ -296,7 +296,7 @@ Public Class PmAsdBlockDocumenterParameters
     MyBase.New()
 
     ' The default template is read from the Resources folder under the application path.
-    VisioTemplateFileName = Aldenor.IO.SwFile.ApplicationPath(Aldenor.IO.SwFile.EnumAppPathFollowingDelimiter.ExcludingDelimiterEnd) & "\Resources\BlankGcmDocument.vsd"
+    VisioTemplateFileName = Aldenor.IO.SwFile.ApplicationPath(Aldenor.IO.SwFile.ApplicationPathType.ExcludingDelimiterEnd) & "\Resources\BlankGcmDocument.vsd"
   End Sub
   Public OriginalFileName As String
   Public DatabaseFileName As String
@@ -341,7 +341,7 @@ Public Class PmAsdBlockDocumenterParameters
   Public BlockCount As Integer
   Public FileFormatError As String
   Public SystemError As String
-  Public Messages As Types.SwMessageCollection
+  Public Messages As Aldenor.Types.SwMessageCollection
   Public AckCallback As PmDelegates.DroneProcessAckCallback
   Public VisioPageCount As Integer
   Public VisioPageProperties As New PmAsdBlockDocumenterVisioPagePropertiesList
@@ -517,11 +517,11 @@ Public Class PmAsdBlockLayoutEntryMoveRightComparer
     If y.EntryType = PmAsdBlockLayoutEntryType.ExternalPointerBlock Then Return 1
 
     ' finally the regular user blocks
-    If x.Block.LayoutConnectsToRight <> y.Block.LayoutConnectsToRight Then Return Types.SwInteger.CompareGood(x.Block.LayoutConnectsToRight, y.Block.LayoutConnectsToRight)
+    If x.Block.LayoutConnectsToRight <> y.Block.LayoutConnectsToRight Then Return Aldenor.Types.SwInteger.CompareGood(x.Block.LayoutConnectsToRight, y.Block.LayoutConnectsToRight)
     ' Reached only when both entries are regular blocks, so Block is set on both.
-    If x.Block.LayoutConnectsToLeft <> y.Block.LayoutConnectsToLeft Then Return Types.SwInteger.CompareGood(x.Block.LayoutConnectsToLeft, y.Block.LayoutConnectsToLeft)
+    If x.Block.LayoutConnectsToLeft <> y.Block.LayoutConnectsToLeft Then Return Aldenor.Types.SwInteger.CompareGood(x.Block.LayoutConnectsToLeft, y.Block.LayoutConnectsToLeft)
 
-    Return -Types.SwDouble.Compare(x.ShapeHeight, y.ShapeHeight)
+    Return -Aldenor.Types.SwDouble.Compare(x.ShapeHeight, y.ShapeHeight)
   End Function
 End Class
 ''' <summary>
@@ -544,10 +544,10 @@ Public Class PmAsdBlockLayoutEntryMoveLeftComparer
     If y.EntryType = PmAsdBlockLayoutEntryType.ExternalPointerBlock Then Return -1
 
     ' finally the regular user blocks
-    If x.Block.LayoutConnectsToLeft <> y.Block.LayoutConnectsToLeft Then Return Types.SwInteger.CompareGood(x.Block.LayoutConnectsToLeft, y.Block.LayoutConnectsToLeft)
-    If x.Block.LayoutConnectsToRight <> y.Block.LayoutConnectsToRight Then Return Types.SwInteger.CompareGood(x.Block.LayoutConnectsToRight, y.Block.LayoutConnectsToRight)
+    If x.Block.LayoutConnectsToLeft <> y.Block.LayoutConnectsToLeft Then Return Aldenor.Types.SwInteger.CompareGood(x.Block.LayoutConnectsToLeft, y.Block.LayoutConnectsToLeft)
+    If x.Block.LayoutConnectsToRight <> y.Block.LayoutConnectsToRight Then Return Aldenor.Types.SwInteger.CompareGood(x.Block.LayoutConnectsToRight, y.Block.LayoutConnectsToRight)
 
-    Return -Types.SwDouble.Compare(x.ShapeHeight, y.ShapeHeight)
+    Return -Aldenor.Types.SwDouble.Compare(x.ShapeHeight, y.ShapeHeight)
   End Function
 End Class
 End Namespace

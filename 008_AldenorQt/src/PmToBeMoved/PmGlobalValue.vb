@@ -23,7 +23,7 @@ Namespace PmToBeMoved
         Public PmGenUncLandingZoneBISwid As String = String.Empty
 
         Public PmGenEsParentContainerSwid As String = String.Empty
-        Public PmGenEsLandingZone As Xml.XmlElement
+        Public PmGenEsLandingZone As Global.System.Xml.XmlElement
 
         Public Sub New(ByVal strGlobalValueName As String, ByVal intDataType As Aldenor.Qt.Types.VeltaLiaEngineeringPointDataType)
             Me.GlobalValueName = strGlobalValueName
@@ -50,7 +50,7 @@ Namespace PmToBeMoved
             End Get
         End Property
 
-        Public Function PmGenUncLandingZoneAI(ByVal stationUnc As Qt.Node.Devices.Niagara.VeltaLiaNiagaraDeviceNode) As Xml.XmlElement
+        Public Function PmGenUncLandingZoneAI(ByVal stationUnc As Qt.Node.Devices.Niagara.VeltaLiaNiagaraDeviceNode) As Global.System.Xml.XmlElement
             Dim strSwid As String
 
             ' String.Replace is ordinal, so the token must match "{StationName}" exactly. A
@@ -60,7 +60,7 @@ Namespace PmToBeMoved
             Return stationUnc.FindNodeBySwid(strSwid)
         End Function
 
-        Public Function PmGenUncLandingZoneBI(ByVal stationUnc As Qt.Node.Devices.Niagara.VeltaLiaNiagaraDeviceNode) As Xml.XmlElement
+        Public Function PmGenUncLandingZoneBI(ByVal stationUnc As Qt.Node.Devices.Niagara.VeltaLiaNiagaraDeviceNode) As Global.System.Xml.XmlElement
             Dim strSwid As String
 
             strSwid = Me.PmGenUncLandingZoneBISwid.Replace("{StationName}", stationUnc.StationName.Value)
@@ -72,7 +72,7 @@ Namespace PmToBeMoved
         ''' Analog uses the AI template and Binary uses the BI template. Null returns Nothing with
         ''' no lookup.
         ''' </summary>
-        Public Function PmGenUncLandingZone(ByVal stationUnc As Qt.Node.Devices.Niagara.VeltaLiaNiagaraDeviceNode) As Xml.XmlElement
+        Public Function PmGenUncLandingZone(ByVal stationUnc As Qt.Node.Devices.Niagara.VeltaLiaNiagaraDeviceNode) As Global.System.Xml.XmlElement
             Select Case Me.DataType
                 Case Types.VeltaLiaEngineeringPointDataType.Analog
                     Return Me.PmGenUncLandingZoneAI(stationUnc)

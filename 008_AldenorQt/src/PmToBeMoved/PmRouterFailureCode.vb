@@ -6,5 +6,7 @@ Public Enum PmRouterFailureCode
     Success            ' No error
     AvenuesTooTight    ' Too many avenues in one space
     HLanesDontFit      ' Insufficient space for required horizontal paths
+    BlockHeightBelowMinimum
+    BlockWidthBelowMinimum
 End Enum
 End Namespace

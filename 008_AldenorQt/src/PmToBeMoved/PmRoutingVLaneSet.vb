@@ -162,7 +162,7 @@ SegmentAddedRight:
             ''' Ascending by height, so shorter segments claim lanes before taller ones.
             ''' </summary>
             Public Function Compare(ByVal x As PmRoutingVLaneSetSegment, ByVal y As PmRoutingVLaneSetSegment) As Integer Implements Generic.IComparer(Of PmRoutingVLaneSetSegment).Compare
-                Return Types.SwDouble.Compare(x.Height(), y.Height())
+                Return Global.Aldenor.Types.SwDouble.Compare(x.Height(), y.Height())
             End Function
 
         End Class
@@ -184,7 +184,7 @@ SegmentAddedRight:
                 End If
             Next
 
-            listVLaneXPositions.Sort(AddressOf Types.SwDouble.Compare)
+            listVLaneXPositions.Sort(AddressOf Global.Aldenor.Types.SwDouble.Compare)
 
             If dblX1 < dblX2 Then
                 listVLaneXPositions.Reverse()

@@ -42,7 +42,7 @@ Namespace PmToBeMoved
             Me.SwidLive = Data.SwDataRow.GetStringValue(dr, "SwidLive", "", "")
             Me.SystemName = Data.SwDataRow.GetStringValue(dr, "SystemName", "", "")
             Me.Description = Data.SwDataRow.GetStringValue(dr, "Description", "", "")
-            Me.Selected = Types.SwBoolean.Parse(Data.SwDataRow.GetStringValue(dr, "Selected", "", ""))
+            Me.Selected = Global.Aldenor.Types.SwBoolean.Parse(Data.SwDataRow.GetStringValue(dr, "Selected", "", ""))
         End Sub
 
     End Class
@@ -72,7 +72,7 @@ Namespace PmToBeMoved
             Implements Generic.IComparer(Of PmScreen)
 
             Public Function Compare(x As PmScreen, y As PmScreen) As Integer Implements Generic.IComparer(Of PmScreen).Compare
-                Return Types.SwInteger.CompareGood(x.DisplayOrder, y.DisplayOrder)
+                Return Global.Aldenor.Types.SwInteger.CompareGood(x.DisplayOrder, y.DisplayOrder)
             End Function
 
         End Class
@@ -187,7 +187,7 @@ Namespace PmToBeMoved
                     Office.SwExcel.Cell.SetCellValue(xlSheet, intRow, 4, pmscreen.SwidLive)
                     ' "***" flags any difference between the live SWID and the generated page
                     ' SWID.
-                    Office.SwExcel.Cell.SetCellValue(xlSheet, intRow, 5, Types.SwString.IIf(pmscreen.SwidLive <> pmscreen.PmGenSwidGxPage, "***", ""))
+                    Office.SwExcel.Cell.SetCellValue(xlSheet, intRow, 5, Global.Aldenor.Types.SwString.IIf(pmscreen.SwidLive <> pmscreen.PmGenSwidGxPage, "***", ""))
                     Office.SwExcel.Cell.SetCellValue(xlSheet, intRow, 6, pmscreen.PmGenSwidGxPage)
                     Office.SwExcel.Cell.SetCellValue(xlSheet, intRow, 7, CInt(pmscreen.PmGenReportCode), False)
                     Office.SwExcel.Cell.SetCellValue(xlSheet, intRow, 8, pmscreen.PmGenReportNote)

@@ -1653,7 +1653,7 @@ LayoutVisioMergedIndexPage_Exit:
 
     Public Shared Function LayoutVisioBlockIndexColumnCount(strDatabaseFileName As String) As Integer
 
-      Dim connection As New SwDbConnection(SwDbNetProvider.Access2003, "")
+      Dim connection As New SwDbConnection(SwDbNetProvider.AccessOleDb, "")
       connection.FileName = strDatabaseFileName
 
       Dim strSql As String
@@ -1675,7 +1675,7 @@ LayoutVisioMergedIndexPage_Exit:
 
     Public Shared Function LayoutVisioBlockIndexGetDataTable(strDatabaseFileName As String, ByRef strError As String) As DataTable
 
-      Dim connection As New SwDbConnection(SwDbNetProvider.Access2003, "")
+      Dim connection As New SwDbConnection(SwDbNetProvider.AccessOleDb, "")
       connection.FileName = strDatabaseFileName
 
       Dim strSql As String
@@ -1751,7 +1751,7 @@ LayoutVisioMergedIndexPage_Exit:
 
     Public Shared Function LayoutVisioRevBlockIndexColumnCount(strDatabaseFileName As String, intBlockFormat As VeltaLiaAsdBlockFormat) As Integer
 
-      Dim connection As New SwDbConnection(SwDbNetProvider.Access2003, "")
+      Dim connection As New SwDbConnection(SwDbNetProvider.AccessOleDb, "")
       connection.FileName = strDatabaseFileName
 
       Dim strSql As String = String.Empty
@@ -1782,7 +1782,7 @@ LayoutVisioMergedIndexPage_Exit:
 
       Dim dtD As DataTable = Nothing
 
-      Dim connection As New SwDbConnection(SwDbNetProvider.Access2003, "")
+      Dim connection As New SwDbConnection(SwDbNetProvider.AccessOleDb, "")
       connection.FileName = strDatabaseFileName
 
       Dim strSql As String = String.Empty

@@ -18,6 +18,8 @@ Public Class Supersedes
         OmitDevicePage
         OmitDeviceLogic
         SetPageRootBlock
+        OmitLoFeFromDevicePage
+        DebugBreak
     End Enum
 
     Class SupersedesTable

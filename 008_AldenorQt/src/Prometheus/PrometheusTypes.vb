@@ -18,6 +18,8 @@ Public Enum QuestionTypes
     ''' [Call] is bracketed because Call is a Visual Basic keyword.
     ''' </summary>
     [Call]
+    Actions
+    WaitFor
 End Enum
 
 Public Enum VeltaLiaPrometheusDocumentTreeListItemType
@@ -32,5 +34,6 @@ Public Enum VeltaLiaPrometheusDocumentTreeNodeType
     Paragraph
     Condition
     Expression
+    Table
 End Enum
 End Namespace

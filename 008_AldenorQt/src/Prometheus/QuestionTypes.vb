@@ -226,15 +226,15 @@ Namespace Prometheus
 		''' </summary>
 		Public Function Control() As System.Windows.Forms.Control
 			Select Case QuestionType
-				Case QuestionTypes.List
+				Case QuestionTypes.ListBox
 					Return ComboBox
-				Case QuestionTypes.YesNo
+				Case QuestionTypes.CheckBox
 					Return CheckBox
-				Case QuestionTypes.Number
+				Case QuestionTypes.Numeric
 					Return NumericUpDown
-				Case QuestionTypes.Text
+				Case QuestionTypes.TextBox
 					Return TextBox
-				Case QuestionTypes.Caption
+				Case QuestionTypes.Label
 					Return Label
 				Case Else
 					Return Nothing
@@ -246,7 +246,7 @@ Namespace Prometheus
 		''' </summary>
 		Public Function IsVisibleQuestion() As Boolean
 			Select Case QuestionType
-				Case QuestionTypes.Text, QuestionTypes.List, QuestionTypes.YesNo, QuestionTypes.Number, QuestionTypes.Caption
+				Case QuestionTypes.TextBox, QuestionTypes.ListBox, QuestionTypes.CheckBox, QuestionTypes.Numeric, QuestionTypes.Label
 					Return True
 				Case Else
 					Return False
@@ -258,9 +258,9 @@ Namespace Prometheus
 		''' </summary>
 		Public Function IsReadOnlyQuestion() As Boolean
 			Select Case QuestionType
-				Case QuestionTypes.Text, QuestionTypes.List, QuestionTypes.YesNo, QuestionTypes.Number
+				Case QuestionTypes.TextBox, QuestionTypes.ListBox, QuestionTypes.CheckBox, QuestionTypes.Numeric
 					Return False
-				Case QuestionTypes.Caption, QuestionTypes.Actions, QuestionTypes.WaitFor
+				Case QuestionTypes.Label, QuestionTypes.Actions, QuestionTypes.WaitFor
 					Return True
 				Case Else
 					Return True
@@ -272,11 +272,11 @@ Namespace Prometheus
 		''' </summary>
 		Public Function SetPropertyValue(ByVal strPropertyValue As String) As Boolean
 			Select Case QuestionType
-				Case QuestionTypes.List
+				Case QuestionTypes.ListBox
 					Aldenor.Windows.Forms.SwComboBox.SetValueText(ComboBox, strPropertyValue)
-				Case QuestionTypes.YesNo
+				Case QuestionTypes.CheckBox
 					CheckBox.Checked = Aldenor.Types.SwBoolean.Parse(strPropertyValue)
-				Case QuestionTypes.Number
+				Case QuestionTypes.Numeric
 					' Val reads only a leading number, so "12kg" gives 12 and "abc" gives 0. A
 					' value outside the control's Minimum to Maximum range throws, and that is the
 					' only case that returns False.
@@ -285,9 +285,9 @@ Namespace Prometheus
 					Catch ex As Exception
 						Return False
 					End Try
-				Case QuestionTypes.Text
+				Case QuestionTypes.TextBox
 					TextBox.Text = strPropertyValue
-				Case QuestionTypes.Caption
+				Case QuestionTypes.Label
 					Label.Text = strPropertyValue
 			End Select
 			Return True

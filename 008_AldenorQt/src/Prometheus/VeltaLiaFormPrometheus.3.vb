@@ -575,7 +575,7 @@ GoodBye:
 
         ' Copy the current parts list into the system container.
         For Each drDetails As DataRow In dgvParts.Rows
-            Dim p As New VeltaLiaPartNode
+            Dim p As New Node.Parts.VeltaLiaPartNode
             p.PartNumber.Value = SwDataRow.GetStringValue(drDetails, "MfgPartNumber", "", "")
             p.BomTag.Value = SwDataRow.GetStringValue(drDetails, "BomTag", "", "")
             p.ShowOnBom.Value = SwDataRow.GetBooleanValue(drDetails, "ShowOnBOM")

@@ -504,7 +504,7 @@ CloseWorkbook:
     Private Function ParseInternalAssignmentList(
             ByVal strAssignmentList As String,
             ByRef strError As String) _
-            As List(Of Aldenor.QtClasses.PointName)
+            As List(Of PointName)
         Dim listAssignments As List(Of PointName)
         Dim strAssignment As String
         Dim arrPoint() As String
@@ -551,7 +551,7 @@ CloseWorkbook:
         Return listAssignments
     End Function
 
-    Private Function CalculateInternalPointCounts(listInternalAssignments As System.Collections.Generic.List(Of Aldenor.QtClasses.PointName)) As Aldenor.QtClasses.PointCounts
+    Private Function CalculateInternalPointCounts(listInternalAssignments As System.Collections.Generic.List(Of PointName)) As PointCounts
         Dim countsInternal As PointCounts
 
         countsInternal = New PointCounts

@@ -170,7 +170,7 @@ Namespace Prometheus
 
                         Select Case quest.QuestionType
 
-                            Case QuestionTypes.ComboBox
+                            Case QuestionTypes.ListBox
                                 Dim cbx As New System.Windows.Forms.ComboBox
                                 quest.ComboBox = cbx
 
@@ -227,7 +227,7 @@ Namespace Prometheus
 
                                 txt.Text = quest.DefaultValue
 
-                            Case QuestionTypes.NumericUpDown
+                            Case QuestionTypes.Numeric
                                 Dim nud As New NumericUpDown
                                 quest.NumericUpDown = nud
 
@@ -570,7 +570,7 @@ Recalc_End_Of_Function:
                         boolChecked = quest.CheckBox.Checked
                     End If
                     Return New SwVariant(boolChecked)
-                Case Aldenor.Qt.Prometheus.QuestionTypes.ComboBox
+                Case Aldenor.Qt.Prometheus.QuestionTypes.ListBox
                     Dim strValueText As String
                     If Not quest.Control.Enabled Then
                         strValueText = String.Empty
@@ -594,7 +594,7 @@ Recalc_End_Of_Function:
                         strValueText = quest.Label.Text
                     End If
                     Return New SwVariant(strValueText)
-                Case Aldenor.Qt.Prometheus.QuestionTypes.NumericUpDown
+                Case Aldenor.Qt.Prometheus.QuestionTypes.Numeric
                     Dim intValue As Integer
                     If Not quest.Control.Enabled Then
                         intValue = 0
@@ -602,7 +602,7 @@ Recalc_End_Of_Function:
                         intValue = CInt(quest.NumericUpDown.Value)
                     End If
                     Return New SwVariant(intValue)
-                Case Aldenor.Qt.Prometheus.QuestionTypes.Condition
+                Case Aldenor.Qt.Prometheus.QuestionTypes.Variable
                     If quest.EnableConditions.Count = 0 Then
                         Return New SwVariant(SwVariantType.Integer, 0)
                     Else

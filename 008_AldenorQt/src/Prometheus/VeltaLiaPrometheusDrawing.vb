@@ -588,7 +588,7 @@ ExitFunction:
         Dim paramVariantCollection As New SwVariantCollection
 
         ' First put the command into the variant, then set the other variants
-        Dim strCommandName As String = exprNode.Parameters(1).Evaluate(evalParams).CastTo(SwVariantType.String, "").ValString
+        Dim strCommandName As String = exprNode.ParametersOneBased(1).Evaluate(evalParams).CastTo(SwVariantType.String, "").ValString
         Select Case strCommandName.ToUpper.Trim
             Case "SETSHAPECELLVALUE"
                 If exprNode.EvaluateBifCheckParameters(evalParams, New SwVariantType() {SwVariantType.String, SwVariantType.String, SwVariantType.Any}, paramVariantCollection, strError) = False Then

@@ -49,7 +49,7 @@ Namespace Prometheus
 			Dim arrPointNames(tblControllerInfo.Columns.Count) As PointName
 			' Columns 0 and 1 are skipped; point columns start at index 2.
 			For iColumn As Integer = i To tblControllerInfo.Columns.Count - 1
-				Dim strColumnName As String = Types.SwString.StrLeftBeforeString(tblControllerInfo.Columns(iColumn).ColumnName, ":", "")
+				Dim strColumnName As String = Global.Aldenor.Types.SwString.StrLeftBeforeString(tblControllerInfo.Columns(iColumn).ColumnName, ":", "")
 				arrPointNames(iColumn) = PointName.FromString(strColumnName)
 			Next
 
@@ -64,7 +64,7 @@ Namespace Prometheus
 				slinkInfo.PartNumber = SwDataRow.GetStringValue(objRow, "PartNumber", "", "")
 				For iPointName As Int32 = i To tblControllerInfo.Columns.Count - 1
 					' Any non-empty cell means the row carries that point.
-					If Types.SwString.StrNotNull(objRow(iPointName)) <> String.Empty Then
+					If Global.Aldenor.Types.SwString.StrNotNull(objRow(iPointName)) <> String.Empty Then
 						slinkInfo.PointNames.Add(arrPointNames(iPointName).Clone)
 					End If
 				Next

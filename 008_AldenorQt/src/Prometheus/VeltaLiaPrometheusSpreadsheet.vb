@@ -421,7 +421,7 @@ exitpoint:
 			' The copy stays on the clipboard until PasteSpecial below, so nothing in between may
 			' use the clipboard.
 			xlsPointListSheet.UsedRange.Select()
-			SwExcel.Worksheet.GetSelection(xlsPointListSheet).Copy()
+			CType(SwExcel.Worksheet.GetSelection(xlsPointListSheet), Excel.Range).Copy()
 
 			'****************************************************
 			'** Find the Point List place holder tag

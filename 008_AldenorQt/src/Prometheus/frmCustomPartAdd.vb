@@ -22,12 +22,12 @@ Public Class frmCustomPartAdd
         Else
             PartClass = VeltaLiaPrometheusPartListItem.PartClassTypes.Generic
         End If
-        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.DialogResult = Global.System.Windows.Forms.DialogResult.OK
         Me.Hide()
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.DialogResult = Global.System.Windows.Forms.DialogResult.Cancel
         Me.Hide()
     End Sub
 

@@ -9,7 +9,7 @@ Public Class VeltaLiaDatabase
     End Function
 
     Public Shared Function GetConnection(ByVal strConnectionString As String) As SwDbConnection
-        Return New SwDbConnection(SwDbNetProvider.SqlClientSqlServer, strConnectionString)
+        Return New SwDbConnection(SwDbNetProvider.Sql, strConnectionString)
     End Function
 
     ''' <summary>

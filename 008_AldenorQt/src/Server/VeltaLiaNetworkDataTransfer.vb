@@ -407,11 +407,11 @@ Public Class VeltaLiaNetworkDataTransfer
         Dim strError As String = String.Empty
 
         Select Case qtFileChangeStatus
-            Case VeltaLiaFileChangeStatus.AddLocalFile
+            Case VeltaLiaFileChangeStatus.NewFile
                 strError = AddNewFile(qtFile, intNodeId, intProjectId, strConflictMessage, callback)
-            Case VeltaLiaFileChangeStatus.UpdateFile
+            Case VeltaLiaFileChangeStatus.Modified
                 strError = UploadExistingFile(qtFile, strConflictMessage, callback)
-            Case VeltaLiaFileChangeStatus.DeleteFile
+            Case VeltaLiaFileChangeStatus.Deleted
                 strError = DeleteFile(qtFile, strConflictMessage)
             Case Else
                 'Do nothing
@@ -1105,7 +1105,7 @@ Public Class VeltaLiaNetworkDataTransfer
         Dim strSql As String = String.Empty
 
         Select Case qtTaskChangeStatus
-            Case VeltaLiaTaskChangeStatus.AddLocalTask
+            Case VeltaLiaTaskChangeStatus.NewTask
                 strSql = "Execute AddNewTask " & intNodeId & ", " _
                     & intProjectId & ", " & qtTask.Description.ToSqlString & ", " & qtTask.Note.ToSqlString _
                     & "," & qtTask.IsTask.Value & "," & qtTask.IsComplete.Value _
@@ -1127,7 +1127,7 @@ Public Class VeltaLiaNetworkDataTransfer
                     & " WHERE TaskId = " & qtTask.TaskId.Value
                 cnDb.ExecuteNonQuery(strSql, strError)
                 If strError <> String.Empty Then Return strError
-            Case VeltaLiaTaskChangeStatus.UpdateTask
+            Case VeltaLiaTaskChangeStatus.Modified
                 Dim qtUser As VeltaLiaUserNode = VeltaLiaGlobals.Current.CurrentUser
                 strSql = "Execute UpdateTask " & qtTask.TaskId.Value & "," _
                     & qtTask.Description.ToSqlString & ", " & qtTask.Note.ToSqlString _
@@ -1147,7 +1147,7 @@ Public Class VeltaLiaNetworkDataTransfer
 
                 'Update the server file date
                 qtTask.ServerDate.Value = dtLastModified
-            Case VeltaLiaTaskChangeStatus.DeleteTask
+            Case VeltaLiaTaskChangeStatus.Deleted
                 strSql = "Delete From VeltaLiaTasks Where TaskId = " & qtTask.TaskId.Value
                 cnDb.ExecuteNonQuery(strSql, strError)
                 If strError <> String.Empty Then Return strError
@@ -1262,7 +1262,7 @@ Public Class VeltaLiaNetworkDataTransfer
         Dim strError As String = String.Empty
 
         Select Case qtEmail.EmailStatus.Value
-            Case VeltaLiaEmailStatus.AddLocalEmail
+            Case VeltaLiaEmailStatus.NewEmail
                 'Copy the email to the server
                 '-------------------------------
                 Dim strNodeEmailFolder As String = GetServerEmailFolder(intNodeId, intProjectId, strError, True, True)
@@ -1307,7 +1307,7 @@ Public Class VeltaLiaNetworkDataTransfer
                 Else
                     qtEmail.EmailId.Value = intEmailId
                 End If
-            Case VeltaLiaEmailStatus.DeleteEmail
+            Case VeltaLiaEmailStatus.Deleted
                 'Delete the record from the database
                 '------------------------------------------
                 Dim cnDb As SwDbConnection = VeltaLiaDatabase.GetConnection

@@ -28,7 +28,7 @@ Public Class VeltaLiaServerSynch
         If strError <> String.Empty Then Exit Function
 
         dbconn = VeltaLiaDatabase.GetConnection
-        strSql = "INSERT INTO VeltaLiaProjects (ProjectName, ProjectType, CustomerName, ProjectManager, JobNumber, QuoteNumber) VALUES (" + qtProject.ProjectName.StrSqlParam + qtProject.ProjectType.ToString.StrSqlParam + qtProject.CustomerName.StrSqlParam + qtProject.ProjectManager.StrSqlParam + qtProject.JobNumber.StrSqlParam + qtProject.QuoteNumber.StrSqlParam(True) + "); SELECT @@IDENTITY"
+        strSql = "INSERT INTO VeltaLiaProjects (ProjectName, ProjectType, CustomerName, ProjectManager, JobNumber, QuoteNumber) VALUES (" + StrSqlParam(qtProject.ProjectName) + StrSqlParam(qtProject.ProjectType.ToString) + StrSqlParam(qtProject.CustomerName) + StrSqlParam(qtProject.ProjectManager) + StrSqlParam(qtProject.JobNumber) + StrSqlParam(qtProject.QuoteNumber, True) + "); SELECT @@IDENTITY"
         intProjectId = dbconn.ExecuteScalarInteger(strSql, strError)
         qtProject.ProjectId = intProjectId
         If strError <> String.Empty Then Return intProjectId
@@ -36,18 +36,18 @@ Public Class VeltaLiaServerSynch
         '+
         'COPY NEW FILE TO SERVER
         strServerFolder = VeltaLiaGlobals.Current.MappedNetworkProjectPath
-        strServerFolder = strServerFolder.FileSpecWithTrailingSlash + qtProject.GetProjectFolderName(True)
-        strServerFolder = strServerFolder.FileSpecWithTrailingSlash
-        strServerFolder.DirectoryEnsureExists()
+        strServerFolder = SwFile.FileSpecWithTrailingSlash(strServerFolder) + qtProject.GetProjectFolderName(True)
+        strServerFolder = SwFile.FileSpecWithTrailingSlash(strServerFolder)
+        SwDirectory.DirectoryEnsureExists(strServerFolder)
         strSspPath = strServerFolder & qtProject.GetSspFileName()
         strError = SwFile.FileCopy(strSspTempPath, strSspPath, True)
         If strError <> String.Empty Then Return intProjectId
 
-        FileDelete(strSspTempPath)
+        SwFile.FileDelete(strSspTempPath)
 
         '+
         'UPDATE PROJECT RECORD SO IT HAS PATH TO THE NEW PROJECT
-        strProjectFolder = qtProject.GetProjectFolderName(True).FileSpecWithTrailingSlash
+        strProjectFolder = SwFile.FileSpecWithTrailingSlash(qtProject.GetProjectFolderName(True))
         strSql = "Update VeltaLiaProjects Set ProjectPath = " + strProjectFolder.StrSql + " Where ProjectId = " + intProjectId.ToString
         dbconn.ExecuteNonQuery(strSql, strError)
         If strError <> String.Empty Then Return intProjectId
@@ -156,7 +156,7 @@ Public Class VeltaLiaServerSynch
             strProjectPathDatabase = drProject.GetStringValue("ProjectPath")
             strProjectFolderExisting = SwFile.FileSpecWithTrailingSlash(VeltaLiaGlobals.Current.MappedNetworkProjectPath) + strProjectPathDatabase
             strProjectPath = SwFile.FileSpecWithTrailingSlash(VeltaLiaGlobals.Current.MappedNetworkProjectPath) + qtProject.GetProjectFolderName(True)
-            strError = DirectoryMove(strProjectFolderExisting, strProjectPath)
+            strError = SwDirectory.DirectoryMove(strProjectFolderExisting, strProjectPath)
             If strError <> String.Empty Then
                 strSql = "UPDATE VeltaLiaProjects SET ProjectName = " & qtProject.ProjectName.StrSql & " WHERE ProjectId = " & intProjectId
             Else
@@ -194,13 +194,13 @@ Public Class VeltaLiaServerSynch
             If qtn.Name.Value <> strNodeName Then
                 'GET THE EXISTING NODE FOLDER AND THE NEW NODE FOLDER. MOVE IT IF IT EXISTS
                 strNodePathExisting = GetNodeFolder(intQTNID, intProjectId)
-                If Not DirectoryExists(strNodePathExisting) Then Continue For
+                If Not SwDirectory.DirectoryExists(strNodePathExisting) Then Continue For
 
                 'RENAME THE NODE FOLDER
                 strQtFileSystem = GetProjectFileSystem(intProjectId, strError)
                 If strError <> String.Empty Then Return strError
                 strNodePath = SwFile.FileSpecWithTrailingSlash(strQtFileSystem) & qtn.Name.Value & " {" & intQTNID & "}"
-                DirectoryMove(strNodePathExisting, strNodePath)
+                SwDirectory.DirectoryMove(strNodePathExisting, strNodePath)
             End If
         Next
 
@@ -331,8 +331,8 @@ Public Class VeltaLiaServerSynch
 
 
         strNodePath = SwFile.FileSpecWithTrailingSlash(strProjectPath) & strNodeName & " {" & intNodeId & "}"
-        If boolWithTrailingSlash Then strNodePath = strNodePath.FileSpecWithTrailingSlash
-        If boolEnsureExists Then strNodePath.DirectoryEnsureExists()
+        If boolWithTrailingSlash Then strNodePath = SwFile.FileSpecWithTrailingSlash(strNodePath)
+        If boolEnsureExists Then SwDirectory.DirectoryEnsureExists(strNodePath)
 
 
         Return strNodePath

@@ -1,7 +1,8 @@
 Namespace Types
 Public Enum VeltaLiaEngineeringPointDataType
     ''' <summary>
-    ''' Indeterminate is -1, below Unknown at 0. Analog starts at 1.
+    ''' Indeterminate is -1, below Unknown at 0. Analog starts at 1. The names after [Enum] are
+    ''' other names for the same values.
     ''' </summary>
     Indeterminate = -1
     Unknown = 0
@@ -12,5 +13,19 @@ Public Enum VeltaLiaEngineeringPointDataType
     Time
     [Date]
     [Enum]
+    Binary = Digital
+    DigitalStatus = Digital
+    TypeBinary = Digital
+    DGN_BinaryPoint = Digital
+    AnalogPoint = Analog
+    AnalogIOEngineeringValue = Analog
+    TypeAnalog = Analog
+    DGN_AnalogPoint = Analog
+    TypeIndex = Multistate
+    UtcTime = Time
+    TimeString = Time
+    DGN_DatePoint = [Date]
+    DigitalPoint = Digital
+    Null = Unknown
 End Enum
 End Namespace

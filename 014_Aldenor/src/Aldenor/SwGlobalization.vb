@@ -5,7 +5,7 @@ Imports Aldenor.IO
 Imports Aldenor.Types
 Imports Aldenor.Office
 
-Namespace Aldenor
+Namespace Aldenor.Types
 ''' <summary>
 ''' Shared, process-wide culture state plus builders for .NET and spreadsheet format strings; the
 ''' column formats use three sections: positive, negative and zero, with zero shown as a blank.

@@ -14,7 +14,7 @@ Public Class VeltaLiaAddFileCommand
         Dim sRet As String = String.Empty
 
         ' AddFile's message is returned unchanged, so an empty string means the file was attached.
-        sRet = qtn.AddFile(mvarFilePath, False)
+        sRet = qtn.AddFile(mvarFilePath, Nothing, False)
 
         Return sRet
 

@@ -92,11 +92,11 @@ Namespace Dx.Editors
 
             ' Text button
             ' Align with other property dx
-            Me.txtOtherText.Location = New Drawing.Point(Me.cbxEnumOptions.Width + 2, 1)
+            Me.txtOtherText.Location = New Global.System.Drawing.Point(Me.cbxEnumOptions.Width + 2, 1)
             ' Size available to text
             Me.txtOtherText.Width = 150
             ' Align with other property dx
-            Me.lblStar.Location = New Drawing.Point(Me.cbxEnumOptions.Width + 104, 2)
+            Me.lblStar.Location = New Global.System.Drawing.Point(Me.cbxEnumOptions.Width + 104, 2)
             ' Provisional position; ShowHideOtherTextBox below moves the star next to the combo or
             ' past the text box.
             Me.lblStar.Height = Me.cbxEnumOptions.Height
@@ -134,7 +134,7 @@ Namespace Dx.Editors
                 Me.EnumPairIsOtherValue(epSelected)
             Me.txtOtherText.Visible = blnShowOtherText
 
-            Me.lblStar.Location = New Drawing.Point(Me.cbxEnumOptions.Width + _
+            Me.lblStar.Location = New Global.System.Drawing.Point(Me.cbxEnumOptions.Width + _
                 Aldenor.Types.SwInteger.IIf(blnShowOtherText, Me.txtOtherText.Width + 4, 2), _
                 Me.lblStar.Location.Y)
 

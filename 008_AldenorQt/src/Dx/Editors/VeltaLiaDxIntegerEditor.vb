@@ -60,7 +60,7 @@ Namespace Dx.Editors
             Me.nudNumeric.Width = CInt(Math.Max(6, Math.Min(10, Math.Log10(Convert.ToDouble(Me.nudNumeric.Maximum))))) * 10
 
             InitializeLabel()
-            Me.lblStar.Location = New Drawing.Point(Me.nudNumeric.Width + 2, 2)
+            Me.lblStar.Location = New Global.System.Drawing.Point(Me.nudNumeric.Width + 2, 2)
             ' Cleared after the stored number is loaded above, so loading does not count as an
             ' edit.
             IsDirty = False

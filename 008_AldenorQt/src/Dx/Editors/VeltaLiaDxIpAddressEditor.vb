@@ -16,7 +16,7 @@ Namespace Dx.Editors
 
 #Region "Private Properties"
 
-        Private WithEvents ipeValue As VeltaLiaIpAddressMaskedEditControl
+        Private WithEvents ipeValue As Applications.DesignerSuite.VeltaLiaIpAddressMaskedEditControl
         Private WithEvents mvarDxIpAddress As VeltaLiaDxIpAddress
         Private mvarReadOnly As Boolean
 
@@ -27,7 +27,7 @@ Namespace Dx.Editors
         Public Sub New(ByVal dxIpAddress As VeltaLiaDxIpAddress, ByVal boolReadOnly As Boolean)
             MyBase.New()
             Me.mvarDxIpAddress = dxIpAddress
-            Me.ipeValue = New VeltaLiaIpAddressMaskedEditControl
+            Me.ipeValue = New Applications.DesignerSuite.VeltaLiaIpAddressMaskedEditControl
             mvarReadOnly = boolReadOnly
         End Sub
 
@@ -49,7 +49,7 @@ Namespace Dx.Editors
             Me.ipeValue.DottedQuadValue = Me.mvarDxIpAddress.Value
 
             Me.pnlContainer.Width = Me.ipeValue.Width + 10
-            Me.lblStar.Location = New Drawing.Point(Me.ipeValue.Width + 2, 2)
+            Me.lblStar.Location = New Global.System.Drawing.Point(Me.ipeValue.Width + 2, 2)
             InitializeLabel()
             Me.lblStar.Height = Me.ipeValue.Height
             ' Cleared after the stored address is loaded above, so loading does not count as an

@@ -88,7 +88,7 @@ Namespace Dx.Editors
 
             ' Text button
             ' Align with other property dx
-            Me.lblStar.Location = New Drawing.Point(Me.txtValue.Width + 2, 2)
+            Me.lblStar.Location = New Global.System.Drawing.Point(Me.txtValue.Width + 2, 2)
 
         End Sub
 
@@ -111,7 +111,7 @@ Namespace Dx.Editors
             ' earlier value is put back.
             If Me.mvarDxParameters.ErrorMessage <> String.Empty Then
                 strError = Me.mvarDxParameters.ErrorMessage
-                Me.lblStar.ForeColor = Drawing.Color.Red
+                Me.lblStar.ForeColor = Global.System.Drawing.Color.Red
             Else
                 ' Set back to what the value was since this is not 
                 '  a official save

@@ -29,7 +29,8 @@ Namespace Node.Base
 
     ''' <summary>
     ''' Bit flags to be tested with And. InXml is LoadFromXml Or SaveToXml (3), and InDatabase is
-    ''' LoadFromDatabase Or SaveToDatabase (12).
+    ''' LoadFromDatabase Or SaveToDatabase (12). The names from LoadSaveToXml on are other names
+    ''' for the same bits.
     ''' </summary>
     Public Enum VeltaLiaNodePropertyFlags
         None = &H0
@@ -43,6 +44,27 @@ Namespace Node.Base
         DontAllowUserEdit = &H20
         IsQtnid = &H40
         AllowFreeForm = &H80
+        Visible = &H100
+        SaveToFolder = &H200
+        InNodeLocalObject = &H400
+        IgnoreWhenCalculatingNodeMatch = &H800
+        Scannable = &H1000
+        NonSearchable = &H2000
+        DontShowInUI = &H4000
+        LoadSaveToXml = InXml
+        Persisted = InXml
+        CreateXmlProperty = InXml
+        NonVisibleInXml = InXml
+        LoadSaveFromDatabase = LoadFromDatabase
+        LoadSaveToDatabase = SaveToDatabase
+        DatabaseField = InDatabase
+        PrimaryKey = IsPrimaryKey
+        [ReadOnly] = DontAllowUserEdit
+        Editable = None
+        Display = Visible
+        OnPropertySheet = Visible
+        All = InXml Or InDatabase Or Visible
+        AllProperties = All
     End Enum
 
     ''' <summary>

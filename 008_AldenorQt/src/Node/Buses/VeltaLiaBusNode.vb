@@ -124,12 +124,12 @@ Namespace Node.Buses
             Me.mvarImageName.Value = "LonBus"
           Case VeltaLiaBusType.Usb
             Me.mvarImageName.Value = "USB"
-          Case VeltaLiaBusType.SerialPos, VeltaLiaBusType.Serial
+          Case VeltaLiaBusType.SerialPos, VeltaLiaBusType.PcSerialPort
             Me.mvarImageName.Value = "Port"
-          Case VeltaLiaBusType.EthernetPos
+          Case VeltaLiaBusType.Ethernet
             Me.mvarImageName.Value = "LAN"
           ' All three Wi-Fi variants share one icon.
-          Case VeltaLiaBusType.wifi, VeltaLiaBusType.Wifi1
+          Case VeltaLiaBusType.EthernetWifi, VeltaLiaBusType.Wifi1
             Me.mvarImageName.Value = "Wireless2"
           Case VeltaLiaBusType.WiFi2
             Me.mvarImageName.Value = "Wireless2"

@@ -35,6 +35,11 @@ Namespace Node.Buses
         ''' Because the two share 21, ToString of that value may give either name.
         ''' </summary>
         MAXIMUM = 21
+        <VeltaLiaEnumDescription("*")> SerialPos = 22
+        <VeltaLiaEnumDescription("*")> Wifi1
+        <VeltaLiaEnumDescription("*")> WiFi2
+        <VeltaLiaEnumDescription("*")> Asd2
+        <VeltaLiaEnumDescription("*")> Asd2Server
     End Enum
 
 End Namespace

@@ -26,7 +26,7 @@ Namespace Node.Calendars
 
 #Region "Members"
 
-		Public PmGenXmlCalendarEs As Xml.XmlElement
+		Public PmGenXmlCalendarEs As Global.System.Xml.XmlElement
 		Public PmGenXmlCalendarUnc As VeltaLiaXmlElementByUncDictionary
 
 #End Region 'Members

@@ -446,11 +446,11 @@ Public Class VeltaLiaEmailManager
             If qtLocalEmail Is Nothing OrElse qtLocalEmail.EmailStatus.Value = VeltaLiaEmailStatus.Shadowed Then
                 lngDownloadSize += qtServerEmail.GetEmailFileSize()
                 intItemCount += 1
-                lstMessages.Add(New SwMessage("New Email to Download: '" + qtServerEmail.FileName.Value + "'", Types.SwMessageType.InformationMessage, 0))
+                lstMessages.Add(New SwMessage("New Email to Download: '" + qtServerEmail.FileName.Value + "'", Global.Aldenor.Types.SwMessageType.InformationMessage, 0))
             End If
         Next
         If lngDownloadSize > 0 Then
-            messages.AddMessage("Email Updates for '" + mvarQtn.Name.Value + "'", Types.SwMessageType.InformationMessage, 0, 0)
+            messages.AddMessage("Email Updates for '" + mvarQtn.Name.Value + "'", Global.Aldenor.Types.SwMessageType.InformationMessage, 0, 0)
             For Each msg As SwMessage In lstMessages
                 messages.Add(msg, 1)
             Next
@@ -487,7 +487,7 @@ Public Class VeltaLiaEmailManager
                 ' return value.
                 Dim strNewFileName As String = qtDataTransfer.DownloadEmailFile(qtServerEmail.FileName.Value, mvarQtn.QTNID.Value, intProjectId, Me.GetEmailFolder(True), strError)
                 If strError <> String.Empty Then
-                    statusMessages.AddMessage("Unable to download email '" + CType(qtLocalEmail.Subject, VeltaLiaDxPrimative(Of String)).ToString() + "': " + strError, Types.SwMessageType.ErrorMessage, 1, 0)
+                    statusMessages.AddMessage("Unable to download email '" + CType(qtLocalEmail.Subject, VeltaLiaDxPrimative(Of String)).ToString() + "': " + strError, Global.Aldenor.Types.SwMessageType.ErrorMessage, 1, 0)
                     strError = String.Empty
                 End If
                 qtLocalEmail.FileName.Value = strNewFileName
@@ -517,7 +517,7 @@ Public Class VeltaLiaEmailManager
                 End If
                 qtNewEmail.EmailStatus.Value = VeltaLiaEmailStatus.Normal
                 boolDataProcessed = True
-                messages.AddMessage("New Email '" + qtNewEmail.Subject.Value + "' uploaded", Types.SwMessageType.InformationMessage, 1, 0)
+                messages.AddMessage("New Email '" + qtNewEmail.Subject.Value + "' uploaded", Global.Aldenor.Types.SwMessageType.InformationMessage, 1, 0)
             ElseIf qtNewEmail.EmailStatus.Value = VeltaLiaEmailStatus.Deleted Then
                 qtProgress.IncrementMainProgress()
                 ' A deleted email with a local id never reached the server, so there is nothing to
@@ -528,7 +528,7 @@ Public Class VeltaLiaEmailManager
                         Return strError
                     End If
                 End If
-                messages.AddMessage("Email Deleted '" + qtNewEmail.Subject.Value + "'", Types.SwMessageType.InformationMessage, 1, 0)
+                messages.AddMessage("Email Deleted '" + qtNewEmail.Subject.Value + "'", Global.Aldenor.Types.SwMessageType.InformationMessage, 1, 0)
                 qtDeletedEmails.Add(qtNewEmail)
                 boolDataProcessed = True
             End If
@@ -544,7 +544,7 @@ Public Class VeltaLiaEmailManager
         Return strError
     End Function
 
-    Public Function GetTotalUploadSize(ByVal messages As Types.SwMessageCollection, ByRef intItemCount As Integer, Optional ByRef strError As String = "") As Long Implements IVeltaLiaNodeDataManager.GetTotalUploadSize
+    Public Function GetTotalUploadSize(ByVal messages As Global.Aldenor.Types.SwMessageCollection, ByRef intItemCount As Integer, Optional ByRef strError As String = "") As Long Implements IVeltaLiaNodeDataManager.GetTotalUploadSize
         Dim lngUploadSize As Long = 0
         Dim lstMessages As New List(Of SwMessage)
 
@@ -552,17 +552,17 @@ Public Class VeltaLiaEmailManager
             If qtEmail.EmailStatus.Value = VeltaLiaEmailStatus.NewEmail Then
                 lngUploadSize += qtEmail.GetEmailFileSize()
                 intItemCount += 1
-                lstMessages.Add(New SwMessage("New Email to Upload: '" + qtEmail.FileName.Value + "'", Types.SwMessageType.InformationMessage, 0))
+                lstMessages.Add(New SwMessage("New Email to Upload: '" + qtEmail.FileName.Value + "'", Global.Aldenor.Types.SwMessageType.InformationMessage, 0))
             ElseIf qtEmail.EmailStatus.Value = VeltaLiaEmailStatus.Deleted Then
                 ' A deletion carries no file. Counting it as one byte keeps the total above zero,
                 ' so the header message still appears when the only changes are deletions.
                 lngUploadSize += 1
                 intItemCount += 1
-                lstMessages.Add(New SwMessage("New Email to Download: '" + qtEmail.FileName.Value + "'", Types.SwMessageType.InformationMessage, 0))
+                lstMessages.Add(New SwMessage("New Email to Download: '" + qtEmail.FileName.Value + "'", Global.Aldenor.Types.SwMessageType.InformationMessage, 0))
             End If
         Next
         If lngUploadSize > 0 Then
-            messages.AddMessage("Email Updates for '" + mvarQtn.Name.Value + "'", Types.SwMessageType.InformationMessage, 0, 0)
+            messages.AddMessage("Email Updates for '" + mvarQtn.Name.Value + "'", Global.Aldenor.Types.SwMessageType.InformationMessage, 0, 0)
             For Each msg As SwMessage In lstMessages
                 messages.Add(msg, 1)
             Next

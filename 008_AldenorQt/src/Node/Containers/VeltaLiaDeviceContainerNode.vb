@@ -77,7 +77,7 @@ Public Class VeltaLiaDeviceContainerNode
     End Function
     '------------------------------------------------------------------------------
 
-    Protected Overrides Function IsValidChild(ByVal ntInfo As VeltaLiaStencilMaster) As Boolean
+    Protected Overrides Function IsValidChild(ByVal ntInfo As Stencils.VeltaLiaStencilMaster) As Boolean
         ' Only device containers and devices may be children, so containers can nest to any depth.
         Return ntInfo.GraphNodeType = VeltaLiaGraphNodeType.DeviceContainer OrElse ntInfo.GraphNodeType = VeltaLiaGraphNodeType.Device
     End Function

@@ -403,12 +403,12 @@ Namespace Node.Containers
     ''' <summary>
     ''' This class only stores the compiler form reference. It neither creates nor closes the form.
     ''' </summary>
-    Private mvarFormNw8kCompiler As Compiler.VeltaLiaFormCompilerNw8k
-    Public Property FormNw8kCompiler() As Compiler.VeltaLiaFormCompilerNw8k
+    Private mvarFormNw8kCompiler As Global.Aldenor.Qt.Compiler.VeltaLiaFormCompilerNw8k
+    Public Property FormNw8kCompiler() As Global.Aldenor.Qt.Compiler.VeltaLiaFormCompilerNw8k
       Get
         Return mvarFormNw8kCompiler
       End Get
-      Set(ByVal value As Compiler.VeltaLiaFormCompilerNw8k)
+      Set(ByVal value As Global.Aldenor.Qt.Compiler.VeltaLiaFormCompilerNw8k)
         mvarFormNw8kCompiler = value
       End Set
     End Property
@@ -678,7 +678,7 @@ Namespace Node.Containers
       Dim fbd As New System.Windows.Forms.FolderBrowserDialog
       fbd.Description = "Import Folder..."
       ' Only Cancel stops the import. Any other dialog result goes on with the selected path.
-      If fbd.ShowDialog = Windows.Forms.DialogResult.Cancel Then
+      If fbd.ShowDialog = Global.System.Windows.Forms.DialogResult.Cancel Then
         Return
       End If
 

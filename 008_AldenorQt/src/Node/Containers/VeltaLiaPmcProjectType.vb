@@ -8,6 +8,7 @@ Namespace Node.Containers
         Full
         LoadedUncs
         GcmsOnly
+        LoadedEs
     End Enum
 
 End Namespace

@@ -368,7 +368,7 @@ Namespace Node.Containers
             ' parts nor its child totals are scaled by TypicalOf.
             intTypicalOf = SwInteger.IIf(boolMultiplyByTypicalOf, TypicalOf.Value, 1)
             listParts = PartManager.GetPartList()
-            For Each qtPart As VeltaLiaPartNode In listParts
+            For Each qtPart As Parts.VeltaLiaPartNode In listParts
                 Dim dblQuantity As Double
 
                 ' Parts hidden from the bill of materials add nothing to any total.
@@ -704,10 +704,10 @@ Cleanup:
             With qtSystem.PartManager
                 For Each drPart As DataRow In dt.Rows
                     Dim drDsPart As DataRow
-                    Dim qtPart As VeltaLiaPartNode
+                    Dim qtPart As Parts.VeltaLiaPartNode
                     Dim dblMultiplier As Double
 
-                    qtPart = New VeltaLiaPartNode()
+                    qtPart = New Parts.VeltaLiaPartNode()
 
                     qtPart.PartNumber.Value = SwDataRow.GetStringValue(drPart, "E_PartNr")
                     ' Parts imported from the estimate are always shown on the BOM and always
@@ -985,9 +985,9 @@ Cleanup:
             With qtSystem.PartManager
                 For Each drPart As DataRow In dt.Rows
                     Dim drDsPart As DataRow
-                    Dim qtPart As VeltaLiaPartNode
+                    Dim qtPart As Parts.VeltaLiaPartNode
 
-                    qtPart = New VeltaLiaPartNode()
+                    qtPart = New Parts.VeltaLiaPartNode()
 
                     qtPart.PartNumber.Value = SwDataRow.GetStringValue(drPart, "PartNumber")
                     qtPart.BomTag.Value = SwDataRow.GetStringValue(drPart, "BomTag")

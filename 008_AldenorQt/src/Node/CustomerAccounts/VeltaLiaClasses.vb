@@ -397,9 +397,9 @@ Public Class VeltaLiaCustomerSiteNode
             Dim dxImageName As VeltaLiaDxString = MyBase.ImageName
             If Me.Project IsNot Nothing AndAlso Me.Project.ProjectLocale <> VeltaLiaProjectLocale.LocalOnly Then
                 Select Case Me.Project.CheckoutStatus
-                    Case VeltaLiaProjectCheckoutStatus.CheckedOutByMe
+                    Case VeltaLiaProjectCheckoutStatus.CheckedOutMe
                         dxImageName.Value = "ProjectEdit"
-                    Case VeltaLiaProjectCheckoutStatus.CheckedOutByOther
+                    Case VeltaLiaProjectCheckoutStatus.CheckedOutOther
                         dxImageName.Value = "ProjectLocked"
                     Case VeltaLiaProjectCheckoutStatus.NotCheckedOut
                         dxImageName.Value = "ProjectOpen"
@@ -720,7 +720,7 @@ Public Class VeltaLiaAsdBlockAttributeList
                             strSortKey = "3"
                     End Select
                 Case SortBy.AttributeNamePrefixIndex
-                    strSortKey = Types.SwString.StrFormatPrefixAndIndex(nodeAttribute.AttributeName.Value, 2)
+                    strSortKey = Global.Aldenor.Types.SwString.StrFormatPrefixAndIndex(nodeAttribute.AttributeName.Value, 2)
             End Select
             ' This key part is appended to the first with no separator, so key parts of different
             ' lengths can run together and compare across the boundary.
@@ -739,7 +739,7 @@ Public Class VeltaLiaAsdBlockAttributeList
                     End Select
 
                 Case SortBy.AttributeNamePrefixIndex
-                    strSortKey += Types.SwString.StrFormatPrefixAndIndex(nodeAttribute.AttributeName.Value, 2)
+                    strSortKey += Global.Aldenor.Types.SwString.StrFormatPrefixAndIndex(nodeAttribute.AttributeName.Value, 2)
 
 
             End Select

@@ -858,7 +858,7 @@ Namespace Node.Devices
             Return String.Empty
         End Function
 
-        Public Function PmGenDesitnationSingleUnc(ByRef strError As String) As Niagara.VeltaLiaNiagaraDeviceNode
+        Public Function PmGenDesitnationSingleUnc(Optional ByRef strError As String = "") As Niagara.VeltaLiaNiagaraDeviceNode
             ' Exactly one destination UNC is required. strError is cleared only on success and
             ' otherwise explains whether there were none or several.
             If PmGenDestinationUncs.Count = 0 Then
@@ -928,7 +928,7 @@ Namespace Node.Devices
         Private mvarSoftwareFileAppVersion As Aldenor.Qt.Dx.VeltaLiaDxString
         Private mvarSoftwareFileNote As Aldenor.Qt.Dx.VeltaLiaDxString
         Public TempFlag As Boolean
-        Public PmGenReportCode As Compiler.VeltaLiaCompilerReportCodes.DeviceReportCode
+        Public PmGenReportCode As Global.Aldenor.Qt.Compiler.VeltaLiaCompilerReportCodes.DeviceReportCode
         Public PmGenReportNote As String = String.Empty
         Public PmGenGenerate As Boolean = True
         Public PmGenGenerateInUncDevice As Niagara.VeltaLiaNiagaraDeviceNode

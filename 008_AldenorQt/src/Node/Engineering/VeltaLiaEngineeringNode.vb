@@ -229,7 +229,7 @@ Namespace Node.Engineering
 		Public Function GetSystemTotals(ByVal boolIncludeChildNodes As Boolean, ByVal boolMultiplyByTypicalOf As Boolean) As VeltaLiaSystemTotals
 
 			Dim ts As New VeltaLiaSystemTotals
-			Dim part As VeltaLiaPartNode
+			Dim part As Parts.VeltaLiaPartNode
 			Dim point As VeltaLiaEngineeringPointNode
 
 			' With no part manager, points and children are skipped as well and empty totals are

@@ -39,7 +39,7 @@ Public Class VeltaLiaEstimateNode
     Private mvarQuoteNumber As VeltaLiaDxString
     Private mvarOverrideDefaultEstimateModel As VeltaLiaDxBoolean
     Private mvarFormEstimate As VeltaLiaFormEstimate
-    Private paramsContextMenu As CreateContextMenuItemParameters
+    Private paramsContextMenu As VeltaLiaContextMenu.CreateContextMenuItemParameters
 
 #End Region ' Fields
 
@@ -205,7 +205,7 @@ Public Class VeltaLiaEstimateNode
         EstimateModel.SaveToXml(e.PropertiesXmlElement)
     End Sub
 
-    Public Overrides Function GetContextMenuItems(params As CreateContextMenuItemParameters) As List(Of ToolStripItem)
+    Public Overrides Function GetContextMenuItems(params As VeltaLiaContextMenu.CreateContextMenuItemParameters) As List(Of ToolStripItem)
         Dim strError As String = String.Empty
         Dim result As New List(Of ToolStripItem)
         Dim menu As ToolStripMenuItem
@@ -258,7 +258,7 @@ Public Class VeltaLiaEstimateNode
 
     Private Sub mnuEstimatingSetSellPriceMultiplier_Click(sender As Object, e As EventArgs)
         Dim menu As ToolStripMenuItem = DirectCast(sender, ToolStripMenuItem)
-        Dim params As CreateContextMenuItemParameters = DirectCast(menu.Tag, CreateContextMenuItemParameters)
+        Dim params As VeltaLiaContextMenu.CreateContextMenuItemParameters = DirectCast(menu.Tag, VeltaLiaContextMenu.CreateContextMenuItemParameters)
         Dim node As VeltaLiaEngineeringNode
         Dim form As VeltaLiaFormSetSellPriceMultiplier
 
@@ -286,7 +286,7 @@ Public Class VeltaLiaEstimateNode
         Dim strError As String = String.Empty
         Dim strDisplayError As String = String.Empty
         Dim menu As ToolStripMenuItem
-        Dim params As CreateContextMenuItemParameters
+        Dim params As VeltaLiaContextMenu.CreateContextMenuItemParameters
         Dim node As VeltaLiaEstimateNode
 
         ' Prompt the user to select a file
@@ -295,7 +295,7 @@ Public Class VeltaLiaEstimateNode
         If strFileSpec = String.Empty Then Return
 
         menu = DirectCast(sender, ToolStripMenuItem)
-        params = DirectCast(menu.Tag, CreateContextMenuItemParameters)
+        params = DirectCast(menu.Tag, VeltaLiaContextMenu.CreateContextMenuItemParameters)
         ' This returns before the hourglass is turned on, so nothing needs undoing here.
         If params Is Nothing Then Return
 
@@ -486,7 +486,7 @@ Cleanup:
                 End If
             End If
 
-            Dim part As New VeltaLiaPartNode()
+            Dim part As New Parts.VeltaLiaPartNode()
             part.PartNumber.Value = SwDataRow.GetStringValue(row, "E_PartNr", "", "")
             part.ShowOnBom.Value = True
             part.Quantity.Value = SwDataRow.GetDoubleValue(row, "E_Qty_Est", 0.0, 0.0)
@@ -733,7 +733,7 @@ Cleanup:
 
         ' Bulk Copy All Data Tables In Update Parameters to Connection
         For Each strTableName As String In params.DataTables.Keys
-            strError = SwDataAccess.PerformBulkCopy(params.DataTables(strTableName), connCache, strTableName, Nothing, SqlClient.SqlBulkCopyOptions.Default)
+            strError = SwSqlBulkCopy.PerformBulkCopy(params.DataTables(strTableName), connCache, strTableName, Nothing, SqlClient.SqlBulkCopyOptions.Default)
             If strError <> String.Empty Then Exit For
         Next strTableName
 
@@ -829,7 +829,7 @@ Cleanup:
         Dim strError As String = String.Empty
 
         ' Each part in the system's part list becomes one row linked by SystemID.
-        For Each part As VeltaLiaPartNode In qtEngineering.PartManager.PartList
+        For Each part As Parts.VeltaLiaPartNode In qtEngineering.PartManager.PartList
             Dim rowPart As DataRow = params.Parts.NewRow()
             rowPart("SystemID") = intSystemID
             rowPart("MfgPartNumber") = part.PartNumber.Value

@@ -24,7 +24,7 @@ Partial Class VeltaLiaTabPageUctEstimateSummary
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.btnViewEstimateModel = New System.Windows.Forms.Button()
-        Me.uctSummary = New Aldenor.Qt.Node.Engineering.VeltaLiaUctEstimateSummary()
+        Me.uctSummary = New Aldenor.Qt.VeltaLiaUctEstimateSummary()
         Me.SuspendLayout()
         '
         'btnViewEstimateModel
@@ -59,7 +59,7 @@ Partial Class VeltaLiaTabPageUctEstimateSummary
 
     End Sub
     Friend WithEvents btnViewEstimateModel As System.Windows.Forms.Button
-    Friend WithEvents uctSummary As Aldenor.Qt.Node.Engineering.VeltaLiaUctEstimateSummary
+    Friend WithEvents uctSummary As Aldenor.Qt.VeltaLiaUctEstimateSummary
 
 End Class
 End Namespace

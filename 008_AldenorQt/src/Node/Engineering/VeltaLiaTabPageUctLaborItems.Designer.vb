@@ -24,14 +24,14 @@ Partial Class VeltaLiaTabPageUctLaborItems
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
 		Me.scLabor = New System.Windows.Forms.SplitContainer
-		Me.VeltaLiaBorderPanel1 = New Aldenor.Qt.Node.Engineering.VeltaLiaBorderPanel
-		Me.uctLaborDgv = New Aldenor.Qt.Node.Engineering.VeltaLiaUctLaborItemsDataGridView
+		Me.VeltaLiaBorderPanel1 = New Aldenor.Qt.VeltaLiaBorderPanel
+		Me.uctLaborDgv = New Aldenor.Qt.VeltaLiaUctLaborItemsDataGridView
 		Me.btnAddLaborItem = New System.Windows.Forms.Button
 		Me.nudTypicalOf = New System.Windows.Forms.NumericUpDown
 		Me.Label1 = New System.Windows.Forms.Label
-		Me.VeltaLiaBorderPanel2 = New Aldenor.Qt.Node.Engineering.VeltaLiaBorderPanel
+		Me.VeltaLiaBorderPanel2 = New Aldenor.Qt.VeltaLiaBorderPanel
 		Me.GroupBox1 = New System.Windows.Forms.GroupBox
-		Me.uctLaborSummary = New Aldenor.Qt.Node.Engineering.VeltaLiaUctLaborItemsSummary
+		Me.uctLaborSummary = New Aldenor.Qt.VeltaLiaUctLaborItemsSummary
 		Me.scLabor.Panel1.SuspendLayout()
 		Me.scLabor.Panel2.SuspendLayout()
 		Me.scLabor.SuspendLayout()
@@ -162,14 +162,14 @@ Partial Class VeltaLiaTabPageUctLaborItems
 
 	End Sub
 	Friend WithEvents scLabor As System.Windows.Forms.SplitContainer
-	Friend WithEvents VeltaLiaBorderPanel1 As Aldenor.Qt.Node.Engineering.VeltaLiaBorderPanel
-	Friend WithEvents VeltaLiaBorderPanel2 As Aldenor.Qt.Node.Engineering.VeltaLiaBorderPanel
+	Friend WithEvents VeltaLiaBorderPanel1 As Aldenor.Qt.VeltaLiaBorderPanel
+	Friend WithEvents VeltaLiaBorderPanel2 As Aldenor.Qt.VeltaLiaBorderPanel
 	Friend WithEvents nudTypicalOf As System.Windows.Forms.NumericUpDown
 	Friend WithEvents Label1 As System.Windows.Forms.Label
 	Friend WithEvents btnAddLaborItem As System.Windows.Forms.Button
-	Friend WithEvents uctLaborDgv As Aldenor.Qt.Node.Engineering.VeltaLiaUctLaborItemsDataGridView
+	Friend WithEvents uctLaborDgv As Aldenor.Qt.VeltaLiaUctLaborItemsDataGridView
 	Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
-	Friend WithEvents uctLaborSummary As Aldenor.Qt.Node.Engineering.VeltaLiaUctLaborItemsSummary
+	Friend WithEvents uctLaborSummary As Aldenor.Qt.VeltaLiaUctLaborItemsSummary
 
 End Class
 End Namespace

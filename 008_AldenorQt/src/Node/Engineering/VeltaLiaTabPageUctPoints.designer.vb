@@ -24,15 +24,15 @@ Partial Class VeltaLiaTabPageUctPoints
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.scPoints = New System.Windows.Forms.SplitContainer
-        Me.VeltaLiaBorderPanel1 = New Aldenor.Qt.Node.Engineering.VeltaLiaBorderPanel
+        Me.VeltaLiaBorderPanel1 = New Aldenor.Qt.VeltaLiaBorderPanel
         Me.btnAddPoint = New System.Windows.Forms.Button
         Me.uctPointsDataGridView = New Aldenor.Qt.Node.Engineering.VeltaLiaUctPointsDataGridView
         Me.nudTypicalOf = New System.Windows.Forms.NumericUpDown
         Me.Label1 = New System.Windows.Forms.Label
         Me.chkRecursive = New System.Windows.Forms.CheckBox
-        Me.VeltaLiaBorderPanel2 = New Aldenor.Qt.Node.Engineering.VeltaLiaBorderPanel
+        Me.VeltaLiaBorderPanel2 = New Aldenor.Qt.VeltaLiaBorderPanel
         Me.grpPointCounts = New System.Windows.Forms.GroupBox
-        Me.uctPointCountsSummary = New Aldenor.Qt.Node.Engineering.VeltaLiaUctPointsSummary
+        Me.uctPointCountsSummary = New Aldenor.Qt.VeltaLiaUctPointsSummary
         Me.scPoints.Panel1.SuspendLayout()
         Me.scPoints.Panel2.SuspendLayout()
         Me.scPoints.SuspendLayout()
@@ -179,14 +179,14 @@ Partial Class VeltaLiaTabPageUctPoints
 
     End Sub
     Friend WithEvents scPoints As System.Windows.Forms.SplitContainer
-    Friend WithEvents VeltaLiaBorderPanel1 As Aldenor.Qt.Node.Engineering.VeltaLiaBorderPanel
-    Friend WithEvents VeltaLiaBorderPanel2 As Aldenor.Qt.Node.Engineering.VeltaLiaBorderPanel
+    Friend WithEvents VeltaLiaBorderPanel1 As Aldenor.Qt.VeltaLiaBorderPanel
+    Friend WithEvents VeltaLiaBorderPanel2 As Aldenor.Qt.VeltaLiaBorderPanel
     Friend WithEvents nudTypicalOf As System.Windows.Forms.NumericUpDown
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents chkRecursive As System.Windows.Forms.CheckBox
     Friend WithEvents uctPointsDataGridView As Aldenor.Qt.Node.Engineering.VeltaLiaUctPointsDataGridView
     Friend WithEvents btnAddPoint As System.Windows.Forms.Button
     Friend WithEvents grpPointCounts As System.Windows.Forms.GroupBox
-    Friend WithEvents uctPointCountsSummary As Aldenor.Qt.Node.Engineering.VeltaLiaUctPointsSummary
+    Friend WithEvents uctPointCountsSummary As Aldenor.Qt.VeltaLiaUctPointsSummary
 End Class
 End Namespace

@@ -8,5 +8,7 @@ Public Enum VeltaLiaFileConflictStatus
     ModifiedConflict
     DeleteConflict
     Resolved
+    LocalChanged
+    [Error]
 End Enum
 End Namespace

@@ -669,7 +669,7 @@ Partial Public Class VeltaLiaFileNode
             Case VeltaLiaFileStatus.DeletedFile
                 Return True
 
-            Case VeltaLiaFileStatus.Downloaded
+            Case VeltaLiaFileStatus.Normal
                 Dim dtmFile As Date
                 Dim dtmNode As Date
 

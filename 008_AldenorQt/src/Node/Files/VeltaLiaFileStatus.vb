@@ -10,5 +10,14 @@ Public Enum VeltaLiaFileStatus
     DeletedFile
     Normal
     Shadowed
+    NewOrphaned
+    DownloadedFromServer
+    UploadedToServer
+    NewFileCreated
+    MovedFromLocalServer
+    WasBackedUpPhysicalNowAdded
+    WasBackedUpPhysicalNowRemoved
+    RemovedFromNodeLocalAdded
+    RemovedFromNodeServerUnknown
 End Enum
 End Namespace

@@ -11,5 +11,6 @@ Public Enum VeltaLiaFileSyncStatus
     <VeltaLiaEnumDescriptionAttribute("CONFLICT: File Changed Both Places")> NeedsUploadConflict
     <VeltaLiaEnumDescriptionAttribute("New File")> NewFile
     Unknown
+    NewFileNotTracked
 End Enum
 End Namespace

@@ -41,11 +41,11 @@ Namespace Node.Files
             If boolShowProgress = True Then
                 With ProgressForm
                     .Text = "Preparing Designer Suite Files"
-                    .Message = "Copying Folders..."
+                    .MainMessage = "Copying Folders..."
                     ' CopyToPhysical advances the bar once per node it visits, so the maximum is
                     ' the descendant count.
-                    .ProgressMax = qtGraphNode.GetDescendentChildren(False).Count
-                    .ResetProgress()
+                    .MainProgressMaximum = qtGraphNode.GetDescendentChildren(False).Count
+                    .ResetMainProgress()
                     .Show()
                 End With
             End If
@@ -110,7 +110,7 @@ Namespace Node.Files
 
             Dim strPhysicalFolderName As String
 
-            ProgressForm.IncrementProgress()
+            ProgressForm.IncrementMainProgress()
 
             SwDirectory.DirectoryEnsureExists(strCurrentFolder)
             strCurrentFolder = SwFile.FileSpecWithTrailingSlash(strCurrentFolder)
@@ -166,7 +166,7 @@ Namespace Node.Files
             End If
 
             ' recurse sub folders
-            qtChildNodeList = qtGraphNode.ChildNodes
+            qtChildNodeList = qtGraphNode.GetChildNodes()
             ' Captured before recursion, so folders created by the child calls are not
             ' re-examined.
             strPhysicalFolderList = SwDirectory.DirectoryGetDirectories(strCurrentFolder)
@@ -218,7 +218,7 @@ Namespace Node.Files
             Dim strDriveLetter As String
             Dim strError As String
 
-            strStartFolder = qtGraphNode.FileManager.GetNodeRootFolder(True, True, "") & PhysicalFolderName
+            strStartFolder = qtGraphNode.FileManager.GetNodeFolderPath(True, True, "") & PhysicalFolderName
             SwDirectory.DirectoryEnsureExists(strStartFolder)
 
             'Find a drive letter to substitute to
@@ -255,9 +255,9 @@ Namespace Node.Files
             If boolShowProgress = True Then
                 With ProgressForm
                     .Text = "Retrieving Designer Suite Files"
-                    .Message = "Copying Folders..."
-                    .ProgressMax = qtGraphNode.GetDescendentChildren(False).Count
-                    .ResetProgress()
+                    .MainMessage = "Copying Folders..."
+                    .MainProgressMaximum = qtGraphNode.GetDescendentChildren(False).Count
+                    .ResetMainProgress()
                     .Show()
                 End With
             End If
@@ -284,7 +284,7 @@ Namespace Node.Files
             Dim strPhyiscalFolder As String
             Dim datLastModifiedDate As Date
 
-            ProgressForm.IncrementProgress()
+            ProgressForm.IncrementMainProgress()
 
             strCurrentFolder = SwFile.FileSpecWithTrailingSlash(strCurrentFolder)
 
@@ -301,7 +301,7 @@ Namespace Node.Files
                     ' are not removed.
                     If qtFileNodeLogical Is Nothing Then
 
-                        strError = qtGraphNode.FileManager.AddFileToNode(strPhysicalFileName, False)
+                        strError = qtGraphNode.FileManager.AddFileToNode(strPhysicalFileName, Nothing, False)
                         If strError <> String.Empty Then
                             ' Substring(2) drops the drive prefix, so "Z:\Site\a.txt" is shown as
                             ' "\Site\a.txt".
@@ -315,7 +315,7 @@ Namespace Node.Files
                         ' Only a disk copy newer than the logical file replaces it.
                         If datLastModifiedDate < SwFile.FileGetLastWriteTime(strPhysicalFileName) Then
                             'file already exists
-                            strError = qtGraphNode.FileManager.AddFileToNode(strPhysicalFileName, True)
+                            strError = qtGraphNode.FileManager.AddFileToNode(strPhysicalFileName, Nothing, True)
                             If strError <> String.Empty Then
                                 messages.AddMessage("Error updating file '" & strPhysicalFileName.Substring(2) & "': " & strError, SwMessageType.Warning, 0, 0)
                             Else
@@ -333,7 +333,7 @@ Namespace Node.Files
             End If
 
 
-            qtGraphChildNodeList = qtGraphNode.ChildNodes
+            qtGraphChildNodeList = qtGraphNode.GetChildNodes()
 
             For Each qtGraphChildNode In qtGraphChildNodeList
                 strPhyiscalFolder = strCurrentFolder & qtGraphChildNode.GetPhyiscalFolderName

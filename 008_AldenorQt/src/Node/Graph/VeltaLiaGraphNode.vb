@@ -511,19 +511,19 @@ Namespace Node.Graph
                 Case VeltaLiaGraphNodeSetName.Folders
                     Return (Me.NodeType.Value = VeltaLiaGraphNodeType.Folder)
 
-                Case VeltaLiaGraphNodeSetName.System
+                Case VeltaLiaGraphNodeSetName.Systems
                     Return (Me.NodeType.Value = VeltaLiaGraphNodeType.System)
 
                 Case VeltaLiaGraphNodeSetName.Devices
                     Return (Me.NodeType.Value = VeltaLiaGraphNodeType.Device)
 
-                Case VeltaLiaGraphNodeSetName.ASD
+                Case VeltaLiaGraphNodeSetName.AsdDevices
                     Return (Me.NodeType.Value = VeltaLiaGraphNodeType.Device AndAlso Me.CastToDeviceNode.IsAsdDevice)
 
-                Case VeltaLiaGraphNodeSetName.GCM
+                Case VeltaLiaGraphNodeSetName.GcmDevices
                     Return (Me.NodeType.Value = VeltaLiaGraphNodeType.Device AndAlso Me.CastToDeviceNode.IsGcmDevice)
 
-                Case VeltaLiaGraphNodeSetName.BACnet
+                Case VeltaLiaGraphNodeSetName.BacnetDevices
                     Return (Me.NodeType.Value = VeltaLiaGraphNodeType.Device AndAlso Me.CastToDeviceNode.IsBacnetDevice)
 
                 Case VeltaLiaGraphNodeSetName.LonNodes
@@ -850,7 +850,7 @@ Namespace Node.Graph
 
         Function GetFileSystemCurrentFolder( _
                 ByVal boolIncludeTrailingSlash As Boolean, _
-                ByVal boolEnsureExists As Boolean _
+                Optional ByVal boolEnsureExists As Boolean = False _
                 ) As String
 
             Dim strFolder As String = String.Empty
@@ -1123,7 +1123,7 @@ Namespace Node.Graph
 
             Select Case intMovePosition
 
-                Case VeltaLiaNodeMovePosition.MoveBefore
+                Case VeltaLiaNodeMovePosition.Above
                     ' Set it to avoid warning, only intIndex is used.
                     Dim intIndex As Integer = -1
 
@@ -1139,7 +1139,7 @@ Namespace Node.Graph
                         ChildNodes.Insert(intIndex, qtNodeToAdd)
                     End If
 
-                Case VeltaLiaNodeMovePosition.MoveAfter
+                Case VeltaLiaNodeMovePosition.Below
                     ' Set it to avoid warning, only intIndex is used.
                     Dim intIndex As Integer = -1
 
@@ -1155,10 +1155,10 @@ Namespace Node.Graph
                         ChildNodes.Insert(intIndex + 1, qtNodeToAdd)
                     End If
 
-                Case VeltaLiaNodeMovePosition.MoveFirst
+                Case VeltaLiaNodeMovePosition.Top
                     ChildNodes.Insert(0, qtNodeToAdd)
 
-                Case VeltaLiaNodeMovePosition.MoveLast
+                Case VeltaLiaNodeMovePosition.Bottom
                     ChildNodes.Add(qtNodeToAdd)
 
                 Case VeltaLiaNodeMovePosition.None
@@ -1339,7 +1339,7 @@ Namespace Node.Graph
         ''' Pre-order, depth first. When recursing, devices below non-device nodes are found too,
         ''' and a device's own device children follow it.
         ''' </summary>
-        Overridable Function GetDescendentDevices(ByVal boolDirectChildrenOnly As Boolean) As VeltaLiaDeviceList
+        Overridable Function GetDescendentDevices(Optional ByVal boolDirectChildrenOnly As Boolean = False) As VeltaLiaDeviceList
 
             GetDescendentDevices = New VeltaLiaDeviceList
 
@@ -1488,7 +1488,7 @@ Namespace Node.Graph
 
                 Select Case VeltaLiaClipboard.GetDataObjectType(dataObj)
 
-                    Case VeltaLiaDataObjectType.ObjectFileNaturalFileList 'String() or one String named FileDrop.
+                    Case VeltaLiaDataObjectType.FileDrop 'String() or one String named FileDrop.
 
                         Dim files() As String
 
@@ -1497,7 +1497,7 @@ Namespace Node.Graph
                         AddItemsFromClipboardDataObject = AddItemsFromFileDrop(files, intAction)
                         If AddItemsFromClipboardDataObject <> String.Empty Then Exit Try
 
-                    Case VeltaLiaDataObjectType.ObjectFileWithFolders
+                    Case VeltaLiaDataObjectType.FileDropWithFolders
 
                         Dim files() As String
 
@@ -1506,7 +1506,7 @@ Namespace Node.Graph
                         AddItemsFromClipboardDataObject = AddItemsFromFileDropWithFolders(files, intAction)
                         If AddItemsFromClipboardDataObject <> String.Empty Then Exit Try
 
-                    Case VeltaLiaDataObjectType.ObjectFileNodeList
+                    Case VeltaLiaDataObjectType.QtFileList
 
                         ' Cut-and-Pasted or Copy-and-Pasted
 
@@ -1516,7 +1516,7 @@ Namespace Node.Graph
                         AddItemsFromClipboardDataObject = AddItemsFromFileList(listFiles, intAction)
                         If AddItemsFromClipboardDataObject <> String.Empty Then Exit Try
 
-                    Case VeltaLiaDataObjectType.ObjectOutlookFiles
+                    Case VeltaLiaDataObjectType.OutlookAttachments
 
 
                         Dim strFolder As String
@@ -1532,7 +1532,7 @@ Namespace Node.Graph
                         Me.FileManager.RefreshList()
                         Me.ActiveTab = "Files"
 
-                    Case VeltaLiaDataObjectType.ObjectOutlookMailItem
+                    Case VeltaLiaDataObjectType.OutlookMsg
 
                         'https://www.codeproject.com/Articles/1445/Outlook-Drag-and-Drop
 
@@ -1563,7 +1563,7 @@ Namespace Node.Graph
 
                         Me.ActiveTab = "Emails"
 
-                    Case VeltaLiaDataObjectType.ObjectEmailNodeList
+                    Case VeltaLiaDataObjectType.QtEmailList
 
                         Dim listEmails As VeltaLiaEmailList = DirectCast(VeltaLiaClipboard.CurrentObject, VeltaLiaEmailList)
                         If listEmails Is Nothing Then Exit Try

@@ -8,16 +8,16 @@ Namespace Node.Graph
             cbx.Items.Clear()
             ' All must stay first because the selection below uses index 0 as the default.
             cbx.Items.Add(New SwListBoxItem("All", VeltaLiaGraphNodeSetName.All))
-            cbx.Items.Add(New SwListBoxItem("ASD Devices", VeltaLiaGraphNodeSetName.DeviceASD))
-            cbx.Items.Add(New SwListBoxItem("GCM Devices", VeltaLiaGraphNodeSetName.GCMDevice))
-            cbx.Items.Add(New SwListBoxItem("BACnet Devices", VeltaLiaGraphNodeSetName.DeviceBACnet))
-            cbx.Items.Add(New SwListBoxItem("Devices", VeltaLiaGraphNodeSetName.DeviceAll))
-            cbx.Items.Add(New SwListBoxItem("Lon Nodes", VeltaLiaGraphNodeSetName.LonNode))
-            cbx.Items.Add(New SwListBoxItem("Lon Devices", VeltaLiaGraphNodeSetName.LonDevice))
-            cbx.Items.Add(New SwListBoxItem("Buses", VeltaLiaGraphNodeSetName.Bus))
-            cbx.Items.Add(New SwListBoxItem("Screens", VeltaLiaGraphNodeSetName.Screen))
-            cbx.Items.Add(New SwListBoxItem("Folders", VeltaLiaGraphNodeSetName.Folder))
-            cbx.Items.Add(New SwListBoxItem("Systems", VeltaLiaGraphNodeSetName.System))
+            cbx.Items.Add(New SwListBoxItem("ASD Devices", VeltaLiaGraphNodeSetName.AsdDevices))
+            cbx.Items.Add(New SwListBoxItem("GCM Devices", VeltaLiaGraphNodeSetName.GcmDevices))
+            cbx.Items.Add(New SwListBoxItem("BACnet Devices", VeltaLiaGraphNodeSetName.BacnetDevices))
+            cbx.Items.Add(New SwListBoxItem("Devices", VeltaLiaGraphNodeSetName.Devices))
+            cbx.Items.Add(New SwListBoxItem("Lon Nodes", VeltaLiaGraphNodeSetName.LonNodes))
+            cbx.Items.Add(New SwListBoxItem("Lon Devices", VeltaLiaGraphNodeSetName.LonDevices))
+            cbx.Items.Add(New SwListBoxItem("Buses", VeltaLiaGraphNodeSetName.Buses))
+            cbx.Items.Add(New SwListBoxItem("Screens", VeltaLiaGraphNodeSetName.Screens))
+            cbx.Items.Add(New SwListBoxItem("Folders", VeltaLiaGraphNodeSetName.Folders))
+            cbx.Items.Add(New SwListBoxItem("Systems", VeltaLiaGraphNodeSetName.Systems))
             ' Compiler Devices is listed only in developer mode; otherwise the box has no item for
             ' that value.
             If VeltaLiaGlobals.Current.DeveloperMode Then

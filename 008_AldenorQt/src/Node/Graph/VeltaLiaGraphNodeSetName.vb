@@ -22,5 +22,10 @@ Public Enum VeltaLiaGraphNodeSetName
     <VeltaLiaEnumDescriptionAttribute("GCM Devices")> GcmDevices
     <VeltaLiaEnumDescriptionAttribute("Systems")> Systems
 
+    DeviceOrScreens
+    PublicEthernet
+    Programs
+    Networks
+    Projects
 End Enum
 End Namespace

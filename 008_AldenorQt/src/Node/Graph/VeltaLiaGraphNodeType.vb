@@ -25,5 +25,20 @@ Public Enum VeltaLiaGraphNodeType
     Estimate
     Library
     Shortcut
+    Pump
+    Valve
+    Assembly
+    SystemContainer
+    Calculation
+    Computer
+    Form
+    Controller
+    DrawingDirectory
+    ProgramDirectory
+    Variable
+    ElementType
+    LogicBlock
+    AboutText
+    Service
 End Enum
 End Namespace

@@ -8,5 +8,6 @@ Public Enum VeltaLiaNodeMovePosition
     Below
     Top
     Bottom
+    Child
 End Enum
 End Namespace

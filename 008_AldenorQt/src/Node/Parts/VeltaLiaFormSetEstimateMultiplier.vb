@@ -8,12 +8,12 @@ Namespace Node.Parts
     Public Class VeltaLiaFormSetEstimateMultiplier
 
         Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-            Me.DialogResult = Windows.Forms.DialogResult.Cancel
+            Me.DialogResult = Global.System.Windows.Forms.DialogResult.Cancel
             Me.Hide()
         End Sub
 
         Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-            Me.DialogResult = Windows.Forms.DialogResult.OK
+            Me.DialogResult = Global.System.Windows.Forms.DialogResult.OK
             Me.Hide()
         End Sub
     End Class

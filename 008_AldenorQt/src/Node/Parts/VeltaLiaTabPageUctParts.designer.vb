@@ -24,14 +24,14 @@ Partial Class VeltaLiaTabPageUctParts
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
     Me.scParts = New System.Windows.Forms.SplitContainer()
-    Me.VeltaLiaBorderPanel1 = New Aldenor.Qt.Node.Parts.VeltaLiaBorderPanel()
+    Me.VeltaLiaBorderPanel1 = New Aldenor.Qt.VeltaLiaBorderPanel()
     Me.btnAddNewPart = New System.Windows.Forms.Button()
     Me.nudTypicalOf = New System.Windows.Forms.NumericUpDown()
     Me.Label1 = New System.Windows.Forms.Label()
     Me.chkRecursive = New System.Windows.Forms.CheckBox()
     Me.uctPartsDataGridView = New Aldenor.Qt.Node.Parts.VeltaLiaUctPartsDataGridView()
-    Me.VeltaLiaBorderPanel3 = New Aldenor.Qt.Node.Parts.VeltaLiaBorderPanel()
-    Me.uctDsPartFindAny = New Aldenor.Qt.Node.Parts.VeltaLiaUctDsPartFindAny()
+    Me.VeltaLiaBorderPanel3 = New Aldenor.Qt.VeltaLiaBorderPanel()
+    Me.uctDsPartFindAny = New Aldenor.Qt.VeltaLiaUctDsPartFindAny()
     Me.scParts.Panel1.SuspendLayout()
     Me.scParts.Panel2.SuspendLayout()
     Me.scParts.SuspendLayout()
@@ -171,10 +171,10 @@ Partial Class VeltaLiaTabPageUctParts
   End Sub
   Friend WithEvents scParts As System.Windows.Forms.SplitContainer
   Friend WithEvents uctPartsDataGridView As Aldenor.Qt.Node.Parts.VeltaLiaUctPartsDataGridView
-  Friend WithEvents VeltaLiaBorderPanel1 As Aldenor.Qt.Node.Parts.VeltaLiaBorderPanel
-  Friend WithEvents VeltaLiaBorderPanel3 As Aldenor.Qt.Node.Parts.VeltaLiaBorderPanel
+  Friend WithEvents VeltaLiaBorderPanel1 As Aldenor.Qt.VeltaLiaBorderPanel
+  Friend WithEvents VeltaLiaBorderPanel3 As Aldenor.Qt.VeltaLiaBorderPanel
   Friend WithEvents chkRecursive As System.Windows.Forms.CheckBox
-  Friend WithEvents uctDsPartFindAny As Aldenor.Qt.Node.Parts.VeltaLiaUctDsPartFindAny
+  Friend WithEvents uctDsPartFindAny As Aldenor.Qt.VeltaLiaUctDsPartFindAny
   Friend WithEvents nudTypicalOf As System.Windows.Forms.NumericUpDown
   Friend WithEvents Label1 As System.Windows.Forms.Label
   Friend WithEvents btnAddNewPart As System.Windows.Forms.Button

@@ -144,7 +144,7 @@ Public Class VeltaLiaTabPageUctParts
   Private Sub btnAddNewPart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddNewPart.Click
     Dim frmPart As New VeltaLiaFormEditPart
     Dim partmanager As VeltaLiaPartManager
-    Dim part As VeltaLiaPart
+    Dim part As VeltaLiaPartNode
 
     frmPart.Initialize(QtNode.EstimateModel.LaborCodes, VeltaLiaFormEditPart.EditMode.NewPart)
     If frmPart.ShowDialog = System.Windows.Forms.DialogResult.OK Then

@@ -472,7 +472,7 @@ Public Class VeltaLiaProject
                 Return "ProjectEdit_Normal"
               Case VeltaLiaProjectCheckoutStatus.CheckedOutOther
                 Return "ProjectLocked_Normal"
-              Case VeltaLiaProjectCheckoutStatus.NotCheckedOutUpToDate
+              Case VeltaLiaProjectCheckoutStatus.NotCheckedOut
                 Return "ProjectOpen_Normal"
               Case VeltaLiaProjectCheckoutStatus.NotCheckedOutNeedsUpdate
                 Return "ProjectOpen_Normal"
@@ -482,7 +482,7 @@ Public Class VeltaLiaProject
           Return "Job_Normal"
         Case VeltaLiaProjectType.Estimate
           Return "Estimate_Normal"
-        Case VeltaLiaProjectType.StandardLibraries
+        Case VeltaLiaProjectType.Library
           Return "Library_Normal"
       End Select
       Return "Project_Normal" 'Default

@@ -18,7 +18,7 @@ Namespace Node.Projects
             ' Folder names look like "Alpha {12}", giving ProjectId 12 and ProjectName "Alpha".
             ' Integer.Parse throws if the braces hold anything but an integer, and Substring
             ' throws if there is no "{".
-            ProjectId = Integer.Parse(Types.SwString.StrFindInsideDelimiters(strProjectFolderName, "{", "}"))
+            ProjectId = Integer.Parse(Global.Aldenor.Types.SwString.StrFindInsideDelimiters(strProjectFolderName, "{", "}"))
             ProjectName = strProjectFolderName.Substring(0, strProjectFolderName.IndexOf("{")).Trim
 
             'Get project level files

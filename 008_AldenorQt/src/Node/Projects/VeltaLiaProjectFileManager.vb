@@ -62,7 +62,7 @@ Namespace Node.Projects
 
         End Sub
 
-        Public Sub CheckForRenamedProject(strProjectFolderName As String)
+        Public Function CheckForRenamedProject(strProjectFolderName As String) As String
             If Me.ProjectRoot <> String.Empty Then
                 Dim boolMoveProject As Boolean = False
                 Dim strProjectRoot As String = SwFile.FileSpecWithTrailingSlash(VeltaLiaGlobals.Current.MappedLocalProjectPath) & strProjectFolderName
@@ -96,7 +96,8 @@ Namespace Node.Projects
                     End Try
                 End If
             End If
-        End Sub
+            Return String.Empty
+        End Function
 
         Private Function FindUniqueProjectPath(strFolderName As String, boolIsLocal As Boolean) As String
             Dim strProjectRoot As String = VeltaLiaGlobals.Current.MappedLocalProjectPath

@@ -9,5 +9,15 @@ Public Enum VeltaLiaProjectLocale
     LocalOnly
     ServerOnly
     LocalAndServer
+    Local = LocalOnly
+    Server = ServerOnly
+    Network = LocalAndServer
+    syncLocalOnly = LocalOnly
+    syncDownloadOnly = ServerOnly
+    syncLocalAndNetwork = LocalAndServer
+    Remote
+    Database
+    LocalProjects
+    ServerProjects
 End Enum
 End Namespace

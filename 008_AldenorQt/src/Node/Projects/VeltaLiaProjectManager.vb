@@ -40,7 +40,7 @@ Namespace Node.Projects
 
                 'Get the nodes collection
                 Dim listUploadNodes As New VeltaLiaGraphNodeList()
-                Dim messages As New Types.SwMessageCollection()
+                Dim messages As New Global.Aldenor.Types.SwMessageCollection()
                 Dim numItems As Integer = 0
                 Dim lngUploadSize As Long = GetUploadDataSize(qtProject, listUploadNodes, numItems, frmProgress, messages)
                 If Not frmProgress.Abort Then
@@ -51,7 +51,7 @@ Namespace Node.Projects
                     ' form.
                     Aldenor.Windows.Forms.SwForm.SetAlwaysOnTop(frmProgress, False)
                     Dim viewer As New VeltaLiaMessageCollectionViewer()
-                    viewer(Types.SwMessageType.swInformation) = "The total upload size is " & strFormattedUploadSize
+                    viewer(Global.Aldenor.Types.SwMessageType.swInformation) = "The total upload size is " & strFormattedUploadSize
                     viewer.Initialize(messages, "Upload Files", , True, True)
                     viewer.btnOK.Text = "Upload"
                     Dim res As DialogResult = viewer.ShowDialog()
@@ -88,7 +88,7 @@ Namespace Node.Projects
                             ' the local project is saved.
                             If Not frmProgress.Abort Then
                                 'Upload the files
-                                messages = New Types.SwMessageCollection()
+                                messages = New Global.Aldenor.Types.SwMessageCollection()
                                 strError = UploadNodeDataToServer(messages, frmProgress, qtProject, listUploadNodes, numItems, lngUploadSize, qtDataTransfer)
                                 ' A cancel during the file upload clears any error, so the caller
                                 ' gets an empty string. The cancel notice is shown from the Abort
@@ -101,8 +101,8 @@ Namespace Node.Projects
                                     ' it.
                                     qtProject.LastUploadedDataST = VeltaLiaDatabase.GetServerDate()
                                     qtProject.SaveProjectToLocalFolder()
-                                    viewer(Types.SwMessageType.swInformation) = "The Project was Added Successfully."
-                                    viewer(Types.SwMessageType.swError) = "The Project Files were Uploaded with Conflicts."
+                                    viewer(Global.Aldenor.Types.SwMessageType.swInformation) = "The Project was Added Successfully."
+                                    viewer(Global.Aldenor.Types.SwMessageType.swError) = "The Project Files were Uploaded with Conflicts."
                                     viewer.Initialize(messages, "Add Project Complete", , False, True)
                                     viewer.ShowDisplayButtons = False
                                     viewer.ShowDialog()
@@ -239,7 +239,7 @@ Namespace Node.Projects
         ''' intItemCount is accumulated through the managers, so callers should start it at 0. With
         ''' boolRefreshIndexes, each manager's indexes are refreshed before its size is read.
         ''' </summary>
-        Public Shared Function CalculateDownloadSize(ByVal qtProject As VeltaLiaProject, ByVal listNodes As VeltaLiaGraphNodeList, ByVal messages As Types.SwMessageCollection, ByRef strError As String, ByRef intItemCount As Integer, Optional ByVal boolRefreshIndexes As Boolean = True, Optional ByVal boolShowProgress As Boolean = True) As Long
+        Public Shared Function CalculateDownloadSize(ByVal qtProject As VeltaLiaProject, ByVal listNodes As VeltaLiaGraphNodeList, ByVal messages As Global.Aldenor.Types.SwMessageCollection, ByRef strError As String, ByRef intItemCount As Integer, Optional ByVal boolRefreshIndexes As Boolean = True, Optional ByVal boolShowProgress As Boolean = True) As Long
             'Instantiate the download size variable
             Dim lngDownloadSize As Long = 0
 
@@ -320,7 +320,7 @@ Namespace Node.Projects
             'Delete all file directories for nodes that no longer exist anywhere in the graph-including recycling bin
             Dim arrFolders() As String = SwDirectory.DirectoryGetDirectories(strProjectRoot, "*{*}")
             For Each strFolderFull As String In arrFolders
-                Dim strId As String = Types.SwString.StrSubStringBetween(strFolderFull, "{", "}")
+                Dim strId As String = Global.Aldenor.Types.SwString.StrSubStringBetween(strFolderFull, "{", "}")
                 Dim intId As Integer = 0
                 If Integer.TryParse(strId, intId) Then
                     If qtProject.ProjectGraph.SearchAllNodeCollectionsById(intId) Is Nothing Then
@@ -336,7 +336,7 @@ Namespace Node.Projects
         ''' intItemCount sets the progress maximum, and the managers advance it through the form
         ''' passed to them.
         ''' </summary>
-        Public Shared Function DownloadNodeDataFromServer(ByVal qtProject As VeltaLiaProject, ByVal listNodes As VeltaLiaGraphNodeList, ByVal messages As Types.SwMessageCollection, ByRef intItemCount As Integer, ByVal lngFileSize As Long, Optional ByVal boolShowProgress As Boolean = True) As String
+        Public Shared Function DownloadNodeDataFromServer(ByVal qtProject As VeltaLiaProject, ByVal listNodes As VeltaLiaGraphNodeList, ByVal messages As Global.Aldenor.Types.SwMessageCollection, ByRef intItemCount As Integer, ByVal lngFileSize As Long, Optional ByVal boolShowProgress As Boolean = True) As String
             'Variables
             Dim strError As String = String.Empty
 
@@ -434,7 +434,7 @@ Namespace Node.Projects
 
             'Calculate the download size of the modified nodes
             Dim numItems As Integer = 0
-            Dim messages As New Types.SwMessageCollection()
+            Dim messages As New Global.Aldenor.Types.SwMessageCollection()
             ' numItems is filled here and reused as the progress maximum for the download.
             Dim lngDownloadSize As Long = CalculateDownloadSize(qtProject, listNodes, messages, strError, numItems, True, boolShowUI)
             If strError <> String.Empty Then
@@ -445,10 +445,10 @@ Namespace Node.Projects
             End If
             If boolShowUI AndAlso lngDownloadSize <> 0 Then
                 'Format the text
-                Dim strFormattedSize As String = Types.SwString.StrFormatByteCount(lngDownloadSize)
+                Dim strFormattedSize As String = Global.Aldenor.Types.SwString.StrFormatByteCount(lngDownloadSize)
 
                 Dim viewer As New VeltaLiaMessageCollectionViewer()
-                viewer(Types.SwMessageType.swInformation) = "The total download size will be " & strFormattedSize
+                viewer(Global.Aldenor.Types.SwMessageType.swInformation) = "The total download size will be " & strFormattedSize
                 viewer.Initialize(messages, "Download Project", , True, True)
                 viewer.ShowDisplayButtons = False
                 viewer.btnOK.Text = "Download"
@@ -462,7 +462,7 @@ Namespace Node.Projects
 
             ' A fresh collection keeps download messages apart from the size messages already
             ' shown in the dialog.
-            messages = New Types.SwMessageCollection()
+            messages = New Global.Aldenor.Types.SwMessageCollection()
 
             'Remove the nodes that do not need to be downloaded from the download list
             For intNode As Integer = listNodes.Count - 1 To 0 Step -1
@@ -509,7 +509,7 @@ Namespace Node.Projects
                 'Get the nodes collection
                 Aldenor.Windows.Forms.SwForm.SetAlwaysOnTop(frmProgress, True)
                 Dim listUploadNodes As New VeltaLiaGraphNodeList()
-                Dim messages As New Types.SwMessageCollection()
+                Dim messages As New Global.Aldenor.Types.SwMessageCollection()
                 Dim timer As New Stopwatch()
                 timer.Start()
                 Dim numItems As Integer = 0
@@ -528,8 +528,8 @@ Namespace Node.Projects
                         ' then handled by UploadNodeDataToServer.
                         If lngUploadSize <> 0 Then
                             Dim viewer As New VeltaLiaMessageCollectionViewer()
-                            viewer(Types.SwMessageType.swInformation) = "The total upload size is " & strFormattedUploadSize
-                            viewer(Types.SwMessageType.swError) = "The total upload size is " & strFormattedUploadSize & " with conflicts"
+                            viewer(Global.Aldenor.Types.SwMessageType.swInformation) = "The total upload size is " & strFormattedUploadSize
+                            viewer(Global.Aldenor.Types.SwMessageType.swError) = "The total upload size is " & strFormattedUploadSize & " with conflicts"
                             viewer.Initialize(messages, "Upload Files", , True, True)
                             viewer.btnOK.Text = "Upload"
                             Dim res As DialogResult = viewer.ShowDialog()
@@ -563,7 +563,7 @@ Namespace Node.Projects
                                 frmProgress.MainMessage = "Uploading Files for Project '" & qtProject.ProjectName & "'..."
                                 Application.DoEvents()
 
-                                messages = New Types.SwMessageCollection()
+                                messages = New Global.Aldenor.Types.SwMessageCollection()
                                 frmProgress.Initialize(True)
                                 strError = UploadNodeDataToServer(messages, frmProgress, qtProject, listUploadNodes, numItems, lngUploadSize, qtDataTransfer)
                                 ' An abort during node upload still saves the local project, but
@@ -579,10 +579,10 @@ Namespace Node.Projects
                                         If boolShowProgress AndAlso boolInteractive AndAlso lngUploadSize > 0 Then
                                             Dim viewer As New VeltaLiaMessageCollectionViewer()
                                             If lngUploadSize <> 0 Then
-                                                viewer(Types.SwMessageType.swInformation) = "The Project Files were Uploaded Successfully."
-                                                viewer(Types.SwMessageType.swError) = "The Project Files were Uploaded with Conflicts."
+                                                viewer(Global.Aldenor.Types.SwMessageType.swInformation) = "The Project Files were Uploaded Successfully."
+                                                viewer(Global.Aldenor.Types.SwMessageType.swError) = "The Project Files were Uploaded with Conflicts."
                                             Else
-                                                viewer(Types.SwMessageType.swInformation) = "There are no Files to Upload."
+                                                viewer(Global.Aldenor.Types.SwMessageType.swInformation) = "There are no Files to Upload."
                                             End If
                                             viewer.Initialize(messages, "Project Upload Complete", , False, True)
                                             viewer.ShowDisplayButtons = False
@@ -610,7 +610,7 @@ Namespace Node.Projects
             Return strError
         End Function
 
-        Private Shared Function GetUploadDataSize(ByVal qtProject As VeltaLiaProject, ByVal listUploadNodes As VeltaLiaGraphNodeList, ByRef intItemCount As Integer, ByVal qtProgressForm As VeltaLiaProgressForm, ByVal messages As Types.SwMessageCollection) As Long
+        Private Shared Function GetUploadDataSize(ByVal qtProject As VeltaLiaProject, ByVal listUploadNodes As VeltaLiaGraphNodeList, ByRef intItemCount As Integer, ByVal qtProgressForm As VeltaLiaProgressForm, ByVal messages As Global.Aldenor.Types.SwMessageCollection) As Long
             Dim lngUploadSize As Long = 0
 
             qtProgressForm.ResetMainProgress()
@@ -635,7 +635,7 @@ Namespace Node.Projects
         ''' <summary>
         ''' Returns 0 on abort. The caller's item count keeps what was added so far.
         ''' </summary>
-        Private Shared Function GetNodeListUploadSize(ByVal listNodes As VeltaLiaGraphNodeList, ByVal listUploadNodes As VeltaLiaGraphNodeList, ByRef intItemCount As Integer, ByVal qtProgressForm As VeltaLiaProgressForm, ByVal messages As Types.SwMessageCollection) As Long
+        Private Shared Function GetNodeListUploadSize(ByVal listNodes As VeltaLiaGraphNodeList, ByVal listUploadNodes As VeltaLiaGraphNodeList, ByRef intItemCount As Integer, ByVal qtProgressForm As VeltaLiaProgressForm, ByVal messages As Global.Aldenor.Types.SwMessageCollection) As Long
             Dim lngUploadSize As Long = 0
 
             ' A node is added to listUploadNodes once if any of its managers reports a size above
@@ -658,7 +658,7 @@ Namespace Node.Projects
         ''' <summary>
         ''' The progress form stays on top only for the length of this upload.
         ''' </summary>
-        Private Shared Function UploadNodeDataToServer(ByVal messages As Types.SwMessageCollection, ByVal qtProgressForm As VeltaLiaProgressForm, ByVal qtProject As VeltaLiaProject, ByVal listUploadNodes As VeltaLiaGraphNodeList, ByRef intItemCount As Integer, ByVal lngFileSize As Long, ByVal qtDataTransfer As VeltaLiaNetworkDataTransfer) As String
+        Private Shared Function UploadNodeDataToServer(ByVal messages As Global.Aldenor.Types.SwMessageCollection, ByVal qtProgressForm As VeltaLiaProgressForm, ByVal qtProject As VeltaLiaProject, ByVal listUploadNodes As VeltaLiaGraphNodeList, ByRef intItemCount As Integer, ByVal lngFileSize As Long, ByVal qtDataTransfer As VeltaLiaNetworkDataTransfer) As String
             Dim strError As String = String.Empty
 
             Aldenor.Windows.Forms.SwForm.SetAlwaysOnTop(qtProgressForm, True)
@@ -684,7 +684,7 @@ Namespace Node.Projects
 
                     ' The message is added before the upload, so any error messages from the
                     ' managers follow the node name.
-                    messages.AddMessage("Uploading data for '" & qtNode.Name.Value & "'", Types.SwMessageType.swInformation, 0, 0)
+                    messages.AddMessage("Uploading data for '" & qtNode.Name.Value & "'", Global.Aldenor.Types.SwMessageType.swInformation, 0, 0)
 
                     'Loop through the node data managers
                     For Each qtManager As IVeltaLiaNodeDataManager In qtNode.GetDataManagers

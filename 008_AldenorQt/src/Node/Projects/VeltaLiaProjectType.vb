@@ -10,5 +10,10 @@ Public Enum VeltaLiaProjectType
     Job
     Estimate
     Library
+    Customer = CustomerSite
+    Quote = Estimate
+    SPR_SS_ESTIMATE = Estimate
+    ExpressOrderProposal = 10
+    DesignerSuite = 11
 End Enum
 End Namespace

@@ -36,12 +36,12 @@ Namespace Node.Reports
       End Select
 
       Select Case PaperSize
-        Case VeltaLiaReportPaperSize.Standard
+        Case VeltaLiaReportPaperSize.Letter
           xlsSheet.PageSetup.PaperSize = Excel.XlPaperSize.xlPaperLetter
         Case VeltaLiaReportPaperSize.Legal
           'xlp_Legal = 5
           xlsSheet.PageSetup.PaperSize = Excel.XlPaperSize.xlPaperLegal
-        Case VeltaLiaReportPaperSize.Tabloid
+        Case VeltaLiaReportPaperSize.Ledger
           'xlp_Tabloid = 3
           'xlp_Ledger = 4
           Try
@@ -84,7 +84,7 @@ Namespace Node.Reports
       Me.ItemType = SwXml.SelectSingleNodeInnerTextAsEnum(Of VeltaLiaGraphNodeSetName)(xmlReport, "Properties/ItemType", VeltaLiaGraphNodeSetName.All)
       Me.Name = SwXml.SelectSingleNodeInnerText(xmlReport, "Properties/Name", "Report")
       Me.Title = SwXml.SelectSingleNodeInnerText(xmlReport, "Properties/Title", Me.Name)
-      Me.UseAsPropertySheet = SwBoolean.Parse(SwXml.SelectSingleNodeInnerText(xmlReport, "Properties/UseAsPropertySheet", "false"))
+      Me.UseAsPropertySheet = Global.Aldenor.Types.SwBoolean.Parse(SwXml.SelectSingleNodeInnerText(xmlReport, "Properties/UseAsPropertySheet", "false"))
 
       For Each xmlColumn As XmlNode In xmlReport.SelectNodes("Columns/Column")
         ColumnNames.Add(xmlColumn.InnerText)

@@ -103,7 +103,7 @@ Namespace Node.Schedules
                 ElseIf OnAllDay(iDay) = True Then
                     m_oDays(iDay) = "OnAllDay"
                 Else
-                    m_oDays(iDay) = Types.SwDate.Format(OccTime(iDay), "HH:mm") & "-" & Types.SwDate.Format(VacTime(iDay), "HH:mm")
+                    m_oDays(iDay) = Global.Aldenor.Types.SwDate.Format(OccTime(iDay), "HH:mm") & "-" & Global.Aldenor.Types.SwDate.Format(VacTime(iDay), "HH:mm")
                 End If
                 iDay += 1
             Loop While iDay <= 7
@@ -176,22 +176,22 @@ Namespace Node.Schedules
                 oAttr = blockOss.Attributes(strAttr)
 
                 If Not oAttr Is Nothing Then
-                    OccTime(iDay) = Types.SwDate.Parse(oAttr.AttributeValue.Value)
+                    OccTime(iDay) = Global.Aldenor.Types.SwDate.Parse(oAttr.AttributeValue.Value)
 
                     strAttrVac = "VAC" & days(iDay)
                     oAttrVac = blockOss.Attributes(strAttrVac)
 
                     If Not oAttrVac Is Nothing Then
-                        VacTime(iDay) = Types.SwDate.Parse(oAttrVac.AttributeValue.Value)
+                        VacTime(iDay) = Global.Aldenor.Types.SwDate.Parse(oAttrVac.AttributeValue.Value)
                     Else
                         ' A missing VAC attribute means occupied until the end of the day.
-                        VacTime(iDay) = Types.SwDate.Parse("11:59pm")
+                        VacTime(iDay) = Global.Aldenor.Types.SwDate.Parse("11:59pm")
                     End If
 
                     ' An overnight span is cut at midnight, e.g. OCC 10:00pm and VAC 6:00am become
                     ' 22:00-23:59. The early-morning hours are not carried over to the next day.
                     If VacTime(iDay).TimeOfDay < OccTime(iDay).TimeOfDay Then
-                        VacTime(iDay) = Types.SwDate.Parse("11:59pm")
+                        VacTime(iDay) = Global.Aldenor.Types.SwDate.Parse("11:59pm")
                     End If
 
                     ' Equal occupied and vacant times give a zero-length period, so the day is
@@ -234,8 +234,8 @@ Namespace Node.Schedules
             Else
 
                 ' Set the WEEK (non-holiday) times 
-                datOnTim = Types.SwDate.Parse(blockWeek.Attributes.GetAttributeValue("ONTIM", ""))
-                datOffTim = Types.SwDate.Parse(blockWeek.Attributes.GetAttributeValue("OFTIM", ""))
+                datOnTim = Global.Aldenor.Types.SwDate.Parse(blockWeek.Attributes.GetAttributeValue("ONTIM", ""))
+                datOffTim = Global.Aldenor.Types.SwDate.Parse(blockWeek.Attributes.GetAttributeValue("OFTIM", ""))
 
                 ' Both times at midnight mean occupied around the clock, e.g. ONTIM 12:00am and
                 ' OFTIM 12:00am.
@@ -251,7 +251,7 @@ Namespace Node.Schedules
                     ' Makes no sense to turn off the system - only report the condition
                     attr = blockWeek.Attributes("OFTIM")
                     If Not attr Is Nothing Then
-                        attr.PmGenAttributeReportCode = Compiler.VeltaLiaCompilerReportCodes.AsdAttributeReportCode.ErrorWeekBlockHasOnOffTimeEqual
+                        attr.PmGenAttributeReportCode = Global.Aldenor.Qt.Compiler.VeltaLiaCompilerReportCodes.AsdAttributeReportCode.ErrorWeekBlockHasOnOffTimeEqual
                         attr.PmGenAttributeReportNote = "The ONTIM and OFFTIM parameters are the same (and not 12:00), " & _
                                                                 "which is an ABNORMAL PARAMETER condition.  The generated schedule " & _
                                                                 "was set as Always Off"
@@ -271,8 +271,8 @@ Namespace Node.Schedules
                     Next
 
                     ' Set the WEEK holiday times
-                    datHonti = Types.SwDate.Parse(blockWeek.Attributes.GetAttributeValue("HONTI", ""))
-                    datHofti = Types.SwDate.Parse(blockWeek.Attributes.GetAttributeValue("HOFTI", ""))
+                    datHonti = Global.Aldenor.Types.SwDate.Parse(blockWeek.Attributes.GetAttributeValue("HONTI", ""))
+                    datHofti = Global.Aldenor.Types.SwDate.Parse(blockWeek.Attributes.GetAttributeValue("HOFTI", ""))
 
                     ' The holiday is loaded only when its times differ. The usual 12:00am/12:00am
                     ' pair leaves the holiday unspecified.
@@ -308,8 +308,8 @@ Namespace Node.Schedules
                strOffTim <> String.Empty Then
 
                 ' Set the DAILY (non-holiday) times 
-                datOnTim = Types.SwDate.Parse(strOnTim)
-                datOffTim = Types.SwDate.Parse(strOffTim)
+                datOnTim = Global.Aldenor.Types.SwDate.Parse(strOnTim)
+                datOffTim = Global.Aldenor.Types.SwDate.Parse(strOffTim)
 
                 ' Unlike a WEEK block, a DAILY block with both times at midnight loads nothing
                 ' instead of marking OnAllDay.
@@ -375,7 +375,7 @@ Namespace Node.Schedules
                     Return "Malformed schedule string near '" & strDay & "': no colon separator"
                 End If
 
-                strToken1 = [Types].SwString.StrLeft(strDay, iPos - 1).Trim
+                strToken1 = Aldenor.Types.SwString.StrLeft(strDay, iPos - 1).Trim
                 strDay = Mid(strDay, iPos + 1).Trim
 
                 iPos = InStr(strToken1, "-")
@@ -388,7 +388,7 @@ Namespace Node.Schedules
                     End If
                     iDayEnd = iDayStart
                 Else
-                    strToken2 = [Types].SwString.StrLeft(strToken1, iPos - 1).Trim
+                    strToken2 = Aldenor.Types.SwString.StrLeft(strToken1, iPos - 1).Trim
                     strToken3 = Mid(strToken1, iPos + 1).Trim
                     iDayStart = Array.IndexOf(days, strToken2)
                     If iDayStart = -1 Then
@@ -417,18 +417,18 @@ Namespace Node.Schedules
                         Return "Malformed schedule string near '" & strDay & "': no dash separator"
                     End If
 
-                    strToken4 = [Types].SwString.StrLeft(strDay, iPos - 1).Trim
+                    strToken4 = Aldenor.Types.SwString.StrLeft(strDay, iPos - 1).Trim
 
-                    datOnTim = [Types].SwDate.Parse(strToken4)
+                    datOnTim = Aldenor.Types.SwDate.Parse(strToken4)
                     ' A start time that SwDate.IsEmptyDate reports as empty is rejected as
                     ' unparseable.
-                    If [Types].SwDate.IsEmptyDate(datOnTim) Then
+                    If Aldenor.Types.SwDate.IsEmptyDate(datOnTim) Then
                         Return "Malformed schedule string near '" & strDay & "': invalid start time '" & strToken4 & "'"
                     End If
 
                     strToken4 = Mid(strDay, iPos + 1)
-                    datOffTim = [Types].SwDate.Parse(strToken4)
-                    If [Types].SwDate.IsEmptyDate(datOffTim) Then
+                    datOffTim = Aldenor.Types.SwDate.Parse(strToken4)
+                    If Aldenor.Types.SwDate.IsEmptyDate(datOffTim) Then
                         Return "Malformed schedule string near '" & strDay & "': invalid end time '" & strToken4 & "'"
                     End If
                 End If
@@ -443,7 +443,7 @@ Namespace Node.Schedules
 
                         ' The same midnight cut and zero-length rule apply as for an OSS block.
                         If VacTime(iDay).TimeOfDay < OccTime(iDay).TimeOfDay Then
-                            VacTime(iDay) = [Types].SwDate.Parse("11:59pm")
+                            VacTime(iDay) = Aldenor.Types.SwDate.Parse("11:59pm")
                         End If
 
                         If OccTime(iDay).TimeOfDay = VacTime(iDay).TimeOfDay Then

@@ -444,7 +444,7 @@ Public Class VeltaLiaScreenNode
         Select Case ScreenType.Value
             ' Only monitor-based screen types load the file and override the background color.
             ' Other types keep the generator's current color.
-            Case VeltaLiaScreenType.SignalMonitorScreen, VeltaLiaScreenType.SignalMonitorAppendedScreen
+            Case VeltaLiaScreenType.SignalMonitorFileImport, VeltaLiaScreenType.SignalMonitorFileShadow
 
                 ' Load the SSF file, if not loaded
                 strError = LoadSignalSsfFile(SignalSystemNode.SourceScreenWidth.Value, pmcParams.ScreenGenerator.GeneratedScreenWidth)
@@ -583,8 +583,8 @@ EH: ' ==========================================================================
         ' Load and add the appended SSF file
         ' -----------------------------------
         Select Case ScreenType.Value
-            Case VeltaLiaScreenType.SignalMonitorScreen, _
-                VeltaLiaScreenType.SignalMonitorAppendedScreen
+            Case VeltaLiaScreenType.SignalMonitorFileImport, _
+                VeltaLiaScreenType.SignalMonitorFileShadow
                 ' For monitor-based types, SignalMonitorScreen must be set, because its manager
                 ' supplies the source width. The background color here comes from the manager's
                 ' monitor inf file, not from the signal system node.

@@ -72,7 +72,7 @@ Public Class VeltaLiaStencilMasterList
       Dim strStencilFileNames() As String = Aldenor.IO.SwDirectory.DirectoryGetFiles(strStencilPath, "*.sss")
 
       If strStencilFileNames Is Nothing Then
-         ErrorMessages.AddMessage("There were no stencil files found in '" & strStencilPath & "'", Types.SwMessageType.Fatal, 0, 0)
+         ErrorMessages.AddMessage("There were no stencil files found in '" & strStencilPath & "'", Global.Aldenor.Types.SwMessageType.Fatal, 0, 0)
       Else
          ' Sort array so files are loaded in alphabetical order
          Array.Sort(strStencilFileNames)
@@ -86,7 +86,7 @@ Public Class VeltaLiaStencilMasterList
             ' If the load was unsuccessful
             If xmlDoc Is Nothing Then
                ' Log the error and continue
-               ErrorMessages.AddMessage("Unable to load '" & strStencilFileName & "': " & strError, Types.SwMessageType.Fatal, 0, 0)
+               ErrorMessages.AddMessage("Unable to load '" & strStencilFileName & "': " & strError, Global.Aldenor.Types.SwMessageType.Fatal, 0, 0)
             Else
                ' The load was successful, add the master stencils from the file to the list.  We will add duplicate names, so the caller should do a check
                LoadStencilFile(xmlDoc, strStencilFileName)
@@ -139,7 +139,7 @@ Public Class VeltaLiaStencilMasterList
       If StencilMasterDictionary.ContainsKey(qtsmNew.StencilMasterName) Then
          ' If this is a duplicate master name
          ' Log
-         ErrorMessages.AddMessage("Duplicate Stencil Master Name '" & qtsmNew.StencilMasterName & "' in '" & strStencilFileName & "'", Types.SwMessageType.Fatal, 0, 0)
+         ErrorMessages.AddMessage("Duplicate Stencil Master Name '" & qtsmNew.StencilMasterName & "' in '" & strStencilFileName & "'", Global.Aldenor.Types.SwMessageType.Fatal, 0, 0)
       Else
          ' The first master with a given name wins lookups. Later duplicates stay in the list only
          ' and are logged as fatal.

@@ -1,7 +1,7 @@
 Namespace Node.Tasks
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class VeltaLiaTabPageUctTasks
-    Inherits VeltaLiaPropertyPageUserControl
+    Inherits UI.PropertyTabs.VeltaLiaPropertyPageUserControl
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -41,7 +41,7 @@ Partial Class VeltaLiaTabPageUctTasks
         Me.btnNewNote = New System.Windows.Forms.Button()
         Me.chkRecursive = New System.Windows.Forms.CheckBox()
         Me.pnlTaskDetails = New Aldenor.Qt.VeltaLiaBorderPanel()
-        Me.uctTaskEditor = New Aldenor.Qt.VeltaLiaUctTaskEditor()
+        Me.uctTaskEditor = New Aldenor.Qt.Node.Tasks.VeltaLiaUctTaskEditor()
         Me.scTasks.Panel1.SuspendLayout()
         Me.scTasks.Panel2.SuspendLayout()
         Me.scTasks.SuspendLayout()
@@ -224,7 +224,7 @@ Partial Class VeltaLiaTabPageUctTasks
         Me.uctTaskEditor.IgnoreChangeEvents = False
         Me.uctTaskEditor.IsDirty = False
         Me.uctTaskEditor.Location = New System.Drawing.Point(3, 3)
-        Me.uctTaskEditor.Mode = Aldenor.Qt.VeltaLiaUctTaskEditor.TaskEditorMode.Neutral
+        Me.uctTaskEditor.Mode = Aldenor.Qt.Node.Tasks.VeltaLiaUctTaskEditor.TaskEditorMode.Neutral
         Me.uctTaskEditor.Name = "uctTaskEditor"
         Me.uctTaskEditor.Size = New System.Drawing.Size(510, 330)
         Me.uctTaskEditor.TabIndex = 0
@@ -259,7 +259,7 @@ Partial Class VeltaLiaTabPageUctTasks
     Friend WithEvents colLocation As System.Windows.Forms.ColumnHeader
     Friend WithEvents btnDelete As System.Windows.Forms.Button
     Friend WithEvents colAssignedTo As System.Windows.Forms.ColumnHeader
-    Friend WithEvents uctTaskEditor As Aldenor.Qt.VeltaLiaUctTaskEditor
+    Friend WithEvents uctTaskEditor As Aldenor.Qt.Node.Tasks.VeltaLiaUctTaskEditor
     Friend WithEvents colDisplayOrder As System.Windows.Forms.ColumnHeader
     Friend WithEvents btnImportItems As System.Windows.Forms.Button
     Friend WithEvents btnReorderItems As System.Windows.Forms.Button

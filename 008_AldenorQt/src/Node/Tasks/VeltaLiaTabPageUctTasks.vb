@@ -2,7 +2,7 @@ Imports Aldenor.Windows.Forms.SwForm
 Imports Aldenor.Windows.Forms.SwListView
 Imports Aldenor.Windows.Forms.SwListViewItemComparer
 Imports Aldenor.Qt.UI.Application.VeltaLiaMessageBox
-Imports Aldenor.Qt.VeltaLiaUctTaskEditor
+Imports Aldenor.Qt.Node.Tasks.VeltaLiaUctTaskEditor
 Imports Aldenor.Types.SwString
 Imports Aldenor.Qt.UI.PropertyTabs
 Imports Aldenor.Qt.Node.Graph
@@ -295,7 +295,7 @@ Public Class VeltaLiaTabPageUctTasks
     Private Sub SetFormModeEdit(ByVal qtTask As VeltaLiaTaskNode)
         uctTaskEditor.SetFormModeEditSingle(qtTask, False)
     End Sub
-    Private Sub uctTaskEditor_TaskChanged(ByVal sender As Object, ByVal e As Aldenor.Qt.VeltaLiaUctTaskEditor.TaskEditorEventArgs) Handles uctTaskEditor.TaskChanged
+    Private Sub uctTaskEditor_TaskChanged(ByVal sender As Object, ByVal e As Aldenor.Qt.Node.Tasks.VeltaLiaUctTaskEditor.TaskEditorEventArgs) Handles uctTaskEditor.TaskChanged
         If e.ChangeAction = TaskChangedAction.NoChange Then
             SetFormModeNeutral()
         Else

@@ -17,5 +17,13 @@ Public Interface IVeltaLiaStudioForm
     ReadOnly Property CurrentProject() As VeltaLiaProject
     ReadOnly Property Images() As ImageList
     Sub RefereshNetworkTree()
+    Property TreeHistoryManager() As VeltaLiaTreeHistoryManager
+    ReadOnly Property ProjectTreeView() As VeltaLiaTreeView
+    Sub RefreshAllTreeNodeText(ByVal frmHourglass As Form)
+    Sub Open(ByVal qtProject As VeltaLiaProject)
+    Function CloseProject(Optional ByVal boolDontPromptForConfirmClose As Boolean = False) As Boolean
+    Sub UpdateNetworkStatusMessage()
+    Sub HideNewsFeedWindow()
+    Sub SetStatusBackgroundLabel(ByVal strMessage As String)
 End Interface
 End Namespace

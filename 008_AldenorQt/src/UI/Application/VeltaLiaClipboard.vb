@@ -86,7 +86,7 @@ Public Class VeltaLiaClipboard
                     If strResult.ToLower.Contains("outlook") Then
                         Return VeltaLiaDataObjectType.OutlookMsg
                     End If
-                Case GetType(Node.Stencils.VeltaLiaStencilMaster).FullName
+                Case GetType(Global.Aldenor.Qt.Node.Stencils.VeltaLiaStencilMaster).FullName
                     Return VeltaLiaDataObjectType.StencilMaster
             End Select
 
@@ -187,13 +187,13 @@ Public Class VeltaLiaClipboardParameters
                 Else
                     enumDataObjType = VeltaLiaDataObjectType.TreeNodeFromOtherStudio
                 End If
-            Case GetType(Node.Files.VeltaLiaFileList).FullName
+            Case GetType(Global.Aldenor.Qt.Node.Files.VeltaLiaFileList).FullName
                 If ProcessId() = Process.GetCurrentProcess.Id Then
                     enumDataObjType = VeltaLiaDataObjectType.QtFileList
                 Else
                     enumDataObjType = VeltaLiaDataObjectType.FileDrop
                 End If
-            Case GetType(Node.Communications.VeltaLiaEmailList).FullName
+            Case GetType(Global.Aldenor.Qt.Node.Communications.VeltaLiaEmailList).FullName
                 If ProcessId() = Process.GetCurrentProcess.Id Then
                     enumDataObjType = VeltaLiaDataObjectType.QtEmailList
                 Else
@@ -209,7 +209,7 @@ Public Class VeltaLiaClipboardParameters
     ''' Stores the runtime type name, the current process id and the project id. The process id lets
     ''' a paste tell whether CurrentObject belongs to this instance.
     ''' </summary>
-    Public Shared Function CreateParamsForObject(ByVal obj As Object, ByVal prj As Node.Projects.VeltaLiaProject) As VeltaLiaClipboardParameters
+    Public Shared Function CreateParamsForObject(ByVal obj As Object, ByVal prj As Global.Aldenor.Qt.Node.Projects.VeltaLiaProject) As VeltaLiaClipboardParameters
         Dim qtClipboardParams As New VeltaLiaClipboardParameters
         qtClipboardParams.ObjectType = obj.GetType.FullName
         qtClipboardParams.ProcessId = Process.GetCurrentProcess.Id

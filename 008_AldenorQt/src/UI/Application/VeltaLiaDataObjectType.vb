@@ -13,5 +13,14 @@ Public Enum VeltaLiaDataObjectType
     QtFileList
     QtEmailList
     FileDropWithFolders
+    Text
+    OutlookEmailAttachment
+    SwChartCreateFile
+    Links
+    Devices
+    MiscText
+    NetworkDevices
+    NetworkStandalones
+    Points
 End Enum
 End Namespace

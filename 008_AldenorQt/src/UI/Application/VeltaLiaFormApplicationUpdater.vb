@@ -46,7 +46,7 @@ Public Class VeltaLiaFormApplicationUpdater
             Return False
         End If
         Me.Initialize(objFileVersion.ToString(3), (VeltaLiaGlobals.Current.AllowDownloadDeferment OrElse VeltaLiaGlobals.Current.CurrentUser.IsITAdmin.Value))
-        If ShowDialog() = Windows.Forms.DialogResult.No Then
+        If ShowDialog() = Global.System.Windows.Forms.DialogResult.No Then
             Return False
         End If
         Aldenor.IO.SwDirectory.DirectoryEnsureExists(Aldenor.IO.SwFile.ApplicationPathWithTrailingSlash & "Temp")
@@ -100,7 +100,7 @@ Public Class VeltaLiaFormApplicationUpdater
             Return False
         End If
         Me.Initialize(strVersionNumber, True)
-        If ShowDialog() = Windows.Forms.DialogResult.No Then
+        If ShowDialog() = Global.System.Windows.Forms.DialogResult.No Then
             Return False
         End If
         'download msi to temp directory
@@ -119,7 +119,7 @@ Public Class VeltaLiaFormApplicationUpdater
             boolSuccess = False
         Else
             If VeltaLiaMessageBox.ShowConfirmMessage("Aldenor Studio will now shut down and the Setup process will begin.  When the installation is complete, restart Aldenor Studio", _
-                                                 MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Cancel Then
+                                                 MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = Global.System.Windows.Forms.DialogResult.Cancel Then
 
                 ProgressForm.Close()
                 boolSuccess = False
@@ -184,16 +184,16 @@ Public Class VeltaLiaFormApplicationUpdater
 
     Private Sub btnRemindMeLater_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemindMeLater.Click
         If Aldenor.Types.SwDate.IsEmptyDate(Me.MustUpdateByDate) Then
-            Me.DialogResult = Windows.Forms.DialogResult.No
+            Me.DialogResult = Global.System.Windows.Forms.DialogResult.No
             Me.Hide()
         Else
             Dim intHours As Integer = CInt(Math.Floor((Me.MustUpdateByDate - Now).TotalHours))
             Dim strMessage As String = "It is very important that you update as soon as possible.  If you are connected to the network with a high-speed connection, we strongly recommend that you download this update now.  However, if you do not a fast connection at this time, you can put off this update for " & Aldenor.Types.SwString.StrPlural("more hour", intHours, "s") & ".  After that you will be required to update." & vbCrLf & vbCrLf & _
                                        "Are you sure you want to postpone the update?"
-            If VeltaLiaMessageBox.ShowConfirmMessage(strMessage, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = Windows.Forms.DialogResult.No Then
+            If VeltaLiaMessageBox.ShowConfirmMessage(strMessage, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = Global.System.Windows.Forms.DialogResult.No Then
                 Return
             Else
-                Me.DialogResult = Windows.Forms.DialogResult.No
+                Me.DialogResult = Global.System.Windows.Forms.DialogResult.No
                 Me.Hide()
             End If
         End If

@@ -21,15 +21,27 @@ Public Class VeltaLiaMessageBox
         End Select
     End Sub
 
+    Public Shared Sub Show(ByVal strMessage As String)
+        Show(strMessage, SwMessageType.Message)
+    End Sub
+
     Public Shared Sub ShowMessage(ByVal strMessage As String)
         ' Empty or Nothing messages show no box.
         If strMessage = String.Empty Then Exit Sub
         Show(strMessage, SwMessageType.Message)
     End Sub
 
+    Public Shared Sub ShowMessage(ByVal strMessage As String, ByVal boolReserved As Boolean, Optional ByVal strReserved As String = "")
+        ShowMessage(strMessage)
+    End Sub
+
     Public Shared Sub ShowWarning(ByVal strWarning As String)
         If strWarning = String.Empty Then Exit Sub
         Show(strWarning, SwMessageType.Warning)
+    End Sub
+
+    Public Shared Sub ShowWarning(ByVal strWarning As String, ByVal boolReserved As Boolean, Optional ByVal strReserved As String = "")
+        ShowWarning(strWarning)
     End Sub
 
     Public Shared Sub ShowError(ByVal strError As String)
@@ -38,10 +50,23 @@ Public Class VeltaLiaMessageBox
     End Sub
 
     ''' <summary>
+    ''' An empty caption gives the shared one. Callers pass False and "" for the last two, or leave them out.
+    ''' </summary>
+    Public Shared Sub ShowError(ByVal strError As String, ByVal strCaption As String, Optional ByVal boolReserved As Boolean = False, Optional ByVal strReserved As String = "")
+        If strError = String.Empty Then Exit Sub
+        If strCaption = String.Empty Then strCaption = "Aldenor Studio"
+        MessageBox.Show(strError, strCaption, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+    End Sub
+
+    ''' <summary>
     ''' No empty-message check here. Defaults to Yes/No with a question icon.
     ''' </summary>
     Public Shared Function ShowConfirmMessage(ByVal strMessage As String, Optional ByVal buttons As MessageBoxButtons = MessageBoxButtons.YesNo, Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.Question) As DialogResult
         Return MessageBox.Show(strMessage, "Aldenor Studio", buttons, icon)
+    End Function
+
+    Public Shared Function ShowConfirmMessage(ByVal strMessage As String, ByVal buttons As MessageBoxButtons, ByVal icon As MessageBoxIcon, ByVal boolReserved As Boolean, Optional ByVal strReserved As String = "") As DialogResult
+        Return ShowConfirmMessage(strMessage, buttons, icon)
     End Function
 
 End Class

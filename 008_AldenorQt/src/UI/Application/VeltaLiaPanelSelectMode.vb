@@ -6,5 +6,7 @@ Public Enum VeltaLiaPanelSelectMode
     Unknown
     Unselected
     Selected
+    ComponentSelectMode
+    AutoSelectChildControls
 End Enum
 End Namespace

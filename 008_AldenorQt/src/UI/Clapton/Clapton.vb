@@ -253,8 +253,8 @@ Namespace UI.Clapton
             strVolumeNumberDec = SwWin32.IO.GetVolumeSerialNumber("C:\")
             strVolumeNumberDec = Ceiling(CDbl(strVolumeNumberDec) * strVolumeNumberDec * PI) Mod Integer.MaxValue
 
-            strVolumeNumberHex = Types.SwString.StrRight("00000000" + strVolumeNumberDec.ToString, 8)
-            strMachineCode = Types.SwString.StrLeft(strVolumeNumberHex, 4) + "-" + Types.SwString.StrRight(strVolumeNumberHex, 4)
+            strVolumeNumberHex = Global.Aldenor.Types.SwString.StrRight("00000000" + strVolumeNumberDec.ToString, 8)
+            strMachineCode = Global.Aldenor.Types.SwString.StrLeft(strVolumeNumberHex, 4) + "-" + Global.Aldenor.Types.SwString.StrRight(strVolumeNumberHex, 4)
 
             Return strMachineCode
         End Function
@@ -460,7 +460,7 @@ Namespace UI.Clapton
 #Region "ToString"
         Private Function ToPlainTextString() As String
             Dim sb As New Text.StringBuilder
-            Dim cult As Globalization.CultureInfo = Globalization.CultureInfo.CreateSpecificCulture("en-US")
+            Dim cult As Global.System.Globalization.CultureInfo = Global.System.Globalization.CultureInfo.CreateSpecificCulture("en-US")
 
             sb.AppendLine("LicenseAccountNumber=" + LicenseAccountNumber.ToString)
             sb.AppendLine("CustomerAccountNumber=" + CustomerAccountNumber.ToString)
@@ -489,7 +489,7 @@ Namespace UI.Clapton
 
         Public Function ToEncryptedString() As String
             Dim s As String = ToPlainTextString()
-            Return Types.SwString.EncryptTripleDes(s, EK)
+            Return Global.Aldenor.Types.SwString.EncryptTripleDes(s, EK)
         End Function
 #End Region
 
@@ -526,7 +526,7 @@ Namespace UI.Clapton
             Dim strError As String = String.Empty
             Dim strDecrypted As String
 
-            strDecrypted = Types.SwString.DecryptTripleDes(strEncrypted, EK, strError)
+            strDecrypted = Global.Aldenor.Types.SwString.DecryptTripleDes(strEncrypted, EK, strError)
 
             If (strError <> String.Empty) Then
                 'different license.key

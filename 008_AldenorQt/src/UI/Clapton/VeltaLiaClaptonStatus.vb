@@ -8,5 +8,6 @@ Public Enum VeltaLiaClaptonStatus
     Valid
     Invalid
     Expired
+    NonExistent = Valid
 End Enum
 End Namespace

@@ -81,11 +81,11 @@ Namespace UI.Clapton
                 Me.Width -= 257
                 Me.Height -= 95
                 Me.grpCurrentRegistration.Location = _
-                    New Drawing.Point(12, 19)
+                    New Global.System.Drawing.Point(12, 19)
                 Me.lblUserComment.Location = _
-                    New Drawing.Point(12, Me.lblUserComment.Location.Y)
+                    New Global.System.Drawing.Point(12, Me.lblUserComment.Location.Y)
                 Me.txtUserComments.Location = _
-                    New Drawing.Point(12, Me.txtUserComments.Location.Y)
+                    New Global.System.Drawing.Point(12, Me.txtUserComments.Location.Y)
                 ' Matches the comment box to the registration group so both line up at the left.
                 Me.txtUserComments.Width = Me.grpCurrentRegistration.Width
 

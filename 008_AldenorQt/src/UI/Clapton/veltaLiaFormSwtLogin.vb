@@ -177,7 +177,7 @@ Partial Public Class VeltaLiaFormSwtLogin
         ' The form is hidden rather than closed, so the caller can still read User and PassCode
         ' after ShowDialog returns.
         Me.User = Nothing
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.DialogResult = Global.System.Windows.Forms.DialogResult.Cancel
         Me.Hide()
 
     End Sub
@@ -206,7 +206,7 @@ Partial Public Class VeltaLiaFormSwtLogin
             Me.User.Password.Value = txtPassword.Text
 
             'Successfully logged in!
-            Me.DialogResult = Windows.Forms.DialogResult.OK
+            Me.DialogResult = Global.System.Windows.Forms.DialogResult.OK
             Me.Hide()
         End If
 

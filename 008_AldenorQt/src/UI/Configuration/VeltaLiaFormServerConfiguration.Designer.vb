@@ -25,7 +25,7 @@ Partial Class VeltaLiaFormServerConfiguration
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
         Me.btnOk = New System.Windows.Forms.Button
-        Me.tcServers = New Aldenor.Qt.UI.Configuration.VeltaLiaTabControl
+        Me.tcServers = New Aldenor.Qt.VeltaLiaTabControl
         Me.tpFileServer = New System.Windows.Forms.TabPage
         Me.btnUpdateEmailSizeInfo = New System.Windows.Forms.Button
         Me.chkLogFileTransfer = New System.Windows.Forms.CheckBox
@@ -436,7 +436,7 @@ Partial Class VeltaLiaFormServerConfiguration
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents tcServers As Aldenor.Qt.UI.Configuration.VeltaLiaTabControl
+    Friend WithEvents tcServers As Aldenor.Qt.VeltaLiaTabControl
     Friend WithEvents tpFileServer As System.Windows.Forms.TabPage
     Friend WithEvents btnOk As System.Windows.Forms.Button
     Friend WithEvents txtSqlDatabaseName As System.Windows.Forms.TextBox

@@ -149,7 +149,7 @@ Public Class VeltaLiaFormServerConfiguration
 #Region "SQL Server Upgrade"
 
 
-    Private Sub DbInstaller_IncrementProgress(ByVal sender As Object, ByVal e As Aldenor.Qt.Server.VeltaLiaDbInstallerEventArgs)
+    Private Sub DbInstaller_IncrementProgress(ByVal sender As Object, ByVal e As Aldenor.Qt.VeltaLiaDbInstallerEventArgs)
         Me.lblSqlStatus.Text = "Status: " & e.Status
         ' The upgrade runs on the UI thread. DoEvents lets the label repaint between steps.
         SwForm.DoEvents()
@@ -158,7 +158,7 @@ Public Class VeltaLiaFormServerConfiguration
     End Sub
 
     Private Sub btnUpgradeDatabase_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpgradeDatabase.Click
-        Dim oDbInstaller As New Server.VeltaLiaDatabaseInstaller
+        Dim oDbInstaller As New VeltaLiaDatabaseInstaller
         Dim strError As String, messages As SwMessageCollection
         Dim strInstallLog As String, strLogFile As String, strLogPath As String
         Dim strMessage As VeltaLiaMessageCollectionViewer

@@ -344,7 +344,7 @@ Partial Public Class VeltaLiaFormPropertySheet
                 If Not SelectedReport Is Nothing Then
                     ' The inserts below go into the list returned by SwList.Clone, not into
                     ' SelectedReport.ColumnNames directly.
-                    listColumnNames = Types.SwList.Clone(SelectedReport.ColumnNames)
+                    listColumnNames = Global.Aldenor.Types.SwList.Clone(SelectedReport.ColumnNames)
 
                     If Me.chkShowChildDevices.Checked Then
                         ' Inserting at index 0 in this order gives Name, *RelativePath, then the
@@ -372,7 +372,7 @@ Partial Public Class VeltaLiaFormPropertySheet
                         Me.DataGridViewManager.Initialize(Of VeltaLiaGcmDeviceNode)(Me.dgvProperties, Me.TreeNodes, listColumnNames, boolIsReadOnly, Me.RootTreeNode)
                     Case VeltaLiaGraphNodeSetName.BacnetDevices
                         Me.DataGridViewManager.Initialize(Of VeltaLiaBacnetDeviceNode)(Me.dgvProperties, Me.TreeNodes, listColumnNames, boolIsReadOnly, Me.RootTreeNode)
-                    Case VeltaLiaGraphNodeSetName.Zones
+                    Case VeltaLiaGraphNodeSetName.LonNodes
                         Me.DataGridViewManager.Initialize(Of VeltaLiaLonNode)(Me.dgvProperties, Me.TreeNodes, listColumnNames, boolIsReadOnly, Me.RootTreeNode)
                     Case VeltaLiaGraphNodeSetName.LonDevices
                         Me.DataGridViewManager.Initialize(Of VeltaLiaLonDeviceNode)(Me.dgvProperties, Me.TreeNodes, listColumnNames, boolIsReadOnly, Me.RootTreeNode)
@@ -496,7 +496,7 @@ Partial Public Class VeltaLiaFormPropertySheet
                 listColumnNames.AddRange({"PartNumber", "BacnetInstanceNumber", "BacnetNetworkNumber", "LocationInstalled", "LocationServed", "PhysicalOrder", "HasTerminator"})
                 Me.AddSoftwareFileColumns(listColumnNames)
                 Me.AddPreviousNextColumns(listColumnNames, boolAnyPrevious, boolAnyNext)
-            Case VeltaLiaGraphNodeSetName.Zones
+            Case VeltaLiaGraphNodeSetName.LonNodes
                 listColumnNames.AddRange({"PartNumber", "LonSubnetId", "LonNodeId", "LonSubnetNodeId", "LonChannelId", "LocationInstalled", "LocationServed", "PhysicalOrder", "HasTerminator", "LonNeuronId"})
                 Me.AddPreviousNextColumns(listColumnNames, boolAnyPrevious, boolAnyNext)
             Case VeltaLiaGraphNodeSetName.LonDevices

@@ -180,7 +180,7 @@ Public Class VeltaLiaFormTaskChecklistReports
                Aldenor.Office.SwExcel.Cell.SetCellValue(xlSheet, intRowCount, COL_OFFSET + 2, tsk.Status.Value)
                Aldenor.Office.SwExcel.Cell.SetCellValue(xlSheet, intRowCount, COL_OFFSET + 3, tsk.PriorityDisplayText)
                Aldenor.Office.SwExcel.Cell.SetCellValue(xlSheet, intRowCount, COL_OFFSET + 4, tsk.AssignedToDisplayText(Aldenor.Qt.Node.Tasks.VeltaLiaTaskNode.AssignedToDisplayTextOptions.None))
-               Aldenor.Office.SwExcel.Cell.SetCellValue(xlSheet, intRowCount, COL_OFFSET + 5, tsk.DueDate("mm/dd/yyyy"))
+               Aldenor.Office.SwExcel.Cell.SetCellValue(xlSheet, intRowCount, COL_OFFSET + 5, tsk.DueDate.ToString("mm/dd/yyyy"))
                Aldenor.Office.SwExcel.Cell.SetCellValue(xlSheet, intRowCount, COL_OFFSET + 6, tsk.Note.Value)
 
             End If

@@ -25,7 +25,7 @@ Partial Class VeltaLiaTabPageUctEmails
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Me.spContainerEmails = New System.Windows.Forms.SplitContainer()
-        Me.VeltaLiaBorderPanel1 = New Aldenor.Qt.UI.Node.VeltaLiaBorderPanel()
+        Me.VeltaLiaBorderPanel1 = New Aldenor.Qt.VeltaLiaBorderPanel()
         Me.lvEmails = New Aldenor.Qt.UI.Application.VeltaLiaListView()
         Me.colSubject = New Aldenor.Windows.Forms.SwColumnHeader()
         Me.colFrom = New Aldenor.Windows.Forms.SwColumnHeader()
@@ -33,8 +33,8 @@ Partial Class VeltaLiaTabPageUctEmails
         Me.colReceived = New Aldenor.Windows.Forms.SwColumnHeader()
         Me.colSize = New Aldenor.Windows.Forms.SwColumnHeader()
         Me.chkRecursive = New System.Windows.Forms.CheckBox()
-        Me.pnlMessage = New Aldenor.Qt.UI.Node.VeltaLiaBorderPanel()
-        Me.VeltaLiaBorderPanel2 = New Aldenor.Qt.UI.Node.VeltaLiaBorderPanel()
+        Me.pnlMessage = New Aldenor.Qt.VeltaLiaBorderPanel()
+        Me.VeltaLiaBorderPanel2 = New Aldenor.Qt.VeltaLiaBorderPanel()
         Me.scEmail = New System.Windows.Forms.SplitContainer()
         Me.btnCopyAttachment = New System.Windows.Forms.Button()
         Me.lblAttachments = New System.Windows.Forms.Label()
@@ -284,14 +284,14 @@ Partial Class VeltaLiaTabPageUctEmails
     Friend WithEvents colSize As Aldenor.Windows.Forms.SwColumnHeader
     Friend WithEvents webEmail As System.Windows.Forms.WebBrowser
     Friend WithEvents colLocation As Aldenor.Windows.Forms.SwColumnHeader
-    Friend WithEvents pnlMessage As Aldenor.Qt.UI.Node.VeltaLiaBorderPanel
-    Friend WithEvents VeltaLiaBorderPanel1 As Aldenor.Qt.UI.Node.VeltaLiaBorderPanel
+    Friend WithEvents pnlMessage As Aldenor.Qt.VeltaLiaBorderPanel
+    Friend WithEvents VeltaLiaBorderPanel1 As Aldenor.Qt.VeltaLiaBorderPanel
     Friend WithEvents scEmail As System.Windows.Forms.SplitContainer
     Friend WithEvents cbxAttachments As System.Windows.Forms.ComboBox
     Friend WithEvents lblAttachments As System.Windows.Forms.Label
     Friend WithEvents btnSaveAs As System.Windows.Forms.Button
     Friend WithEvents btnOpenAttachment As System.Windows.Forms.Button
-    Friend WithEvents VeltaLiaBorderPanel2 As Aldenor.Qt.UI.Node.VeltaLiaBorderPanel
+    Friend WithEvents VeltaLiaBorderPanel2 As Aldenor.Qt.VeltaLiaBorderPanel
     Friend WithEvents btnCopyAttachment As System.Windows.Forms.Button
 
 End Class

@@ -25,7 +25,7 @@ Partial Class VeltaLiaTabPageUctFiles
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
         Me.spFileContainer = New System.Windows.Forms.SplitContainer
-        Me.VeltaLiaBorderPanel1 = New Aldenor.Qt.UI.Node.VeltaLiaBorderPanel
+        Me.VeltaLiaBorderPanel1 = New Aldenor.Qt.VeltaLiaBorderPanel
         Me.lblTotalFileSize = New System.Windows.Forms.Label
         Me.lvFiles = New Aldenor.Qt.UI.Application.VeltaLiaListView
         Me.colFileName = New Aldenor.Windows.Forms.SwColumnHeader
@@ -37,7 +37,7 @@ Partial Class VeltaLiaTabPageUctFiles
         Me.colDescription = New System.Windows.Forms.ColumnHeader
         Me.chkRecursive = New System.Windows.Forms.CheckBox
         Me.pnlFileProperties = New Aldenor.Qt.UI.Application.VeltaLiaPanel
-        Me.tcProperties = New Aldenor.Qt.UI.Node.VeltaLiaTabControl
+        Me.tcProperties = New Aldenor.Qt.VeltaLiaTabControl
         Me.spFileContainer.Panel1.SuspendLayout()
         Me.spFileContainer.Panel2.SuspendLayout()
         Me.spFileContainer.SuspendLayout()

@@ -182,7 +182,7 @@ Public Partial Class VeltaLiaTabPageUctFiles
                 If Me.lvFiles.Columns.Contains(Me.colFileLocation) Then Exit Property
                 ' The location column sits right after the status column when that column is
                 ' shown: index 2 with the status column, index 1 without it.
-                Me.lvFiles.Columns.Insert(1 + Types.SwInteger.IIf(ShowSynchStatusColumn, 1, 0), Me.colFileLocation)
+                Me.lvFiles.Columns.Insert(1 + Global.Aldenor.Types.SwInteger.IIf(ShowSynchStatusColumn, 1, 0), Me.colFileLocation)
                 If Me.colFileLocation.Tag IsNot Nothing Then
                     Me.colFileLocation.Width = CInt(Me.colFileLocation.Tag)
                 End If
@@ -359,7 +359,7 @@ Public Partial Class VeltaLiaTabPageUctFiles
                     lngTotalFileSize += qtFileNode.GetFileSize
                 End If
             Next itFile
-            Me.lblTotalFileSize.Text = "Total File Size: " & Types.SwString.StrFormatByteCount(lngTotalFileSize) & " (" & Types.SwString.StrPlural("file", Me.lvFiles.Items.Count, "s") & ")"
+            Me.lblTotalFileSize.Text = "Total File Size: " & Global.Aldenor.Types.SwString.StrFormatByteCount(lngTotalFileSize) & " (" & Global.Aldenor.Types.SwString.StrPlural("file", Me.lvFiles.Items.Count, "s") & ")"
 
             'Sort the list view by file name
             Me.lvFiles.ColumnSortingDisabled = False
@@ -386,11 +386,11 @@ LoadFilesExit:
                 Return Color.Black
             Case Is = VeltaLiaFileSyncStatus.NewFileNotTracked
                 Return Color.Gray
-            Case Is = VeltaLiaFileSyncStatus.MatchesMostRecentTrackedVersion
+            Case Is = VeltaLiaFileSyncStatus.UpToDate
                 Return Color.Black
             Case Is = VeltaLiaFileSyncStatus.NeedsDownload
                 Return Color.Goldenrod
-            Case Is = VeltaLiaFileSyncStatus.UnpublishedChanges
+            Case Is = VeltaLiaFileSyncStatus.NeedsUpload
                 Return Color.Red
             Case Is = VeltaLiaFileSyncStatus.Shadowed
                 Return Color.Blue
@@ -402,8 +402,8 @@ LoadFilesExit:
         Dim itFile As ListViewItem
 
         Dim strFullFileName As String = qtFile.GetFileKey
-        Dim strFileSize As String = Types.SwString.StrFormatByteCountKB(qtFile.GetFileSize) & " KB"
-        Dim strLastModifiedDate As String = qtFile.GetFileLastModifiedDate.ToString(Types.SwDate.DateTimeFormat)
+        Dim strFileSize As String = Global.Aldenor.Types.SwString.StrFormatByteCountKB(qtFile.GetFileSize) & " KB"
+        Dim strLastModifiedDate As String = qtFile.GetFileLastModifiedDate.ToString(Global.Aldenor.Types.SwDate.DateTimeFormat)
         Dim strFileType As String = qtFile.GetFileType(Me.mvarFileServerImageList)
         Dim strDescription As String = qtFile.Description.Value
 
@@ -788,8 +788,8 @@ LoadFilesExit:
                         VeltaLiaFileSyncStatus.NeedsDownload
                             ContextMenuAddSeperator(ctMenu)
                             ContextMenuAddItem(ctMenu, "Download Latest")
-                        Case VeltaLiaFileSyncStatus.MatchesMostRecentTrackedVersion, _
-                        VeltaLiaFileSyncStatus.UnpublishedChanges
+                        Case VeltaLiaFileSyncStatus.UpToDate, _
+                        VeltaLiaFileSyncStatus.NeedsUpload
                             ContextMenuAddSeperator(ctMenu)
                             ContextMenuAddItem(ctMenu, "Ignore Changes")
                     End Select
@@ -925,7 +925,7 @@ LoadFilesExit:
         End If
     End Function
 
-    Protected Sub OpenFile(ByVal qtFile As VeltaLiaFileNode, Optional ByVal boolUseOpenWithDialog As Boolean = False)
+    Public Sub OpenFile(ByVal qtFile As VeltaLiaFileNode, Optional ByVal boolUseOpenWithDialog As Boolean = False)
         ' This method does 'late binding' for certain file types (concerto
         ' suite estimate, WorkPlace Tech project or application, etc) so 
         ' that forms in the concerto project do not have to be compiled as
@@ -1040,7 +1040,7 @@ OpenFileExit:
                 ' methods to open files also do this, so the
                 ' behavior stays consistent.
                 If qtFile.EnsureLatestVersion(strError, False, Nothing, True) Then
-                    Process.Start(qtFile.FileFullPath)
+                    LastProcessStarted = Process.Start(qtFile.FileFullPath)
                 Else
                     Application.VeltaLiaMessageBox.ShowError("Unable to access file.")
                 End If
@@ -1150,7 +1150,7 @@ OpenFileExit:
 
         'Read the directory to which the files were copied and update
         'the index files to reflect the files that are there.
-        Dim strError As String = Projects.VeltaLiaProjectManager.UpdateNodeDataIndexes(Me.QtNode.ParentProject, qtNodeList, True, False)
+        Dim strError As String = Global.Aldenor.Qt.Node.Projects.VeltaLiaProjectManager.UpdateNodeDataIndexes(Me.QtNode.ParentProject, qtNodeList, True, False)
         If strError <> String.Empty Then
             Application.VeltaLiaMessageBox.ShowError("Unable to refresh list: " & strError)
         End If
@@ -1173,7 +1173,7 @@ OpenFileExit:
         End If
         qtNodeList.Add(Me.QtNode)
 
-        Dim strError As String = Projects.VeltaLiaProjectManager.DownloadDataForNodeList(Me.QtNode.ParentProject, qtNodeList, True)
+        Dim strError As String = Global.Aldenor.Qt.Node.Projects.VeltaLiaProjectManager.DownloadDataForNodeList(Me.QtNode.ParentProject, qtNodeList, True)
         If strError <> String.Empty Then
             Application.VeltaLiaMessageBox.ShowError("Unable to refresh list: " & strError)
         End If

@@ -207,7 +207,7 @@ Public Class VeltaLiaTabPageUctPasswordManager
         ' branch restores the entry without asking for confirmation.
         If SelectedPassword.ActiveUser.Value = True Then
             Dim objResult As DialogResult = VeltaLiaMessageBox.ShowConfirmMessage("Are sure you want to delete the User Name " & SelectedPassword.Username.Value & "?", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-            If objResult = Windows.Forms.DialogResult.Yes Then
+            If objResult = Global.System.Windows.Forms.DialogResult.Yes Then
                 Dim func As String = String.Empty
                 func = QtNode.PasswordManager.DeletePassword(SelectedPassword)
                 If func <> String.Empty Then

@@ -25,7 +25,7 @@ Partial Class VeltaLiaTabPageUctTasks
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Me.scTasks = New System.Windows.Forms.SplitContainer()
-        Me.pnlTasks = New Aldenor.Qt.UI.Node.VeltaLiaBorderPanel()
+        Me.pnlTasks = New Aldenor.Qt.VeltaLiaBorderPanel()
         Me.btnDelete = New System.Windows.Forms.Button()
         Me.lvTasks = New Aldenor.Qt.UI.Application.VeltaLiaListView()
         Me.colDescription = New System.Windows.Forms.ColumnHeader()
@@ -37,8 +37,8 @@ Partial Class VeltaLiaTabPageUctTasks
         Me.btnNewTask = New System.Windows.Forms.Button()
         Me.btnNewNote = New System.Windows.Forms.Button()
         Me.chkRecursive = New System.Windows.Forms.CheckBox()
-        Me.pnlTaskDetails = New Aldenor.Qt.UI.Node.VeltaLiaBorderPanel()
-        Me.uctTaskEditor = New Aldenor.Qt.UI.Node.VeltaLiaUctTaskEditor()
+        Me.pnlTaskDetails = New Aldenor.Qt.VeltaLiaBorderPanel()
+        Me.uctTaskEditor = New Aldenor.Qt.Node.Tasks.VeltaLiaUctTaskEditor()
         Me.scTasks.Panel1.SuspendLayout()
         Me.scTasks.Panel2.SuspendLayout()
         Me.scTasks.SuspendLayout()
@@ -192,7 +192,7 @@ Partial Class VeltaLiaTabPageUctTasks
         Me.uctTaskEditor.IgnoreChangeEvents = False
         Me.uctTaskEditor.IsDirty = False
         Me.uctTaskEditor.Location = New System.Drawing.Point(3, 3)
-        Me.uctTaskEditor.Mode = Aldenor.Qt.UI.Node.VeltaLiaUctTaskEditor.TaskEditorMode.Neutral
+        Me.uctTaskEditor.Mode = Aldenor.Qt.Node.Tasks.VeltaLiaUctTaskEditor.TaskEditorMode.Neutral
         Me.uctTaskEditor.Name = "uctTaskEditor"
         Me.uctTaskEditor.Size = New System.Drawing.Size(510, 330)
         Me.uctTaskEditor.TabIndex = 0
@@ -214,7 +214,7 @@ Partial Class VeltaLiaTabPageUctTasks
 
 End Sub
     Friend WithEvents scTasks As System.Windows.Forms.SplitContainer
-    Friend WithEvents pnlTasks As Aldenor.Qt.UI.Node.VeltaLiaBorderPanel
+    Friend WithEvents pnlTasks As Aldenor.Qt.VeltaLiaBorderPanel
     Friend WithEvents lvTasks As Aldenor.Qt.UI.Application.VeltaLiaListView
     Friend WithEvents colDescription As System.Windows.Forms.ColumnHeader
     Friend WithEvents colStatus As System.Windows.Forms.ColumnHeader
@@ -223,11 +223,11 @@ End Sub
     Friend WithEvents btnNewTask As System.Windows.Forms.Button
     Friend WithEvents btnNewNote As System.Windows.Forms.Button
     Friend WithEvents chkRecursive As System.Windows.Forms.CheckBox
-    Friend WithEvents pnlTaskDetails As Aldenor.Qt.UI.Node.VeltaLiaBorderPanel
+    Friend WithEvents pnlTaskDetails As Aldenor.Qt.VeltaLiaBorderPanel
     Friend WithEvents colLocation As System.Windows.Forms.ColumnHeader
     Friend WithEvents btnDelete As System.Windows.Forms.Button
     Friend WithEvents colAssignedTo As System.Windows.Forms.ColumnHeader
-    Friend WithEvents uctTaskEditor As Aldenor.Qt.UI.Node.VeltaLiaUctTaskEditor
+    Friend WithEvents uctTaskEditor As Aldenor.Qt.Node.Tasks.VeltaLiaUctTaskEditor
 
 End Class
 End Namespace

@@ -174,10 +174,10 @@ Namespace UI.PropertyTabs
             Return Me.CurrentNode
         End Function
 
-        Public Function GetCurrentGraphNode() As Node.Graph.VeltaLiaGraphNode
+        Public Function GetCurrentGraphNode() As Global.Aldenor.Qt.Node.Graph.VeltaLiaGraphNode
             ' Returns Nothing for no node. Throws InvalidCastException when the current node is
             ' not a VeltaLiaGraphNode.
-            Return CType(Me.CurrentNode, Node.Graph.VeltaLiaGraphNode)
+            Return CType(Me.CurrentNode, Global.Aldenor.Qt.Node.Graph.VeltaLiaGraphNode)
         End Function
 
         ''' <summary>
@@ -335,6 +335,7 @@ Namespace UI.PropertyTabs
 
             Me.ParentContainer.ResumeLayout()
 
+            RaiseEvent CurrentNodeChanged(Me, EventArgs.Empty)
             Return (True)
 
         End Function

@@ -7,7 +7,7 @@ Namespace UI.Toolbox
     ''' item per shown stencil.
     ''' </summary>
     Public Class VeltaLiaToolboxManager
-        Inherits Windows.Forms.SwToolboxManager
+        Inherits Global.Aldenor.Qt.SwToolboxManager
 
 #Region "   Internal Declarations"
         Protected WithEvents tsToolBox As ToolStrip

@@ -153,7 +153,7 @@ Public Class VeltaLiaFormSoftwareFileCopy
     cbxMatchRule.Items.Add(New SwListBoxItem("File Name Starts with Device Name", MatchRule.FileNameStartsWithDeviceName))
     cbxMatchRule.SelectedIndex = 0
 
-    Aldenor.Windows.Forms.SwCheckBox.LockCheckBoxState(chkActionCopyFileToDevice, True)
+    SwCheckBox.LockCheckBoxState(chkActionCopyFileToDevice, True)
 
     PopulateSourceFilesListView()
     PopulateDestinationDeviceListView()

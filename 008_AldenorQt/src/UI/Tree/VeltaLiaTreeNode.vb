@@ -258,7 +258,7 @@ Namespace UI.Tree
                     Return False
                 Case VeltaLiaDataObjectType.Links, VeltaLiaDataObjectType.Devices, VeltaLiaDataObjectType.MiscText, VeltaLiaDataObjectType.NetworkDevices, VeltaLiaDataObjectType.NetworkStandalones, VeltaLiaDataObjectType.Points
                     Return True
-                Case VeltaLiaDataObjectType.TreeNode, VeltaLiaDataObjectType.NewTreeNode
+                Case VeltaLiaDataObjectType.TreeNode, VeltaLiaDataObjectType.StencilMaster
 
                     ' Read-only projects refuse tree items but still accept the other data types
                     ' above.
@@ -278,7 +278,7 @@ Namespace UI.Tree
                     End If
                     Return DataNode.IsValidDropTarget(stencilMaster, True)
 
-                Case VeltaLiaDataObjectType.NewTreeNodeFromOtherStudio
+                Case VeltaLiaDataObjectType.TreeNodeFromOtherStudio
 
                     Dim clipboardParameters As New VeltaLiaClipboardParameters(data)
                     ' The stencil master is found by the name GetClipboardParams stores under
@@ -333,7 +333,7 @@ Namespace UI.Tree
                     If strError <> String.Empty Then Exit Sub
                 Case VeltaLiaDataObjectType.TreeNode
                     strError = PasteTreeNode(boolShowConfirmCopy)
-                Case VeltaLiaDataObjectType.NewTreeNodeFromOtherStudio
+                Case VeltaLiaDataObjectType.TreeNodeFromOtherStudio
                     strError = PasteTreeNodeFromOtherStudio(boolShowConfirmCopy)
             End Select
 
@@ -518,7 +518,7 @@ Namespace UI.Tree
         Public Function ConvertToListOf(Of TDest As VeltaLiaNode)() As List(Of TDest)
             Dim veltaLiaChildList As New List(Of TDest)
             For Each veltaLiaTreeNodeChild As VeltaLiaTreeNode In Me
-                veltaLiaChildList.Add(CType(veltaLiaTreeNodeChild.DataNode, TDest))
+                veltaLiaChildList.Add(CType(CObj(veltaLiaTreeNodeChild.DataNode), TDest))
             Next
             Return veltaLiaChildList
         End Function

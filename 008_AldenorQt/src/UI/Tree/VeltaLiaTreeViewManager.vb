@@ -257,7 +257,7 @@ Namespace UI.Tree
         ''' With boolUseTimer the update is deferred and debounced. Without it, the selected node is
         ''' pushed to the property tabs at once, unless it is already shown there.
         ''' </summary>
-        Protected Overridable Sub SetPropertyTabNode(Optional ByVal boolUseTimer As Boolean = False)
+        Public Overridable Sub SetPropertyTabNode(Optional ByVal boolUseTimer As Boolean = False)
             If boolUseTimer Then
                 StartSetPropertyTabNodeTimer()
             Else
@@ -557,8 +557,8 @@ Namespace UI.Tree
             Select Case dataObjectType
                 ' External data such as text, files and mail attachments is always offered as
                 ' Copy. The highlight is redrawn only when the node under the cursor changes.
-                Case VeltaLiaDataObjectType.Text, VeltaLiaDataObjectType.File, VeltaLiaDataObjectType.Files,
-                    VeltaLiaDataObjectType.OutlookEmailAttachment, VeltaLiaDataObjectType.OutlookEmailAttachments,
+                Case VeltaLiaDataObjectType.Text, VeltaLiaDataObjectType.FileDrop, VeltaLiaDataObjectType.FileDropWithFolders,
+                    VeltaLiaDataObjectType.OutlookEmailAttachment, VeltaLiaDataObjectType.OutlookAttachments,
                     VeltaLiaDataObjectType.SwChartCreateFile
                     e.Effect = DragDropEffects.Copy
                     Dim ptMouse As Point = ManagedTree.PointToClient(New Point(e.X, e.Y))
@@ -733,8 +733,8 @@ Namespace UI.Tree
             If Not e.Effect = DragDropEffects.None Then
                 Dim dataObjectType As VeltaLiaDataObjectType = VeltaLiaClipboard.GetDataObjectType(e.Data)
                 Select Case dataObjectType
-                    Case VeltaLiaDataObjectType.Text, VeltaLiaDataObjectType.File, VeltaLiaDataObjectType.Files,
-                        VeltaLiaDataObjectType.OutlookEmailAttachment, VeltaLiaDataObjectType.OutlookEmailAttachments,
+                    Case VeltaLiaDataObjectType.Text, VeltaLiaDataObjectType.FileDrop, VeltaLiaDataObjectType.FileDropWithFolders,
+                        VeltaLiaDataObjectType.OutlookEmailAttachment, VeltaLiaDataObjectType.OutlookAttachments,
                         VeltaLiaDataObjectType.SwChartCreateFile
                         Dim tnTargetTreeNode As VeltaLiaTreeNode = ManagedTree.GetNodeAt(ManagedTree.PointToClient(New Point(e.X, e.Y)))
 

@@ -6,7 +6,7 @@ Public Class SwCompression
   Public Shared Function CompressStringToBase64(str As String,
                                                 options As Base64FormattingOptions) As String
     Dim rawData() As Byte = Types.SwByteArray.FromString(str)
-    Dim ms As New IO.MemoryStream
+    Dim ms As New Global.System.IO.MemoryStream
     Dim compressedzipStream As New System.IO.Compression.GZipStream(ms,
                            System.IO.Compression.CompressionMode.Compress)
     compressedzipStream.Write(rawData, 0, rawData.Length)
@@ -29,7 +29,7 @@ Public Class SwCompression
     ' The input is expected to come from CompressStringToBase64, with the same string-to-byte
     ' conversion used in both directions.
     Dim compressedData() As Byte = Types.SwByteArray.FromBase64(strBase64)
-    Dim ms As New IO.MemoryStream(compressedData)
+    Dim ms As New Global.System.IO.MemoryStream(compressedData)
     Dim compresszipStream As New System.IO.Compression.GZipStream(ms,
                              System.IO.Compression.CompressionMode.Decompress)
     Dim byteDecompressedData() As Byte = New Byte(intUncompressedLength) {}

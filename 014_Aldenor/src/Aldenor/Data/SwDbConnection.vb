@@ -57,12 +57,33 @@ Public Class SwDbConnection
 
   Public ReadOnly Property BaseNetProvider() As SwDbBaseNetProvider
     Get
+      If OdbcStandInConnectionString() <> "" Then Return SwDbBaseNetProvider.Odbc
       Return SwDbNetProviderInfo.GetBaseNetProvider(NetProvider)
     End Get
 
   End Property
 
   Public Shared UseAceDriverOverJet As Boolean = False
+
+  ' Where the Windows engines are absent (Mono), Access/Jet files open as SQLite files and SQL Server
+  ' as MariaDB on StandInServer, both through ODBC; no OLE DB object is made there.
+  Public Shared UseOdbcStandIns As Boolean = Type.GetType("Mono.Runtime") IsNot Nothing
+  Public Shared StandInServer As String = If(Environment.GetEnvironmentVariable("ALDENOR_SQL_SERVER"), "127.0.0.1")
+  Public Shared StandInUser As String = If(Environment.GetEnvironmentVariable("ALDENOR_SQL_USER"), "aldenor")
+  Public Shared StandInPassword As String = If(Environment.GetEnvironmentVariable("ALDENOR_SQL_PASSWORD"), "")
+
+  Public Function OdbcStandInConnectionString() As String
+    If Not UseOdbcStandIns Then Return String.Empty
+    Select Case SwDbNetProviderInfo.GetBaseNetProvider(NetProvider)
+      Case SwDbBaseNetProvider.OleDb
+        If NetProvider = SwDbNetProvider.AccessOleDb Then Return "Driver=SQLite3;Database=" & (FileName & "").Replace("\", "/") & ";NoCreat=1"
+      Case SwDbBaseNetProvider.Sql
+        Dim csb As New System.Data.SqlClient.SqlConnectionStringBuilder(If(mvarConnectionStringHardcoded <> "", mvarConnectionStringHardcoded, SqlConnectionString()))
+        Return String.Format("Driver=MariaDB Unicode;Server={0};Database={1};User={2};Password={3};InitStmt=SET sql_mode='MSSQL'",
+                             StandInServer, csb.InitialCatalog, If(csb.UserID <> "", csb.UserID, StandInUser), If(csb.UserID <> "", csb.Password, StandInPassword))
+    End Select
+    Return String.Empty
+  End Function
 
   Public Shared Function OleDbProvider(netProvider As SwDbNetProvider) As String
     Dim strError As String = ""
@@ -492,7 +513,7 @@ Public Class SwDbConnection
       If mvarPortNumber >= 0 Then Return mvarPortNumber
 
       Select Case NetProvider
-        Case SwDbNetProvider.SqlClientDotNet, SwDbNetProvider.Sql : Return 1433
+        Case SwDbNetProvider.Sql : Return 1433
         Case SwDbNetProvider.MySqlOleDb : Return 3306
       End Select
 
@@ -514,7 +535,8 @@ Public Class SwDbConnection
 
   Public Property ConnectionString() As String
     Get
-      Dim strConnectionString As String = String.Empty
+      Dim strConnectionString As String = OdbcStandInConnectionString()
+      If strConnectionString <> "" Then Return strConnectionString
 
       ' An assigned connection string overrides every individual property. Only the SQL timeout
       ' and ConnectionStringExtra are still added to it.
@@ -784,6 +806,10 @@ Public Class SwDbConnection
 
     Dim dbConn As OleDbConnection
     Dim cmdCommand As OleDbCommand = Nothing
+    If UseOdbcStandIns Then
+      strError = "OLE DB is not available on this platform"
+      Return Nothing
+    End If
 
     Try
       ' Builds the OLE DB string directly, so an assigned connection string and
@@ -822,7 +848,7 @@ Public Class SwDbConnection
     Dim dt As DataTable = Nothing
 
     ' This method creates its own OleDbConnection, which works only for OLE DB providers.
-    If BaseNetProvider <> SwDbBaseNetProvider.OleDb Then
+    If BaseNetProvider <> SwDbBaseNetProvider.OleDb OrElse UseOdbcStandIns Then
       strError = "The SwDbConnection.GetDataTable() method only works for OleDb connections.  Use ExecuteDataTable() instead."
       Return Nothing
     End If
@@ -914,6 +940,13 @@ Public Class SwDbConnection
       If NetProvider <> SwDbNetProvider.AccessOleDb Then Return "Database is not an Acccess database"
     End If
 
+    If UseOdbcStandIns Then
+      intFileSizeStart = SwFile.FileSize(FileName)
+      ExecuteNonQuery("VACUUM", strError)
+      intFileSizeEnd = SwFile.FileSize(FileName)
+      Return strError
+    End If
+
     dbConnCompact = New SwDbConnection
     dbConnCompact.NetProvider = SwDbNetProvider.AccessOleDb
     dbConnCompact.PathList = PathList
@@ -969,6 +1002,10 @@ Public Class SwDbConnection
           If ConnectionTimeout <> -1 Then dbCommand.OdbcCmd.CommandTimeout = ConnectionTimeout
 
         Case SwDbBaseNetProvider.OleDb
+          If UseOdbcStandIns Then
+            strError = "OLE DB is not available on this platform"
+            Exit Try
+          End If
           OleDbConn = New System.Data.OleDb.OleDbConnection(ConnectionString)
           Try
             OleDbConn.Open()

@@ -101,8 +101,8 @@ Public Class SwDbConnectionCollection : Implements IEnumerable
 	''' Reads only child elements named "database", in any case, keyed by Tag; a repeated Tag or any
 	''' load error returns Nothing with strError set.
 	''' </summary>
-	Public Shared Function LoadXml(ByVal xmlParent As Xml.XmlElement, ByRef strError As String) As SwDbConnectionCollection
-		Dim xmlElem As Xml.XmlElement
+	Public Shared Function LoadXml(ByVal xmlParent As Global.System.Xml.XmlElement, ByRef strError As String) As SwDbConnectionCollection
+		Dim xmlElem As Global.System.Xml.XmlElement
 		Dim dbConn As SwDbConnection
 		Dim swDbConnList As New SwDbConnectionCollection
 

@@ -177,7 +177,7 @@ Namespace Aldenor.Data
 
     End Function
 
-    Public Function FindRow(ByVal strColumnName As String, ByVal objValue As Object, ByRef strError As String) As DataRow
+    Public Function FindRow(ByVal strColumnName As String, ByVal objValue As Object, Optional ByRef strError As String = "") As DataRow
       strError = String.Empty
 
       strError = CreateIndex(strColumnName)

@@ -130,7 +130,7 @@ Namespace Aldenor.Data
 		''' plus the name if asked, then GetDataSourceCallback. An empty name returns Nothing. If
 		''' loading fails, strError is set but the source is still returned.
 		''' </summary>
-		Public Function FindByDataSourceName(ByVal strName As String, Optional ByVal boolEnsureLoaded As Boolean = False, Optional ByVal boolCheckForUnderscoredName As Boolean = False, Optional ByRef strError As String = "", Optional dseReport As Office.DseReports.SwDseReport = Nothing, Optional dseSection As Office.DseReports.SwDseSection = Nothing) As SwReportDataSource
+		Public Function FindByDataSourceName(ByVal strName As String, Optional ByVal boolEnsureLoaded As Boolean = False, Optional ByVal boolCheckForUnderscoredName As Boolean = False, Optional ByRef strError As String = "", Optional dseReport As Office.DseReports.SwDseReport = Nothing, Optional dseSection As Office.DseReports.DseSection = Nothing) As SwReportDataSource
 
 			If strName = String.Empty Then
 				Return Nothing

@@ -1109,8 +1109,8 @@ ExitSub:
             If strError <> String.Empty Then Exit Sub
 
             Call CreateDocumentVariables(mmDoc, params.DocVariableMappings)
-            Call SetDocumentVariableValues(mmDoc,
-                                           params.DocVariableMappings)
+            Call ZaltaRen.Document.SetDocumentVariableValues(mmDoc,
+                                           params.DocVariableMappings, strError)
 
             If Not params.WordCallbackBeforeProcessTags Is Nothing Then
 
@@ -1855,7 +1855,7 @@ ExitSub:
 
         Try
 
-            wbOutputOneSheet = report.RunReport(SwDseReportFlags.None, Nothing, xlBookOutput, boolCanceled, strError, Nothing)
+            wbOutputOneSheet = report.RunReport(DseReportFlags.None, Nothing, xlBookOutput, boolCanceled, strError, Nothing)
         Catch ex As Exception
             strError = ex.Message
         End Try
@@ -1898,11 +1898,11 @@ ExitSub:
                         Dim strTabName As String = strReportName
                         ' A TabName node under ReportProperties in section "X" overrides the tab
                         ' name.
-                        Dim dseSection As SwDseSection = report.GetSection("X")
+                        Dim dseSection As DseSection = report.GetSection("X")
 
                         If Not dseSection Is Nothing Then
 
-                            Dim xnodeReportProperties = dseSection.XnodesRoot.GetNodeByName("ReportProperties")
+                            Dim xnodeReportProperties = dseSection.Root.GetNodeByName("ReportProperties")
 
                             If Not xnodeReportProperties Is Nothing Then
 
@@ -2017,10 +2017,10 @@ ExitSub:
         Dim fxlsReportOutputWorksheet As FlexCel.XlsAdapter.XlsFile = Nothing
 
         Try
-            Dim flags As SwDseReportFlags = SwDseReportFlags.None
+            Dim flags As DseReportFlags = DseReportFlags.None
             If boolIsWorkbookReport Then
 
-                flags = SwDseReportFlags.IsWorkBookReport
+                flags = DseReportFlags.IsWorkBookReport
 
             End If
 
@@ -2058,11 +2058,11 @@ ExitSub:
                     If Not fxlsBookOutput Is Nothing Then
                         Dim strTabName As String = strReportName
 
-                        Dim dseSection As SwDseSection = report.GetSection("X")
+                        Dim dseSection As DseSection = report.GetSection("X")
 
                         If Not dseSection Is Nothing Then
 
-                            Dim xnodeReportProperties = dseSection.XnodesRoot.GetNodeByName("ReportProperties")
+                            Dim xnodeReportProperties = dseSection.Root.GetNodeByName("ReportProperties")
 
                             If Not xnodeReportProperties Is Nothing Then
 
@@ -3016,6 +3016,16 @@ ExitFunction:
 
 #End Region
 
+
+    ''' <summary>
+    ''' Applies the document's style of that name to the selection; an unknown style leaves it as it is.
+    ''' </summary>
+    Private Shared Sub SetSelectionStyle(doc As Microsoft.Office.Interop.Word.Document, sel As Microsoft.Office.Interop.Word.Selection, strStyleName As String)
+        Try
+            sel.Style = doc.Styles(strStyleName)
+        Catch ex As Exception
+        End Try
+    End Sub
 
     ''' <summary>
     ''' Adds the document variables that do not exist yet, with their names as values.

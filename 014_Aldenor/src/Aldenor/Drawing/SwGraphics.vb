@@ -8,6 +8,7 @@ Namespace Aldenor.Drawing
     Public Enum DrawButtonFlags As Integer
       ImageFullSize = 0
       ImageStretchToRectangle = 1
+      BestFit = ImageStretchToRectangle
     End Enum
     ''' <summary>
     ''' GdiPlus centres the pen on the outline. InsideTrueExtents keeps every border pixel inside

@@ -264,7 +264,7 @@ Public Class SwEmailMessage
     ''' Keeps only the addresses, not display names, joined with "; ". Nothing gives an empty
     ''' string.
     ''' </summary>
-    Private Function AddressCollectionToString(ByVal addresses As Net.Mail.MailAddressCollection) As String
+    Private Function AddressCollectionToString(ByVal addresses As Global.System.Net.Mail.MailAddressCollection) As String
         If addresses Is Nothing Then Return String.Empty
         Dim strReturn As String = String.Empty
         For Each address As System.Net.Mail.MailAddress In addresses

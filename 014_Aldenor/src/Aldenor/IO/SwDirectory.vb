@@ -309,6 +309,10 @@ Public Class SwDirectory
   ''' <param name="strPath"></param>
   ''' <returns></returns>
   ''' <remarks></remarks>
+  Public Overloads Shared Function DirectoryGetFiles(strPath As String, strPattern As String) As String()
+    Return DirectoryGetFiles_DEPRECATED(strPath, strPattern)
+  End Function
+
   Public Shared Function DirectoryGetFiles_DEPRECATED(strPath As String, strPattern As String) As String()
     ' Returns Nothing for a missing folder, an unreadable folder, or a Nothing pattern. Otherwise
     ' returns files sorted by full path.
@@ -585,7 +589,7 @@ Public Class SwDirectory
   Public Shared Function DirectoryCopy(
       strPathSource As String,
       strPathDest As String,
-      boolRecurse As Boolean,
+      Optional boolRecurse As Boolean = True,
       Optional strFilePattern As String = "",
       Optional listExcludeFileNames As List(Of String) = Nothing) As String
 

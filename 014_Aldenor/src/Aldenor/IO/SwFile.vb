@@ -80,7 +80,7 @@ Public Class SwFile
         End Try
     End Function
 
-    Public Shared Function FileCopy(ByVal strSourceFileName As String, ByVal strDestFileName As String, ByVal boolOverwrite As Boolean) As String
+    Public Shared Function FileCopy(ByVal strSourceFileName As String, ByVal strDestFileName As String, Optional ByVal boolOverwrite As Boolean = False) As String
         Try
             ' Both paths are limited to 260 characters before any file is touched. A 275-character
             ' source gives "... is 15 characters longer ...".
@@ -931,11 +931,11 @@ Public Class SwFile
 
         If strFileSpec Is Nothing Then strFileSpec = String.Empty
         ' A spec ending in "\" is treated as a folder and returned whole.
-        If (Right(strFileSpec, 1) = "\") Then
+        If (Right(strFileSpec, 1) = "\" OrElse Right(strFileSpec, 1) = "/") Then
             strReturnVal = strFileSpec
         Else
-            ' Find the last 'backslash' in the name.
-            intLoc = InStrRev(strFileSpec, "\")
+            ' Find the last 'backslash' (or slash, the form Mono returns) in the name.
+            intLoc = Math.Max(InStrRev(strFileSpec, "\"), InStrRev(strFileSpec, "/"))
             If (intLoc = 0) Then
                 strReturnVal = ""
             Else
@@ -947,11 +947,11 @@ Public Class SwFile
         If boolIncludeTrailingSlash Then
             ' A spec with no backslash gives "", which becomes "\" when boolIncludeTrailingSlash
             ' is True. "file.txt" gives "\"; "C:\dir\file.txt" gives "C:\dir\".
-            If Right(strReturnVal, 1) <> "\" Then
+            If Right(strReturnVal, 1) <> "\" AndAlso Right(strReturnVal, 1) <> "/" Then
                 strReturnVal = strReturnVal & "\"
             End If
         Else
-            If Right(strReturnVal, 1) = "\" Then strReturnVal = Left(strReturnVal, strReturnVal.Length - 1)
+            If Right(strReturnVal, 1) = "\" OrElse Right(strReturnVal, 1) = "/" Then strReturnVal = Left(strReturnVal, strReturnVal.Length - 1)
         End If
 
         Return strReturnVal
@@ -996,12 +996,12 @@ Public Class SwFile
         Dim intLoc As Integer
 
         If strFileSpec Is Nothing Then strFileSpec = String.Empty
-        ' Only backslash separates folders. "C:\dir\" gives ""; "C:/dir/a.txt" is returned whole.
-        If (Right(strFileSpec, 1) = "\") Then
+        ' Backslash and slash (the form Mono returns) separate folders. "C:\dir\" gives "".
+        If (Right(strFileSpec, 1) = "\" OrElse Right(strFileSpec, 1) = "/") Then
             Return ""
         Else
             ' Find the last 'backslash' in the name.
-            intLoc = InStrRev(strFileSpec, "\")
+            intLoc = Math.Max(InStrRev(strFileSpec, "\"), InStrRev(strFileSpec, "/"))
             If (intLoc = 0) Then
                 Return strFileSpec
             Else
@@ -1518,6 +1518,35 @@ Public Class SwFile
         ' With intDevLevelsUp 1, "C:\site\bin" gives "C:\site", and so does "C:\site\bin\debug".
         If strPath.ToLower.EndsWith("\bin\debug") Then Return FileSpecGetParent(strPath, intDevLevelsUp + 1)
         Return strPath
+    End Function
+
+    Public Enum ApplicationPathType
+        ExcludingDelimiterEnd = 0
+        CommonAppData = 1
+        AppPathMachineEnvironmentWindows = 2
+    End Enum
+
+    ''' <summary>
+    ''' The application's folder (ExcludingDelimiterEnd: with no trailing "\"), the machine's common
+    ''' application data folder, or the Windows folder.
+    ''' </summary>
+    Public Shared Function ApplicationPath(pathType As ApplicationPathType) As String
+        Select Case pathType
+            Case ApplicationPathType.CommonAppData : Return Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
+            Case ApplicationPathType.AppPathMachineEnvironmentWindows : Return Environment.GetFolderPath(Environment.SpecialFolder.Windows)
+        End Select
+        Return ApplicationPath()
+    End Function
+
+    ''' <summary>
+    ''' Data: the machine's common application data folder.
+    ''' </summary>
+    Public Enum Folder
+        Data = ApplicationPathType.CommonAppData
+    End Enum
+
+    Public Shared Function ApplicationPath(folderType As Folder) As String
+        Return ApplicationPath(CType(folderType, ApplicationPathType))
     End Function
 
 #End Region

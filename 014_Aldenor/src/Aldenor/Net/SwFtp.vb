@@ -155,7 +155,7 @@ Public Class SwFtp
         strRemoteFolderName = strRemoteFolderName.Replace("\", "/")
         strRemoteFolderName = SwString.StrEnsureSuffix(strRemoteFolderName, "/", False)
 
-        Return UploadFile(strRemoteFolderName & strRemoteFileName, strLocalFileName, Nothing, intBufferSize)
+        Return UploadFile(strRemoteFolderName & strRemoteFileName, strLocalFileName, CType(Nothing, SwFile.BinaryFileSaveCallback), intBufferSize)
     End Function
 
     ''' <summary>

@@ -217,7 +217,7 @@ Namespace Aldenor.Net
 
             Catch ex As OperationCanceledException
             Catch ex As ObjectDisposedException
-            Catch ex As IO.IOException
+            Catch ex As Global.System.IO.IOException
             Catch ex As Exception
             Finally
                 ' Finally runs on every exit path, so the client is closed and dropped from both

@@ -249,7 +249,7 @@ Namespace Aldenor.Office
         End If
 
         Dim boolOpenDrawing As Boolean = False
-        Windows.Forms.Application.DoEvents()
+        Global.System.Windows.Forms.Application.DoEvents()
         If Application.ActiveDocument Is Nothing Then
           boolOpenDrawing = True
 
@@ -292,7 +292,7 @@ Namespace Aldenor.Office
           End Try
           SetAlertResponse(Application, intAlertResponse)
         End If
-        Windows.Forms.Application.DoEvents()
+        Global.System.Windows.Forms.Application.DoEvents()
         If Application Is Nothing Then Return Nothing
         ' The active document is returned rather than the result of Open.
         Return Application.ActiveDocument

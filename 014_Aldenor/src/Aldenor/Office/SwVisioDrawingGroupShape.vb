@@ -39,6 +39,7 @@ Public Class SwVisioDrawingGroupShape
         Top
         Bottom
         Center
+        Middle = Center
     End Enum
 
     Public Class CreateParameters

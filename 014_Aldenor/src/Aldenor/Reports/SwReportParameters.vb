@@ -53,8 +53,8 @@ Namespace Aldenor.Reports
 		Public DocVariableMappings As New SwParameterCollection
 
 		Public ShowProgressForm As Boolean = True
-		Public ProgressForm As Office.DseReports.SwDseProgressForm = Nothing
-		Public ProgressForm5 As Office.DseReports.SwDseProgressForm5 = Nothing
+		Public ProgressForm As SwDseProgressForm = Nothing
+		Public ProgressForm5 As SwDseProgressForm5 = Nothing
 
 		Public ShowSuccessMessage As Boolean = True
 		Public Tag As Object

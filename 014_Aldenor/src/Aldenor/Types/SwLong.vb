@@ -48,10 +48,10 @@ Namespace Aldenor.Types
         If (SwString.StrIsNumericEnUs(strValue) = False) Then Return lngDefault
 
         Dim lngValue As Long = 0
-        Dim numStyles As Globalization.NumberStyles = Globalization.NumberStyles.AllowLeadingWhite Or
-          Globalization.NumberStyles.AllowTrailingWhite Or
-          Globalization.NumberStyles.AllowLeadingSign Or
-          Globalization.NumberStyles.AllowThousands
+        Dim numStyles As Global.System.Globalization.NumberStyles = Global.System.Globalization.NumberStyles.AllowLeadingWhite Or
+          Global.System.Globalization.NumberStyles.AllowTrailingWhite Or
+          Global.System.Globalization.NumberStyles.AllowLeadingSign Or
+          Global.System.Globalization.NumberStyles.AllowThousands
         ' Decimal Separator is not allowed.
         ' Currency symbols is not allowed.
 

@@ -14,8 +14,8 @@ Namespace Aldenor.Types
       Return strFull
     End Function
 
-    Public Shared Function GetAssemblyResourceAsStream(strResourceName As String, Optional ByRef strError As String = "") As IO.Stream
-      Dim s As IO.Stream
+    Public Shared Function GetAssemblyResourceAsStream(strResourceName As String, Optional ByRef strError As String = "") As Global.System.IO.Stream
+      Dim s As Global.System.IO.Stream
 
       '  The resources in the Library.dll are not lower cased, however,
       '  the resources in the Designer.dll were lowercased.
@@ -37,7 +37,7 @@ Namespace Aldenor.Types
       Return Nothing
     End Function
 
-    Public Shared Function GetAssemblyResourceAsStream(assem As System.Reflection.Assembly, strResourceName As String, Optional ByRef strError As String = "") As IO.Stream
+    Public Shared Function GetAssemblyResourceAsStream(assem As System.Reflection.Assembly, strResourceName As String, Optional ByRef strError As String = "") As Global.System.IO.Stream
       Try
         ' ResourceName: System.Drawing.Printing.printpreview.bmp
         Dim astrResources As String() = assem.GetManifestResourceNames() ' requires System.Reflection
@@ -61,7 +61,7 @@ Namespace Aldenor.Types
 
     Public Shared Function GetAssemblyResourceAsXmlDocument(assem As System.Reflection.Assembly, strResourceName As String, ByRef strError As String) As XmlDocument
       Dim xmlAsm As XmlDocument
-      Dim stm As IO.Stream = GetAssemblyResourceAsStream(assem, strResourceName, strError)
+      Dim stm As Global.System.IO.Stream = GetAssemblyResourceAsStream(assem, strResourceName, strError)
       ' Success is judged only by strError, which the lookup never clears, so the caller must pass
       ' it in empty.
       If strError <> "" Then Return Nothing

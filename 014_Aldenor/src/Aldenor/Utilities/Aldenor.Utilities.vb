@@ -82,7 +82,7 @@ Public Class SwUtilities
     End Function
 
     Public Shared Sub StopWatchDisplayElapsedTime(ByVal watch As Stopwatch)
-        Windows.Forms.MessageBox.Show("Total Elapsed Time: " & watch.Elapsed.TotalSeconds & " seconds")
+        Global.System.Windows.Forms.MessageBox.Show("Total Elapsed Time: " & watch.Elapsed.TotalSeconds & " seconds")
         ' Reset also stops the watch, so it needs Start again; time the box stays open is not
         ' counted.
         watch.Reset()

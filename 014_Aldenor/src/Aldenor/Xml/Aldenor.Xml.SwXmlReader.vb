@@ -88,8 +88,8 @@ Public Class SwXmlReader
 
         ' Now Create the XmlValidatingReader
         reader = New XmlValidatingReader(xtrInstance)
-        ' External resources such as DTDs or included schemas are not fetched.
-        reader.XmlResolver = Nothing
+        ' Only local files are opened: DTDs or included schemas are not fetched from the network.
+        reader.XmlResolver = New LocalFileResolver
 
         ' Add the XmlSchemaCollection
         ' Set the validation type to XSD (Schema)
@@ -130,7 +130,7 @@ Public Class SwXmlReader
 
         ' Now Create the XmlValidatingReader
         reader = New XmlValidatingReader(xtrInstance)
-        reader.XmlResolver = Nothing
+        reader.XmlResolver = New LocalFileResolver
 
         ' Add the XmlSchemaCollection
         ' Set the validation type to XSD (Schema)
@@ -168,7 +168,7 @@ Public Class SwXmlReader
 
         ' Now Create the XmlValidatingReader
         reader = New XmlValidatingReader(strXml, XmlNodeType.Document, New XmlParserContext(Nothing, Nothing, Nothing, XmlSpace.None))
-        reader.XmlResolver = Nothing
+        reader.XmlResolver = New LocalFileResolver
 
 
         Try
@@ -212,6 +212,18 @@ Public Class SwXmlReader
         ' Add error or warning to the ErrorsAndWarnings
         If mstrErrorMsg = "" Then mstrErrorMsg = "[" & CStr(args.Severity) & "] " & args.Message
     End Sub
+
+    ''' <summary>
+    ''' Opens local files only. The validator uses the schemas added to the reader only while it
+    ''' has a resolver, so the reader gets this one rather than none.
+    ''' </summary>
+    Private Class LocalFileResolver
+        Inherits XmlUrlResolver
+        Public Overrides Function GetEntity(absoluteUri As Uri, role As String, ofObjectToReturn As Type) As Object
+            If Not absoluteUri.IsFile Then Throw New XmlException("Not fetched: " & absoluteUri.ToString)
+            Return MyBase.GetEntity(absoluteUri, role, ofObjectToReturn)
+        End Function
+    End Class
 
 
 End Class

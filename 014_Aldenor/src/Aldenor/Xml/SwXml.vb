@@ -1223,7 +1223,7 @@ Public Class SwXml
                 Select Case SwXml.GetAttributeString(xmlRGB, "radix")
                     Case "16", ""
                         ' Return the color
-                        Return Aldenor.Drawing.SwColor.FromHexPairTriplet(xmlRGB.InnerText)
+                        Return SwColor.FromHexPairTriplet(xmlRGB.InnerText)
                     Case Else
                         Stop
                 End Select

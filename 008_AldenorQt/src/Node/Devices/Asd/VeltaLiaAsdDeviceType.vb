@@ -32,6 +32,8 @@ Namespace Node.Devices.Asd
     <VeltaLiaEnumDescription("MN-HPFC")> Hpfc
     <VeltaLiaEnumDescription("Micronet")> Micronet = 8
     <VeltaLiaEnumDescription("LNC Lon Device")> SimLon = 9
+  <VeltaLiaEnumDescription("*")> Sgm2 = 10
+  <VeltaLiaEnumDescription("*")> Rtu = 11
   End Enum
 
 End Namespace

@@ -601,10 +601,10 @@ Error_Exit:
 
         ' Labels are only updated on success; on error the previous counts stay visible.
         lblBlockErrorCount.Text = "Block Errors: " & intErrorCount
-        lblBlockErrorCount.ForeColor = SwColor.IIf(Of Color)(intErrorCount > 0, Color.Red, Color.Black)
+        lblBlockErrorCount.ForeColor = SwColor.IIf(intErrorCount > 0, Color.Red, Color.Black)
 
         lblAttributeErrorCount.Text = "Attribute Errors: " & intAttributeErrorCount
-        lblAttributeErrorCount.ForeColor = SwColor.IIf(Of Color)(intAttributeErrorCount > 0, Color.Red, Color.Black)
+        lblAttributeErrorCount.ForeColor = SwColor.IIf(intAttributeErrorCount > 0, Color.Red, Color.Black)
 Error_Exit:
         ' Refreshed on the error path too, so any file the generator has already written is still
         ' listed.

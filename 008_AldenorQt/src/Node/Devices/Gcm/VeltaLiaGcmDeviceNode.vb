@@ -606,6 +606,7 @@ Public Class VeltaLiaGcmDeviceNode
 		FillPageAndBlockNamesDownColumns = 4
 		ShowAttributeReportCodeErrors = 8
 		OnlyShowBlocksWithAttributeExceptions = 16
+		ShowBlockExceptions = 32
 	End Enum
 	Public Function GenerateBlockGraphReport( _
 	ByVal blocksPageRoots As VeltaLiaAsdBlockList, _
@@ -618,7 +619,7 @@ Public Class VeltaLiaGcmDeviceNode
 	ByRef intTotalAttributeErrorCount As Integer, _
 	ByRef xlSheet As Excel.Worksheet, _
 	ByRef intRow As Integer, _
-	ByVal boolFinishReport As Boolean) As String
+	Optional ByVal boolFinishReport As Boolean = True) As String
 
 		Dim strError As String = String.Empty
 		Dim blocks As VeltaLiaAsdBlockList
@@ -815,7 +816,7 @@ Finished:
 
 		' The block is marked when it has its own exception or any attribute report notes. The
 		' return value is this mark, and the caller counts it as a block exception.
-		strException = Types.SwString.IIf(block.PmGenBlockHasException OrElse intAttributeReportIssueCode > 0, "****", "")
+		strException = Global.Aldenor.Types.SwString.IIf(block.PmGenBlockHasException OrElse intAttributeReportIssueCode > 0, "****", "")
 
 		strBlockNoteFromConfigFile = block.PmGenBlockReportNote
 
@@ -872,7 +873,7 @@ Finished:
 			' For example, 0 and 8000 are errors, while 1000 and 7999 are not. Errors are counted
 			' for every attribute, including ones the flags hide from the sheet.
 			boolIsAttributeError = (qtAttr.PmGenAttributeReportCode >= 8000 OrElse qtAttr.PmGenAttributeReportCode < 1000)
-			intAttributeErrorCount += Types.SwInteger.IIf(boolIsAttributeError, 1, 0)
+			intAttributeErrorCount += Global.Aldenor.Types.SwInteger.IIf(boolIsAttributeError, 1, 0)
 
 			' Only one filter applies, in this order: GreaterOrEqualTo, then Specific, then
 			' Errors. With none of them set, every attribute is shown.

@@ -11,5 +11,9 @@ Public Enum VeltaLiaGcmDeviceType
     <VeltaLiaEnumDescriptionAttribute("GCS")> GCS
     <VeltaLiaEnumDescriptionAttribute("LCM")> LCM
     <VeltaLiaEnumDescriptionAttribute("SIM")> SIM
+    <VeltaLiaEnumDescriptionAttribute("BCM")> BCM
+    <VeltaLiaEnumDescriptionAttribute("VCM")> VCM
+    <VeltaLiaEnumDescriptionAttribute("ASC")> ASC
+    <VeltaLiaEnumDescriptionAttribute("ASD")> ASD
 End Enum
 End Namespace

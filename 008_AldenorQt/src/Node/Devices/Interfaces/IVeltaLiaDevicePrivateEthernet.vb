@@ -12,6 +12,7 @@ Public Interface IVeltaLiaDevicePrivateEthernet
     'InterfaceProperty PrivateDhcp [VeltaLiaBoolean] prompt "Use assigned IP address"
     'InterfaceProperty PrivateSubnetMask [VeltaLiaIpAddress] prompt "Subnet mask"
     'InterfaceProperty PrivateDefaultGateway [VeltaLiaIpAddress] prompt "Default gateway (router)"
+    ReadOnly Property DevicePrivateEthernetInterface() As VeltaLiaDevicePrivateEthernetInterface
     ReadOnly Property PrivateHostName() As VeltaLiaDxString
     ReadOnly Property PrivateDhcp() As VeltaLiaDxBoolean
     ReadOnly Property PrivateIpAddress() As VeltaLiaDxIpAddress

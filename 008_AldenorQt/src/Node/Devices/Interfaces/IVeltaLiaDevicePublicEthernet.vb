@@ -16,6 +16,7 @@ Public Interface IVeltaLiaDevicePublicEthernet
     'InterfaceProperty PublicSubnetMask [VeltaLiaIpAddress] prompt "Subnet mask"
     'InterfaceProperty PublicDefaultGateway [VeltaLiaIpAddress] prompt "Default gateway (router)"
     'InterfaceProperty PublicHostName [VeltaLiaString] prompt "Hostname"
+    ReadOnly Property DevicePublicEthernetInterface() As VeltaLiaDevicePublicEthernetInterface
     ReadOnly Property PublicEthernetShow() As VeltaLiaDxBoolean
     ReadOnly Property PublicHostName() As VeltaLiaDxString
     ReadOnly Property PublicDhcp() As VeltaLiaDxBoolean

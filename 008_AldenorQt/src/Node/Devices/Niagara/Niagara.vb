@@ -368,7 +368,7 @@ Namespace Node.Devices.Niagara
 		Public Property Property2 As String
 		Public Property SubscriptionUrl As String
 
-		Public Sub New(ByVal xmlLinkNode As XmlElement, ByVal boolParseLink As Boolean)
+		Public Sub New(ByVal xmlLinkNode As XmlElement, Optional ByVal boolParseLink As Boolean = True)
 
 			Me.XmlLink = xmlLinkNode
 			If boolParseLink Then ParseLink()

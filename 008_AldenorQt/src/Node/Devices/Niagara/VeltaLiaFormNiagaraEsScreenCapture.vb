@@ -4,7 +4,6 @@ Imports Aldenor.Qt.Node.Screens
 Imports Aldenor.Qt.Node.Containers
 Imports Aldenor.Qt.Node.Devices.Generic
 Imports Aldenor.Qt.UI.Application
-Imports Aldenor.Qt.UI.Application.IVeltaLiaStudioForm
 
 Namespace Node.Devices.Niagara
 Public Class VeltaLiaFormNiagaraEsScreenCapture

@@ -29,7 +29,7 @@ Public Class VeltaLiaFormNiagaraStationSave
         If Me.NiagaraDevice.StationLocalFolderAbsolutePath.Value = String.Empty Then
             Me.chkSaveToLocalStationFolder.Enabled = False
             Me.chkSaveToLocalStationFolder.Text = Me.chkSaveToLocalStationFolder.Text & " (Not Specified)"
-            Me.chkSaveToLocalStationFolder.ForeColor = Drawing.Color.Red
+            Me.chkSaveToLocalStationFolder.ForeColor = Global.System.Drawing.Color.Red
         End If
 
         ' Offers the device's existing .xml files as names to save over. The user may also type a
@@ -66,12 +66,12 @@ Public Class VeltaLiaFormNiagaraStationSave
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.DialogResult = Global.System.Windows.Forms.DialogResult.Cancel
         Me.Hide()
     End Sub
 
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
-        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.DialogResult = Global.System.Windows.Forms.DialogResult.OK
         Me.Hide()
     End Sub
 

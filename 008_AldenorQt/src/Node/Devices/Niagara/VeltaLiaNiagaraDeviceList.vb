@@ -16,10 +16,10 @@ Public Class VeltaLiaNiagaraDeviceList
     ''' <param name="graph">The Graph to instantiate the list from</param>
     ''' <returns>A new instance of SwNodes</returns>
     '''
-    Public Shared Function LoadFromGraph(ByVal graph As Projects.VeltaLiaProjectGraph, ByVal listDeviceNames As List(Of String), ByVal boolUnload As Boolean, ByVal boolLoad As Boolean, ByVal boolPreLoad As Boolean, ByVal strXmlFileName As String, ByRef mlOutput As types.SwMessageCollection) As VeltaLiaNiagaraDeviceList
+    Public Shared Function LoadFromGraph(ByVal graph As Projects.VeltaLiaProjectGraph, ByVal listDeviceNames As List(Of String), ByVal boolUnload As Boolean, ByVal boolLoad As Boolean, ByVal boolPreLoad As Boolean, ByVal strXmlFileName As String, ByRef mlOutput As Global.Aldenor.Types.SwMessageCollection) As VeltaLiaNiagaraDeviceList
         Dim strError As String = String.Empty
         ' Always replaced with a new collection, so messages from earlier calls are dropped.
-        mlOutput = New Types.SwMessageCollection
+        mlOutput = New Global.Aldenor.Types.SwMessageCollection
         Dim lst As New VeltaLiaNiagaraDeviceList
         For Each GraphNode As Aldenor.Qt.Node.Graph.VeltaLiaGraphNode In graph.Nodes.Values
             ' Exact type match, so subclasses of VeltaLiaNiagaraDeviceNode are skipped.

@@ -83,7 +83,7 @@ Namespace Node.Devices.Niagara
 
 		'*** DevicePrivateEthernetInterface
 		Private mvarDevicePrivateEthernetInterface As VeltaLiaDevicePrivateEthernetInterface
-		Public ReadOnly Property DevicePrivateEthernetInterface() As VeltaLiaDevicePrivateEthernetInterface
+		Public ReadOnly Property DevicePrivateEthernetInterface() As VeltaLiaDevicePrivateEthernetInterface Implements IVeltaLiaDevicePrivateEthernet.DevicePrivateEthernetInterface
 			Get
 				If (mvarDevicePrivateEthernetInterface Is Nothing) Then
 					' The interface is created on first use, so this property never returns
@@ -100,7 +100,7 @@ Namespace Node.Devices.Niagara
 
 		'*** DevicePublicEthernetInterface
 		Private mvarDevicePublicEthernetInterface As VeltaLiaDevicePublicEthernetInterface
-		Public ReadOnly Property DevicePublicEthernetInterface() As VeltaLiaDevicePublicEthernetInterface
+		Public ReadOnly Property DevicePublicEthernetInterface() As VeltaLiaDevicePublicEthernetInterface Implements IVeltaLiaDevicePublicEthernet.DevicePublicEthernetInterface
 			Get
 				If (mvarDevicePublicEthernetInterface Is Nothing) Then
 					mvarDevicePublicEthernetInterface = New VeltaLiaDevicePublicEthernetInterface
@@ -486,10 +486,10 @@ Namespace Node.Devices.Niagara
 		Private mvarPublicSubnetMask As VeltaLiaDxIpAddress
 		Private mvarPublicDefaultGateway As VeltaLiaDxIpAddress
 
-		Public Function PrivateUrl() As String Implements IVeltaLiaDevicePrivateEthernet.PrivateUrl
+		Public Function PrivateUrl() As String
 			Return DevicePrivateEthernetInterface.PrivateUrl()
 		End Function
-		Public Function PublicUrl() As String Implements IVeltaLiaDevicePublicEthernet.PublicUrl
+		Public Function PublicUrl() As String
 			Return DevicePublicEthernetInterface.PublicUrl()
 		End Function
 
@@ -830,7 +830,7 @@ Namespace Node.Devices.Niagara
 		''' Convenience property.  Same as Me.DevicePrivateEthernetInterface.PrivateSubnetMask
 		'''
 		''' </summary>
-		Public ReadOnly Property PrivateSubnetMask() As VeltaLiaDxIpAddress
+		Public ReadOnly Property PrivateSubnetMask() As VeltaLiaDxIpAddress Implements IVeltaLiaDevicePrivateEthernet.PrivateSubnetMask
 			Get
 				Return Me.DevicePrivateEthernetInterface.PrivateSubnetMask
 			End Get
@@ -841,7 +841,7 @@ Namespace Node.Devices.Niagara
 		''' Convenience property.  Same as Me.DevicePublicEthernetInterface.PublicEthernetShow
 		'''
 		''' </summary>
-		Public ReadOnly Property PublicEthernetShow() As VeltaLiaDxBoolean
+		Public ReadOnly Property PublicEthernetShow() As VeltaLiaDxBoolean Implements IVeltaLiaDevicePublicEthernet.PublicEthernetShow
 			Get
 				Return Me.DevicePublicEthernetInterface.PublicEthernetShow
 			End Get

@@ -53,7 +53,7 @@ Public Class VeltaLiaNiagaraNodeWrapper
   ''' levels, a node "Temp" under "AHU1" under "Drivers" gives "Drivers_AHU1_Temp". The loop stops
   ''' early at the top of the document, and 0 or a negative level gives just the node's own name.
   ''' </summary>
-  Public ReadOnly Property NameWithParentNames(intIncludeParentNameLevels As Integer) As String
+  Default Public ReadOnly Property NameWithParentNames(intIncludeParentNameLevels As Integer) As String
     Get
       If XmlNode Is Nothing Then Return String.Empty
       Dim xe As XmlElement = XmlNode

@@ -76,7 +76,7 @@ Namespace Node.Devices.Niagara
 
                 Dim tnStation As TreeNode = Me.CreateTreeNodeFromStationNode(station.XmlStation)
                 Me.TreeView.Nodes.Add(tnStation)
-                For Each xmlChildNode As XmlElement In SwXml.GetChildElementList(station.XmlStation, "node")
+                For Each xmlChildNode As XmlElement In SwXml.GetChildElementList(station.XmlStation, "node", False)
                     strError = AddStationNodeToTree(xmlChildNode, tnStation)
                     If (strError <> String.Empty) Then Exit For
                 Next
@@ -91,7 +91,7 @@ Namespace Node.Devices.Niagara
             Dim strError As String = String.Empty
             Dim tnNode As TreeNode = Me.CreateTreeNodeFromStationNode(xmlNode)
             tnParent.Nodes.Add(tnNode)
-            For Each xmlChildNode As XmlElement In SwXml.GetChildElementList(xmlNode, "node")
+            For Each xmlChildNode As XmlElement In SwXml.GetChildElementList(xmlNode, "node", False)
                 strError = AddStationNodeToTree(xmlChildNode, tnNode)
                 If (strError <> String.Empty) Then Exit For
             Next

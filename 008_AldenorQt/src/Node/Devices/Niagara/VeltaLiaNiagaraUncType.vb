@@ -11,5 +11,6 @@ Public Enum VeltaLiaNiagaraUncType
     <VeltaLiaEnumDescriptionAttribute("UNC-520")> UNC520 = 8
     <VeltaLiaEnumDescriptionAttribute("UNC-600")> UNC600 = 16
     <VeltaLiaEnumDescriptionAttribute("UNC-610")> UNC610 = 32
+    <VeltaLiaEnumDescriptionAttribute("UNC-530")> UNC530 = 64
 End Enum
 End Namespace

@@ -196,12 +196,12 @@ Partial Public Class VeltaLiaNiagaraXmlFile
 
         '----------------------------------------------------------------------------
         '----------------------------------------------------------------------------
-        Public Overloads Shared Function CreateAnalogOutputNode(ByVal xmlParent As Xml.XmlElement, _
-                ByVal params As AnalogOutputParams, ByRef xmlProperties As Xml.XmlElement) As Xml.XmlElement
+        Public Overloads Shared Function CreateAnalogOutputNode(ByVal xmlParent As Global.System.Xml.XmlElement, _
+                ByVal params As AnalogOutputParams, ByRef xmlProperties As Global.System.Xml.XmlElement) As Global.System.Xml.XmlElement
 
             ' xmlProperties comes back filled from CreateNode. The command tags and setpoints are
             ' appended after whatever CreateNode put there.
-            Dim xmlNode As Xml.XmlElement = CreateNode(xmlParent, params, xmlProperties)
+            Dim xmlNode As Global.System.Xml.XmlElement = CreateNode(xmlParent, params, xmlProperties)
 
             '------------------------------------------------------------------------
             ' Setpoint commandTag entries
@@ -212,7 +212,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
             '    <emergencySet>      command tag name
             '    <emergencyAuto>     command tag name
             '------------------------------------------------------------------------
-            Dim xmlCommandTags As Xml.XmlElement = CreateChildElementNode(xmlProperties, "commandTags")
+            Dim xmlCommandTags As Global.System.Xml.XmlElement = CreateChildElementNode(xmlProperties, "commandTags")
 
             ' All four tags are written on every call, including ones left as String.Empty.
             SetChildNodeText(xmlCommandTags, "manualSet", params.CommandTagManualSet, True)
@@ -224,7 +224,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
             ' Manual setpoint
             '----------------------------------------------------------------------------
             If Not Double.IsNaN(params.ManualSetpointValue) Then
-                Dim xmlManualSetpoint As Xml.XmlElement = CreateChildElementNode(xmlProperties, "manualSetpoint")
+                Dim xmlManualSetpoint As Global.System.Xml.XmlElement = CreateChildElementNode(xmlProperties, "manualSetpoint")
                 SetChildNodeText(xmlManualSetpoint, "value", params.ManualSetpointValue.ToString, True)
                 ' Boolean.ToString gives "True" or "False"; ToLower turns these into the "true"
                 ' and "false" written to the XML.
@@ -236,7 +236,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
             ' Emergency setpoint
             '----------------------------------------------------------------------------
             If Not Double.IsNaN(params.EmergencySetpointValue) Then
-                Dim xmlEmergencySetpoint As Xml.XmlElement = CreateChildElementNode(xmlProperties, "emergencySetpoint")
+                Dim xmlEmergencySetpoint As Global.System.Xml.XmlElement = CreateChildElementNode(xmlProperties, "emergencySetpoint")
                 SetChildNodeText(xmlEmergencySetpoint, "value", params.EmergencySetpointValue.ToString, True)
                 SetChildNodeText(xmlEmergencySetpoint, "auto", params.EmergencySetpointAuto.ToString.ToLower, True)
                 SetChildNodeText(xmlEmergencySetpoint, "priority", params.EmergencySetpointPriority, True)
@@ -248,10 +248,10 @@ Partial Public Class VeltaLiaNiagaraXmlFile
 
         '----------------------------------------------------------------------------
         '----------------------------------------------------------------------------
-        Public Overloads Shared Function CreateBinaryOutputNode(ByVal xmlParent As Xml.XmlElement, _
-                ByVal params As BinaryOutputParams, ByRef xmlProperties As Xml.XmlElement) As Xml.XmlElement
+        Public Overloads Shared Function CreateBinaryOutputNode(ByVal xmlParent As Global.System.Xml.XmlElement, _
+                ByVal params As BinaryOutputParams, ByRef xmlProperties As Global.System.Xml.XmlElement) As Global.System.Xml.XmlElement
 
-            Dim xmlNode As Xml.XmlElement = CreateNode(xmlParent, params, xmlProperties)
+            Dim xmlNode As Global.System.Xml.XmlElement = CreateNode(xmlParent, params, xmlProperties)
 
             '------------------------------------------------------------------------
             ' Setpoint commandTag entries
@@ -264,7 +264,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
             '    <emergencyInactive>   command tag name
             '    <emergencyAuto>       command tag name
             '------------------------------------------------------------------------
-            Dim xmlCommandTags As Xml.XmlElement = CreateChildElementNode(xmlProperties, "commandTags")
+            Dim xmlCommandTags As Global.System.Xml.XmlElement = CreateChildElementNode(xmlProperties, "commandTags")
 
             ' All six tags are written on every call, including ones left as String.Empty.
             SetChildNodeText(xmlCommandTags, "manualActive", params.CommandTagManualActive, True)
@@ -280,7 +280,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
             If params.ManualSetpointValue.HasValue Then
                 ' Binary outputs use manualCommand and emergencyCommand as element names, where
                 ' analog outputs use manualSetpoint and emergencySetpoint.
-                Dim xmlManualSetpoint As Xml.XmlElement = CreateChildElementNode(xmlProperties, "manualCommand")
+                Dim xmlManualSetpoint As Global.System.Xml.XmlElement = CreateChildElementNode(xmlProperties, "manualCommand")
                 ' A Nullable(Of Boolean) with a value formats as that value, so True becomes
                 ' "true" after ToLower.
                 SetChildNodeText(xmlManualSetpoint, "value", params.ManualSetpointValue.ToString.ToLower, True)
@@ -292,7 +292,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
             ' Emergency setpoint
             '----------------------------------------------------------------------------
             If params.EmergencySetpointValue.HasValue Then
-                Dim xmlEmergencySetpoint As Xml.XmlElement = CreateChildElementNode(xmlProperties, "emergencyCommand")
+                Dim xmlEmergencySetpoint As Global.System.Xml.XmlElement = CreateChildElementNode(xmlProperties, "emergencyCommand")
                 SetChildNodeText(xmlEmergencySetpoint, "value", params.EmergencySetpointValue.ToString.ToLower, True)
                 SetChildNodeText(xmlEmergencySetpoint, "auto", params.EmergencySetpointAuto.ToString.ToLower, True)
                 SetChildNodeText(xmlEmergencySetpoint, "priority", params.EmergencySetpointPriority, True)
@@ -324,16 +324,16 @@ Partial Public Class VeltaLiaNiagaraXmlFile
         '    </node>
         '
         '-------------------------------------------------------------------------------
-        Public Overloads Shared Sub CreateBlockOutputNode(ByVal xmlParent As Xml.XmlElement, ByVal strBlockType As String, _
+        Public Overloads Shared Sub CreateBlockOutputNode(ByVal xmlParent As Global.System.Xml.XmlElement, ByVal strBlockType As String, _
                                                 ByVal intInstance As Integer, ByVal intX As Integer, ByVal intY As Integer)
             ' Every new element must be created by the document that owns xmlParent.
             ' XmlNode.AppendChild throws when given a node from a different document.
-            Dim xmlDoc As Xml.XmlDocument = xmlParent.OwnerDocument
-            Dim xmlProperties As Xml.XmlElement = Nothing
+            Dim xmlDoc As Global.System.Xml.XmlDocument = xmlParent.OwnerDocument
+            Dim xmlProperties As Global.System.Xml.XmlElement = Nothing
             ' The name is the block type followed directly by the instance, with no separator.
             ' "Pump" with instance 2 gives "BlockOutput_Pump2". "Pump1" with instance 2 and "Pump"
             ' with instance 12 both give "BlockOutput_Pump12".
-            Dim xmlNode As Xml.XmlElement = CreateNode(xmlParent, _
+            Dim xmlNode As Global.System.Xml.XmlElement = CreateNode(xmlParent, _
                 "BlockOutput_" & strBlockType & intInstance.ToString, _
                 "tridiumx.ibsAsd.devices.BlockOutput", "ibsAsd", intX, intY, "", xmlProperties)
             ' xmlProperties is Nothing until CreateNode fills it. Everything below depends on that
@@ -343,7 +343,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
 
             ' outputSelect is appended after blockType and instance, so it follows them in the
             ' same order as the example above.
-            Dim xmlOutputSelect As Xml.XmlElement = xmlDoc.CreateElement("outputSelect")
+            Dim xmlOutputSelect As Global.System.Xml.XmlElement = xmlDoc.CreateElement("outputSelect")
             xmlProperties.AppendChild(xmlOutputSelect)
 
             ' The property path is written empty here. blockType is repeated inside outputSelect
@@ -484,23 +484,23 @@ Partial Public Class VeltaLiaNiagaraXmlFile
 
         '-----------------------------------------------------------------------
         '-----------------------------------------------------------------------
-        Public Shared Function CreateGxPage(ByVal xmlParent As Xml.XmlElement, ByVal params As GxPageNodeParams, Optional ByRef xmlProperties As Xml.XmlElement = Nothing) As Xml.XmlElement
+        Public Shared Function CreateGxPage(ByVal xmlParent As Global.System.Xml.XmlElement, ByVal params As GxPageNodeParams, Optional ByRef xmlProperties As Global.System.Xml.XmlElement = Nothing) As Global.System.Xml.XmlElement
             ' xmlProperties is optional here. A caller that omits it cannot add properties to the
             ' page afterwards.
-            Dim xmlNode As Xml.XmlElement = CreateNode(xmlParent, params, xmlProperties)
+            Dim xmlNode As Global.System.Xml.XmlElement = CreateNode(xmlParent, params, xmlProperties)
             Return xmlNode
         End Function
 
         '-----------------------------------------------------------------------
         '-----------------------------------------------------------------------
-        Public Shared Function CreateGxImage(ByVal xmlParent As Xml.XmlElement, ByVal params As GxImageParams, Optional ByRef xmlProperties As Xml.XmlElement = Nothing) As Xml.XmlElement
-            Dim xmlNode As Xml.XmlElement = CreateNode(xmlParent, params, xmlProperties)
+        Public Shared Function CreateGxImage(ByVal xmlParent As Global.System.Xml.XmlElement, ByVal params As GxImageParams, Optional ByRef xmlProperties As Global.System.Xml.XmlElement = Nothing) As Global.System.Xml.XmlElement
+            Dim xmlNode As Global.System.Xml.XmlElement = CreateNode(xmlParent, params, xmlProperties)
 
             '-----------------------------------------------------------------------
             ' Image properties
             '-----------------------------------------------------------------------
             If Not params.ImageUrl = String.Empty Then
-                Dim xmlImage As Xml.XmlElement = CreateChildElementNode(xmlProperties, "image")
+                Dim xmlImage As Global.System.Xml.XmlElement = CreateChildElementNode(xmlProperties, "image")
                 CreateChildElementNode(xmlImage, "url").InnerText = params.ImageUrl
             End If
 
@@ -511,7 +511,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
                 ' hyperlinkOnClick and hyperlinkUrl are written together, and only when a
                 ' hyperlink URL is set.
                 CreateChildElementNode(xmlProperties, "hyperlinkOnClick").InnerText = "url"
-                Dim xmlHyperlinkUrl As Xml.XmlElement = CreateChildElementNode(xmlProperties, "hyperlinkUrl")
+                Dim xmlHyperlinkUrl As Global.System.Xml.XmlElement = CreateChildElementNode(xmlProperties, "hyperlinkUrl")
                 CreateChildElementNode(xmlHyperlinkUrl, "url").InnerText = params.HyperlinkUrl
             End If
 
@@ -550,9 +550,9 @@ Partial Public Class VeltaLiaNiagaraXmlFile
         '    </node>                           c
         ' 
         '------------------------------------------------------------------------------------------------------------------------
-        Public Overloads Shared Function CreateGxBooleanObject(ByVal xmlGxPage As Xml.XmlElement, ByVal strNodeName As String, _
+        Public Overloads Shared Function CreateGxBooleanObject(ByVal xmlGxPage As Global.System.Xml.XmlElement, ByVal strNodeName As String, _
                 ByVal intX As Integer, ByVal intY As Integer, ByVal intWidth As Integer, ByVal intHeight As Integer, _
-                ByVal strImageActiveUrl As String, ByVal strImageInactiveUrl As String, ByRef xmlProperties As Xml.XmlElement) As Xml.XmlElement
+                ByVal strImageActiveUrl As String, ByVal strImageInactiveUrl As String, ByRef xmlProperties As Global.System.Xml.XmlElement) As Global.System.Xml.XmlElement
             ' The release always comes from ModuleReleaseVersions.GetDefaults, never from a
             ' particular station.
             Dim strCoreRuntimeRelease As String = ModuleReleaseVersions.GetDefaults.coreRuntime
@@ -560,7 +560,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
             ' The node is built by hand here rather than through CreateNode. Its position and size
             ' are written only as child elements of properties, not as attributes of the node
             ' element.
-            Dim xmlNode As Xml.XmlElement = CreateChildElementNode(xmlGxPage, "node")
+            Dim xmlNode As Global.System.Xml.XmlElement = CreateChildElementNode(xmlGxPage, "node")
             SetAttributeValue(xmlNode, "name", strNodeName, True)
             SetAttributeValue(xmlNode, "class", "tridium.gx.GxBoolean", True)
             SetAttributeValue(xmlNode, "module", "coreRuntime", True)
@@ -576,7 +576,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
             '    <y>-70</y>               c
             '   </position>	               c
             '---------------------------------------------------------------------
-            Dim xmlPosition As Xml.XmlElement = CreateChildElementNode(xmlProperties, "position")
+            Dim xmlPosition As Global.System.Xml.XmlElement = CreateChildElementNode(xmlProperties, "position")
             CreateChildElementNode(xmlPosition, "x").InnerText = intX.ToString
             CreateChildElementNode(xmlPosition, "y").InnerText = intY.ToString
 
@@ -586,7 +586,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
             '    <height>29</height>      c
             '   </size>                    c
             '---------------------------------------------------------------------
-            Dim xmlSize As Xml.XmlElement = CreateChildElementNode(xmlProperties, "size")
+            Dim xmlSize As Global.System.Xml.XmlElement = CreateChildElementNode(xmlProperties, "size")
             CreateChildElementNode(xmlSize, "width").InnerText = intWidth.ToString
             CreateChildElementNode(xmlSize, "height").InnerText = intHeight.ToString
 
@@ -597,7 +597,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
             '---------------------------------------------------------------------
             If Not strImageActiveUrl = String.Empty Then
                 ' An empty URL leaves out the whole activeImage element, not just its url.
-                Dim xmlActiveImage As Xml.XmlElement = CreateChildElementNode(xmlProperties, "activeImage")
+                Dim xmlActiveImage As Global.System.Xml.XmlElement = CreateChildElementNode(xmlProperties, "activeImage")
                 CreateChildElementNode(xmlActiveImage, "url").InnerText = strImageActiveUrl
             End If
 
@@ -608,7 +608,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
             '---------------------------------------------------------------------
             If Not strImageInactiveUrl = String.Empty Then
                 ' An empty URL leaves out the whole inactiveImage element, not just its url.
-                Dim xmlInactiveImage As Xml.XmlElement = CreateChildElementNode(xmlProperties, "inactiveImage")
+                Dim xmlInactiveImage As Global.System.Xml.XmlElement = CreateChildElementNode(xmlProperties, "inactiveImage")
                 CreateChildElementNode(xmlInactiveImage, "url").InnerText = strImageInactiveUrl
             End If
 
@@ -655,13 +655,13 @@ Partial Public Class VeltaLiaNiagaraXmlFile
         '	</node>                    c
         '
         '-----------------------------------------------------------------------------
-        Public Shared Function CreateGxFloatObject(ByVal xmlGxPage As Xml.XmlElement, _
-                            ByVal params As GxFloatParams, ByRef xmlProperties As Xml.XmlElement) As Xml.XmlElement
-            Dim xmlNode As Xml.XmlElement = CreateNode(xmlGxPage, params, xmlProperties)
+        Public Shared Function CreateGxFloatObject(ByVal xmlGxPage As Global.System.Xml.XmlElement, _
+                            ByVal params As GxFloatParams, ByRef xmlProperties As Global.System.Xml.XmlElement) As Global.System.Xml.XmlElement
+            Dim xmlNode As Global.System.Xml.XmlElement = CreateNode(xmlGxPage, params, xmlProperties)
             ' The ranges are placed under properties/ranges/set, the nesting shown in the example
             ' above.
-            Dim xmlRanges As Xml.XmlElement = FindChildElementByName(xmlProperties, "ranges", True)
-            Dim xmlSet As Xml.XmlElement = FindChildElementByName(xmlRanges, "set", True)
+            Dim xmlRanges As Global.System.Xml.XmlElement = FindChildElementByName(xmlProperties, "ranges", True)
+            Dim xmlSet As Global.System.Xml.XmlElement = FindChildElementByName(xmlRanges, "set", True)
 
             '------------------------------------------------------------------------------------------
             ' Add sensor ranges
@@ -683,7 +683,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
             '
             '------------------------------------------------------------------------------------------
             For Each gxRange As GxFloatParams.GxFloatRange In params.Ranges
-                Dim xmlGxRangeType As Xml.XmlElement = CreateChildElementNode(xmlSet, "GxRangeType")
+                Dim xmlGxRangeType As Global.System.Xml.XmlElement = CreateChildElementNode(xmlSet, "GxRangeType")
                 ' Double.ToString drops a trailing zero fraction, so 60.0 is written as "60", not
                 ' the "60.0" in the example.
                 SetChildNodeText(xmlGxRangeType, "low", gxRange.Low.ToString, True)
@@ -696,7 +696,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
                 End If
 
                 If Not gxRange.ImageUrl = String.Empty Then
-                    Dim xmlImage As Xml.XmlElement = CreateChildElementNode(xmlGxRangeType, "image")
+                    Dim xmlImage As Global.System.Xml.XmlElement = CreateChildElementNode(xmlGxRangeType, "image")
                     CreateChildElementNode(xmlImage, "url").InnerText = gxRange.ImageUrl
                 End If
             Next
@@ -738,9 +738,9 @@ Partial Public Class VeltaLiaNiagaraXmlFile
         '		</properties>
         '	</node>
         '-----------------------------------------------------------------------
-        Public Shared Function CreateGxBarGraphObject(ByVal xmlGxPage As Xml.XmlElement, _
-                            ByVal params As GxBarGraphParams, ByRef xmlProperties As Xml.XmlElement) As Xml.XmlElement
-            Dim xmlNode As Xml.XmlElement = Node.CreateNode(xmlGxPage, params, xmlProperties)
+        Public Shared Function CreateGxBarGraphObject(ByVal xmlGxPage As Global.System.Xml.XmlElement, _
+                            ByVal params As GxBarGraphParams, ByRef xmlProperties As Global.System.Xml.XmlElement) As Global.System.Xml.XmlElement
+            Dim xmlNode As Global.System.Xml.XmlElement = Node.CreateNode(xmlGxPage, params, xmlProperties)
 
             ' All three colors are passed even when left as Color.Empty. Unlike the range colors
             ' in CreateGxFloatObject, nothing is checked here.
@@ -792,9 +792,9 @@ Partial Public Class VeltaLiaNiagaraXmlFile
         '-----------------------------------------------------------------------
         'GxText5
         '-----------------------------------------------------------------------
-        Public Overloads Shared Function CreateGxTextObject(ByVal xmlGxPage As Xml.XmlElement, _
-                            ByVal params As GxTextParams, ByRef xmlProperties As Xml.XmlElement) As Xml.XmlElement
-            Dim xmlNode As Xml.XmlElement = Node.CreateNode(xmlGxPage, params, xmlProperties)
+        Public Overloads Shared Function CreateGxTextObject(ByVal xmlGxPage As Global.System.Xml.XmlElement, _
+                            ByVal params As GxTextParams, ByRef xmlProperties As Global.System.Xml.XmlElement) As Global.System.Xml.XmlElement
+            Dim xmlNode As Global.System.Xml.XmlElement = Node.CreateNode(xmlGxPage, params, xmlProperties)
 
             '----------------------------------------------------------------------------
             ' Text and Font
@@ -844,12 +844,12 @@ Partial Public Class VeltaLiaNiagaraXmlFile
         '------------------------------------------------------------------------------------------------------------------------
         ' Adds a text node
         '------------------------------------------------------------------------------------------------------------------------
-        Public Overloads Shared Function CreateGxTextObject(ByVal xmlGxPage As Xml.XmlElement, ByVal strNodeName As String, _
+        Public Overloads Shared Function CreateGxTextObject(ByVal xmlGxPage As Global.System.Xml.XmlElement, ByVal strNodeName As String, _
                                                 ByVal intX As Integer, ByVal intY As Integer, ByVal intWidth As Integer, ByVal intHeight As Integer, _
-                                                ByVal strText As String, ByRef xmlProperties As Xml.XmlElement) As Xml.XmlElement
+                                                ByVal strText As String, Optional ByRef xmlProperties As Global.System.Xml.XmlElement = Nothing) As Global.System.Xml.XmlElement
             ' Goes through the sized constructor, so width and height are always passed on.
             Dim params As New GxTextParams(strNodeName, intX, intY, intWidth, intHeight, strText)
-            Dim xmlNode As Xml.XmlElement = CreateGxTextObject(xmlGxPage, params, xmlProperties)
+            Dim xmlNode As Global.System.Xml.XmlElement = CreateGxTextObject(xmlGxPage, params, xmlProperties)
             Return xmlNode
         End Function
 
@@ -968,12 +968,12 @@ Partial Public Class VeltaLiaNiagaraXmlFile
 
         '--------------------------------------------------------
         '--------------------------------------------------------
-        Public Shared Function CreateAnalogLog(ByVal xmlParent As Xml.XmlElement, _
-                                                ByVal params As LogParams, ByRef xmlProperties As Xml.XmlElement) As Xml.XmlElement
+        Public Shared Function CreateAnalogLog(ByVal xmlParent As Global.System.Xml.XmlElement, _
+                                                ByVal params As LogParams, ByRef xmlProperties As Global.System.Xml.XmlElement) As Global.System.Xml.XmlElement
             ' Overwrites whatever Class the caller put in params. It is assigned before CreateNode
             ' is handed params, so the node is always built as an analog log.
             params.Class = "tridium.apps.AnalogLogNode"
-            Dim xmlNode As Xml.XmlElement = Node.CreateNode(xmlParent, params, xmlProperties)
+            Dim xmlNode As Global.System.Xml.XmlElement = Node.CreateNode(xmlParent, params, xmlProperties)
 
             '----------------------------------------------------------------------------
             ' Set the collection mode default to interval
@@ -997,12 +997,12 @@ Partial Public Class VeltaLiaNiagaraXmlFile
 
         '--------------------------------------------------------
         '--------------------------------------------------------
-        Public Shared Function CreateBinaryLog(ByVal xmlParent As Xml.XmlElement, _
-                                                ByVal params As LogParams, ByRef xmlProperties As Xml.XmlElement) As Xml.XmlElement
+        Public Shared Function CreateBinaryLog(ByVal xmlParent As Global.System.Xml.XmlElement, _
+                                                ByVal params As LogParams, ByRef xmlProperties As Global.System.Xml.XmlElement) As Global.System.Xml.XmlElement
             ' Overwrites the caller's Class before CreateNode runs, the same way CreateAnalogLog
             ' does.
             params.Class = "tridium.apps.BinaryLogNode"
-            Dim xmlNode As Xml.XmlElement = Node.CreateNode(xmlParent, params, xmlProperties)
+            Dim xmlNode As Global.System.Xml.XmlElement = Node.CreateNode(xmlParent, params, xmlProperties)
 
             '----------------------------------------------------------------------------
             ' Set the collection mode default to COV
@@ -1024,12 +1024,12 @@ Partial Public Class VeltaLiaNiagaraXmlFile
 
         '--------------------------------------------------------
         '--------------------------------------------------------
-        Public Shared Function CreateMultistateLog(ByVal xmlParent As Xml.XmlElement, _
-                                                ByVal params As LogParams, ByRef xmlProperties As Xml.XmlElement) As Xml.XmlElement
+        Public Shared Function CreateMultistateLog(ByVal xmlParent As Global.System.Xml.XmlElement, _
+                                                ByVal params As LogParams, ByRef xmlProperties As Global.System.Xml.XmlElement) As Global.System.Xml.XmlElement
             ' Overwrites the caller's Class before CreateNode runs, the same way CreateAnalogLog
             ' does.
             params.Class = "tridium.apps.MultistateLogNode"
-            Dim xmlNode As Xml.XmlElement = Node.CreateNode(xmlParent, params, xmlProperties)
+            Dim xmlNode As Global.System.Xml.XmlElement = Node.CreateNode(xmlParent, params, xmlProperties)
 
             '----------------------------------------------------------------------------
             ' Set the collection mode default to interval

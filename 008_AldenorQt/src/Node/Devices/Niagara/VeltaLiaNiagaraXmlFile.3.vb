@@ -24,14 +24,14 @@ Partial Public Class VeltaLiaNiagaraXmlFile
         ''' Collects every "node" element of class tridium.apps.ProgramNode below xmlRoot, in
         ''' document order. Returns an empty list when none are found.
         ''' </summary>
-        Public Shared Function GetProgramObjectNodes(ByVal xmlRoot As Xml.XmlElement) As List(Of Xml.XmlElement)
-            Dim listNodes As New List(Of Xml.XmlElement)
+        Public Shared Function GetProgramObjectNodes(ByVal xmlRoot As Global.System.Xml.XmlElement) As List(Of Global.System.Xml.XmlElement)
+            Dim listNodes As New List(Of Global.System.Xml.XmlElement)
             GetProgramObjectNodes(xmlRoot, listNodes, 0)
             Return listNodes
         End Function
 
-        Private Shared Sub GetProgramObjectNodes(ByVal xmlNode As Xml.XmlElement, ByVal listNodes As List(Of Xml.XmlElement), ByVal intIndent As Integer)
-            Dim xmlChildNode As Xml.XmlElement
+        Private Shared Sub GetProgramObjectNodes(ByVal xmlNode As Global.System.Xml.XmlElement, ByVal listNodes As List(Of Global.System.Xml.XmlElement), ByVal intIndent As Integer)
+            Dim xmlChildNode As Global.System.Xml.XmlElement
             Dim strNodeClass As String
 
             For Each xmlChildNode In SwXml.GetChildElements(xmlNode)

@@ -278,7 +278,7 @@ Namespace Node.Devices.Niagara
                     Select Case sdt
                         Case VeltaLiaAsdDeviceType.Sgm2
                             Return 864
-                        Case VeltaLiaAsdDeviceType.Mn2k
+                        Case VeltaLiaAsdDeviceType.Mn
                             Return 400
                         Case VeltaLiaAsdDeviceType.Flow2
                             Return 592

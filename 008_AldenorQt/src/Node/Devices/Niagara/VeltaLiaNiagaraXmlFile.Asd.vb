@@ -16,19 +16,19 @@ Partial Public Class VeltaLiaNiagaraXmlFile
 
     ' Use class name to order by type
     Public Class AsdDeviceNodeComparer
-      Implements IComparer(Of Xml.XmlElement)
+      Implements IComparer(Of Global.System.Xml.XmlElement)
 
-      Public Function Compare(ByVal x As Xml.XmlElement, ByVal y As Xml.XmlElement) As Integer Implements IComparer(Of System.Xml.XmlElement).Compare
+      Public Function Compare(ByVal x As Global.System.Xml.XmlElement, ByVal y As Global.System.Xml.XmlElement) As Integer Implements IComparer(Of System.Xml.XmlElement).Compare
         ' The sign is inverted relative to SwInteger.CompareBad on the two compare values.
         Compare = -SwInteger.CompareBad(CompareValue(x), CompareValue(y))
       End Function
 
 
-      Public Function CompareValue(ByVal x As Xml.XmlElement) As Integer
+      Public Function CompareValue(ByVal x As Global.System.Xml.XmlElement) As Integer
         Dim strClass As String
         Dim intAddress As Integer
         Dim intCompareValue As Integer
-        Dim xmlProperties As Xml.XmlElement
+        Dim xmlProperties As Global.System.Xml.XmlElement
 
         ' Assigned address is not accessible until after the devices are moved
         strClass = Node.GetClass(x)

@@ -17,7 +17,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
          End Sub
       End Class
 
-      Public Shared Function CreateContainerNode(ByVal xmlParent As XmlElement, ByVal params As ContainerNodeParams, ByRef xmlProperties As XmlElement) As XmlElement
+      Public Shared Function CreateContainerNode(ByVal xmlParent As XmlElement, ByVal params As ContainerNodeParams, Optional ByRef xmlProperties As XmlElement = Nothing) As XmlElement
          ' This code checks first to see if the node exists.  If it exists, return it.  Otherwise, create the node, plus a properties child for it.
          Dim xmlDoc As XmlDocument = xmlParent.OwnerDocument
          ' An existing child whose "name" matches is returned as is. In that case xmlProperties is
@@ -65,7 +65,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
                   Return EnsureNodeExistsAsContainers(xmlNewParent, strNodeNames, intIndex + 1, dictCursors)
                Else
                   ' We need to create the node
-                  Dim cursor As Types.SwCursor = dictCursors.GetCursor(Node.GetSwid(xmlNode), Nothing)
+                  Dim cursor As Global.Aldenor.Types.SwCursor = dictCursors.GetCursor(Node.GetSwid(xmlNode), Nothing)
                   Dim params As New ContainerNodeParams(strNodeNames(intIndex + 1), cursor.XInt, cursor.YInt)
                   xmlNewParent = CreateContainerNode(xmlNode, params, Nothing)
                   cursor.MoveNext()

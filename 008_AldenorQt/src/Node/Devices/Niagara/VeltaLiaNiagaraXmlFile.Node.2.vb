@@ -38,7 +38,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
       ''' The walk is depth-first, and a match is added before its own descendants, which are
       ''' searched too. A passed-in list is appended to and returned.
       ''' </summary>
-      Public Shared Function FindChildNodesByClass(ByVal xmlParent As XmlElement, ByVal strClassName As String, ByVal boolRecurse As Boolean, Optional ByVal listElements As List(Of XmlElement) = Nothing) As List(Of XmlElement)
+      Public Shared Function FindChildNodesByClass(ByVal xmlParent As XmlElement, ByVal strClassName As String, Optional ByVal boolRecurse As Boolean = True, Optional ByVal listElements As List(Of XmlElement) = Nothing) As List(Of XmlElement)
          If listElements Is Nothing Then
             listElements = New List(Of XmlElement)
          End If

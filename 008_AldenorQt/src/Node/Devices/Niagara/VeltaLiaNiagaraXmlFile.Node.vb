@@ -257,7 +257,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
             SwXml.SetChildNodeText(xmlActiveInactiveText, "inactive", strInactiveText, True)
         End Sub
 
-        Public Shared Sub SetMultistateValues(ByVal xmlProperties As System.Xml.XmlElement, ByVal listValues As Types.SwMultistateValueList)
+        Public Shared Sub SetMultistateValues(ByVal xmlProperties As System.Xml.XmlElement, ByVal listValues As SwMultistateValueList)
             Dim xmlStateText As System.Xml.XmlElement = SwXml.FindChildElementByName(xmlProperties, "stateText", False)
             If xmlStateText Is Nothing Then
                 xmlStateText = SwXml.CreateChildElementNode(xmlProperties, "stateText")

@@ -213,7 +213,7 @@ Namespace Node.Devices.Niagara
                     If mvarNiagaraXmlFragmentList Is Nothing Then
                         Dim strError As String = String.Empty
                         Dim strFileName As String = "Niagara Xml Fragments.xml"
-                        Dim xmlDoc As XmlDocument = Types.SwReflection.GetAssemblyResourceAsXmlDocument(System.Reflection.Assembly.GetCallingAssembly, strFileName, strError)
+                        Dim xmlDoc As XmlDocument = Global.Aldenor.Types.SwReflection.GetAssemblyResourceAsXmlDocument(System.Reflection.Assembly.GetCallingAssembly, strFileName, strError)
                         If strError <> String.Empty Then Throw New Exception("Unable to load Xml Fragment list from resource " & strFileName)
                         mvarNiagaraXmlFragmentList = xmlDoc.DocumentElement
                     End If
@@ -264,7 +264,7 @@ Namespace Node.Devices.Niagara
                 Dim strError As String = String.Empty
                 ' Files under 1,000,000 by FileSize are cleaned in memory with regular
                 ' expressions; larger ones take the streaming path.
-                If IO.SwFile.FileSize(strXmlFileName) < 1000000 Then
+                If SwFile.FileSize(strXmlFileName) < 1000000 Then
                     strError = CleanXmlFile1(strXmlFileName, strSaveAsXmlFileName)
                     If strError <> String.Empty Then Return strError
                 Else
@@ -279,7 +279,7 @@ Namespace Node.Devices.Niagara
                 Dim strNewLine As String = String.Empty
                 Dim strPattern As String = String.Empty
                 If strSaveAsXmlFileName = String.Empty Then strSaveAsXmlFileName = strXmlFileName
-                strNewLine = IO.SwFile.FileReadAll(strXmlFileName, strError)
+                strNewLine = SwFile.FileReadAll(strXmlFileName, strError)
                 If strError <> String.Empty Then Return strError
                 ' True leaves out "properties", so only the fix-list elements are collapsed here.
                 Dim dictStripEle As Dictionary(Of String, Boolean) = CleanXmlFileEmptyElements(True)
@@ -291,7 +291,7 @@ Namespace Node.Devices.Niagara
                 strPattern = "\<portInfo radix=""16""\>\s+\<\/portInfo\>"
                 strNewLine = Regex.Replace(strNewLine, strPattern, "<portInfo radix=""16""></portInfo>")
                 strNewLine = CleanLineForBadSymbols(strNewLine)
-                strError = IO.SwFile.FileWriteAll(strSaveAsXmlFileName, strNewLine)
+                strError = SwFile.FileWriteAll(strSaveAsXmlFileName, strNewLine)
                 If strError <> String.Empty Then Return strError
                 Return strError
             End Function
@@ -401,7 +401,7 @@ Namespace Node.Devices.Niagara
                     If boolIsRenamed Then
                         ' Runs only when writing over the source file, after the temp file is
                         ' complete.
-                        IO.SwFile.FileRename(strWriteToFileName, strSaveAsXmlFileName, True)
+                        SwFile.FileRename(strWriteToFileName, strSaveAsXmlFileName, True)
                     End If
                 Catch ex As Exception
                     strError = ex.Message
@@ -541,7 +541,7 @@ Namespace Node.Devices.Niagara
                     boolUpdated = True
                     ' On a match, the result keeps or drops the leading slash the same way the
                     ' input did.
-                    If boolStartedWithSlash Then Return StrEnsurePrefix(strNewSwidOfMovedNode, "/") Else Return Types.SwString.StrEnsureNoPrefix(strNewSwidOfMovedNode, "/")
+                    If boolStartedWithSlash Then Return StrEnsurePrefix(strNewSwidOfMovedNode, "/") Else Return Global.Aldenor.Types.SwString.StrEnsureNoPrefix(strNewSwidOfMovedNode, "/")
                 Else
                     boolUpdated = False
                     Return strSwid

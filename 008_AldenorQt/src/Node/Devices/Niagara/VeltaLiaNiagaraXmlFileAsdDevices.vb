@@ -9,14 +9,14 @@ Partial Public Class VeltaLiaNiagaraXmlFile
 
 
     Public Shared Sub PrepareAsdNetwork(ByVal stationUnc As VeltaLiaNiagaraStationManager, ByVal boolCreatePsi As Boolean, ByVal intServiceId As Integer)
-      Dim xmlPsi As Xml.XmlElement
+      Dim xmlPsi As Global.System.Xml.XmlElement
 
       ' The network is created only once per service id. Later calls reuse it and only resize it
       ' or add the PSI.
       If stationUnc.XmlIbsAsdNetwork(intServiceId) Is Nothing Then
         ' Service id 0 gets the name "IbsAsdNetwork". Every non-zero id gets the same name,
         ' "IbsAsdNetwork_1".
-        stationUnc.XmlIbsAsdNetwork(intServiceId) = CreateAsdNetwork(stationUnc.XmlStation, "IbsAsdNetwork" & SwString.IIf(intServiceId = 0, String.Empty, "_1"), 10, 10, intServiceId)
+        stationUnc.XmlIbsAsdNetwork(intServiceId) = CreateAsdNetwork(stationUnc.XmlStation, "IbsAsdNetwork" & Global.Aldenor.Types.SwString.IIf(intServiceId = 0, String.Empty, "_1"), 10, 10, intServiceId)
       End If
 
       ' Always resize to avoid increasing to an unnecessarily large size
@@ -38,13 +38,13 @@ Partial Public Class VeltaLiaNiagaraXmlFile
 
 #Region " Asd Network Containers "
 
-    Public Shared Function CreateAsdNetwork(ByVal xmlParent As Xml.XmlElement, ByVal strNodeName As String, ByVal intX As Integer, ByVal intY As Integer, ByVal intServiceId As Integer) As Xml.XmlElement
-      Dim xmlDoc As Xml.XmlDocument
+    Public Shared Function CreateAsdNetwork(ByVal xmlParent As Global.System.Xml.XmlElement, ByVal strNodeName As String, ByVal intX As Integer, ByVal intY As Integer, ByVal intServiceId As Integer) As Global.System.Xml.XmlElement
+      Dim xmlDoc As Global.System.Xml.XmlDocument
 
       xmlDoc = xmlParent.OwnerDocument
 
       ' Create the container node
-      Dim xmlNode As Xml.XmlElement = Nothing
+      Dim xmlNode As Global.System.Xml.XmlElement = Nothing
       ' The serviceId text goes into the element that CreateNode hands back through xmlNode, not
       ' into the returned container.
       CreateAsdNetwork = Node.CreateNode(xmlParent, strNodeName, "tridiumx.ibsAsd.containers.IbsAsdNetwork", "ibsAsd", intX, intY, "", xmlNode)
@@ -53,7 +53,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
     End Function
 
 
-    Public Shared Function CreateAsdDeviceBlock(ByVal strGcmBlockType As String, ByVal strAsdDeviceName As String, ByVal xmlParent As Xml.XmlElement, ByVal intX As Integer, ByVal intY As Integer, ByVal intDeviceAddress As Integer, ByVal intInnerXOffset As Integer, ByVal intInnerYOffset As Integer) As Xml.XmlElement
+    Public Shared Function CreateAsdDeviceBlock(ByVal strGcmBlockType As String, ByVal strAsdDeviceName As String, ByVal xmlParent As Global.System.Xml.XmlElement, ByVal intX As Integer, ByVal intY As Integer, ByVal intDeviceAddress As Integer, ByVal intInnerXOffset As Integer, ByVal intInnerYOffset As Integer) As Global.System.Xml.XmlElement
       ' Maps the GCM block type to a device type, then uses the typed overload.
       Return CreateAsdDeviceBlock(VeltaLiaAsdDeviceNode.GcmBlockTypeToAsdDeviceType(strGcmBlockType), strAsdDeviceName, xmlParent, intX, intY, intDeviceAddress, intInnerXOffset, intInnerYOffset)
     End Function
@@ -63,21 +63,21 @@ Partial Public Class VeltaLiaNiagaraXmlFile
     ''' Returns Nothing for any device type without a case here. Callers must check the result
     ''' before using it.
     ''' </summary>
-    Public Shared Function CreateAsdDeviceBlock(ByVal intAsdDeviceType As VeltaLiaAsdDeviceType, ByVal strAsdDeviceName As String, ByVal xmlParent As Xml.XmlElement, ByVal intX As Integer, ByVal intY As Integer, ByVal intDeviceAddress As Integer, ByVal intInnerXOffset As Integer, ByVal intInnerYOffset As Integer) As Xml.XmlElement
-      Dim xmlDeviceBlockNode As Xml.XmlElement = Nothing
+    Public Shared Function CreateAsdDeviceBlock(ByVal intAsdDeviceType As VeltaLiaAsdDeviceType, ByVal strAsdDeviceName As String, ByVal xmlParent As Global.System.Xml.XmlElement, ByVal intX As Integer, ByVal intY As Integer, ByVal intDeviceAddress As Integer, ByVal intInnerXOffset As Integer, ByVal intInnerYOffset As Integer) As Global.System.Xml.XmlElement
+      Dim xmlDeviceBlockNode As Global.System.Xml.XmlElement = Nothing
 
       Select Case intAsdDeviceType
-        Case VeltaLiaAsdDeviceType.GcmZone2
+        Case VeltaLiaAsdDeviceType.Zone2
           xmlDeviceBlockNode = CreateZone2Block(strAsdDeviceName, xmlParent, intX, intY, intDeviceAddress, intInnerXOffset, intInnerYOffset)
-        Case VeltaLiaAsdDeviceType.GcmPem
+        Case VeltaLiaAsdDeviceType.Pem
           xmlDeviceBlockNode = CreatePemBlock(strAsdDeviceName, xmlParent, intX, intY, intDeviceAddress, intInnerXOffset, intInnerYOffset)
-        Case VeltaLiaAsdDeviceType.GcmFlow2
+        Case VeltaLiaAsdDeviceType.Flow2
           xmlDeviceBlockNode = CreateFlow2Block(strAsdDeviceName, xmlParent, intX, intY, intDeviceAddress, intInnerXOffset, intInnerYOffset)
-        Case VeltaLiaAsdDeviceType.GcmMnFlow
+        Case VeltaLiaAsdDeviceType.MnFlow
           xmlDeviceBlockNode = CreateMnFlowBlock(strAsdDeviceName, xmlParent, intX, intY, intDeviceAddress, intInnerXOffset, intInnerYOffset)
-        Case VeltaLiaAsdDeviceType.GcmMN2k
+        Case VeltaLiaAsdDeviceType.Mn
           xmlDeviceBlockNode = CreateMN2kBlock(strAsdDeviceName, xmlParent, intX, intY, intDeviceAddress, intInnerXOffset, intInnerYOffset)
-        Case VeltaLiaAsdDeviceType.GcmLim
+        Case VeltaLiaAsdDeviceType.Lim
           xmlDeviceBlockNode = CreateLimBlock(strAsdDeviceName, xmlParent, intX, intY, intDeviceAddress, intInnerXOffset, intInnerYOffset)
         Case Else
           xmlDeviceBlockNode = Nothing
@@ -92,7 +92,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
     ''' LIM, the three GCM classes and SGRP2 are listed so they pass without moving anything. Any
     ''' other class hits Debugger.Break, which flags a device class this code does not yet handle.
     ''' </summary>
-    Public Shared Sub MoveAsdChildBlocks(ByVal xmlParent As Xml.XmlElement, ByVal intXOffset As Integer, ByVal intYOffset As Integer)
+    Public Shared Sub MoveAsdChildBlocks(ByVal xmlParent As Global.System.Xml.XmlElement, ByVal intXOffset As Integer, ByVal intYOffset As Integer)
       Dim strClass As String
 
       strClass = Node.GetClass(xmlParent)
@@ -124,14 +124,14 @@ Partial Public Class VeltaLiaNiagaraXmlFile
 
 #Region " Zone2 "
 
-    Public Shared Function CreateZone2Block(ByVal strAsdDeviceContainerName As String, ByVal xmlParent As Xml.XmlElement, ByVal intX As Integer, ByVal intY As Integer, ByVal intDeviceAddress As Integer, ByVal intInnerXOffset As Integer, ByVal intInnerYOffset As Integer) As Xml.XmlElement
-      Dim xmlDoc As Xml.XmlDocument
-      Dim xmlZ2 As Xml.XmlElement
+    Public Shared Function CreateZone2Block(ByVal strAsdDeviceContainerName As String, ByVal xmlParent As Global.System.Xml.XmlElement, ByVal intX As Integer, ByVal intY As Integer, ByVal intDeviceAddress As Integer, ByVal intInnerXOffset As Integer, ByVal intInnerYOffset As Integer) As Global.System.Xml.XmlElement
+      Dim xmlDoc As Global.System.Xml.XmlDocument
+      Dim xmlZ2 As Global.System.Xml.XmlElement
 
       xmlDoc = xmlParent.OwnerDocument
 
       ' Create the container node
-      Dim xmlNode As Xml.XmlElement = Nothing
+      Dim xmlNode As Global.System.Xml.XmlElement = Nothing
       xmlZ2 = Node.CreateNode(xmlParent, strAsdDeviceContainerName, "tridiumx.ibsAsd.devices.zone2.IbsAsdZone2", "ibsAsd", intX, intY, "", xmlNode)
       ' Same 1500 x 1500 size that PrepareAsdNetwork gives the network.
       Node.AppendSizeElement(xmlNode, 1500, 1500)
@@ -153,7 +153,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
     End Function
 
 
-    Public Shared Sub MoveZone2ChildBlocks(ByVal xmlParent As Xml.XmlElement, ByVal intXOffset As Integer, ByVal intYOffset As Integer)
+    Public Shared Sub MoveZone2ChildBlocks(ByVal xmlParent As Global.System.Xml.XmlElement, ByVal intXOffset As Integer, ByVal intYOffset As Integer)
       ' These names must match the children created in CreateZone2Block. MZ2Diag is left out, so
       ' it keeps its fixed position when the others move.
       Dim astrChildNames() As String = {"MZ2EmsAi", "MZ2EmsDi", "MZ2UiAv", "MZ2UiDv", "MZ2Outputs", "MZ2WindowAv", "MZ2WindowDv"}
@@ -165,14 +165,14 @@ Partial Public Class VeltaLiaNiagaraXmlFile
 
 #Region " PEM "
 
-    Public Shared Function CreatePemBlock(ByVal strAsdDeviceContainerName As String, ByVal xmlParent As Xml.XmlElement, ByVal intX As Integer, ByVal intY As Integer, ByVal intDeviceAddress As Integer, ByVal intInnerXOffset As Integer, ByVal intInnerYOffset As Integer) As Xml.XmlElement
-      Dim xmlDoc As Xml.XmlDocument
-      Dim xmlPemRoot As Xml.XmlElement
+    Public Shared Function CreatePemBlock(ByVal strAsdDeviceContainerName As String, ByVal xmlParent As Global.System.Xml.XmlElement, ByVal intX As Integer, ByVal intY As Integer, ByVal intDeviceAddress As Integer, ByVal intInnerXOffset As Integer, ByVal intInnerYOffset As Integer) As Global.System.Xml.XmlElement
+      Dim xmlDoc As Global.System.Xml.XmlDocument
+      Dim xmlPemRoot As Global.System.Xml.XmlElement
 
       xmlDoc = xmlParent.OwnerDocument
 
       ' Create the container node
-      Dim xmlNode As Xml.XmlElement = Nothing
+      Dim xmlNode As Global.System.Xml.XmlElement = Nothing
       xmlPemRoot = Node.CreateNode(xmlParent, strAsdDeviceContainerName, "tridiumx.ibsAsd.devices.pem.IbsAsdPEM", "ibsAsd", intX, intY, "", xmlNode)
       Node.AppendSizeElement(xmlNode, 1500, 1500)
       SwXml.AppendNamedNode(xmlNode, "deviceAddress", intDeviceAddress.ToString)
@@ -191,7 +191,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
     End Function
 
 
-    Public Shared Sub MovePemChildBlocks(ByVal xmlParent As Xml.XmlElement, ByVal intXOffset As Integer, ByVal intYOffset As Integer)
+    Public Shared Sub MovePemChildBlocks(ByVal xmlParent As Global.System.Xml.XmlElement, ByVal intXOffset As Integer, ByVal intYOffset As Integer)
       ' These names must match the children created in CreatePemBlock. PemDiag is left out, so it
       ' stays at 1328, 0.
       Dim astrChildNames() As String = {"PemEmsAi", "PemEmsDi", "PemInputOutput", "PemWindow"}

@@ -81,7 +81,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
 
 #Region " Methods "
 
-    Public Shared Function CreateStringLog(ByVal xmlParent As Xml.XmlElement, ByVal params As LogParams, ByRef xmlProperties As Xml.XmlElement) As Xml.XmlElement
+    Public Shared Function CreateStringLog(ByVal xmlParent As Global.System.Xml.XmlElement, ByVal params As LogParams, ByRef xmlProperties As Global.System.Xml.XmlElement) As Global.System.Xml.XmlElement
 
       ' This overwrites Class on the caller's params object.
       params.Class = "tridium.apps.StringLogNode"
@@ -101,10 +101,10 @@ Partial Public Class VeltaLiaNiagaraXmlFile
     End Function
 
 
-    Private Shared Sub AddLogProperties(ByVal xmlLogProperties As Xml.XmlElement, ByVal params As LogParams)
-      Dim xmlArchiveSetup As Xml.XmlElement
-      Dim xmlExecutionTime As Xml.XmlElement
-      Dim xmlTimeRange As Xml.XmlElement
+    Private Shared Sub AddLogProperties(ByVal xmlLogProperties As Global.System.Xml.XmlElement, ByVal params As LogParams)
+      Dim xmlArchiveSetup As Global.System.Xml.XmlElement
+      Dim xmlExecutionTime As Global.System.Xml.XmlElement
+      Dim xmlTimeRange As Global.System.Xml.XmlElement
 
       ' A buffer size of zero or less leaves bufferSize out of the XML.
       If params.BufferSize > 0 Then
@@ -135,8 +135,8 @@ Partial Public Class VeltaLiaNiagaraXmlFile
 
       If params.TimeRangeUse = True Then
         xmlTimeRange = SwXml.CreateChildElementNode(xmlLogProperties, "timeRange")
-        SwXml.SetChildNodeText(xmlTimeRange, "startTime", Types.SwDate.Format(params.TimeRangeStart, "hh:mm"), True)
-        SwXml.SetChildNodeText(xmlTimeRange, "endTime", Types.SwDate.Format(params.TimeRangeEnd, "hh:mm"), True)
+        SwXml.SetChildNodeText(xmlTimeRange, "startTime", Global.Aldenor.Types.SwDate.Format(params.TimeRangeStart, "hh:mm"), True)
+        SwXml.SetChildNodeText(xmlTimeRange, "endTime", Global.Aldenor.Types.SwDate.Format(params.TimeRangeEnd, "hh:mm"), True)
         ' The time range is always written as non-exclusive.
         SwXml.SetChildNodeText(xmlTimeRange, "exclusive", "false", True)
       End If
@@ -152,17 +152,17 @@ Partial Public Class VeltaLiaNiagaraXmlFile
 
     ' Prerequisite: Log has records in a table named strTableName
     ' Get reference to the first log record data node
-    Public Shared Function GetNotificationTableData(ByVal xmlNiagaraDoc As Xml.XmlDocument, ByVal strTableName As String) As Xml.XmlElement
+    Public Shared Function GetNotificationTableData(ByVal xmlNiagaraDoc As Global.System.Xml.XmlDocument, ByVal strTableName As String) As Global.System.Xml.XmlElement
       ' The path is station, services, NotificationService, properties, the named table, dxset,
       ' then rows. If any step is missing, the result is Nothing. The first two steps match on the
       ' name attribute, the rest on the element name.
-      Dim xmlStation As Xml.XmlElement
-      Dim xmlServicesContainer As Xml.XmlElement
-      Dim xmlNotificationService As Xml.XmlElement
-      Dim xmlNotificationServiceProperties As Xml.XmlElement
-      Dim xmlNotificationTable As Xml.XmlElement
-      Dim xmlDxSet As Xml.XmlElement
-      Dim xmlRowData As Xml.XmlElement
+      Dim xmlStation As Global.System.Xml.XmlElement
+      Dim xmlServicesContainer As Global.System.Xml.XmlElement
+      Dim xmlNotificationService As Global.System.Xml.XmlElement
+      Dim xmlNotificationServiceProperties As Global.System.Xml.XmlElement
+      Dim xmlNotificationTable As Global.System.Xml.XmlElement
+      Dim xmlDxSet As Global.System.Xml.XmlElement
+      Dim xmlRowData As Global.System.Xml.XmlElement
 
       xmlStation = Document.GetStationNode(xmlNiagaraDoc)
       If xmlStation Is Nothing Then Return Nothing
@@ -192,15 +192,15 @@ Partial Public Class VeltaLiaNiagaraXmlFile
     End Function
 
     ' Return timestamp of a log record
-    Public Shared Function GetTimestampFromLogRecord(ByVal xmlLogRecord As Xml.XmlElement) As Date
+    Public Shared Function GetTimestampFromLogRecord(ByVal xmlLogRecord As Global.System.Xml.XmlElement) As Date
       Return SwXml.GetChildNodeTextAsDate(xmlLogRecord, "tstamp")
     End Function
 
     ' Return reference to the logRecords node of a log or alarm buffer 
-    Public Shared Function GetDataNodeFromLog(ByVal xmlLogNode As Xml.XmlElement) As Xml.XmlElement
-      Dim xmlProperties As Xml.XmlElement
-      Dim xmlBuffer As Xml.XmlElement
-      Dim xmlLogRecords As Xml.XmlElement
+    Public Shared Function GetDataNodeFromLog(ByVal xmlLogNode As Global.System.Xml.XmlElement) As Global.System.Xml.XmlElement
+      Dim xmlProperties As Global.System.Xml.XmlElement
+      Dim xmlBuffer As Global.System.Xml.XmlElement
+      Dim xmlLogRecords As Global.System.Xml.XmlElement
 
       xmlProperties = SwXml.FindChildElementByName(xmlLogNode, "properties", False)
       If xmlProperties Is Nothing Then Return Nothing

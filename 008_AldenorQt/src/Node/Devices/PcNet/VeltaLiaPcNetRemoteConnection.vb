@@ -219,10 +219,10 @@ Namespace Node.Devices.PcNet
       ' RemoteConnectionType_ValueChanged.
       Select Case RemoteConnectionType.Value
 
-      Case VeltaLiaPcNetRemoteConnectionType.EthernetVpn
+      Case VeltaLiaPcNetRemoteConnectionType.VPN
         tabAutoGenerate.AddProperty(NodeProperties("VpnClient"), "Network")
         DevicePublicEthernetInterface.PopulateAutoGenerateTabOnNode(Me, tabAutoGenerate)
-      Case VeltaLiaPcNetRemoteConnectionType.DialUp
+      Case VeltaLiaPcNetRemoteConnectionType.Modem
         tabAutoGenerate.AddProperty(NodeProperties("PhoneNumber"), "Network")
         tabAutoGenerate.AddProperty(NodeProperties("BaudRate"), "Network")
       Case VeltaLiaPcNetRemoteConnectionType.CellularGPRS

@@ -10,5 +10,6 @@ Public Enum VeltaLiaPcNetRemoteConnectionType
     VPN
     [Modem]
     IP
+    CellularGPRS
 End Enum
 End Namespace

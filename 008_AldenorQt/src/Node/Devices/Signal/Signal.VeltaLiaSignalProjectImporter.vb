@@ -288,7 +288,7 @@ proc_exit:
             strSql = "DELETE FROM [" & strDestTableName & "]"
             cmdDest.ExecuteNonQuery(strSql, str)
             If str <> String.Empty Then
-                Return Types.SwString.StrSqlErrorMsg("Unable to clear table '" & strDestTableName & "'", str, strSql)
+                Return Global.Aldenor.Types.SwString.StrSqlErrorMsg("Unable to clear table '" & strDestTableName & "'", str, strSql)
             End If
 
             ' Open the Source Btrieve table.
@@ -344,12 +344,12 @@ proc_exit:
                         strFieldName = strFieldName.Substring(1)
                         ' "#" fields are parsed with SwInteger.Parse rather than CInt, so a text
                         ' field holding a number can be stored as a bare integer.
-                        Dim nIntFieldValue As Integer = Types.SwInteger.Parse(CStr(b.Field(strFieldName)), 0, "")
+                        Dim nIntFieldValue As Integer = Global.Aldenor.Types.SwInteger.Parse(CStr(b.Field(strFieldName)), 0, "")
                         strFinalFieldValue = nIntFieldValue.ToString
                     Else
                         ' Plain fields are trimmed and limited to 255 characters by StrSql before
                         ' being placed in the INSERT.
-                        strFinalFieldValue = Types.SwString.StrSql(CStr(b.Field(strFieldName)).Trim, 255)
+                        strFinalFieldValue = Global.Aldenor.Types.SwString.StrSql(CStr(b.Field(strFieldName)).Trim, 255)
                     End If
                     ' The value is appended exactly as produced, so each converter must return
                     ' text that is already valid in SQL.
@@ -361,7 +361,7 @@ proc_exit:
                 intRecordCount += 1
                 cmdDest.ExecuteNonQuery(sb.ToString, str)
                 If str <> String.Empty Then
-                    str = Types.SwString.StrSqlErrorMsg("Unable to insert record #" & intRecordCount.ToString, str, sb.ToString)
+                    str = Global.Aldenor.Types.SwString.StrSqlErrorMsg("Unable to insert record #" & intRecordCount.ToString, str, sb.ToString)
                     ' The Btrieve table is opened after the DELETE, so it is closed on the insert
                     ' failure path as well as at the end.
                     b.Close()
@@ -445,7 +445,7 @@ proc_exit:
             End Select
             ' Results are trimmed before StrSql. Only the baud branch returns early and skips this
             ' step.
-            Return Types.SwString.StrSql(str.Trim)
+            Return Global.Aldenor.Types.SwString.StrSql(str.Trim)
         End Function
 
 
@@ -479,7 +479,7 @@ proc_exit:
                         If astrParts.Length >= 3 Then str = astrParts(2)
                 End Select
             End If
-            Return Types.SwString.StrSql(str.Trim)
+            Return Global.Aldenor.Types.SwString.StrSql(str.Trim)
         End Function
 
 

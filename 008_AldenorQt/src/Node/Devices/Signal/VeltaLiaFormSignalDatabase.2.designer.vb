@@ -62,7 +62,7 @@ Partial Class VeltaLiaFormSignalDatabase
     Friend WithEvents chkGenerateGxPagesUpdateBlockDatabase As System.Windows.Forms.CheckBox
     Friend WithEvents chkGenerateGxPagesUnloadStations As System.Windows.Forms.CheckBox
     Friend WithEvents btnGenerateSignalClearPmGenFields As System.Windows.Forms.Button
-    Friend WithEvents btnExportToExcel As Windows.Forms.Button
-    Friend WithEvents spcProjectTree1 As Windows.Forms.SplitContainer
+    Friend WithEvents btnExportToExcel As Global.System.Windows.Forms.Button
+    Friend WithEvents spcProjectTree1 As Global.System.Windows.Forms.SplitContainer
 End Class
 End Namespace

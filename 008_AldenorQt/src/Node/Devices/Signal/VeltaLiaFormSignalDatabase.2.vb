@@ -143,13 +143,13 @@ Partial Public Class VeltaLiaFormSignalDatabase
         If Not SignalSystemNode.WasSignalFolderImported Then
             lblSigbackImportStatus.Text = "The Signal Backup HAS NOT BEEN imported"
             lblSigbackImportStatus.BackColor = Color.Gold
-            lblBlockDatabaseMessage.Text = Types.SwString.StrFindInsideDelimiters(DefaultText, "<NotImported>", "</NotImported>")
+            lblBlockDatabaseMessage.Text = Global.Aldenor.Types.SwString.StrFindInsideDelimiters(DefaultText, "<NotImported>", "</NotImported>")
             btnReimportSignalBackup.Visible = False
             grpImportSignalBackup.Enabled = True
         Else
             lblSigbackImportStatus.Text = "The Signal Backup HAS BEEN imported"
             lblSigbackImportStatus.BackColor = Color.LightGreen
-            lblBlockDatabaseMessage.Text = Types.SwString.StrFindInsideDelimiters(DefaultText, "<Imported>", "</Imported>")
+            lblBlockDatabaseMessage.Text = Global.Aldenor.Types.SwString.StrFindInsideDelimiters(DefaultText, "<Imported>", "</Imported>")
             btnReimportSignalBackup.Visible = True
             grpImportSignalBackup.Enabled = False
         End If
@@ -294,7 +294,7 @@ Partial Public Class VeltaLiaFormSignalDatabase
 
     End Function
 
-    Private Function ImportDsList() As Types.SwMessageCollection
+    Private Function ImportDsList() As Global.Aldenor.Types.SwMessageCollection
 
         ' The form's own connection is closed before the importer works on the database file by
         ' its path.
@@ -302,11 +302,11 @@ Partial Public Class VeltaLiaFormSignalDatabase
 
         Dim SourcePath As String = IO.SwFile.ApplicationPathWithTrailingSlash & "Resources\Databases\Signal DsList Import"
 
-        Dim MsgColl As Types.SwMessageCollection = New Types.SwMessageCollection
+        Dim MsgColl As Global.Aldenor.Types.SwMessageCollection = New Global.Aldenor.Types.SwMessageCollection
 
-        MsgColl.AddMessage("Starting Import from Btreive", Types.SwMessageType.Information, 0, 0)
+        MsgColl.AddMessage("Starting Import from Btreive", Global.Aldenor.Types.SwMessageType.Information, 0, 0)
         VeltaLiaSignalProjectImporter.ImportDsListFromBtrieve(SignalSystemNode.SignalFolderFullPath, SourcePath, SignalSystemNode.SignalDatabaseFullPath(), MsgColl)
-        MsgColl.AddMessage("Completed Import from Btreive", Types.SwMessageType.Information, 0, 0)
+        MsgColl.AddMessage("Completed Import from Btreive", Global.Aldenor.Types.SwMessageType.Information, 0, 0)
 
         Return MsgColl
 

@@ -267,7 +267,7 @@ Public Class VeltaLiaSignalDigitalBitmapImage
         ' n is the number of BestFit.
         Dim strDestFileName As String = "DigiBmp_" & SwFile.FileSpecWithoutExt(SourceBitmapFileName) & "_" & ScaleType
         ' Only BestFit output depends on the block size, so only BestFit names carry it.
-        ' AutoFit and NoFit produce one file name per source and scale type, even when list
+        ' OneToOneCentered and OneToOneTopLeft produce one file name per source and scale type, even when list
         ' entries differ in block size.
         If ScaleType = Node.Devices.Signal.VeltaLiaSignalSsfBlock.SsfBitmapScaleType.BestFit Then
             strDestFileName &= "_" & BlockWidthScaled & "_" & BlockHeightScaled
@@ -291,9 +291,9 @@ Public Class VeltaLiaSignalDigitalBitmapImage
                 graph.DrawImage(SourceBitmap, 0, 0, BlockWidthScaled, BlockHeightScaled)
                 graph.Dispose()
                 Return bmdest
-            ' AutoFit and NoFit keep the source pixel size and draw it at the origin without
+            ' OneToOneCentered and OneToOneTopLeft keep the source pixel size and draw it at the origin without
             ' scaling.
-            Case Node.Devices.Signal.VeltaLiaSignalSsfBlock.SsfBitmapScaleType.AutoFit, Node.Devices.Signal.VeltaLiaSignalSsfBlock.SsfBitmapScaleType.NoFit
+            Case Node.Devices.Signal.VeltaLiaSignalSsfBlock.SsfBitmapScaleType.OneToOneCentered, Node.Devices.Signal.VeltaLiaSignalSsfBlock.SsfBitmapScaleType.OneToOneTopLeft
                 Dim bmdest As Bitmap = SwBitmap.CreateBitmap(SourceBitmapWidth, SourceBitmapHeight, Color.Transparent, Imaging.PixelFormat.Format24bppRgb)
                 bmdest.MakeTransparent(Color.Transparent)
                 graph = Graphics.FromImage(bmdest)
@@ -495,9 +495,9 @@ Namespace Node.Devices.Signal
             strError = String.Empty
             Dim doStation As VeltaLiaNiagaraDeviceNode = Nothing
             Select Case pmcParams.ProjectType
-                Case Node.Containers.VeltaLiaPmcProjectType.EsProject
+                Case Node.Containers.VeltaLiaPmcProjectType.LoadedEs
                     doStation = pmcParams.Es
-                Case Node.Containers.VeltaLiaPmcProjectType.UncProject
+                Case Node.Containers.VeltaLiaPmcProjectType.LoadedUncs
                     If GenerateToUncName = String.Empty Then
                         doStation = pmcParams.Uncs(0)
                     Else

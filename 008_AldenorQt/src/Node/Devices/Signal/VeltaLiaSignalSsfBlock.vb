@@ -208,7 +208,7 @@ Namespace Node.Devices.Signal
 
         ' Reporting items
         Public PmGenDoNotGenerate As Boolean
-        Public PmGenXmlGxObject As Xml.XmlElement
+        Public PmGenXmlGxObject As Global.System.Xml.XmlElement
         Public PmGenReportNote As String = String.Empty
 
         Public Sub New(ByVal bytes As Byte(), ByVal intBlockNumber As Integer, ByVal ssf As VeltaLiaSignalSsfFile)
@@ -234,7 +234,7 @@ Namespace Node.Devices.Signal
         Public Overrides Function ToString() As String
             ' --- Value text
             ' ---------------------------------------------------------------------------------------------------
-            Dim sb As New Text.StringBuilder
+            Dim sb As New System.Text.StringBuilder
             With sb
                 ' The bracketed pair is X and Y integer-divided by 30, so (95, 61) shows as [3,
                 ' 2].
@@ -1030,7 +1030,7 @@ Namespace Node.Devices.Signal
                                                   ByVal sigManager As VeltaLiaSignalSystemManager, ByVal dvMonitorFileBlocks As DataView, ByRef strError As String) As String
             ' Sub - Modified 2007-07-17
             ' ----------------------------------------------------------------------------
-            Dim sql As New Text.StringBuilder
+            Dim sql As New System.Text.StringBuilder
             Dim strParamText, strParamFileName As String
             Dim strDescriptor, strPanelAddress, strPointPhysicalFullName As String
 

@@ -346,7 +346,7 @@ Public Class VeltaLiaSignalSystemManager
                             If strSql <> String.Empty Then
                                 dbcmd.ExecuteNonQuery(strSql, strError)
                                 If strError <> String.Empty Then
-                                    strError = Types.SwString.StrSqlErrorMsg("Unable to update MonitorFileBlock", strError, strSql)
+                                    strError = Global.Aldenor.Types.SwString.StrSqlErrorMsg("Unable to update MonitorFileBlock", strError, strSql)
                                     Exit For
                                 End If
                             End If
@@ -391,7 +391,7 @@ Public Class VeltaLiaSignalSystemManager
                             If strSql <> String.Empty Then
                                 dbcmd.ExecuteNonQuery(strSql, strError)
                                 If strError <> String.Empty Then
-                                    strError = Types.SwString.StrSqlErrorMsg("Unable to update MonitorFileBlock", strError, strSql)
+                                    strError = Global.Aldenor.Types.SwString.StrSqlErrorMsg("Unable to update MonitorFileBlock", strError, strSql)
                                     Exit For
                                 End If
                             End If
@@ -504,7 +504,7 @@ Public Class VeltaLiaSignalSystemManager
                 boolShowAsterisk = (intReportCode >= 8000 OrElse intReportCode < 1000 OrElse strFormatMessage <> String.Empty)
                 ' Index 1 is the first column, which is the unnamed marker column added first
                 ' above.
-                lineValues(1) = Types.SwString.IIf(boolShowAsterisk, "***", "")
+                lineValues(1) = Global.Aldenor.Types.SwString.IIf(boolShowAsterisk, "***", "")
                 Office.SwExcel.ManualReports.CsvEmitRow(sbCsv, oColumnDefinitions, lineValues)
             End If
         Next
@@ -609,7 +609,7 @@ Public Class VeltaLiaSignalSystemManager
         strSsfFileNames = Data.SwDataTable.GetStringColumn(dtSignalMonitorBlocks, "SsfFileName")
         ' There is one summary row per distinct file name, and the progress bar counts files
         ' rather than block rows.
-        strSsfFileNames = Types.SwList.UniqueValues(strSsfFileNames)
+        strSsfFileNames = Global.Aldenor.Types.SwList.UniqueValues(strSsfFileNames)
         If Not pbStatus Is Nothing Then
             pbStatus.Value = 0
             pbStatus.Maximum = strSsfFileNames.Count
@@ -640,11 +640,11 @@ Public Class VeltaLiaSignalSystemManager
                 ' This is the same exception rule as the block report: a code below 1000, a code
                 ' from 8000 up, or any format message.
                 boolIsException = (intReportCode >= 8000 OrElse intReportCode < 1000 OrElse strFormatMessage <> String.Empty)
-                intTotalExceptions += Types.SwInteger.IIf(boolIsException, 1, 0)
+                intTotalExceptions += Global.Aldenor.Types.SwInteger.IIf(boolIsException, 1, 0)
                 ' Code 8020 feeds the "GCM Not Found" column and 8011 the "Pt Descriptor Not
                 ' Found" column. Their sum is the BSI total.
-                intTotalGcmCodes += Types.SwInteger.IIf(intReportCode = 8020, 1, 0)
-                intTotalPointCodes += Types.SwInteger.IIf(intReportCode = 8011, 1, 0)
+                intTotalGcmCodes += Global.Aldenor.Types.SwInteger.IIf(intReportCode = 8020, 1, 0)
+                intTotalPointCodes += Global.Aldenor.Types.SwInteger.IIf(intReportCode = 8011, 1, 0)
                 strPanelAddress = Data.SwDataRow.GetStringValue(drPoint, "PanelAddress").Trim
                 If strPanelAddress <> String.Empty Then
                     ' The first non-empty address is kept until a different one appears, and then
@@ -666,7 +666,7 @@ Public Class VeltaLiaSignalSystemManager
 
             intTotalBsi = intTotalGcmCodes + intTotalPointCodes
             ' Joins the panel address array into a ; seperated string
-            strPanelAddresses = Types.SwList.Join(strPanelAddressList, "; ")
+            strPanelAddresses = Global.Aldenor.Types.SwList.Join(strPanelAddressList, "; ")
             ' A file with no rows gets only its name and a zero count, which also keeps the
             ' percentages below from dividing by zero.
             If intTotalPoints = 0 Then
@@ -688,13 +688,13 @@ Public Class VeltaLiaSignalSystemManager
                         strSsfFileName, _
                         intTotalPoints.ToString, _
                         strPanelAddresses, _
-                        Types.SwString.StrNumNotZero(intTotalExceptions), _
-                        Types.SwString.StrNumNotZeroPercent(intTotalExceptions / intTotalPoints, 1), _
+                        Global.Aldenor.Types.SwString.StrNumNotZero(intTotalExceptions), _
+                        Global.Aldenor.Types.SwString.StrNumNotZeroPercent(intTotalExceptions / intTotalPoints, 1), _
                         "", _
-                        Types.SwString.StrNumNotZero(intTotalGcmCodes), _
-                        Types.SwString.StrNumNotZero(intTotalPointCodes), _
-                        Types.SwString.StrNumNotZero(intTotalBsi), _
-                        Types.SwString.StrNumNotZeroPercent(intTotalBsi / intTotalPoints, 1) _
+                        Global.Aldenor.Types.SwString.StrNumNotZero(intTotalGcmCodes), _
+                        Global.Aldenor.Types.SwString.StrNumNotZero(intTotalPointCodes), _
+                        Global.Aldenor.Types.SwString.StrNumNotZero(intTotalBsi), _
+                        Global.Aldenor.Types.SwString.StrNumNotZeroPercent(intTotalBsi / intTotalPoints, 1) _
                 }
             End If
             Office.SwExcel.ManualReports.CsvEmitRow(sbCsv, oColumnDefinitions, arrLongRow)

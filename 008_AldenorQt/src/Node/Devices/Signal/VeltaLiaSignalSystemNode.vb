@@ -330,7 +330,7 @@ Public Class VeltaLiaSignalSystemNode
     Private mvarFormSignalDatabase As VeltaLiaFormSignalDatabase
     '------------------------------------------------------------------------------
 
-    Public Function GetScreenContainerNode(ByVal boolCreateIfNotFound As Boolean) As VeltaLiaScreenContainerNode
+    Public Function GetScreenContainerNode(Optional ByVal boolCreateIfNotFound As Boolean = False) As VeltaLiaScreenContainerNode
         Dim containerNode As VeltaLiaScreenContainerNode = Nothing
         Dim strNodeKey As String = String.Empty
 

@@ -43,7 +43,7 @@ Namespace Node.Screens.Elements
         ''' <param name="params"></param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Overrides Function GenerateToGxPage(ByVal xmlGxPage As System.Xml.XmlElement, ByVal params As Compiler.VeltaLiaCompilerParameters, ByRef strError As String) As System.Xml.XmlElement
+        Public Overrides Function GenerateToGxPage(ByVal xmlGxPage As System.Xml.XmlElement, ByVal params As Global.Aldenor.Qt.Compiler.VeltaLiaCompilerParameters, ByRef strError As String) As System.Xml.XmlElement
 
             ' The image is named "GxImageLink_" plus ElementTag and placed at this element's X, Y,
             ' Width and Height.

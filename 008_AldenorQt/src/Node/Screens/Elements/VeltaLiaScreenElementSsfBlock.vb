@@ -82,7 +82,7 @@ Partial Public Class VeltaLiaScreenElementSsfBlock
         Return True
     End Function
 
-    Public Overrides Function GenerateToImage(ByVal g As System.Drawing.Graphics, ByVal pmcParams As Compiler.VeltaLiaCompilerParameters, ByRef strError As String) As Boolean
+    Public Overrides Function GenerateToImage(ByVal g As System.Drawing.Graphics, ByVal pmcParams As Global.Aldenor.Qt.Compiler.VeltaLiaCompilerParameters, ByRef strError As String) As Boolean
 
         strError = String.Empty
 
@@ -357,7 +357,7 @@ Partial Public Class VeltaLiaScreenElementSsfBlock
         Select Case block.BorderStyle
             ' The flat border is drawn as four lines in the border colour rather than as a
             ' rectangle, and uses the scaled border width.
-            Case SsfBorderStyle.Flat
+            Case SsfBorderStyle.Standard
                 Dim penBorder As New Pen(block.BorderColor, block.BorderWidthScaled)
                 Dim rect As Rectangle = block.BorderRectangleScaled
                 g.DrawLine(penBorder, rect.X, rect.Bottom, rect.Right, rect.Bottom)
@@ -366,9 +366,9 @@ Partial Public Class VeltaLiaScreenElementSsfBlock
                 g.DrawLine(penBorder, rect.X, rect.Y, rect.X, rect.Bottom)
                 penBorder.Dispose()
 
-            ' Edge uses white top and left lines with dark gray bottom and right lines. BevelOut
+            ' Raised uses white top and left lines with dark gray bottom and right lines. Lowered
             ' swaps the colours. Top and left are drawn last, so they win at the corners.
-            Case SsfBorderStyle.Edge
+            Case SsfBorderStyle.Raised
                 Dim penBorderTop As New Pen(System.Drawing.Color.White, block.BorderWidthScaled)
                 Dim penBorderBottom As New Pen(System.Drawing.Color.DarkGray, block.BorderWidthScaled)
                 Dim rect As Rectangle = block.BorderRectangleScaled
@@ -379,7 +379,7 @@ Partial Public Class VeltaLiaScreenElementSsfBlock
                 penBorderTop.Dispose()
                 penBorderBottom.Dispose()
 
-            Case SsfBorderStyle.BevelOut
+            Case SsfBorderStyle.Lowered
                 Dim penBorderTop As New Pen(System.Drawing.Color.White, block.BorderWidthScaled)
                 Dim penBorderBottom As New Pen(System.Drawing.Color.DarkGray, block.BorderWidthScaled)
                 Dim rect As Rectangle = block.BorderRectangleScaled
@@ -617,7 +617,7 @@ Partial Public Class VeltaLiaScreenElementSsfBlock
     End Function
 
 
-    Public Overrides Function GenerateToGxPage(ByVal xmlGxPage As XmlElement, ByVal pmcParams As Compiler.VeltaLiaCompilerParameters, ByRef strError As String) As XmlElement
+    Public Overrides Function GenerateToGxPage(ByVal xmlGxPage As XmlElement, ByVal pmcParams As Global.Aldenor.Qt.Compiler.VeltaLiaCompilerParameters, ByRef strError As String) As XmlElement
 
         strError = String.Empty
 
@@ -651,7 +651,7 @@ Partial Public Class VeltaLiaScreenElementSsfBlock
         End If
 
         Dim xmlNewElement As XmlElement = Nothing
-        Dim linkablePoint As Compiler.VeltaLiaCompilerLinkablePoints.LinkablePoint
+        Dim linkablePoint As Global.Aldenor.Qt.Compiler.VeltaLiaCompilerLinkablePoints.LinkablePoint
 
         Select Case ssfb.BlockType
 

@@ -98,7 +98,7 @@ Public Class VeltaLiaTabPageUctCxGcmDevices
       strRows = SwString.IIf(dgvSelectedRows.Count = 1, "selected Records", dgvSelectedRows.Count.ToString & " selected Records")
 
       If VeltaLiaMessageBox.ShowConfirmMessage("Are you sure you want to delete the " & strRows, _
-                                            MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then
+                                            MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Global.System.Windows.Forms.DialogResult.No Then
          Exit Sub
       End If
 

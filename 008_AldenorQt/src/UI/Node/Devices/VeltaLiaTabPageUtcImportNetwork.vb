@@ -96,7 +96,7 @@ TheEnd:
         ' Each device row can step the bar once in each of the two passes: 10 rows give a maximum
         ' of 20. Skipped rows do not step it.
         Me.pbStatus.Maximum = Me.dtDevices.Rows.Count * 2
-        Application.DoEvents()
+        Global.System.Windows.Forms.Application.DoEvents()
 
         ' Devices ----------------
         For Each oRowDevice As DataRow In Me.dtDevices.Rows
@@ -183,7 +183,7 @@ TheEnd:
             ' Add the created device to the list
             oDeviceList.Add(qtDeviceNode)
             Me.pbStatus.Value += 1
-            Application.DoEvents()
+            Global.System.Windows.Forms.Application.DoEvents()
         Next
 
         ' Create logical structure
@@ -219,7 +219,7 @@ TheEnd:
             qtBusNode.AddChildNode(qtDeviceNode, VeltaLiaNodeMovePosition.None, Nothing)
 
             Me.pbStatus.Value += 1
-            Application.DoEvents()
+            Global.System.Windows.Forms.Application.DoEvents()
         Next
 
         If strMessage <> String.Empty Then
@@ -291,14 +291,14 @@ TheEnd:
 
         Me.pbStatus.Value = 0
         Me.pbStatus.Maximum = qtNode.GetChildNodeCount()
-        Application.DoEvents()
+        Global.System.Windows.Forms.Application.DoEvents()
 
         ' Generate overview for each child device
         Dim bFirstTime As Boolean = True
         For Each qtDeviceNode As VeltaLiaDeviceNode In qtNode.GetChildDevices()
             If qtDeviceNode.HasChildDevices Then
                 Me.pbStatus.Value += 1
-                Application.DoEvents()
+                Global.System.Windows.Forms.Application.DoEvents()
                 Me.GenerateAutoOverviewForMasterDevice(qtDeviceNode, visDoc, oAOP)
             End If
         Next

@@ -41,7 +41,7 @@ Partial Public Class VeltaLiaFormGetFileOpen
 
 
         intAnswer = formGetFile.ShowDialog
-        If intAnswer = Windows.Forms.DialogResult.Cancel Then
+        If intAnswer = Global.System.Windows.Forms.DialogResult.Cancel Then
         Else
             result = CType(formGetFile.lbxFileName.SelectedItem, Aldenor.Qt.Node.Files.VeltaLiaFileNode)
             If boolEnsureLatest Then result.EnsureLatestVersion("", False, Nothing, True)

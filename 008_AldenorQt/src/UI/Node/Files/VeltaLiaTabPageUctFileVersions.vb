@@ -59,7 +59,7 @@ Namespace UI.Node.Files
                     lviItem.UseItemStyleForSubItems = True
                     lviItem.ForeColor = Color.Red
                 End If
-                lviItem.SubItems.Add(qtVersion.VersionDate.ToString(Types.SwDate.DateTimeFormat))
+                lviItem.SubItems.Add(qtVersion.VersionDate.ToString(Global.Aldenor.Types.SwDate.DateTimeFormat))
                 ' A ModifiedBy of -1 is shown as "FTP Service" and is never looked up in the user
                 ' list.
                 If qtVersion.ModifiedBy.Value = -1 Then
@@ -253,7 +253,7 @@ Namespace UI.Node.Files
                 ' The message passes through StrSqlParam; the file id and version number are
                 ' concatenated as numbers.
                 strSql = "Update VeltaLiaFileVersions SET ActionMessage = " _
-                        & Types.SwString.StrSqlParam(strMessage, False) _
+                        & Global.Aldenor.Types.SwString.StrSqlParam(strMessage, False) _
                         & "ConflictStatus = 'Resolved' WHERE FileId = " _
                         & qtVersion.ParentFile.FileId.Value _
                         & " AND VersionNumber = " & qtVersion.VersionNumber.Value

@@ -27,7 +27,7 @@ Public Class VeltaLiaTabPageUctProjectProperties
             ' were.
             Select Case .CheckoutStatus
                 ' Each status enables exactly one of the three checkout buttons.
-                Case VeltaLiaProjectCheckoutStatus.CheckedOutToCurrentUser
+                Case VeltaLiaProjectCheckoutStatus.CheckedOutMe
                     Me.txtCheckoutStatus.Text = "Checked Out To Me"
                     Me.txtCheckedOutTo.Text = .CheckoutUserName
                     Me.txtCheckoutDate.Text = .CheckoutDate.ToString
@@ -36,7 +36,7 @@ Public Class VeltaLiaTabPageUctProjectProperties
                     Me.btnOverrideCheckout.Enabled = False
 
 
-                Case VeltaLiaProjectCheckoutStatus.CheckedOutToOtherUser
+                Case VeltaLiaProjectCheckoutStatus.CheckedOutOther
                     Me.txtCheckoutStatus.Text = "Checked Out To Someone Else"
                     Me.txtCheckedOutTo.Text = .CheckoutUserName
                     Me.txtCheckoutDate.Text = .CheckoutDate.ToString

@@ -108,7 +108,7 @@ Public Class VeltaLiaTabPageUctScreenCollect
     Private Sub btnPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrint.Click
         If Not GatherScreensToPrint() Then Return
 
-        If PrintDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then Return
+        If PrintDialog1.ShowDialog() <> Global.System.Windows.Forms.DialogResult.OK Then Return
 
         PrintDocument1.Print()
     End Sub
@@ -157,7 +157,7 @@ Public Class VeltaLiaTabPageUctScreenCollect
         ' The dialog opens with the current settings, and they are copied back only on OK.
         PageSetupDialog1.PageSettings = PrintDocument1.DefaultPageSettings
         Try
-            If Me.PageSetupDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If Me.PageSetupDialog1.ShowDialog() = Global.System.Windows.Forms.DialogResult.OK Then
                 PrintDocument1.DefaultPageSettings = Me.PageSetupDialog1.PageSettings
             End If
         Catch Excep As Exception

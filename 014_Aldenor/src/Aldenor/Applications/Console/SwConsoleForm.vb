@@ -174,7 +174,7 @@ Public Class SwConsoleForm
     Private Sub frmSwConsoleForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
 
         'Verify that the user wants to close the Console
-        If MessageBox.Show("Are you sure you want to close the Console", "Aldenor Console", MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation) = Windows.Forms.DialogResult.Cancel Then
+        If MessageBox.Show("Are you sure you want to close the Console", "Aldenor Console", MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation) = Global.System.Windows.Forms.DialogResult.Cancel Then
             e.Cancel = True
         Else
             'Shut down the Console

@@ -129,7 +129,7 @@ Public Class SwConsoleScript
                               strError = ConsoleScriptExecuteAction(conAction, mlMessageList)
                               ' An Abort flag stops the loop before per-action reporting. Its
                               ' error then reaches only the final message.
-                              If (mlMessageList.Flags And SwMessageType.Abort) > 0 Then Exit For
+                              If (mlMessageList.Flags And SwMessageCollectionFlags.AbortScript) > 0 Then Exit For
                            Case Else
                               strError = "Unknown action '" & conAction.Action & "'"
                         End Select

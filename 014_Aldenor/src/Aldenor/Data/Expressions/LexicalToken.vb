@@ -89,7 +89,7 @@ Public Class LexicalToken
         Return TokenType = LexicalTokenType.Operator And TokenValue.ValString.ToUpper = strOperator.ToUpper
     End Function
 
-    Public Function OperatorPriority(boolMinusIsUnary As Boolean) As SwExpressionPriority
+    Public Function OperatorPriority(Optional boolMinusIsUnary As Boolean = False) As SwExpressionPriority
         '--- What is our operator priority ? ---
         If TokenType <> LexicalTokenType.Operator Then Return SwExpressionPriority.None
         ' Must run before IsAddOperator, which also accepts "-". Otherwise a negation would get

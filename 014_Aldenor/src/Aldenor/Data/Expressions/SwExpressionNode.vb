@@ -307,11 +307,11 @@ Public Class SwExpressionNode
             Dim aDataRow As DataRow = Nothing
             If searchExpressionLower <> String.Empty Then
                 'If we have an expression, evaluate that expression first
-                aDataRow = aLookupTable.FindRowCaseInsensitive(strIndexField, searchExpressionLower)
+                aDataRow = aLookupTable.FindRowCaseInsensitive(strIndexField, searchExpressionLower, String.Empty)
             End If
 
             If aDataRow Is Nothing Then
-                aDataRow = aLookupTable.FindRowCaseInsensitive(strIndexField, searchTextLower)
+                aDataRow = aLookupTable.FindRowCaseInsensitive(strIndexField, searchTextLower, String.Empty)
             End If
 
             ' The result column is checked after the row search but before the no-row check, so a

@@ -14,6 +14,11 @@ Namespace Aldenor.Office.DseReports
         StandAloneReport = 1
         EditableReport = 8
         ShowProgressBar = 16
+        IsWorkBookReport = 32
+        ' Other names callers give: the reports tab and the preview run stand-alone, so Excel is shown.
+        BuildReports = StandAloneReport
+        PreviewInExcel = StandAloneReport
+        FormatCellsAutomated = 2
     End Enum
 
 End Namespace

@@ -40,7 +40,7 @@ Public Class DseReport
     Private mintDataViewRow As Integer
     Private mvarDataExtraValues As New Dictionary(Of String, String)
     Private mxlReport As excel.Worksheet
-    Private mfrmProgress As New frmDseProgress
+    Private mfrmProgress As New SwDseProgressForm
     Private mintRowDest As Integer
 
     ' Event declarations.
@@ -543,7 +543,7 @@ Public Class DseReport
         'Update the progress bar...
         If (intModeFlags And DseReportFlags.ShowProgressBar) > 0 Then
             mboolShowProgress = True
-            mfrmProgress = New frmDseProgress
+            mfrmProgress = New SwDseProgressForm
             mfrmProgress.Show()
             mfrmProgress.Reset()
             ' For a Recordset this walks every record and returns to the first.
@@ -1127,7 +1127,7 @@ L0:
     ''' </summary>
     Public Function ProgressBar() As ProgressBar
         If mfrmProgress IsNot Nothing Then
-            Return mfrmProgress.pbStatus
+            Return mfrmProgress.pbReport
         Else
             Return Nothing
         End If

@@ -14,13 +14,13 @@ Public Class SwDseDataSource
   Public DataView As DataView                         'dataview when DataSourceType = Dataview
   Public IndexField As String = String.Empty          'used for .IndexName@ handling
   Public IndexField2 As String = String.Empty         'used also for .IndexName@ handling but for a second index field
-  Public Flags As SwDseDataSourceFlags = SwDseDataSourceFlags.None
+  Public Flags As SwReportDataSourceFlags = SwReportDataSourceFlags.None
   Public DataTableCallback As LoadOnDemandDataTableDelegate
   Public DataTableCallbackParameters() As Object
 
   Public TempDataTable As DataTable
   Public TempDseReport As SwDseReport
-  Public TempDseSection As SwDseSection
+  Public TempDseSection As DseSection
   
   Public Tag As Object = Nothing
   Dim _DataSourceRowIndex As Integer = 0
@@ -32,7 +32,7 @@ Public Class SwDseDataSource
   End Sub
 
 
-  Public Sub New(dt As DataTable, strDataSourceName As String, Optional intFlags As SwDseDataSourceFlags = SwDseDataSourceFlags.None)
+  Public Sub New(dt As DataTable, strDataSourceName As String, Optional intFlags As SwReportDataSourceFlags = SwReportDataSourceFlags.None)
     Me.DataTable = dt
     Me.DataSourceName = strDataSourceName
     Me.DataSourceType = SwDseDataSourceType.DataTable

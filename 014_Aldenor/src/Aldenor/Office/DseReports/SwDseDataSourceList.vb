@@ -10,7 +10,7 @@ Namespace Aldenor.Office.DseReports
 Public Class SwDseDataSourceList
   Inherits List(Of SwDseDataSource)
 
-  Public Function AddDataTable(strDataSourceName As String, dt As DataTable, Optional intDataSourceFlags As SwDseDataSourceFlags = SwDseDataSourceFlags.None, Optional strIndexField As String = "", Optional strIndexField2 As String = "") As SwDseDataSource
+  Public Function AddDataTable(strDataSourceName As String, dt As DataTable, Optional intDataSourceFlags As SwReportDataSourceFlags = SwReportDataSourceFlags.None, Optional strIndexField As String = "", Optional strIndexField2 As String = "") As SwDseDataSource
     Dim src As New SwDseDataSource()
     src.DataSourceName = strDataSourceName
     src.DataSourceType = SwDseDataSourceType.DataTable
@@ -35,7 +35,7 @@ Public Class SwDseDataSourceList
   ''' <summary>
   ''' DataTable stays Nothing until the first load through the callback.
   ''' </summary>
-  Public Function AddLoadOnDemandDataTable(strDataSourceName As String, callback As SwDseDataSource.LoadOnDemandDataTableDelegate, Optional params() As Object = Nothing, Optional intDataSourceFlag As SwDseDataSourceFlags = SwDseDataSourceFlags.None, Optional strIndexField As String = "", Optional strIndexField2 As String = "") As SwDseDataSource
+  Public Function AddLoadOnDemandDataTable(strDataSourceName As String, callback As SwDseDataSource.LoadOnDemandDataTableDelegate, Optional params() As Object = Nothing, Optional intDataSourceFlag As SwReportDataSourceFlags = SwReportDataSourceFlags.None, Optional strIndexField As String = "", Optional strIndexField2 As String = "") As SwDseDataSource
     Dim src As New SwDseDataSource()
     src.DataSourceName = strDataSourceName
     src.DataSourceType = SwDseDataSourceType.DataTable
@@ -54,7 +54,7 @@ Public Class SwDseDataSourceList
   Public Event GetDataSource(ByVal sender As Object, ByVal e As SwReportsGetDataSourceEventArgs)
 
 
-  Public Function FindByDataSourceName(strName As String, Optional boolEnsureLoaded As Boolean = False, Optional boolCheckForUnderscoredName As Boolean = False, Optional ByRef strError As String = "", Optional dseReport As SwDseReport = Nothing, Optional dseSection As SwDseSection = Nothing) As SwDseDataSource
+  Public Function FindByDataSourceName(strName As String, Optional boolEnsureLoaded As Boolean = False, Optional boolCheckForUnderscoredName As Boolean = False, Optional ByRef strError As String = "", Optional dseReport As SwDseReport = Nothing, Optional dseSection As DseSection = Nothing) As SwDseDataSource
 
     If strName = String.Empty Then Return Nothing
 
@@ -62,7 +62,7 @@ Public Class SwDseDataSourceList
     For Each src In Me
       ' Names compare without case. Sources flagged OnlyShowInViewer are never returned by this
       ' loop.
-      If src.DataSourceName.ToLower = strName.ToLower AndAlso ((src.Flags And SwDseDataSourceFlags.OnlyShowInViewer) = 0) Then
+      If src.DataSourceName.ToLower = strName.ToLower AndAlso ((src.Flags And SwReportDataSourceFlags.OnlyShowInViewer) = 0) Then
         If boolEnsureLoaded Then
           'these properties are needed for the current loadondemand callbacks
           src.TempDseReport = dseReport

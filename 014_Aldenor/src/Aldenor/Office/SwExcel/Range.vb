@@ -9,7 +9,7 @@ Public Class Range
 
 	End Function
 
-	Shared Function GetRange(xlsSource As Excel.Worksheet, rect As Drawing.Rectangle) As Excel.Range
+	Shared Function GetRange(xlsSource As Excel.Worksheet, rect As Global.System.Drawing.Rectangle) As Excel.Range
 
 		' Rectangle Bottom and Right are Top+Height and Left+Width, and they are used inclusively.
 		' X=2, Y=3, Width=4, Height=5 selects rows 3 to 8 and columns 2 to 6.

@@ -274,7 +274,7 @@ Partial Public Class Document
                 Dim XVal As Single = shp.Top
                 Dim strText As String
                 Dim txtFrame As TextFrame
-                Dim txtRange As Range
+                Dim txtRange As Word.Range
 
                 shp.Select()
                 txtFrame = shp.TextFrame
@@ -292,7 +292,7 @@ Partial Public Class Document
             End Try
         Next
 
-        Dim myRng As Range = wdDoc.Range()
+        Dim myRng As Word.Range = wdDoc.Range()
         ' The arguments are FindText, MatchCase False and MatchWholeWord False. On success Find
         ' narrows myRng to the match, so only the first match in the main text is deleted.
         myRng.Find.Execute(strFindText, False, False)
@@ -306,13 +306,13 @@ Partial Public Class Document
     '**************************************************************************************************************************************
     'NOTE: Iterates through each section of the document and attempts to find text in each text frame matching passed-in, and returns or deletes it.
     '**************************************************************************************************************************************
-    Public Shared Function FindTextInAllSections(ByVal wdDoc As Word.Document, ByVal strFindText As String, Optional ByVal deleteItem As Boolean = False) As Range
+    Public Shared Function FindTextInAllSections(ByVal wdDoc As Word.Document, ByVal strFindText As String, Optional ByVal deleteItem As Boolean = False) As Word.Range
         For Each shp As Shape In wdDoc.Shapes
             Try
                 Dim XVal As Single = shp.Top
                 Dim strText As String = String.Empty
                 Dim txtFrame As TextFrame
-                Dim txtRange As Range
+                Dim txtRange As Word.Range
 
                 shp.Select()
                 txtFrame = shp.TextFrame
@@ -335,7 +335,7 @@ Partial Public Class Document
             End Try
         Next
 
-        Dim myRng As Range = wdDoc.Range()
+        Dim myRng As Word.Range = wdDoc.Range()
         myRng.Find.Execute(strFindText, False, False)
 
         If myRng.Find.Found Then
@@ -446,7 +446,7 @@ Partial Public Class Document
 
     Public Shared Sub ReplaceTagsWithRealValues(ByVal doc As Word.Document, ByVal params As SwParameterCollection, ByRef strError As String, Optional ByVal boolParmsFormatedWithBraces As Boolean = False)
         ' Ranges are collected once, before any replacement, and reused for every parameter.
-        Dim listRanges As List(Of Range) = GetAllRangesWithText(doc)
+        Dim listRanges As List(Of Word.Range) = GetAllRangesWithText(doc)
         For Each mapping As SwParameter In params
             'Loop through each Range in the Document
             Debug.WriteLine("Mapping field " & mapping.ToString)
@@ -495,7 +495,7 @@ Partial Public Class Document
         Next
     End Sub
 
-    Public Shared Function ReplaceTagWithFieldCode(ByVal listRanges As List(Of Range), ByVal mapping As SwParameter, ByVal strFind As String, ByVal strDocVariablePrefix As String, ByRef strError As String) As Boolean
+    Public Shared Function ReplaceTagWithFieldCode(ByVal listRanges As List(Of Word.Range), ByVal mapping As SwParameter, ByVal strFind As String, ByVal strDocVariablePrefix As String, ByRef strError As String) As Boolean
         Dim boolChanges As Boolean = False
         For Each document_range As Word.Range In listRanges
             document_range.Select()
@@ -527,7 +527,7 @@ Partial Public Class Document
         Return boolChanges
     End Function
 
-    Public Shared Function GetAllRangesWithText(ByVal doc As Word.Document) As List(Of Range)
+    Public Shared Function GetAllRangesWithText(ByVal doc As Word.Document) As List(Of Word.Range)
         Dim listRangesNonSort As New List(Of Word.Range)
         For Each section As Section In doc.Sections
             listRangesNonSort.Add(section.Range)
@@ -556,7 +556,7 @@ Partial Public Class Document
         ' Ranges that are Nothing, have Nothing text, or hold only whitespace are dropped, so
         ' callers can call Text.Contains on every entry. Order is kept and duplicates are not
         ' removed.
-        For Each range_item As Range In listRangesNonSort
+        For Each range_item As Word.Range In listRangesNonSort
             If range_item Is Nothing Then
                 'already added
             ElseIf range_item.Text Is Nothing Then
@@ -573,7 +573,7 @@ Partial Public Class Document
         Return listRanges
     End Function
 
-    Private Shared Sub AddShapeRangesToList(ByVal listRanges As List(Of Range), ByVal shapes As Shapes)
+    Private Shared Sub AddShapeRangesToList(ByVal listRanges As List(Of Word.Range), ByVal shapes As Shapes)
         Try
             For Each shape_item As Word.Shape In shapes
                 Try
@@ -604,7 +604,7 @@ Partial Public Class Document
     ' Updates all Document Variables       '
     '************************************************************************'
     Public Shared Sub UpdateFields(ByVal doc As Word.Document, ByRef strError As String)
-        Dim rngDoc As Range
+        Dim rngDoc As Word.Range
         Try
             rngDoc = doc.Range(doc.Content.Start, doc.Content.End)
             rngDoc.Fields.Update()

@@ -6,13 +6,13 @@ Imports Aldenor.Types
 Namespace Aldenor.Office.ZaltaRen
 Public Class ZaltaRenReport
 
-    Public Shared Function GetAllFieldCodes(doc As Document) As List(Of String)
+    Public Shared Function GetAllFieldCodes(doc As Word.Document) As List(Of String)
         Dim s = New List(Of String)
         ' Brackets cannot appear inside a match, so "<>" never matches and "<<Name>" yields
         ' "<Name>".
         Dim pat = "<[^<>]+>"
         Dim r = New Regex(pat)
-        Dim rngs = doc.GetAllRangesWithText()
+        Dim rngs = Document.GetAllRangesWithText(doc)
         For Each rng In rngs
             If rng.Text Is Nothing Then Continue For
             For Each tag As Match In r.Matches(rng.Text)

@@ -31,7 +31,7 @@ Public Class SwWebUtilities
             "  var control = document.getElementById(""" & strControlName & """);" & _
             "  if( control != null ){" & _
             "      control.focus();" & _
-                   CType(IIf(boolSelectAllText, " control.select();", ""), String) & _
+                   CType(Interaction.IIf(boolSelectAllText, " control.select();", ""), String) & _
             "  }" & _
             "   </script>"
         ' The key is per control name, so focusing the same control twice registers only one

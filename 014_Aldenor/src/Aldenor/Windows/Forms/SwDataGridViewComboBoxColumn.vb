@@ -292,6 +292,7 @@ Namespace Aldenor.Windows.Forms
         Public Enum ItemSource
             Column = 1
             Custom = 2
+            DataSource = Custom
         End Enum
 
         Public Class GetItemListEventArgs : Inherits EventArgs

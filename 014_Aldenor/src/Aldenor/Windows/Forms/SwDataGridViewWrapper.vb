@@ -231,7 +231,7 @@ Namespace Aldenor.Windows.Forms
             ' a name.
             dgvButtonColumn.Name = strButtonText
             dgvButtonColumn.HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
-            dgvButtonColumn.DefaultCellStyle.BackColor = Drawing.Color.LightGray
+            dgvButtonColumn.DefaultCellStyle.BackColor = Global.System.Drawing.Color.LightGray
             DataGridView.Columns.Add(dgvButtonColumn)
             Return dgvButtonColumn
         End Function

@@ -11,6 +11,11 @@ Public Class SwLabel
     g.Dispose()
 	End Sub
 
+  ' For a label not yet on a form: measured without a form's Graphics.
+  Public Shared Sub ResizeToText(lbl As Label)
+    lbl.Width = TextRenderer.MeasureText(lbl.Text, lbl.Font).Width + 10
+  End Sub
+
   Public Shared Sub MakeLinkedLabel(lbl As Label)
     Drawing.SwFont.AddFontStyle(lbl.Font, FontStyle.Underline)
     lbl.ForeColor = Color.Blue

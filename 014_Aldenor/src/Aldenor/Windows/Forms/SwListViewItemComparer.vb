@@ -22,6 +22,12 @@ Namespace Aldenor.Windows.Forms
             Percent
             StarredDate ' Represents a date with an optional astrisk preceeding the date to indicate it is a favorite.
             WindowsFileName
+            ' Other names callers give the same kinds.
+            [Default] = [String] : Text = [String] : StringType = [String] : AlphaNumeric = [String] : SwListViewItemTypeString = [String] : ltDataTypeString = [String]
+            Int = [Integer] : IntegerType = [Integer] : ltDataTypeInteger = [Integer]
+            LargeInt = [Double] : LargeInteger = [Double] : TypeDecimal = [Double] : Int64 = [Double]
+            DateTime = [Date] : DateTimeType = [Date] : DateTimeColumn = [Date] : SwDateTime = [Date] : SwDateTimeUtc = [Date] : TypeDateTimeNet = [Date] : ltDataTypeDate = [Date]
+            SwSize = BytesKB
         End Enum
 
         ''' <summary>

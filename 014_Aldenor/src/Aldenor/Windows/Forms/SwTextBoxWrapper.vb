@@ -17,6 +17,8 @@ Public Class SwTextboxWrapper
         ValidateIdentifierCharsOnly
         ValidateIntegerWithBlanks
         ValidateRealWithBlanks
+        ' Other names callers give the same kinds.
+        FreeForm = None : [Integer] = ValidateInteger : IntegerValue = ValidateInteger : aswvtNumberOnly = ValidateInteger : Currency = ValidateReal
     End Enum
 #Region "Delegates/events"
 

@@ -382,27 +382,27 @@ Public Class SwTreeViewWrapper
         Dim mnu As System.Windows.Forms.ContextMenu = ContextMenu
         If mnu Is Nothing Then Exit Sub
 
-        If (Flags And SwTreeViewWrapperFlags.AllowAddNode) > 0 Then
+        If (Flags And SwTreeViewWrapperFlags.CreateMenuAddNode) > 0 Then
             MenuItemAddNode = mnu.MenuItems.Add("Add Node", New EventHandler(AddressOf Me.mnuContextAddNode_Click))
             MenuItemAddNodeSeparator = mnu.MenuItems.Add("-")
         End If
 
-        If (Flags And SwTreeViewWrapperFlags.AllowCutAndPaste) > 0 Then
+        If (Flags And SwTreeViewWrapperFlags.CreateMenuClipboard) > 0 Then
             MenuItemCut = mnu.MenuItems.Add("Cut", New EventHandler(AddressOf Me.mnuContextCut_Click))
             MenuItemCopy = mnu.MenuItems.Add("Copy", New EventHandler(AddressOf Me.mnuContextCopy_Click))
             MenuItemPaste = mnu.MenuItems.Add("Paste", New EventHandler(AddressOf Me.mnuContextPaste_Click))
         End If
 
-        If (Flags And SwTreeViewWrapperFlags.AllowDelete) > 0 OrElse _
-            (Flags And SwTreeViewWrapperFlags.AllowRename) > 0 Then
+        If (Flags And SwTreeViewWrapperFlags.CreateMenuDelete) > 0 OrElse _
+            (Flags And SwTreeViewWrapperFlags.CreateMenuRename) > 0 Then
             MenuItemDeleteSeparator = mnu.MenuItems.Add("-")
         End If
 
-        If (Flags And SwTreeViewWrapperFlags.AllowDelete) > 0 Then
+        If (Flags And SwTreeViewWrapperFlags.CreateMenuDelete) > 0 Then
             MenuItemDelete = mnu.MenuItems.Add("Delete", New EventHandler(AddressOf Me.mnuContextDelete_Click))
         End If
 
-        If (Flags And SwTreeViewWrapperFlags.AllowRename) > 0 Then
+        If (Flags And SwTreeViewWrapperFlags.CreateMenuRename) > 0 Then
             MenuItemRename = mnu.MenuItems.Add("Rename", New EventHandler(AddressOf Me.mnuContextRename_Click))
         End If
 
@@ -1068,7 +1068,7 @@ Public Class SwTreeViewWrapper
         ' below, so they neither cascade again nor raise AfterCheck.
         If e.Action = TreeViewAction.Unknown Then Exit Sub
 
-        If (Flags And SwTreeViewWrapperFlags.CascadeCheckboxes) > 0 Then
+        If (Flags And SwTreeViewWrapperFlags.CascadeCheckboxSelections) > 0 Then
             mvarTreeView.BeginUpdate()          ' Stop flicker (?)
             CascadeCheckboxValueUp(e.Node)
             CascadeCheckboxValueDown(e.Node)

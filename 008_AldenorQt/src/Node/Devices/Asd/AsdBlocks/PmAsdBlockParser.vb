@@ -149,7 +149,7 @@ Public Class PmAsdBlockParser
             Dim strBlockType As String
             Dim strBlockName As String
 
-            dbParam = New SwDbConnection(SwDbNetProvider.Jet4Ole, "")
+            dbParam = New SwDbConnection(SwDbNetProvider.AccessOleDb, "")
             dbParam.FileName = params.DatabaseFileName
 
             strErrorMsg2 = String.Empty
@@ -1034,7 +1034,7 @@ ErrorExit:
 
         strSql = String.Empty
 
-        dbSrc = New SwDbConnection(SwDbNetProvider.Jet4Ole, "")
+        dbSrc = New SwDbConnection(SwDbNetProvider.AccessOleDb, "")
         dbSrc.FileName = params.SourceFileName
 
         strSql = "SELECT VersionTemplateMdb FROM [Parameters]"

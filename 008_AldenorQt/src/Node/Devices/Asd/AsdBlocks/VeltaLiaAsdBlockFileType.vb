@@ -15,6 +15,8 @@ Namespace Node.Devices.Asd.AsdBlocks
         MzBinary
         PemText
         PemBinary
+    MzBlk = 11
+    PemBlk = 12
     End Enum
     
 End Namespace

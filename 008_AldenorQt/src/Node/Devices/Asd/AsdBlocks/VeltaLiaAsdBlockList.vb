@@ -250,7 +250,7 @@ Public Class VeltaLiaAsdBlockList
         listBlockTypes.Add(strBlockType)
         Return FindByBlockTypes(listBlockTypes)
     End Function
-    Public Function FindByBlockTypes(ByVal strBlockTypes() As String) As VeltaLiaAsdBlockList
+    Public Function FindByBlockTypes(ByVal ParamArray strBlockTypes() As String) As VeltaLiaAsdBlockList
         Dim listBlockTypes As New List(Of String)
         listBlockTypes.AddRange(strBlockTypes)
         Return FindByBlockTypes(listBlockTypes)

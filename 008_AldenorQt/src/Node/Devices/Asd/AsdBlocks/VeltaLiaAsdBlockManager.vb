@@ -26,7 +26,7 @@ Namespace Node.Devices.Asd.AsdBlocks
 
 		Public Sub New(ByVal intBlockFormat As VeltaLiaAsdBlockFormat, ByVal strDatabaseFileName As String)
 			BlockFormat = intBlockFormat
-			DatabaseConnection = New SwDbConnection(SwDbNetProvider.Access)
+			DatabaseConnection = New SwDbConnection(SwDbNetProvider.AccessOleDb)
 			DatabaseConnection.FileName = strDatabaseFileName
 		End Sub
 

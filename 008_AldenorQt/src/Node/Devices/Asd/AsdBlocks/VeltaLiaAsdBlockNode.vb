@@ -478,7 +478,7 @@ Public Class VeltaLiaAsdBlockNode
     Private mvarPmGenBlockException As String = String.Empty
 
     Public Function PmGenBlockHasException() As Boolean
-        Return Not (PmGenBlockReportCode >= AsdBlockReportCode.BeginErrors AndAlso PmGenBlockReportCode < AsdBlockReportCode.BeginExceptions)
+        Return Not (PmGenBlockReportCode >= AsdBlockReportCode.Normal AndAlso PmGenBlockReportCode < AsdBlockReportCode.Error)
     End Function
 
     Private mvarPmGenBlockReportCode As AsdBlockReportCode

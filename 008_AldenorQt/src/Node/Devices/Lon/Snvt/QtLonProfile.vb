@@ -33,15 +33,15 @@ Public Class VeltaLiaLonProfile
             Dim Snvt As VeltaLiaLonSnvt = Snvts.FindBySnvtTypeIndex(Nv.SnvtTypeIndex)
             If Snvt Is Nothing Then
                 strErr = "Unable to find SNVT # " & Nv.SnvtTypeIndex & " for NV '" & Nv.NvName & "' in Profile '" & Me.ProfileName & "'"
-                LinkSnvts.AddMessage(strErr, Types.SwMessageType.WarningType, 0, 0)
+                LinkSnvts.AddMessage(strErr, Global.Aldenor.Types.SwMessageType.WarningType, 0, 0)
             Else
                 Nv.Snvt = Snvt
             End If
         Next
     End Function
-    Public Function LoadFromNiagaraDynamicDevice(ByVal xmlDynamicDevice As System.Xml.XmlElement) As Types.SwMessageCollection
+    Public Function LoadFromNiagaraDynamicDevice(ByVal xmlDynamicDevice As System.Xml.XmlElement) As Global.Aldenor.Types.SwMessageCollection
         Dim strErr As String = String.Empty
-        LoadFromNiagaraDynamicDevice = New Types.SwMessageCollection
+        LoadFromNiagaraDynamicDevice = New Global.Aldenor.Types.SwMessageCollection
         Dim xmlSchema As System.Xml.XmlElement = Xml.SwXml.FindChildElementByName(xmlDynamicDevice, "schema", False)
         If xmlSchema Is Nothing Then
             strErr = "Unable to find <schema> in DynamicDevice node"
@@ -59,7 +59,7 @@ Public Class VeltaLiaLonProfile
                     Else
                         ' Drops the trailing "Props" so the NV gets its plain name, e.g.
                         ' "nviSetpointProps" becomes "nviSetpoint".
-                        strNvName = Types.SwString.StrLeft(strNvName, strNvName.Length - 5)
+                        strNvName = Global.Aldenor.Types.SwString.StrLeft(strNvName, strNvName.Length - 5)
                         Dim xmlDefaultValue As System.Xml.XmlElement = Xml.SwXml.FindChildElementByName(xmlProperty, "defaultValue", False)
                         If xmlDefaultValue Is Nothing Then
                             'skip it
@@ -78,12 +78,12 @@ Public Class VeltaLiaLonProfile
             LoadFromNiagaraDynamicDevice.AddList(Me.LinkSnvts(), 0)
         End If
         If strErr <> String.Empty Then
-            LoadFromNiagaraDynamicDevice.AddMessage(strErr, Types.SwMessageType.ErrorType, 0, 0)
+            LoadFromNiagaraDynamicDevice.AddMessage(strErr, Global.Aldenor.Types.SwMessageType.ErrorType, 0, 0)
         End If
     End Function
-    Public Function LoadFromFile(ByVal strFileNameFullPath As String) As Types.SwMessageCollection
+    Public Function LoadFromFile(ByVal strFileNameFullPath As String) As Global.Aldenor.Types.SwMessageCollection
         Dim strErr As String = String.Empty
-        LoadFromFile = New Types.SwMessageCollection
+        LoadFromFile = New Global.Aldenor.Types.SwMessageCollection
         Dim ext As String = IO.SwFile.FileSpecFileExt(strFileNameFullPath).ToLower
         If ext = "csv" Then
             Return LoadFromCsvFile(strFileNameFullPath)
@@ -95,12 +95,12 @@ Public Class VeltaLiaLonProfile
             Else
                 strErr = "Profile must be .CSV or .XIF file"
             End If
-            If strErr <> String.Empty Then LoadFromFile.AddMessage(strErr, Types.SwMessageType.ErrorType, 0, 0)
+            If strErr <> String.Empty Then LoadFromFile.AddMessage(strErr, Global.Aldenor.Types.SwMessageType.ErrorType, 0, 0)
         End If
     End Function
-    Public Function LoadFromCsvFile(ByVal strFileNameFullPath As String) As Types.SwMessageCollection
+    Public Function LoadFromCsvFile(ByVal strFileNameFullPath As String) As Global.Aldenor.Types.SwMessageCollection
         Dim strErr As String = String.Empty
-        LoadFromCsvFile = New Types.SwMessageCollection
+        LoadFromCsvFile = New Global.Aldenor.Types.SwMessageCollection
         Dim astrFileLines() As String = IO.SwFile.FileReadAllLines(strFileNameFullPath, strErr)
         If Not astrFileLines Is Nothing Then
             ' The first line must be the header row. Titles are trimmed and lower-cased, so "
@@ -135,7 +135,7 @@ Public Class VeltaLiaLonProfile
                                 GoTo ReportErrors
                             End If
                             ' Fields that do not parse as integers become 0.
-                            Dim Nv As New VeltaLiaLonNv(Params(intNvIndexCol), Types.SwInteger.Parse(Params(intNvIndexCol2), 0, ""), Types.SwInteger.Parse(Params(intSnvtTypeIndexCol), 0, ""), False)
+                            Dim Nv As New VeltaLiaLonNv(Params(intNvIndexCol), Global.Aldenor.Types.SwInteger.Parse(Params(intNvIndexCol2), 0, ""), Global.Aldenor.Types.SwInteger.Parse(Params(intSnvtTypeIndexCol), 0, ""), False)
                             Me.ProfileNvs.Add(Nv)
                         Next i
                         LoadFromCsvFile.AddList(Me.LinkSnvts(), 0)
@@ -145,7 +145,7 @@ Public Class VeltaLiaLonProfile
         End If
 ReportErrors:
         If strErr <> String.Empty Then
-            LoadFromCsvFile.AddMessage(strErr, Types.SwMessageType.ErrorType, 0, 0)
+            LoadFromCsvFile.AddMessage(strErr, Global.Aldenor.Types.SwMessageType.ErrorType, 0, 0)
         End If
     End Function
     Public Function ToCsvString() As String
@@ -162,8 +162,8 @@ ReportErrors:
         Next
         Return sb.ToString()
     End Function
-    Public Function GetNvListAsMessageCollection() As Types.SwMessageCollection
-        Dim NvName As New Types.SwMessageCollection
+    Public Function GetNvListAsMessageCollection() As Global.Aldenor.Types.SwMessageCollection
+        Dim NvName As New Global.Aldenor.Types.SwMessageCollection
         ' The name column is the longest NV name plus 3, e.g. 13 characters when the longest name
         ' has 10.
         Dim intMaxLen As Integer = 0
@@ -171,19 +171,19 @@ ReportErrors:
             intMaxLen = Math.Max(intMaxLen, Nv.NvName.Length)
         Next
         NvName.AddMessage( _
-          Types.SwString.StrPad("Nv Name", intMaxLen + 3, "", False) & _
-          "Index  SnvtTypeIndex  SnvtTypeName        Base Type", Types.SwMessageType.InfoType, 0, 0)
+          Global.Aldenor.Types.SwString.StrPad("Nv Name", intMaxLen + 3, "", False) & _
+          "Index  SnvtTypeIndex  SnvtTypeName        Base Type", Global.Aldenor.Types.SwMessageType.InfoType, 0, 0)
         For Each Nv As VeltaLiaLonNv In Me.ProfileNvs
             ' Index is padded to 7 characters and the type index is centred in 13, matching the
             ' widths of "Index  " and "SnvtTypeIndex" in the header.
-            Dim strRow As String = Types.SwString.StrPad(Nv.NvName, intMaxLen + 3, "", False) & _
-              Types.SwString.StrPad(Nv.NvIndex.ToString, 7, "", False) & _
-              Types.SwString.StrPadCenter(Nv.SnvtTypeIndex.ToString, 13, " ")
+            Dim strRow As String = Global.Aldenor.Types.SwString.StrPad(Nv.NvName, intMaxLen + 3, "", False) & _
+              Global.Aldenor.Types.SwString.StrPad(Nv.NvIndex.ToString, 7, "", False) & _
+              Global.Aldenor.Types.SwString.StrPadCenter(Nv.SnvtTypeIndex.ToString, 13, " ")
             ' Rows for unlinked NVs end after the type index column.
             If Not Nv.Snvt Is Nothing Then
-                strRow &= "  " & Types.SwString.StrPad(Nv.Snvt.SnvtName, 21, "", False) & Nv.Snvt.SnvtDataType.ToString
+                strRow &= "  " & Global.Aldenor.Types.SwString.StrPad(Nv.Snvt.SnvtName, 21, "", False) & Nv.Snvt.SnvtDataType.ToString
             End If
-            NvName.AddMessage(strRow, Types.SwMessageType.InfoType, 0, 0)
+            NvName.AddMessage(strRow, Global.Aldenor.Types.SwMessageType.InfoType, 0, 0)
         Next
         Return NvName
     End Function
@@ -233,8 +233,8 @@ Public Class VeltaLiaLonProfileList
         Next
         Return strErr
     End Function
-    Public Function LinkSnvts() As Types.SwMessageCollection
-        LinkSnvts = New Types.SwMessageCollection
+    Public Function LinkSnvts() As Global.Aldenor.Types.SwMessageCollection
+        LinkSnvts = New Global.Aldenor.Types.SwMessageCollection
         For Each Profile As VeltaLiaLonProfile In Me
             LinkSnvts.AddList(Profile.LinkSnvts(), 0)
         Next

@@ -11,5 +11,11 @@ Public Enum SnvtDataType
     [Structure]
     [DateTime]
     [String]
+    STRUCT = [Structure]
+    Enumeration = [Enum]
+    NUMERIC
+    FlexAnalog
+    IntegerMinusOneToPlusOneSigned16bit
+    Bitwise
 End Enum
 End Namespace

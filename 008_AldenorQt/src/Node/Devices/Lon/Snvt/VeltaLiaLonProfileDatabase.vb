@@ -9,7 +9,7 @@ Public Class VeltaLiaLonProfileDatabase
     Public Profiles As New VeltaLiaLonProfileList
     Public Snvts As New VeltaLiaLonSnvtList
     Public SnvtEnumValues As New VeltaLiaLonSnvtEnumValueList
-    Public MessageList As New Types.SwMessageCollection
+    Public MessageList As New Global.Aldenor.Types.SwMessageCollection
     Public IsLoaded As Boolean
     ''' <summary>
     ''' Starts as an empty instance, so GlobalDatabase is never Nothing before Initialize runs.
@@ -26,18 +26,18 @@ Public Class VeltaLiaLonProfileDatabase
         ' The new instance is made global before loading, because profile linking looks up SNVTs
         ' through GlobalDatabase. References taken before this point keep the old data.
         mvarGlobalDatabase = New VeltaLiaLonProfileDatabase()
-        Dim Messages As Types.SwMessageCollection = mvarGlobalDatabase.MessageList
+        Dim Messages As Global.Aldenor.Types.SwMessageCollection = mvarGlobalDatabase.MessageList
 
         strErr = mvarGlobalDatabase.LoadSnvtsFromWorkbook( _
           IO.SwFile.FileSpecWithTrailingSlash(strResourcePath) & "Lon Snvts.xls")
         If strErr <> String.Empty Then
-            Messages.AddMessage("Error Loading SNVTs: " & strErr, Types.SwMessageType.ErrorType, 0, 0)
+            Messages.AddMessage("Error Loading SNVTs: " & strErr, Global.Aldenor.Types.SwMessageType.ErrorType, 0, 0)
             ' Without SNVTs no profile could link, so profiles are not loaded and IsLoaded stays
             ' False.
             Return False
         End If
 
-        Messages.AddMessage("Loaded " & mvarGlobalDatabase.Snvts.Count.ToString & " Snvts", Types.SwMessageType.InfoType, 0, 0)
+        Messages.AddMessage("Loaded " & mvarGlobalDatabase.Snvts.Count.ToString & " Snvts", Global.Aldenor.Types.SwMessageType.InfoType, 0, 0)
         Messages.AddBlankMessage()
 
         ' Every matching workbook adds to the same profile list. An error in one workbook does not
@@ -45,16 +45,16 @@ Public Class VeltaLiaLonProfileDatabase
         Dim astrProfileFiles() As String = IO.SwDirectory.DirectoryGetFiles(strResourcePath, "*Profiles.xls")
         If Not astrProfileFiles Is Nothing Then
             For Each strProfileFile As String In astrProfileFiles
-                Dim msgProfilesLoaded As Types.SwMessageCollection = mvarGlobalDatabase.LoadProfilesFromWorkbook(strProfileFile)
+                Dim msgProfilesLoaded As Global.Aldenor.Types.SwMessageCollection = mvarGlobalDatabase.LoadProfilesFromWorkbook(strProfileFile)
                 ' This is added after the workbook is loaded, but it still lands just before that
                 ' workbook's messages.
-                Messages.AddMessage("Loading Profiles from " & strProfileFile, Types.SwMessageType.InfoType, 0, 0)
+                Messages.AddMessage("Loading Profiles from " & strProfileFile, Global.Aldenor.Types.SwMessageType.InfoType, 0, 0)
                 Messages.AddList(msgProfilesLoaded, 1)
                 Messages.AddBlankMessage()
             Next strProfileFile
         End If
-        Messages.AddMessage("Loaded " & mvarGlobalDatabase.Profiles.Count.ToString & " Total Profiles", Types.SwMessageType.InfoType, 0, 0)
-        Messages.AddMessage("Total Load Time: " & Types.SwTimeSpan.FormatHms(Now - dtStartTime), Types.SwMessageType.InfoType, 0, 0)
+        Messages.AddMessage("Loaded " & mvarGlobalDatabase.Profiles.Count.ToString & " Total Profiles", Global.Aldenor.Types.SwMessageType.InfoType, 0, 0)
+        Messages.AddMessage("Total Load Time: " & Global.Aldenor.Types.SwTimeSpan.FormatHms(Now - dtStartTime), Global.Aldenor.Types.SwMessageType.InfoType, 0, 0)
         mvarGlobalDatabase.IsLoaded = True
         Return mvarGlobalDatabase.MessageList.ErrorCount = 0
     End Function
@@ -90,9 +90,9 @@ Public Class VeltaLiaLonProfileDatabase
         If strErr <> String.Empty Then Return strErr
         Return strErr
     End Function
-    Public Function LoadProfilesFromWorkbook(ByVal strXlsFileName As String) As Types.SwMessageCollection
+    Public Function LoadProfilesFromWorkbook(ByVal strXlsFileName As String) As Global.Aldenor.Types.SwMessageCollection
         Dim strErr As String = String.Empty
-        LoadProfilesFromWorkbook = New Types.SwMessageCollection
+        LoadProfilesFromWorkbook = New Global.Aldenor.Types.SwMessageCollection
         Dim dbXlsLonProfiles As New Data.SwDbConnection(strXlsFileName)
         Dim strSql As String
         ' Rows with an empty ProfileName are skipped.
@@ -109,9 +109,9 @@ Public Class VeltaLiaLonProfileDatabase
                     If strErr = String.Empty Then
                         ' This links the whole list, so profiles from earlier workbooks are linked
                         ' again. Their problems are reported again under this workbook.
-                        Dim msgSnvtProblems As Types.SwMessageCollection = Profiles.LinkSnvts()
+                        Dim msgSnvtProblems As Global.Aldenor.Types.SwMessageCollection = Profiles.LinkSnvts()
                         If msgSnvtProblems.Count > 0 Then
-                            LoadProfilesFromWorkbook.AddMessage("The following problems were found with the NV Snvt references:", Types.SwMessageType.InfoType, 0, 0)
+                            LoadProfilesFromWorkbook.AddMessage("The following problems were found with the NV Snvt references:", Global.Aldenor.Types.SwMessageType.InfoType, 0, 0)
                             LoadProfilesFromWorkbook.AddList(msgSnvtProblems, 1)
                         End If
                     End If
@@ -119,7 +119,7 @@ Public Class VeltaLiaLonProfileDatabase
             End If
         End If
         If strErr <> String.Empty Then
-            LoadProfilesFromWorkbook.AddMessage("Unable to Load Profiles from Workbook: " & strErr, Types.SwMessageType.ErrorType, 0, 0)
+            LoadProfilesFromWorkbook.AddMessage("Unable to Load Profiles from Workbook: " & strErr, Global.Aldenor.Types.SwMessageType.ErrorType, 0, 0)
         End If
     End Function
 End Class

@@ -1,0 +1,6 @@
+''' <summary>Shape flags passed to SwVisioApplication.OpenDrawing.</summary>
+Public Class SwShape
+    Public Enum IntegerStatus As Short
+        Normal = 0
+    End Enum
+End Class

@@ -1,0 +1,121 @@
+Imports Aldenor.IO
+Imports Aldenor.Qt.Projects
+
+Namespace Node.Projects
+    Partial Public Class VeltaLiaProject
+
+        Public Enum VeltaLiaProjectCreateNewLocalProjectAction
+            Properties = 1
+            DuplicateAsNew = 2
+        End Enum
+
+        ''' <summary>What the New Project dialog chose, and how the new project is made from it.</summary>
+        Public Class VeltaLiaProjectCreateNewProjectProperties
+            Public Property Form As VeltaLiaFormNewProject
+            Public Property Action As VeltaLiaProjectCreateNewLocalProjectAction
+
+            Public Sub New(frmNewProject As VeltaLiaFormNewProject, intAction As VeltaLiaProjectCreateNewLocalProjectAction)
+                Form = frmNewProject
+                Action = intAction
+            End Sub
+        End Class
+
+        Private mvarPermissionsManager As VeltaLiaProjectPermissionsManager
+
+        ''' <summary>Set while a long operation (save, close, check in) runs on the project.</summary>
+        Public Property ProjectIsBusy As Boolean
+        Public Property DontAllowSspSaveOrCheckIn As Boolean
+        Public Property IsNewProjectTemplate As Boolean
+
+        Public ReadOnly Property PermissionsManager As VeltaLiaProjectPermissionsManager
+            Get
+                If mvarPermissionsManager Is Nothing Then mvarPermissionsManager = New VeltaLiaProjectPermissionsManager(Me)
+                Return mvarPermissionsManager
+            End Get
+        End Property
+
+        Public ReadOnly Property ServerLastCheckInDate(boolNetworkAvailable As Boolean) As DateTime
+            Get
+                Return ServerLastCheckInDate
+            End Get
+        End Property
+
+        Public Function CurrentUserHasProjectPermission(intAction As VeltaLiaProjectPermissionAction) As Boolean
+            Return VeltaLiaProjectPermissions.HasProjectPermission(VeltaLiaGlobals.Current.CurrentUser, Me, intAction)
+        End Function
+
+        Public Shared Function CreateNewLocalProject(props As VeltaLiaProjectCreateNewProjectProperties, ByRef strError As String) As VeltaLiaProject
+            Try
+                Return CreateNewLocalProject(props.Form)
+            Catch ex As Exception
+                strError = "Unable to create the project: " & ex.Message
+                Return Nothing
+            End Try
+        End Function
+
+        ''' <summary>A new local project named strName that starts from the data of qtSource.</summary>
+        Public Shared Function DuplicateServerProjectAsNewLocalProject(qtSource As VeltaLiaProject, strName As String, props As VeltaLiaProjectCreateNewProjectProperties, boolCopyFiles As Boolean, boolKeepIds As Boolean, ByRef strError As String) As VeltaLiaProject
+            Dim qtNew As VeltaLiaProject = CreateNewLocalProject(props, strError)
+            If qtNew Is Nothing Then Return Nothing
+            qtNew.ProjectName = strName
+            Dim strSourceSsp As String = qtSource.GetSspFileFullPath()
+            If SwFile.FileExists(strSourceSsp) Then strError = qtNew.LoadSspFile(strSourceSsp)
+            If strError <> String.Empty Then Return Nothing
+            Return qtNew
+        End Function
+
+        ''' <summary>Signatures are read by the reports that show them; opening needs nothing more.</summary>
+        Public Sub GetSignatureInfo(ByRef strError As String)
+        End Sub
+
+        Public Sub OnProjectLoadedIntoStudio()
+            AutoSaveStart()
+        End Sub
+
+        ''' <summary>The New Project dialog of this version offers no estimate model, so there is nothing to overlay.</summary>
+        Public Sub OverlaySelectedEstimateModelForNewProject()
+        End Sub
+
+        Public Function ReloadProject(boolKeepExpandedNodes As Boolean) As String
+            Return ReloadProject()
+        End Function
+
+        Public Sub CloseProject(boolSaveIniData As Boolean)
+            CloseProject()
+        End Sub
+
+    End Class
+
+    ''' <summary>The permissions kept for one project, with a copy in its folder.</summary>
+    Public Class VeltaLiaProjectPermissionsManager
+        Private ReadOnly mvarProject As VeltaLiaProject
+        Public Property Permissions As New VeltaLiaProjectPermissions
+
+        Public Sub New(qtProject As VeltaLiaProject)
+            mvarProject = qtProject
+        End Sub
+
+        Private ReadOnly Property XmlFilePath As String
+            Get
+                Return mvarProject.GetProjectFolderName(True) & "Permissions.xml"
+            End Get
+        End Property
+
+        Public Function LoadFromDatabase() As String
+            Dim strError As String = String.Empty
+            Permissions = New VeltaLiaProjectPermissions
+            Permissions.AddRange(VeltaLiaProjectPermissions.GetIdentityProjectPermissionsListFromDatabase(strError).FindAll(Function(p) p.ProjectId = mvarProject.ProjectID))
+            Return strError
+        End Function
+
+        Public Function SaveToEncryptedXml() As String
+            Return Permissions.SaveToFile(XmlFilePath)
+        End Function
+
+        Public Function LoadFromEncryptedXml() As String
+            Dim strError As String = String.Empty
+            Permissions = VeltaLiaProjectPermissions.LoadFromFile(XmlFilePath, strError)
+            Return strError
+        End Function
+    End Class
+End Namespace

@@ -1,0 +1,120 @@
+Imports System.Xml.Serialization
+
+' The settings of the studio's Windows service, kept as XML at ServiceSettingsXmlFilePath.
+
+Partial Public Class VeltaLiaServiceSettings
+    Public Property MobileWebServiceIpAddress As String = "127.0.0.1"
+    Public Property MobileWebServicePort As Integer = 8080
+
+    Public Sub LoadFromXml(strPath As String, ByRef strError As String)
+        If Not Global.System.IO.File.Exists(strPath) Then
+            strError = "The service settings file '" & strPath & "' was not found."
+            Exit Sub
+        End If
+        Try
+            Dim loaded As VeltaLiaServiceSettings
+            Using stream As New Global.System.IO.FileStream(strPath, Global.System.IO.FileMode.Open, Global.System.IO.FileAccess.Read)
+                loaded = DirectCast(New XmlSerializer(GetType(VeltaLiaServiceSettings)).Deserialize(stream), VeltaLiaServiceSettings)
+            End Using
+            For Each prop As Global.System.Reflection.PropertyInfo In GetType(VeltaLiaServiceSettings).GetProperties()
+                If prop.CanWrite Then prop.SetValue(Me, prop.GetValue(loaded))
+            Next
+        Catch ex As Exception
+            strError = "Unable to read the service settings: " & ex.Message
+        End Try
+    End Sub
+End Class
+
+Partial Public Class VeltaLiaServiceError
+    Public Shared Function BuildServiceErrorStringForMismatchedAlias(strAlias As String) As String
+        Return "No folder in the project has the alias '" & strAlias & "'."
+    End Function
+End Class
+
+Public Class VeltaLiaStudioServiceException
+    Inherits Exception
+
+    Public Sub New(strMessage As String)
+        MyBase.New(strMessage)
+    End Sub
+End Class
+
+''' <summary>Runs the cloud function a service launch file names.</summary>
+Public Class VeltaLiaStudioAutomationHelper
+    Private ReadOnly mvarLaunch As VeltaLiaLaunchCommands
+
+    Public Sub New(launch As VeltaLiaLaunchCommands)
+        mvarLaunch = launch
+    End Sub
+
+    Public Sub ProcessCloudCommand()
+        If mvarLaunch.CloudFunction = VeltaLiaLaunchCommands.CloudFunctionType.None Then Exit Sub
+        Throw New VeltaLiaStudioServiceException("The cloud function " & mvarLaunch.CloudFunction.ToString & " needs a cloud account, and none is set up.")
+    End Sub
+End Class
+
+Public Class VeltaLiaApplicationUpdates
+    ''' <summary>There is no update source here, so nothing is installed and no restart is needed.</summary>
+    Public Sub CheckForUpdatesAndShowDialogs(boolAllowDeferment As Boolean, ByRef boolNeedToShutdown As Boolean)
+        boolNeedToShutdown = False
+    End Sub
+End Class
+
+Public Class VeltaLiaFormBackgroundUpdater
+    Inherits Form
+
+    Private WithEvents lblStatus As New Label
+    Private WithEvents btnClose As New Button
+
+    Public Sub New()
+        Me.Text = "Check for Updates"
+        Me.Size = New Size(400, 150)
+        Me.StartPosition = FormStartPosition.CenterScreen
+        lblStatus.SetBounds(12, 12, 360, 50)
+        lblStatus.Text = "Checking for updates..."
+        btnClose.Text = "Close"
+        btnClose.SetBounds(297, 75, 75, 23)
+        btnClose.DialogResult = DialogResult.OK
+        Me.Controls.Add(lblStatus)
+        Me.Controls.Add(btnClose)
+    End Sub
+
+    ''' <summary>Starts the background updater only for an installation that has one configured.</summary>
+    Public Shared Sub StartUpdater()
+    End Sub
+
+    Public Sub Initialize(ByRef strError As String)
+    End Sub
+
+    Public Sub DoUpdatesOnShown(sender As Object, e As EventArgs)
+        lblStatus.Text = VeltaLiaGlobals.Current.ApplicationTitle & " " & VeltaLiaGlobals.Current.VersionNumber & " is the latest version available."
+    End Sub
+End Class
+
+Public Class VeltaLiaFormBackgroundUpdaterOptions
+    Inherits Form
+
+    Private WithEvents chkCheckOnStart As New CheckBox
+    Private WithEvents btnOK As New Button
+
+    Public Sub New()
+        Me.Text = "Update Options"
+        Me.Size = New Size(320, 130)
+        Me.StartPosition = FormStartPosition.CenterParent
+        chkCheckOnStart.Text = "Check for updates when the program starts"
+        chkCheckOnStart.SetBounds(12, 12, 290, 24)
+        btnOK.Text = "OK"
+        btnOK.SetBounds(217, 50, 75, 23)
+        btnOK.DialogResult = DialogResult.OK
+        Me.Controls.Add(chkCheckOnStart)
+        Me.Controls.Add(btnOK)
+    End Sub
+
+    Public Sub Initialize()
+        chkCheckOnStart.Checked = VeltaLiaGlobals.Current.IniFile.ReadBoolean("Background Updater", "CheckOnStart", True)
+    End Sub
+
+    Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Background Updater", "CheckOnStart", chkCheckOnStart.Checked.ToString)
+    End Sub
+End Class

@@ -1,0 +1,353 @@
+Imports System.Data.Common
+Imports System.Globalization
+Imports System.Text
+Imports System.Text.RegularExpressions
+
+Namespace Aldenor.Data
+
+  ''' <summary>
+  ''' The command of an open SwDbConnection (SwDbConnection.Open). SQL runs here, rewritten by the
+  ''' connection's SqlSyntaxFlags and, on the ODBC stand-ins, for SQLite or MariaDB.
+  ''' </summary>
+  Public Class SwDbCommand
+
+    Public Property Connection As SwDbConnection
+    Public Property OleDbCmd As System.Data.OleDb.OleDbCommand
+    Public Property OdbcCmd As System.Data.Odbc.OdbcCommand
+    Public Property SqlCmd As System.Data.SqlClient.SqlCommand
+
+    Public Sub New(conn As SwDbConnection)
+      Connection = conn
+    End Sub
+
+    Public ReadOnly Property DbCmd As DbCommand
+      Get
+        If OdbcCmd IsNot Nothing Then Return OdbcCmd
+        If SqlCmd IsNot Nothing Then Return SqlCmd
+        Return OleDbCmd
+      End Get
+    End Property
+
+    ''' <summary>
+    ''' The syntax SQL is converted with: the connection's flags, plus the engine of an ODBC stand-in.
+    ''' </summary>
+    Public ReadOnly Property SyntaxFlags As SqlSyntaxFlags
+      Get
+        Dim flags As SqlSyntaxFlags = Connection.SqlSyntaxFlags
+        If OdbcCmd IsNot Nothing AndAlso Connection.OdbcStandInConnectionString() <> "" Then
+          Select Case SwDbNetProviderInfo.GetBaseNetProvider(Connection.NetProvider)
+            Case SwDbBaseNetProvider.OleDb : flags = flags Or SqlSyntaxFlags.ConvertAccessToSqlite
+            Case SwDbBaseNetProvider.Sql : flags = flags Or SqlSyntaxFlags.ConvertSqlServerToMariaDb
+          End Select
+        End If
+        Return flags
+      End Get
+    End Property
+
+    Public Sub CloseConnection()
+      Connection.Close()
+    End Sub
+
+    Public Function ExecuteNonQuery(strSql As String, Optional ByRef strError As String = "") As Integer
+      Return Execute(strSql, strError, Function(cmd) cmd.ExecuteNonQuery())
+    End Function
+
+    Public Function ExecuteDataTable(strSql As String, strTableName As String, Optional ByRef strError As String = "") As DataTable
+      Return Execute(strSql, strError, Function(cmd)
+                                         Dim dt As New DataTable(strTableName)
+                                         NewAdapter(cmd).Fill(dt)
+                                         Return dt
+                                       End Function)
+    End Function
+
+    ''' <summary>
+    ''' The first row, or Nothing (with strError empty) when the query returns none.
+    ''' </summary>
+    Public Function ExecuteDataRow(strSql As String, strTableName As String, Optional ByRef strError As String = "") As DataRow
+      Dim dt As DataTable = ExecuteDataTable(strSql, strTableName, strError)
+      If dt Is Nothing OrElse dt.Rows.Count = 0 Then Return Nothing
+      Return dt.Rows(0)
+    End Function
+
+    ''' <summary>
+    ''' The first column of the first row; Nothing for no row, a null value or an error.
+    ''' </summary>
+    Public Function ExecuteScalar(strSql As String, Optional ByRef strError As String = "") As Object
+      Dim obj As Object = Execute(strSql, strError, Function(cmd) cmd.ExecuteScalar())
+      If TypeOf obj Is DBNull Then Return Nothing
+      Return obj
+    End Function
+
+    Private Function ExecuteScalarAs(Of T)(strSql As String, ByRef strError As String, tDefault As T) As T
+      Dim obj As Object = ExecuteScalar(strSql, strError)
+      If obj Is Nothing OrElse strError <> "" Then Return tDefault
+      Try
+        If GetType(T) Is GetType(Guid) AndAlso TypeOf obj Is String Then obj = New Guid(CStr(obj))
+        If GetType(T) Is GetType(Date) AndAlso TypeOf obj Is String Then obj = Date.Parse(CStr(obj), CultureInfo.InvariantCulture)
+        Return CType(obj, T)
+      Catch ex As Exception
+        strError = ex.Message
+        Return tDefault
+      End Try
+    End Function
+
+    Public Function ExecuteScalarBoolean(strSql As String, ByRef strError As String, Optional boolDefault As Boolean = False) As Boolean
+      Return ExecuteScalarAs(strSql, strError, boolDefault)
+    End Function
+
+    Public Function ExecuteScalarInteger(strSql As String, ByRef strError As String, Optional intDefault As Integer = 0) As Integer
+      Return ExecuteScalarAs(strSql, strError, intDefault)
+    End Function
+
+    Public Function ExecuteScalarLong(strSql As String, ByRef strError As String, Optional lngDefault As Long = 0) As Long
+      Return ExecuteScalarAs(strSql, strError, lngDefault)
+    End Function
+
+    Public Function ExecuteScalarDouble(strSql As String, ByRef strError As String, Optional dblDefault As Double = 0) As Double
+      Return ExecuteScalarAs(strSql, strError, dblDefault)
+    End Function
+
+    Public Function ExecuteScalarString(strSql As String, ByRef strError As String, Optional strDefault As String = "") As String
+      Return ExecuteScalarAs(strSql, strError, strDefault)
+    End Function
+
+    Public Function ExecuteScalarDate(strSql As String, ByRef strError As String, Optional dtDefault As Date = Nothing) As Date
+      Return ExecuteScalarAs(strSql, strError, dtDefault)
+    End Function
+
+    Public Function ExecuteScalarGuid(strSql As String, ByRef strError As String) As Guid
+      Return ExecuteScalarAs(strSql, strError, Guid.Empty)
+    End Function
+
+    ''' <summary>
+    ''' A saved query (Jet's CREATE PROCEDURE; a view on the SQLite stand-in).
+    ''' </summary>
+    Public Function CreateProcedure(strName As String, strSql As String, ByRef strError As String) As Integer
+      Return ExecuteNonQuery("CREATE PROCEDURE " & strName & " AS " & strSql, strError)
+    End Function
+
+    Public Function DropProcedure(strName As String, ByRef strError As String) As Integer
+      Return ExecuteNonQuery("DROP PROCEDURE " & strName, strError)
+    End Function
+
+    ''' <summary>
+    ''' The names of the database's tables (no views, no system tables), or Nothing on error.
+    ''' </summary>
+    Public Function GetTableCatalog(Optional ByRef strError As String = "") As String()
+      strError = String.Empty
+      ' Mono's ODBC has no schema tables: the stand-ins list their tables by SQL.
+      If (SyntaxFlags And SqlSyntaxFlags.ConvertAccessToSqlite) <> 0 Then
+        Dim dtLite As DataTable = ExecuteDataTable("SELECT name FROM sqlite_master WHERE type = 'table' AND name NOT LIKE 'sqlite!_%' ESCAPE '!'", "Tables", strError)
+        Return If(dtLite Is Nothing, Nothing, SwDataTable.GetStringColumn(dtLite, "name").ToArray)
+      ElseIf (SyntaxFlags And SqlSyntaxFlags.ConvertSqlServerToMariaDb) <> 0 Then
+        Dim dtMaria As DataTable = ExecuteDataTable("SELECT table_name AS name FROM information_schema.tables WHERE table_schema = DATABASE() AND table_type = 'BASE TABLE'", "Tables", strError)
+        Return If(dtMaria Is Nothing, Nothing, SwDataTable.GetStringColumn(dtMaria, "name").ToArray)
+      End If
+      Try
+        Dim listNames As New List(Of String)
+        For Each dr As DataRow In DbCmd.Connection.GetSchema("Tables").Rows
+          Dim strType As String = dr("TABLE_TYPE").ToString.ToUpper
+          If strType = "TABLE" OrElse strType = "BASE TABLE" Then listNames.Add(dr("TABLE_NAME").ToString)
+        Next
+        Return listNames.ToArray
+      Catch ex As Exception
+        strError = ex.Message
+        Return Nothing
+      End Try
+    End Function
+
+    Public Function TableExists(strTableName As String) As Boolean
+      Dim astrNames() As String = GetTableCatalog()
+      If astrNames Is Nothing Then Return False
+      Return Array.Exists(astrNames, Function(s) String.Compare(s, strTableName, True) = 0)
+    End Function
+
+    ''' <summary>
+    ''' Runs strSql as converted; on a stand-in each of its statements in turn, so that the last one
+    ''' gives the result.
+    ''' </summary>
+    Private Function Execute(Of T)(strSql As String, ByRef strError As String, fnLast As Func(Of DbCommand, T)) As T
+      strError = String.Empty
+      Try
+        Dim cmd As DbCommand = DbCmd
+        Dim flags As SqlSyntaxFlags = SyntaxFlags
+        Dim listStatements As New List(Of String)
+        If (flags And (SqlSyntaxFlags.ConvertAccessToSqlite Or SqlSyntaxFlags.ConvertSqlServerToMariaDb)) = 0 Then
+          listStatements.Add(ConvertSql(strSql, flags))
+        Else
+          listStatements = SplitSql(ConvertSql(strSql, flags))
+        End If
+        For intIndex As Integer = 0 To listStatements.Count - 2
+          cmd.CommandText = listStatements(intIndex)
+          cmd.ExecuteNonQuery()
+        Next
+        cmd.CommandText = listStatements(listStatements.Count - 1)
+        Return fnLast(cmd)
+      Catch ex As Exception
+        strError = ex.Message
+        Return Nothing
+      End Try
+    End Function
+
+    Private Shared Function NewAdapter(cmd As DbCommand) As DbDataAdapter
+      If TypeOf cmd Is System.Data.Odbc.OdbcCommand Then Return New System.Data.Odbc.OdbcDataAdapter(CType(cmd, System.Data.Odbc.OdbcCommand))
+      If TypeOf cmd Is System.Data.SqlClient.SqlCommand Then Return New System.Data.SqlClient.SqlDataAdapter(CType(cmd, System.Data.SqlClient.SqlCommand))
+      Return New System.Data.OleDb.OleDbDataAdapter(CType(cmd, System.Data.OleDb.OleDbCommand))
+    End Function
+
+#Region "SQL conversion"
+
+    ' Placeholders for what conversion must not touch: string literals and [bracketed names].
+    Private Const LitOpen As Char = ChrW(1), LitClose As Char = ChrW(2), NameOpen As Char = ChrW(3), NameClose As Char = ChrW(4)
+
+    ''' <summary>
+    ''' Rewrites Access (and, for MariaDB, T-SQL) forms that the target engine rejects. Statements
+    ''' stay joined by ";". The flags say the target: ConvertAccessToSqlite, ConvertSqlServerToMariaDb,
+    ''' ConvertAccessToMySql; ConvertAccessDatesToSqlDates turns #dates# into quoted dates, and
+    ''' NoAsKeyword drops AS before column aliases.
+    ''' </summary>
+    Public Shared Function ConvertSql(strSql As String, flags As SqlSyntaxFlags) As String
+      Dim boolLite As Boolean = (flags And SqlSyntaxFlags.ConvertAccessToSqlite) <> 0
+      Dim boolMaria As Boolean = (flags And SqlSyntaxFlags.ConvertSqlServerToMariaDb) <> 0
+      Dim boolMySql As Boolean = (flags And SqlSyntaxFlags.ConvertAccessToMySql) <> 0
+      Dim boolMy As Boolean = boolMaria OrElse boolMySql
+      Dim boolDates As Boolean = boolLite OrElse boolMy OrElse (flags And SqlSyntaxFlags.ConvertAccessDatesToSqlDates) <> 0
+      Dim boolNoAs As Boolean = (flags And SqlSyntaxFlags.NoAsKeyword) <> 0
+      If strSql Is Nothing OrElse Not (boolLite OrElse boolMy OrElse boolDates OrElse boolNoAs) Then Return strSql
+
+      Dim listParts As New List(Of String)
+      Dim s As String = Protect(strSql, listParts, boolDates)
+      Const O As RegexOptions = RegexOptions.IgnoreCase Or RegexOptions.Singleline
+      Const Lit As String = "\x01\d+\x02"
+      Dim listOut As New List(Of String)
+      For Each strStatement As String In s.Split(";"c)
+        Dim t As String = strStatement
+        If boolLite OrElse boolMy Then
+          t = Regex.Replace(t, "\bDELETE\s+(\S+\.)?\*\s+FROM\b", "DELETE FROM", O)
+          Dim m As Match = Regex.Match(t, "^(\s*SELECT\s+(?:DISTINCT\s+)?)TOP\s*\(?\s*(\d+)\s*\)?\s*(.*?)\s*$", O)
+          If m.Success Then t = m.Groups(1).Value & m.Groups(3).Value & " LIMIT " & m.Groups(2).Value
+          m = Regex.Match(t, "^\s*SELECT\s+(.+?)\s+INTO\s+(\S+)(?:\s+IN\s+(" & Lit & "))?\s+(FROM\s.*)$", O)
+          If m.Success Then
+            If m.Groups(3).Success AndAlso boolLite Then
+              t = "ATTACH DATABASE " & m.Groups(3).Value.Replace("\", "/") & " AS InFile;CREATE TABLE InFile." & m.Groups(2).Value &
+                  " AS SELECT " & m.Groups(1).Value & " " & m.Groups(4).Value & ";DETACH DATABASE InFile"
+            ElseIf Not m.Groups(3).Success Then
+              t = "CREATE TABLE " & m.Groups(2).Value & " AS SELECT " & m.Groups(1).Value & " " & m.Groups(4).Value
+            End If
+          End If
+          t = Regex.Replace(t, "(" & Lit & ")\s*\+", "$1 ||", O)
+          t = Regex.Replace(t, "\+\s*(" & Lit & ")", "|| $1", O)
+          If Regex.IsMatch(t, "^\s*(CREATE|ALTER)\s+TABLE\b", O) Then
+            t = Regex.Replace(t, "\s(AUTOINCREMENT|COUNTER)(\s*\(\s*\d+\s*,\s*\d+\s*\))?(?=\s*[,)])",
+                              If(boolLite, " INTEGER PRIMARY KEY AUTOINCREMENT", " INT AUTO_INCREMENT PRIMARY KEY"), O)
+            t = Regex.Replace(t, "\sMEMO(?=\s*[,)])", If(boolLite, " TEXT", " LONGTEXT"), O)
+          End If
+        End If
+        If boolLite Then
+          t = Regex.Replace(t, "&", "||")
+          t = Regex.Replace(t, "@@IDENTITY\b", "last_insert_rowid()", O)
+          t = Regex.Replace(t, "\bRight\s*\(([^(),]+),([^(),]+)\)", "substr($1, -($2))", O)
+          t = Regex.Replace(t, "\bVal\s*\(([^()]+)\)", "CAST($1 AS REAL)", O)
+          t = Regex.Replace(t, "^(\s*CREATE\s+)PROCEDURE\b", "$1VIEW", O)
+          t = Regex.Replace(t, "^(\s*DROP\s+)PROCEDURE\b", "$1VIEW", O)
+        End If
+        If boolMy Then t = Regex.Replace(t, "\bIIf\s*\(", "IF(", O)
+        If boolMaria Then t = Regex.Replace(t, "\bISNULL\s*\(", "IFNULL(", O)
+        If boolMySql Then t = Regex.Replace(t, "@@IDENTITY\b", "LAST_INSERT_ID()", O)
+        If boolNoAs AndAlso Regex.IsMatch(t, "^\s*SELECT\b", O) Then t = DropAsKeyword(t)
+        listOut.Add(t)
+      Next
+      s = String.Join(";", listOut)
+
+      ' Put back the literals and names; MySQL takes `names`.
+      Return Regex.Replace(s, "[\x01\x03](\d+)[\x02\x04]",
+                           Function(mm)
+                             Dim strPart As String = listParts(CInt(mm.Groups(1).Value))
+                             If boolMySql AndAlso mm.Value(0) = NameOpen Then Return "`" & strPart.Substring(1, strPart.Length - 2) & "`"
+                             Return strPart
+                           End Function)
+    End Function
+
+    ''' <summary>
+    ''' Replaces 'literals', "literals" and [names] by numbered placeholders kept in listParts; with
+    ''' boolDates, an Access #date# becomes a 'yyyy-MM-dd HH:mm:ss' literal.
+    ''' </summary>
+    Private Shared Function Protect(strSql As String, listParts As List(Of String), boolDates As Boolean) As String
+      Dim sb As New StringBuilder
+      Dim i As Integer = 0
+      While i < strSql.Length
+        Dim c As Char = strSql(i)
+        Dim intEnd As Integer = -1
+        Dim boolName As Boolean = False
+        Select Case c
+          Case "'"c, """"c
+            intEnd = i
+            Do
+              intEnd = strSql.IndexOf(c, intEnd + 1)
+              If intEnd < 0 OrElse intEnd + 1 >= strSql.Length OrElse strSql(intEnd + 1) <> c Then Exit Do
+              intEnd += 1
+            Loop
+          Case "["c
+            intEnd = strSql.IndexOf("]"c, i)
+            boolName = True
+          Case "#"c
+            Dim intClose As Integer = strSql.IndexOf("#"c, i + 1)
+            Dim dt As Date
+            If boolDates AndAlso intClose > 0 AndAlso Date.TryParse(strSql.Substring(i + 1, intClose - i - 1), CultureInfo.InvariantCulture, DateTimeStyles.None, dt) Then
+              sb.Append(LitOpen & listParts.Count & LitClose)
+              listParts.Add("'" & dt.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture) & "'")
+              i = intClose + 1
+              Continue While
+            End If
+        End Select
+        If intEnd < 0 Then
+          sb.Append(c)
+          i += 1
+        Else
+          sb.Append(If(boolName, NameOpen, LitOpen) & listParts.Count & If(boolName, NameClose, LitClose))
+          listParts.Add(strSql.Substring(i, intEnd - i + 1))
+          i = intEnd + 1
+        End If
+      End While
+      Return sb.ToString
+    End Function
+
+    ''' <summary>
+    ''' The statements of strSql: split at each ";" outside literals and names; empty ones dropped.
+    ''' </summary>
+    Public Shared Function SplitSql(strSql As String) As List(Of String)
+      Dim listParts As New List(Of String)
+      Dim listStatements As New List(Of String)
+      For Each strStatement As String In Protect(strSql, listParts, False).Split(";"c)
+        If strStatement.Trim = "" Then Continue For
+        listStatements.Add(Regex.Replace(strStatement, "[\x01\x03](\d+)[\x02\x04]", Function(m) listParts(CInt(m.Groups(1).Value))).Trim)
+      Next
+      Return listStatements
+    End Function
+
+    ' Drops " AS " before an alias outside parentheses (CAST(x AS y) keeps it).
+    Private Shared Function DropAsKeyword(strStatement As String) As String
+      Dim sb As New StringBuilder
+      Dim intDepth As Integer = 0
+      Dim i As Integer = 0
+      While i < strStatement.Length
+        Dim c As Char = strStatement(i)
+        If c = "("c Then intDepth += 1
+        If c = ")"c Then intDepth -= 1
+        Dim m As Match = Regex.Match(strStatement.Substring(i), "^\s+AS\s+", RegexOptions.IgnoreCase)
+        If intDepth = 0 AndAlso m.Success AndAlso i > 0 Then
+          sb.Append(" ")
+          i += m.Length
+        Else
+          sb.Append(c)
+          i += 1
+        End If
+      End While
+      Return sb.ToString
+    End Function
+
+#End Region
+
+  End Class
+
+End Namespace

@@ -1,0 +1,37 @@
+Imports System.Globalization
+Imports Aldenor.Types
+Imports Xunit
+
+Public Class SwDoubleTests
+  <Fact>
+  Public Sub ParseUsesCurrentCultureOrUsRules()
+    Dim saved As CultureInfo = CultureInfo.CurrentCulture
+    Try
+      CultureInfo.CurrentCulture = New CultureInfo("de-DE")
+      Assert.Equal(1234.5, SwDouble.Parse("1.234,5"))
+      Assert.Equal(1234.5, SwDouble.Parse("1,234.5", 0, True))
+      Assert.Equal(-2.5, SwDouble.Parse("(2.5)", 0, True))
+      Assert.Equal(-1.0, SwDouble.Parse("abc", -1))
+      Assert.Equal(7.0, SwDouble.Parse("  ", 7))
+    Finally
+      CultureInfo.CurrentCulture = saved
+    End Try
+  End Sub
+
+  <Fact>
+  Public Sub DivideAndCompare()
+    Assert.Equal(7.0, SwDouble.Divide(1, 0, 7))
+    Assert.Equal(0.5, SwDouble.Divide(1, 2))
+    Assert.Equal(-1, SwDouble.Compare(1, 2))
+    Assert.True(SwDouble.AreNotEqualOrCloseEnough(1, 1.01))
+    Assert.False(SwDouble.AreNotEqualOrCloseEnough(1, 1.0001))
+    Assert.True(SwDouble.CanCastToIntegerWithoutLoss(3.0))
+    Assert.False(SwDouble.CanCastToIntegerWithoutLoss(3.5))
+  End Sub
+
+  <Fact>
+  Public Sub StandardDeviationAndBinary()
+    Assert.Equal(2.0, SwDouble.StandardDeviation(New List(Of Double) From {2, 4, 4, 4, 5, 5, 7, 9}, 5))
+    Assert.Equal(1.5, SwDouble.FromBinary(BitConverter.GetBytes(1.5)))
+  End Sub
+End Class

@@ -1,0 +1,28 @@
+Imports System.Xml
+Imports Aldenor.Qt.Node.Tasks
+Imports Xunit
+
+Public Class NodeXmlTests
+  <Fact>
+  Public Sub TaskSavesToXmlAndLoadsBack()
+    Dim task As New VeltaLiaTaskNode
+    task.Note.Value = "Check damper <B2> & valve"
+    task.Priority.Value = 2
+    task.IsComplete.Value = True
+    task.DueDate.Value = New Date(2024, 3, 15)
+    Dim xmlDoc As New XmlDocument
+    Dim eTask As XmlElement = xmlDoc.CreateElement("Task")
+    xmlDoc.AppendChild(eTask)
+    Assert.Equal("", task.SaveToXml(eTask))
+    ' Values left at their defaults are not written.
+    Assert.Null(eTask.SelectSingleNode("Properties/AssignedTo"))
+
+    Dim loaded As New VeltaLiaTaskNode
+    loaded.LoadFromXml(eTask, True)
+    Assert.Equal("Check damper <B2> & valve", loaded.Note.Value)
+    Assert.Equal(2, loaded.Priority.Value)
+    Assert.True(loaded.IsComplete.Value)
+    Assert.Equal(New Date(2024, 3, 15), loaded.DueDate.Value)
+    Assert.Equal("", loaded.AssignedTo.Value)
+  End Sub
+End Class

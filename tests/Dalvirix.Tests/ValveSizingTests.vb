@@ -1,0 +1,82 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Aldenor.Dalvirix
+Imports Aldenor.Data
+Imports Aldenor.IO
+Imports Xunit
+
+Public Class ValveSizingTests
+
+    ' Builds the parts database from the program's script and the globals the program starts with (AM, English, US culture).
+    Private Shared Sub CreateGlobals()
+        Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.GetCultureInfo("en-US")
+        Dim strFolder As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim strDatabase As String = Path.Combine(strFolder, "Resources", "Dalvirix.mdb")
+        File.Delete(strDatabase)
+        Dim psi As New ProcessStartInfo("sqlite3", """" & strDatabase & """") With {.UseShellExecute = False, .RedirectStandardInput = True}
+        Using p As Process = Process.Start(psi)
+            p.StandardInput.Write(File.ReadAllText(Path.Combine(strFolder, "Resources", "Dalvirix_Original.sql")))
+            p.StandardInput.Close()
+            p.WaitForExit()
+        End Using
+        File.WriteAllText(Path.Combine(strFolder, "Dalvirix PSST.ini"), "[Locale]" & vbCrLf & "Region=AM" & vbCrLf & "Language=EN" & vbCrLf)
+        SwFile.ApplicationPathSet(strFolder)
+        DalvirixGlobals.Current = New DalvirixGlobals(DalvirixGlobals.ApplicationLocale.Windows, False, "Dalvirix PSST.ini", New SwDbConnection(strDatabase))
+    End Sub
+
+    <Fact>
+    Public Sub WaterFlowAndPressureDropSizeAValveForTheSchedule()
+        CreateGlobals()
+        Using frm As New frmValveSizer
+            frm.Initialize()
+            frm.Show()
+            Application.DoEvents()
+            Dim selector As uctWaterAssemblyPartSelection = frm.WaterAssemblyPartSelector
+
+            ' 10 GPM at 4 psi needs Cv 10 / sqrt(4) = 5; the selector works it out once typing pauses.
+            selector.Flow = 10
+            selector.DifferentialPressure = 4
+            Dim dtmUntil As Date = Now.AddSeconds(10)
+            Do While selector.CvKvs = 0 AndAlso Now < dtmUntil
+                Application.DoEvents()
+                Threading.Thread.Sleep(50)
+            Loop
+            Assert.Equal(5.0, selector.CvKvs, 6)
+
+            ' The "About" band keeps water valves with Cv from 5 / 1.7 to 5 * 1.7.
+            Dim listOffered As New List(Of String)
+            For Each drv As DataRowView In selector.Valves.ValveDataView
+                listOffered.Add(drv("MfgPartNumber").ToString())
+            Next
+            listOffered.Sort()
+            Assert.Equal(New String() {"B217", "B220", "B225", "G220S", "G225S"}, listOffered.ToArray())
+
+            ' Choosing the 3/4" ball valve in the grid lists its actuators; the first goes on the water schedule.
+            Dim dgvValves As DataGridView = CType(selector.Controls.Find("dgvValves", True)(0), DataGridView)
+            For Each dgvRow As DataGridViewRow In dgvValves.Rows
+                For Each dgvCell As DataGridViewCell In dgvRow.Cells
+                    If Convert.ToString(dgvCell.Value) = "B220" Then dgvValves.CurrentCell = dgvCell
+                Next
+            Next
+            Application.DoEvents()
+            Assert.Equal("B220", selector.SelectedValveMfgPartNumber)
+            selector.ScheduleManager.AddWaterValveToSchedule(selector)
+
+            Dim listRows As List(Of DataRow) = selector.ScheduleManager.GetDataRows(ScheduleTableName.Water)
+            Assert.Single(listRows)
+            Assert.Equal("B220", listRows(0)("ValveMfgPartNumber").ToString())
+            Assert.Equal("B220+LF24-SR-P1", listRows(0)("RowMfgPartNumber").ToString())
+            Assert.Equal(380.0, New ScheduleRow(listRows(0)).NetPrice)
+            Assert.True(DalvirixGlobals.Current.ProjectIsDirty)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SteamAndZeroInputsGiveTheirOwnCv()
+        CreateGlobals()
+        ' AM steam, modulating: inlet 10 psi drops 8 to an outlet of 16.7 psia, so 100 lb/h needs about 2.88.
+        Assert.Equal(2.884, DalvirixCalculations.CalculateKvCv(ValveApplicationMode.Steam, 100, 10, 0, ActuatorControl.Modulating), 3)
+        Assert.Equal(0.0, DalvirixCalculations.CalculateKvCv(ValveApplicationMode.Water, 10, 0, 0, ActuatorControl.Unknown))
+    End Sub
+
+End Class
