@@ -76,6 +76,8 @@ Public Class VeltaLiaGlobals
                 End If
             Next
         End If
+        ' The server's users, which the login looks the current user up in (empty when the server is unreachable).
+        Me.UserList = VeltaLiaUserManager.GetUserList()
     End Sub
 
     Public Sub LoadIsSeBranchAndCurrencyFields()

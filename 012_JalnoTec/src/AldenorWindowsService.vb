@@ -233,7 +233,7 @@ Public Class AldenorWindowsService
     Protected Overrides Sub OnStart(ByVal args() As String)
         MyBase.OnStart(args)
 
-        SwFile.ApplicationPathSet(SwFile.ApplicationPath(1))
+        SwFile.ApplicationPathSet(Path.GetDirectoryName(GetType(AldenorWindowsService).Assembly.Location))
         ' VeltaLiaGlobals.Current must exist and be initialized before the first WriteToLog, because
         ' the log path comes from it. Without it the log write fails and WriteToLog swallows the
         ' error.

@@ -197,10 +197,10 @@ Public MustInherit Class SwStudioServiceThread
    Protected Sub RunStudio(ByVal strLaunchCommandsFilePath As String, ByRef strStdOutput As String, ByRef strStdError As String, Optional ByVal intTimeoutSec As Integer = 0)
       strStdOutput = String.Empty
       strStdError = String.Empty
-      Dim strExePath As String = SwFile.FileSpecWithTrailingSlash(IO.Path.GetDirectoryName(Application.ExecutablePath)) & CType(VeltaLiaGlobals.Current, SwApplicationGlobals).ApplicationTitle & ".exe"
+      Dim strExePath As String = SwFile.FileSpecWithTrailingSlash(SwFile.ApplicationPath) & CType(VeltaLiaGlobals.Current, SwApplicationGlobals).ApplicationTitle & ".exe"
       If Not (SwFile.FileExists(strExePath)) Then
          ' If the executable is not beside this program, look for it one folder up.
-         strExePath = (SwFile.FileSpecGetParent(IO.Path.GetDirectoryName(Application.ExecutablePath), 1, True) & CType(VeltaLiaGlobals.Current, SwApplicationGlobals).ApplicationTitle & ".exe")
+         strExePath = (SwFile.FileSpecGetParent(SwFile.ApplicationPath, 1, True) & CType(VeltaLiaGlobals.Current, SwApplicationGlobals).ApplicationTitle & ".exe")
          If Not SwFile.FileExists(strExePath) Then
             strStdError = "Cannot find " & CType(VeltaLiaGlobals.Current, SwApplicationGlobals).ApplicationTitle
             Return

@@ -31,7 +31,7 @@ Public Class frmProjectExplorer
         tvProject.Nodes.Add(dsGlobals.Project.RootTreeNode)
         dsGlobals.Project.RootTreeNode.ExpandAll()
         dsGlobals.Project.IsProjectOpen = True
-        Me.Text = dsGlobals.Application.ApplicationTitle & " - " & SwFile.FileSpecFileName(dsGlobals.Project.Ds2FileFullPath)
+        Me.Text = dsGlobals.Application.ApplicationTitle & " - " & System.IO.Path.GetFileName(dsGlobals.Project.Ds2FileFullPath)
         Return String.Empty
     End Function
 
@@ -54,7 +54,7 @@ Public Class frmProjectExplorer
             Dim astrFiles As String() = SwDirectory.DirectoryGetFiles(strFolder, strPattern)
             If astrFiles Is Nothing Then Continue For
             For Each strFile As String In astrFiles
-                lvFiles.Items.Add(SwFile.FileSpecFileName(strFile)).Tag = strFile
+                lvFiles.Items.Add(System.IO.Path.GetFileName(strFile)).Tag = strFile
             Next
         Next
     End Sub

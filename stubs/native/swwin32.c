@@ -238,6 +238,26 @@ unsigned GetSystemDirectoryA(char *buf, unsigned size)
     return copy_dir(d, buf, size);
 }
 
+/* every drive is this machine's one volume: its serial is a hash of /etc/machine-id, as Windows keeps one per volume */
+int GetVolumeInformationA(const char *root, char *name, unsigned nsize, unsigned *serial, unsigned *maxlen, unsigned *flags, char *fs, unsigned fsize)
+{
+    char id[256] = "", path[4096]; unsigned h = 2166136261u, i; struct stat st; FILE *fp;
+    unixpath(root ? root : "\\", path, sizeof path);
+    if (stat(path, &st) != 0) return 0;
+    if (!(fp = fopen("/etc/machine-id", "r")) && !(fp = fopen("/var/lib/dbus/machine-id", "r"))) return 0;
+    if (!fgets(id, sizeof id, fp)) id[0] = 0;
+    fclose(fp);
+    for (i = 0; id[i] && id[i] != '\n'; i++) h = (h ^ (unsigned char)id[i]) * 16777619u;
+    if (name && nsize) name[0] = 0;
+    if (serial) *serial = h;
+    if (maxlen) *maxlen = 255;
+    if (flags) *flags = 0x0000000F;   /* case-sensitive search, case-preserved, unicode names, ACLs */
+    if (fs && fsize) snprintf(fs, fsize, "NTFS");
+    return 1;
+}
+int GetVolumeInformation(const char *root, char *name, unsigned nsize, unsigned *serial, unsigned *maxlen, unsigned *flags, char *fs, unsigned fsize)
+{ return GetVolumeInformationA(root, name, nsize, serial, maxlen, flags, fs, fsize); }
+
 /* ---- shfolder / shell32 ---- */
 
 int SHGetFolderPathA(void *hwnd, int folder, void *token, int flags, char *path)

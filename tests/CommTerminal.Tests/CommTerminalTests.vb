@@ -109,6 +109,18 @@ Public Class CommTerminalTests
     End Sub
 
     <Fact>
+    Public Sub LogOff_LogsInAndLeavesTheControllerLoggedOff()
+        Dim controller As New Nw8000Controller.Nw8000Controller
+        Dim frm As frmCommTerminal = OpenTerminal(controller.Listen(0), System.IO.Path.Combine(mvarAppPath, "LogOff.blk"))
+
+        Invoke(frm, "btnLogOff_Click", New Object, EventArgs.Empty)
+        controller.Stop()
+
+        Assert.Empty(mvarDialogs)
+        Assert.Equal(frmCommTerminal.TerminalStateValue.LoggedOff, frm.TerminalState)
+    End Sub
+
+    <Fact>
     Public Sub Vt100ListView_AppliesCursorAndEraseCodes()
         Dim lv As New Vt100ListView
         lv.Initialize()

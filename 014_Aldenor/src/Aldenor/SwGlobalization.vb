@@ -46,7 +46,7 @@ Public Class SwGlobalization
         Get
             If mvarCurrentCulture Is Nothing Then
                 mvarCurrentCulture = CultureInfo.CurrentCulture
-                mvarCurrentRegion = New RegionInfo(mvarCurrentCulture.Name)
+                mvarCurrentRegion = New RegionInfo(If(mvarCurrentCulture.Name = String.Empty, "en-US", mvarCurrentCulture.Name))
             End If
             ' ALWAYS Set US Culture
             If mvarUSCulture Is Nothing Then
@@ -77,7 +77,7 @@ Public Class SwGlobalization
 
     Public Shared ReadOnly Property CurrentRegion As System.Globalization.RegionInfo
         Get
-            If mvarCurrentRegion Is Nothing Then mvarCurrentRegion = New RegionInfo(CurrentCulture.Name)
+            If mvarCurrentRegion Is Nothing Then mvarCurrentRegion = New RegionInfo(If(CurrentCulture.Name = String.Empty, "en-US", CurrentCulture.Name))
             Return mvarCurrentRegion
         End Get
     End Property

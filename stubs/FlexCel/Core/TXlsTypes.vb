@@ -19,6 +19,25 @@ Namespace Core
         Print_Titles
     End Enum
 
+    ''' <summary>NoneDown writes over what is at the destination; ShiftRowDown moves whole rows down to make room; ShiftColRight deletes whole columns, moving the columns to the right left.</summary>
+    Public Enum TFlxInsertMode
+        NoneDown
+        ShiftRowDown
+        ShiftColRight
+    End Enum
+
+    Public Enum TRangeCopyMode
+        All
+    End Enum
+
+    ''' <summary>A formula as a cell value; Text starts with "=".</summary>
+    Public Class TFormula
+        Public Sub New(ByVal text As String)
+            Me.Text = text
+        End Sub
+        Public Property Text As String
+    End Class
+
     ''' <summary>1-based cell range.</summary>
     Public Class TXlsCellRange
         Public Sub New(ByVal top As Integer, ByVal left As Integer, ByVal bottom As Integer, ByVal right As Integer)
@@ -35,8 +54,19 @@ Namespace Core
         Public Sub New(ByVal row As Integer, ByVal col As Integer)
             Me.Row = row : Me.Col = col
         End Sub
+        ''' <summary>From an A1 reference such as "D5" or "$D$5".</summary>
+        Public Sub New(ByVal cellRef As String)
+            Dim ref As New NPOI.SS.Util.CellReference(cellRef)
+            Me.Row = ref.Row + 1 : Me.Col = ref.Col + 1
+        End Sub
         Public Property Row As Integer
         Public Property Col As Integer
+        ''' <summary>Relative A1 reference, such as "D5".</summary>
+        Public ReadOnly Property CellRef As String
+            Get
+                Return New NPOI.SS.Util.CellReference(Row - 1, Col - 1).FormatAsString()
+            End Get
+        End Property
     End Class
 
     Public Class TXlsNamedRange

@@ -58,7 +58,7 @@ Namespace XlsAdapter
             target.DisplayGridlines = source.DisplayGridlines
         End Sub
 
-        Private Function MapStyle(ByVal style As ICellStyle, ByVal sourceBook As IWorkbook, ByVal book As IWorkbook, ByVal styles As Dictionary(Of Short, ICellStyle), ByVal boolSameBook As Boolean) As ICellStyle
+        Friend Function MapStyle(ByVal style As ICellStyle, ByVal sourceBook As IWorkbook, ByVal book As IWorkbook, ByVal styles As Dictionary(Of Short, ICellStyle), ByVal boolSameBook As Boolean) As ICellStyle
             If boolSameBook Then Return style
             Dim result As ICellStyle = Nothing
             If styles.TryGetValue(style.Index, result) Then Return result

@@ -12,6 +12,8 @@ Namespace XlsAdapter
         Private mvarActiveSheet As Integer = 1
         Private mvarHasMacros As Boolean
         Private ReadOnly mvarCustomProperties As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
+        ''' <summary>Styles made in this book for each source book that InsertAndCopyRange copied from.</summary>
+        Private ReadOnly mvarStyleMaps As New Dictionary(Of IWorkbook, Dictionary(Of Short, ICellStyle))
 
         Public Property AllowOverwritingFiles As Boolean
         Public Property ActiveFileName As String = String.Empty
@@ -33,6 +35,7 @@ Namespace XlsAdapter
             mvarActiveSheet = 1
             mvarHasMacros = False
             mvarCustomProperties.Clear()
+            mvarStyleMaps.Clear()
             ActiveFileName = String.Empty
         End Sub
 
@@ -44,6 +47,7 @@ Namespace XlsAdapter
                 book = WorkbookFactory.Create(fs)
             End Using
             mvarCustomProperties.Clear()
+            mvarStyleMaps.Clear()
             If TypeOf book Is XSSFWorkbook Then
                 mvarBook = DirectCast(book, XSSFWorkbook)
                 mvarHasMacros = mvarBook.IsMacroEnabled()
@@ -501,6 +505,8 @@ Namespace XlsAdapter
             Dim cell As ICell = If(r.GetCell(col - 1), r.CreateCell(col - 1))
             If value Is Nothing OrElse TypeOf value Is DBNull Then
                 cell.SetBlank()
+            ElseIf TypeOf value Is TFormula Then
+                cell.SetCellFormula(DirectCast(value, TFormula).Text.TrimStart("="c))
             ElseIf TypeOf value Is String OrElse TypeOf value Is Char Then
                 cell.SetCellValue(CStr(value))
             ElseIf TypeOf value Is Boolean Then
@@ -517,6 +523,37 @@ Namespace XlsAdapter
                 cell.SetCellValue(Convert.ToDouble(value))
             Else
                 cell.SetCellValue(value.ToString())
+            End If
+        End Sub
+
+        ''' <summary>Nothing for an empty cell; a Double, String or Boolean; a TFormula for a formula; an error as its text ("#DIV/0!").</summary>
+        Public Function GetCellValue(ByVal row As Integer, ByVal col As Integer) As Object
+            Dim cell As ICell = GetCell(row, col)
+            If cell Is Nothing Then Return Nothing
+            Select Case cell.CellType
+                Case CellType.Numeric : Return cell.NumericCellValue
+                Case CellType.String : Return cell.StringCellValue
+                Case CellType.Boolean : Return cell.BooleanCellValue
+                Case CellType.Error : Return FormulaError.ForInt(cell.ErrorCellValue).String
+                Case CellType.Formula : Return New TFormula("=" & cell.CellFormula)
+                Case Else : Return Nothing
+            End Select
+        End Function
+
+        ''' <summary>Enters text as Excel does when it is typed: numbers, TRUE/FALSE and dates take their type (a date gets a date format), anything else stays text.</summary>
+        Public Sub SetCellFromString(ByVal row As Integer, ByVal col As Integer, ByVal value As String)
+            Dim dbl As Double
+            Dim dt As DateTime
+            If String.IsNullOrEmpty(value) Then
+                SetCellValue(row, col, Nothing)
+            ElseIf Double.TryParse(value, Globalization.NumberStyles.Float Or Globalization.NumberStyles.AllowThousands, Globalization.CultureInfo.CurrentCulture, dbl) Then
+                SetCellValue(row, col, dbl)
+            ElseIf String.Equals(value, "TRUE", StringComparison.OrdinalIgnoreCase) OrElse String.Equals(value, "FALSE", StringComparison.OrdinalIgnoreCase) Then
+                SetCellValue(row, col, String.Equals(value, "TRUE", StringComparison.OrdinalIgnoreCase))
+            ElseIf DateTime.TryParse(value, Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, dt) Then
+                SetCellValue(row, col, dt)
+            Else
+                SetCellValue(row, col, value)
             End If
         End Sub
 
@@ -543,6 +580,81 @@ Namespace XlsAdapter
             Next
             Return Nothing
         End Function
+
+#End Region
+
+#Region " Ranges "
+
+        ''' <summary>Copies the cells of sourceRange on sourceSheet (1-based) of sourceWorkbook destCount times, one block under the other, to destRow/destCol of the active sheet: values, formulas with their relative references moved as Excel moves them, formats, row heights and merged cells. ShiftRowDown first moves the rows from destRow down to make room.</summary>
+        Public Sub InsertAndCopyRange(ByVal sourceRange As TXlsCellRange, ByVal destRow As Integer, ByVal destCol As Integer, ByVal destCount As Integer, ByVal insertMode As TFlxInsertMode, ByVal copyMode As TRangeCopyMode, ByVal sourceWorkbook As XlsFile, ByVal sourceSheet As Integer)
+            Dim source As ISheet = sourceWorkbook.Book.GetSheetAt(sourceSheet - 1)
+            Dim intRows As Integer = sourceRange.Bottom - sourceRange.Top + 1
+            Dim intColShift As Integer = destCol - sourceRange.Left
+            If insertMode = TFlxInsertMode.ShiftRowDown AndAlso Sheet.PhysicalNumberOfRows > 0 AndAlso destRow - 1 <= Sheet.LastRowNum Then Sheet.ShiftRows(destRow - 1, Sheet.LastRowNum, intRows * destCount)
+            Dim styles As Dictionary(Of Short, ICellStyle) = Nothing
+            If Not mvarStyleMaps.TryGetValue(source.Workbook, styles) Then
+                styles = New Dictionary(Of Short, ICellStyle)
+                mvarStyleMaps(source.Workbook) = styles
+            End If
+            Dim boolSameBook As Boolean = source.Workbook Is mvarBook
+            For intCopy As Integer = 0 To destCount - 1
+                Dim intRowShift As Integer = destRow + intCopy * intRows - sourceRange.Top
+                For intRow As Integer = sourceRange.Top To sourceRange.Bottom
+                    Dim srcRow As IRow = source.GetRow(intRow - 1)
+                    If srcRow Is Nothing Then Continue For
+                    Dim dstRow As IRow = GetOrCreateRow(intRow + intRowShift)
+                    dstRow.Height = srcRow.Height
+                    dstRow.ZeroHeight = srcRow.ZeroHeight
+                    If srcRow.IsFormatted AndAlso srcRow.RowStyle IsNot Nothing Then dstRow.RowStyle = SheetCopier.MapStyle(srcRow.RowStyle, source.Workbook, mvarBook, styles, boolSameBook)
+                    For Each srcCell As ICell In srcRow.Cells
+                        If srcCell.ColumnIndex + 1 < sourceRange.Left OrElse srcCell.ColumnIndex + 1 > sourceRange.Right Then Continue For
+                        Dim dstCell As ICell = If(dstRow.GetCell(srcCell.ColumnIndex + intColShift), dstRow.CreateCell(srcCell.ColumnIndex + intColShift))
+                        dstCell.CellStyle = SheetCopier.MapStyle(srcCell.CellStyle, source.Workbook, mvarBook, styles, boolSameBook)
+                        Select Case srcCell.CellType
+                            Case CellType.Numeric : dstCell.SetCellValue(srcCell.NumericCellValue)
+                            Case CellType.String : dstCell.SetCellValue(srcCell.StringCellValue)
+                            Case CellType.Boolean : dstCell.SetCellValue(srcCell.BooleanCellValue)
+                            Case CellType.Error : dstCell.SetCellErrorValue(srcCell.ErrorCellValue)
+                            Case CellType.Formula : dstCell.SetCellFormula(MoveFormula(srcCell.CellFormula, DirectCast(source.Workbook, XSSFWorkbook), sourceSheet - 1, intRowShift, intColShift))
+                            Case Else : dstCell.SetBlank()
+                        End Select
+                    Next
+                Next
+                For intRegion As Integer = 0 To source.NumMergedRegions - 1
+                    Dim region As CellRangeAddress = source.GetMergedRegion(intRegion)
+                    If region.FirstRow + 1 >= sourceRange.Top AndAlso region.LastRow + 1 <= sourceRange.Bottom AndAlso region.FirstColumn + 1 >= sourceRange.Left AndAlso region.LastColumn + 1 <= sourceRange.Right Then
+                        Sheet.AddMergedRegion(New CellRangeAddress(region.FirstRow + intRowShift, region.LastRow + intRowShift, region.FirstColumn + intColShift, region.LastColumn + intColShift))
+                    End If
+                Next
+            Next
+        End Sub
+
+        ''' <summary>The formula as it reads when its cell moves by rows and cols: relative references move, absolute ones stay.</summary>
+        Private Shared Function MoveFormula(ByVal formula As String, ByVal book As XSSFWorkbook, ByVal sheetIndex As Integer, ByVal rows As Integer, ByVal cols As Integer) As String
+            Dim evalBook As XSSFEvaluationWorkbook = XSSFEvaluationWorkbook.Create(book)
+            Dim ptgs As NPOI.SS.Formula.PTG.Ptg() = NPOI.SS.Formula.FormulaParser.Parse(formula, evalBook, NPOI.SS.Formula.FormulaType.Cell, sheetIndex, -1)
+            Dim version As NPOI.SS.SpreadsheetVersion = NPOI.SS.SpreadsheetVersion.EXCEL2007
+            If rows <> 0 Then NPOI.SS.Formula.FormulaShifter.CreateForRowCopy(sheetIndex, book.GetSheetName(sheetIndex), 0, version.LastRowIndex, rows, version).AdjustFormula(ptgs, sheetIndex)
+            If cols <> 0 Then NPOI.SS.Formula.FormulaShifter.CreateForColumnCopy(sheetIndex, book.GetSheetName(sheetIndex), 0, version.LastColumnIndex, cols, version).AdjustFormula(ptgs, sheetIndex)
+            Return NPOI.SS.Formula.FormulaRenderer.ToFormulaString(evalBook, ptgs)
+        End Function
+
+        ''' <summary>ShiftColRight removes the range's columns from the whole active sheet and moves the columns on their right left (cells, widths, formulas).</summary>
+        Public Sub DeleteRange(ByVal range As TXlsCellRange, ByVal insertMode As TFlxInsertMode)
+            If insertMode <> TFlxInsertMode.ShiftColRight Then Throw New NotSupportedException("DeleteRange: only ShiftColRight is supported.")
+            Dim intCount As Integer = range.Right - range.Left + 1
+            Dim intLast As Integer = ColCount
+            For Each r As IRow In EnumerateRows(Sheet).ToList()
+                For intCol As Integer = range.Left To range.Right
+                    Dim cell As ICell = r.GetCell(intCol - 1)
+                    If cell IsNot Nothing Then r.RemoveCell(cell)
+                Next
+            Next
+            For intCol As Integer = range.Left To intLast - intCount
+                SetColWidth(intCol, GetColWidth(intCol + intCount))
+            Next
+            If intLast > range.Right Then DirectCast(Sheet, XSSFSheet).ShiftColumns(range.Right, intLast - 1, -intCount)
+        End Sub
 
 #End Region
 

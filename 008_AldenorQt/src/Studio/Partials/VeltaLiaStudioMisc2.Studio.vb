@@ -114,18 +114,16 @@ End Class
 
 Namespace Server
     Partial Public Class VeltaLiaDatabase
-        ''' <summary>Whether the server database is at least the given version (VeltaLiaVersion table).</summary>
+        ''' <summary>Whether the server database is at least the given version (AldenorStudioVersionHistory).</summary>
         Public Shared Function DatabaseVersionIsAtLeast(strVersion As String) As Boolean
-            Dim strError As String = String.Empty
-            Dim dt As DataTable = GetConnection().ExecuteDataTable("SELECT * FROM VeltaLiaVersion", strError)
-            If dt Is Nothing OrElse dt.Rows.Count = 0 Then Return False
-            Dim verDb As Version = Nothing
-            If Not Version.TryParse(dt.Rows(0)(0).ToString, verDb) Then Return False
-            Return verDb >= New Version(strVersion)
+            Dim verDatabase As Version = Nothing, verMinApplication As Version = Nothing
+            If GetDatabaseVersionInfo(verDatabase, verMinApplication) <> String.Empty Then Return False
+            Return verDatabase >= New Version(strVersion)
         End Function
 
         ''' <summary>The server is upgraded by its own installer; nothing is changed from here.</summary>
-        Public Shared Function UpgradeServerToLatestIfPossible(strConnectionString As String, strLogPath As String, boolInteractive As Boolean) As SwMessageCollection
+        Public Shared Function UpgradeServerToLatestIfPossible(strConnectionString As String, strLogPath As String, ByRef boolUpgraded As Boolean) As SwMessageCollection
+            boolUpgraded = False
             Return New SwMessageCollection
         End Function
     End Class

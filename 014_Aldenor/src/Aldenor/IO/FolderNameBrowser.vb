@@ -5,7 +5,7 @@ Namespace Aldenor.IO
 
     ''' <summary>
     ''' Caption, folder box, Browse button and an optional Clear button; Browse opens a folder dialog
-    ''' at FolderName, or DefaultRootFolderName when it is empty. FolderNameChanged is raised on change.
+    ''' at FolderName, or DefaultRootFolderName when it is empty. FolderNameChanged is raised when the user changes it.
     ''' </summary>
     <System.ComponentModel.DefaultEvent("FolderNameChanged")>
     Public Class FolderNameBrowser
@@ -17,6 +17,8 @@ Namespace Aldenor.IO
         Private WithEvents txtFolderName As New TextBox With {.ReadOnly = True}
         Private WithEvents btnBrowse As New Button With {.Text = "...", .Width = 30}
         Private WithEvents btnClear As New Button With {.Text = "Clear", .Width = 50, .Visible = False}
+
+        Private mvarSettingFolderName As Boolean
 
         Public Property OpenDialogTitle As String = "Select Folder"
         Public Property DefaultRootFolderName As String = String.Empty
@@ -41,7 +43,9 @@ Namespace Aldenor.IO
                 Return txtFolderName.Text
             End Get
             Set(value As String)
+                mvarSettingFolderName = True
                 txtFolderName.Text = value
+                mvarSettingFolderName = False
             End Set
         End Property
 
@@ -93,16 +97,16 @@ Namespace Aldenor.IO
             Using dlg As New FolderBrowserDialog
                 dlg.Description = OpenDialogTitle
                 dlg.SelectedPath = If(FolderName <> String.Empty, FolderName, DefaultRootFolderName)
-                If dlg.ShowDialog(Me) = DialogResult.OK Then FolderName = dlg.SelectedPath
+                If dlg.ShowDialog(Me) = DialogResult.OK Then txtFolderName.Text = dlg.SelectedPath
             End Using
         End Sub
 
         Private Sub btnClear_Click(sender As Object, e As EventArgs) Handles btnClear.Click
-            FolderName = String.Empty
+            txtFolderName.Text = String.Empty
         End Sub
 
         Private Sub txtFolderName_TextChanged(sender As Object, e As EventArgs) Handles txtFolderName.TextChanged
-            RaiseEvent FolderNameChanged(Me, e)
+            If Not mvarSettingFolderName Then RaiseEvent FolderNameChanged(Me, e)
         End Sub
 
     End Class

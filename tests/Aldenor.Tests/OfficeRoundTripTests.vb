@@ -1,0 +1,59 @@
+Imports System.IO
+Imports Aldenor.Office
+Imports Microsoft.Office.Interop
+Imports Xunit
+
+Public Class OfficeRoundTripTests
+  Private ReadOnly strBase As String = Path.Combine(Path.GetTempPath(), "aldenor-office-" & Guid.NewGuid.ToString("N"))
+
+  <Fact>
+  Public Sub DrawingShapesAndCellsReadBackAfterReopen()
+    Dim visApp As New Visio.Application
+    Dim visDoc As Visio.Document = visApp.Documents.Add("")
+    Dim visPage As Visio.Page = SwVisioDocument.GetActivePage(visDoc)
+    SwVisioPage.SetPageName(visPage, "Plan")
+    Dim shp As Visio.Shape = visPage.DrawRectangle(1, 1, 3, 2)
+    shp.Name = "Valve1"
+    Assert.True(SwVisioShape.SetCellStringValue(shp, "Prop.Tag", "V-101"))
+    Assert.True(SwVisioShape.SetCellDoubleValue(shp, "User.Flow", 2.5))
+    Assert.True(SwVisioShape.SetShapeWidth(shp, 4))
+    Assert.Equal("", SwVisioDocument.SaveAs(visDoc, strBase & ".vsd"))
+    SwVisioDocument.Close(visDoc)
+    Assert.Null(visDoc)
+
+    Dim strError As String = ""
+    visDoc = SwVisioApplication.OpenDrawing(strBase & ".vsd", visApp, strError)
+    Assert.Equal("", strError)
+    shp = SwVisioPage.FindShapeByName(SwVisioDocument.FindPageByName(visDoc, "plan"), "VALVE1")
+    Assert.Equal("V-101", SwVisioShape.GetCellStringValue(shp, "Prop.Tag"))
+    Assert.Equal(2.5, SwVisioShape.GetCellDoubleValue(shp, "User.Flow"))
+    Assert.Equal(4.0, SwVisioShape.GetShapeWidth(shp))
+    Assert.Equal("", SwVisioShape.GetCellStringValue(shp, "Prop.Missing"))
+    Assert.False(SwVisioShape.CellExists(shp, "Prop.Missing"))
+    SwVisioDocument.Close(visDoc)
+    File.Delete(strBase & ".vsd")
+  End Sub
+
+  <Fact>
+  Public Sub WorksheetCellsReadBackAfterReopen()
+    Dim dt As New DataTable
+    dt.Columns.Add("Tag") : dt.Columns.Add("Qty", GetType(Integer))
+    dt.Rows.Add("V-101", 2) : dt.Rows.Add("V-102", DBNull.Value)
+    Dim strError As String = ""
+    Dim xlBook As Excel.Workbook = SwExcel.Application.OpenWorkbookFromDataTable(dt, strBase & ".xls", "Valves", False, strError)
+    Assert.Equal("", strError)
+    SwExcel.Workbook.CloseWorkbook(xlBook)
+
+    xlBook = SwExcel.Application.OpenWorkbook(strBase & ".xlsx", True, strError)
+    Assert.Equal("", strError)
+    Dim xlSheet As Excel.Worksheet = SwExcel.Workbook.GetWorksheetByName(xlBook, "Valves")
+    Assert.Equal("V-101", SwExcel.Cell.GetCellStringValue(xlSheet, 2, 1))
+    Assert.Equal(2, SwExcel.Cell.GetCellIntegerValue(xlSheet, 2, 2))
+    Dim dtBack As DataTable = SwExcel.Table.ToDataTable(xlSheet)
+    Assert.Equal({"Tag", "Qty"}, dtBack.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName).ToArray())
+    Assert.Equal("V-102", dtBack.Rows(1)("Tag"))
+    Assert.Equal("", dtBack.Rows(1)("Qty"))
+    SwExcel.Application.ShutdownApplication(xlBook.Application)
+    File.Delete(strBase & ".xlsx")
+  End Sub
+End Class
