@@ -142,6 +142,8 @@ Public Class StationTree
     Private Sub tv_AfterCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles mvarTreeView.AfterCheck
 
         Dim snode As StationNode = e.Node
+        ' Mono unchecks every node when CheckBoxes is turned off; that is no user's choice.
+        If Not TreeView.CheckBoxes Then Exit Sub
 
         'Save status in IsCheckedSave.  (Only matters when IsSelectedForCollection=True)
         snode.IsCheckedSave = snode.Checked

@@ -81,7 +81,7 @@ Public Class MzPemDocumenter
         End If
 
         params.AddVeoGroupsPage = HasVeoGroupsPage
-        BlocksWithPageRootsMisc = BlocksWithPageRootsTemp.GetBlocksWithPageRoot(, True)
+        BlocksWithPageRootsMisc = BlocksWithPageRootsTemp.GetBlocksWithPageRoot(Nothing, True)
 
         ' The following code works around a Visio bug that occurs when there are over 20 Pages in a Visio File
         ' The bug is not reproducable.

@@ -133,6 +133,9 @@ Namespace Microsoft.Office.Interop.Visio
             End Get
             Set(value As String)
                 mFormula = If(value, String.Empty)
+                ' A plain number in local syntax (the current culture's decimal separator) is kept in universal syntax.
+                Dim d As Double
+                If Double.TryParse(mFormula.Trim().TrimStart("="c), Globalization.NumberStyles.Float, Globalization.CultureInfo.CurrentCulture, d) Then mFormula = mFormula.Replace(Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator, ".")
             End Set
         End Property
         Public Property FormulaU As String
@@ -300,8 +303,9 @@ Namespace Microsoft.Office.Interop.Visio
         End Property
         Public Property Begin As Integer
         Public Property [End] As Integer
+        ''' <summary>The field replaces the text and shows its formula's value (a plain string or number; any other formula shows as written).</summary>
         Public Sub AddCustomField(formula As String, format As Short)
-            mShape.Text &= "{" & formula & "}"
+            mShape.Text = New Cell With {.Formula = formula}.ResultStr
         End Sub
     End Class
 
@@ -1640,7 +1644,7 @@ Namespace Microsoft.Office.Interop.Visio
         Friend Sub New()
             mDocuments.mApplication = DirectCast(Me, Application)
         End Sub
-        Public Property Visible As Boolean
+        Public Property Visible As Boolean = True
         Public Property ScreenUpdating As Short = -1
         Public Property AlertResponse As Short
         Public Property EventsEnabled As Short = -1
@@ -1656,7 +1660,7 @@ Namespace Microsoft.Office.Interop.Visio
         End Property
         Public ReadOnly Property VBAEnabled As Boolean
             Get
-                Return False
+                Return True
             End Get
         End Property
         Public ReadOnly Property WindowHandle32 As Integer
@@ -1718,5 +1722,8 @@ Namespace Microsoft.Office.Interop.Visio
     <ProgId("Visio.InvisibleApp")>
     Public Class InvisibleApp
         Inherits Application
+        Public Sub New()
+            Visible = False
+        End Sub
     End Class
 End Namespace

@@ -17,20 +17,24 @@ Public Class OfficeRoundTripTests
     Assert.True(SwVisioShape.SetCellStringValue(shp, "Prop.Tag", "V-101"))
     Assert.True(SwVisioShape.SetCellDoubleValue(shp, "User.Flow", 2.5))
     Assert.True(SwVisioShape.SetShapeWidth(shp, 4))
+    Assert.True(SwVisioShape.SetText(shp, "old"))
+    Assert.True(SwVisioShape.SetText(shp, "V-101 ""main"""))
     Assert.Equal("", SwVisioDocument.SaveAs(visDoc, strBase & ".vsd"))
     SwVisioDocument.Close(visDoc)
     Assert.Null(visDoc)
 
     Dim strError As String = ""
-    visDoc = SwVisioApplication.OpenDrawing(strBase & ".vsd", visApp, strError)
+    visDoc = SwVisioApplication.OpenDrawing(strBase & ".vsd", False, strError)
     Assert.Equal("", strError)
+    Assert.False(SwVisioDocument.GetApplication(visDoc).Visible)
     shp = SwVisioPage.FindShapeByName(SwVisioDocument.FindPageByName(visDoc, "plan"), "VALVE1")
     Assert.Equal("V-101", SwVisioShape.GetCellStringValue(shp, "Prop.Tag"))
     Assert.Equal(2.5, SwVisioShape.GetCellDoubleValue(shp, "User.Flow"))
     Assert.Equal(4.0, SwVisioShape.GetShapeWidth(shp))
     Assert.Equal("", SwVisioShape.GetCellStringValue(shp, "Prop.Missing"))
     Assert.False(SwVisioShape.CellExists(shp, "Prop.Missing"))
-    SwVisioDocument.Close(visDoc)
+    Assert.Equal("V-101 ""main""", shp.Characters.Text)
+    SwVisioApplication.Shutdown(visDoc)
     File.Delete(strBase & ".vsd")
   End Sub
 

@@ -11,7 +11,7 @@ Imports Aldenor.Xml
 
 Namespace Prometheus
     ''' <summary>
-    ''' Exposes the point arrays to expressions by member name, with the index passed as the second
+    ''' Exposes the point arrays to expressions by member name, with the index passed as the first
     ''' parameter. Any other member name falls through to the base class.
     ''' </summary>
     Friend Class SatelittePointsObject
@@ -31,13 +31,13 @@ Namespace Prometheus
 
             Select Case strMemberName
                 Case "PointName"
-                    ' The index must be the second parameter. With fewer than two parameters an
+                    ' The index must be the first parameter. With no parameter an
                     ' error value is returned rather than an exception.
-                    If params.Count < 2 Then
+                    If params.Count < 1 Then
                         Return New SwVariant(SwVariantType.swvt_error, "Index required for '" + strMemberName + "'")
                     End If
 
-                    intIndex = params(2).CastTo(SwVariantType.swvt_int, "", -1, -1).ValInteger
+                    intIndex = params(1).CastTo(SwVariantType.swvt_int, "", -1, -1).ValInteger
                     ' Valid indexes run from 1 to Length - 1, so element 0 is never returned. For
                     ' a PointNames array of length 5, indexes 1 to 4 are accepted and 0 or 5 give
                     ' an error value.
@@ -51,11 +51,11 @@ Namespace Prometheus
                     Return New SwVariant(PointNames(intIndex))
 
                 Case "PointDescription"
-                    If params.Count < 2 Then
+                    If params.Count < 1 Then
                         Return New SwVariant(SwVariantType.swvt_error, "Index required for '" + strMemberName + "'")
                     End If
 
-                    intIndex = params(2).CastTo(SwVariantType.swvt_int, "", -1, -1).ValInteger
+                    intIndex = params(1).CastTo(SwVariantType.swvt_int, "", -1, -1).ValInteger
                     If intIndex < 1 OrElse intIndex >= PointNames.Length Then
                         Return New SwVariant( _
                             SwVariantType.swvt_error, _
@@ -66,11 +66,11 @@ Namespace Prometheus
                     Return New SwVariant(PointDescriptions(intIndex))
 
                 Case "PointType"
-                    If params.Count < 2 Then
+                    If params.Count < 1 Then
                         Return New SwVariant(SwVariantType.swvt_error, "Index required for '" + strMemberName + "'")
                     End If
 
-                    intIndex = params(2).CastTo(SwVariantType.swvt_int, "", -1, -1).ValInteger
+                    intIndex = params(1).CastTo(SwVariantType.swvt_int, "", -1, -1).ValInteger
                     If intIndex < 1 OrElse intIndex >= PointNames.Length Then
                         Return New SwVariant( _
                             SwVariantType.swvt_error, _

@@ -847,6 +847,7 @@ Public Class SwDbConnection
     Dim dadt As OleDbDataAdapter = Nothing
     Dim dt As DataTable = Nothing
 
+    If OdbcStandInConnectionString() <> "" Then Return ExecuteDataTable(If(strCmd = "", "SELECT * FROM [" & strTableName & "]", strCmd), strTableName, strError)
     ' This method creates its own OleDbConnection, which works only for OLE DB providers.
     If BaseNetProvider <> SwDbBaseNetProvider.OleDb OrElse UseOdbcStandIns Then
       strError = "The SwDbConnection.GetDataTable() method only works for OleDb connections.  Use ExecuteDataTable() instead."

@@ -187,8 +187,8 @@ Public Class SwFlexReport
             If boolGroupBreak Then
                 If msecSections(0).GroupOn = "sheets" Then
                     DeleteControlColumn()
-                    mfxlsReport.InsertAndCopySheets(mintTemplateSheet, mfxlsReport.SheetCount + 1, 1, mfxlsTemplate)
-                    mfxlsReport.ActiveSheet = mfxlsReport.SheetCount
+                    mfxlsReport.InsertAndCopySheets(mintTemplateSheet, mfxlsReport.ActiveSheet + 1, 1, mfxlsTemplate)
+                    mfxlsReport.ActiveSheet += 1
                     mfxlsReport.ClearSheet()
                     intRowDest = 1
                 Else

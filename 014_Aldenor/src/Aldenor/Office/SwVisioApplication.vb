@@ -240,7 +240,7 @@ Namespace Aldenor.Office
           ' If we need to start Visio, start it
           Try
             ' Create new instance of Microsoft Visio
-            Application = Activator.CreateInstance(Marshal.GetTypeFromCLSID(New System.Guid("00021A20-0000-0000-C000-000000000046")))
+            Application = New Application
             Application.Visible = Not InvisibleApp
           Catch ex As Exception
             ErrorMessage = "Unable to Start Visio: " & ex.Message
@@ -330,7 +330,7 @@ Namespace Aldenor.Office
 
       Try
         ' Create new instance of Microsoft Visio
-        VisioApp = Activator.CreateInstance(Marshal.GetTypeFromCLSID(New System.Guid("00021A20-0000-0000-C000-000000000046")))
+        VisioApp = New Application
       Catch ex As Exception
         strError = "Unable to Start Visio: " & ex.Message
         Return Nothing
@@ -569,7 +569,7 @@ Namespace Aldenor.Office
           ' If we need to start Visio, start it
           Try
             ' Create new instance of Microsoft Visio
-            Application = Activator.CreateInstance(Marshal.GetTypeFromCLSID(New System.Guid("00021A20-0000-0000-C000-000000000046")))
+            Application = New Application
             Application.Visible = Not InvisibleApp
           Catch ex As Exception
             ErrorMessage = "Unable to Start Visio: " & ex.Message

@@ -1,0 +1,49 @@
+Imports System.Xml
+Imports Aldenor.IO
+Imports Aldenor.Xml
+Imports Aldenor.Qt
+Imports Aldenor.Qt.Compiler
+Imports Aldenor.Qt.Node.Devices.Gcm
+Imports Aldenor.Qt.Node.Devices.Niagara
+Imports Xunit
+
+Public Class CompilerTests
+  <Fact>
+  Public Sub ConvertsGcmIntoUncStationConfig()
+    SwFile.ApplicationPathSet(AppDomain.CurrentDomain.BaseDirectory)
+    If VeltaLiaGlobals.Current Is Nothing Then VeltaLiaGlobals.Current = New VeltaLiaGlobals()
+    Dim template As New VeltaLiaFormCompilerNw8k.ConvertProjectTemplate
+    template.LoadFromIniFile("Standard")
+
+    Dim unc As New VeltaLiaNiagaraDeviceNode(Nothing)
+    unc.StationManager = New VeltaLiaNiagaraStationManager(Nothing)
+    Assert.Equal("", unc.StationManager.LoadStation(template.TemplateLocalFilePathWithTrailingSlash & template.UncTemplateXmlFileName))
+    unc.StationManager.PmGenReset()
+    Assert.Equal("", unc.StationManager.RenameStation("TowerUnc"))
+
+    Dim gcm As New VeltaLiaGcmDeviceNode
+    gcm.Name.Value = "Gcm3"
+    gcm.NetworkNumber.Value = 2
+    gcm.GcmNumber.Value = 3
+    Dim params As New VeltaLiaCompilerParameters(Nothing)
+    params.Gcms.Add(gcm)
+    ' A GCM without a destination UNC is refused.
+    Assert.StartsWith("Unable to generate Gcm Serial Device in UNC for GCM 'Gcm3'", VeltaLiaCompilerAsdGcmToUnc.GcmSerial.GenerateGcmSerialDevicesInUncs(params))
+    gcm.PmGenDestinationUncs.Add(unc)
+    Assert.Equal("", VeltaLiaCompilerAsdGcmToUnc.GcmSerial.GenerateGcmSerialDevicesInUncs(params))
+
+    Dim strConfig As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "qt-compiler-config.xml")
+    Assert.Equal("", SwXml.Save(unc.StationManager.XmlDocument, strConfig))
+    Assert.Equal("", VeltaLiaNiagaraXmlFile.File.CleanXmlFile(strConfig, ""))
+    Dim xmlDoc As New XmlDocument
+    xmlDoc.Load(strConfig)
+    Dim station As XmlElement = CType(xmlDoc.DocumentElement.FirstChild, XmlElement)
+    Assert.Equal("TowerUnc", station.GetAttribute("name"))
+    Assert.Equal("0", station.SelectSingleNode("node[@name='services']/node[@class='tridiumx.gcm.GcmCommService']/properties/serviceId").InnerText)
+    Dim device As XmlNode = station.SelectSingleNode("node[@name='GcmSerialNetwork']/node[@class='tridiumx.gcm.devices.GcmDevice']")
+    Assert.Equal("Gcm3", device.Attributes("name").Value)
+    Assert.Equal("2", device.SelectSingleNode("properties/network").InnerText)
+    Assert.Equal("3", device.SelectSingleNode("properties/panel").InnerText)
+    Assert.NotNull(device.SelectSingleNode("node[@name='PollOnDemand']"))
+  End Sub
+End Class
