@@ -9,15 +9,15 @@ from xml.sax.saxutils import escape
 PORT = int(sys.argv[1]) if len(sys.argv) > 1 else 8080
 AUTH = "Basic " + base64.b64encode(("%s:%s" % (sys.argv[2] if len(sys.argv) > 2 else "admin",
                                                sys.argv[3] if len(sys.argv) > 3 else "admin")).encode()).decode()
-HOURS = 24  # each log holds one record an hour for the last HOURS hours
+HOURS = 24  # each log holds one record an hour for the HOURS hours before the server started
+NEWEST = datetime.datetime.now().replace(minute=0, second=0, microsecond=0)
 
 
 def records(sql):
-    newest = datetime.datetime.now().replace(minute=0, second=0, microsecond=0)
     m = re.search(r"TStamp\s*>\s*'([^']+)'", sql, re.I)
     after = datetime.datetime.strptime(m.group(1), "%Y-%m-%d %H:%M:%S") if m else None
     for k in range(HOURS):  # newest first, as ORDER BY TStamp DESC asks
-        t = newest - datetime.timedelta(hours=k)
+        t = NEWEST - datetime.timedelta(hours=k)
         if after is None or t > after:
             yield t, 20.0 + k / 2
 

@@ -20,3 +20,6 @@ CREATE VIEW qryVsdWireTags AS SELECT VsdWireTags.*, VsdFiles.IsDsreInReport Or V
 CREATE VIEW qryVsdPoints AS SELECT VsdParts.*, VsdParts.System AS VsdPointSystem, VsdParts.SubSystem AS VsdPointSubSystem FROM VsdParts WHERE VsdParts.IsPoint = 1;
 CREATE VIEW qryVsdDevicePoints AS SELECT VsdParts.* FROM VsdParts WHERE VsdParts.IsDevice = 1;
 CREATE VIEW qryVsdPartsForDsre AS SELECT * FROM qryVsdParts WHERE IsInReport = 1;
+CREATE VIEW qryNDFields AS SELECT VsdDevicePoints.*, VsdParts.System, VsdParts.SubSystem FROM VsdDevicePoints LEFT JOIN VsdParts ON VsdDevicePoints.VsdPartID = VsdParts.VsdPartID;
+CREATE TRIGGER qryNDFields_Update INSTEAD OF UPDATE ON qryNDFields BEGIN UPDATE VsdDevicePoints SET IoType=NEW.IoType, PointType=NEW.PointType, PointTypeDescription=NEW.PointTypeDescription, PointPartNumber=NEW.PointPartNumber WHERE VsdDevicePointID=OLD.VsdDevicePointID; END;
+CREATE TRIGGER qryVsdPoints_Update INSTEAD OF UPDATE ON qryVsdPoints BEGIN UPDATE VsdParts SET PartNumber=NEW.PartNumber WHERE VsdPartID=OLD.VsdPartID; END;

@@ -250,6 +250,14 @@ Namespace Aldenor.Data
           t = Regex.Replace(t, "\bVal\s*\(([^()]+)\)", "CAST($1 AS REAL)", O)
           t = Regex.Replace(t, "^(\s*CREATE\s+)PROCEDURE\b", "$1VIEW", O)
           t = Regex.Replace(t, "^(\s*DROP\s+)PROCEDURE\b", "$1VIEW", O)
+          ' Access UPDATE a INNER JOIN b ON c SET a.x = e WHERE w: SQLite's UPDATE a SET x = e FROM b WHERE (c) AND (w).
+          Dim mUpd As Match = Regex.Match(t, "^\s*UPDATE\s+(\S+)\s+INNER\s+JOIN\s+(.+?)\s+ON\s+(.+?)\s+SET\s+(.+?)(?:\s+WHERE\s+(.+?))?\s*$", O)
+          If mUpd.Success Then
+            Dim strTarget As String = Regex.Match(mUpd.Groups(4).Value, "^\s*([^\s.]+)\.").Groups(1).Value
+            t = "UPDATE " & strTarget & " SET " & Regex.Replace(mUpd.Groups(4).Value, "(^|,)\s*" & Regex.Escape(strTarget) & "\.", "$1 ", O).Trim &
+                " FROM " & If(String.Compare(strTarget, mUpd.Groups(1).Value, True) = 0, mUpd.Groups(2).Value, mUpd.Groups(1).Value) &
+                " WHERE (" & mUpd.Groups(3).Value & ")" & If(mUpd.Groups(5).Success, " AND (" & mUpd.Groups(5).Value & ")", "")
+          End If
         End If
         If boolMy Then t = Regex.Replace(t, "\bIIf\s*\(", "IF(", O)
         If boolMaria Then t = Regex.Replace(t, "\bISNULL\s*\(", "IFNULL(", O)

@@ -124,7 +124,7 @@ Namespace Aldenor.Types
             Return StrSqlDate(dt, boolUseMsAccessFormat) & IIf(boolLast, "", ", ")
         End Function
 
-        Public Function StrSqlParam(ByVal bool As Boolean, ByVal boolUseMsAccessFormat As Boolean, ByVal boolLast As Boolean) As String
+        Public Function StrSqlParam(ByVal bool As Boolean, ByVal boolLast As Boolean, ByVal boolUseMsAccessFormat As Boolean) As String
             Return StrSql(bool, boolUseMsAccessFormat) & IIf(boolLast, "", ", ")
         End Function
 

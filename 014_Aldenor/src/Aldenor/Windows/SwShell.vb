@@ -9,7 +9,8 @@ Namespace Aldenor.Windows
         ''' </summary>
         Public Shared Function RunProcess(ByVal strExePath As String, ByVal strArguments As String, ByVal intTimeoutSec As Integer,
                                           ByRef strStdOutput As String, ByRef strStdError As String) As Integer
-            Dim psi As New ProcessStartInfo(strExePath, strArguments)
+            ' A program path written with "\" is given this platform's separator, so that Mono loads the program's assemblies from its folder.
+            Dim psi As New ProcessStartInfo(strExePath.Replace("\"c, System.IO.Path.DirectorySeparatorChar), strArguments)
             psi.UseShellExecute = False
             psi.CreateNoWindow = True
             psi.RedirectStandardOutput = True

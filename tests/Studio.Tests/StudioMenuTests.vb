@@ -1,0 +1,60 @@
+Imports System.Windows.Forms
+Imports Aldenor.Qt
+Imports Xunit
+
+''' <summary>Each menu area of frmStudio: a click reaches its handler, which runs through the Studio's own classes.</summary>
+Public Class StudioMenuTests
+    Implements IClassFixture(Of StudioFixture)
+
+    Private ReadOnly S As StudioFixture
+
+    Public Sub New(fixture As StudioFixture)
+        S = fixture
+    End Sub
+
+    <Fact>
+    Public Sub File_LicenceOpensTheLicenceDialog_AndTheLicenceCheckKeepsProjectsClosed()
+        Assert.True(VeltaLiaGlobals.Current.InvalidLicense)
+        Assert.False(S.OnUi(Function()
+                                S.Member(Of ToolStripMenuItem)("mnuFile").ShowDropDown()
+                                S.Member(Of ToolStripMenuItem)("mnuFile").HideDropDown()
+                                Return S.Member(Of ToolStripItem)("mnuFileOpenProject").Enabled
+                            End Function))
+        Assert.Contains("VeltaLiaFormClapton", S.Click("mnuFileLicense"))
+    End Sub
+
+    <Fact>
+    Public Sub View_StatusBarHidesAndShowsTheStatusStrip()
+        Dim fnVisible = Function() S.OnUi(Function() S.Member(Of StatusStrip)("StatusStrip").Visible)
+        Dim boolBefore As Boolean = fnVisible()
+        S.Click("mnuViewStatusBar")
+        Assert.Equal(Not boolBefore, fnVisible())
+        Assert.Equal(Not boolBefore, S.OnUi(Function() S.Member(Of ToolStripMenuItem)("mnuViewStatusBar").Checked))
+        S.Click("mnuViewStatusBar")
+        Assert.Equal(boolBefore, fnVisible())
+    End Sub
+
+    <Fact>
+    Public Sub Tools_OptionsOpensTheOptionsDialog()
+        Assert.Contains("frmStudioOptions", S.Click("mnuToolsOptions"))
+    End Sub
+
+    <Fact>
+    Public Sub Admin_ServerConfigurationOpensTheServerSettings()
+        Assert.Contains("VeltaLiaFormServerConfiguration", S.Click("mnuAdminServerConfiguration"))
+    End Sub
+
+    <Fact>
+    Public Sub Developer_SystemPropertiesTabTogglesTheSetting()
+        Dim boolBefore As Boolean = VeltaLiaGlobals.Current.ShowSystemPropertiesTab
+        S.Click("mnuDeveloperToggleShowSystemPropertiesTab")
+        Assert.Equal(Not boolBefore, VeltaLiaGlobals.Current.ShowSystemPropertiesTab)
+        Assert.Equal(Not boolBefore, S.OnUi(Function() S.Member(Of ToolStripMenuItem)("mnuDeveloperToggleShowSystemPropertiesTab").Checked))
+        S.Click("mnuDeveloperToggleShowSystemPropertiesTab")
+    End Sub
+
+    <Fact>
+    Public Sub Help_AboutShowsTheAboutBox()
+        Assert.Contains("frmAbout", S.Click("mnuHelpAbout"))
+    End Sub
+End Class
