@@ -34,3 +34,4 @@ CREATE TABLE IF NOT EXISTS VeltaLiaFiles (FileId INT AUTO_INCREMENT PRIMARY KEY,
   FileName VARCHAR(255), Description VARCHAR(1000), Details VARCHAR(1000), ExtendedProperties TEXT, FileSize BIGINT, IsVersioned BIT,
   VersionNumber INT, Status INT, LastModifiedDate DATETIME, LastUpdated DATETIME, PropertiesLastUpdated DATETIME, ServerDate DATETIME,
   ServerFileST DATETIME, ServerPropertiesST DATETIME, UpdatedBy INT, RestoredFrom VARCHAR(255), RestoredFileDate DATETIME, RestoredCurrent BIT);
+CREATE TABLE IF NOT EXISTS VeltaLiaEmails (EmailId INT AUTO_INCREMENT PRIMARY KEY INVISIBLE, NodeId INT, ProjectId INT, ToAddress VARCHAR(255), FromAddress VARCHAR(255), Subject VARCHAR(255), FileName VARCHAR(255), ReceivedDate DATETIME, EmailSize FLOAT);

@@ -93,9 +93,7 @@ Public Class ServiceTests
         Using proc As Process = Process.Start(psi)
             proc.StandardInput.Write("DROP DATABASE IF EXISTS aldenorservice; CREATE DATABASE aldenorservice; USE aldenorservice;" & vbLf &
                                      "CREATE FUNCTION GetDate() RETURNS DATETIME RETURN NOW();" & vbLf &
-                                     File.ReadAllText(Path.Combine(Path.GetDirectoryName(GetType(ServiceTests).Assembly.Location), "Studio Server.sql")) & vbLf &
-                                     "CREATE TABLE IF NOT EXISTS VeltaLiaEmails (EmailId INT AUTO_INCREMENT PRIMARY KEY INVISIBLE, NodeId INT, ProjectId INT, ToAddress VARCHAR(255)," &
-                                     " FromAddress VARCHAR(255), Subject VARCHAR(255), FileName VARCHAR(255), ReceivedDate DATETIME, EmailSize FLOAT);")
+                                     File.ReadAllText(Path.Combine(Path.GetDirectoryName(GetType(ServiceTests).Assembly.Location), "Studio Server.sql")))
             proc.StandardInput.Close()
             proc.WaitForExit()
             Assert.Equal(0, proc.ExitCode)
