@@ -1,7 +1,3 @@
-Imports Aldenor.IO
-Imports Aldenor.Data
-Imports Aldenor.Qt.UI.Application
-
 Namespace Pz
 ''' <summary>
 ''' Where a parts (Pz) database is: the language editions (US, EN), the SQL Server master
@@ -38,15 +34,15 @@ Public Class VeltaLiaPz
         End Set
     End Property
 
-    Public Shared Function PzConnection(ByVal locale As PzLocale) As SwDbConnection
+    Public Shared Function PzConnection(ByVal locale As PzLocale) As Global.Aldenor.Data.SwDbConnection
         Select Case locale
             Case PzLocale.Database, PzLocale.Custom
-                Return New SwDbConnection(SwDbNetProvider.Sql, VeltaLiaGlobals.Current.IniFile.ReadEntry("Developer", "PzConnection", "", False))
+                Return New Global.Aldenor.Data.SwDbConnection(Global.SwDbNetProvider.Sql, VeltaLiaGlobals.Current.IniFile.ReadEntry("Developer", "PzConnection", "", False))
             Case PzLocale.US, PzLocale.EN
-                If PzConnectionLocation = PzLocale.FileServerFtp Then Return New SwDbConnection(PzCache.PzCacheServerFullPath())
-                Return New SwDbConnection(PzCache.PzCacheLocalFullPath())
+                If PzConnectionLocation = PzLocale.FileServerFtp Then Return New Global.Aldenor.Data.SwDbConnection(PzCache.PzCacheServerFullPath())
+                Return New Global.Aldenor.Data.SwDbConnection(PzCache.PzCacheLocalFullPath())
             Case Else
-                Return New SwDbConnection(PzCache.PzCacheLocalFullPath())
+                Return New Global.Aldenor.Data.SwDbConnection(PzCache.PzCacheLocalFullPath())
         End Select
     End Function
 
@@ -71,9 +67,9 @@ Public Class VeltaLiaPz
         ''' </summary>
         Public Shared Function IsOutOfDate() As Boolean
             Dim strServer As String = PzCacheServerFullPath()
-            If strServer = String.Empty OrElse Not SwFile.FileExists(strServer) Then Return False
-            If Not SwFile.FileExists(PzCacheLocalFullPath()) Then Return True
-            Return SwFile.FileCompareLastWriteTime(PzCacheLocalFullPath(), strServer) < 0
+            If strServer = String.Empty OrElse Not Global.Aldenor.IO.SwFile.FileExists(strServer) Then Return False
+            If Not Global.Aldenor.IO.SwFile.FileExists(PzCacheLocalFullPath()) Then Return True
+            Return Global.Aldenor.IO.SwFile.FileCompareLastWriteTime(PzCacheLocalFullPath(), strServer) < 0
         End Function
 
         ''' <summary>
@@ -83,15 +79,15 @@ Public Class VeltaLiaPz
         Public Shared Function CheckForUpdatesFromCompanyServer(ByRef boolShowUpdateIsReadyMessage As Boolean) As String
             boolShowUpdateIsReadyMessage = False
             If Not IsOutOfDate() Then Return String.Empty
-            SwDirectory.DirectoryEnsureExists(SwFile.FileSpecPath(PzCacheLocalFullPath(), False))
-            Dim strError As String = SwFile.FileCopy(PzCacheServerFullPath(), PzCacheLocalFullPath(), True)
+            Global.Aldenor.IO.SwDirectory.DirectoryEnsureExists(Global.Aldenor.IO.SwFile.FileSpecPath(PzCacheLocalFullPath(), False))
+            Dim strError As String = Global.Aldenor.IO.SwFile.FileCopy(PzCacheServerFullPath(), PzCacheLocalFullPath(), True)
             boolShowUpdateIsReadyMessage = (strError = String.Empty)
             Return strError
         End Function
 
         Public Shared Sub WarnIfPzCacheVersionIsOutOfDate()
             If IsOutOfDate() Then
-                VeltaLiaMessageBox.ShowWarning("A newer parts database is on the file server. Restart the program to download it.")
+                Global.Aldenor.Qt.UI.Application.VeltaLiaMessageBox.ShowWarning("A newer parts database is on the file server. Restart the program to download it.")
             End If
         End Sub
     End Class
