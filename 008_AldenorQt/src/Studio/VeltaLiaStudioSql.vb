@@ -10,12 +10,7 @@ Public Class VeltaLiaStudioSql
         Dim cmd As System.Data.Common.DbCommand = swCmd.DbCmd
         Try
             cmd.CommandText = strSql
-            cmd.Parameters.Clear()
-            For Each value As Object In values
-                Dim p As System.Data.Common.DbParameter = cmd.CreateParameter()
-                p.Value = If(value, DBNull.Value)
-                cmd.Parameters.Add(p)
-            Next
+            swCmd.SetParameters(values)
             cmd.ExecuteNonQuery()
         Catch ex As Exception
             strError = ex.Message
@@ -33,12 +28,7 @@ Public Class VeltaLiaStudioSql
         Dim cmd As System.Data.Common.DbCommand = swCmd.DbCmd
         Try
             cmd.CommandText = strSql
-            cmd.Parameters.Clear()
-            For Each value As Object In values
-                Dim p As System.Data.Common.DbParameter = cmd.CreateParameter()
-                p.Value = If(value, DBNull.Value)
-                cmd.Parameters.Add(p)
-            Next
+            swCmd.SetParameters(values)
             Dim dt As New DataTable("Data")
             Using reader As System.Data.Common.DbDataReader = cmd.ExecuteReader()
                 dt.Load(reader)

@@ -44,6 +44,18 @@ Namespace Aldenor.Data
       End Get
     End Property
 
+    ''' <summary>
+    ''' Binds the values, in order, to the command's "?" placeholders; Nothing is sent as NULL.
+    ''' </summary>
+    Public Sub SetParameters(values As IEnumerable)
+      DbCmd.Parameters.Clear()
+      For Each value As Object In values
+        Dim p As DbParameter = DbCmd.CreateParameter()
+        p.Value = If(value, DBNull.Value)
+        DbCmd.Parameters.Add(p)
+      Next
+    End Sub
+
     Public Sub CloseConnection()
       Connection.Close()
     End Sub

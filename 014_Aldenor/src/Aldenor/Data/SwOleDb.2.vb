@@ -11,27 +11,7 @@ Namespace Aldenor.Data
       Dim dt As DataTable = New SwDbConnection(SwDbNetProvider.AccessOleDb) With {.FileName = strSourceFile}.ExecuteDataTable(strSql, strError)
       If strError <> String.Empty Then Return strError
 
-      Dim conn As New SwDbConnection(SwDbNetProvider.AccessOleDb) With {.FileName = strDestFile}
-      Dim cmd As SwDbCommand = conn.Open(strError)
-      If strError <> String.Empty Then Return strError
-      Try
-        Dim listColumns As List(Of String) = dt.Columns.Cast(Of DataColumn).Select(Function(c) "[" & c.ColumnName & "]").ToList
-        cmd.DbCmd.CommandText = "INSERT INTO [" & strDestTable & "] (" & String.Join(", ", listColumns) & ") VALUES (" &
-                                String.Join(", ", listColumns.Select(Function(c) "?")) & ")"
-        For Each dr As DataRow In dt.Rows
-          cmd.DbCmd.Parameters.Clear()
-          For Each obj As Object In dr.ItemArray
-            Dim param As System.Data.Common.DbParameter = cmd.DbCmd.CreateParameter()
-            param.Value = obj
-            cmd.DbCmd.Parameters.Add(param)
-          Next
-          cmd.DbCmd.ExecuteNonQuery()
-        Next
-      Catch ex As Exception
-        strError = ex.Message
-      End Try
-      conn.Close()
-      Return strError
+      Return SwSqlBulkCopy.PerformBulkCopy(dt, New SwDbConnection(SwDbNetProvider.AccessOleDb) With {.FileName = strDestFile}, strDestTable)
     End Function
 
   End Class

@@ -49,12 +49,7 @@ Namespace Aldenor.Data
             String.Join(", ", mappings.ConvertAll(Function(m) "?")) & ")"
           If intTimeoutSeconds <> -1 Then cmd.CommandTimeout = intTimeoutSeconds
           For Each dr As DataRow In dt.Rows
-            cmd.Parameters.Clear()
-            For Each m As SqlBulkCopyColumnMapping In mappings
-              Dim p As System.Data.Common.DbParameter = cmd.CreateParameter()
-              p.Value = If(m.SourceColumn <> "", dr(m.SourceColumn), dr(m.SourceOrdinal))
-              cmd.Parameters.Add(p)
-            Next
+            swCmd.SetParameters(mappings.ConvertAll(Function(m) If(m.SourceColumn <> "", dr(m.SourceColumn), dr(m.SourceOrdinal))))
             cmd.ExecuteNonQuery()
           Next
           tx.Commit()
