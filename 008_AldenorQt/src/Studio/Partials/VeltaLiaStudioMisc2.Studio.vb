@@ -131,12 +131,6 @@ End Namespace
 
 Namespace UI.Configuration
     Partial Public Class VeltaLiaFormServerConfiguration
-        ''' <summary>Backs up the server database the way the Backup button does.</summary>
-        Public Function BackupDatabase() As String
-            btnBackup_Click(btnBackup, EventArgs.Empty)
-            Return String.Empty
-        End Function
-
         ''' <summary>Finds files of the server's projects by name.</summary>
         Public Shared Sub ShowSearchFilesDialog()
             Dim strName As String = InputBox("Find files whose name contains:", "Search Files")
@@ -187,7 +181,7 @@ Namespace Node.Stencils
                     writer.WriteLine(master.ToString)
                 Next
             End Using
-            Process.Start(strFile)
+            Aldenor.IO.SwFile.ShellExecute(0, "open", strFile, "", "", 1)
         End Sub
     End Class
 End Namespace

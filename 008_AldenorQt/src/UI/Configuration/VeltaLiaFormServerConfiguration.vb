@@ -189,6 +189,17 @@ Public Class VeltaLiaFormServerConfiguration
 #End Region
 
     Private Sub btnBackup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBackup.Click
+        Dim strError As String = BackupDatabase()
+        If strError <> String.Empty Then
+            VeltaLiaMessageBox.ShowError("Unable to backup database: " & strError)
+        Else
+            VeltaLiaMessageBox.ShowMessage("Backup complete")
+            LoadSqlBackups()
+        End If
+    End Sub
+
+    ''' <summary>Backs up the server database into NetworkSqlBackupPath; returns the error, or "".</summary>
+    Public Function BackupDatabase() As String
         Dim conn As SwDbConnection
         Dim strSql As String, strBackupName As String
         Dim strError As String
@@ -229,14 +240,8 @@ Public Class VeltaLiaFormServerConfiguration
         SwForm.HourglassOn(Me)
         conn.ExecuteNonQuery(strSql, strError)
         SwForm.HourglassOff(Me)
-        If strError <> String.Empty Then
-            VeltaLiaMessageBox.ShowError("Unable to backup database: " & strError)
-        Else
-            VeltaLiaMessageBox.ShowMessage("Backup complete")
-            LoadSqlBackups()
-        End If
-
-    End Sub
+        Return strError
+    End Function
 
     Private Sub Conn_InfoMessage(ByVal sender As Object, ByVal e As System.Data.SqlClient.SqlInfoMessageEventArgs)
         If e.Message.Contains("percent processed") Then

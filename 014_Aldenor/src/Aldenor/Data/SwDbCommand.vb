@@ -186,8 +186,14 @@ Namespace Aldenor.Data
         Dim listStatements As New List(Of String)
         If (flags And (SqlSyntaxFlags.ConvertAccessToSqlite Or SqlSyntaxFlags.ConvertSqlServerToMariaDb)) = 0 Then
           listStatements.Add(ConvertSql(strSql, flags))
+        ElseIf (flags And SqlSyntaxFlags.ConvertSqlServerToMariaDb) <> 0 AndAlso BackupToDisk(strSql) Then
+          Return Nothing
+        ElseIf Regex.IsMatch(ConvertSql(strSql, flags), "^\s*CREATE\s+(OR\s+REPLACE\s+)?(PROCEDURE|FUNCTION|TRIGGER)\b", RegexOptions.IgnoreCase) Then
+          ' A routine's body keeps its ";" (one batch, one statement).
+          listStatements.Add(ConvertSql(strSql, flags).Trim)
         Else
           listStatements = SplitSql(ConvertSql(strSql, flags))
+          If listStatements.Count = 0 Then Return Nothing
         End If
         For intIndex As Integer = 0 To listStatements.Count - 2
           cmd.CommandText = listStatements(intIndex)
@@ -199,6 +205,27 @@ Namespace Aldenor.Data
         strError = ex.Message
         Return Nothing
       End Try
+    End Function
+
+    ''' <summary>
+    ''' T-SQL's BACKUP DATABASE [name] TO DISK = N'file' on the MariaDB stand-in: mariadb-dump writes the database
+    ''' to the file. False when strSql is no such statement; a failed dump throws.
+    ''' </summary>
+    Private Function BackupToDisk(strSql As String) As Boolean
+      Dim m As Match = Regex.Match(strSql, "^\s*BACKUP\s+DATABASE\s+\[((?:[^\]]|\]\])+)\]\s+TO\s+DISK\s*=\s*N?'((?:[^']|'')+)'", RegexOptions.IgnoreCase)
+      If Not m.Success Then Return False
+      Dim csb As New System.Data.Odbc.OdbcConnectionStringBuilder(Connection.OdbcStandInConnectionString())
+      Dim fnValue = Function(strKey As String) If(csb.ContainsKey(strKey), CStr(csb(strKey)), "")
+      Dim psi As New ProcessStartInfo("mariadb-dump") With {.UseShellExecute = False, .RedirectStandardError = True}
+      psi.Arguments = String.Format("--host=""{0}"" --user=""{1}"" --routines --result-file=""{2}"" -- ""{3}""", fnValue("Server"), fnValue("User"),
+                                    m.Groups(2).Value.Replace("''", "'").Replace("\", "/"), m.Groups(1).Value.Replace("]]", "]"))
+      If fnValue("Password") <> "" Then psi.EnvironmentVariables("MYSQL_PWD") = fnValue("Password")
+      Using proc As Process = Process.Start(psi)
+        Dim strErr As String = proc.StandardError.ReadToEnd()
+        proc.WaitForExit()
+        If proc.ExitCode <> 0 Then Throw New InvalidOperationException(strErr.Trim)
+      End Using
+      Return True
     End Function
 
     Private Shared Function NewAdapter(cmd As DbCommand) As DbDataAdapter
@@ -273,12 +300,15 @@ Namespace Aldenor.Data
         End If
         If boolMy Then t = Regex.Replace(t, "\bIIf\s*\(", "IF(", O)
         If boolMaria Then t = Regex.Replace(t, "\bISNULL\s*\(", "IFNULL(", O)
+        If boolMaria Then t = SysCatalogToMariaDb(t)
         If boolMySql Then t = Regex.Replace(t, "@@IDENTITY\b", "LAST_INSERT_ID()", O)
         If boolNoAs AndAlso Regex.IsMatch(t, "^\s*SELECT\b", O) Then t = DropAsKeyword(t)
         listOut.Add(t)
       Next
       s = String.Join(";", listOut)
 
+      ' SQL Server's schema dbo is the database itself on MariaDB.
+      If boolMaria Then s = Regex.Replace(s, "\bTABLE_SCHEMA\s*=\s*\x01(\d+)\x02", Function(mm) If(listParts(CInt(mm.Groups(1).Value)).ToLower = "'dbo'", "TABLE_SCHEMA = DATABASE()", mm.Value), O)
       ' Put back the literals and names; MySQL takes `names`.
       Return Regex.Replace(s, "[\x01\x03](\d+)[\x02\x04]",
                            Function(mm)
@@ -286,6 +316,25 @@ Namespace Aldenor.Data
                              If boolMySql AndAlso mm.Value(0) = NameOpen Then Return "`" & strPart.Substring(1, strPart.Length - 2) & "`"
                              Return strPart
                            End Function)
+    End Function
+
+    ' SQL Server's catalog views, as MariaDB's information_schema gives them (the columns the code reads).
+    Private Shared ReadOnly SysCatalogViews As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase) From {
+      {"tables", "SELECT TABLE_NAME AS name, TABLE_NAME AS object_id FROM information_schema.TABLES WHERE TABLE_SCHEMA = DATABASE() AND TABLE_TYPE = 'BASE TABLE'"},
+      {"views", "SELECT TABLE_NAME AS name, TABLE_NAME AS object_id FROM information_schema.TABLES WHERE TABLE_SCHEMA = DATABASE() AND TABLE_TYPE = 'VIEW'"},
+      {"columns", "SELECT TABLE_NAME AS object_id, COLUMN_NAME AS name, ORDINAL_POSITION AS column_id, DATA_TYPE AS system_type_id, CHARACTER_MAXIMUM_LENGTH AS max_length, IS_NULLABLE = 'YES' AS is_nullable FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = DATABASE()"},
+      {"types", "SELECT DISTINCT DATA_TYPE AS user_type_id, DATA_TYPE AS name FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = DATABASE()"},
+      {"extended_properties", "SELECT TABLE_NAME AS major_id, ORDINAL_POSITION AS minor_id, 'MS_Description' AS name, COLUMN_COMMENT AS value FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = DATABASE() AND COLUMN_COMMENT <> ''"}}
+
+    ' sys.tables.name becomes sys_tables.name, and sys.tables [AS x] a derived table named sys_tables (or x); a "*" after
+    ' other columns (which MariaDB refuses) is the first catalog view's.
+    Private Shared Function SysCatalogToMariaDb(t As String) As String
+      Const O As RegexOptions = RegexOptions.IgnoreCase Or RegexOptions.Singleline
+      If Not Regex.IsMatch(t, "\bsys\.(tables|views|columns|types|extended_properties)\b", O) Then Return t
+      t = Regex.Replace(t, ",\s*\*(\s+FROM\s+sys\.(\w+))", ", sys_$2.*$1", O)
+      t = Regex.Replace(t, "\bsys\.(tables|views|columns|types|extended_properties)\.", "sys_$1.", O)
+      Return Regex.Replace(t, "\bsys\.(tables|views|columns|types|extended_properties)\b(?:\s+AS\s+(\w+))?",
+                           Function(m) "(" & SysCatalogViews(m.Groups(1).Value) & ") AS " & If(m.Groups(2).Success, m.Groups(2).Value, "sys_" & m.Groups(1).Value.ToLower), O)
     End Function
 
     ''' <summary>
@@ -310,6 +359,13 @@ Namespace Aldenor.Data
           Case "["c
             intEnd = strSql.IndexOf("]"c, i)
             boolName = True
+          Case "-"c
+            ' A -- comment is dropped up to its line's end (it may hold quotes and ";").
+            If i + 2 <= strSql.Length AndAlso strSql.Substring(i).StartsWith("--") AndAlso (i + 2 = strSql.Length OrElse Char.IsWhiteSpace(strSql(i + 2))) Then
+              Dim intEol As Integer = strSql.IndexOf(vbLf, i)
+              i = If(intEol < 0, strSql.Length, intEol)
+              Continue While
+            End If
           Case "#"c
             Dim intClose As Integer = strSql.IndexOf("#"c, i + 1)
             Dim dt As Date

@@ -1,6 +1,6 @@
 -- The Studio's server database (SQL Server in the code; MariaDB here, loaded by .ci/mariadb and the start):
 -- the tables its start and project list read, with the columns the code reads and writes.
--- @login (set by the loader) is the login name that the Studio's user lookup matches to WindowsUserName.
+-- @login (set by .ci/mariadb; unset when the Server Wizard installs) is the login name that the Studio's user lookup matches to WindowsUserName.
 CREATE TABLE IF NOT EXISTS AldenorStudioVersionHistory (VersionNumber VARCHAR(20), MinimumApplicationVersion VARCHAR(20));
 INSERT INTO AldenorStudioVersionHistory SELECT '1.1.22', '0.0.0' FROM DUAL WHERE NOT EXISTS (SELECT * FROM AldenorStudioVersionHistory);
 
@@ -8,10 +8,8 @@ CREATE TABLE IF NOT EXISTS VeltaLiaUsers (UserId INT AUTO_INCREMENT PRIMARY KEY,
   EmailAddress VARCHAR(100), CustomerUserNumber INT, CustomerAccountNumber INT, CustomerOfficeId INT, OfficeId INT,
   WindowsUserName VARCHAR(50), IsActive BIT, IsLockedOut BIT, IsAccountManager BIT, IsITAdmin BIT, IsPermissionsAdmin BIT,
   Extension VARCHAR(20), LastUpdatedSwt DATETIME, Password VARCHAR(50), SmioAccountAdmin BIT, SmioHistoryViewer BIT);
-PREPARE addUser FROM 'INSERT INTO VeltaLiaUsers (FirstName, LastName, CustomerUserNumber, CustomerAccountNumber, WindowsUserName, IsActive, IsLockedOut, IsAccountManager, IsITAdmin, IsPermissionsAdmin)
-  SELECT ''Studio'', ''User'', 1, 1, ?, 1, 0, 0, 1, 0 FROM DUAL WHERE ? IS NOT NULL AND NOT EXISTS (SELECT * FROM VeltaLiaUsers WHERE WindowsUserName = ?)';
-EXECUTE addUser USING @login, @login, @login;
-DEALLOCATE PREPARE addUser;
+INSERT INTO VeltaLiaUsers (FirstName, LastName, CustomerUserNumber, CustomerAccountNumber, WindowsUserName, IsActive, IsLockedOut, IsAccountManager, IsITAdmin, IsPermissionsAdmin)
+  SELECT 'Studio', 'User', 1, 1, @login, 1, 0, 0, 1, 0 FROM DUAL WHERE @login IS NOT NULL AND NOT EXISTS (SELECT * FROM VeltaLiaUsers WHERE WindowsUserName = @login);
 
 CREATE TABLE IF NOT EXISTS VeltaLiaProjects (ProjectId INT AUTO_INCREMENT PRIMARY KEY, ProjectName VARCHAR(255), ProjectType VARCHAR(50),
   CustomerName VARCHAR(255), ProjectManager VARCHAR(100), JobNumber VARCHAR(50), QuoteNumber VARCHAR(50), ProjectPath VARCHAR(255),
@@ -35,3 +33,6 @@ CREATE TABLE IF NOT EXISTS VeltaLiaFiles (FileId INT AUTO_INCREMENT PRIMARY KEY,
   VersionNumber INT, Status INT, LastModifiedDate DATETIME, LastUpdated DATETIME, PropertiesLastUpdated DATETIME, ServerDate DATETIME,
   ServerFileST DATETIME, ServerPropertiesST DATETIME, UpdatedBy INT, RestoredFrom VARCHAR(255), RestoredFileDate DATETIME, RestoredCurrent BIT);
 CREATE TABLE IF NOT EXISTS VeltaLiaEmails (EmailId INT AUTO_INCREMENT PRIMARY KEY INVISIBLE, NodeId INT, ProjectId INT, ToAddress VARCHAR(255), FromAddress VARCHAR(255), Subject VARCHAR(255), FileName VARCHAR(255), ReceivedDate DATETIME, EmailSize FLOAT);
+CREATE TABLE IF NOT EXISTS VeltaLiaCloudAccounts (CloudAccountID INT AUTO_INCREMENT PRIMARY KEY, AccountType VARCHAR(50), AccountUserID VARCHAR(255), AccountUserName VARCHAR(255), AccountPassword VARCHAR(255), AccountName VARCHAR(255), UnknownUserId INT, TokenAccess VARCHAR(4000), TokenRenewal VARCHAR(4000), AccessExpireDate DATETIME, NextStreamPosition VARCHAR(255), TokenType VARCHAR(50));
+CREATE TABLE IF NOT EXISTS VeltaLiaSignatures (SignatureID INT AUTO_INCREMENT PRIMARY KEY, FileID INT, NodeID INT, ProjectID INT, SignUserID INT,
+  SignDate DATETIME, SignComment VARCHAR(1000), UnsignUserID INT, UnsignDate DATETIME, UnsignComment VARCHAR(1000));

@@ -1,0 +1,77 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Aldenor.Data
+Imports Aldenor.Qt
+Imports Aldenor.Qt.UI.Configuration
+Imports Xunit
+
+''' <summary>
+''' Issue 18: the Studio's server jobs (backup, server wizard, developer reports) on the MariaDB stand-in, from the
+''' started Studio.
+''' </summary>
+Public Class StudioServerTests
+    Implements IClassFixture(Of StudioFixture)
+
+    Private ReadOnly S As StudioFixture
+
+    Public Sub New(fixture As StudioFixture)
+        S = fixture
+    End Sub
+
+    <Fact>
+    Public Sub LaunchSqlBackup_WritesTheDatabaseDumpThatTheBackupListShows()
+        Dim strDir As String = VeltaLiaGlobals.Current.NetworkSqlBackupPath(True)
+        Dim strError As String = S.OnUi(Function()
+                                            Using form As New VeltaLiaFormServerConfiguration()
+                                                form.Initialize(False)
+                                                Return form.BackupDatabase()
+                                            End Using
+                                        End Function)
+        Assert.Equal("", strError)
+        Dim fi As FileInfo = New DirectoryInfo(strDir).GetFiles("DbBackup *.bak").OrderByDescending(Function(f) f.LastWriteTime).First()
+        Assert.Contains("CREATE TABLE `VeltaLiaSignatures`", File.ReadAllText(fi.FullName))
+    End Sub
+
+    <Fact>
+    Public Sub ServerWizard_OpensAndItsInstallerCreatesANewServerDatabase()
+        Assert.Equal("Server Setup Wizard", S.OnUi(Function()
+                                                       Using form As New VeltaLiaFormServerWizard()
+                                                           Return form.Text
+                                                       End Using
+                                                   End Function))
+        Dim installer As New VeltaLiaDatabaseInstaller()
+        Dim strError As String = installer.InstallDb("Data Source=127.0.0.1;Initial Catalog=master;Integrated Security=True;Connect Timeout=6;",
+                                                     "Aldenor18 Wizard", "aldenor18", "pw18", New Aldenor.Types.SwMessageCollection)
+        Assert.Equal("", strError)
+        Dim conn As SwDbConnection = Aldenor.Qt.Server.VeltaLiaDatabase.GetConnection("Data Source=127.0.0.1;Initial Catalog=Aldenor18 Wizard;User ID=aldenor18;Password=pw18")
+        Assert.Equal(0, conn.ExecuteScalarInteger("SELECT COUNT(*) FROM VeltaLiaCloudAccounts", strError))
+        Assert.Equal("", strError)
+        Assert.NotEqual(Nothing, conn.ExecuteScalarDate("SELECT GetDate()", strError))
+    End Sub
+
+    <Fact>
+    Public Sub Developer_StencilMasterReportWritesTheReport()
+        Dim strFile As String = VeltaLiaGlobals.Current.TempFilePath(True) & "Stencil Device Report.txt"
+        Directory.CreateDirectory(VeltaLiaGlobals.Current.TempFilePath(False))
+        If File.Exists(strFile) Then File.Delete(strFile)
+        S.Click("mnuDeveloperStencilReports")
+        Assert.True(File.Exists(strFile))
+    End Sub
+
+    <Fact>
+    Public Sub Developer_SqlDocumenterListsTheTablesAndColumnsOfTheServerDatabase()
+        Dim listTables As List(Of String) = S.OnUi(Function()
+                                                       Using form As New frmSqlServerUtilities()
+                                                           form.AddConnectionString(New SwDbConnection("127.0.0.1", "aldenortest", True).ConnectionString)
+                                                           form.Show()
+                                                           CType(form.Controls.Find("btnConnect", True)(0), Button).PerformClick()
+                                                           Return CType(form.Controls.Find("lbxTables", True)(0), CheckedListBox).Items.Cast(Of String).ToList()
+                                                       End Using
+                                                   End Function)
+        Assert.Contains("VeltaLiaSignatures", listTables)
+        Dim sti As New SwDataSql.SqlTableStructureInfo
+        Dim conn As New SwDbConnection(SwDbNetProvider.Sql, "") With {.ConnectionString = "Data Source=127.0.0.1;Initial Catalog=aldenortest;Integrated Security=True"}
+        Assert.Equal("", sti.Initialize(conn, "VeltaLiaSignatures"))
+        Assert.Equal("SignatureID", sti.SysColumnsDataTable.Rows(0)("ColumnName"))
+    End Sub
+End Class
