@@ -54,9 +54,9 @@ Public Class VeltaLiaStudioAutomationHelper
 End Class
 
 Public Class VeltaLiaApplicationUpdates
-    ''' <summary>There is no update source here, so nothing is installed and no restart is needed.</summary>
+    ''' <summary>Offers the setup program published in the network folder (VeltaLiaFormApplicationUpdater); a started install needs a shutdown.</summary>
     Public Sub CheckForUpdatesAndShowDialogs(boolAllowDeferment As Boolean, ByRef boolNeedToShutdown As Boolean)
-        boolNeedToShutdown = False
+        boolNeedToShutdown = New UI.Application.VeltaLiaFormApplicationUpdater().CheckNetworkFolderForUpdates()
     End Sub
 End Class
 
@@ -86,8 +86,13 @@ Public Class VeltaLiaFormBackgroundUpdater
     Public Sub Initialize(ByRef strError As String)
     End Sub
 
+    ''' <summary>Offers the setup program published in the network folder (VeltaLiaFormApplicationUpdater).</summary>
     Public Sub DoUpdatesOnShown(sender As Object, e As EventArgs)
-        lblStatus.Text = VeltaLiaGlobals.Current.ApplicationTitle & " " & VeltaLiaGlobals.Current.VersionNumber & " is the latest version available."
+        If New UI.Application.VeltaLiaFormApplicationUpdater().CheckNetworkFolderForUpdates() Then
+            lblStatus.Text = "The setup program of the new version has been started."
+        Else
+            lblStatus.Text = "No update was installed. " & VeltaLiaGlobals.Current.ApplicationTitle & " " & VeltaLiaGlobals.Current.VersionNumber & " is running."
+        End If
     End Sub
 End Class
 
