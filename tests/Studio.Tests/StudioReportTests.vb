@@ -33,6 +33,8 @@ Public Class StudioReportTests
             Assert.DoesNotContain("MessageBoxForm", S.Click("mnuToolsReportsSignatures"))
         Finally
             VeltaLiaGlobals.Current.CurrentProject = Nothing
+            VeltaLiaStudioSql.ExecuteNonQuery(conn, "DELETE FROM VeltaLiaSignatures WHERE ProjectID = ?", intProjectId)
+            VeltaLiaStudioSql.ExecuteNonQuery(conn, "DELETE FROM VeltaLiaProjects WHERE ProjectId = ?", intProjectId)
         End Try
     End Sub
 
