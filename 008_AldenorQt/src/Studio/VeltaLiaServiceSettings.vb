@@ -47,9 +47,25 @@ Public Class VeltaLiaStudioAutomationHelper
         mvarLaunch = launch
     End Sub
 
+    ''' <summary>
+    ''' The Studio's part of the service's cloud share processor for the launch file's FileId: a new share and a file
+    ''' changed in the Studio write the server's file to FileTempLocation (the service uploads it); a file changed in the
+    ''' cloud (downloaded to FileTempLocation) becomes the server's next version, with its VeltaLiaFiles row.
+    ''' </summary>
     Public Sub ProcessCloudCommand()
+        Dim strError As String = String.Empty
         If mvarLaunch.CloudFunction = VeltaLiaLaunchCommands.CloudFunctionType.None Then Exit Sub
-        Throw New VeltaLiaStudioServiceException("The cloud function " & mvarLaunch.CloudFunction.ToString & " needs a cloud account, and none is set up.")
+        Dim strServerFile As String = Server.VeltaLiaServerSynch.GetFilePath(mvarLaunch.FileId, strError)
+        If strError = String.Empty AndAlso mvarLaunch.CloudFunction = VeltaLiaLaunchCommands.CloudFunctionType.ProcessFileChangeInCloud Then
+            strError = Aldenor.IO.SwFile.FileCopy(mvarLaunch.FileTempLocation, strServerFile, True)
+            If strError = String.Empty Then
+                strError = VeltaLiaStudioSql.ExecuteNonQuery(Server.VeltaLiaDatabase.GetConnection(), "UPDATE VeltaLiaFiles SET VersionNumber = COALESCE(VersionNumber, 0) + 1, FileSize = ?, LastModifiedDate = ?, LastUpdated = GetDate(), UpdatedBy = ? WHERE FileId = ?",
+                                                           New Global.System.IO.FileInfo(strServerFile).Length, Global.System.IO.File.GetLastWriteTime(strServerFile), mvarLaunch.UserId, mvarLaunch.FileId)
+            End If
+        ElseIf strError = String.Empty Then
+            strError = Aldenor.IO.SwFile.FileCopy(strServerFile, mvarLaunch.FileTempLocation, True)
+        End If
+        If strError <> String.Empty Then Throw New VeltaLiaStudioServiceException("The cloud function " & mvarLaunch.CloudFunction.ToString & " failed: " & strError)
     End Sub
 End Class
 
