@@ -33,6 +33,18 @@ Public Class StudioServerTests
     End Sub
 
     <Fact>
+    Public Sub SqlBackup_OfADatabaseTheServerLacks_ReturnsTheError()
+        Dim strError As String = S.OnUi(Function()
+                                            Using form As New VeltaLiaFormServerConfiguration()
+                                                form.Initialize(False)
+                                                form.Controls.Find("txtSqlDatabaseName", True)(0).Text = "NoSuchDatabase18"
+                                                Return form.BackupDatabase()
+                                            End Using
+                                        End Function)
+        Assert.Contains("NoSuchDatabase18", strError)
+    End Sub
+
+    <Fact>
     Public Sub ServerWizard_OpensAndItsInstallerCreatesANewServerDatabase()
         Assert.Equal("Server Setup Wizard", S.OnUi(Function()
                                                        Using form As New VeltaLiaFormServerWizard()
