@@ -28,10 +28,22 @@ CREATE TABLE IF NOT EXISTS VeltaLiaProjectGroups (GroupId INT AUTO_INCREMENT PRI
   DisplayOrder INT, Path VARCHAR(1000));
 CREATE TABLE IF NOT EXISTS VeltaLiaProjectGroupAssociations (ProjectGroupId INT, ProjectId INT);
 
-CREATE TABLE IF NOT EXISTS VeltaLiaGraphNodes (QTNID INT, ProjectId INT, Name VARCHAR(255), LastModified DATETIME, ModifiedBy INT);
+CREATE TABLE IF NOT EXISTS VeltaLiaGraphNodes (QTNID INT, ProjectId INT, Name VARCHAR(255), LastModified DATETIME, ModifiedBy INT,
+  Status VARCHAR(50) DEFAULT 'Normal');
 CREATE TABLE IF NOT EXISTS VeltaLiaGraphNodeAliases (NodeId INT, ProjectId INT, Alias VARCHAR(255), Description VARCHAR(1000));
 CREATE TABLE IF NOT EXISTS VeltaLiaFiles (FileId INT AUTO_INCREMENT PRIMARY KEY, ProjectId INT, NodeId INT, ParentNodeId INT,
   FileName VARCHAR(255), Description VARCHAR(1000), Details VARCHAR(1000), ExtendedProperties TEXT, FileSize BIGINT, IsVersioned BIT,
-  VersionNumber INT, Status INT, LastModifiedDate DATETIME, LastUpdated DATETIME, PropertiesLastUpdated DATETIME, ServerDate DATETIME,
+  VersionNumber INT, Status VARCHAR(50) DEFAULT 'Normal', LastModifiedDate DATETIME, LastUpdated DATETIME, PropertiesLastUpdated DATETIME, ServerDate DATETIME,
   ServerFileST DATETIME, ServerPropertiesST DATETIME, UpdatedBy INT, RestoredFrom VARCHAR(255), RestoredFileDate DATETIME, RestoredCurrent BIT);
 CREATE TABLE IF NOT EXISTS VeltaLiaEmails (EmailId INT AUTO_INCREMENT PRIMARY KEY INVISIBLE, NodeId INT, ProjectId INT, ToAddress VARCHAR(255), FromAddress VARCHAR(255), Subject VARCHAR(255), FileName VARCHAR(255), ReceivedDate DATETIME, EmailSize FLOAT);
+CREATE TABLE IF NOT EXISTS VeltaLiaScheduledTasks (TaskId INT AUTO_INCREMENT PRIMARY KEY, Program VARCHAR(1000), Arguments VARCHAR(1000),
+  IntervalMinutes INT, NextRunTime DATETIME);
+
+-- AddNewFile NodeId, ProjectId, FileName, UserId, Status, IsVersioned, Description, ExtendedProperties: adds a file's
+-- record (version 1) and returns it.
+CREATE OR REPLACE PROCEDURE AddNewFile(pNodeId INT, pProjectId INT, pFileName VARCHAR(255), pUserId INT, pStatus VARCHAR(50),
+  pIsVersioned BIT, pDescription VARCHAR(1000), pExtendedProperties TEXT)
+  INSERT INTO VeltaLiaFiles (NodeId, ProjectId, FileName, UpdatedBy, Status, IsVersioned, Description, ExtendedProperties, VersionNumber,
+    LastUpdated, PropertiesLastUpdated, ServerDate, ServerFileST, ServerPropertiesST)
+  VALUES (pNodeId, pProjectId, pFileName, pUserId, pStatus, pIsVersioned, pDescription, pExtendedProperties, 1, NOW(), NOW(), NOW(), NOW(), NOW())
+  RETURNING *;

@@ -59,6 +59,7 @@ Public Class VeltaLiaGlobals
         Me.IniFile = Nothing
         Me.TrapExceptions = Me.IniFile.ReadBoolean("Application", "TrapExceptions", True)
         Me.LocalOnly = Me.IniFile.ReadBoolean("Application", "LocalOnly", False)
+        SwDirectory.DirectoryCreate(ConfigPath())
     End Sub
 
     ''' <summary>

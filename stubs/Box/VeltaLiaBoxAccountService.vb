@@ -43,8 +43,12 @@ Public Class VeltaLiaBoxAccountService
         End Get
     End Property
 
+    Friend Function ShareFolder(share As BoxShare) As String
+        Return Path.Combine(Folder, "files", share.ShareId.ToString)
+    End Function
+
     Friend Function FilePath(share As BoxShare) As String
-        Return Path.Combine(Folder, "files", share.ShareId.ToString, share.FileName)
+        Return Path.Combine(ShareFolder(share), share.FileName)
     End Function
 
     Friend Sub Save()
@@ -79,7 +83,7 @@ Public Class VeltaLiaBoxAccountService
     ''' <summary>The shared link of the stand-in is the share's folder on this machine.</summary>
     Public Sub EnsureInvitationUrl(invitation As IVeltaLiaCloudShareInvitation) Implements IVeltaLiaCloudAccountServiceInterface.EnsureInvitationUrl
         Dim share As BoxShare = DirectCast(invitation, BoxInvitation).Share
-        share.Url = New Uri(Path.GetDirectoryName(FilePath(share)) & Path.DirectorySeparatorChar).AbsoluteUri
+        share.Url = New Uri(ShareFolder(share) & Path.DirectorySeparatorChar).AbsoluteUri
         Save()
         invitation.FileUrl = share.Url
     End Sub
@@ -89,7 +93,7 @@ Public Class VeltaLiaBoxAccountService
             strError = VeltaLiaStudioSql.ExecuteNonQuery(Conn, "UPDATE VeltaLiaCloudShares SET ShareRemoved = GetDate() WHERE CloudFileShareID = ?", share.ShareId.ToString)
             If strError <> String.Empty Then Exit For
             share.Removed = True
-            If Directory.Exists(Path.GetDirectoryName(FilePath(share))) Then Directory.Delete(Path.GetDirectoryName(FilePath(share)), True)
+            If Directory.Exists(ShareFolder(share)) Then Directory.Delete(ShareFolder(share), True)
         Next
         Save()
     End Sub
@@ -131,7 +135,7 @@ Public Class BoxFolderShare
     End Property
 
     Public Sub CreateFolderInCloud(ByRef strError As String) Implements IVeltaLiaFolderShare.CreateFolderInCloud
-        Directory.CreateDirectory(Path.GetDirectoryName(mvarAccount.FilePath(mvarShare)))
+        Directory.CreateDirectory(mvarAccount.ShareFolder(mvarShare))
         mvarShare.CreatedInCloud = True
         mvarAccount.Save()
     End Sub
@@ -198,7 +202,7 @@ Public Class BoxCloudFile
 
     Public Sub UpdateFileInCloud(strFilePath As String, intStudioUserId As Integer, ByRef strError As String) Implements IVeltaLiaCloudFile.UpdateFileInCloud
         Try
-            Directory.CreateDirectory(Path.GetDirectoryName(mvarAccount.FilePath(mvarShare)))
+            Directory.CreateDirectory(mvarAccount.ShareFolder(mvarShare))
             File.Copy(strFilePath, mvarAccount.FilePath(mvarShare), True)
             mvarShare.UpdatedBy = intStudioUserId
             mvarShare.CreatedInCloud = True

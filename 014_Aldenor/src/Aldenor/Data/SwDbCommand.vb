@@ -273,6 +273,10 @@ Namespace Aldenor.Data
         End If
         If boolMy Then t = Regex.Replace(t, "\bIIf\s*\(", "IF(", O)
         If boolMaria Then t = Regex.Replace(t, "\bISNULL\s*\(", "IFNULL(", O)
+        ' T-SQL DATEADD(unit, n, date): MariaDB's TIMESTAMPADD takes the same arguments.
+        If boolMaria Then t = Regex.Replace(t, "\bDATEADD\s*\(", "TIMESTAMPADD(", O)
+        ' T-SQL EXEC[UTE] proc a, b: MariaDB's CALL proc(a, b).
+        If boolMaria Then t = Regex.Replace(t, "^\s*EXEC(?:UTE)?\s+([^\s(]+)\s*(.*?)\s*$", "CALL $1($2)", O)
         If boolMySql Then t = Regex.Replace(t, "@@IDENTITY\b", "LAST_INSERT_ID()", O)
         If boolNoAs AndAlso Regex.IsMatch(t, "^\s*SELECT\b", O) Then t = DropAsKeyword(t)
         listOut.Add(t)

@@ -28,14 +28,17 @@ Namespace Aldenor.Types
 
         ''' <summary>
         ''' Parses with the current culture, or month-first US rules when boolParseUsingEnUs. Text
-        ''' with only a time ("11:59pm") gives that time today. Empty or unparsable text gives
-        ''' EmptyDate.
+        ''' with only a time ("11:59pm") gives that time today. An ls listing's "MMM d HH:mm" is the
+        ''' latest such date not past tomorrow. Empty or unparsable text gives EmptyDate.
         ''' </summary>
         Public Shared Function Parse(ByVal strValue As String, Optional ByVal boolParseUsingEnUs As Boolean = False) As Date
             If strValue Is Nothing OrElse strValue.Trim = String.Empty Then Return EmptyDate()
             Dim culture As CultureInfo = If(boolParseUsingEnUs, SwGlobalization.USCulture, CultureInfo.CurrentCulture)
             Dim styles As DateTimeStyles = DateTimeStyles.AllowWhiteSpaces
             Dim dt As Date
+            ' The dates of an ls-style listing (FTP LIST): "Dec 15 02:09" within the last year, else "Nov 03  2025".
+            If Date.TryParseExact(strValue.Trim, "MMM d HH:mm", CultureInfo.InvariantCulture, styles, dt) Then Return If(dt > Date.Now.AddDays(1), dt.AddYears(-1), dt)
+            If Date.TryParseExact(strValue.Trim, "MMM d yyyy", CultureInfo.InvariantCulture, styles, dt) Then Return dt
             If Date.TryParse(strValue.Trim, culture, styles, dt) Then Return dt
             If Date.TryParse(strValue.Trim, CultureInfo.InvariantCulture, styles, dt) Then Return dt
             Return EmptyDate()
