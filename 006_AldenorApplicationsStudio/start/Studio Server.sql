@@ -47,3 +47,5 @@ CREATE OR REPLACE PROCEDURE AddNewFile(pNodeId INT, pProjectId INT, pFileName VA
     LastUpdated, PropertiesLastUpdated, ServerDate, ServerFileST, ServerPropertiesST)
   VALUES (pNodeId, pProjectId, pFileName, pUserId, pStatus, pIsVersioned, pDescription, pExtendedProperties, 1, NOW(), NOW(), NOW(), NOW(), NOW())
   RETURNING *;
+CREATE TABLE IF NOT EXISTS VeltaLiaCloudShares (CloudShareId INT AUTO_INCREMENT PRIMARY KEY, FileID INT, ShareFileType VARCHAR(20),
+  SharedBy INT, CloudFileShareID VARCHAR(255), ShareRemoved DATETIME, LastSyncUtc DATETIME);
