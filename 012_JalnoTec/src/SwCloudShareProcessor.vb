@@ -89,6 +89,7 @@ Public Class SwCloudShareProcessor
 			Throw New ArgumentException("Invalid cloud file name: " & cloudFile.FileName)
 		End If
 
+		SwDirectory.DirectoryEnsureExists(VeltaLiaGlobals.Current.CloudFileTempPath(True))
 		Return VeltaLiaGlobals.Current.CloudFileTempPath(True) & strFileName
 	End Function
 
