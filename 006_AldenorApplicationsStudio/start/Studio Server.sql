@@ -35,3 +35,8 @@ CREATE TABLE IF NOT EXISTS VeltaLiaFiles (FileId INT AUTO_INCREMENT PRIMARY KEY,
   VersionNumber INT, Status INT, LastModifiedDate DATETIME, LastUpdated DATETIME, PropertiesLastUpdated DATETIME, ServerDate DATETIME,
   ServerFileST DATETIME, ServerPropertiesST DATETIME, UpdatedBy INT, RestoredFrom VARCHAR(255), RestoredFileDate DATETIME, RestoredCurrent BIT);
 CREATE TABLE IF NOT EXISTS VeltaLiaEmails (EmailId INT AUTO_INCREMENT PRIMARY KEY INVISIBLE, NodeId INT, ProjectId INT, ToAddress VARCHAR(255), FromAddress VARCHAR(255), Subject VARCHAR(255), FileName VARCHAR(255), ReceivedDate DATETIME, EmailSize FLOAT);
+
+-- User groups (Everyone holds every user), the users' file subscriptions (read by the service's file notifications).
+CREATE TABLE IF NOT EXISTS VeltaLiaUserGroups (GroupId INT AUTO_INCREMENT PRIMARY KEY, GroupName VARCHAR(255));
+CREATE TABLE IF NOT EXISTS VeltaLiaUserGroupMembers (GroupId INT, UserId INT);
+CREATE TABLE IF NOT EXISTS VeltaLiaFileSubscriptions (SubscriptionId INT AUTO_INCREMENT PRIMARY KEY, UserId INT, ProjectId INT, NodeId INT, FileId INT, LastNotified DATETIME);

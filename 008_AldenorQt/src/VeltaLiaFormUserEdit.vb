@@ -225,7 +225,10 @@ Public Class VeltaLiaFormUserEdit
         If chkLockedOut.Enabled Then User.IsLockedOut.Value = chkLockedOut.Checked
 
         strError = String.Empty
-        If UserEditMode = EditMode.NewUser Then
+        If SwtClient Is Nothing Then
+            ' No account server client (the account manager's Local mode): the row of this server is written.
+            strError = VeltaLiaUserManager.SaveLocalUser(CustomerAccountNumber, User, txtPassword.Text, UserEditMode = EditMode.NewUser)
+        ElseIf UserEditMode = EditMode.NewUser Then
             ' The error text comes back in strError; an empty string means the save succeeded.
             SwtClient.AddUser(CustomerAccountNumber, User, txtPassword.Text, strError)
         Else

@@ -196,6 +196,22 @@ Public Class VeltaLiaUserManager
     End Function
 
     ''' <summary>
+    ''' Writes a user of this server's VeltaLiaUsers without the account server: a new user gets the
+    ''' next free customer user number of the table and its password.
+    ''' </summary>
+    Public Shared Function SaveLocalUser(ByVal intCustomerAccountNumber As Integer, ByVal qtUser As VeltaLiaUserNode, ByVal strPassword As String, ByVal boolNewUser As Boolean) As String
+        If Not boolNewUser Then Return UpdateUser(qtUser)
+        Dim strError As String = String.Empty
+        Dim db As SwDbConnection = VeltaLiaDatabase.GetConnection()
+        qtUser.CustomerAccountNumber.Value = intCustomerAccountNumber
+        qtUser.CustomerUserNumber.Value = db.ExecuteScalarInteger("SELECT COALESCE(MAX(CustomerUserNumber), 0) + 1 FROM VeltaLiaUsers", strError, 0)
+        If strError <> String.Empty Then Return strError
+        strError = AddUser(qtUser)
+        If strError <> String.Empty Then Return strError
+        Return VeltaLiaStudioSql.ExecuteNonQuery(db, "UPDATE VeltaLiaUsers SET Password = ? WHERE CustomerUserNumber = ?", strPassword, qtUser.CustomerUserNumber.Value)
+    End Function
+
+    ''' <summary>
     ''' On a query failure this returns an empty list, never Nothing, and puts a prefixed message in
     ''' strError.
     ''' </summary>

@@ -181,30 +181,10 @@ Public Class VeltaLiaFormImportDs2005Project
     End Sub
 End Class
 
-Public Class VeltaLiaFormRemoteLogIn
-    Inherits VeltaLiaFormStudioTool
-
-    Public Sub New()
-        Me.Text = "Remote Login"
-    End Sub
-
-    Public Sub Initialize2()
-    End Sub
-End Class
-
 Public Class VeltaLiaFormServerBackdoor
     Inherits VeltaLiaFormStudioTool
     Public Sub New()
         Me.Text = "Server Backdoor"
-    End Sub
-End Class
-
-Public Class VeltaLiaFormFileSubscriptionManger
-    Inherits VeltaLiaFormStudioTool
-    Public Sub New()
-        Me.Text = "File Subscriptions"
-    End Sub
-    Public Overloads Sub Initialize(ByRef strError As String)
     End Sub
 End Class
 
@@ -221,38 +201,6 @@ Public Class VeltaLiaFormPermissionsProjectLevel
     End Sub
 End Class
 
-Public Class VeltaLiaFormPermissionsManagement
-    Inherits VeltaLiaFormStudioTool
-    Public Sub New()
-        Me.Text = "Permissions"
-    End Sub
-End Class
-
-Public Class VeltaLiaFormAccountManager
-    Inherits VeltaLiaFormStudioTool
-
-    Public Enum AccountEditMode
-        Local = 1
-        Network = 2
-    End Enum
-
-    Public Sub New()
-        Me.Text = "Users and Licenses"
-    End Sub
-
-    Public Overloads Function Initialize(cn As SwDbConnection, cnTransaction As SwDbConnection, intCustomerAccountNumber As Integer, intMode As AccountEditMode) As String
-        If cn Is Nothing Then Return "No database connection."
-        Return String.Empty
-    End Function
-End Class
-
-Public Class VeltaLiaFormServerManageWorkstations
-    Inherits VeltaLiaFormStudioTool
-    Public Sub New()
-        Me.Text = "Libraries"
-    End Sub
-End Class
-
 Public Class VeltaLiaFormEnterpriseManager
     Inherits VeltaLiaFormStudioTool
     Public Sub New()
@@ -262,37 +210,6 @@ Public Class VeltaLiaFormEnterpriseManager
         If connections Is Nothing OrElse connections.DataConnection Is Nothing Then Return "No database connection."
         Return String.Empty
     End Function
-End Class
-
-Public Class VeltaLiaFormCloudAccountList
-    Inherits VeltaLiaFormStudioTool
-    Public Sub New()
-        Me.Text = "Cloud Accounts"
-    End Sub
-    Public Overloads Function Initialize(cn As SwDbConnection, intType As SwCloudAccountType) As String
-        If cn Is Nothing Then Return "No database connection."
-        Me.Text = intType.ToString & " Accounts"
-        Return String.Empty
-    End Function
-End Class
-
-Public Class VeltaLiaFormServiceConfigurationMultiServer
-    Inherits VeltaLiaFormStudioTool
-    Public Sub New()
-        Me.Text = "Windows Service"
-    End Sub
-    Public Overloads Sub Initialize(images As ImageList, ByRef strError As String)
-    End Sub
-End Class
-
-Public Class VeltaLiaFormTaskSchedulerWatcher
-    Inherits VeltaLiaFormStudioTool
-    Public Sub New()
-        Me.Text = "Task Scheduler"
-    End Sub
-    Public Overloads Sub Initialize(strIpAddress As String, intPort As Integer, ByRef strError As String)
-        Me.Text = "Task Scheduler - " & strIpAddress & ":" & intPort.ToString
-    End Sub
 End Class
 
 ''' <summary>Emergency recovery: lists the local project files to a CSV file, and copies them back to the server from it.</summary>
@@ -344,13 +261,6 @@ Public Class VeltaLiaFormServerEmergencyRecover
     Inherits VeltaLiaFormServerEmergencyRecover2
 End Class
 
-Public Class VeltaLiaFormExceptions
-    Inherits VeltaLiaFormStudioTool
-    Public Sub New()
-        Me.Text = "Exceptions"
-    End Sub
-End Class
-
 Public Class VeltaLiaFormAccessDatabaseTests
     Inherits VeltaLiaFormStudioTool
     Public Sub New()
@@ -372,23 +282,3 @@ Public Class VeltaLiaFormWebServerTestBench
     End Sub
 End Class
 
-Public Class VeltaLiaFormPrometheusSystemEditor
-    Inherits VeltaLiaFormStudioTool
-    Public Sub New()
-        Me.Text = "Prometheus System Editor"
-    End Sub
-End Class
-
-Public Class VeltaLiaFormPrometheusExpressionTester
-    Inherits VeltaLiaFormStudioTool
-    Public Sub New()
-        Me.Text = "Expression Tester"
-    End Sub
-End Class
-
-Public Class VeltaLiaFormSystemLibraryManager
-    Inherits VeltaLiaFormStudioTool
-    Public Sub New()
-        Me.Text = "Multi-File System Library"
-    End Sub
-End Class

@@ -47,7 +47,7 @@ Partial Public Class VeltaLiaWorkPlaceTechController
     End Function
 End Class
 
-''' <summary>The user groups of the account; this server keeps none besides Everyone.</summary>
+''' <summary>The names of the user groups of this server (VeltaLiaUserGroups).</summary>
 Public Class VeltaLiaUserGroupList
     Inherits List(Of String)
 
@@ -67,13 +67,27 @@ Public Class VeltaLiaUserGroupList
 End Class
 
 Partial Public Class VeltaLiaUserManager
-    ''' <summary>Everyone holds every user by definition, so there is no membership to update.</summary>
+    Public Const EVERYONE_GROUP_NAME As String = "Everyone"
+
+    ''' <summary>
+    ''' Makes the Everyone group hold exactly the users of VeltaLiaUsers: creates the group when it
+    ''' is missing, adds the users it lacks and drops members whose user is gone.
+    ''' </summary>
     Public Shared Sub ResynchEveryoneGroup()
+        Dim cn As SwDbConnection = VeltaLiaDatabase.GetConnection()
+        Dim strError As String = String.Empty
+        Dim dt As DataTable = VeltaLiaStudioSql.ExecuteDataTable(cn, "SELECT GroupId FROM VeltaLiaUserGroups WHERE GroupName = ?", strError, EVERYONE_GROUP_NAME)
+        If dt IsNot Nothing AndAlso dt.Rows.Count = 0 Then strError = VeltaLiaStudioSql.ExecuteNonQuery(cn, "INSERT INTO VeltaLiaUserGroups (GroupName) VALUES (?)", EVERYONE_GROUP_NAME)
+        If strError = String.Empty Then strError = VeltaLiaStudioSql.ExecuteNonQuery(cn, "INSERT INTO VeltaLiaUserGroupMembers (GroupId, UserId) SELECT g.GroupId, u.UserId FROM VeltaLiaUserGroups g, VeltaLiaUsers u WHERE g.GroupName = ? AND NOT EXISTS (SELECT * FROM VeltaLiaUserGroupMembers m WHERE m.GroupId = g.GroupId AND m.UserId = u.UserId)", EVERYONE_GROUP_NAME)
+        If strError = String.Empty Then strError = VeltaLiaStudioSql.ExecuteNonQuery(cn, "DELETE FROM VeltaLiaUserGroupMembers WHERE GroupId IN (SELECT GroupId FROM VeltaLiaUserGroups WHERE GroupName = ?) AND UserId NOT IN (SELECT UserId FROM VeltaLiaUsers)", EVERYONE_GROUP_NAME)
+        If strError <> String.Empty Then VeltaLiaGlobals.WriteLine("Unable to resynchronize the Everyone group: " & strError)
     End Sub
 
     Public Shared Function GetGroupsFromDatabase(ByRef strError As String) As VeltaLiaUserGroupList
         Dim list As New VeltaLiaUserGroupList
-        list.Add("Everyone")
+        Dim dt As DataTable = VeltaLiaStudioSql.ExecuteDataTable(VeltaLiaDatabase.GetConnection(), "SELECT GroupName FROM VeltaLiaUserGroups ORDER BY GroupName", strError)
+        If dt Is Nothing Then Return list
+        list.AddRange(dt.Rows.Cast(Of DataRow).Select(Function(dr) SwDataRow.GetStringValue(dr, "GroupName", "", "")))
         Return list
     End Function
 
