@@ -1,4 +1,5 @@
 Imports Aldenor.Data
+Imports Aldenor.IO
 Imports Aldenor.Types
 Imports Aldenor.Qt.Server
 Imports Aldenor.Qt.UI.Application
@@ -145,6 +146,7 @@ Public Class VeltaLiaFormPermissionsManagement
 
     ''' <summary>Writes the denied actions to the network file and the administrator flags to VeltaLiaUsers.</summary>
     Public Function Save() As String
+        SwDirectory.DirectoryEnsureExists(VeltaLiaGlobals.Current.NetworkSystemConfigPath(False))
         Dim strError As String = mvarPermissions.SaveToEncryptedXml(True)
         If strError <> String.Empty Then Return strError
         VeltaLiaGlobals.Current.IdentityProjectPermissions = mvarPermissions

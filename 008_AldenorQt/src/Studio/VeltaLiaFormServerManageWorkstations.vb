@@ -78,7 +78,7 @@ Public Class VeltaLiaFormServerManageWorkstations
         If Not Global.System.IO.Directory.Exists(strFolder) Then Exit Sub
         For Each strFile As String In Global.System.IO.Directory.GetFiles(strFolder, "*", Global.System.IO.SearchOption.AllDirectories).OrderBy(Function(f) f)
             Dim fi As New Global.System.IO.FileInfo(strFile)
-            Dim lvi As New ListViewItem(strFile.Substring(strFolder.Length))
+            Dim lvi As New ListViewItem(strFile.Substring(strFolder.Length).TrimStart("\"c, "/"c))
             lvi.SubItems.Add(Math.Ceiling(fi.Length / 1024).ToString("#,0") & " KB")
             lvi.SubItems.Add(fi.LastWriteTime.ToString("g"))
             lvi.Tag = strFile

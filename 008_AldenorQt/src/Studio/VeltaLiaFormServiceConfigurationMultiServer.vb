@@ -91,8 +91,7 @@ Public Class VeltaLiaFormServiceConfigurationMultiServer
         btnDelete.SetBounds(560, 70, 80, 23)
         tpFolders.Controls.AddRange(New Control() {lvFolders, btnAdd, btnEdit, btnDelete})
 
-        AddPage("Domain Mappings").Controls.Add(dgvDomainMappings)
-        dgvDomainMappings.SetBounds(12, 12, 630, 370)
+        AddGrid(AddPage("Domain Mappings"), "Mail to a domain whose alias ends with the suffix goes to the account", dgvDomainMappings, 8, 330)
 
         Dim tpMail As TabPage = AddPage("Mail")
         AddLabeled(tpMail, "SMTP server:", txtSmtpServer, 12, 300)
@@ -113,15 +112,9 @@ Public Class VeltaLiaFormServiceConfigurationMultiServer
         AddLabeled(tpCompanies, "Port:", nudMobilePort, 36, 80)
         nudMobilePort.Maximum = 65535
         AddLabeled(tpCompanies, "Root:", txtMobileRoot, 64, 150)
-        intTop = 94
-        For Each pair As KeyValuePair(Of String, DataGridView) In New Dictionary(Of String, DataGridView) From {{"Task scheduler", dgvTaskSchedulerServers}, {"Mobile web service", dgvMobileWebServiceServers}, {"Cloud shares", dgvCloudServers}}
-            Dim lbl As New Label With {.Text = pair.Key}
-            lbl.SetBounds(12, intTop, 200, 16)
-            pair.Value.SetBounds(12, intTop + 16, 630, 80)
-            tpCompanies.Controls.Add(lbl)
-            tpCompanies.Controls.Add(pair.Value)
-            intTop += 100
-        Next
+        AddGrid(tpCompanies, "Task scheduler", dgvTaskSchedulerServers, 92, 70)
+        AddGrid(tpCompanies, "Mobile web service", dgvMobileWebServiceServers, 190, 70)
+        AddGrid(tpCompanies, "Cloud shares", dgvCloudServers, 288, 70)
 
         Me.Controls.AddRange(New Control() {tcSettings, btnSave})
     End Sub
@@ -138,6 +131,31 @@ Public Class VeltaLiaFormServiceConfigurationMultiServer
         ctl.SetBounds(155, intTop, intWidth, 20)
         tp.Controls.Add(lbl)
         tp.Controls.Add(ctl)
+    End Sub
+
+    ''' <summary>A titled grid with Add and Remove buttons (each button's Tag is its grid).</summary>
+    Private Sub AddGrid(tp As TabPage, strLabel As String, dgv As DataGridView, intTop As Integer, intHeight As Integer)
+        Dim lbl As New Label With {.Text = strLabel}
+        lbl.SetBounds(12, intTop + 4, 440, 16)
+        Dim btnAddRow As New Button With {.Text = "Add", .Tag = dgv}
+        btnAddRow.SetBounds(486, intTop, 75, 23)
+        Dim btnRemoveRow As New Button With {.Text = "Remove", .Tag = dgv}
+        btnRemoveRow.SetBounds(567, intTop, 75, 23)
+        AddHandler btnAddRow.Click, AddressOf btnAddRow_Click
+        AddHandler btnRemoveRow.Click, AddressOf btnRemoveRow_Click
+        dgv.AllowUserToAddRows = False
+        dgv.SetBounds(12, intTop + 26, 630, intHeight)
+        tp.Controls.AddRange(New Control() {lbl, btnAddRow, btnRemoveRow, dgv})
+    End Sub
+
+    Private Sub btnAddRow_Click(sender As Object, e As EventArgs)
+        CType(CType(CType(sender, Button).Tag, DataGridView).DataSource, IBindingList).AddNew()
+    End Sub
+
+    Private Sub btnRemoveRow_Click(sender As Object, e As EventArgs)
+        Dim dgv As DataGridView = CType(CType(sender, Button).Tag, DataGridView)
+        If dgv.CurrentRow Is Nothing Then Exit Sub
+        CType(dgv.DataSource, IBindingList).RemoveAt(dgv.CurrentRow.Index)
     End Sub
 
     Private Shared Sub BindGrid(dgv As DataGridView, source As Object)
@@ -239,7 +257,9 @@ Public Class VeltaLiaFormServiceConfigurationMultiServer
 
     ''' <summary>Takes the values of the controls into Settings and writes ServiceSettings.xml.</summary>
     Public Function Save() As String
-        Me.Validate()
+        For Each dgv As DataGridView In New DataGridView() {dgvDomainMappings, dgvTaskSchedulerServers, dgvMobileWebServiceServers, dgvCloudServers}
+            dgv.EndEdit()
+        Next
         mvarSettings.EmailMonitorEnabled = chkEmailMonitor.Checked
         mvarSettings.PasswordMonitorEnabled = chkPasswordMonitor.Checked
         mvarSettings.CloudShareProcessorEnabled = chkCloudShareProcessor.Checked

@@ -1,0 +1,235 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Aldenor.Data
+Imports Aldenor.Qt
+Imports Aldenor.Qt.Server
+Imports Xunit
+
+''' <summary>
+''' The admin, tools, view and developer dialogs of issue 19: each opens from its Studio menu and does
+''' its job on rows, files or settings made here (names hold "Issue19").
+''' </summary>
+Public Class StudioAdminDialogTests
+    Implements IClassFixture(Of StudioFixture)
+
+    Private ReadOnly S As StudioFixture
+
+    Public Sub New(fixture As StudioFixture)
+        S = fixture
+    End Sub
+
+    ''' <summary>A control or other WithEvents member of a form, by name.</summary>
+    Private Shared Function Ctl(Of T)(form As Object, strName As String) As T
+        Return CType(form.GetType().GetProperty(strName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(form), T)
+    End Function
+
+    Private Shared Function Db() As SwDbConnection
+        Return VeltaLiaDatabase.GetConnection()
+    End Function
+
+    Private Shared Function Scalar(strSql As String, ParamArray values() As Object) As Object
+        Dim strError As String = String.Empty
+        Dim dt As DataTable = VeltaLiaStudioSql.ExecuteDataTable(Db, strSql, strError, values)
+        Assert.Equal(String.Empty, strError)
+        Return If(dt.Rows.Count = 0, Nothing, dt.Rows(0)(0))
+    End Function
+
+    <Fact>
+    Public Sub Job1_AccountManagerLocal_AddsAUserRow_AndTheEveryoneGroupHoldsIt()
+        Dim intAccount As Integer = VeltaLiaGlobals.Current.CurrentCustomerAccountNumber
+        VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaUsers WHERE LastName = ?", "Issue19")
+        Dim listNames As List(Of String) = S.OnUi(Function()
+                                                      Dim edit As New VeltaLiaFormUserEdit
+                                                      edit.Initialize(intAccount, Nothing, Nothing)
+                                                      Ctl(Of TextBox)(edit, "txtFirstName").Text = "Ada"
+                                                      Ctl(Of TextBox)(edit, "txtLastName").Text = "Issue19"
+                                                      Ctl(Of TextBox)(edit, "txtEmail").Text = "ada.issue19@example.com"
+                                                      Ctl(Of TextBox)(edit, "txtPassword").Text = "Secret19x"
+                                                      edit.Show()
+                                                      Ctl(Of Button)(edit, "btnOK").PerformClick()
+                                                      Assert.False(edit.Visible)
+                                                      Dim form As New VeltaLiaFormAccountManager
+                                                      Assert.Equal(String.Empty, form.Initialize(Db, Db, intAccount, VeltaLiaFormAccountManager.AccountEditMode.Local))
+                                                      Return form.Users.Select(Function(u) u.LastName.Value).ToList
+                                                  End Function)
+        Assert.Contains("Issue19", listNames)
+        Assert.Equal("Secret19x", Scalar("SELECT Password FROM VeltaLiaUsers WHERE LastName = ?", "Issue19"))
+
+        VeltaLiaUserManager.ResynchEveryoneGroup()
+        Assert.Contains("Everyone", VeltaLiaUserManager.GetGroupsFromDatabase(""))
+        Assert.NotNull(Scalar("SELECT m.UserId FROM VeltaLiaUserGroupMembers m INNER JOIN VeltaLiaUserGroups g ON g.GroupId = m.GroupId INNER JOIN VeltaLiaUsers u ON u.UserId = m.UserId WHERE g.GroupName = 'Everyone' AND u.LastName = ?", "Issue19"))
+        VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaUsers WHERE LastName = ?", "Issue19")
+        VeltaLiaUserManager.ResynchEveryoneGroup()
+        Assert.Null(Scalar("SELECT m.UserId FROM VeltaLiaUserGroupMembers m WHERE m.UserId NOT IN (SELECT UserId FROM VeltaLiaUsers)"))
+    End Sub
+
+    <Fact>
+    Public Sub Job2_PermissionsManagement_DeniesAnActionOfAUserOnAProject()
+        Assert.Contains("VeltaLiaFormPermissionsManagement", S.Click("mnuAdminPermissionsManagement"))
+        VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaProjects WHERE ProjectName = ?", "Issue19 Permissions")
+        VeltaLiaStudioSql.ExecuteNonQuery(Db, "INSERT INTO VeltaLiaProjects (ProjectName) VALUES (?)", "Issue19 Permissions")
+        Dim intProjectId As Integer = CInt(Scalar("SELECT ProjectId FROM VeltaLiaProjects WHERE ProjectName = ?", "Issue19 Permissions"))
+        Dim strError As String = S.OnUi(Function()
+                                            Dim form As New VeltaLiaFormPermissionsManagement
+                                            Assert.Equal(String.Empty, form.Initialize())
+                                            Dim lstProjects As ListBox = Ctl(Of ListBox)(form, "lstProjects")
+                                            lstProjects.SelectedIndex = Enumerable.Range(0, lstProjects.Items.Count).First(Function(i) lstProjects.GetItemText(lstProjects.Items(i)) = "Issue19 Permissions")
+                                            Ctl(Of CheckedListBox)(form, "clbActions").SetItemChecked(0, False)
+                                            Return form.Save()
+                                        End Function)
+        Assert.Equal(String.Empty, strError)
+        Dim list As VeltaLiaProjectPermissions = VeltaLiaProjectPermissions.GetIdentityProjectPermissionsListFromDatabase(strError)
+        Assert.Contains(list, Function(p) p.ProjectId = intProjectId AndAlso p.Action = VeltaLiaProjectPermissionAction.Read)
+        Assert.True(File.Exists(VeltaLiaGlobals.Current.NetworkSystemConfigPath(True) & "Project Permissions.xml"))
+    End Sub
+
+    <Fact>
+    Public Sub Job3_Libraries_AddsAFileToADistributionFolder()
+        Assert.Contains("VeltaLiaFormServerManageWorkstations", S.Click("mnuAdminLibraries"))
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "Issue19 Report.txt")
+        File.WriteAllText(strFile, "report")
+        Dim listFiles As List(Of String) = S.OnUi(Function()
+                                                      Dim form As New VeltaLiaFormServerManageWorkstations
+                                                      form.Initialize()
+                                                      Assert.Equal(String.Empty, form.AddFiles({strFile}))
+                                                      Return Ctl(Of ListView)(form, "lvFiles").Items.Cast(Of ListViewItem).Select(Function(lvi) lvi.Text).ToList
+                                                  End Function)
+        Assert.Contains("Issue19 Report.txt", listFiles)
+        Assert.True(File.Exists(VeltaLiaGlobals.Current.ReportsServerPath(True) & "Issue19 Report.txt"))
+    End Sub
+
+    <Fact>
+    Public Sub Job4_CloudAccounts_AddsResetsAndDeletesABoxAccount()
+        Assert.Contains("VeltaLiaFormCloudAccountList", S.Click("mnuAdminCloudAccounts"))
+        S.OnUi(Function()
+                   Dim form As New VeltaLiaFormCloudAccountList
+                   Assert.Equal(String.Empty, form.Initialize(Db, SwCloudAccountType.Box))
+                   Dim acct As New SwCloudAccount(Db) With {.AccountType = SwCloudAccountType.Box, .AccountName = "Issue19 Box", .UserName = "issue19", .TokenAccess = "token19"}
+                   Assert.Equal(String.Empty, form.SaveAccount(acct))
+                   Assert.Contains(form.Accounts, Function(a) a.AccountName = "Issue19 Box")
+                   Assert.Equal("token19", Scalar("SELECT TokenAccess FROM VeltaLiaCloudAccounts WHERE CloudAccountID = ?", acct.Id))
+                   Assert.Equal(String.Empty, form.ResetAuthorization(acct))
+                   Assert.Equal("", Scalar("SELECT TokenAccess FROM VeltaLiaCloudAccounts WHERE CloudAccountID = ?", acct.Id))
+                   Assert.Equal(String.Empty, form.DeleteAccount(acct))
+                   Assert.DoesNotContain(form.Accounts, Function(a) a.Id = acct.Id)
+                   Return True
+               End Function)
+    End Sub
+
+    <Fact>
+    Public Sub Job5_WindowsService_WritesTheSettingsTheServiceReads()
+        Assert.Contains("VeltaLiaFormServiceConfigurationMultiServer", S.Click("mnuAdminWindowsService"))
+        Dim strError As String = S.OnUi(Function()
+                                            Dim msg As String = String.Empty
+                                            Dim form As New VeltaLiaFormServiceConfigurationMultiServer
+                                            form.Initialize(Nothing, msg)
+                                            form.Show()
+                                            Ctl(Of TextBox)(form, "txtSmtpServer").Text = "127.0.0.1"
+                                            Ctl(Of CheckBox)(form, "chkTaskScheduler").Checked = True
+                                            Dim dgv As DataGridView = Ctl(Of DataGridView)(form, "dgvTaskSchedulerServers")
+                                            Dim companies = CType(dgv.DataSource, System.ComponentModel.BindingList(Of VeltaLiaCompanyConnectionInfo))
+                                            companies.Clear()
+                                            Ctl(Of TabControl)(form, "tcSettings").SelectedTab = CType(dgv.Parent, TabPage)
+                                            dgv.Parent.Controls.OfType(Of Button).Single(Function(b) b.Tag Is dgv AndAlso b.Text = "Add").PerformClick()
+                                            companies.Single.CompanyName = "Issue19"
+                                            companies.Single.CustomerAccountNumber = 19
+                                            msg &= form.Save()
+                                            form.Close()
+                                            Return msg
+                                        End Function)
+        Assert.Equal(String.Empty, strError)
+        Dim settings As New VeltaLiaServiceSettings
+        settings.LoadFromXml(VeltaLiaGlobals.Current.ServiceSettingsXmlFilePath, strError, True)
+        Assert.Equal(String.Empty, strError)
+        Assert.Equal("127.0.0.1", settings.SmtpServer.Host)
+        Assert.True(settings.ShouldTaskSchedulerRun())
+        Assert.Equal("Issue19", settings.TaskSchedulerServerList.Single.CompanyName)
+    End Sub
+
+    <Fact>
+    Public Sub Job6_TaskScheduler_ReportsAServiceThatIsNotThere()
+        Dim strError As String = S.OnUi(Function()
+                                            Dim msg As String = String.Empty
+                                            Dim form As New VeltaLiaFormTaskSchedulerWatcher
+                                            form.Initialize("127.0.0.1", 9, msg)
+                                            Return msg
+                                        End Function)
+        Assert.StartsWith("Unable to reach the task scheduler at 127.0.0.1:9", strError)
+    End Sub
+
+    <Fact>
+    Public Sub Job7_ViewExceptions_ShowsTheCoreDump()
+        File.WriteAllText(VeltaLiaFormExceptions.CoreDumpFilePath, "Core Dumped on today" & vbCrLf & vbCrLf & "Issue19 failure" & vbCrLf)
+        Assert.Contains("VeltaLiaFormExceptions", S.Click("mnuDeveloperViewExceptions"))
+        Assert.Contains("Issue19 failure", S.OnUi(Function()
+                                                      Dim form As New VeltaLiaFormExceptions
+                                                      form.Initialize()
+                                                      Return Ctl(Of TextBox)(form, "txtDump").Text
+                                                  End Function))
+    End Sub
+
+    <Fact>
+    Public Sub Job8_ExpressionTester_EvaluatesWithTheIdentifiersGiven()
+        Assert.Contains("VeltaLiaFormPrometheusExpressionTester", S.Click("mnuDeveloperExpressionTester"))
+        Assert.Equal(9.0, CDbl(VeltaLiaFormPrometheusExpressionTester.Evaluate("x * 2 + 1", "x = 4").Value))
+    End Sub
+
+    <Fact>
+    Public Sub Job8_PrometheusSystemEditor_ListsTheCatalog_AndOpensOnlyForASystemNode()
+        Dim strSystem As String = Prometheus.VeltaLiaPrometheus.PrometheusSystemsPath(True) & "Issue19 Air\Issue19 AHU"
+        Directory.CreateDirectory(strSystem.Replace("\", "/"))
+        File.WriteAllText(strSystem.Replace("\", "/") & "/System Data.xls", "")
+        File.WriteAllText(strSystem.Replace("\", "/") & "/System Data.ini", "[System]" & vbLf & "SystemID=ISSUE19AHU" & vbLf)
+        Assert.Contains("VeltaLiaFormPrometheusSystemEditor", S.Click("mnuToolsPrometheusSystemEditor"))
+        S.OnUi(Function()
+                   Dim form As New VeltaLiaFormPrometheusSystemEditor
+                   Assert.Equal(String.Empty, form.Initialize())
+                   Dim tv As TreeView = Ctl(Of TreeView)(form, "tvSystems")
+                   Dim tn As TreeNode = tv.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Issue19 Air").Nodes(0)
+                   Assert.Equal("ISSUE19AHU", CType(tn.Tag, Prometheus.VeltaLiaPrometheusSystemCatalogItem).SystemID)
+                   tv.SelectedNode = tn
+                   Assert.Equal("Select the system in the project tree that the Prometheus system is for.", form.OpenSystem())
+                   Return True
+               End Function)
+    End Sub
+
+    <Fact>
+    Public Sub Job9_SystemLibrary_PublishesAWorkstationFileToTheServer()
+        Dim strLocal As String = VeltaLiaGlobals.Current.SystemLibraryPath(True)
+        Directory.CreateDirectory(strLocal)
+        File.WriteAllText(strLocal & "Issue19 Library.vss", "library")
+        Assert.Contains("VeltaLiaFormSystemLibraryManager", S.Click("mnuToolsLibrariesMfSystemLibrary"))
+        Dim strStatus As String = S.OnUi(Function()
+                                             Dim form As New VeltaLiaFormSystemLibraryManager
+                                             form.Initialize()
+                                             Assert.Equal(String.Empty, form.PublishToServer(New List(Of String) From {"Issue19 Library.vss"}))
+                                             Return Ctl(Of ListView)(form, "lvFiles").Items.Cast(Of ListViewItem).Single(Function(lvi) lvi.Text = "Issue19 Library.vss").SubItems(3).Text
+                                         End Function)
+        Assert.Equal("Same", strStatus)
+        Assert.True(File.Exists(VeltaLiaGlobals.Current.SystemLibraryServerPath(True) & "Issue19 Library.vss"))
+    End Sub
+
+    <Fact>
+    Public Sub Job10_FileSubscriptions_ListsAndEndsTheUsersSubscriptions()
+        Dim intUserId As Integer = VeltaLiaGlobals.Current.CurrentUser.UserId.Value
+        VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaFileSubscriptions WHERE UserId = ? AND NodeId = 1919", intUserId)
+        VeltaLiaStudioSql.ExecuteNonQuery(Db, "INSERT INTO VeltaLiaFileSubscriptions (UserId, ProjectId, NodeId) VALUES (?, 0, 1919)", intUserId)
+        Assert.Contains("VeltaLiaFormFileSubscriptionManger", S.Click("mnuViewFileSubscriptions"))
+        S.OnUi(Function()
+                   Dim msg As String = String.Empty
+                   Dim form As New VeltaLiaFormFileSubscriptionManger
+                   form.Initialize(msg)
+                   Assert.Equal(String.Empty, msg)
+                   Dim lvi As ListViewItem = Ctl(Of ListView)(form, "lvSubscriptions").Items.Cast(Of ListViewItem).Single(Function(i) i.SubItems(2).Text = "(every file of the folder)")
+                   Assert.Equal(String.Empty, form.Unsubscribe(New List(Of Integer) From {CInt(lvi.Tag)}))
+                   Return True
+               End Function)
+        Assert.Null(Scalar("SELECT SubscriptionId FROM VeltaLiaFileSubscriptions WHERE UserId = ? AND NodeId = 1919", intUserId))
+    End Sub
+
+    <Fact>
+    Public Sub Job10_RemoteLogin_OpensWithTheAccountFamilyFromTheAccountServer()
+        Assert.Contains("VeltaLiaFormRemoteLogIn", S.Click("mnuFileRemoteLogin"))
+    End Sub
+End Class
