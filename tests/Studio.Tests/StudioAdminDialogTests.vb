@@ -158,6 +158,65 @@ Public Class StudioAdminDialogTests
         Assert.StartsWith("Unable to reach the task scheduler at 127.0.0.1:9", strError)
     End Sub
 
+    Private Class MobileHost
+        Implements IVeltaLiaCustomerWebServiceHost
+        Public ReadOnly Property MobileWebServiceServers As IEnumerable(Of VeltaLiaCompanyConnectionInfo) Implements IVeltaLiaCustomerWebServiceHost.MobileWebServiceServers
+            Get
+                Return {New VeltaLiaCompanyConnectionInfo With {.CustomerAccountNumber = VeltaLiaGlobals.Current.CurrentCustomerAccountNumber, .ConnectionString = VeltaLiaGlobals.Current.SqlServerConnectionString}}
+            End Get
+        End Property
+        Public ReadOnly Property TaskSchedulerServers As IEnumerable(Of VeltaLiaCompanyConnectionInfo) Implements IVeltaLiaCustomerWebServiceHost.TaskSchedulerServers
+            Get
+                Return MobileWebServiceServers
+            End Get
+        End Property
+        Public ReadOnly Property TaskScheduler As VeltaLiaTaskScheduler Implements IVeltaLiaCustomerWebServiceHost.TaskScheduler
+        Public Function HandleError(strError As String) As Boolean Implements IVeltaLiaCustomerWebServiceHost.HandleError
+            Console.WriteLine(strError)
+            Return True
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' The service's HTTPS listener under Mono takes its certificate from ~/.config/.mono/httplistener/PORT.cer and
+    ''' .pvk (made here with openssl, removed afterwards); the watcher trusts it for the test.
+    ''' </summary>
+    <Fact>
+    Public Sub Job6_TaskScheduler_ShowsTheTasksTheServiceReports()
+        Const PORT As Integer = 18919
+        VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaScheduledTasks WHERE Program = ?", "issue19.sh")
+        VeltaLiaStudioSql.ExecuteNonQuery(Db, "INSERT INTO VeltaLiaScheduledTasks (Program, Arguments, IntervalMinutes, NextRunTime) VALUES (?, ?, 60, GetDate())", "issue19.sh", "-x")
+        Dim strCert As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), ".mono", "httplistener", PORT.ToString)
+        Directory.CreateDirectory(Path.GetDirectoryName(strCert))
+        For Each strArgs As String In {"req -x509 -newkey rsa:2048 -nodes -subj /CN=127.0.0.1 -days 1 -keyout """ & strCert & ".pem"" -out """ & strCert & ".crt""",
+                                       "x509 -in """ & strCert & ".crt"" -outform DER -out """ & strCert & ".cer""", "rsa -in """ & strCert & ".pem"" -outform PVK -pvk-none -out """ & strCert & ".pvk"""}
+            Using p As Process = Process.Start(New ProcessStartInfo("openssl", strArgs) With {.UseShellExecute = False, .RedirectStandardError = True})
+                p.StandardError.ReadToEnd()
+                p.WaitForExit()
+            End Using
+        Next
+        Dim callback = System.Net.ServicePointManager.ServerCertificateValidationCallback
+        System.Net.ServicePointManager.ServerCertificateValidationCallback = Function(sender, cert, chain, errors) True
+        VeltaLiaStudioCustomerWebSevice.Port = PORT
+        VeltaLiaStudioCustomerWebSevice.Start(New MobileHost)
+        Try
+            Dim strResult As String = S.OnUi(Function()
+                                                 Dim msg As String = String.Empty
+                                                 Dim form As New VeltaLiaFormTaskSchedulerWatcher
+                                                 form.Initialize("127.0.0.1", PORT, msg)
+                                                 Return msg & String.Join(";", Ctl(Of ListView)(form, "lvTasks").Items.Cast(Of ListViewItem).Select(Function(lvi) lvi.Text & " " & lvi.SubItems(1).Text & " " & lvi.SubItems(2).Text))
+                                             End Function)
+            Assert.Contains("issue19.sh -x 60", strResult)
+        Finally
+            VeltaLiaStudioCustomerWebSevice.Stop()
+            System.Net.ServicePointManager.ServerCertificateValidationCallback = callback
+            For Each strExt As String In {".pem", ".crt", ".cer", ".pvk"}
+                File.Delete(strCert & strExt)
+            Next
+            VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaScheduledTasks WHERE Program = ?", "issue19.sh")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Job7_ViewExceptions_ShowsTheCoreDump()
         File.WriteAllText(VeltaLiaFormExceptions.CoreDumpFilePath, "Core Dumped on today" & vbCrLf & vbCrLf & "Issue19 failure" & vbCrLf)
@@ -195,14 +254,26 @@ Public Class StudioAdminDialogTests
     End Sub
 
     <Fact>
-    Public Sub Job9_SystemLibrary_PublishesAWorkstationFileToTheServer()
+    Public Sub Job9_SystemLibrary_ShowsTheLibraryProperties_AndPublishesAWorkstationFileToTheServer()
         Dim strLocal As String = VeltaLiaGlobals.Current.SystemLibraryPath(True)
         Directory.CreateDirectory(strLocal)
         File.WriteAllText(strLocal & "Issue19 Library.vss", "library")
+        Dim strDb As String = VeltaLiaGlobals.Current.DatabaseFilesPath(True) & VeltaLiaFormSystemLibraryManager.PROPERTIES_DATABASE_NAME
+        Directory.CreateDirectory(Path.GetDirectoryName(strDb.Replace("\", "/")))
+        File.Delete(strDb.Replace("\", "/"))
+        Dim conn As New SwDbConnection(strDb)
+        Dim strError As String = conn.CreateNew()
+        For Each strSql As String In {"CREATE TABLE Categories (CategoryID INTEGER, CategoryGroup VARCHAR(50), CategoryName VARCHAR(50))", "INSERT INTO Categories VALUES (1, 'Issue19', 'Valves')",
+                                      "CREATE TABLE Properties (CategoryID INTEGER, PropertyID INTEGER, PropertyName VARCHAR(50))", "INSERT INTO Properties VALUES (1, 1, 'Size')",
+                                      "CREATE TABLE PropertyValues (CategoryID INTEGER, PropertyID INTEGER, PropertyValueCode VARCHAR(50))", "INSERT INTO PropertyValues VALUES (1, 1, 'DN50')"}
+            conn.ExecuteNonQuery(strSql, strError)
+            Assert.Equal(String.Empty, strError)
+        Next
         Assert.Contains("VeltaLiaFormSystemLibraryManager", S.Click("mnuToolsLibrariesMfSystemLibrary"))
         Dim strStatus As String = S.OnUi(Function()
                                              Dim form As New VeltaLiaFormSystemLibraryManager
-                                             form.Initialize()
+                                             Assert.Equal(String.Empty, form.Initialize())
+                                             Assert.Equal("DN50", Ctl(Of TreeView)(form, "tvProperties").Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Issue19\Valves").Nodes(0).Nodes(0).Text)
                                              Assert.Equal(String.Empty, form.PublishToServer(New List(Of String) From {"Issue19 Library.vss"}))
                                              Return Ctl(Of ListView)(form, "lvFiles").Items.Cast(Of ListViewItem).Single(Function(lvi) lvi.Text = "Issue19 Library.vss").SubItems(3).Text
                                          End Function)
