@@ -36,7 +36,7 @@ Public Class StudioAdminDialogTests
     End Function
 
     <Fact>
-    Public Sub Job1_AccountManagerLocal_AddsAUserRow_AndTheEveryoneGroupHoldsIt()
+    Public Sub Job1_AccountManagerLocal_AddsAndEditsAUserRow_AndTheEveryoneGroupHoldsIt()
         Dim intAccount As Integer = VeltaLiaGlobals.Current.CurrentCustomerAccountNumber
         VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaUsers WHERE LastName = ?", "Issue19")
         Dim listNames As List(Of String) = S.OnUi(Function()
@@ -51,9 +51,15 @@ Public Class StudioAdminDialogTests
                                                       Assert.False(edit.Visible)
                                                       Dim form As New VeltaLiaFormAccountManager
                                                       Assert.Equal(String.Empty, form.Initialize(Db, Db, intAccount, VeltaLiaFormAccountManager.AccountEditMode.Local))
-                                                      Return form.Users.Select(Function(u) u.LastName.Value).ToList
+                                                      edit = New VeltaLiaFormUserEdit
+                                                      edit.Initialize(intAccount, form.Users.Single(Function(u) u.LastName.Value = "Issue19"), Nothing, Nothing)
+                                                      Ctl(Of TextBox)(edit, "txtFirstName").Text = "Grace"
+                                                      edit.Show()
+                                                      Ctl(Of Button)(edit, "btnOK").PerformClick()
+                                                      Assert.Equal(String.Empty, form.Initialize(Db, Db, intAccount, VeltaLiaFormAccountManager.AccountEditMode.Local))
+                                                      Return form.Users.Select(Function(u) u.FirstName.Value & " " & u.LastName.Value).ToList
                                                   End Function)
-        Assert.Contains("Issue19", listNames)
+        Assert.Contains("Grace Issue19", listNames)
         Assert.Equal("Secret19x", Scalar("SELECT Password FROM VeltaLiaUsers WHERE LastName = ?", "Issue19"))
 
         VeltaLiaUserManager.ResynchEveryoneGroup()
