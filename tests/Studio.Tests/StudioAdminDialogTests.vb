@@ -88,6 +88,7 @@ Public Class StudioAdminDialogTests
         Dim list As VeltaLiaProjectPermissions = VeltaLiaProjectPermissions.GetIdentityProjectPermissionsListFromDatabase(strError)
         Assert.Contains(list, Function(p) p.ProjectId = intProjectId AndAlso p.Action = VeltaLiaProjectPermissionAction.Read)
         Assert.True(File.Exists(VeltaLiaGlobals.Current.NetworkSystemConfigPath(True) & "Project Permissions.xml"))
+        VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaProjects WHERE ProjectId = ?", intProjectId)
     End Sub
 
     <Fact>
