@@ -41,3 +41,8 @@ CREATE TABLE IF NOT EXISTS VeltaLiaScheduledTasks (TaskId INT AUTO_INCREMENT PRI
   IntervalMinutes INT, NextRunTime DATETIME);
 CREATE TABLE IF NOT EXISTS VeltaLiaCloudShares (CloudShareId INT AUTO_INCREMENT PRIMARY KEY, FileID INT, ShareFileType VARCHAR(20),
   SharedBy INT, CloudFileShareID VARCHAR(255), ShareRemoved DATETIME, LastSyncUtc DATETIME);
+
+-- User groups (Everyone holds every user), the users' file subscriptions (read by the service's file notifications).
+CREATE TABLE IF NOT EXISTS VeltaLiaUserGroups (GroupId INT AUTO_INCREMENT PRIMARY KEY, GroupName VARCHAR(255));
+CREATE TABLE IF NOT EXISTS VeltaLiaUserGroupMembers (GroupId INT, UserId INT);
+CREATE TABLE IF NOT EXISTS VeltaLiaFileSubscriptions (SubscriptionId INT AUTO_INCREMENT PRIMARY KEY, UserId INT, ProjectId INT, NodeId INT, FileId INT, LastNotified DATETIME);
