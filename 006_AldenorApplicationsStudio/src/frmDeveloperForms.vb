@@ -77,34 +77,6 @@ Public Class frmAustin
     End Sub
 End Class
 
-Public Class frmDonBoxFiles
-    Inherits frmDeveloperTestForm
-    Public Sub New()
-        MyBase.New("Box Files")
-    End Sub
-End Class
-
-Public Class frmDonCloudObjectsForServiceTest
-    Inherits frmDeveloperTestForm
-    Public Sub New()
-        MyBase.New("Cloud Objects For Service Test")
-    End Sub
-End Class
-
-Public Class frmDevTaskTrackingReport
-    Inherits frmDeveloperTestForm
-    Public Sub New()
-        MyBase.New("Task Tracking Report")
-    End Sub
-End Class
-
-Public Class frmAdminChangeServerConfig
-    Inherits frmDeveloperTestForm
-    Public Sub New()
-        MyBase.New("Change Server")
-    End Sub
-End Class
-
 Public Class DsUcFormTestbench
     Inherits frmDeveloperTestForm
     Public Sub New()
