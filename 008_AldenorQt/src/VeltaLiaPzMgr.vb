@@ -20,8 +20,10 @@ Public Class VeltaLiaPzMgr
         ColumnNotFound = -2
     End Enum
 
+    ''' <summary>The parts database server and catalog: [Parts Database Manager] SqlServer and SqlDatabase in the ini file.</summary>
     Public Shared Function PzConnection() As SwDbConnection
-        Return New SwDbConnection("IC", "Pz", True)
+        Dim ini As Aldenor.IO.SwIniFile = VeltaLiaGlobals.Current.IniFile
+        Return New SwDbConnection(ini.ReadEntry(PzMfgIniFileSectionName, "SqlServer", "IC", False), ini.ReadEntry(PzMfgIniFileSectionName, "SqlDatabase", "Pz", False), True)
     End Function
 
     Public Shared Function SavedTasksFolder() As String

@@ -42,19 +42,6 @@ Public Class VeltaLiaFormPzPartsBrowser
     End Sub
 End Class
 
-Public Class VeltaLiaFormPzMgrMain
-    Inherits VeltaLiaFormStudioTool
-    Public Sub New()
-        Me.Text = "Parts Database"
-    End Sub
-    Public Overloads Function Initialize(boolAdminMode As Boolean) As String
-        If boolAdminMode Then Me.Text = "Parts Database (Admin)"
-        Return String.Empty
-    End Function
-    Public Sub OnFormShown()
-    End Sub
-End Class
-
 Public Class VeltaLiaFormPzMgrUserParts
     Inherits VeltaLiaFormStudioTool
     Public Sub New()
@@ -72,16 +59,6 @@ Public Class VeltaLiaFormPzMgrPackageList2
         Me.Text = "My Packages"
     End Sub
     Public Overloads Sub Initialize(boolUserPackages As Boolean)
-    End Sub
-End Class
-
-Public Class VeltaLiaFormPzPartImageList
-    Inherits VeltaLiaFormStudioTool
-    Public Sub New()
-        Me.Text = "My Part Images"
-    End Sub
-    Public Overloads Sub Initialize(intLocale As PzLocale, cn As SwDbConnection, ByRef strError As String)
-        If cn Is Nothing Then strError = "No parts database connection."
     End Sub
 End Class
 
@@ -114,13 +91,6 @@ Public Class VeltaLiaFormPzMgrCacheToDsMdb
     Inherits VeltaLiaFormPzMgrTool
     Public Sub New()
         Me.Text = "Cache To Designer Suite Database"
-    End Sub
-End Class
-
-Public Class VeltaLiaFormPzMgrValveParts
-    Inherits VeltaLiaFormPzMgrTool
-    Public Sub New()
-        Me.Text = "Validate Schema"
     End Sub
 End Class
 
