@@ -10,50 +10,6 @@ Public Class VeltaLiaDsVisioDrawing
     End Sub
 End Class
 
-''' <summary>Browses the parts of the local parts cache.</summary>
-Public Class VeltaLiaFormDsPartBrowse
-    Inherits VeltaLiaFormStudioTool
-
-    Protected WithEvents dgvParts As New DataGridView
-    Public Property BrowsePartsOnly As Boolean
-    Public Property Context As VeltaLiaDsContext
-
-    Public Sub New()
-        dgvParts.ReadOnly = True
-        dgvParts.SetBounds(12, 12, 600, 385)
-        dgvParts.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
-        Me.Controls.Add(dgvParts)
-    End Sub
-
-    Public Overloads Function Initialize(ctx As VeltaLiaDsContext) As String
-        Context = ctx
-        Dim strError As String = VeltaLiaPzCacheData.Parts.Initialize(VeltaLiaPz.PzConnection(PzLocale.Local), False)
-        dgvParts.DataSource = VeltaLiaPzCacheData.Parts.Table
-        Return strError
-    End Function
-End Class
-
-Public Class VeltaLiaFormDsPartFindValve2
-    Inherits VeltaLiaFormDsPartBrowse
-    Public Property ShowImages As Boolean
-    Public Property ImagePath As String = String.Empty
-    Public Overloads Function Initialize(ctx As VeltaLiaDsContext, boolSmartClone As Boolean) As String
-        Return Initialize(ctx)
-    End Function
-End Class
-
-Public Class VeltaLiaFormDsPartFindExtProps
-    Inherits VeltaLiaFormDsPartBrowse
-    Public Property ExtPropsCategoryName As String = String.Empty
-End Class
-
-Public Class VeltaLiaFormDsPartFindActuator2
-    Inherits VeltaLiaFormDsPartBrowse
-    Public Sub New()
-        Me.Text = "Browse Actuators"
-    End Sub
-End Class
-
 ''' <summary>Shown while the valve browser loads; it closes only once AllowClose is set.</summary>
 Public Class VeltaLiaFormDsPartFindValveSplashScreen
     Inherits Form
@@ -69,13 +25,6 @@ Public Class VeltaLiaFormDsPartFindValveSplashScreen
 
     Private Sub Me_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         If Not AllowClose AndAlso e.CloseReason = CloseReason.UserClosing Then e.Cancel = True
-    End Sub
-End Class
-
-Public Class VeltaLiaFormDsStencilUtilities
-    Inherits VeltaLiaFormStudioTool
-    Public Sub New()
-        Me.Text = "Stencil Utilities"
     End Sub
 End Class
 
