@@ -52,26 +52,27 @@ Public Class VeltaLiaFormPzMgrMain
         For Each dr As DataRow In dtTables.Rows
             cbxTables.Items.Add(dr("TableName").ToString)
         Next
-        If cbxTables.Items.Count > 0 Then cbxTables.SelectedIndex = 0
-        Return lblStatus.Text
+        If cbxTables.Items.Count > 0 Then strError = SelectTable(cbxTables.Items(0).ToString)
+        Return strError
     End Function
 
     Public Sub OnFormShown()
     End Sub
 
     Private Sub cbxTables_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbxTables.SelectedIndexChanged
-        SelectTable(cbxTables.Text)
+        If cbxTables.Text <> mvarTableName Then SelectTable(cbxTables.Text)
     End Sub
 
-    Public Sub SelectTable(strTableName As String)
+    ''' <summary>Shows the rows of the table; returns the error text.</summary>
+    Public Function SelectTable(strTableName As String) As String
         Dim strError As String = String.Empty
-        If cbxTables.Text <> strTableName Then cbxTables.Text = strTableName
         mvarTableName = strTableName
+        If cbxTables.Text <> strTableName Then cbxTables.Text = strTableName
         Dim dt As DataTable = mvarConnection.ExecuteDataTable("SELECT * FROM [" & strTableName & "]", strTableName, strError)
         dgvRows.DataSource = dt
-        lblStatus.Text = If(dt Is Nothing, strError, String.Empty)
-        If dt IsNot Nothing Then lblStatus.Text = dt.Rows.Count.ToString & " rows"
-    End Sub
+        lblStatus.Text = If(dt Is Nothing, strError, dt.Rows.Count.ToString & " rows")
+        Return strError
+    End Function
 
     ''' <summary>Writes the added, changed and deleted rows of the table shown; returns the error text.</summary>
     Public Function SaveChanges() As String
@@ -103,8 +104,7 @@ Public Class VeltaLiaFormPzMgrMain
             End Select
             If strError <> String.Empty Then Return strError
         Next
-        SelectTable(mvarTableName)
-        Return strError
+        Return SelectTable(mvarTableName)
     End Function
 
     Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click

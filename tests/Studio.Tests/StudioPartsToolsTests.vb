@@ -1,0 +1,165 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Aldenor.Data
+Imports Aldenor.Qt
+Imports Aldenor.Applications.Studio
+Imports Xunit
+
+''' <summary>
+''' Issue 20: the parts tools, part browsers, stencil utilities and developer tools, each reached through the
+''' Studio's own menu handler (behind the licence check), on rows and files made here (named i20).
+''' </summary>
+Public Class StudioPartsToolsTests
+    Implements IClassFixture(Of StudioFixture)
+
+    Private ReadOnly S As StudioFixture
+
+    Public Sub New(fixture As StudioFixture)
+        S = fixture
+    End Sub
+
+    ''' <summary>Runs a frmStudio handler on the UI thread; each window it opens is read by fnRead, then closed.</summary>
+    Private Function RunHandler(strHandler As String, fnRead As Func(Of Form, Object)) As List(Of Object)
+        Return S.OnUi(Function()
+                          Dim listBefore As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList()
+                          Dim listRead As New List(Of Object)
+                          Dim inspect As Action = Sub()
+                                                      For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                                          If listBefore.Contains(f) OrElse Not f.Visible Then Continue For
+                                                          listRead.Add(fnRead(f))
+                                                          f.Close()
+                                                      Next
+                                                  End Sub
+                          Dim tmr As New Timer With {.Interval = 300}
+                          AddHandler tmr.Tick, Sub() inspect()
+                          tmr.Start()
+                          Try
+                              GetType(frmStudio).GetMethod(strHandler, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(S.Studio, New Object() {S.Studio, EventArgs.Empty})
+                          Finally
+                              tmr.Dispose()
+                          End Try
+                          inspect()
+                          Return listRead
+                      End Function)
+    End Function
+
+    Private Shared Function Server() As SwDbConnection
+        Return Aldenor.Qt.Server.VeltaLiaDatabase.GetConnection()
+    End Function
+
+    <Fact>
+    Public Sub AdminPartsDatabase_ShowsThePzTablesAndSavesAnEditedRow()
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Parts Database Manager", "SqlServer", "127.0.0.1")
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Parts Database Manager", "SqlDatabase", "aldenortest")
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Parts Database Manager", "AldenorMenu", "True")
+        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(Server(), "DELETE FROM Pz_Parts WHERE MfgPartNumber = ?", "I20-PZ1"))
+        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(Server(), "INSERT INTO Pz_Parts (MfgID, MfgPartNumber, Description) VALUES ('I20', ?, 'before')", "I20-PZ1"))
+
+        Dim listRead = RunHandler("mnuAdminPartsDatabase_Click", Function(f)
+                                                                        Dim fm = TryCast(f, VeltaLiaFormPzMgrMain)
+                                                                        If fm Is Nothing Then Return f.GetType.Name
+                                                                        fm.SelectTable("Pz_Parts")
+                                                                        fm.Rows.Select("MfgPartNumber = 'I20-PZ1'")(0)("Description") = "after"
+                                                                        Return fm.Text & "|" & fm.SaveChanges()
+                                                                    End Function)
+        Assert.Contains("Parts Database (Admin) - aldenortest|", listRead)
+        Dim strError As String = String.Empty
+        Assert.Equal("after", VeltaLiaStudioSql.ExecuteDataTable(Server(), "SELECT Description FROM Pz_Parts WHERE MfgPartNumber = ?", strError, "I20-PZ1").Rows(0)(0))
+    End Sub
+
+    <Fact>
+    Public Sub ValidateSchema_NamesTheSchemaTableMissingOnTheGivenDatabase()
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Parts Database Manager", "SqlServer", "127.0.0.1")
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Parts Database Manager", "SqlDatabase", "aldenortest")
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "i20 validate.mdb")
+        File.Delete(strFile)
+        Sqlite(strFile, "CREATE TABLE Pz_Parts (PartUID INTEGER PRIMARY KEY, MfgID TEXT); CREATE TABLE Pz_Parts_Vendors (VendorID TEXT);")
+        Dim dt As DataTable = S.OnUi(Function()
+                                         Using f As New VeltaLiaFormPzMgrValveParts
+                                             f.Initialize(New SwDbConnection(strFile))
+                                             Assert.Equal("", f.Validate())
+                                             Return f.Results
+                                         End Using
+                                     End Function)
+        Assert.Equal("", dt.Select("TableName = 'Pz_Parts'")(0)("Problem"))
+        Assert.StartsWith("Primary key column PartUID", dt.Select("TableName = 'Pz_Parts_Vendors'")(0)("Problem").ToString)
+        Assert.StartsWith("Table not found", dt.Select("TableName = 'Pz_Parts_Sensors'")(0)("Problem").ToString)
+    End Sub
+
+    Private Shared Sub Sqlite(strFile As String, strSql As String)
+        Dim p As Process = Process.Start(New ProcessStartInfo("sqlite3", """" & strFile & """") With {.RedirectStandardInput = True, .UseShellExecute = False})
+        p.StandardInput.Write(strSql)
+        p.StandardInput.Close()
+        p.WaitForExit()
+    End Sub
+
+    ''' <summary>A parts cache made from the Designer Suite's Parts schema, with i20 companies and parts of each kind.</summary>
+    Private Shared Sub EnsurePartsCache()
+        Dim strFile As String = Pz.VeltaLiaPz.PzCache.PzCacheLocalFullPath().Replace("\", "/")
+        Directory.CreateDirectory(Path.GetDirectoryName(strFile))
+        If Not File.Exists(strFile) Then
+            Dim strRoot As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(StudioPartsToolsTests).Assembly.Location), "..", "..", "..", ".."))
+            Sqlite(strFile, File.ReadAllText(Path.Combine(strRoot, "015_AldenorApplicationsDesignerSuite", "start", "Databases", "Parts.sql")))
+        End If
+        Sqlite(strFile, "CREATE TABLE IF NOT EXISTS Parts_ValveBodies (MfgID VARCHAR(10), MfgPartNumber VARCHAR(40));" &
+               "CREATE VIEW IF NOT EXISTS qryParts_ValveMfgIDs AS SELECT MfgID FROM Parts_ValveBodies GROUP BY MfgID;" &
+               "DELETE FROM Companies WHERE PartDbCompanyCode LIKE 'I20%'; DELETE FROM Parts WHERE MfgID LIKE 'I20%';" &
+               "DELETE FROM Parts_Sensors WHERE MfgID LIKE 'I20%'; DELETE FROM Parts_Actuators WHERE MfgID LIKE 'I20%'; DELETE FROM Parts_ValveBodies WHERE MfgID LIKE 'I20%';" &
+               "INSERT INTO Companies VALUES ('I20S', 'I20 Sensors', 1, 0), ('I20A', 'I20 Actuators', 1, 0);" &
+               "INSERT INTO Parts (MfgID, MfgPartNumber, Description) VALUES ('I20S', 'I20-TS1', 'i20 sensor'), ('I20A', 'I20-ACT1', 'i20 actuator'), ('I20A', 'I20-VB1', 'i20 valve body');" &
+               "INSERT INTO Parts_Sensors VALUES ('I20S', 'I20-TS1', 1); INSERT INTO Parts_Actuators VALUES ('I20A', 'I20-ACT1', 1); INSERT INTO Parts_ValveBodies VALUES ('I20A', 'I20-VB1');")
+    End Sub
+
+    <Fact>
+    Public Sub BrowseSensorsAndValves_ListTheFindersManufacturersAndOnlyPartsOfTheirKind()
+        EnsurePartsCache()
+        Dim fnRead = Function(f As Form) As Object
+                         Dim fb = TryCast(f, VeltaLiaFormDsPartBrowse)
+                         If fb Is Nothing Then Return f.GetType.Name
+                         Return String.Join(",", fb.Manufacturers.Rows.Cast(Of DataRow).Select(Function(r) r("CompanyName").ToString).Where(Function(s) s.StartsWith("I20"))) & "|" &
+                                String.Join(",", fb.Parts.Rows.Cast(Of DataRow).Select(Function(r) r("MfgPartNumber").ToString).Where(Function(s) s.StartsWith("I20"))) & "|" & fb.ShowImages
+                     End Function
+        Assert.Contains("I20 Sensors|I20-TS1|False", RunHandler("mnuToolsBrowseSensors_Click", fnRead))
+        Assert.Contains("I20 Actuators|I20-VB1|True", RunHandler("mnuToolsBrowseValves_Click", fnRead))
+    End Sub
+
+    <Fact>
+    Public Sub DeveloperStencilUtilities_ListsTheStencilsOfTheStencilFolderWithTheirMasters()
+        Dim strFolder As String = VeltaLiaGlobals.Current.DsStencilsPath(False).Replace("\", "/")
+        Directory.CreateDirectory(strFolder)
+        File.WriteAllText(Path.Combine(strFolder, "I20 Valves.vss"), "<VisioDocument><Masters><Master Name=""I20 Valve"" Prompt=""Two-way valve"" /></Masters></VisioDocument>")
+        Dim listRead = RunHandler("mnuDeveloperDsStencilUtilities_Click", Function(f)
+                                                                                Dim fs = TryCast(f, VeltaLiaFormDsStencilUtilities)
+                                                                                If fs Is Nothing Then Return f.GetType.Name
+                                                                                Dim tn As TreeNode = fs.Stencils.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith("I20 Valves.vss"))
+                                                                                Return tn.Text & "|" & tn.Nodes(0).Text
+                                                                            End Function)
+        Assert.Contains("I20 Valves.vss (1 masters)|I20 Valve - Two-way valve", listRead)
+    End Sub
+
+    <Fact>
+    Public Sub DeveloperTaskReports_ListsOpenTasksWithTheirProject()
+        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(Server(), "DELETE FROM VeltaLiaTasks WHERE Description LIKE ?", "i20 %"))
+        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(Server(), "INSERT INTO VeltaLiaTasks (ProjectId, Description, IsTask, IsComplete) VALUES (-20, ?, 1, 0), (-20, ?, 1, 1)", "i20 open", "i20 done"))
+        Dim listRead = RunHandler("mnuDevTaskReports_Click", Function(f)
+                                                                   Dim fr = TryCast(f, frmDevTaskTrackingReport)
+                                                                   If fr Is Nothing Then Return f.GetType.Name
+                                                                   Return String.Join(",", fr.Tasks.Rows.Cast(Of DataRow).Select(Function(r) r("Description").ToString).Where(Function(s) s.StartsWith("i20")))
+                                                               End Function)
+        Assert.Contains("i20 open", listRead)
+    End Sub
+
+    <Fact>
+    Public Sub ChangeServer_RefusesAMissingFolderAndKeepsTheSettings()
+        Dim strRoot As String = VeltaLiaGlobals.Current.NetworkRootPath(False)
+        Dim strText As String = S.OnUi(Function()
+                                           Using f As New frmAdminChangeServerConfig
+                                               f.Controls.OfType(Of TextBox).First().Text = "/nonexistent/i20"
+                                               Return f.TestSettings()
+                                           End Using
+                                       End Function)
+        Assert.Contains("/nonexistent/i20", strText)
+        Assert.Equal(strRoot, VeltaLiaGlobals.Current.NetworkRootPath(False))
+    End Sub
+End Class
