@@ -4,13 +4,6 @@ Imports Aldenor.Qt.Pz
 
 ' The parts database windows the studio's Tools and Developer menus open.
 
-Public Class VeltaLiaPzUser
-    ''' <summary>The user parts live in the local parts cache, which carries its own version.</summary>
-    Public Shared Function EnsureLatestDatabaseVersion() As String
-        Return String.Empty
-    End Function
-End Class
-
 ''' <summary>One shared parts browser over the local parts cache.</summary>
 Public Class VeltaLiaFormPzPartsBrowser
     Inherits VeltaLiaFormStudioTool
