@@ -87,6 +87,28 @@ Public Class StudioPartsToolsTests
         Assert.StartsWith("Table not found", dt.Select("TableName = 'Pz_Parts_Sensors'")(0)("Problem").ToString)
     End Sub
 
+    <Fact>
+    Public Sub CacheToPzDatabase_CopiesThePzTablesIntoTheGivenFile()
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Parts Database Manager", "SqlServer", "127.0.0.1")
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Parts Database Manager", "SqlDatabase", "aldenortest")
+        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(Server(), "DELETE FROM Pz_Parts WHERE MfgPartNumber = ?", "I20-PZ2"))
+        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(Server(), "INSERT INTO Pz_Parts (MfgID, MfgPartNumber, MfgListPrice, IsTopPart) VALUES ('I20', ?, 12.5, 1)", "I20-PZ2"))
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "i20 cache.mdb")
+        File.WriteAllBytes(strFile, New Byte() {})
+        Dim cn As New SwDbConnection(strFile)
+        Assert.Equal("", S.OnUi(Function()
+                                    Using f As New VeltaLiaFormPzMgrCacheToPzMdb
+                                        f.Initialize(cn)
+                                        Return f.CacheTables()
+                                    End Using
+                                End Function))
+        Dim strError As String = String.Empty
+        Dim dt As DataTable = cn.ExecuteDataTable("SELECT MfgListPrice, IsTopPart FROM Pz_Parts WHERE MfgPartNumber = 'I20-PZ2'", "Pz_Parts", strError)
+        Assert.Equal("", strError)
+        Assert.Equal(12.5, CDbl(dt.Rows(0)(0)))
+        Assert.True(CBool(dt.Rows(0)(1)))
+    End Sub
+
     Private Shared Sub Sqlite(strFile As String, strSql As String)
         Dim p As Process = Process.Start(New ProcessStartInfo("sqlite3", """" & strFile & """") With {.RedirectStandardInput = True, .UseShellExecute = False})
         p.StandardInput.Write(strSql)

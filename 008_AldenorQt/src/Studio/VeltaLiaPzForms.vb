@@ -73,13 +73,6 @@ Public Class VeltaLiaFormPzMgrAddRecords
     End Sub
 End Class
 
-Public Class VeltaLiaFormPzMgrCacheToPzMdb
-    Inherits VeltaLiaFormPzMgrTool
-    Public Sub New()
-        Me.Text = "Cache To Pz Database"
-    End Sub
-End Class
-
 Public Class VeltaLiaFormPzMgrCacheToDsMdb
     Inherits VeltaLiaFormPzMgrTool
     Public Sub New()

@@ -52,6 +52,8 @@ Namespace Aldenor.Data
       For Each value As Object In values
         Dim p As DbParameter = DbCmd.CreateParameter()
         p.Value = If(value, DBNull.Value)
+        ' The SQLite ODBC driver refuses a Decimal parameter; it stores the number as REAL anyway.
+        If TypeOf value Is Decimal AndAlso (SyntaxFlags And SqlSyntaxFlags.ConvertAccessToSqlite) <> 0 Then p.Value = CDbl(value)
         DbCmd.Parameters.Add(p)
       Next
     End Sub
