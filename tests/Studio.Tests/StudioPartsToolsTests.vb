@@ -173,6 +173,21 @@ Public Class StudioPartsToolsTests
     End Sub
 
     <Fact>
+    Public Sub DeveloperBoxFiles_ListsTheFilesSharedInTheCloudAccount()
+        Dim strOld As String = VeltaLiaGlobals.Current.IniFile.ReadEntry("Cloud", "Folder", VeltaLiaGlobals.Current.AppDataPath(True) & "Box", False)
+        Dim strFolder As String = Path.Combine(Path.GetTempPath(), "i20 box")
+        Directory.CreateDirectory(strFolder)
+        File.WriteAllText(Path.Combine(strFolder, "shares.xml"), "<ArrayOfBoxShare><BoxShare><ShareId>1</ShareId><FileId>2020</FileId><ProjectId>-20</ProjectId><FileName>i20 drawing.vsd</FileName></BoxShare></ArrayOfBoxShare>")
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Cloud", "Folder", strFolder)
+        Try
+            Dim listRead = RunHandler("mnuDeveloperDonBox_Click", Function(f) If(TypeOf f Is frmDonBoxFiles, String.Join(",", CType(f, frmDonBoxFiles).Files.Select(Function(c) c.FileName & "/" & c.ProjectId)), f.GetType.Name))
+            Assert.Contains("i20 drawing.vsd/-20", listRead)
+        Finally
+            VeltaLiaGlobals.Current.IniFile.WriteEntry("Cloud", "Folder", strOld)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ChangeServer_RefusesAMissingFolderAndKeepsTheSettings()
         Dim strRoot As String = VeltaLiaGlobals.Current.NetworkRootPath(False)
         Dim strText As String = S.OnUi(Function()
