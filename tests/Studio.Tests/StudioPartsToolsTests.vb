@@ -147,6 +147,22 @@ Public Class StudioPartsToolsTests
     End Sub
 
     <Fact>
+    Public Sub ToolsPartImages_ListsTheImagesOfThePartImagesFolderWithTheirParts()
+        EnsurePartsCache()
+        Dim strFolder As String = VeltaLiaGlobals.Current.PartImagesPath(False).Replace("\", "/")
+        Directory.CreateDirectory(strFolder)
+        Using bmp As New System.Drawing.Bitmap(2, 2)
+            bmp.Save(Path.Combine(strFolder, "I20-TS1.png"), System.Drawing.Imaging.ImageFormat.Png)
+        End Using
+        Dim listRead = RunHandler("mnuToolsUserPartImages_Click", Function(f)
+                                                                        Dim fi = TryCast(f, VeltaLiaFormPzPartImageList)
+                                                                        If fi Is Nothing Then Return f.GetType.Name
+                                                                        Return String.Join(",", fi.Images.Select("FileName = 'I20-TS1.png'").Select(Function(r) r("MfgID").ToString & "/" & r("Description").ToString))
+                                                                    End Function)
+        Assert.Contains("I20S/i20 sensor", listRead)
+    End Sub
+
+    <Fact>
     Public Sub DeveloperStencilUtilities_ListsTheStencilsOfTheStencilFolderWithTheirMasters()
         Dim strFolder As String = VeltaLiaGlobals.Current.DsStencilsPath(False).Replace("\", "/")
         Directory.CreateDirectory(strFolder)
