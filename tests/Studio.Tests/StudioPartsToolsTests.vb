@@ -198,6 +198,7 @@ Public Class StudioPartsToolsTests
         Try
             Dim listRead = RunHandler("mnuDeveloperDonBox_Click", Function(f) If(TypeOf f Is frmDonBoxFiles, String.Join(",", CType(f, frmDonBoxFiles).Files.Select(Function(c) c.FileName & "/" & c.ProjectId)), f.GetType.Name))
             Assert.Contains("i20 drawing.vsd/-20", listRead)
+            Assert.Contains("Files (1)", RunHandler("mnuDonTestCloudServerFunctions_Click", Function(f) If(TypeOf f Is frmDonCloudObjectsForServiceTest, CType(f, frmDonCloudObjectsForServiceTest).Objects.Nodes(0).Text, f.GetType.Name)))
         Finally
             VeltaLiaGlobals.Current.IniFile.WriteEntry("Cloud", "Folder", strOld)
         End Try
