@@ -4,13 +4,6 @@ Imports Aldenor.Qt.Pz
 
 ' The parts database windows the studio's Tools and Developer menus open.
 
-Public Class VeltaLiaPzUser
-    ''' <summary>The user parts live in the local parts cache, which carries its own version.</summary>
-    Public Shared Function EnsureLatestDatabaseVersion() As String
-        Return String.Empty
-    End Function
-End Class
-
 ''' <summary>One shared parts browser over the local parts cache.</summary>
 Public Class VeltaLiaFormPzPartsBrowser
     Inherits VeltaLiaFormStudioTool
@@ -42,19 +35,6 @@ Public Class VeltaLiaFormPzPartsBrowser
     End Sub
 End Class
 
-Public Class VeltaLiaFormPzMgrMain
-    Inherits VeltaLiaFormStudioTool
-    Public Sub New()
-        Me.Text = "Parts Database"
-    End Sub
-    Public Overloads Function Initialize(boolAdminMode As Boolean) As String
-        If boolAdminMode Then Me.Text = "Parts Database (Admin)"
-        Return String.Empty
-    End Function
-    Public Sub OnFormShown()
-    End Sub
-End Class
-
 Public Class VeltaLiaFormPzMgrUserParts
     Inherits VeltaLiaFormStudioTool
     Public Sub New()
@@ -72,16 +52,6 @@ Public Class VeltaLiaFormPzMgrPackageList2
         Me.Text = "My Packages"
     End Sub
     Public Overloads Sub Initialize(boolUserPackages As Boolean)
-    End Sub
-End Class
-
-Public Class VeltaLiaFormPzPartImageList
-    Inherits VeltaLiaFormStudioTool
-    Public Sub New()
-        Me.Text = "My Part Images"
-    End Sub
-    Public Overloads Sub Initialize(intLocale As PzLocale, cn As SwDbConnection, ByRef strError As String)
-        If cn Is Nothing Then strError = "No parts database connection."
     End Sub
 End Class
 
@@ -103,24 +73,10 @@ Public Class VeltaLiaFormPzMgrAddRecords
     End Sub
 End Class
 
-Public Class VeltaLiaFormPzMgrCacheToPzMdb
-    Inherits VeltaLiaFormPzMgrTool
-    Public Sub New()
-        Me.Text = "Cache To Pz Database"
-    End Sub
-End Class
-
 Public Class VeltaLiaFormPzMgrCacheToDsMdb
     Inherits VeltaLiaFormPzMgrTool
     Public Sub New()
         Me.Text = "Cache To Designer Suite Database"
-    End Sub
-End Class
-
-Public Class VeltaLiaFormPzMgrValveParts
-    Inherits VeltaLiaFormPzMgrTool
-    Public Sub New()
-        Me.Text = "Validate Schema"
     End Sub
 End Class
 

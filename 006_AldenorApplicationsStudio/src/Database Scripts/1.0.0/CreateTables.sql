@@ -46,3 +46,5 @@ CREATE TABLE IF NOT EXISTS VeltaLiaCloudShares (CloudShareId INT AUTO_INCREMENT 
 CREATE TABLE IF NOT EXISTS VeltaLiaUserGroups (GroupId INT AUTO_INCREMENT PRIMARY KEY, GroupName VARCHAR(255));
 CREATE TABLE IF NOT EXISTS VeltaLiaUserGroupMembers (GroupId INT, UserId INT);
 CREATE TABLE IF NOT EXISTS VeltaLiaFileSubscriptions (SubscriptionId INT AUTO_INCREMENT PRIMARY KEY, UserId INT, ProjectId INT, NodeId INT, FileId INT, LastNotified DATETIME);
+-- The project tasks on the company server that the Studio's Task Tracking Report lists (VeltaLiaNetworkDataTransfer columns).
+CREATE TABLE IF NOT EXISTS VeltaLiaTasks (TaskId INT AUTO_INCREMENT PRIMARY KEY, NodeId INT, ProjectId INT, Description VARCHAR(255), Note TEXT, IsTask BIT DEFAULT 1, IsComplete BIT DEFAULT 0, Status VARCHAR(50), Priority VARCHAR(50), DueDate DATETIME, CompletionDate DATETIME, AssignedTo VARCHAR(255), CreatedBy VARCHAR(255), CreationDate DATETIME, LastUpdated DATETIME, DisplayOrder INT, ChecklistItemId INT, IsChecklistTask BIT DEFAULT 0);
