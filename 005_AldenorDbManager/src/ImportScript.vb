@@ -791,6 +791,17 @@ ReturnError:
     End Function
 
     ''' <summary>
+    ''' Opens swDbConn as SwDbConnection.Open does, through the ODBC stand-in where there is one.
+    ''' </summary>
+    Private Shared Function DbOpen(ByVal swDbConn As SwDbConnection, ByRef strError As String) As SwDbCommand
+        If swDbConn Is Nothing Then
+            strError = "Database not specified"
+            Return Nothing
+        End If
+        Return swDbConn.Open(strError)
+    End Function
+
+    ''' <summary>
     ''' Needs an output database chosen by an earlier selectdatabase or createdatabase, and a class
     ''' resolved by ResolveLinks. The main table is created before the company queries and index
     ''' tables, which are built on the same open command. The connection is closed on every exit
@@ -800,7 +811,7 @@ ReturnError:
       ByVal isParams As ImportScriptParameters) As String
 
         Dim strError As String = String.Empty
-        Dim cmd As System.Data.OleDb.OleDbCommand = Nothing
+        Dim cmd As SwDbCommand = Nothing
         Dim query As String
 
         If (impAction.QLibClass Is Nothing) Then
@@ -817,10 +828,10 @@ ReturnError:
             GoTo ErrorExit
         End If
 
-        cmd = SwDbConnection.OleDbOpen(OutputDatabase, strError)
+        cmd = DbOpen(OutputDatabase, strError)
         If (cmd Is Nothing) Then GoTo ErrorExit
 
-        SwOleDb.ExecuteNonQuery(cmd, query, strError)
+        cmd.ExecuteNonQuery(query, strError)
         If (strError <> "") Then GoTo ErrorExit
 
         If (impAction.QLibClass.Properties.AnyCompanies()) Then
@@ -835,8 +846,8 @@ ReturnError:
 
 ErrorExit:
         If Not (cmd Is Nothing) Then
-            If Not (cmd.Connection.State = ConnectionState.Closed) Then
-                cmd.Connection.Close()
+            If Not (cmd.DbCmd.Connection.State = ConnectionState.Closed) Then
+                cmd.DbCmd.Connection.Close()
             End If
         End If
 
@@ -850,15 +861,15 @@ ErrorExit:
     Private Function ExecuteActionCreateProcedure(ByVal impAction As ImportScriptAction, _
       ByVal isParams As ImportScriptParameters) As String
 
-        Dim cmd As System.Data.OleDb.OleDbCommand
+        Dim cmd As SwDbCommand
         Dim strError As String = String.Empty
 
-        cmd = SwDbConnection.OleDbOpen(OutputDatabase, strError)
+        cmd = DbOpen(OutputDatabase, strError)
         If (cmd Is Nothing) Then
             GoTo ErrorExit
         End If
 
-        SwOleDb.CreateProcedure(cmd, _
+        cmd.CreateProcedure( _
             impAction.TableDest, _
             impAction.QuerySql, _
             strError)
@@ -867,8 +878,8 @@ ErrorExit:
 
 ErrorExit:
         If Not (cmd Is Nothing) Then
-            If Not (cmd.Connection.State = ConnectionState.Closed) Then _
-              cmd.Connection.Close()
+            If Not (cmd.DbCmd.Connection.State = ConnectionState.Closed) Then _
+              cmd.DbCmd.Connection.Close()
         End If
 
         Return strError
@@ -882,7 +893,7 @@ ErrorExit:
     ''' database.
     ''' </summary>
     Private Function ExecuteActionCreateTableCompanyQueries(ByVal impAction As ImportScriptAction, _
-      ByVal isParams As ImportScriptParameters, ByVal cmd As System.Data.OleDb.OleDbCommand) As String
+      ByVal isParams As ImportScriptParameters, ByVal cmd As SwDbCommand) As String
 
         Dim strError As String = String.Empty
         Dim qLibProp As QLibProperty
@@ -905,7 +916,7 @@ ErrorExit:
                   "] WHERE [" & strTableSource & "].[" & _
                   strQLibPropertyName & "] <> ''"
 
-                SwOleDb.CreateProcedure(cmd, strQueryNameUniq, strQuery, strError)
+                cmd.CreateProcedure(strQueryNameUniq, strQuery, strError)
                 If (strError <> "") Then Exit For
 
                 strQueryNameInUse = "qry" & strTableSource & "_" & strQLibPropertyName & "_inuse"
@@ -926,7 +937,7 @@ ErrorExit:
                     End If
                 End If
 
-                SwOleDb.CreateProcedure(cmd, strQueryNameInUse, strQuery, strError)
+                cmd.CreateProcedure(strQueryNameInUse, strQuery, strError)
                 If (strError <> "") Then Exit For
 
             End If
@@ -942,7 +953,7 @@ ErrorExit:
     ''' createtable.
     ''' </summary>
     Private Function ExecuteActionCreateTableIndexes(ByVal impAction As ImportScriptAction, _
-      ByVal isParams As ImportScriptParameters, ByVal cmd As System.Data.OleDb.OleDbCommand) As String
+      ByVal isParams As ImportScriptParameters, ByVal cmd As SwDbCommand) As String
 
         Dim i As Integer
         Dim strError As String = String.Empty
@@ -951,12 +962,12 @@ ErrorExit:
         Dim strQuery As String
 
         strQuery = "CREATE TABLE [" & strFieldIndexTableName & "] (FieldName VARCHAR(40), FieldID INTEGER)"
-        SwOleDb.ExecuteNonQuery(cmd, strQuery, strError)
+        cmd.ExecuteNonQuery(strQuery, strError)
         If (strError <> "") Then GoTo ErrorExit
 
         strPVTableName = GetPropertyValuesTableName(impAction.TableDest)
         strQuery = "CREATE TABLE [" & strPVTableName & "] (FieldID INTEGER, PropertyValue VARCHAR(25), PropertyText VARCHAR(50))"
-        SwOleDb.ExecuteNonQuery(cmd, strQuery, strError)
+        cmd.ExecuteNonQuery(strQuery, strError)
         If (strError <> "") Then GoTo ErrorExit
 
         Dim qLibProp As QLibProperty
@@ -980,13 +991,13 @@ ErrorExit:
 
                 strQuery = "INSERT INTO [" & strFieldIndexTableName & "] (FieldName, FieldID) VALUES ('" & _
                     Replace(qLibProp.PropertyName, "'", "''") & "', " & i.ToString & ")"
-                SwOleDb.ExecuteNonQuery(cmd, strQuery, strError)
+                cmd.ExecuteNonQuery(strQuery, strError)
                 If (strError <> "") Then GoTo ErrorExit
 
                 ' Each enum field also gets one row with an empty value and an empty text.
                 strQuery = "INSERT INTO [" & strPVTableName & "] (FieldID, PropertyValue, PropertyText) VALUES (" & _
                     i.ToString & ", '', '')"
-                SwOleDb.ExecuteNonQuery(cmd, strQuery, strError)
+                cmd.ExecuteNonQuery(strQuery, strError)
                 If (strError <> "") Then GoTo ErrorExit
 
                 ' Only properties of the root class get the _uniq and _inuse saved queries.
@@ -1004,7 +1015,7 @@ ErrorExit:
                       "] WHERE [" & strTableSource & "].[" & _
                       strFieldName & "] <> ''"
 
-                    SwOleDb.CreateProcedure(cmd, strQueryNameUniq, strQuery, strError)
+                    cmd.CreateProcedure(strQueryNameUniq, strQuery, strError)
                     If (strError <> "") Then GoTo ErrorExit
 
                     strQueryNameInUse = "qry" & strTableSource & "_" & strFieldName & "_inuse"
@@ -1016,7 +1027,7 @@ ErrorExit:
                     "] = [" & strPVQuery & "].PropertyValue WHERE ((([" & strPVQuery & _
                     "].FieldID) = " & qLibProp.FieldID.ToString & "))"
 
-                    SwOleDb.CreateProcedure(cmd, strQueryNameInUse, strQuery, strError)
+                    cmd.CreateProcedure(strQueryNameInUse, strQuery, strError)
                     If (strError <> "") Then GoTo ErrorExit
                 End If
 
@@ -1036,14 +1047,14 @@ ErrorExit:
 
         Dim rowsAffected As Integer
         Dim strError As String = String.Empty
-        Dim cmd As System.Data.OleDb.OleDbCommand
+        Dim cmd As SwDbCommand
 
-        cmd = SwDbConnection.OleDbOpen(impAction.QueryDb, strError)
+        cmd = DbOpen(impAction.QueryDb, strError)
         If (cmd Is Nothing) Then
             GoTo ErrorExit
         End If
 
-        rowsAffected = SwOleDb.ExecuteNonQuery(cmd, impAction.QuerySql, strError)
+        rowsAffected = cmd.ExecuteNonQuery(impAction.QuerySql, strError)
         If (strError <> "") Then
             strError = "Unable to execute query: " & strError & _
               "  {SQL=" & impAction.QuerySql & "}"
@@ -1058,8 +1069,8 @@ ErrorExit:
 ErrorExit:
 
         If Not (cmd Is Nothing) Then _
-          If Not (cmd.Connection.State = ConnectionState.Closed) Then _
-          cmd.Connection.Close()
+          If Not (cmd.DbCmd.Connection.State = ConnectionState.Closed) Then _
+          cmd.DbCmd.Connection.Close()
 
         Return strError
 
@@ -1075,20 +1086,20 @@ ErrorExit:
         Dim pos As Integer
         Dim strQuerySql As String
         Dim strError As String = String.Empty
-        Dim cmdDest As System.Data.OleDb.OleDbCommand = Nothing
-        Dim cmdSource As System.Data.OleDb.OleDbCommand = Nothing
+        Dim cmdDest As SwDbCommand = Nothing
+        Dim cmdSource As SwDbCommand = Nothing
         Dim strNewSql As String
         Dim rowsAffected As Integer
         Dim strIntoClause As String
 
-        cmdDest = SwDbConnection.OleDbOpen(OutputDatabase, strError)
+        cmdDest = DbOpen(OutputDatabase, strError)
         If (strError <> "") Then
             GoTo ErrorExit
         End If
 
         ' Drop table if it exists
         strNewSql = "DROP TABLE [" & impAction.TableDest & "]"
-        SwOleDb.ExecuteNonQuery(cmdDest, strNewSql, strError)
+        cmdDest.ExecuteNonQuery(strNewSql, strError)
         ' No error checking here -- if the table does not exist, report no error
 
         ' Otherwise, look for "FROM" clause.  If exists, slice in "INTO" 
@@ -1113,12 +1124,12 @@ ErrorExit:
 
         ' The statement runs on the source connection, and its IN clause writes the new table into
         ' the output database file.
-        cmdSource = SwDbConnection.OleDbOpen(impAction.QueryDb, strError)
+        cmdSource = DbOpen(impAction.QueryDb, strError)
         If (cmdSource Is Nothing) Then
             GoTo ErrorExit
         End If
 
-        rowsAffected = SwOleDb.ExecuteNonQuery(cmdSource, strNewSql, strError)
+        rowsAffected = cmdSource.ExecuteNonQuery(strNewSql, strError)
         If (strError <> "") Then
 
             strError = "Unable to copy table: " & strError & "  {SQL=" & impAction.QuerySql & "}"
@@ -1132,12 +1143,12 @@ ErrorExit:
 ErrorExit:
 
         If Not (cmdSource Is Nothing) Then _
-          If Not (cmdSource.Connection.State = ConnectionState.Closed) Then _
-            cmdSource.Connection.Close()
+          If Not (cmdSource.DbCmd.Connection.State = ConnectionState.Closed) Then _
+            cmdSource.DbCmd.Connection.Close()
 
         If Not (cmdDest Is Nothing) Then _
-          If Not (cmdDest.Connection.State = ConnectionState.Closed) Then _
-            cmdDest.Connection.Close()
+          If Not (cmdDest.DbCmd.Connection.State = ConnectionState.Closed) Then _
+            cmdDest.DbCmd.Connection.Close()
 
         Return strError
 
@@ -1146,8 +1157,8 @@ ErrorExit:
     Private Function ExecuteActionImportRecords(ByVal impAction As ImportScriptAction, _
       ByVal isParams As ImportScriptParameters) As Boolean
 
-        Dim cmdDest As System.Data.OleDb.OleDbCommand = Nothing
-        Dim cmdSource As System.Data.OleDb.OleDbCommand = Nothing
+        Dim cmdDest As SwDbCommand = Nothing
+        Dim cmdSource As SwDbCommand = Nothing
         Dim dtSource As System.Data.DataTable
         Dim arrDestinationStringColumnIndices As ArrayList
         Dim strSql As String = String.Empty
@@ -1219,16 +1230,16 @@ ErrorExit:
         If (isParams.MessageList.ErrorCount > 0) Then GoTo ErrorExit
 
         ' Create Connection to Destination Database
-        cmdDest = SwDbConnection.OleDbOpen(OutputDatabase, strError)
+        cmdDest = DbOpen(OutputDatabase, strError)
         If (cmdDest Is Nothing) Then GoTo ErrorExit
 
         ' Create Cursor to Source database
-        cmdSource = SwDbConnection.OleDbOpen(impAction.QueryDb, strError)
+        cmdSource = DbOpen(impAction.QueryDb, strError)
         If (cmdSource Is Nothing) Then GoTo ErrorExit
 
         ' The whole source result is loaded into memory first, and its row count sets the progress
         ' maximum below.
-        dtSource = SwOleDb.ExecuteDataTable(cmdSource, impAction.QuerySql, _
+        dtSource = cmdSource.ExecuteDataTable(impAction.QuerySql, _
           "ImportRecordsSource", strError)
         If (dtSource Is Nothing) Then GoTo ErrorExit
 
@@ -1335,7 +1346,7 @@ ErrorExit:
             ' rowsAffected sums what each statement reports. For update and delete it can differ
             ' from intRecordCount, which counts source rows read.
             rowsAffected += _
-                SwOleDb.ExecuteNonQuery(cmdDest, strSqlValue, strError)
+                cmdDest.ExecuteNonQuery(strSqlValue, strError)
             If (strError <> "") Then
                 strError &= " (SQL: " & strSqlValue & ")"
                 GoTo ErrorExit
@@ -1368,12 +1379,12 @@ ErrorExit:
         isParams.ExpressionEvaluateParameters.SymbolTableDataRow = Nothing
 
         If Not (cmdDest Is Nothing) Then _
-          If Not (cmdDest.Connection.State = ConnectionState.Closed) Then _
-          cmdDest.Connection.Close()
+          If Not (cmdDest.DbCmd.Connection.State = ConnectionState.Closed) Then _
+          cmdDest.DbCmd.Connection.Close()
 
         If Not (cmdSource Is Nothing) Then _
-          If Not (cmdSource.Connection.State = ConnectionState.Closed) Then _
-          cmdSource.Connection.Close()
+          If Not (cmdSource.DbCmd.Connection.State = ConnectionState.Closed) Then _
+          cmdSource.DbCmd.Connection.Close()
 
         If Not (isParams.StatusForm Is Nothing) Then
             isParams.StatusForm.StatusCancelEnabled = False
@@ -1629,8 +1640,8 @@ ErrorExit:
     Private Function ExecuteActionAddPropertyValues(ByVal impAction As ImportScriptAction, _
       ByVal isParams As ImportScriptParameters) As String
 
-        Dim cmdDest As System.Data.OleDb.OleDbCommand = Nothing
-        Dim cmdSource As System.Data.OleDb.OleDbCommand = Nothing
+        Dim cmdDest As SwDbCommand = Nothing
+        Dim cmdSource As SwDbCommand = Nothing
         Dim strSQL As String = String.Empty
         Dim strError As String = String.Empty
         Dim intValuesAdded As Integer
@@ -1656,7 +1667,7 @@ ErrorExit:
 
         End If
 
-        cmdDest = SwDbConnection.OleDbOpen(OutputDatabase, strError)
+        cmdDest = DbOpen(OutputDatabase, strError)
         If (cmdDest Is Nothing) Then GoTo ErrorExit
 
         If Not (impAction.PropertyValues Is Nothing) AndAlso _
@@ -1675,7 +1686,7 @@ ErrorExit:
                       SwString.StrSqlTrim(qlbValue.PropertyValue) & ", " & _
                       SwString.StrSqlTrim(qlbValue.PropertyText) & ")"
 
-                    SwOleDb.ExecuteNonQuery(cmdDest, strSQL, strError)
+                    cmdDest.ExecuteNonQuery(strSQL, strError)
                     If (strError <> "") Then GoTo ErrorExit
 
                     intValuesAdded += 1
@@ -1692,7 +1703,7 @@ ErrorExit:
                       SwString.StrSqlTrim(qpval.PropertyValue) & ", " & _
                       SwString.StrSqlTrim(qpval.PropertyText) & ")"
 
-                    SwOleDb.ExecuteNonQuery(cmdDest, strSQL, strError)
+                    cmdDest.ExecuteNonQuery(strSQL, strError)
                     If (strError <> "") Then GoTo ErrorExit
 
                     intValuesAdded += 1
@@ -1707,10 +1718,10 @@ ErrorExit:
 
         If Not (impAction.QueryDb Is Nothing) Then
 
-            cmdSource = SwDbConnection.OleDbOpen(impAction.QueryDb, strError)
+            cmdSource = DbOpen(impAction.QueryDb, strError)
             If (cmdSource Is Nothing) Then GoTo ErrorExit
 
-            dtPropertyValues = SwOleDb.ExecuteDataTable(cmdSource, impAction.QuerySql, _
+            dtPropertyValues = cmdSource.ExecuteDataTable(impAction.QuerySql, _
               "PropertyValues", strError)
             If (strError <> "") Then
                 strError = "Unable to query database for property values: " & strError & _
@@ -1741,7 +1752,7 @@ ErrorExit:
                         SwString.StrSqlTrim(dr.Item("PropertyValue")) & ", " & _
                          SwString.StrSqlTrim(dr.Item("PropertyText")) & ")"
 
-                        SwOleDb.ExecuteNonQuery(cmdDest, strSQL, strError)
+                        cmdDest.ExecuteNonQuery(strSQL, strError)
                         If (strError <> "") Then GoTo ErrorExit
 
                         intValuesAdded += 1
@@ -1771,12 +1782,12 @@ ErrorExit:
 
 ErrorExit:
         If Not (cmdDest Is Nothing) Then _
-          If Not (cmdDest.Connection.State = ConnectionState.Closed) Then _
-          cmdDest.Connection.Close()
+          If Not (cmdDest.DbCmd.Connection.State = ConnectionState.Closed) Then _
+          cmdDest.DbCmd.Connection.Close()
 
         If Not (cmdSource Is Nothing) Then _
-          If Not (cmdSource.Connection.State = ConnectionState.Closed) Then _
-          cmdSource.Connection.Close()
+          If Not (cmdSource.DbCmd.Connection.State = ConnectionState.Closed) Then _
+          cmdSource.DbCmd.Connection.Close()
 
         If (strError = String.Empty) Then
             isParams.MessageList.AddMessage( _
@@ -1797,7 +1808,7 @@ ErrorExit:
       ByVal impAction As ImportScriptAction, _
       ByVal isParams As ImportScriptParameters, _
       ByVal dtPropertyValues As DataTable, _
-      ByVal cmdDest As System.Data.OleDb.OleDbCommand, _
+      ByVal cmdDest As SwDbCommand, _
       ByRef intValuesAdded As Integer _
       ) As String
 
@@ -1868,7 +1879,7 @@ ErrorExit:
                           SwDataRow.GetStringValue(drCurrent, "MasterValueString", "", ""), True) & _
                           ")"
 
-                        SwOleDb.ExecuteNonQuery(cmdDest, strSql, strError)
+                        cmdDest.ExecuteNonQuery(strSql, strError)
                         If (strError <> "") Then GoTo ErrorExit
                         intValuesAdded += 1
 
@@ -1899,16 +1910,16 @@ ErrorExit:
       ByVal isParams As ImportScriptParameters) As String
 
         Dim strError As String = String.Empty
-        Dim cmd As System.Data.OleDb.OleDbCommand
+        Dim cmd As SwDbCommand
         Dim dt As DataTable
         Dim lkp As SwLookupTable
 
-        cmd = SwDbConnection.OleDbOpen(impAction.QueryDb, strError)
+        cmd = DbOpen(impAction.QueryDb, strError)
         If (cmd Is Nothing) Then
             GoTo ErrorExit
         End If
 
-        dt = SwOleDb.ExecuteDataTable(cmd, impAction.QuerySql, _
+        dt = cmd.ExecuteDataTable(impAction.QuerySql, _
           "PropertyValues", strError)
         If (strError <> "") Then
             strError = "Unable to query database to load lookup table: " & strError & _
@@ -1925,8 +1936,8 @@ ErrorExit:
 
 ErrorExit:
         If Not (cmd Is Nothing) Then _
-          If Not (cmd.Connection.State = ConnectionState.Closed) Then _
-            cmd.Connection.Close()
+          If Not (cmd.DbCmd.Connection.State = ConnectionState.Closed) Then _
+            cmd.DbCmd.Connection.Close()
 
         Return strError
 

@@ -157,7 +157,7 @@ ExitSub:
     End Function
     '**********************************************************************************
     'create class table
-    Public Function SaveToDatabase(ByVal cmd As OleDbCommand, _
+    Public Function SaveToDatabase(ByVal cmd As SwDbCommand, _
                                    ByVal strClassIndexTableName As String, _
                                    ByVal strPropertyIndexTableName As String, _
                                    ByVal boolCreateTables As Boolean) _
@@ -170,7 +170,7 @@ ExitSub:
         If boolCreateTables Then
             'create class index
             strSql = "CREATE TABLE [" & strClassIndexTableName & "] (ClassID INTEGER, ClassName VARCHAR(100))"
-            Aldenor.Data.SwOleDb.ExecuteNonQuery(cmd, strSql, strError)
+            cmd.ExecuteNonQuery(strSql, strError)
             If strError <> "" Then Return strError
 
 
@@ -180,7 +180,7 @@ ExitSub:
             'find last ID used
             strSql = "SELECT Max(ClassID) FROM [" & strClassIndexTableName & "]"
             ' New IDs carry on after the highest ClassID already in the table.
-            intID = CType(Aldenor.Data.SwOleDb.ExecuteScalar(cmd, strSql, strError), Integer)
+            intID = CType(cmd.ExecuteScalar(strSql, strError), Integer)
             If strError <> "" Then Return strError
         End If
 
@@ -197,7 +197,7 @@ ExitSub:
                    & objClass.ClassID.ToString _
                    & ", " & Aldenor.Types.SwString.StrSql(objClass.ClassName) & ")"
 
-            Aldenor.Data.SwOleDb.ExecuteNonQuery(cmd, strSql, strError)
+            cmd.ExecuteNonQuery(strSql, strError)
             ' The loop stops at the first failed insert. Rows already inserted stay, and those
             ' classes keep their new ClassID.
             If strError <> "" Then Return strError

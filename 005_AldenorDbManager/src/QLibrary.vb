@@ -207,7 +207,7 @@ Public Class QLibrary
     Public Function SaveToDatabase(ByVal swConn As SwDbConnection) As String
         Dim strSql As String
         Dim strError As String = String.Empty
-        Dim swoconn As OleDb.OleDbCommand = swConn.OleDbOpen(strError, False)
+        Dim swoconn As SwDbCommand = swConn.Open(strError)
 
         Dim qlClass As QLibClass
         Dim qlProp As QLibProperty
@@ -218,41 +218,41 @@ Public Class QLibrary
         End If
 
         strSql = "CREATE TABLE [_ClassIndex] (ClassID INTEGER, ClassName VARCHAR(100))"
-        Call SwOleDb.ExecuteNonQuery(swoconn, strSql, strError)
+        Call swoconn.ExecuteNonQuery(strSql, strError)
         If Not strError = "" Then
             Return strError
         End If
 
         strSql = "CREATE TABLE [_PropertyIndex] (PropertyID INTEGER, ClassID INTEGER, PropertyName VARCHAR(32), [Position] INTEGER)"
-        Call SwOleDb.ExecuteNonQuery(swoconn, strSql, strError)
+        Call swoconn.ExecuteNonQuery(strSql, strError)
         If Not strError = "" Then
             Return strError
         End If
         ' This query must exist before qryPropertyValueIndex, which selects from it. The LEFT JOIN
         ' keeps properties whose ClassID has no matching class row.
         strSql = "SELECT [_PropertyIndex].PropertyID, [_ClassIndex].ClassName, [_PropertyIndex].PropertyName, [_ClassIndex].ClassID FROM _PropertyIndex LEFT JOIN _ClassIndex ON [_PropertyIndex].ClassID = [_ClassIndex].ClassID;"
-        Call SwOleDb.CreateProcedure(swoconn, "qryPropertyIndex", strSql, strError)
+        Call swoconn.CreateProcedure("qryPropertyIndex", strSql, strError)
         If Not strError = "" Then
             Return strError
         End If
 
         strSql = "CREATE TABLE [_PropertyValues_Integer] (PVID AUTOINCREMENT, PropertyID INTEGER, PropertyValue INTEGER, " & _
                 "PropertyDisplayText VARCHAR(60), PropertyDisplayOrder INTEGER, MasterValueInteger INTEGER, MasterValueString VARCHAR(60))"
-        Call SwOleDb.ExecuteNonQuery(swoconn, strSql, strError)
+        Call swoconn.ExecuteNonQuery(strSql, strError)
         If Not strError = "" Then
             Return strError
         End If
 
         strSql = "CREATE TABLE [_PropertyValues_Enum] (PVID AUTOINCREMENT, PropertyID INTEGER, " & _
                 "PropertyValue VARCHAR(32), PropertyDisplayValue VARCHAR(32))"
-        Call SwOleDb.ExecuteNonQuery(swoconn, strSql, strError)
+        Call swoconn.ExecuteNonQuery(strSql, strError)
         If Not strError = "" Then
             Return strError
         End If
 
         strSql = "CREATE TABLE [_PropertyValues_String32] (PVID AUTOINCREMENT, PropertyID INTEGER, " & _
                 "PropertyValue VARCHAR(32))"
-        Call SwOleDb.ExecuteNonQuery(swoconn, strSql, strError)
+        Call swoconn.ExecuteNonQuery(strSql, strError)
         If Not strError = "" Then
             Return strError
         End If
@@ -261,7 +261,7 @@ Public Class QLibrary
         ' AddPropertyValue.
         strSql = "CREATE TABLE [_RecordPropertyValues] (RecUID AUTOINCREMENT, PropertyID INTEGER, " & _
                 "PvTable VARCHAR(1), PVID INTEGER)"
-        Call SwOleDb.ExecuteNonQuery(swoconn, strSql, strError)
+        Call swoconn.ExecuteNonQuery(strSql, strError)
         If Not strError = "" Then
             Return strError
         End If
@@ -269,7 +269,7 @@ Public Class QLibrary
         ' Part.Color, and display text Red gives Part.Color.Red. Only the integer value table is
         ' joined here.
         strSql = "SELECT ClassID, ClassName, qryPropertyIndex.PropertyID, PropertyName, [ClassName] & '.' & [PropertyName] AS PropertyFullName, PVID, PropertyValue, [ClassName] & '.' & [PropertyName] & '.' & [PropertyDisplayText] AS PropertyValueFullName, PropertyDisplayText, PropertyDisplayOrder, MasterValueInteger, MasterValueString FROM qryPropertyIndex INNER JOIN _PropertyValues_Integer ON qryPropertyIndex.PropertyID = [_PropertyValues_Integer].PropertyID ORDER BY ClassID, qryPropertyIndex.PropertyID, PropertyDisplayOrder;"
-        Call SwOleDb.CreateProcedure(swoconn, "qryPropertyValueIndex", strSql, strError)
+        Call swoconn.CreateProcedure("qryPropertyValueIndex", strSql, strError)
         If Not strError = "" Then
             Return strError
         End If
@@ -282,7 +282,7 @@ Public Class QLibrary
             intNextClassID += 1
             qlClass.ClassID = intNextClassID
             strSql = "INSERT INTO [_ClassIndex] (ClassID, ClassName) VALUES (" & intNextClassID.ToString & ", " & qlClass.ClassName.StrSql & ")"
-            Call SwOleDb.ExecuteNonQuery(swoconn, strSql, strError)
+            Call swoconn.ExecuteNonQuery(strSql, strError)
             If Not strError = "" Then
                 Return strError
             End If
@@ -293,11 +293,11 @@ Public Class QLibrary
                 strSql = "INSERT INTO [_PropertyIndex] (PropertyID, ClassID, PropertyName, [Position]) " & _
                         "VALUES (" & intNextPropertyID.ToString & ", " & intNextClassID.ToString & ", " & qlProp.PropertyName.StrSql & _
                         ", " & qlProp.Position.ToString & ")"
-                Call SwOleDb.ExecuteNonQuery(swoconn, strSql, strError)
+                Call swoconn.ExecuteNonQuery(strSql, strError)
             Next qlProp
         Next qlClass
 
-        swConn.OleDbClose()
+        swConn.Close()
 
         Return strError
 
@@ -315,7 +315,7 @@ Public Class QLibrary
         Dim strSql As String = String.Empty
         Dim strSqlSelect As String = String.Empty
         Dim qlPropValExisting As QLibPropertyValue
-        Dim swoconn As OleDb.OleDbCommand
+        Dim swoconn As SwDbCommand
 
         qlPropValExisting = qlProperty.PropertyValues.Item(qlPropertyValue.PropertyValue)
         If Not qlPropValExisting Is Nothing Then
@@ -326,7 +326,7 @@ Public Class QLibrary
         Do
             Select Case qlPropertyValue.PvTable
                 Case "", "E"
-                    strSql = "INSERT INTO _PropertyValues_Enum (PropertyID, PropertyValue, PropertyDisplayValue) " & _
+                    strSql = "INSERT INTO _PropertyValues_Enum (PropertyID, PropertyValue, PropertyDisplayValue) VALUES (" & _
                             SwString.StrSqlParam(qlProperty.PropertyID, False) & _
                             SwString.StrSqlParam(qlPropertyValue.PropertyValue, False) & _
                             SwString.StrSqlParam(qlPropertyValue.PropertyDisplayValue, True) & ")"
@@ -337,7 +337,7 @@ Public Class QLibrary
                     ' AUTOINCREMENT gives to the latest insert.
                     strSqlSelect = "SELECT MAX(PVID) AS MaxPVID FROM _PropertyValues_Enum"
                 Case "S"
-                    strSql = "INSERT INTO _PropertyValues_String32 (PropertyID, PropertyValue) " & _
+                    strSql = "INSERT INTO _PropertyValues_String32 (PropertyID, PropertyValue) VALUES (" & _
                             SwString.StrSqlParam(qlProperty.PropertyID, False) & _
                             SwString.StrSqlParam(qlPropertyValue.PropertyValue, True) & ")"
                     strSqlSelect = "SELECT MAX(PVID) AS MaxPVID FROM _PropertyValues_String32"
@@ -347,13 +347,13 @@ Public Class QLibrary
 
             ' The connection is opened only after a table has been chosen, so code "I" never opens
             ' it.
-            swoconn = swConn.OleDbOpen(strError, False)
+            swoconn = swConn.Open(strError)
             If swoconn Is Nothing Then Exit Do
 
-            SwOleDb.ExecuteNonQuery(swoconn, strSql, strError)
+            swoconn.ExecuteNonQuery(strSql, strError)
             If Not strError = "" Then Exit Do
 
-            qlPropertyValue.PVID = CInt(SwOleDb.ExecuteScalar(swoconn, strSqlSelect, strError))
+            qlPropertyValue.PVID = CInt(swoconn.ExecuteScalar(strSqlSelect, strError))
             If Not strError = "" Then Exit Do
 
             ' The value is linked and added only after the insert and the ID read have both

@@ -236,6 +236,13 @@ Namespace Aldenor.Data
         Dim t As String = strStatement
         If boolLite OrElse boolMy Then
           t = Regex.Replace(t, "\bDELETE\s+(\S+\.)?\*\s+FROM\b", "DELETE FROM", O)
+          ' Access DELETE t.col FROM t: the named column deletes whole rows, as DELETE FROM t.
+          t = Regex.Replace(t, "^(\s*)DELETE\s+[^\s.]+\.[^\s*]+\s+FROM\b", "$1DELETE FROM", O)
+          ' Access ALTER TABLE t ALTER COLUMN c type: MariaDB's MODIFY COLUMN; SQLite keeps any length in any
+          ' column, so there only the column's presence is checked.
+          Dim mAlt As Match = Regex.Match(t, "^\s*ALTER\s+TABLE\s+(\S+)\s+ALTER\s+COLUMN\s+(\S+)\s+(.+)$", O)
+          If mAlt.Success Then t = If(boolLite, "SELECT " & mAlt.Groups(2).Value & " FROM " & mAlt.Groups(1).Value & " LIMIT 0",
+                                      "ALTER TABLE " & mAlt.Groups(1).Value & " MODIFY COLUMN " & mAlt.Groups(2).Value & " " & mAlt.Groups(3).Value)
           Dim m As Match = Regex.Match(t, "^(\s*SELECT\s+(?:DISTINCT\s+)?)TOP\s*\(?\s*(\d+)\s*\)?\s*(.*?)\s*$", O)
           If m.Success Then t = m.Groups(1).Value & m.Groups(3).Value & " LIMIT " & m.Groups(2).Value
           m = Regex.Match(t, "^\s*SELECT\s+(.+?)\s+INTO\s+(\S+)(?:\s+IN\s+(" & Lit & "))?\s+(FROM\s.*)$", O)
@@ -262,6 +269,9 @@ Namespace Aldenor.Data
           t = Regex.Replace(t, "\bVal\s*\(([^()]+)\)", "CAST($1 AS REAL)", O)
           t = Regex.Replace(t, "^(\s*CREATE\s+)PROCEDURE\b", "$1VIEW", O)
           t = Regex.Replace(t, "^(\s*DROP\s+)PROCEDURE\b", "$1VIEW", O)
+          ' Access UPDATE t SET t.x = e: SQLite takes no table name before a column it sets.
+          Dim mSet As Match = Regex.Match(t, "^(\s*UPDATE\s+([^\s.]+)\s+SET\s)(.*)$", O)
+          If mSet.Success Then t = mSet.Groups(1).Value & Regex.Replace(mSet.Groups(3).Value, "(^|,)(\s*)" & Regex.Escape(mSet.Groups(2).Value) & "\.", "$1$2", O)
           ' Access UPDATE a INNER JOIN b ON c SET a.x = e WHERE w: SQLite's UPDATE a SET x = e FROM b WHERE (c) AND (w).
           Dim mUpd As Match = Regex.Match(t, "^\s*UPDATE\s+(\S+)\s+INNER\s+JOIN\s+(.+?)\s+ON\s+(.+?)\s+SET\s+(.+?)(?:\s+WHERE\s+(.+?))?\s*$", O)
           If mUpd.Success Then

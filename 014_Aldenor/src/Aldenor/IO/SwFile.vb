@@ -839,8 +839,8 @@ Public Class SwFile
         '
 
         If strFileSpec Is Nothing Then strFileSpec = String.Empty
-        ' Only one trailing backslash is removed, the same result as FileSpecWithoutTrailingSlash.
-        If strFileSpec.EndsWith("\") Then
+        ' Only one trailing backslash or slash is removed, the same result as FileSpecWithoutTrailingSlash.
+        If strFileSpec.EndsWith("\") OrElse strFileSpec.EndsWith("/") Then
             Return Left(strFileSpec, strFileSpec.Length - 1)
         Else
             Return strFileSpec
@@ -872,7 +872,7 @@ Public Class SwFile
 
         ' An empty or null spec becomes "\", the root of the current drive. This is why some
         ' callers test for empty before calling it.
-        If Not strFileSpec.EndsWith("\") Then
+        If Not strFileSpec.EndsWith("\") AndAlso Not strFileSpec.EndsWith("/") Then
             Return strFileSpec & "\"
         Else
             Return strFileSpec
@@ -886,7 +886,7 @@ Public Class SwFile
         '
         If strFileSpec Is Nothing Then strFileSpec = String.Empty
 
-        If Not strFileSpec.EndsWith("\") Then
+        If Not strFileSpec.EndsWith("\") AndAlso Not strFileSpec.EndsWith("/") Then
             Return strFileSpec
         Else
             Return SwString.StrLeft(strFileSpec, strFileSpec.Length - 1)
@@ -1017,7 +1017,7 @@ Public Class SwFile
         Dim intLoc As Integer
 
         If strFileSpec Is Nothing Then strFileSpec = String.Empty
-        If (Right(strFileSpec, 1) = "\") Then
+        If (Right(strFileSpec, 1) = "\" OrElse Right(strFileSpec, 1) = "/") Then
             Return ""
         Else
             ' Find the last 'dot' in the name.
@@ -1064,8 +1064,8 @@ Public Class SwFile
         intLoc1 = InStrRev(strFileSpec, ".")
 
         If intLoc1 > 0 Then
-            intLoc2 = InStrRev(strFileSpec, "\")
-            ' A dot counts only if it comes after the last backslash. "C:\dir\file.txt" gives
+            intLoc2 = Math.Max(InStrRev(strFileSpec, "\"), InStrRev(strFileSpec, "/"))
+            ' A dot counts only if it comes after the last backslash or slash. "C:\dir\file.txt" gives
             ' "C:\dir\file"; "C:\v1.2\file" is unchanged.
             If intLoc2 = 0 OrElse intLoc2 < intLoc1 Then
                 Return Left(strFileSpec, intLoc1 - 1)
@@ -1151,12 +1151,12 @@ Public Class SwFile
         Dim intLoc As Integer
         If strFileSpec Is Nothing Then strFileSpec = String.Empty
         For inx As Integer = 1 To intLevelsUp
-            intLoc = InStrRev(strFileSpec, "\")
+            intLoc = Math.Max(InStrRev(strFileSpec, "\"), InStrRev(strFileSpec, "/"))
             If intLoc = 0 Then
                 Return String.Empty
             End If
-            ' Each level cuts at the last backslash. "C:\a\b\c" up 2 gives "C:\a"; "C:\a" up 2
-            ' gives "C:" and then "", because no backslash remains. IIf returns Object, hence
+            ' Each level cuts at the last backslash or slash. "C:\a\b\c" up 2 gives "C:\a"; "C:\a" up 2
+            ' gives "C:" and then "", because no separator remains. IIf returns Object, hence
             ' CInt.
             strFileSpec = Left(strFileSpec, intLoc - CInt(IIf(boolIncludeTrailingSlash, 0, 1)))
         Next
