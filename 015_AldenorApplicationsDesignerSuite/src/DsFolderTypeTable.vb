@@ -81,7 +81,7 @@ Public Class DsFolderTypeTable
         If SwArrayList.AddUnique(malImageFileNames, strFileName, -1) Then
             If imlImageList IsNot Nothing Then
                 Try
-                    imlImageList.Images.Add(New System.Drawing.Bitmap(strFullFileName))
+                    imlImageList.Images.Add(New System.Drawing.Bitmap(strFullFileName.Replace("\"c, System.IO.Path.DirectorySeparatorChar)))
                 Catch ex As Exception
                     System.Diagnostics.Debugger.Break()
                 End Try

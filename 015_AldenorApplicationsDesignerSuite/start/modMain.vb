@@ -13,7 +13,7 @@ Module modMain
 
         Dim strError As String = "Usage: ""Designer Suite 2005.exe"" ""<launcher file>"" [/AldenorStudio]"
         Dim dslLauncher As New DsLauncher
-        If args.Length > 0 AndAlso Not args(0).StartsWith("/") Then strError = dslLauncher.Initialize(args(0))
+        If args.Length > 0 AndAlso args(0).ToLower <> "/aldenorstudio" Then strError = dslLauncher.Initialize(args(0))
         If strError = "" Then
             dsgGlobals.Project.DsLauncher = dslLauncher
             dsgGlobals.Project.Ds2FileFullPath = dslLauncher.Ds2FileFullPath()
