@@ -1008,7 +1008,6 @@
             PropertiesWorksheet = Aldenor.Office.SwExcel.Workbook.GetWorksheetByName(xlBook, "DsScheduleProperties")
             DataWorksheet = CType(xlBook.Worksheets(1), ExcelInterop.Worksheet)
             SetupToolsMenu()
-            SetupContextMenu()
             ScheduleOpened = True
             RaiseEvent AfterScheduleOpened(Me, New System.EventArgs)
             Return String.Empty
