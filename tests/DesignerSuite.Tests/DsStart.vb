@@ -9,6 +9,8 @@ Imports Aldenor.Applications.DesignerSuite
 Public Class DsStart
   Public Shared ReadOnly RepoRoot As String = FindRepoRoot()
   Public Shared ReadOnly StartDir As String = Path.Combine(RepoRoot, "015_AldenorApplicationsDesignerSuite", "start")
+  ''' <summary>The start's build output: the program's folder with its Db, Templates and Resources.</summary>
+  Public Shared ReadOnly StartBin As String = Path.Combine(StartDir, "bin", "Debug")
 
   Public Globals As DsGlobals
   Public Explorer As frmProjectExplorer
@@ -44,6 +46,14 @@ Public Class DsStart
       "<Folder><Properties><Name>01Drawings</Name><FullPath>" & ds.ProjectDir & "/01Drawings</FullPath></Properties></Folder>" &
       "<Folder><Properties><Name>02Schedules</Name><FullPath>" & ds.ProjectDir & "/02Schedules</FullPath></Properties></Folder>" &
       "</Folders></Folder></Folders></DesignerSuiteLauncher>")
+
+    ' The program's settings file lives in the Windows folder: here the project's own, naming the start's folder.
+    Dim strWinDir As String = Path.Combine(ds.ProjectDir, "windows")
+    Directory.CreateDirectory(strWinDir)
+    File.WriteAllText(Path.Combine(strWinDir, "Designer Suite 2005.ini"), "[application]" & vbLf & "InstallPath=" & StartBin & "/" & vbLf)
+    Environment.SetEnvironmentVariable("WINDIR", strWinDir)
+    ' The program runs in its own folder, where the part library (SwQLibrary.xml) is read by its bare name.
+    Environment.CurrentDirectory = StartBin
 
     ' As modMain.Main, up to Application.Run.
     ds.Globals = New DsGlobals(True)

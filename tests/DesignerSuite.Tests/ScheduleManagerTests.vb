@@ -32,6 +32,8 @@ Public Class ScheduleManagerTests
     frm.DataWorksheet_BeforeRightClick(CType(frm.DataWorksheet.Cells(6, 2), Excel.Range), False)
     ExcelMenuEvent(frm, "ShowValveWizard")
     Assert.True(frm.PartFindForm.Visible)
+    ' The selector lists the parts database's valve assembly (start/Databases/Parts.sql).
+    Assert.Equal("Matches: 1", frm.PartFindForm.Controls.Find("lblMatchCount", True)(0).Text)
     ' The manager asks for the workbook to be closed in Excel first; the test only lets the windows go.
     frm.PartFindForm.Dispose()
     frm.Dispose()
