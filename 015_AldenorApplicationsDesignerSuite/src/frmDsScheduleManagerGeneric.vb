@@ -27,11 +27,11 @@ Public Class frmDsScheduleManagerGeneric
     End Sub
 
     ''' <summary>
-    ''' This window is hidden once it has been set up.
+    ''' Like the valve schedule's, this window is shown once the schedule is open.
     ''' </summary>
     Private Sub frmDsScheduleManagerValves_InitializationComplete(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.InitializationComplete
         HelpFileResourceName = "HelpSchedule.rtf"
-        Me.Visible = False
+        ShowScheduleManagerForm = True
     End Sub
 
     ''' <summary>

@@ -2,6 +2,7 @@ Imports System.IO
 Imports Aldenor.Applications.DesignerSuite
 Imports Aldenor.Office
 Imports Microsoft.Office.Interop
+Imports System.Windows.Forms
 Imports Xunit
 
 Public Class ScheduleManagerTests
@@ -14,12 +15,30 @@ Public Class ScheduleManagerTests
     Return strFile
   End Function
 
-  ''' <summary>What Excel does when the workbook's menu macro writes an event name into the properties sheet.</summary>
+  ''' <summary>What Excel does when the workbook's menu macro writes an event name into the properties sheet and clears it.</summary>
   Private Shared Sub ExcelMenuEvent(frm As frmDsScheduleManager, strEventName As String)
     Dim rng As Excel.Range = CType(frm.PropertiesWorksheet.Cells(1, 5), Excel.Range)
     rng.Value = strEventName
     frm.PropertiesWorksheet_Change(rng)
+    ' The macro then clears the cell, a second change that the manager passes over.
+    rng.Value = ""
+    frm.PropertiesWorksheet_Change(rng)
   End Sub
+
+  ''' <summary>Clicks a button that shows a modal dialog; the dialog is cancelled once seen. True if it was shown.</summary>
+  Private Shared Function ClickShows(btn As Button, tDialog As Type) As Boolean
+    Dim boolSeen As Boolean = False
+    Using tmr As New Timer With {.Interval = 200}
+      AddHandler tmr.Tick, Sub()
+                             For Each frm As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form).ToArray()
+                               If frm.GetType Is tDialog AndAlso frm.Visible Then boolSeen = True : frm.DialogResult = DialogResult.Cancel
+                             Next
+                           End Sub
+      tmr.Start()
+      btn.PerformClick()
+    End Using
+    Return boolSeen
+  End Function
 
   <Fact>
   Public Sub ValveScheduleOpensItsManagerAndTheValveSelector()
@@ -34,8 +53,28 @@ Public Class ScheduleManagerTests
     Assert.True(frm.PartFindForm.Visible)
     ' The selector lists the parts database's valve assembly (start/Databases/Parts.sql).
     Assert.Equal("Matches: 1", frm.PartFindForm.Controls.Find("lblMatchCount", True)(0).Text)
+    ' The selector's Cv calculator and options, and the schedule's help.
+    CType(frm.PartFindForm.Controls.Find("chkCvRange", True)(0), CheckBox).Checked = True
+    Assert.True(ClickShows(CType(frm.PartFindForm.Controls.Find("btnCvCalc", True)(0), Button), GetType(frmValveCvCalculator)))
+    Assert.True(ClickShows(CType(frm.PartFindForm.Controls.Find("btnOptions", True)(0), Button), GetType(frmValveOptions)))
+    ExcelMenuEvent(frm, "ShowHelp")
+    Dim frmHelp As frmRtfFileWindow = System.Windows.Forms.Application.OpenForms.OfType(Of frmRtfFileWindow)().Single()
+    frmHelp.Dispose()
     ' The manager asks for the workbook to be closed in Excel first; the test only lets the windows go.
     frm.PartFindForm.Dispose()
+    frm.Dispose()
+  End Sub
+
+  <Fact>
+  Public Sub GenericScheduleTakesTheProjectPropertiesFromItsExcelMenu()
+    Dim ds As DsStart = DsStart.Open("i21generic")
+    Dim strFile As String = NewSchedule(ds, "Damper Schedule.xls")
+    Assert.Equal("", DsSchedule.OpenSchedule(ds.Globals, strFile, SwOleFileProperties.GetCustomPropertyValueString(strFile, "DsScheduleClassName")))
+    Dim frm As frmDsScheduleManagerGeneric = System.Windows.Forms.Application.OpenForms.OfType(Of frmDsScheduleManagerGeneric)().Single()
+    Assert.True(frm.Visible)
+    ds.Globals.Project.ProjectName = "School 21"
+    ExcelMenuEvent(frm, "InsertProjectProperties")
+    Assert.Equal("School 21", CType(frm.DataWorksheet.Cells(2, 2), Excel.Range).Value)
     frm.Dispose()
   End Sub
 End Class
