@@ -231,14 +231,16 @@ Public Class DsUcControllerDictionary
     End Sub
 
     ''' <summary>
-    ''' Value lists a column control can name as "{FromMethod:Name}". No such list is known in this
-    ''' checkout, so only None exists and it gives an empty list.
+    ''' Value lists a column control can name as "{FromMethod:Name}": ShapeClasses lists the
+    ''' selectable controllers of the dictionary; None gives an empty list.
     ''' </summary>
     Public Enum DsUcListControlValueType
         None
+        ShapeClasses
     End Enum
 
     Public Shared Function GetListControlValues(ByVal intValueType As DsUcListControlValueType) As List(Of String)
+        If intValueType = DsUcListControlValueType.ShapeClasses Then Return New List(Of String)(GetShapeClassList())
         Return New List(Of String)
     End Function
 

@@ -603,10 +603,10 @@ Public Class DsUcShapeBuilder
         Device = 0
     End Enum
 
-    ''' <summary>A folder by key: "RM" is the Resources folder under the application path.</summary>
+    ''' <summary>A folder by key: "RM" is the Resources folder under the application path; another key names no folder.</summary>
     Private Shared Function FileSpec(ByVal strKey As String) As String
         If strKey = "RM" Then Return SwFile.ApplicationPathWithTrailingSlash & "Resources"
-        Return SwFile.ApplicationPath()
+        Return String.Empty
     End Function
 #End Region
 
