@@ -24,6 +24,16 @@ Partial Class frmProjectExplorer
         Me.tvProject = New System.Windows.Forms.TreeView
         Me.lvFiles = New System.Windows.Forms.ListView
         Me.imlFolders = New System.Windows.Forms.ImageList(Me.components)
+        Me.mnuMain = New System.Windows.Forms.MenuStrip
+        Me.mnuProject = New System.Windows.Forms.ToolStripMenuItem
+        Me.mnuProjectScan = New System.Windows.Forms.ToolStripMenuItem
+        Me.mnuProjectBillOfMaterials = New System.Windows.Forms.ToolStripMenuItem
+        Me.mnuTools = New System.Windows.Forms.ToolStripMenuItem
+        Me.mnuToolsImportScripts = New System.Windows.Forms.ToolStripMenuItem
+        Me.mnuToolsImportWizard = New System.Windows.Forms.ToolStripMenuItem
+        Me.mnuHelp = New System.Windows.Forms.ToolStripMenuItem
+        Me.mnuHelpLicense = New System.Windows.Forms.ToolStripMenuItem
+        Me.mnuMain.SuspendLayout()
         Me.splMain.Panel1.SuspendLayout()
         Me.splMain.Panel2.SuspendLayout()
         Me.splMain.SuspendLayout()
@@ -61,22 +71,85 @@ Partial Class frmProjectExplorer
         Me.imlFolders.ColorDepth = System.Windows.Forms.ColorDepth.Depth24Bit
         Me.imlFolders.ImageSize = New System.Drawing.Size(16, 16)
         '
+        'mnuMain
+        '
+        Me.mnuMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuProject, Me.mnuTools, Me.mnuHelp})
+        Me.mnuMain.Name = "mnuMain"
+        Me.mnuMain.TabIndex = 1
+        '
+        'mnuProject
+        '
+        Me.mnuProject.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuProjectScan, Me.mnuProjectBillOfMaterials})
+        Me.mnuProject.Name = "mnuProject"
+        Me.mnuProject.Text = "&Project"
+        '
+        'mnuProjectScan
+        '
+        Me.mnuProjectScan.Name = "mnuProjectScan"
+        Me.mnuProjectScan.Text = "&Scan Drawings and Schedules"
+        '
+        'mnuProjectBillOfMaterials
+        '
+        Me.mnuProjectBillOfMaterials.Name = "mnuProjectBillOfMaterials"
+        Me.mnuProjectBillOfMaterials.Text = "&Bill of Materials..."
+        '
+        'mnuTools
+        '
+        Me.mnuTools.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuToolsImportScripts, Me.mnuToolsImportWizard})
+        Me.mnuTools.Name = "mnuTools"
+        Me.mnuTools.Text = "&Tools"
+        '
+        'mnuToolsImportScripts
+        '
+        Me.mnuToolsImportScripts.Name = "mnuToolsImportScripts"
+        Me.mnuToolsImportScripts.Text = "Import &Scripts..."
+        '
+        'mnuToolsImportWizard
+        '
+        Me.mnuToolsImportWizard.Name = "mnuToolsImportWizard"
+        Me.mnuToolsImportWizard.Text = "Import &Wizard..."
+        '
+        'mnuHelp
+        '
+        Me.mnuHelp.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuHelpLicense})
+        Me.mnuHelp.Name = "mnuHelp"
+        Me.mnuHelp.Text = "&Help"
+        '
+        'mnuHelpLicense
+        '
+        Me.mnuHelpLicense.Name = "mnuHelpLicense"
+        Me.mnuHelpLicense.Text = "&License..."
+        '
         'frmProjectExplorer
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(640, 480)
         Me.Controls.Add(Me.splMain)
+        Me.Controls.Add(Me.mnuMain)
+        Me.MainMenuStrip = Me.mnuMain
         Me.Name = "frmProjectExplorer"
         Me.Text = "Designer Suite 2005"
         Me.splMain.Panel1.ResumeLayout(False)
         Me.splMain.Panel2.ResumeLayout(False)
         Me.splMain.ResumeLayout(False)
+        Me.mnuMain.ResumeLayout(False)
+        Me.mnuMain.PerformLayout()
         Me.ResumeLayout(False)
+        Me.PerformLayout()
 
     End Sub
     Friend WithEvents splMain As System.Windows.Forms.SplitContainer
     Friend WithEvents tvProject As System.Windows.Forms.TreeView
     Friend WithEvents lvFiles As System.Windows.Forms.ListView
     Friend WithEvents imlFolders As System.Windows.Forms.ImageList
+    Friend WithEvents mnuMain As System.Windows.Forms.MenuStrip
+    Friend WithEvents mnuProject As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuProjectScan As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuProjectBillOfMaterials As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTools As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsImportScripts As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsImportWizard As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpLicense As System.Windows.Forms.ToolStripMenuItem
 End Class

@@ -72,4 +72,48 @@ Public Class frmProjectExplorer
         If strError <> "" Then MessageBox.Show(strError, mvarDsGlobals.Application.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
 
+    ''' <summary>
+    ''' Brings the project database up to date and scans the drawings and schedules of the folders
+    ''' marked for scanning, with the scan's status dialog.
+    ''' </summary>
+    Private Sub mnuProjectScan_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuProjectScan.Click
+        Dim pdb As New ProjectDb(mvarDsGlobals)
+        Dim boolCanceled As Boolean
+        Dim strError As String = pdb.EnsureDatabaseIsCurrent(ProjectDb.CurrentDatabaseVersion)
+        If strError = "" Then strError = pdb.ScanVsdFiles(mvarDsGlobals.tblFolderTypeTable, False, boolCanceled, Me)
+        If strError <> "" Then MessageBox.Show(strError, mvarDsGlobals.Application.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+    End Sub
+
+    ''' <summary>
+    ''' The bill of materials dialog in report mode; its Run Report reads the project's parts.
+    ''' </summary>
+    Private Sub mnuProjectBillOfMaterials_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuProjectBillOfMaterials.Click
+        Using frm As New frmBillOfMaterials
+            frm.Initialize(mvarDsGlobals)
+            frm.ShowDialog(Me)
+        End Using
+    End Sub
+
+    Private Sub mnuToolsImportScripts_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuToolsImportScripts.Click
+        Using frm As New Aldenor.DbManager.frmImportScripts
+            frm.SetDefaultPath(mvarDsGlobals.Application.DbManagerPath)
+            frm.ShowDialog(Me)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The import wizard on the parts database, with its import sets in the DbManager folder.
+    ''' </summary>
+    Private Sub mnuToolsImportWizard_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuToolsImportWizard.Click
+        Dim iwz As New Aldenor.DbManager.ImportWizard(mvarDsGlobals.Application.ApplicationTitle, Me.Icon, mvarDsGlobals.Application.PartsDatabasePath, _
+                                                      mvarDsGlobals.Application.IniFile, "ImportWizard", mvarDsGlobals.Application.DbManagerPath)
+        iwz.ShowImportWizardDialog()
+    End Sub
+
+    Private Sub mnuHelpLicense_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuHelpLicense.Click
+        Using frm As New frmLicense
+            frm.ShowDialog(Me)
+        End Using
+    End Sub
+
 End Class
