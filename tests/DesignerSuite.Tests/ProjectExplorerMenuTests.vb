@@ -17,6 +17,46 @@ Public Class ProjectExplorerMenuTests
     End Using
   End Function
 
+  ''' <summary>Clicks a menu item that shows a modal dialog; fnSeen reads the dialog once shown, then it is cancelled.</summary>
+  Private Shared Function ClickShows(Of T As Form)(mnu As ToolStripMenuItem, fnSeen As Func(Of T, String)) As String
+    Dim strSeen As String = Nothing
+    Using tmr As New Timer With {.Interval = 300}
+      AddHandler tmr.Tick, Sub()
+                             Dim afrm As Form() = Application.OpenForms.Cast(Of Form).ToArray()
+                             ' A message box on the way is answered OK, as a user would; the dialog is read on a later tick.
+                             Dim frmBox As Form = afrm.FirstOrDefault(Function(f) f.GetType.Name = "MessageBoxForm")
+                             If frmBox IsNot Nothing Then frmBox.Close() : Return
+                             For Each frm As T In afrm.OfType(Of T)()
+                               If frm.Visible AndAlso strSeen Is Nothing Then strSeen = fnSeen(frm) : frm.DialogResult = DialogResult.Cancel
+                             Next
+                           End Sub
+      tmr.Start()
+      mnu.PerformClick()
+    End Using
+    Return strSeen
+  End Function
+
+  <Fact>
+  Public Sub LicenseDialogShowsTheRefusal()
+    Dim ds As DsStart = DsStart.Open("i21license")
+    ds.Explorer.Show()
+    ' The licence stand-in refuses every request with its system error.
+    Assert.Equal("License Error: " & CStr(&H80041001),
+                 ClickShows(Of frmLicense)(MenuItem(ds, "mnuHelp", "mnuHelpLicense"), Function(frm) frm.Controls.Find("lblStatus1", True)(0).Text))
+    ds.Explorer.Dispose()
+  End Sub
+
+  <Fact>
+  Public Sub ImportScriptsAndWizardOpenFromTheToolsMenu()
+    Dim ds As DsStart = DsStart.Open("i21import")
+    ds.Explorer.Show()
+    Assert.Equal("", ClickShows(Of Aldenor.DbManager.frmImportScripts)(MenuItem(ds, "mnuTools", "mnuToolsImportScripts"), Function(frm) frm.Controls.Find("txtFileName", True)(0).Text))
+    ' The wizard lists the import sets of the DbManager folder (the start's Parts set).
+    Assert.Equal("Parts", ClickShows(Of Aldenor.DbManager.frmImportWizard)(MenuItem(ds, "mnuTools", "mnuToolsImportWizard"),
+                                                                          Function(frm) CType(frm.Controls.Find("lvImportSets", True)(0), ListView).Items(0).SubItems(1).Text))
+    ds.Explorer.Dispose()
+  End Sub
+
   <Fact>
   Public Sub ScanWritesTheDrawingsPagesIntoTheProjectDatabase()
     Dim ds As DsStart = DsStart.Open("i21scan")
