@@ -10,15 +10,18 @@ Imports Xunit
 ''' </summary>
 Public Class DrawingMacroToolTests
   ''' <summary>
-  ''' Runs fnRun while a timer answers its dialogs as the user would: "form type:button" pairs, each
-  ''' clicked when shown (posted, so that a dialog the click opens gets its answer too).
+  ''' Runs fnRun while a timer answers its dialogs as the user would: "form type:button" (clicked,
+  ''' posted so that a dialog the click opens gets its answer too) or "form type:control=text" (typed).
   ''' </summary>
   Private Shared Function RunClicking(fnRun As Func(Of String), ParamArray astrAnswers() As String) As String
     Using tmr As New Timer With {.Interval = 300}
       AddHandler tmr.Tick, Sub()
                              For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
                                For Each strAnswer As String In astrAnswers
-                                 If frm.Visible AndAlso frm.GetType.Name = strAnswer.Split(":"c)(0) Then frm.BeginInvoke(New MethodInvoker(AddressOf CType(frm.Controls.Find(strAnswer.Split(":"c)(1), True)(0), Button).PerformClick))
+                                 Dim astr As String() = strAnswer.Split(":"c, "="c)
+                                 If Not frm.Visible OrElse frm.GetType.Name <> astr(0) Then Continue For
+                                 Dim ctl As Control = frm.Controls.Find(astr(1), True)(0)
+                                 If astr.Length > 2 Then ctl.Text = astr(2) Else frm.BeginInvoke(New MethodInvoker(AddressOf CType(ctl, Button).PerformClick))
                                Next
                              Next
                            End Sub
@@ -39,5 +42,19 @@ Public Class DrawingMacroToolTests
     visDoc.Save()
     visApp.Quit()
     Assert.Contains("Ds.Shape.Controller.UC-8IO", File.ReadAllText(strVsd))
+  End Sub
+
+  <Fact>
+  Public Sub PartPropertiesWriteTheEditedQuantityIntoTheSelectedShape()
+    Dim ds As DsStart = DsStart.Open("i21partprops")
+    Dim strVsd As String = Path.Combine(ds.ProjectDir, "Sensor.vsd")
+    File.Copy(Path.Combine(DsStart.RepoRoot, "examples", "DrawingMacrosHost", "Sample.vsd"), strVsd)
+    Dim visApp As New Visio.Application
+    Dim visDoc As Visio.Document = visApp.Documents.Open(strVsd)
+    visApp.ActiveWindow.Select(visApp.ActivePage.Shapes(1), 2)
+    Assert.Equal("", RunClicking(Function() New DsForDrawings35().CallDs5(visApp, "PartProperties", ds.Globals.Project.ProjectDbFullPath(), 1, DsStart.StartBin & "/", "", 0, ""),
+                                 "frmDsPartProperties:txtQuantity=3", "frmDsPartProperties:btnOK"))
+    Assert.Equal("3", Aldenor.Office.SwVisioShape.GetCellStringValue(visApp.ActivePage.Shapes(1), "Prop.P13"))
+    visApp.Quit()
   End Sub
 End Class
