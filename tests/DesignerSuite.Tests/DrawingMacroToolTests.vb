@@ -11,7 +11,8 @@ Imports Xunit
 Public Class DrawingMacroToolTests
   ''' <summary>
   ''' Runs fnRun while a timer answers its dialogs as the user would: "form type:button" (clicked,
-  ''' posted so that a dialog the click opens gets its answer too) or "form type:control=text" (typed).
+  ''' posted so that a dialog the click opens gets its answer too), "form type:control=text" (typed)
+  ''' or "form type:" (the window closed).
   ''' </summary>
   Private Shared Function RunClicking(fnRun As Func(Of String), ParamArray astrAnswers() As String) As String
     Using tmr As New Timer With {.Interval = 300}
@@ -20,6 +21,7 @@ Public Class DrawingMacroToolTests
                                For Each strAnswer As String In astrAnswers
                                  Dim astr As String() = strAnswer.Split(":"c, "="c)
                                  If Not frm.Visible OrElse frm.GetType.Name <> astr(0) Then Continue For
+                                 If astr(1) = "" Then frm.BeginInvoke(New MethodInvoker(AddressOf frm.Close)) : Continue For
                                  Dim ctl As Control = frm.Controls.Find(astr(1), True)(0)
                                  If astr.Length > 2 Then ctl.Text = astr(2) Else frm.BeginInvoke(New MethodInvoker(AddressOf CType(ctl, Button).PerformClick))
                                Next
@@ -55,6 +57,18 @@ Public Class DrawingMacroToolTests
     Assert.Equal("", RunClicking(Function() New DsForDrawings35().CallDs5(visApp, "PartProperties", ds.Globals.Project.ProjectDbFullPath(), 1, DsStart.StartBin & "/", "", 0, ""),
                                  "frmDsPartProperties:txtQuantity=3", "frmDsPartProperties:btnOK"))
     Assert.Equal("3", Aldenor.Office.SwVisioShape.GetCellStringValue(visApp.ActivePage.Shapes(1), "Prop.P13"))
+    visApp.Quit()
+  End Sub
+
+  <Fact>
+  Public Sub SmartCloneMakesAPlainShapeASmartClone()
+    Dim ds As DsStart = DsStart.Open("i21clone")
+    Dim visApp As New Visio.Application
+    visApp.Documents.Open(Path.Combine(ds.ProjectDir, "01Drawings", "Sample Drawing.vsd"))
+    visApp.ActiveWindow.Select(visApp.ActivePage.DrawRectangle(1, 1, 2, 2), 2)
+    Assert.Equal("", RunClicking(Function() New DsForDrawings35().CallDs5(visApp, "SmartClone", ds.Globals.Project.ProjectDbFullPath(), 1, DsStart.StartBin & "/", "", 0, ""),
+                                 "frmDsSmartClone:"))
+    Assert.StartsWith("Ds.Shape.SmartClone", Aldenor.Office.SwVisioShape.GetCellStringValue(visApp.ActivePage.Shapes(1), "Prop.DsShapeClassName"))
     visApp.Quit()
   End Sub
 End Class
