@@ -59,5 +59,17 @@ Public Class ImportScriptRunTests
         Assert.Equal("Valve", cmd.ExecuteScalar())
       End Using
     End Using
+    ' A value added to the library lands in the database's enum values with its new ID.
+    Dim strError As String = ""
+    Dim qlib As QLibrary = QLibrary.LoadFromXmlFile(Path.Combine(strDir, "SwQLibrary.xml"), "SwQLibrary.xsd", strError)
+    Dim qpv As QLibPropertyValue = qlib.AddPropertyValue(New Aldenor.Data.SwDbConnection(strDb), qlib.GetPropertyByFullName("Database.Part.Description"),
+                                                         New QLibPropertyValue With {.PropertyValue = "V21", .PropertyDisplayValue = "Valve 21"}, strError)
+    Assert.Equal("", strError)
+    Using conn As New OdbcConnection("Driver=SQLite3;Database=" & strDb)
+      conn.Open()
+      Using cmd As New OdbcCommand("SELECT PropertyDisplayValue FROM _PropertyValues_Enum WHERE PVID = " & qpv.PVID, conn)
+        Assert.Equal("Valve 21", cmd.ExecuteScalar())
+      End Using
+    End Using
   End Sub
 End Class
