@@ -10,6 +10,9 @@ Public Class frmProjectExplorer
 
     Private mvarDsGlobals As DsGlobals
 
+    ''' <summary>The last bill of materials report shown in Excel.</summary>
+    Public Property BillOfMaterialsReport As Microsoft.Office.Interop.Excel.Workbook
+
     Public ReadOnly Property ProjectTreeView() As TreeView Implements IProjectExplorerForm.ProjectTreeView
         Get
             Return tvProject
@@ -85,12 +88,19 @@ Public Class frmProjectExplorer
     End Sub
 
     ''' <summary>
-    ''' The bill of materials dialog in report mode; its Run Report reads the project's parts.
+    ''' The bill of materials dialog in report mode; its Run Report reads the project's parts, and
+    ''' the report is written from the BOM template (its detail section by the dialog) and shown in Excel.
     ''' </summary>
     Private Sub mnuProjectBillOfMaterials_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuProjectBillOfMaterials.Click
         Using frm As New frmBillOfMaterials
             frm.Initialize(mvarDsGlobals)
-            frm.ShowDialog(Me)
+            If frm.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            Dim dse As New Aldenor.Office.DseReports.DseReport(mvarDsGlobals.Application.GetTemplateFileName("ExcelBom"), New DataTable)
+            AddHandler dse.OnDetailSectionGenerate, Sub(objSender As Object, ev As Aldenor.Office.DseReports.DseReportRunReportEventArgs)
+                                                        frm.GenerateBomReportLines(dse)
+                                                        ev.WasHandled = True
+                                                    End Sub
+            BillOfMaterialsReport = dse.RunReport(Aldenor.Office.DseReports.DseReportFlags.StandAloneReport)
         End Using
     End Sub
 
