@@ -10,7 +10,8 @@ Public Class VeltaLiaDsMigration
     ''' <summary>
     ''' Returns the error text, empty on success. Names: Document_Scan (scans the drawing into the
     ''' project database), UpdateSystemListToVsd (writes the project's systems into the drawing),
-    ''' and Designer Suite's shape tools: PartProperties and SmartClone (on the selected shape) and
+    ''' and Designer Suite's shape tools: PartProperties, SmartClone and the Universal Controller's
+    ''' CioModuleOrder (on the selected shape), SxwModuleOrder (on the drawing) and
     ''' BuildControllerShapes (draws the Universal Controller shapes on the active page).
     ''' </summary>
     Public Shared Function CallDs5(ByVal visApp As Visio.Application, ByVal strFunctionName As String, ByVal strProjectDbFileName As String, _
@@ -25,7 +26,7 @@ Public Class VeltaLiaDsMigration
                 Return New VeltaLiaDsProjectDb(objDsContext).ScanVisioFile(visApp.ActiveDocument, intVsdFileId, True, -1, True)
             Case "UpdateSystemListToVsd"
                 Return New VeltaLiaDsProjectDb(objDsContext).UpdateSystemListToVsd(visApp.ActiveDocument, intVsdFileId)
-            Case "PartProperties", "SmartClone", "BuildControllerShapes"
+            Case "PartProperties", "SmartClone", "BuildControllerShapes", "CioModuleOrder", "SxwModuleOrder"
                 Return CallDesignerSuiteShapeTool(visApp, strFunctionName)
             Case Else
                 Return "Unknown Designer Suite function '" & strFunctionName & "'."
@@ -43,9 +44,21 @@ Public Class VeltaLiaDsMigration
             Return New Aldenor.Applications.DesignerSuite.DsUcShapeBuilder().StartShapeBuildProcess(visApp.ActivePage, _
                 Aldenor.Applications.DesignerSuite.DsUcControllerDictionary.GetShapeClassList(), Nothing, True, False, False)
         End If
+        If strFunctionName = "SxwModuleOrder" Then
+            Using frm As New Aldenor.Applications.DesignerSuite.DsUcFormSxwModuleOrder
+                strError = frm.Initialize(visApp.ActiveDocument)
+                If strError = String.Empty Then frm.ShowDialog()
+            End Using
+            Return strError
+        End If
         If visApp.ActiveWindow Is Nothing OrElse visApp.ActiveWindow.Selection.Count = 0 Then Return "Select a shape first."
         Dim shp As Visio.Shape = visApp.ActiveWindow.Selection(1)
-        If strFunctionName = "SmartClone" Then
+        If strFunctionName = "CioModuleOrder" Then
+            Using frm As New Aldenor.Applications.DesignerSuite.DsUcFormCioModuleOrder
+                strError = frm.Initialize(shp)
+                If strError = String.Empty Then frm.ShowDialog()
+            End Using
+        ElseIf strFunctionName = "SmartClone" Then
             Using frm As New Aldenor.Applications.DesignerSuite.frmDsSmartClone
                 strError = frm.Initialize(shp, dsg, "Generic")
                 If strError = String.Empty Then frm.ShowDialog()

@@ -6,7 +6,7 @@ Imports Aldenor.Applications.DesignerSuite
 Module Program
     Function Main(ByVal args() As String) As Integer
         If args.Length < 3 Then
-            Console.Error.WriteLine("usage: DrawingMacrosHost.exe ""<drawing>"" ""<project database>"" <VsdFileId> [""<application folder>""] [PartProperties|SmartClone|BuildControllerShapes]")
+            Console.Error.WriteLine("usage: DrawingMacrosHost.exe ""<drawing>"" ""<project database>"" <VsdFileId> [""<application folder>""] [PartProperties|SmartClone|BuildControllerShapes|CioModuleOrder|SxwModuleOrder]")
             Return 2
         End If
         Dim strAppPath As String = If(args.Length > 3, args(3), AppDomain.CurrentDomain.BaseDirectory)
