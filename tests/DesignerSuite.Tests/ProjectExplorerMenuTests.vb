@@ -58,13 +58,21 @@ Public Class ProjectExplorerMenuTests
   End Sub
 
   <Fact>
-  Public Sub ScanWritesTheDrawingsPagesIntoTheProjectDatabase()
+  Public Sub ScanWritesTheDrawingsPagesAndTheSchedulesPartsIntoTheProjectDatabase()
     Dim ds As DsStart = DsStart.Open("i21scan")
+    ' A valve schedule from the start's template with one valve in its first data row.
+    Dim strXls As String = IO.Path.Combine(ds.ProjectDir, "02Schedules", "Valves.xls")
+    Dim strTemplate As String = IO.Path.Combine(DsStart.StartDir, "Templates", "Spreadsheets", "Valve Schedule.xls")
+    IO.File.WriteAllText(strXls, IO.File.ReadAllText(strTemplate).Replace("  </Worksheet>" & vbLf & "  <Worksheet Name=""DsScheduleProperties""",
+      "    <Cell R=""5"" C=""1"" T=""String"" V=""V-1"" />" & vbLf & "    <Cell R=""5"" C=""2"" T=""String"" V=""VX-050-24"" />" & vbLf &
+      "  </Worksheet>" & vbLf & "  <Worksheet Name=""DsScheduleProperties"""))
+    IO.File.Copy(strTemplate & ".dsoprops.xml", strXls & ".dsoprops.xml")
     ds.Explorer.Show()
     MenuItem(ds, "mnuProject", "mnuProjectScan").PerformClick()
     Dim strDb As String = ds.Globals.Project.ProjectDbFullPath()
     Assert.Equal("Page-1", Query(strDb, "SELECT PageName FROM VsdPages INNER JOIN VsdFiles ON VsdPages.FileID = VsdFiles.FileID WHERE VsdFiles.FileName = '01Drawings\Sample Drawing.vsd'"))
     Assert.NotNull(Query(strDb, "SELECT TSPagesLastScanned FROM VsdFiles WHERE FileName = '01Drawings\Sample Drawing.vsd'"))
+    Assert.Equal("V-1", Query(strDb, "SELECT BomTag FROM VsdParts INNER JOIN VsdFiles ON VsdParts.VsdFileID = VsdFiles.FileID WHERE VsdFiles.FileName = '02Schedules\Valves.xls' AND PartNumber = 'VX-050-24'"))
     ds.Explorer.Dispose()
   End Sub
 End Class
