@@ -21,4 +21,10 @@ Public Class StartTests
     End Using
     Assert.EndsWith(" - Sample.ds2", strSeen)
   End Sub
+
+  <Fact>
+  Public Sub ProjectTreeLoadsItsFolderImages()
+    ' The folder types name their images with a leading backslash (\Pictures\ClosedFolder.bmp).
+    Assert.NotEqual(0, DsStart.Open("i21images").Explorer.ProjectTreeView.ImageList.Images.Count)
+  End Sub
 End Class
