@@ -10,6 +10,9 @@ Public Class frmProjectExplorer
 
     Private mvarDsGlobals As DsGlobals
 
+    ''' <summary>The last bill of materials report shown in Excel.</summary>
+    Public Property BillOfMaterialsReport As Microsoft.Office.Interop.Excel.Workbook
+
     Public ReadOnly Property ProjectTreeView() As TreeView Implements IProjectExplorerForm.ProjectTreeView
         Get
             Return tvProject
@@ -70,6 +73,57 @@ Public Class frmProjectExplorer
             strError = DsSchedule.OpenSchedule(mvarDsGlobals, strFileName, SwOleFileProperties.GetCustomPropertyValueString(strFileName, "DsScheduleClassName"))
         End If
         If strError <> "" Then MessageBox.Show(strError, mvarDsGlobals.Application.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+    End Sub
+
+    ''' <summary>
+    ''' Brings the project database up to date and scans the drawings and schedules of the folders
+    ''' marked for scanning, with the scan's status dialog.
+    ''' </summary>
+    Private Sub mnuProjectScan_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuProjectScan.Click
+        Dim pdb As New ProjectDb(mvarDsGlobals)
+        Dim boolCanceled As Boolean
+        Dim strError As String = pdb.EnsureDatabaseIsCurrent(ProjectDb.CurrentDatabaseVersion)
+        If strError = "" Then strError = pdb.ScanVsdFiles(mvarDsGlobals.tblFolderTypeTable, False, boolCanceled, Me)
+        If strError <> "" Then MessageBox.Show(strError, mvarDsGlobals.Application.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+    End Sub
+
+    ''' <summary>
+    ''' The bill of materials dialog in report mode; its Run Report reads the project's parts, and
+    ''' the report is written from the BOM template (its detail section by the dialog) and shown in Excel.
+    ''' </summary>
+    Private Sub mnuProjectBillOfMaterials_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuProjectBillOfMaterials.Click
+        Using frm As New frmBillOfMaterials
+            frm.Initialize(mvarDsGlobals)
+            If frm.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            Dim dse As New Aldenor.Office.DseReports.DseReport(mvarDsGlobals.Application.GetTemplateFileName("ExcelBom"), New DataTable)
+            AddHandler dse.OnDetailSectionGenerate, Sub(objSender As Object, ev As Aldenor.Office.DseReports.DseReportRunReportEventArgs)
+                                                        frm.GenerateBomReportLines(dse)
+                                                        ev.WasHandled = True
+                                                    End Sub
+            BillOfMaterialsReport = dse.RunReport(Aldenor.Office.DseReports.DseReportFlags.StandAloneReport)
+        End Using
+    End Sub
+
+    Private Sub mnuToolsImportScripts_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuToolsImportScripts.Click
+        Using frm As New Aldenor.DbManager.frmImportScripts
+            frm.SetDefaultPath(mvarDsGlobals.Application.DbManagerPath)
+            frm.ShowDialog(Me)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The import wizard on the parts database, with its import sets in the DbManager folder.
+    ''' </summary>
+    Private Sub mnuToolsImportWizard_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuToolsImportWizard.Click
+        Dim iwz As New Aldenor.DbManager.ImportWizard(mvarDsGlobals.Application.ApplicationTitle, Me.Icon, mvarDsGlobals.Application.PartsDatabasePath, _
+                                                      mvarDsGlobals.Application.IniFile, "ImportWizard", mvarDsGlobals.Application.DbManagerPath)
+        iwz.ShowImportWizardDialog()
+    End Sub
+
+    Private Sub mnuHelpLicense_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuHelpLicense.Click
+        Using frm As New frmLicense
+            frm.ShowDialog(Me)
+        End Using
     End Sub
 
 End Class

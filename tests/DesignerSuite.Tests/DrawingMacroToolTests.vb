@@ -1,0 +1,74 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Aldenor.Applications.DesignerSuite
+Imports Microsoft.Office.Interop
+Imports Xunit
+
+''' <summary>
+''' The Designer Suite tools a drawing's macros call through DsForDrawings35.CallDs5, with the Visio
+''' stand-in doing Visio's part (as examples/DrawingMacrosHost does).
+''' </summary>
+Public Class DrawingMacroToolTests
+  ''' <summary>
+  ''' Runs fnRun while a timer answers its dialogs as the user would: "form type:button" (clicked,
+  ''' posted so that a dialog the click opens gets its answer too), "form type:control=text" (typed)
+  ''' or "form type:" (the window closed).
+  ''' </summary>
+  Private Shared Function RunClicking(fnRun As Func(Of String), ParamArray astrAnswers() As String) As String
+    Using tmr As New Timer With {.Interval = 300}
+      AddHandler tmr.Tick, Sub()
+                             For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                               For Each strAnswer As String In astrAnswers
+                                 Dim astr As String() = strAnswer.Split(":"c, "="c)
+                                 If Not frm.Visible OrElse frm.GetType.Name <> astr(0) Then Continue For
+                                 If astr(1) = "" Then frm.BeginInvoke(New MethodInvoker(AddressOf frm.Close)) : Continue For
+                                 Dim ctl As Control = frm.Controls.Find(astr(1), True)(0)
+                                 If astr.Length > 2 Then ctl.Text = astr(2) Else frm.BeginInvoke(New MethodInvoker(AddressOf CType(ctl, Button).PerformClick))
+                               Next
+                             Next
+                           End Sub
+      tmr.Start()
+      Return fnRun()
+    End Using
+  End Function
+
+  <Fact>
+  Public Sub ControllerShapeBuilderDrawsTheShippedControllerOnThePage()
+    Dim ds As DsStart = DsStart.Open("i21ucshape")
+    Dim strVsd As String = Path.Combine(ds.ProjectDir, "01Drawings", "Sample Drawing.vsd")
+    Dim visApp As New Visio.Application
+    Dim visDoc As Visio.Document = visApp.Documents.Open(strVsd)
+    ' OK on the new controller's properties; No to renaming other devices that refer to it.
+    Assert.Equal("", RunClicking(Function() New DsForDrawings35().CallDs5(visApp, "BuildControllerShapes", ds.Globals.Project.ProjectDbFullPath(), 1, DsStart.StartBin & "/", "", 0, ""),
+                                 "frmDsPartPropertiesController:btnOK", "DsUcRenameControllerForm:btnNo"))
+    visDoc.Save()
+    visApp.Quit()
+    Assert.Contains("Ds.Shape.Controller.UC-8IO", File.ReadAllText(strVsd))
+  End Sub
+
+  <Fact>
+  Public Sub PartPropertiesWriteTheEditedQuantityIntoTheSelectedShape()
+    Dim ds As DsStart = DsStart.Open("i21partprops")
+    Dim strVsd As String = Path.Combine(ds.ProjectDir, "Sensor.vsd")
+    File.Copy(Path.Combine(DsStart.RepoRoot, "examples", "DrawingMacrosHost", "Sample.vsd"), strVsd)
+    Dim visApp As New Visio.Application
+    Dim visDoc As Visio.Document = visApp.Documents.Open(strVsd)
+    visApp.ActiveWindow.Select(visApp.ActivePage.Shapes(1), 2)
+    Assert.Equal("", RunClicking(Function() New DsForDrawings35().CallDs5(visApp, "PartProperties", ds.Globals.Project.ProjectDbFullPath(), 1, DsStart.StartBin & "/", "", 0, ""),
+                                 "frmDsPartProperties:txtQuantity=3", "frmDsPartProperties:btnOK"))
+    Assert.Equal("3", Aldenor.Office.SwVisioShape.GetCellStringValue(visApp.ActivePage.Shapes(1), "Prop.P13"))
+    visApp.Quit()
+  End Sub
+
+  <Fact>
+  Public Sub SmartCloneMakesAPlainShapeASmartClone()
+    Dim ds As DsStart = DsStart.Open("i21clone")
+    Dim visApp As New Visio.Application
+    visApp.Documents.Open(Path.Combine(ds.ProjectDir, "01Drawings", "Sample Drawing.vsd"))
+    visApp.ActiveWindow.Select(visApp.ActivePage.DrawRectangle(1, 1, 2, 2), 2)
+    Assert.Equal("", RunClicking(Function() New DsForDrawings35().CallDs5(visApp, "SmartClone", ds.Globals.Project.ProjectDbFullPath(), 1, DsStart.StartBin & "/", "", 0, ""),
+                                 "frmDsSmartClone:"))
+    Assert.StartsWith("Ds.Shape.SmartClone", Aldenor.Office.SwVisioShape.GetCellStringValue(visApp.ActivePage.Shapes(1), "Prop.DsShapeClassName"))
+    visApp.Quit()
+  End Sub
+End Class

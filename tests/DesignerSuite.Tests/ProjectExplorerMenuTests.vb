@@ -1,0 +1,78 @@
+Imports System.Data.Odbc
+Imports System.Windows.Forms
+Imports Aldenor.Applications.DesignerSuite
+Imports Xunit
+
+Public Class ProjectExplorerMenuTests
+  Private Shared Function MenuItem(ds As DsStart, strMenu As String, strItem As String) As ToolStripMenuItem
+    Return CType(CType(ds.Explorer.MainMenuStrip.Items(strMenu), ToolStripMenuItem).DropDownItems(strItem), ToolStripMenuItem)
+  End Function
+
+  Private Shared Function Query(strDb As String, strSql As String) As Object
+    Using conn As New OdbcConnection("Driver=SQLite3;Database=" & strDb.Replace("\", "/"))
+      conn.Open()
+      Using cmd As New OdbcCommand(strSql, conn)
+        Return cmd.ExecuteScalar()
+      End Using
+    End Using
+  End Function
+
+  ''' <summary>Clicks a menu item that shows a modal dialog; fnSeen reads the dialog once shown, then it is cancelled.</summary>
+  Private Shared Function ClickShows(Of T As Form)(mnu As ToolStripMenuItem, fnSeen As Func(Of T, String)) As String
+    Dim strSeen As String = Nothing
+    Using tmr As New Timer With {.Interval = 300}
+      AddHandler tmr.Tick, Sub()
+                             Dim afrm As Form() = Application.OpenForms.Cast(Of Form).ToArray()
+                             ' A message box on the way is answered OK, as a user would; the dialog is read on a later tick.
+                             Dim frmBox As Form = afrm.FirstOrDefault(Function(f) f.GetType.Name = "MessageBoxForm")
+                             If frmBox IsNot Nothing Then frmBox.Close() : Return
+                             For Each frm As T In afrm.OfType(Of T)()
+                               If frm.Visible AndAlso strSeen Is Nothing Then strSeen = fnSeen(frm) : frm.DialogResult = DialogResult.Cancel
+                             Next
+                           End Sub
+      tmr.Start()
+      mnu.PerformClick()
+    End Using
+    Return strSeen
+  End Function
+
+  <Fact>
+  Public Sub LicenseDialogShowsTheRefusal()
+    Dim ds As DsStart = DsStart.Open("i21license")
+    ds.Explorer.Show()
+    ' The licence stand-in refuses every request with its system error.
+    Assert.Equal("License Error: " & CStr(&H80041001),
+                 ClickShows(Of frmLicense)(MenuItem(ds, "mnuHelp", "mnuHelpLicense"), Function(frm) frm.Controls.Find("lblStatus1", True)(0).Text))
+    ds.Explorer.Dispose()
+  End Sub
+
+  <Fact>
+  Public Sub ImportScriptsAndWizardOpenFromTheToolsMenu()
+    Dim ds As DsStart = DsStart.Open("i21import")
+    ds.Explorer.Show()
+    Assert.Equal("", ClickShows(Of Aldenor.DbManager.frmImportScripts)(MenuItem(ds, "mnuTools", "mnuToolsImportScripts"), Function(frm) frm.Controls.Find("txtFileName", True)(0).Text))
+    ' The wizard lists the import sets of the DbManager folder (the start's Parts set).
+    Assert.Equal("Parts", ClickShows(Of Aldenor.DbManager.frmImportWizard)(MenuItem(ds, "mnuTools", "mnuToolsImportWizard"),
+                                                                          Function(frm) CType(frm.Controls.Find("lvImportSets", True)(0), ListView).Items(0).SubItems(1).Text))
+    ds.Explorer.Dispose()
+  End Sub
+
+  <Fact>
+  Public Sub ScanWritesTheDrawingsPagesAndTheSchedulesPartsIntoTheProjectDatabase()
+    Dim ds As DsStart = DsStart.Open("i21scan")
+    ' A valve schedule from the start's template with one valve in its first data row.
+    Dim strXls As String = IO.Path.Combine(ds.ProjectDir, "02Schedules", "Valves.xls")
+    Dim strTemplate As String = IO.Path.Combine(DsStart.StartDir, "Templates", "Spreadsheets", "Valve Schedule.xls")
+    IO.File.WriteAllText(strXls, IO.File.ReadAllText(strTemplate).Replace("  </Worksheet>" & vbLf & "  <Worksheet Name=""DsScheduleProperties""",
+      "    <Cell R=""5"" C=""1"" T=""String"" V=""V-1"" />" & vbLf & "    <Cell R=""5"" C=""2"" T=""String"" V=""VX-050-24"" />" & vbLf &
+      "  </Worksheet>" & vbLf & "  <Worksheet Name=""DsScheduleProperties"""))
+    IO.File.Copy(strTemplate & ".dsoprops.xml", strXls & ".dsoprops.xml")
+    ds.Explorer.Show()
+    MenuItem(ds, "mnuProject", "mnuProjectScan").PerformClick()
+    Dim strDb As String = ds.Globals.Project.ProjectDbFullPath()
+    Assert.Equal("Page-1", Query(strDb, "SELECT PageName FROM VsdPages INNER JOIN VsdFiles ON VsdPages.FileID = VsdFiles.FileID WHERE VsdFiles.FileName = '01Drawings\Sample Drawing.vsd'"))
+    Assert.NotNull(Query(strDb, "SELECT TSPagesLastScanned FROM VsdFiles WHERE FileName = '01Drawings\Sample Drawing.vsd'"))
+    Assert.Equal("V-1", Query(strDb, "SELECT BomTag FROM VsdParts INNER JOIN VsdFiles ON VsdParts.VsdFileID = VsdFiles.FileID WHERE VsdFiles.FileName = '02Schedules\Valves.xls' AND PartNumber = 'VX-050-24'"))
+    ds.Explorer.Dispose()
+  End Sub
+End Class
