@@ -134,6 +134,10 @@ Partial Public Class frmCommTerminal
                     intTerminalState = TerminalStateValue.SelectVeoGroupPrompt
                 ElseIf strLine.StartsWith("VIEW EDIT DATA") Then
                     intTerminalState = TerminalStateValue.LcmViewEditDataPrompt
+                ElseIf strLine.StartsWith("PG DOWN") Then
+                    intTerminalState = TerminalStateValue.LcmPgDownPrompt
+                ElseIf strLine.StartsWith("PG UP") Then
+                    intTerminalState = TerminalStateValue.LcmPgUpPrompt
                 ElseIf strLine.StartsWith("WHAT?") Then
                     intTerminalState = TerminalStateValue.WhatPrompt
                 End If

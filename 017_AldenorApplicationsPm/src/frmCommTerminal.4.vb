@@ -365,6 +365,7 @@ Done:
         If Abort Then Return errMsg
 
         Me.IsComplete = True
+        Me.IsVeoGroupsComplete = True
 
         Return errMsg
     End Function
@@ -521,11 +522,7 @@ Done:
     Private Function GetGcmVeoGroupData(ByVal veoGroup As VeoGroupInfo, _
                                             ByVal logInfo As PmAsdBlockLogInfo) As String
         Dim errormsg As String = String.Empty
-        Dim cmd As SwDbCommand
-        Dim cn As SwDbConnection = Nothing
         Dim title As String
-
-        Dim strSqlToExecute As String = String.Empty
 
         '=== Show the Current VEO Group
         If Not SendByte(13) Then Return Nothing
@@ -612,6 +609,30 @@ Done:
             GoTo Done
         End If
 
+        errormsg = SaveVeoGroupData(veoGroup)
+
+Done:
+        Return errormsg
+
+' A mismatch on the screen skips the database write entirely. Two ESCs are sent to leave the
+' attribute screen.
+LeaveScreen:
+        SendByte(27)
+        SendByte(27)
+        GoTo Done
+    End Function
+
+    ''' <summary>
+    ''' Replaces the group's VeoGroups row and its 20 VeoGroupAttributes rows with the values read,
+    ''' and marks the group read.
+    ''' </summary>
+    Private Function SaveVeoGroupData(ByVal veoGroup As VeoGroupInfo) As String
+        Dim errormsg As String = String.Empty
+        Dim cmd As SwDbCommand
+        Dim cn As SwDbConnection = Nothing
+        Dim strSqlToExecute As String = String.Empty
+        Dim intIndex As Integer
+
         'Open Database Connection
         cn = New SwDbConnection(SwDbNetProvider.AccessOleDb, "")
         cn.FileName = SaveFileFullPath
@@ -681,34 +702,182 @@ Done:
 Done:
         If cn IsNot Nothing Then cn.Close()
         Return errormsg
-
-' A mismatch on the screen skips the database write entirely. Two ESCs are sent to leave the
-' attribute screen.
-LeaveScreen:
-        SendByte(27)
-        SendByte(27)
-        GoTo Done
     End Function
 
     ''' <summary>
-    ''' A controller of an older revision answers VIEW/EDIT/OVRD DATA with "WHAT?". It has no VEO
-    ''' group screens to read, so the groups stay unread and the file keeps its block data only.
+    ''' A controller of an older revision answers VIEW/EDIT/OVRD DATA with "WHAT?" and stays at its Data
+    ''' Base Menu. Its VIEW EDIT DATA screen asks for a group number and shows the group on two pages
+    ''' of ten attributes. Every group not yet read is read here, group 0 (the current status data)
+    ''' included.
     ''' </summary>
     Private Function GetOlderRevVeoData(ByVal logInfo As PmAsdBlockLogInfo) As String
-        SendByte(27)
-        Return "The controller has no VIEW/EDIT/OVRD DATA screen, so the VEO Group data of " & logInfo.NetworkName & " cannot be collected"
+        Dim errormsg As String = String.Empty
+
+        If Not SendLine("VIEW EDIT DATA") Then Return Nothing
+        If Not WaitForTerminalState(TerminalStateValue.LcmViewEditDataPrompt, 10) Then
+            If Abort Then Return errormsg
+            Return "Unable to synchronize to View Edit Data Prompt.  See Terminal Output for more detail."
+        End If
+
+        pbBlocks.Value = 0
+        pbBlocks.Maximum = (logInfo.VeoInfo.VeoGroupCount + 1) * 20
+
+        For intVeoCounter As Integer = 0 To logInfo.VeoInfo.VeoGroupCount
+            Dim veoGroup As VeoGroupInfo = logInfo.VeoInfo.VeoGroups(intVeoCounter)
+
+            If Not veoGroup.WasReadComplete Then
+                AppendText(txtCaptureLog, "Getting VEO Data for VEO GROUP " & veoGroup.VeoGroupNumber.ToString & "..." + vbNewLine)
+                For intRetryCounter As Integer = 1 To 5
+                    errormsg = GetOlderRevVeoGroupData(veoGroup)
+                    If errormsg = String.Empty OrElse Abort Then Exit For
+                    AppendText(txtCaptureLog, "    Request #" & intRetryCounter.ToString & " failed: " & errormsg & _
+                               SwString.IIf(intRetryCounter < 5, " (Retrying)", " (Giving up)") + vbNewLine)
+                Next
+
+                If Abort Then Return String.Empty
+                If Not veoGroup.WasReadComplete Then
+                    Return "Unable to retrieve Data for VEO Group #" & veoGroup.VeoGroupNumber.ToString & ": " & errormsg
+                End If
+            End If
+
+            pbBlocks.Value += 20
+            UpdateControls()
+        Next
+
+        Return String.Empty
     End Function
 
     ''' <summary>
-    ''' The current status is the attribute values just read from the VEO group screens. Every group
-    ''' must have been read; the controller is then left at its main menu.
+    ''' Reads the two pages of one group and stores the group. Each page shows the title on line 1,
+    ''' "GROUP:n PAGE:p" on line 2, and on lines 3 to 12 one attribute each: its two-digit number,
+    ''' its value and its description. Expects to start at the View Edit Data prompt and returns to it.
+    ''' </summary>
+    Private Function GetOlderRevVeoGroupData(ByVal veoGroup As VeoGroupInfo) As String
+        Dim errormsg As String = String.Empty
+        Dim title As String
+        Dim mtchAttribute As Match
+
+        '=== Show the first page of the group
+        If Not SendLine(veoGroup.VeoGroupNumber.ToString) Then Return Nothing
+
+        For intPage As Integer = 1 To 2
+            If Not WaitForTerminalState(If(intPage = 1, TerminalStateValue.LcmPgDownPrompt, TerminalStateValue.LcmPgUpPrompt), 10) Then
+                If Abort Then GoTo LeaveScreen
+                errormsg = "Unable to synchronize to page " & intPage.ToString & " of VEO Group #" & veoGroup.VeoGroupNumber.ToString & _
+                           ".  See Terminal Output for more detail."
+                GoTo LeaveScreen
+            End If
+
+            title = lvVt100.GetLine(1)
+            If veoGroup.Title = String.Empty Then
+                veoGroup.Title = title
+            ElseIf veoGroup.Title <> title Then
+                errormsg = "The Title for the VEO Group is mismatched.  Found '" & _
+                            title & "'; expecting '" & veoGroup.Title & "'"
+                GoTo LeaveScreen
+            End If
+
+            If lvVt100.GetLine(2) <> "GROUP:" & veoGroup.VeoGroupNumber.ToString & " PAGE:" & intPage.ToString Then
+                errormsg = "The GROUP/PAGE Line is incorrect: " & lvVt100.GetLine(2)
+                GoTo LeaveScreen
+            End If
+
+            For intLine As Integer = 3 To 12
+                Dim attr As VeoGroupAttributeInfo = veoGroup.Attributes(intPage * 10 + intLine - 12)
+
+                mtchAttribute = Regex.Match(lvVt100.GetLine(intLine), _
+                                            "^(?<AttributeNumber>\d\d)  (?<Value>NOT DEFINED|\S+)\s*(?<Description>.*)$")
+                If Not mtchAttribute.Success OrElse CInt(mtchAttribute.Groups("AttributeNumber").Value) <> attr.AttributeNumber Then
+                    errormsg = "The line of VEO Attribute #" & attr.AttributeNumber.ToString & " is malformed: " & lvVt100.GetLine(intLine)
+                    GoTo LeaveScreen
+                ElseIf attr.Description <> mtchAttribute.Groups("Description").Value Then
+                    errormsg = "The Description for the VEO Attribute is mismatched.  Found '" & _
+                                mtchAttribute.Groups("Description").Value & "'; expecting '" & attr.Description & "'"
+                    GoTo LeaveScreen
+                ElseIf mtchAttribute.Groups("Value").Value <> "NOT DEFINED" AndAlso _
+                    Not VeltaLiaAsdBlockAttributeNode.ValueIsPointer(mtchAttribute.Groups("Value").Value, VeltaLiaAsdBlockFormat.VeoGroups) Then
+                    errormsg = "The value '" & mtchAttribute.Groups("Value").Value & "' is not valid."
+                    GoTo LeaveScreen
+                End If
+
+                attr.AttributeValue = mtchAttribute.Groups("Value").Value
+            Next
+
+            If Abort Then GoTo LeaveScreen
+
+            '=== Down shows the second page
+            If intPage = 1 AndAlso Not SendBytes(ChrW(27) & "[B", errormsg) Then Return errormsg
+        Next
+
+        '=== Back to the View Edit Data prompt
+        SendByte(27)
+        If Not WaitForTerminalState(TerminalStateValue.LcmViewEditDataPrompt, 10) Then
+            If Abort Then Return errormsg
+            Return "Unable to synchronize to View Edit Data Prompt.  See Terminal Output for more detail."
+        End If
+
+        Return SaveVeoGroupData(veoGroup)
+
+' A page that does not read right is left, so the next try starts at the View Edit Data prompt.
+LeaveScreen:
+        SendByte(27)
+        PauseForCommRead(1)
+        Return errormsg
+    End Function
+
+    ''' <summary>
+    ''' The current status data is VEO group 0. On the current revision its screen is one step left
+    ''' of the first group on the Select VEO Group screen, and it is read as the other groups are; an
+    ''' older revision shows it as group 0 of its VIEW EDIT DATA screen. The controller is then left at
+    ''' its main menu.
     ''' </summary>
     Private Function GetCurrentStatusData(ByVal logInfo As PmAsdBlockLogInfo) As String
-        For intVeoCounter As Integer = 1 To logInfo.VeoInfo.VeoGroupCount
-            If Not logInfo.VeoInfo.VeoGroups(intVeoCounter).WasReadComplete Then
-                Return "VEO Group #" & intVeoCounter.ToString & " was not read"
+        Dim errormsg As String = String.Empty
+        Dim veoGroup As VeoGroupInfo = logInfo.VeoInfo.VeoGroups(0)
+
+        If Not veoGroup.WasReadComplete Then
+            AppendText(txtCaptureLog, "Getting Current Status Data..." + vbNewLine)
+            pbBlocks.Value = 0
+            pbBlocks.Maximum = 20
+
+            If Not ReturnToMainMenu() Then Return "Unable to return to Main Menu"
+            If Not SendLine("SYSTEM") Then Return Nothing
+            If Not WaitForTerminalState(TerminalStateValue.SystemMenu, 10) Then
+                If Abort Then Return errormsg
+                Return "Unable to synchronize to System Menu.  See Terminal Output for more detail."
             End If
-        Next
+
+            If Not SendLine("DATA BASE") Then Return Nothing
+            If Not WaitForTerminalState(TerminalStateValue.DataBaseMenu, 10) Then
+                If Abort Then Return errormsg
+                Return "Unable to synchronize to Data Base Menu.  See Terminal Output for more detail."
+            End If
+
+            If Not SendLine("VIEW/EDIT/OVRD DATA") Then Return Nothing
+            If WaitForTerminalState(TerminalStateValue.SelectVeoGroupPrompt, 10) Then
+                '=== Left of the first group is the current status screen
+                If Not SendBytes(ChrW(27) & "[D", errormsg) Then Return errormsg
+                PauseForCommRead(1)
+
+                For intRetryCounter As Integer = 1 To 5
+                    pbBlocks.Value = 0
+                    errormsg = GetGcmVeoGroupData(veoGroup, logInfo)
+                    If errormsg = String.Empty OrElse Abort Then Exit For
+                    AppendText(txtCaptureLog, "    Request #" & intRetryCounter.ToString & " failed: " & errormsg & _
+                               SwString.IIf(intRetryCounter < 5, " (Retrying)", " (Giving up)") + vbNewLine)
+                Next
+            ElseIf Abort Then
+                Return errormsg
+            ElseIf Me.TerminalState = TerminalStateValue.WhatPrompt Then
+                errormsg = GetOlderRevVeoData(logInfo)
+            Else
+                Return "Unable to synchronize to Select VEO Group Prompt.  See Terminal Output for more detail."
+            End If
+
+            If Abort Then Return String.Empty
+            If Not veoGroup.WasReadComplete Then Return "Unable to retrieve Current Status Data: " & errormsg
+        End If
+
         If Not ReturnToMainMenu() AndAlso Not Abort Then Return "Unable to return to Main Menu"
         Return String.Empty
     End Function

@@ -1,4 +1,6 @@
 ' Stand-in for an NW8000 controller: its login, menus, block list and block data reports and VEO group screens, served over TCP on 127.0.0.1.
+' The VEO screens show what the controller holds: the title and ATTn descriptions of its LABEL:VEOnn blocks and the points
+' of VeoPoints; group 0 is the current status data. OlderRevision serves the older revision's paged VIEW EDIT DATA screens.
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Text
@@ -16,6 +18,11 @@ Public Class Nw8000Controller
         {"DO:FAN1", {"VALUE=ON", "INPUT=AI:OAT"}},
         {"LABEL:VEO01", {"TITLE=VEO GROUP 1", "VWLVL=1", "CHLVL=2"}}}
     Public Property VeoGroupCount As Integer = 10
+    ''' <summary>The point of each VEO group attribute, keyed LABEL:VEOnn:ATTn; an attribute not held is NOT DEFINED.</summary>
+    Public ReadOnly Property VeoPoints As New Dictionary(Of String, String) From {
+        {"LABEL:VEO01:ATT1", "AI:OAT:VALUE"}}
+    ''' <summary>An older revision answers VIEW/EDIT/OVRD DATA with WHAT? and shows each group on two VIEW EDIT DATA pages.</summary>
+    Public Property OlderRevision As Boolean
 
     Private Enum Screen
         LoggedOff
@@ -30,6 +37,8 @@ Public Class Nw8000Controller
         DataBaseMenu
         SelectVeoGroup
         VeoAttribute
+        ViewEditData
+        ViewEditPage
     End Enum
 
     Private mvarListener As TcpListener
@@ -68,6 +77,7 @@ Public Class Nw8000Controller
         Dim listSelected As New List(Of String)
         Dim intGroup As Integer = 1
         Dim intAttribute As Integer = 1
+        Dim intPage As Integer = 1
         Dim intLast As Integer = -1
         Dim intPending As Integer = -1
 
@@ -82,11 +92,13 @@ Public Class Nw8000Controller
                                                     Case Screen.ReportsMenu : send(vbCrLf & "REPORTS MENU" & vbCrLf & "  BLOCK LIST" & vbCrLf & "  BLOCK DATA" & vbCrLf)
                                                     Case Screen.SelectBlock : send("SEL BLOCK TO REPORT:" & vbCrLf)
                                                     Case Screen.SystemMenu : send(vbCrLf & "SYSTEM MENU" & vbCrLf & "  DATA BASE" & vbCrLf)
-                                                    Case Screen.DataBaseMenu : send(vbCrLf & "DATA BASE MENU" & vbCrLf & "  VIEW/EDIT/OVRD DATA" & vbCrLf)
+                                                    Case Screen.DataBaseMenu : send(vbCrLf & "DATA BASE MENU" & vbCrLf & If(OlderRevision, "  VIEW EDIT DATA", "  VIEW/EDIT/OVRD DATA") & vbCrLf)
                                                     Case Screen.SelectVeoGroup
-                                                        send(ChrW(27) & "[2J" & ChrW(27) & "[H" & "SELECT VEO GROUP" & vbCrLf & vbCrLf & "GROUP:" & intGroup & vbCrLf & "VEO GROUP " & intGroup)
+                                                        send(ChrW(27) & "[2J" & ChrW(27) & "[H" & "SELECT VEO GROUP" & vbCrLf & vbCrLf & "GROUP:" & intGroup & vbCrLf & VeoTitle(intGroup))
                                                     Case Screen.VeoAttribute
-                                                        send(ChrW(27) & "[2J" & ChrW(27) & "[H" & "VEO GROUP " & intGroup & vbCrLf & vbCrLf & "GROUP:" & intGroup & " ATTRIB:" & intAttribute & vbCrLf & "NOT DEFINED")
+                                                        send(ChrW(27) & "[2J" & ChrW(27) & "[H" & VeoTitle(intGroup) & vbCrLf & VeoDescription(intGroup, intAttribute) & vbCrLf & "GROUP:" & intGroup & " ATTRIB:" & intAttribute & vbCrLf & VeoPoint(intGroup, intAttribute))
+                                                    Case Screen.ViewEditData : send(ChrW(27) & "[2J" & ChrW(27) & "[H" & "VIEW EDIT DATA" & vbCrLf & "GROUP NUMBER:" & vbCrLf)
+                                                    Case Screen.ViewEditPage : send(ViewEditPage(intGroup, intPage))
                                                 End Select
                                             End Sub
 
@@ -105,11 +117,19 @@ Public Class Nw8000Controller
                     Dim intNext As Integer = If(stream.DataAvailable, stream.ReadByte(), -1)
                     If intNext = AscW("["c) Then
                         Dim chKey As Char = ChrW(stream.ReadByte())
+                        ' Right and Left step through groups 0 (the current status data) to VeoGroupCount and round again;
+                        ' Down and Up step through a group's attributes, or through the two pages of the older revision.
                         If screen = Screen.SelectVeoGroup AndAlso chKey = "C"c Then
-                            intGroup = If(intGroup >= VeoGroupCount, 1, intGroup + 1)
+                            intGroup = If(intGroup >= VeoGroupCount, 0, intGroup + 1)
                             showMenu(screen)
-                        ElseIf screen = Screen.VeoAttribute AndAlso chKey = "B"c Then
-                            intAttribute = Math.Min(20, intAttribute + 1)
+                        ElseIf screen = Screen.SelectVeoGroup AndAlso chKey = "D"c Then
+                            intGroup = If(intGroup <= 0, VeoGroupCount, intGroup - 1)
+                            showMenu(screen)
+                        ElseIf screen = Screen.VeoAttribute AndAlso (chKey = "B"c OrElse chKey = "A"c) Then
+                            intAttribute = Math.Max(1, Math.Min(20, intAttribute + If(chKey = "B"c, 1, -1)))
+                            showMenu(screen)
+                        ElseIf screen = Screen.ViewEditPage AndAlso (chKey = "B"c OrElse chKey = "A"c) Then
+                            intPage = If(chKey = "B"c, 2, 1)
                             showMenu(screen)
                         End If
                         Continue Do
@@ -124,6 +144,8 @@ Public Class Nw8000Controller
                         Case Screen.DataBaseMenu : showMenu(Screen.SystemMenu)
                         Case Screen.SelectVeoGroup : showMenu(Screen.DataBaseMenu)
                         Case Screen.VeoAttribute : showMenu(Screen.SelectVeoGroup)
+                        Case Screen.ViewEditData : showMenu(Screen.DataBaseMenu)
+                        Case Screen.ViewEditPage : showMenu(Screen.ViewEditData)
                     End Select
                     intPending = intNext
                     Continue Do
@@ -197,15 +219,26 @@ Public Class Nw8000Controller
                     Case Screen.SystemMenu
                         If strLine = "DATA BASE" Then showMenu(Screen.DataBaseMenu) Else If strLine <> "" Then send("WHAT?" & vbCrLf)
                     Case Screen.DataBaseMenu
-                        If strLine = "VIEW/EDIT/OVRD DATA" Then
+                        If strLine = "VIEW/EDIT/OVRD DATA" AndAlso Not OlderRevision Then
                             intGroup = 1
                             showMenu(Screen.SelectVeoGroup)
+                        ElseIf strLine = "VIEW EDIT DATA" AndAlso OlderRevision Then
+                            showMenu(Screen.ViewEditData)
                         ElseIf strLine <> "" Then
                             send("WHAT?" & vbCrLf)
                         End If
                     Case Screen.SelectVeoGroup
                         intAttribute = 1
                         showMenu(Screen.VeoAttribute)
+                    Case Screen.ViewEditData
+                        Dim intNumber As Integer
+                        If Integer.TryParse(strLine, intNumber) AndAlso intNumber >= 0 AndAlso intNumber <= VeoGroupCount Then
+                            intGroup = intNumber
+                            intPage = 1
+                            showMenu(Screen.ViewEditPage)
+                        ElseIf strLine <> "" Then
+                            send("WHAT?" & vbCrLf)
+                        End If
                 End Select
             Loop
         Catch ex As IO.IOException
@@ -213,6 +246,44 @@ Public Class Nw8000Controller
         End Try
         client.Close()
     End Sub
+
+    ''' <summary>The value of attribute NAME of a block held, or Nothing.</summary>
+    Private Function BlockAttribute(ByVal strBlock As String, ByVal strName As String) As String
+        If Not Blocks.ContainsKey(strBlock) Then Return Nothing
+        For Each strAttribute As String In Blocks(strBlock)
+            If strAttribute.StartsWith(strName & "=") Then Return strAttribute.Substring(strName.Length + 1)
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>The TITLE of LABEL:VEOnn; without that block the group shows its number (group 0: CURRENT STATUS DATA).</summary>
+    Public Function VeoTitle(ByVal intGroup As Integer) As String
+        Dim strBlock As String = "LABEL:VEO" & intGroup.ToString("00")
+        If Blocks.ContainsKey(strBlock) Then Return If(BlockAttribute(strBlock, "TITLE"), String.Empty)
+        Return If(intGroup = 0, "CURRENT STATUS DATA", "VEO GROUP " & intGroup)
+    End Function
+
+    Public Function VeoDescription(ByVal intGroup As Integer, ByVal intAttribute As Integer) As String
+        Return If(BlockAttribute("LABEL:VEO" & intGroup.ToString("00"), "ATT" & intAttribute), String.Empty)
+    End Function
+
+    Public Function VeoPoint(ByVal intGroup As Integer, ByVal intAttribute As Integer) As String
+        Dim strPoint As String = Nothing
+        If VeoPoints.TryGetValue("LABEL:VEO" & intGroup.ToString("00") & ":ATT" & intAttribute, strPoint) Then Return strPoint
+        Return "NOT DEFINED"
+    End Function
+
+    ''' <summary>
+    ''' A page of the older revision: the title, GROUP:n PAGE:p, one line per attribute (two-digit number, the point
+    ''' or NOT DEFINED, the description) and the page prompt, PG DOWN on page 1 and PG UP on page 2.
+    ''' </summary>
+    Public Function ViewEditPage(ByVal intGroup As Integer, ByVal intPage As Integer) As String
+        Dim sb As New StringBuilder(ChrW(27) & "[2J" & ChrW(27) & "[H" & VeoTitle(intGroup) & vbCrLf & "GROUP:" & intGroup & " PAGE:" & intPage & vbCrLf)
+        For intAttribute As Integer = intPage * 10 - 9 To intPage * 10
+            sb.Append(intAttribute.ToString("00") & "  " & VeoPoint(intGroup, intAttribute).PadRight(24) & " " & VeoDescription(intGroup, intAttribute) & vbCrLf)
+        Next
+        Return sb.ToString & If(intPage = 1, "PG DOWN FOR MORE", "PG UP FOR PREVIOUS") & vbCrLf
+    End Function
 
     Private Function Heading(ByVal strTitle As String) As String
         Return vbCrLf & strTitle & vbCrLf & DeviceLine & "  " & Now.ToString("MM/dd/yy HH:mm") & vbCrLf

@@ -1,0 +1,81 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Aldenor.Applications.Pm
+Imports Aldenor.Data
+Imports Aldenor.IO
+Imports Xunit
+
+''' <summary>
+''' Get Block Data to its end against the stand-in controller holding titled VEO labels: the VEO groups and the
+''' current status data (group 0) go into the .blk, on the current revision's screens and on the older revision's.
+''' </summary>
+Public Class VeoCollectionTests
+    Implements IDisposable
+
+    Private ReadOnly mvarAppPath As String = System.IO.Path.GetDirectoryName(GetType(VeoCollectionTests).Assembly.Location)
+    Private ReadOnly mvarDialogs As New List(Of String)
+    Private ReadOnly mvarGuard As New Timer With {.Interval = 500}
+    Private mvarTerminal As frmCommTerminal
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mvarGuard.Stop()
+        If mvarTerminal IsNot Nothing Then mvarTerminal.Hide()
+    End Sub
+
+    Private Shared Function Query(ByVal strBlk As String, ByVal strSql As String) As String()
+        Dim dbc As New SwDbConnection(SwDbNetProvider.AccessOleDb, "")
+        Dim strError As String = String.Empty
+        dbc.FileName = strBlk
+        Dim dt As DataTable = dbc.ExecuteDataTable(strSql, strError)
+        Assert.Equal("", strError)
+        Return dt.Rows.Cast(Of DataRow).Select(Function(dr) String.Join(" ", dr.ItemArray.Select(Function(o) o.ToString))).ToArray
+    End Function
+
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub GetBlockData_WritesTheVeoGroupsAndCurrentStatusDataIntoTheBlkFile(ByVal boolOlderRevision As Boolean)
+        ' An LCM has one VEO group besides its current status data (group 0).
+        Dim controller As New Nw8000Controller.Nw8000Controller With {.DeviceLine = "NET1:LCM01:LOCAL", .VeoGroupCount = 1, .OlderRevision = boolOlderRevision}
+        controller.Blocks.Clear()
+        controller.Blocks.Add("AI:OAT", {"VALUE=72.5", "UNITS=DEG F", "INPUT=NONE"})
+        controller.Blocks.Add("LABEL:VEO00", {"TITLE=PLANT STATUS", "ATT1=OUTSIDE AIR"})
+        controller.Blocks.Add("LABEL:VEO01", {"TITLE=AIR HANDLER 1", "VWLVL=1", "CHLVL=2", "ATT1=SUPPLY TEMP", "ATT12=TEMP UNITS"})
+        controller.VeoPoints.Clear()
+        controller.VeoPoints.Add("LABEL:VEO00:ATT1", "AI:OAT:VALUE")
+        controller.VeoPoints.Add("LABEL:VEO01:ATT1", "AI:OAT:VALUE")
+        controller.VeoPoints.Add("LABEL:VEO01:ATT12", "AI:OAT:UNITS")
+        Dim intPort As Integer = controller.Listen(0)
+
+        SwFile.ApplicationPathSet(mvarAppPath)
+        System.IO.File.WriteAllText(System.IO.Path.Combine(mvarAppPath, "Settings.ini"), "[Comm]" & vbCrLf & "TcpAddress=127.0.0.1:" & intPort & vbCrLf)
+        Dim strBlk As String = System.IO.Path.Combine(mvarAppPath, "Veo" & boolOlderRevision.ToString & ".blk")
+        System.IO.File.Copy(System.IO.Path.Combine(mvarAppPath, "Resources", "PM Comm Utility Collection Template.mdb"), strBlk, True)
+        mvarTerminal = New frmCommTerminal
+        mvarTerminal.Show()
+        mvarTerminal.SaveFileFullPath = strBlk
+        mvarTerminal.AdminCollectOnlyLabelBlocks = True
+        ' A message box would wait for a click: it is closed and its caption kept, so the test fails.
+        AddHandler mvarGuard.Tick, Sub()
+                                       For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+                                           If Not TypeOf f Is frmCommTerminal Then
+                                               mvarDialogs.Add(f.Text)
+                                               f.Close()
+                                           End If
+                                       Next
+                                   End Sub
+        mvarGuard.Start()
+
+        GetType(frmCommTerminal).GetMethod("btnGetBlockData_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mvarTerminal, {New Object, EventArgs.Empty})
+        controller.Stop()
+
+        Assert.Empty(mvarDialogs)
+        Assert.Equal({"0 0 0 PLANT STATUS", "1 1 2 AIR HANDLER 1"}, Query(strBlk, "SELECT VeoGroupNumber, ViewLevel, ChangeLevel, Title FROM VeoGroups ORDER BY VeoGroupNumber"))
+        Assert.Equal({"0 1 OUTSIDE AIR AI:OAT:VALUE", "1 1 SUPPLY TEMP AI:OAT:VALUE", "1 12 TEMP UNITS AI:OAT:UNITS"},
+                     Query(strBlk, "SELECT VeoGroupNumber, VeoAttributeNumber, Description, AttributeValue FROM VeoGroupAttributes WHERE AttributeValue <> 'NOT DEFINED' ORDER BY VeoGroupNumber, VeoAttributeNumber"))
+        Assert.Equal({"40"}, Query(strBlk, "SELECT COUNT(*) FROM VeoGroupAttributes"))
+        Assert.Equal({"True True"}, Query(strBlk, "SELECT IsVeoGroupsComplete, IsComplete FROM [Parameters]"))
+        Assert.True(mvarTerminal.IsVeoGroupsComplete)
+    End Sub
+
+End Class
