@@ -39,6 +39,8 @@ Public Class VeoCollectionTests
         Dim controller As New Nw8000Controller.Nw8000Controller With {.DeviceLine = "NET1:LCM01:LOCAL", .VeoGroupCount = 1, .OlderRevision = boolOlderRevision}
         controller.Blocks.Clear()
         controller.Blocks.Add("AI:OAT", {"VALUE=72.5", "UNITS=DEG F", "INPUT=NONE"})
+        ' A block type beyond AI, AO, DI, DO and LABEL in the block list (only LABEL blocks are read).
+        controller.Blocks.Add("TREND:LOG1", {"NOFIN=1", "INP1=AI:OAT:VALUE"})
         controller.Blocks.Add("LABEL:VEO00", {"TITLE=PLANT STATUS", "ATT1=OUTSIDE AIR"})
         controller.Blocks.Add("LABEL:VEO01", {"TITLE=AIR HANDLER 1", "VWLVL=1", "CHLVL=2", "ATT1=SUPPLY TEMP", "ATT12=TEMP UNITS"})
         controller.VeoPoints.Clear()

@@ -1,15 +1,70 @@
 -- Schema and rows of "GCM Standard Blocks.mdb" as a SQLite file (the Access file is not in the repo).
 CREATE TABLE GCM_StandardBlocks (BlockType TEXT PRIMARY KEY, Description TEXT);
+-- AttributeType as the code reads it: I input, O output, P parameter. Numbered attributes run as far as the code reads
+-- them (LABEL ATT0..ATT20, ZONE2 UI 1..8, TREND inputs 1..4); counts the code takes from the block (NUMAI, AVS, NSTGS ...) get 1..8.
 CREATE TABLE GCM_StandardAttributes (BlockType TEXT, AttributeName TEXT, AttributeType TEXT, Description TEXT);
 CREATE TABLE MZ_OutputAttributes (BlockType TEXT, AttributeName TEXT);
 CREATE TABLE Pem_OutputAttributes (BlockType TEXT, AttributeName TEXT);
 CREATE VIEW qryGCM_StandardBlocks AS SELECT * FROM GCM_StandardBlocks;
 CREATE VIEW qryGCM_StandardAttributes AS SELECT BlockType || ':' || AttributeName AS LookupKey, * FROM GCM_StandardAttributes;
-INSERT INTO GCM_StandardBlocks VALUES ('AI', 'Analog Input'), ('AO', 'Analog Output'), ('DI', 'Digital Input'), ('DO', 'Digital Output'), ('LABEL', 'Label');
-INSERT INTO GCM_StandardAttributes VALUES
- ('AI', 'VALUE', 'NUMBER', 'Present value'), ('AI', 'UNITS', 'TEXT', 'Units'), ('AI', 'INPUT', 'POINTER', 'Input point'),
- ('AO', 'VALUE', 'NUMBER', 'Present value'), ('AO', 'UNITS', 'TEXT', 'Units'), ('AO', 'INPUT', 'POINTER', 'Source'),
- ('DI', 'VALUE', 'STATE', 'Present state'), ('DI', 'INPUT', 'POINTER', 'Input point'),
- ('DO', 'VALUE', 'STATE', 'Present state'), ('DO', 'INPUT', 'POINTER', 'Source'),
- ('LABEL', 'TITLE', 'TEXT', 'Title'), ('LABEL', 'MESSG', 'TEXT', 'Message'), ('LABEL', 'VWLVL', 'NUMBER', 'View level'), ('LABEL', 'CHLVL', 'NUMBER', 'Change level'),
- ('LABEL', 'ATT0', 'TEXT', 'VEO attribute 0'), ('LABEL', 'ATT1', 'TEXT', 'VEO attribute 1'), ('LABEL', 'ATT2', 'TEXT', 'VEO attribute 2'), ('LABEL', 'ATT3', 'TEXT', 'VEO attribute 3'), ('LABEL', 'ATT4', 'TEXT', 'VEO attribute 4'), ('LABEL', 'ATT5', 'TEXT', 'VEO attribute 5'), ('LABEL', 'ATT6', 'TEXT', 'VEO attribute 6'), ('LABEL', 'ATT7', 'TEXT', 'VEO attribute 7'), ('LABEL', 'ATT8', 'TEXT', 'VEO attribute 8'), ('LABEL', 'ATT9', 'TEXT', 'VEO attribute 9'), ('LABEL', 'ATT10', 'TEXT', 'VEO attribute 10'), ('LABEL', 'ATT11', 'TEXT', 'VEO attribute 11'), ('LABEL', 'ATT12', 'TEXT', 'VEO attribute 12'), ('LABEL', 'ATT13', 'TEXT', 'VEO attribute 13'), ('LABEL', 'ATT14', 'TEXT', 'VEO attribute 14'), ('LABEL', 'ATT15', 'TEXT', 'VEO attribute 15'), ('LABEL', 'ATT16', 'TEXT', 'VEO attribute 16'), ('LABEL', 'ATT17', 'TEXT', 'VEO attribute 17'), ('LABEL', 'ATT18', 'TEXT', 'VEO attribute 18'), ('LABEL', 'ATT19', 'TEXT', 'VEO attribute 19'), ('LABEL', 'ATT20', 'TEXT', 'VEO attribute 20');
+INSERT INTO GCM_StandardBlocks VALUES
+ ('AI', 'Analog Input'), ('AO', 'Analog Output'), ('DI', 'Digital Input'), ('DO', 'Digital Output'), ('LABEL', 'Label'), ('APT', NULL), ('DPT', NULL), ('OSS', NULL),
+ ('HOLI', NULL), ('SCHED', NULL), ('WEEK', NULL), ('DAILY', NULL), ('TREND', NULL), ('SNET', NULL), ('SGCM', NULL), ('SGRP2', NULL),
+ ('RNET', NULL), ('RLCM', NULL), ('POLL', NULL), ('ALARM', NULL), ('BTUH', NULL), ('CALEN', NULL), ('COS', NULL), ('DCC', NULL),
+ ('DEGDA', NULL), ('DELAY', NULL), ('EDL', NULL), ('ENTHL', NULL), ('FLOW', NULL), ('HILO', NULL), ('LIMIT', NULL), ('LOGIC', NULL),
+ ('LOOP', NULL), ('MATH', NULL), ('MTR', NULL), ('PWM', NULL), ('RAMP', NULL), ('RESET', NULL), ('SEQ', NULL), ('SLECT', NULL),
+ ('TOTAL', NULL), ('TSTAT', NULL), ('ZONE2', NULL), ('FLO2', NULL), ('LIM', NULL), ('MN', NULL), ('MNFLO', NULL), ('SIM', NULL),
+ ('PEM1', NULL);
+INSERT INTO GCM_StandardAttributes (BlockType, AttributeName, AttributeType) VALUES
+ ('AI', 'VALUE', 'O'), ('AI', 'UNITS', 'P'), ('AI', 'INPUT', 'I'), ('AO', 'VALUE', 'O'), ('AO', 'UNITS', 'P'), ('AO', 'INPUT', 'I'), ('DI', 'VALUE', 'O'), ('DI', 'INPUT', 'I'),
+ ('DO', 'VALUE', 'O'), ('DO', 'INPUT', 'I'), ('LABEL', 'TITLE', 'P'), ('LABEL', 'MESSG', 'P'), ('LABEL', 'VWLVL', 'P'), ('LABEL', 'CHLVL', 'P'), ('LABEL', 'ATT0', 'P'), ('LABEL', 'ATT1', 'P'),
+ ('LABEL', 'ATT2', 'P'), ('LABEL', 'ATT3', 'P'), ('LABEL', 'ATT4', 'P'), ('LABEL', 'ATT5', 'P'), ('LABEL', 'ATT6', 'P'), ('LABEL', 'ATT7', 'P'), ('LABEL', 'ATT8', 'P'), ('LABEL', 'ATT9', 'P'),
+ ('LABEL', 'ATT10', 'P'), ('LABEL', 'ATT11', 'P'), ('LABEL', 'ATT12', 'P'), ('LABEL', 'ATT13', 'P'), ('LABEL', 'ATT14', 'P'), ('LABEL', 'ATT15', 'P'), ('LABEL', 'ATT16', 'P'), ('LABEL', 'ATT17', 'P'),
+ ('LABEL', 'ATT18', 'P'), ('LABEL', 'ATT19', 'P'), ('LABEL', 'ATT20', 'P'), ('APT', 'AINP', 'I'), ('APT', 'DFTAV', 'P'), ('APT', 'UNITS', 'P'), ('DPT', 'DINP', 'I'), ('DPT', 'DFTDV', 'P'),
+ ('WEEK', 'ACTDA', 'P'), ('WEEK', 'ONTIM', 'P'), ('WEEK', 'OFTIM', 'P'), ('WEEK', 'HONTI', 'P'), ('WEEK', 'HOFTI', 'P'), ('DAILY', 'ONTIM', 'P'), ('DAILY', 'OFTIM', 'P'), ('SCHED', '1ONTM', 'P'),
+ ('SCHED', '2ONTM', 'P'), ('SCHED', '3ONTM', 'P'), ('SCHED', '4ONTM', 'P'), ('SCHED', '1OFTM', 'P'), ('SCHED', '2OFTM', 'P'), ('SCHED', '3OFTM', 'P'), ('SCHED', '4OFTM', 'P'), ('SCHED', '1AOUT', 'P'),
+ ('SCHED', '2AOUT', 'P'), ('SCHED', '3AOUT', 'P'), ('SCHED', '4AOUT', 'P'), ('SCHED', 'ACTD1', 'P'), ('SCHED', 'ACTD2', 'P'), ('SCHED', 'ACTD3', 'P'), ('SCHED', 'ACTD4', 'P'), ('SCHED', 'ACTH1', 'P'),
+ ('SCHED', 'ACTH2', 'P'), ('SCHED', 'ACTH3', 'P'), ('SCHED', 'ACTH4', 'P'), ('HOLI', '1ONDA', 'P'), ('HOLI', '2ONDA', 'P'), ('HOLI', '3ONDA', 'P'), ('HOLI', '4ONDA', 'P'), ('HOLI', '1OFDA', 'P'),
+ ('HOLI', '2OFDA', 'P'), ('HOLI', '3OFDA', 'P'), ('HOLI', '4OFDA', 'P'), ('HOLI', '1ONTM', 'P'), ('HOLI', '2ONTM', 'P'), ('HOLI', '3ONTM', 'P'), ('HOLI', '4ONTM', 'P'), ('HOLI', '1OFTM', 'P'),
+ ('HOLI', '2OFTM', 'P'), ('HOLI', '3OFTM', 'P'), ('HOLI', '4OFTM', 'P'), ('HOLI', '1AOUT', 'P'), ('HOLI', '2AOUT', 'P'), ('HOLI', '3AOUT', 'P'), ('HOLI', '4AOUT', 'P'), ('TREND', 'TITLE', 'P'),
+ ('TREND', 'NOFIN', 'P'), ('TREND', 'SMPLS', 'P'), ('TREND', 'SMODE', 'P'), ('TREND', 'SRHRS', 'P'), ('TREND', 'SRMIN', 'P'), ('TREND', 'SSSTI', 'P'), ('TREND', 'START', 'P'), ('TREND', 'STOP', 'P'),
+ ('TREND', 'TMODE', 'P'), ('TREND', 'INTY1', 'P'), ('TREND', 'INTY2', 'P'), ('TREND', 'INTY3', 'P'), ('TREND', 'INTY4', 'P'), ('TREND', 'INP1', 'I'), ('TREND', 'INP2', 'I'), ('TREND', 'INP3', 'I'),
+ ('TREND', 'INP4', 'I'), ('SNET', 'AVS', 'P'), ('SNET', 'DVS', 'P'), ('SNET', 'UPTIM', 'P'), ('SNET', 'AIN1', 'I'), ('SNET', 'AIN2', 'I'), ('SNET', 'AIN3', 'I'), ('SNET', 'AIN4', 'I'),
+ ('SNET', 'AIN5', 'I'), ('SNET', 'AIN6', 'I'), ('SNET', 'AIN7', 'I'), ('SNET', 'AIN8', 'I'), ('SNET', 'DIN1', 'I'), ('SNET', 'DIN2', 'I'), ('SNET', 'DIN3', 'I'), ('SNET', 'DIN4', 'I'),
+ ('SNET', 'DIN5', 'I'), ('SNET', 'DIN6', 'I'), ('SNET', 'DIN7', 'I'), ('SNET', 'DIN8', 'I'), ('SGCM', 'AVS', 'P'), ('SGCM', 'DVS', 'P'), ('SGCM', 'UPTIM', 'P'), ('SGCM', 'AIN1', 'I'),
+ ('SGCM', 'AIN2', 'I'), ('SGCM', 'AIN3', 'I'), ('SGCM', 'AIN4', 'I'), ('SGCM', 'AIN5', 'I'), ('SGCM', 'AIN6', 'I'), ('SGCM', 'AIN7', 'I'), ('SGCM', 'AIN8', 'I'), ('SGCM', 'DIN1', 'I'),
+ ('SGCM', 'DIN2', 'I'), ('SGCM', 'DIN3', 'I'), ('SGCM', 'DIN4', 'I'), ('SGCM', 'DIN5', 'I'), ('SGCM', 'DIN6', 'I'), ('SGCM', 'DIN7', 'I'), ('SGCM', 'DIN8', 'I'), ('RNET', 'GCNUM', 'P'),
+ ('RNET', 'DATYP', 'P'), ('RNET', 'AVNUM', 'P'), ('RNET', 'DVNUM', 'P'), ('RLCM', 'LCM', 'P'), ('RLCM', 'DATYP', 'P'), ('RLCM', 'AVNUM', 'P'), ('RLCM', 'DVNUM', 'P'), ('RLCM', 'AV', 'O'),
+ ('RLCM', 'DV', 'O'), ('POLL', 'DATYP', 'P'), ('POLL', 'NAME', 'P'), ('POLL', 'NOADD', 'P'), ('MTR', 'MESSG', 'P'), ('COS', 'MESSG', 'P'), ('ALARM', 'MESSG', 'P'), ('ENTHL', 'IUNIT', 'P'),
+ ('SLECT', 'DATYP', 'P'), ('SLECT', 'AINP1', 'I'), ('SLECT', 'AINP2', 'I'), ('SLECT', 'DINP1', 'I'), ('SLECT', 'DINP2', 'I'), ('SLECT', 'AV', 'O'), ('SLECT', 'DV', 'O'), ('LOGIC', 'INOUT', 'P'),
+ ('LOGIC', 'INVT1', 'P'), ('LOGIC', 'INVT2', 'P'), ('LOGIC', 'INVT3', 'P'), ('LOGIC', 'INVT4', 'P'), ('LOGIC', 'INVT5', 'P'), ('LOGIC', 'INVT6', 'P'), ('LOGIC', 'INVT7', 'P'), ('LOGIC', 'INVT8', 'P'),
+ ('LOGIC', 'DINP1', 'I'), ('LOGIC', 'DINP2', 'I'), ('LOGIC', 'DINP3', 'I'), ('LOGIC', 'DINP4', 'I'), ('LOGIC', 'DINP5', 'I'), ('LOGIC', 'DINP6', 'I'), ('LOGIC', 'DINP7', 'I'), ('LOGIC', 'DINP8', 'I'),
+ ('FLO2', 'RSPEN', 'P'), ('FLO2', 'REMSP', 'O'), ('LIM', 'NUMAI', 'P'), ('LIM', 'NUMDI', 'P'), ('LIM', 'NUMAV', 'P'), ('LIM', 'NUMDV', 'P'), ('LIM', 'NUMRO', 'P'), ('LIM', 'NUMOV', 'P'),
+ ('LIM', 'AIN1', 'I'), ('LIM', 'AIN2', 'I'), ('LIM', 'AIN3', 'I'), ('LIM', 'AIN4', 'I'), ('LIM', 'AIN5', 'I'), ('LIM', 'AIN6', 'I'), ('LIM', 'AIN7', 'I'), ('LIM', 'AIN8', 'I'),
+ ('LIM', 'DIN1', 'I'), ('LIM', 'DIN2', 'I'), ('LIM', 'DIN3', 'I'), ('LIM', 'DIN4', 'I'), ('LIM', 'DIN5', 'I'), ('LIM', 'DIN6', 'I'), ('LIM', 'DIN7', 'I'), ('LIM', 'DIN8', 'I'),
+ ('LIM', 'AV1', 'O'), ('LIM', 'AV2', 'O'), ('LIM', 'AV3', 'O'), ('LIM', 'AV4', 'O'), ('LIM', 'AV5', 'O'), ('LIM', 'AV6', 'O'), ('LIM', 'AV7', 'O'), ('LIM', 'AV8', 'O'),
+ ('LIM', 'DV1', 'O'), ('LIM', 'DV2', 'O'), ('LIM', 'DV3', 'O'), ('LIM', 'DV4', 'O'), ('LIM', 'DV5', 'O'), ('LIM', 'DV6', 'O'), ('LIM', 'DV7', 'O'), ('LIM', 'DV8', 'O'),
+ ('LIM', 'RO1', 'O'), ('LIM', 'RO2', 'O'), ('LIM', 'RO3', 'O'), ('LIM', 'RO4', 'O'), ('LIM', 'RO5', 'O'), ('LIM', 'RO6', 'O'), ('LIM', 'RO7', 'O'), ('LIM', 'RO8', 'O'),
+ ('LIM', 'OV1', 'O'), ('LIM', 'OV2', 'O'), ('LIM', 'OV3', 'O'), ('LIM', 'OV4', 'O'), ('LIM', 'OV5', 'O'), ('LIM', 'OV6', 'O'), ('LIM', 'OV7', 'O'), ('LIM', 'OV8', 'O'),
+ ('MN', 'NUMAI', 'P'), ('MN', 'NUMDI', 'P'), ('MN', 'NUMAO', 'P'), ('MN', 'NUMDO', 'P'), ('MN', 'AIN1', 'I'), ('MN', 'AIN2', 'I'), ('MN', 'AIN3', 'I'), ('MN', 'AIN4', 'I'),
+ ('MN', 'AIN5', 'I'), ('MN', 'AIN6', 'I'), ('MN', 'AIN7', 'I'), ('MN', 'AIN8', 'I'), ('MN', 'DIN1', 'I'), ('MN', 'DIN2', 'I'), ('MN', 'DIN3', 'I'), ('MN', 'DIN4', 'I'),
+ ('MN', 'DIN5', 'I'), ('MN', 'DIN6', 'I'), ('MN', 'DIN7', 'I'), ('MN', 'DIN8', 'I'), ('MN', 'AV1', 'O'), ('MN', 'AV2', 'O'), ('MN', 'AV3', 'O'), ('MN', 'AV4', 'O'),
+ ('MN', 'AV5', 'O'), ('MN', 'AV6', 'O'), ('MN', 'AV7', 'O'), ('MN', 'AV8', 'O'), ('MN', 'DV1', 'O'), ('MN', 'DV2', 'O'), ('MN', 'DV3', 'O'), ('MN', 'DV4', 'O'),
+ ('MN', 'DV5', 'O'), ('MN', 'DV6', 'O'), ('MN', 'DV7', 'O'), ('MN', 'DV8', 'O'), ('SEQ', 'NSTGS', 'P'), ('SEQ', 'ON1', 'P'), ('SEQ', 'ON2', 'P'), ('SEQ', 'ON3', 'P'),
+ ('SEQ', 'ON4', 'P'), ('SEQ', 'ON5', 'P'), ('SEQ', 'ON6', 'P'), ('SEQ', 'ON7', 'P'), ('SEQ', 'ON8', 'P'), ('SEQ', 'OFF1', 'P'), ('SEQ', 'OFF2', 'P'), ('SEQ', 'OFF3', 'P'),
+ ('SEQ', 'OFF4', 'P'), ('SEQ', 'OFF5', 'P'), ('SEQ', 'OFF6', 'P'), ('SEQ', 'OFF7', 'P'), ('SEQ', 'OFF8', 'P'), ('SEQ', 'DV1', 'O'), ('SEQ', 'DV2', 'O'), ('SEQ', 'DV3', 'O'),
+ ('SEQ', 'DV4', 'O'), ('SEQ', 'DV5', 'O'), ('SEQ', 'DV6', 'O'), ('SEQ', 'DV7', 'O'), ('SEQ', 'DV8', 'O'), ('SIM', 'TYPE', 'P'), ('SIM', 'NUMAI', 'P'), ('SIM', 'NUMDI', 'P'),
+ ('SIM', 'NUMAO', 'P'), ('SIM', 'NUMDO', 'P'), ('SIM', 'DATA1', 'P'), ('SIM', 'DATA2', 'P'), ('SIM', 'DATA3', 'P'), ('SIM', 'DATA4', 'P'), ('SIM', 'AIN1', 'I'), ('SIM', 'AIN2', 'I'),
+ ('SIM', 'AIN3', 'I'), ('SIM', 'AIN4', 'I'), ('SIM', 'AIN5', 'I'), ('SIM', 'AIN6', 'I'), ('SIM', 'AIN7', 'I'), ('SIM', 'AIN8', 'I'), ('SIM', 'DIN1', 'I'), ('SIM', 'DIN2', 'I'),
+ ('SIM', 'DIN3', 'I'), ('SIM', 'DIN4', 'I'), ('SIM', 'DIN5', 'I'), ('SIM', 'DIN6', 'I'), ('SIM', 'DIN7', 'I'), ('SIM', 'DIN8', 'I'), ('SIM', 'AV1', 'O'), ('SIM', 'AV2', 'O'),
+ ('SIM', 'AV3', 'O'), ('SIM', 'AV4', 'O'), ('SIM', 'AV5', 'O'), ('SIM', 'AV6', 'O'), ('SIM', 'AV7', 'O'), ('SIM', 'AV8', 'O'), ('SIM', 'DV1', 'O'), ('SIM', 'DV2', 'O'),
+ ('SIM', 'DV3', 'O'), ('SIM', 'DV4', 'O'), ('SIM', 'DV5', 'O'), ('SIM', 'DV6', 'O'), ('SIM', 'DV7', 'O'), ('SIM', 'DV8', 'O'), ('SIM', 'UDV1', 'O'), ('SIM', 'UDV2', 'O'),
+ ('SIM', 'UDV3', 'O'), ('SIM', 'UDV4', 'O'), ('SIM', 'UDV5', 'O'), ('SIM', 'UDV6', 'O'), ('SIM', 'UDV7', 'O'), ('SIM', 'UDV8', 'O'), ('ZONE2', 'NUMAI', 'P'), ('ZONE2', 'NUMDI', 'P'),
+ ('ZONE2', 'NUMAV', 'P'), ('ZONE2', 'NUMDV', 'P'), ('ZONE2', 'TYUI1', 'P'), ('ZONE2', 'TYUI2', 'P'), ('ZONE2', 'TYUI3', 'P'), ('ZONE2', 'TYUI4', 'P'), ('ZONE2', 'TYUI5', 'P'), ('ZONE2', 'TYUI6', 'P'),
+ ('ZONE2', 'TYUI7', 'P'), ('ZONE2', 'TYUI8', 'P'), ('ZONE2', 'AIN1', 'I'), ('ZONE2', 'AIN2', 'I'), ('ZONE2', 'AIN3', 'I'), ('ZONE2', 'AIN4', 'I'), ('ZONE2', 'AIN5', 'I'), ('ZONE2', 'AIN6', 'I'),
+ ('ZONE2', 'AIN7', 'I'), ('ZONE2', 'AIN8', 'I'), ('ZONE2', 'DIN1', 'I'), ('ZONE2', 'DIN2', 'I'), ('ZONE2', 'DIN3', 'I'), ('ZONE2', 'DIN4', 'I'), ('ZONE2', 'DIN5', 'I'), ('ZONE2', 'DIN6', 'I'),
+ ('ZONE2', 'DIN7', 'I'), ('ZONE2', 'DIN8', 'I'), ('ZONE2', 'AV1', 'O'), ('ZONE2', 'AV2', 'O'), ('ZONE2', 'AV3', 'O'), ('ZONE2', 'AV4', 'O'), ('ZONE2', 'AV5', 'O'), ('ZONE2', 'AV6', 'O'),
+ ('ZONE2', 'AV7', 'O'), ('ZONE2', 'AV8', 'O'), ('ZONE2', 'DV1', 'O'), ('ZONE2', 'DV2', 'O'), ('ZONE2', 'DV3', 'O'), ('ZONE2', 'DV4', 'O'), ('ZONE2', 'DV5', 'O'), ('ZONE2', 'DV6', 'O'),
+ ('ZONE2', 'DV7', 'O'), ('ZONE2', 'DV8', 'O'), ('ZONE2', 'UIAV1', 'O'), ('ZONE2', 'UIAV2', 'O'), ('ZONE2', 'UIAV3', 'O'), ('ZONE2', 'UIAV4', 'O'), ('ZONE2', 'UIAV5', 'O'), ('ZONE2', 'UIAV6', 'O'),
+ ('ZONE2', 'UIAV7', 'O'), ('ZONE2', 'UIAV8', 'O'), ('ZONE2', 'UIDV1', 'O'), ('ZONE2', 'UIDV2', 'O'), ('ZONE2', 'UIDV3', 'O'), ('ZONE2', 'UIDV4', 'O'), ('ZONE2', 'UIDV5', 'O'), ('ZONE2', 'UIDV6', 'O'),
+ ('ZONE2', 'UIDV7', 'O'), ('ZONE2', 'UIDV8', 'O');
