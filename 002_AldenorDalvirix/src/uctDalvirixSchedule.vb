@@ -233,6 +233,15 @@ Public Class uctDalvirixSchedule
             AddHandler dgv.SelectionChanged, AddressOf Me.dgv_SelectionChanged
             AddHandler dgv.CellClick, AddressOf dgv_CellClick
             AddHandler dgv.RowsAdded, AddressOf dgv_RowsAdded
+            ' Mono's grid raises neither RowsAdded nor DataBindingComplete for a row added to the
+            ' bound table, so there the list's own event runs the same two handlers.
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then
+                AddHandler bsScheduleData.ListChanged, Sub(sender As Object, e As System.ComponentModel.ListChangedEventArgs)
+                                                           If e.ListChangedType <> System.ComponentModel.ListChangedType.ItemAdded Then Exit Sub
+                                                           dgv_RowsAdded(dgv, New DataGridViewRowsAddedEventArgs(e.NewIndex, 1))
+                                                           dgv_DataBindingComplete(dgv, e)
+                                                       End Sub
+            End If
         End If
     End Sub
 

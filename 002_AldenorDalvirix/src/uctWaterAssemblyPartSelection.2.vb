@@ -336,6 +336,7 @@ Partial Public Class uctWaterAssemblyPartSelection
         objCell.Value = strNewValue
       End If
 
+      dgvValves.ClearSelection()
       objCell.Selected = True
       Exit For
     Next

@@ -732,7 +732,12 @@ Public Class SwFile
                 Return "The file does not exist"
             End If
             ' In .NET Framework, Process.Start with a file name goes through the shell, so
-            ' documents open in their associated program.
+            ' documents open in their associated program. Mono does not hand a document on:
+            ' there "\" becomes "/" and xdg-open gets the document.
+            If Path.DirectorySeparatorChar = "/"c Then
+                strFileName = strFileName.Replace("\", "/")
+                If Not strFileName.EndsWith(".exe", StringComparison.OrdinalIgnoreCase) Then strArguments = """" & strFileName & """" : strFileName = "xdg-open"
+            End If
             Process.Start(strFileName, strArguments)
             Return String.Empty
         Catch ex As Exception
@@ -967,6 +972,13 @@ Public Class SwFile
             ' Only the second character is tested, so the first is returned upper-cased even if it
             ' is not a letter. FileSpecHasDriveLetter adds the letter check.
             Return UCase(Left(strFileSpec, 1))
+        ElseIf Left(strFileSpec, 1) = "/" Then
+            ' A Unix path has no drive letter: its disk is the longest mount point that holds it.
+            Dim strRoot As String = "/"
+            For Each objDrive As System.IO.DriveInfo In System.IO.DriveInfo.GetDrives()
+                If (strFileSpec.Replace("\", "/") & "/").StartsWith(objDrive.Name.TrimEnd("/"c) & "/") AndAlso objDrive.Name.Length > strRoot.Length Then strRoot = objDrive.Name
+            Next
+            Return strRoot
         Else
             Return ""
         End If
@@ -1956,8 +1968,12 @@ Public Class SwFile
 
     Public Shared Function ShowPdfFile(ByVal strPdfFileNameFullPath As String) As String
         Try
-            ' fire up Foxit or whatever PDF reader is installed on machine
-            Process.Start(strPdfFileNameFullPath)
+            ' fire up Foxit or whatever PDF reader is installed on machine (under Mono through xdg-open)
+            If Path.DirectorySeparatorChar = "/"c Then
+                Process.Start("xdg-open", """" & strPdfFileNameFullPath.Replace("\", "/") & """")
+            Else
+                Process.Start(strPdfFileNameFullPath)
+            End If
         Catch ex As Exception
             Return ex.Message
         End Try
