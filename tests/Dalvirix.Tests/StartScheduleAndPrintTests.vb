@@ -72,4 +72,130 @@ Public Class StartScheduleAndPrintTests
         End Using
     End Sub
 
+    ' A stand-in for xdg-open first on PATH that writes what it gets into xdg-open.log.
+    Private Shared Function FakeXdgOpen() As String
+        Dim strBin As String = Path.Combine(mstrFolder, "fakebin")
+        Directory.CreateDirectory(strBin)
+        Dim strLog As String = Path.Combine(strBin, "xdg-open.log")
+        File.Delete(strLog)
+        File.WriteAllText(Path.Combine(strBin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$@"" >> '" & strLog & "'" & vbLf)
+        Process.Start("chmod", "+x """ & Path.Combine(strBin, "xdg-open") & """").WaitForExit()
+        If Not Environment.GetEnvironmentVariable("PATH").StartsWith(strBin) Then Environment.SetEnvironmentVariable("PATH", strBin & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Return strLog
+    End Function
+
+    Private Shared Function WaitForFile(ByVal strFile As String) As String
+        Dim dtmUntil As Date = Now.AddSeconds(10)
+        Do While Not File.Exists(strFile) AndAlso Now < dtmUntil
+            Threading.Thread.Sleep(100)
+        Loop
+        Return File.ReadAllText(strFile)
+    End Function
+
+    Private Shared Function FindMenuItem(ByVal items As ToolStripItemCollection, ByVal strName As String) As ToolStripMenuItem
+        For Each item As ToolStripMenuItem In items.OfType(Of ToolStripMenuItem)()
+            If item.Name = strName Then Return item
+            Dim found As ToolStripMenuItem = FindMenuItem(item.DropDownItems, strName)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    Private Shared Sub ClickMenu(ByVal frm As Form, ByVal strName As String)
+        FindMenuItem(FindControl(Of MenuStrip)(frm, "mnuStripParent").Items, strName).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    <Fact>
+    Public Sub EditingARowSelectsItsOwnValveAgain()
+        CreateGlobals("")
+        Using frm As New frmValveSizer
+            frm.Initialize()
+            frm.Show()
+            Dim selector As uctWaterAssemblyPartSelection = frm.WaterAssemblyPartSelector
+            ChooseWaterValve(selector, "B225")
+            selector.ScheduleManager.AddWaterValveToSchedule(selector)
+            ChooseWaterValve(selector, "B217")
+            Dim dgv As DataGridView = FindControl(Of DataGridView)(selector.ScheduleManager, "dgvScheduleWater")
+            selector.ScheduleManager.dgv_CellClick(dgv, New DataGridViewCellEventArgs(dgv.Columns("Edit").Index, 0))
+            Application.DoEvents()
+            Assert.Equal("B225", selector.SelectedValveMfgPartNumber)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PrintShowsTheReportAndHandsItToTheBrowser()
+        CreateGlobals("[CustomerData]" & vbCrLf & "CustomerCompany=Try 23 Inc" & vbCrLf)
+        Dim strLog As String = FakeXdgOpen()
+        Using frm As New frmValveSizer
+            frm.Initialize()
+            frm.Show()
+            Dim selector As uctWaterAssemblyPartSelection = frm.WaterAssemblyPartSelector
+            ChooseWaterValve(selector, "B220")
+            selector.ScheduleManager.AddWaterValveToSchedule(selector)
+            ClickMenu(frm, "mnuFilePrint")
+            Dim preview As Form = Application.OpenForms.Cast(Of Form).First(Function(f) TypeOf f Is frmReportPreview)
+            Dim view As ReportView = preview.Controls.OfType(Of ReportView)().First()
+            ' The labels come from their translations, not their keys.
+            Assert.Contains("Company:", view.Text)
+            Assert.Contains("Try 23 Inc", view.Text)
+            Assert.DoesNotContain("lblCustomerCompany", view.Text)
+            Assert.Contains("B220+LF24-SR", view.Text)
+            FindControl(Of Button)(preview, "btnPrint").PerformClick()
+            Dim strFile As String = WaitForFile(strLog).Trim()
+            Assert.Equal(view.DocumentText, File.ReadAllText(strFile))
+            preview.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HelpMenuHandsTheDocumentToXdgOpen()
+        CreateGlobals("")
+        Dim strLog As String = FakeXdgOpen()
+        Directory.CreateDirectory(Path.Combine(mstrFolder, "Resources", "Help"))
+        Dim strPdf As String = Path.Combine(mstrFolder, "Resources", "Help", "SelectPro_Instructions.pdf")
+        File.WriteAllText(strPdf, "%PDF-1.4")
+        Using frm As New frmValveSizer
+            frm.Initialize()
+            ClickMenu(frm, "mnuHelpInstructions")
+            Assert.Equal(strPdf, WaitForFile(strLog).Trim())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DamperSizeAndRatingChooseActuatorsWithEnoughTorque()
+        CreateGlobals("")
+        Using frm As New frmValveSizer
+            frm.Initialize()
+            frm.Show()
+            FindMenuItem(FindControl(Of MenuStrip)(frm, "mnuStripParent").Items, "mnuPartsDamperActuator").Checked = True
+            Application.DoEvents()
+            Dim selector As uctDamperActuatorPartSelection = frm.DamperActuatorPartSelector
+            ' 24" x 24" is 4 sq ft; at 20 in-lb per sq ft it needs 80 in-lb, which only the 133 in-lb actuators give.
+            FindControl(Of TextBox)(selector, "txtWidth").Text = "24"
+            FindControl(Of TextBox)(selector, "txtHeight").Text = "24"
+            FindControl(Of TextBox)(selector, "txtAirFlowCFM").Text = "2000"
+            FindControl(Of TextBox)(selector, "txtMfrTorqueRating").Text = "20"
+            Dim dgv As DataGridView = FindControl(Of DataGridView)(selector, "dgvDamperActuators")
+            Assert.Equal(New String() {"AF24", "AF24-SR"}, dgv.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("MfgPartNumber").Value.ToString()).ToArray())
+            dgv.Rows(1).Selected = True
+            FindControl(Of Button)(selector, "btnAddToSchedule").PerformClick()
+            Dim row As DataRow = selector.ScheduleManager.GetDataRows(ScheduleTableName.DamperActuator).Single()
+            Assert.Equal("AF24-SR", row("ActuatorMfgPartNumber").ToString())
+            Assert.Equal("4", row("ActuatorDamperArea").ToString())
+            Assert.Equal("500", row("FPM").ToString())
+            Assert.Equal("80", row("Torque").ToString())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheShippedSettingsLeaveRegionAndLanguageToTheFirstRun()
+        CreateGlobals("")
+        Dim strIni As String = Path.Combine(mstrFolder, "Shipped PSST.ini")
+        File.Copy(Path.Combine(mstrFolder, "..", "..", "..", "..", "010_AldenorDalvirix", "src", "Dalvirix PSST.ini"), strIni, True)
+        Dim globals As New DalvirixGlobals(DalvirixGlobals.ApplicationLocale.Windows, False, strIni, DalvirixGlobals.Current.DalvirixConnection)
+        Assert.Equal(DalvirixRegion.Unknown, globals.Region)
+        Assert.Equal(DalvirixLanguage.Unknown, globals.Language)
+    End Sub
+
 End Class
