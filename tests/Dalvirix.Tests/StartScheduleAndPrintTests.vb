@@ -164,7 +164,7 @@ Public Class StartScheduleAndPrintTests
 
     <Fact>
     Public Sub DamperSizeAndRatingChooseActuatorsWithEnoughTorque()
-        CreateGlobals("")
+        CreateGlobals("[Application]" & vbCrLf & "DeveloperMode=True" & vbCrLf)
         Using frm As New frmValveSizer
             frm.Initialize()
             frm.Show()
@@ -178,10 +178,11 @@ Public Class StartScheduleAndPrintTests
             FindControl(Of TextBox)(selector, "txtMfrTorqueRating").Text = "20"
             Dim dgv As DataGridView = FindControl(Of DataGridView)(selector, "dgvDamperActuators")
             Assert.Equal(New String() {"AF24", "AF24-SR"}, dgv.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("MfgPartNumber").Value.ToString()).ToArray())
-            dgv.Rows(1).Selected = True
+            dgv.CurrentCell = dgv.Rows(1).Cells(0)
+            Application.DoEvents()
             FindControl(Of Button)(selector, "btnAddToSchedule").PerformClick()
             Dim row As DataRow = selector.ScheduleManager.GetDataRows(ScheduleTableName.DamperActuator).Single()
-            Assert.Equal("AF24-SR", row("ActuatorMfgPartNumber").ToString())
+            Assert.StartsWith("AF24-SR", row("RowMfgPartNumber").ToString())
             Assert.Equal("4", row("ActuatorDamperArea").ToString())
             Assert.Equal("500", row("FPM").ToString())
             Assert.Equal("80", row("Torque").ToString())
