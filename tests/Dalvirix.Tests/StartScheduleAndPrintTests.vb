@@ -199,4 +199,96 @@ Public Class StartScheduleAndPrintTests
         Assert.Equal(DalvirixLanguage.Unknown, globals.Language)
     End Sub
 
+    ' Serves the given files (by URL path, query left out) on the loopback address the test's App.config names.
+    Private Class LoopbackFiles
+        Implements IDisposable
+        Private ReadOnly mobjListener As New Net.HttpListener
+
+        Public Sub New(ByVal dictFiles As Dictionary(Of String, Byte()))
+            mobjListener.Prefixes.Add("http://127.0.0.1:8123/")
+            mobjListener.Start()
+            Dim t As New Threading.Thread(Sub()
+                                              Try
+                                                  Do
+                                                      Dim ctx As Net.HttpListenerContext = mobjListener.GetContext()
+                                                      Dim abBody As Byte() = Nothing
+                                                      If dictFiles.TryGetValue(Uri.UnescapeDataString(ctx.Request.Url.AbsolutePath), abBody) Then
+                                                          ctx.Response.OutputStream.Write(abBody, 0, abBody.Length)
+                                                      Else
+                                                          ctx.Response.StatusCode = 404
+                                                      End If
+                                                      ctx.Response.Close()
+                                                  Loop
+                                              Catch ex As Exception
+                                              End Try
+                                          End Sub) With {.IsBackground = True}
+            t.Start()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            mobjListener.Close()
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub ThePdfOfferShowsTheFreeSpaceOfThePdfFoldersDisk()
+        CreateGlobals("")
+        Dim dictFiles As New Dictionary(Of String, Byte()) From {{"/PdfFiles.aspx", Text.Encoding.ASCII.GetBytes("B220.pdf,8,2026-11-01 10:00:00|||")}}
+        Using server As New LoopbackFiles(dictFiles), frm As New frmPdfDownload
+            Dim strError As String = String.Empty
+            Assert.True(frm.Initialize("CheckAfterDate", "Download PDF Cutsheets", strError, False))
+            Assert.Matches("^Available Space: [0-9,]+ MB$", FindControl(Of Label)(frm, "lblAvailableSpace").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DownloadStartsTheUpdaterFromItsFolderAndItInstallsTheNewVersion()
+        CreateGlobals("")
+        ' A program folder of its own with the updater the build puts beside Dalvirix.
+        Dim strApp As String = Path.Combine(mstrFolder, "app23")
+        If Directory.Exists(strApp) Then Directory.Delete(strApp, True)
+        Dim strBuilt As String = Path.Combine(mstrFolder, "..", "..", "..", "..", "010_AldenorDalvirix", "src", "bin", "Debug")
+        Directory.CreateDirectory(Path.Combine(strApp, "Updater"))
+        Directory.CreateDirectory(Path.Combine(strApp, "Resources"))
+        For Each strFile As String In Directory.GetFiles(Path.Combine(strBuilt, "Updater"))
+            File.Copy(strFile, Path.Combine(strApp, "Updater", Path.GetFileName(strFile)))
+        Next
+        File.Copy(Path.Combine(strBuilt, "Resources", "dalvirixIcon.png"), Path.Combine(strApp, "Resources", "dalvirixIcon.png"))
+        SwFile.ApplicationPathSet(strApp)
+        Dim abZip As Byte()
+        Using ms As New MemoryStream
+            Using zip As New IO.Compression.ZipArchive(ms, IO.Compression.ZipArchiveMode.Create)
+                Using w As New StreamWriter(zip.CreateEntry("Dalvirix SelectPro/Version 1.0.150.txt").Open())
+                    w.Write("update 23")
+                End Using
+            End Using
+            abZip = ms.ToArray()
+        End Using
+        Dim dictFiles As New Dictionary(Of String, Byte()) From {
+            {"/Downloads/FileList.aspx", Text.Encoding.ASCII.GetBytes("Dalvirix SelectPro v.1.0.150.zip," & abZip.Length & ",2026-12-01<br/>")},
+            {"/Downloads/Dalvirix SelectPro v.1.0.150.zip", abZip}}
+        Dim strInstalled As String = Path.Combine(strApp, "Version 1.0.150.txt")
+        Using server As New LoopbackFiles(dictFiles), frm As New frmDownloadLatestVersion
+            Try
+                Assert.True(frm.CheckForUpdates())
+                frm.Show()
+                FindControl(Of Button)(frm, "btnDownload").PerformClick()
+                Dim dtmUntil As Date = Now.AddSeconds(60)
+                Do While Not File.Exists(strInstalled) AndAlso Now < dtmUntil
+                    Threading.Thread.Sleep(200)
+                Loop
+                Assert.Equal("update 23", File.ReadAllText(strInstalled))
+            Finally
+                ' The updater then waits on its "updated" message: end it, by the id of this test's own child.
+                For Each strProc As String In Directory.GetDirectories("/proc")
+                    Try
+                        Dim strStat As String = File.ReadAllText(Path.Combine(strProc, "stat"))
+                        If strStat.Substring(strStat.LastIndexOf(")"c) + 2).Split(" "c)(1) = Process.GetCurrentProcess().Id.ToString() AndAlso File.ReadAllText(Path.Combine(strProc, "cmdline")).Contains("Dalvirix SelectPro Updater.exe") Then Process.GetProcessById(CInt(Path.GetFileName(strProc))).Kill()
+                    Catch ex As Exception
+                    End Try
+                Next
+            End Try
+        End Using
+    End Sub
+
 End Class
