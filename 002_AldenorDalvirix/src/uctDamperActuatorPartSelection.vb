@@ -53,6 +53,13 @@ Public Class uctDamperActuatorPartSelection
         Me.Controls.Add(pnlParameters)
         Me.Controls.Add(btnAddToSchedule)
         MyBase.Initialize(formValveSizer, scheduleManager)
+        ValveSizer.FormatDataGridView(dgvDamperActuators)
+        For Each astrColumn As String() In New String()() {New String() {"MfgPartNumber", "Part Number"}, New String() {"ActuatorDescription", "Description"},
+                                                           New String() {"ActuatorTorque", "Torque"}, New String() {"ActuatorSignalRangeText", "Control"},
+                                                           New String() {"ActuatorRunningTimeText", "Running Time"}, New String() {"ActuatorDatasheet", "Datasheet"},
+                                                           New String() {"ActuatorPrice", "List Price"}}
+            dgvDamperActuators.Columns.Add(New DataGridViewTextBoxColumn With {.Name = astrColumn(0), .DataPropertyName = astrColumn(0), .HeaderText = astrColumn(1)})
+        Next
         mvarActuatorsDataView = ActuatorTable.LoadDamperActuators()
         dgvDamperActuators.DataSource = mvarActuatorsDataView
     End Sub
