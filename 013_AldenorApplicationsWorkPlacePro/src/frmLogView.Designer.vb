@@ -132,7 +132,6 @@ Partial Class frmLogView
         Me.dgLog.RowHeadersVisible = False
         Me.dgLog.Size = New System.Drawing.Size(680, 248)
         Me.dgLog.TabIndex = 4
-        Me.dgLog.TableStyles.AddRange(New System.Windows.Forms.DataGridTableStyle() {Me.ValueLogStyle, Me.AuditLogStyle, Me.ErrorLogStyle, Me.EventTableStyle, Me.AlertTableStyle, Me.AppTableStyle})
         '
         'ValueLogStyle
         '
@@ -339,6 +338,7 @@ Partial Class frmLogView
         Me.AppTable_MessageText.MappingName = "MessageText"
         Me.AppTable_MessageText.ReadOnly = True
         Me.AppTable_MessageText.Width = 300
+        Me.dgLog.TableStyles.AddRange(New System.Windows.Forms.DataGridTableStyle() {Me.ValueLogStyle, Me.AuditLogStyle, Me.ErrorLogStyle, Me.EventTableStyle, Me.AlertTableStyle, Me.AppTableStyle})
         '
         'frmLogView
         '

@@ -333,8 +333,8 @@ Public Class frmTaskSchedulerUtility
                 End If
                 strStatus = objTask.Status.ToString
                 ' When no next run is scheduled, the status text is shown in its place.
-                strNextRunTime = SwString.IIf(objTask.NextRunTime = SwDate.EmptyDate, strStatus, SwDate.Format(objTask.NextRunTime, "h:mm:ss am/pm  mm/dd/yyyy"))
-                strLastRunTime = SwString.IIf(objTask.MostRecentRunTime = SwDate.EmptyDate, "", SwDate.Format(objTask.MostRecentRunTime, "h:mm:ss am/pm  mm/dd/yyyy"))
+                strNextRunTime = SwString.IIf(SwDate.IsEmptyDate(objTask.NextRunTime), strStatus, SwDate.Format(objTask.NextRunTime, "h:mm:ss am/pm  mm/dd/yyyy"))
+                strLastRunTime = SwString.IIf(SwDate.IsEmptyDate(objTask.MostRecentRunTime), "", SwDate.Format(objTask.MostRecentRunTime, "h:mm:ss am/pm  mm/dd/yyyy"))
                 TasksTable.Rows.Add(New Object() {strTaskNameModified, WpuMisc.GetUtilityName(strApplicationArg), strApplicationArg, strStatus, strNextRunTime, strLastRunTime})
             End If
         Next str

@@ -1,25 +1,40 @@
 #!/usr/bin/env python3
-# Loopback stand-in for the station's HTTP server (prism, backup, command, appdb query) with basic auth.
-# usage: station.py [port] [user] [password]   (defaults 8080 admin admin; listens on 127.0.0.1 only)
-import base64, datetime, re, sys
+# Loopback stand-in for a station's HTTP server (a device; prism, backup, command, appdb query) with basic auth.
+# It answers from the station data file it is given (JSON): {"hostId": …, "stationName": …,
+#   "logs": {"Station/Logs/OA_Temp": [{"TStamp": "yyyy-mm-dd hh:mm:ss", "Value": …, "Status": …}, …], …}}
+# usage: station.py DATAFILE [port] [user] [password]   (defaults 8080 admin admin; listens on 127.0.0.1 only)
+import base64, json, re, sys
 from http.server import BaseHTTPRequestHandler, ThreadingHTTPServer
 from urllib.parse import urlsplit, parse_qs
-from xml.sax.saxutils import escape
+from xml.sax.saxutils import escape, quoteattr
 
-PORT = int(sys.argv[1]) if len(sys.argv) > 1 else 8080
-AUTH = "Basic " + base64.b64encode(("%s:%s" % (sys.argv[2] if len(sys.argv) > 2 else "admin",
-                                               sys.argv[3] if len(sys.argv) > 3 else "admin")).encode()).decode()
-HOURS = 24  # each log holds one record an hour for the HOURS hours before the server started
-NEWEST = datetime.datetime.now().replace(minute=0, second=0, microsecond=0)
+DATAFILE = sys.argv[1]
+PORT = int(sys.argv[2]) if len(sys.argv) > 2 else 8080
+AUTH = "Basic " + base64.b64encode(("%s:%s" % (sys.argv[3] if len(sys.argv) > 3 else "admin",
+                                               sys.argv[4] if len(sys.argv) > 4 else "admin")).encode()).decode()
+with open(DATAFILE, "rb") as f:
+    RAW = f.read()
+STATION = json.loads(RAW)
+LOGS = STATION.get("logs", {})
 
 
-def records(sql):
+def archive_table(swid):
+    # the archive's table of a log: the path's names, "_" doubled inside a name, joined by "_", upper case
+    return "_".join(n.replace("_", "__") for n in swid.strip("/").split("/")).upper()
+
+
+def record_xml(rec):
+    return "<RECORD>" + "".join("<%s>%s</%s>" % (k.upper(), escape(str(v)), k.upper()) for k, v in rec.items()) + "</RECORD>\n"
+
+
+def query(sql):
+    m = re.search(r"\bFROM\s+(?:\w+\.)?(\w+)", sql, re.I)
+    swid = next((s for s in LOGS if m and archive_table(s) == m.group(1).upper()), None)
+    if swid is None:
+        return None
     m = re.search(r"TStamp\s*>\s*'([^']+)'", sql, re.I)
-    after = datetime.datetime.strptime(m.group(1), "%Y-%m-%d %H:%M:%S") if m else None
-    for k in range(HOURS):  # newest first, as ORDER BY TStamp DESC asks
-        t = NEWEST - datetime.timedelta(hours=k)
-        if after is None or t > after:
-            yield t, 20.0 + k / 2
+    rows = [r for r in LOGS[swid] if m is None or r["TStamp"] > m.group(1)]
+    return sorted(rows, key=lambda r: r["TStamp"], reverse=bool(re.search(r"ORDER\s+BY\s+TStamp\s+DESC", sql, re.I)))
 
 
 class Station(BaseHTTPRequestHandler):
@@ -41,21 +56,31 @@ class Station(BaseHTTPRequestHandler):
         url = urlsplit(self.path)
         q = {k: v[0] for k, v in parse_qs(url.query).items()}
         if url.path == "/prism":
-            self.send(200, "hostId:Qnx-LOOPBACK-0001\nstationName=Station\n")
+            self.send(200, "hostId:%s\nstationName=%s\nlogs=%d\n" % (STATION["hostId"], STATION["stationName"], len(LOGS)))
         elif url.path == "/prism/backup":
             if q.get("format") == "sns":
-                self.send(200, b"SNS\x00" + bytes(range(256)), "application/octet-stream")
+                self.send(200, RAW, "application/octet-stream")
+            elif q.get("format") == "xml":
+                body = "".join('<log swid=%s>\n%s</log>\n' % (quoteattr(s), "".join(record_xml(r) for r in rows)) for s, rows in LOGS.items())
+                self.send(200, '<?xml version="1.0"?>\n<station name=%s hostId=%s>\n%s</station>\n'
+                          % (quoteattr(STATION["stationName"]), quoteattr(STATION["hostId"]), body), "text/xml")
             else:
-                self.send(200, '<?xml version="1.0"?>\n<station name="Station" class="tridium.foundation.station"/>\n', "text/xml")
+                self.send(400, "unknown backup format")
         elif url.path == "/command/invoke":
-            self.send(200, "OK" if q.get("command") == "archive" and q.get("swid") else "unknown command")
+            if q.get("command") != "archive":
+                self.send(400, "unknown command")
+            elif q.get("swid", "").strip("/") not in LOGS:
+                self.send(404, "no such log")
+            else:
+                self.send(200, "OK")
         elif url.path == "/appdb/query":
-            rows = list(records(q.get("sql", "")))
+            rows = query(q.get("sql", ""))
+            if rows is None:
+                self.send(404, "no such table")
+                return
             if q.get("limit", "none") != "none":
                 rows = rows[:int(q["limit"])]
-            body = "".join("<RECORD><TSTAMP>%s</TSTAMP><VALUE>%s</VALUE><STATUS>%s</STATUS></RECORD>\n"
-                           % (t.strftime("%Y-%m-%d %H:%M:%S"), v, escape("{ok}")) for t, v in rows)
-            self.send(200, '<?xml version="1.0"?>\n<RESULTS>\n' + body + "</RESULTS>\n", "text/xml")
+            self.send(200, '<?xml version="1.0"?>\n<RESULTS>\n' + "".join(record_xml(r) for r in rows) + "</RESULTS>\n", "text/xml")
         else:
             self.send(404, "not found")
 

@@ -1,4 +1,5 @@
 ' Stand-in for the TaskScheduler library (Windows Task Scheduler 1.0): each task is a file <name>.job in a folder, by default <LocalApplicationData>/Tasks, or the folder the TASKSCHEDULER_FOLDER environment variable names.
+' A task keeps the triggers set in its properties dialog (once, or every n minutes, days or weeks from a start time) and computes its next run from them; nothing here starts a task when it is due.
 Imports System.IO
 Imports System.Xml.Linq
 
@@ -55,6 +56,32 @@ Public Class ScheduledTasks
     End Sub
 End Class
 
+Public Enum TriggerKind
+    Once
+    Minutes
+    Daily
+    Weekly
+End Enum
+
+''' <summary>When a task runs: once at StartTime, or every Interval minutes, days or weeks from StartTime.</summary>
+Public Class Trigger
+    Public Property Kind As TriggerKind = TriggerKind.Daily
+    Public Property StartTime As DateTime = DateTime.Today
+    Public Property Interval As Integer = 1
+
+    ''' <summary>The first run at or after dt; DateTime.MinValue when there is none.</summary>
+    Public Function NextRunAfter(ByVal dt As DateTime) As DateTime
+        If StartTime >= dt Then Return StartTime
+        If Kind = TriggerKind.Once OrElse Interval < 1 Then Return DateTime.MinValue
+        Dim period As TimeSpan = If(Kind = TriggerKind.Minutes, TimeSpan.FromMinutes(Interval), TimeSpan.FromDays(If(Kind = TriggerKind.Weekly, 7, 1) * Interval))
+        Return StartTime.AddTicks(CLng(Math.Ceiling((dt - StartTime).Ticks / period.Ticks)) * period.Ticks)
+    End Function
+
+    Public Overrides Function ToString() As String
+        Return If(Kind = TriggerKind.Once, "Once at " & StartTime.ToString(), "Every " & Interval & " " & Kind.ToString().ToLower() & " from " & StartTime.ToString())
+    End Function
+End Class
+
 Public Class Task
     Implements IDisposable
 
@@ -64,6 +91,7 @@ Public Class Task
     Public Property Parameters As String = ""
     Public Property WorkingDirectory As String = ""
     Public Property Comment As String = ""
+    Public ReadOnly Property Triggers As New List(Of Trigger)
 
     Friend Sub New(ByVal name As String)
         mvarName = name
@@ -77,6 +105,9 @@ Public Class Task
         t.WorkingDirectory = CStr(x.Element("WorkingDirectory"))
         t.Comment = CStr(x.Element("Comment"))
         t.mvarMostRecentRunTime = CDate(x.Element("MostRecentRunTime"))
+        For Each xt As XElement In x.Elements("Trigger")
+            t.Triggers.Add(New Trigger With {.Kind = CType([Enum].Parse(GetType(TriggerKind), CStr(xt.Attribute("Kind"))), TriggerKind), .StartTime = CDate(xt.Attribute("StartTime")), .Interval = CInt(xt.Attribute("Interval"))})
+        Next
         Return t
     End Function
 
@@ -86,10 +117,11 @@ Public Class Task
         End Get
     End Property
 
-    ''' <summary>No triggers are kept here, so there is never a next run.</summary>
+    ''' <summary>The earliest next run of the triggers; DateTime.MinValue when none has one.</summary>
     Public ReadOnly Property NextRunTime As DateTime
         Get
-            Return DateTime.MinValue
+            Dim times = Triggers.Select(Function(tr) tr.NextRunAfter(DateTime.Now)).Where(Function(dt) dt <> DateTime.MinValue)
+            Return If(times.Any(), times.Min(), DateTime.MinValue)
         End Get
     End Property
 
@@ -101,14 +133,17 @@ Public Class Task
 
     Public ReadOnly Property Status As TaskStatus
         Get
-            Return If(mvarMostRecentRunTime = DateTime.MinValue, TaskStatus.NeverRun, TaskStatus.NoTriggers)
+            If Triggers.Count = 0 Then Return TaskStatus.NoTriggers
+            If NextRunTime = DateTime.MinValue Then Return TaskStatus.NoTriggerTime
+            Return If(mvarMostRecentRunTime = DateTime.MinValue, TaskStatus.NeverRun, TaskStatus.Ready)
         End Get
     End Property
 
     Public Sub Save()
         Call New XElement("Task", New XElement("ApplicationName", ApplicationName), New XElement("Parameters", Parameters),
             New XElement("WorkingDirectory", WorkingDirectory), New XElement("Comment", Comment),
-            New XElement("MostRecentRunTime", mvarMostRecentRunTime)).Save(ScheduledTasks.FileOf(mvarName))
+            New XElement("MostRecentRunTime", mvarMostRecentRunTime),
+            Triggers.Select(Function(tr) New XElement("Trigger", New XAttribute("Kind", tr.Kind.ToString()), New XAttribute("StartTime", tr.StartTime), New XAttribute("Interval", tr.Interval)))).Save(ScheduledTasks.FileOf(mvarName))
     End Sub
 
     ''' <summary>Stores the task under another name; the task then has that name.</summary>

@@ -437,6 +437,8 @@ Public Class SwWebRequest
             Catch ex As Exception
                 strError = ex.Message
                 Return Nothing
+            Finally
+                content.Close()
             End Try
         End If
     End Function
@@ -453,6 +455,8 @@ Public Class SwWebRequest
             Catch ex As Exception
                 strError = ex.Message
                 Return Nothing
+            Finally
+                content.Close()
             End Try
         End If
     End Function
