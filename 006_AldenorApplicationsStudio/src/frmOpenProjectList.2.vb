@@ -356,10 +356,10 @@ Partial Public Class frmOpenProjectList
         If lvLocalProjects.SelectedItems.Count > 0 Then selectedProjectName = lvLocalProjects.SelectedItems.Item(0).SubItems(0).Text Else selectedProjectName = String.Empty
         lvLocalProjects.Items.Clear()
 
-        Dim projectsInLocalFolderList As VeltaLiaProjectList = ProjectsInLocalFolderList.GetProjectsByLocale(VeltaLiaProjectLocale.LocalProjects)
+        Dim localProjectsList As VeltaLiaProjectList = ProjectsInLocalFolderList.GetProjectsByLocale(VeltaLiaProjectLocale.LocalProjects)
         Dim listItemToSelect As ListViewItem = Nothing
 
-        For Each project In projectsInLocalFolderList
+        For Each project In localProjectsList
             Dim li As New ListViewItem(project.ProjectName, "Project")
             li.SubItems.Add(project.LocalSspFileModifiedDate.ToString(Aldenor.Types.SwDate.DateTimeFormatLocalized(False)))
 

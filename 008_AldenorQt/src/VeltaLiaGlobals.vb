@@ -160,7 +160,7 @@ Public Class VeltaLiaGlobals
 
     Public Sub SetShowTreeToolTips()
         If Me.IStudioForm IsNot Nothing AndAlso Me.IStudioForm.NetworkTreeView IsNot Nothing Then
-            Me.IStudioForm.NetworkTreeView.ShowNodeToolTips = Me.IniFile.ReadBoolean("Settings", "ShowTreeToolTips", True)
+            Me.IStudioForm.NetworkTreeView.ShowNodeToolTips = Not Me.IniFile.ReadBoolean("Application", "HideTreeToolTips", False)
         End If
     End Sub
 
@@ -348,7 +348,7 @@ Public Class VeltaLiaGlobals
 #Region "Settings in the ini file"
     Public ReadOnly Property ShowOpenProjectList As Boolean
         Get
-            Return Me.IniFile.ReadBoolean("Settings", "ShowOpenProjectList", True)
+            Return Not Me.IniFile.ReadBoolean("Application", "DoNotShowOpenProject", False)
         End Get
     End Property
 

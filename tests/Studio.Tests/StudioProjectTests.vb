@@ -1,0 +1,89 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Aldenor.Qt
+Imports Aldenor.Qt.Node.Projects
+Imports Aldenor.Applications.Studio
+Imports Xunit
+
+''' <summary>
+''' Project jobs of the started Studio (issue 26), each begun just behind the licence check: the handlers that the
+''' File menu's New/Open Project guard, with the windows they open answered as a user would.
+''' </summary>
+Public Class StudioProjectTests
+    Implements IClassFixture(Of StudioFixture)
+
+    Private ReadOnly S As StudioFixture
+
+    Public Sub New(fixture As StudioFixture)
+        S = fixture
+    End Sub
+
+#Region "Try helpers"
+    Private Function Main() As frmMain
+        Dim objForms As Object = GetType(frmStudio).Assembly.GetType("Aldenor.Applications.Studio.My.MyProject").GetProperty("Forms", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
+        Return CType(objForms.GetType().GetProperty("frmMain").GetValue(objForms), frmMain)
+    End Function
+
+    Private Shared Function Field(Of T)(o As Object, strName As String) As T
+        Dim ty As Type = o.GetType()
+        While ty IsNot Nothing
+            Dim p As PropertyInfo = ty.GetProperty(strName, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly)
+            If p IsNot Nothing Then Return CType(p.GetValue(o), T)
+            Dim f As FieldInfo = ty.GetField(strName, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly)
+            If f IsNot Nothing Then Return CType(f.GetValue(o), T)
+            ty = ty.BaseType
+        End While
+        Throw New MissingMemberException(o.GetType().Name, strName)
+    End Function
+
+    ''' <summary>
+    ''' Runs act on the UI thread. Each window it opens is handed once to answer (which may click its buttons); a window
+    ''' still open after its answer (or after a second look) is closed. Returns the type names (and texts of message
+    ''' boxes) of the windows seen.
+    ''' </summary>
+    Private Function Try_(act As Action, Optional answer As Func(Of Form, Boolean) = Nothing) As List(Of String)
+        Return S.OnUi(Function()
+                          Dim listBefore As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList()
+                          Dim listSeen As New List(Of String)
+                          Dim listAnswered As New List(Of Form)
+                          Dim tmr As New Timer With {.Interval = 300}
+                          AddHandler tmr.Tick, Sub()
+                                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                                       If listBefore.Contains(f) OrElse Not f.Visible Then Continue For
+                                                       If listAnswered.Contains(f) Then
+                                                           f.Close()
+                                                           Continue For
+                                                       End If
+                                                       listAnswered.Add(f)
+                                                       listSeen.Add(f.GetType().Name & If(f.GetType().Name.Contains("MessageBox"), ":" & f.Controls.Cast(Of Control).Select(Function(c) c.Text).FirstOrDefault(Function(t) t.Length > 2), ""))
+                                                       If answer Is Nothing OrElse Not answer(f) Then f.Close()
+                                                   Next
+                                               End Sub
+                          tmr.Start()
+                          Try
+                              act()
+                          Finally
+                              tmr.Dispose()
+                          End Try
+                          Return listSeen
+                      End Function)
+    End Function
+
+    Private Shared Sub Click(f As Form, strButton As String)
+        Field(Of Button)(f, strButton).PerformClick()
+    End Sub
+#End Region
+
+    <Fact>
+    Public Sub OpenProjectList_OpensAndListsTheLocalProjects()
+        Dim intLocal As Integer = -1
+        Dim listSeen As List(Of String) = Try_(Sub() Main().ShowOpenProjectList(True),
+                                               Function(f)
+                                                   If TypeOf f Is frmOpenProjectList Then intLocal = Field(Of ListView)(f, "lvLocalProjects").Items.Count
+                                                   Return False
+                                               End Function)
+        Assert.Contains("frmOpenProjectList", listSeen)
+        Assert.True(intLocal >= 0)
+    End Sub
+End Class
