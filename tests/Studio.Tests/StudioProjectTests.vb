@@ -56,7 +56,7 @@ Public Class StudioProjectTests
                                                            Continue For
                                                        End If
                                                        listAnswered.Add(f)
-                                                       listSeen.Add(f.GetType().Name & If(f.GetType().Name.Contains("MessageBox"), ":" & f.Controls.Cast(Of Control).Select(Function(c) c.Text).FirstOrDefault(Function(t) t.Length > 2), ""))
+                                                       listSeen.Add(f.GetType().Name & If(f.GetType().Name = "MessageBoxForm", ":" & Field(Of String)(f, "msgbox_text"), ""))
                                                        If answer Is Nothing OrElse Not answer(f) Then f.Close()
                                                    Next
                                                End Sub
@@ -70,8 +70,9 @@ Public Class StudioProjectTests
                       End Function)
     End Function
 
+    ''' <summary>Clicks the button after the answering tick has ended, so that a window the click opens is answered too.</summary>
     Private Shared Sub Click(f As Form, strButton As String)
-        Field(Of Button)(f, strButton).PerformClick()
+        f.BeginInvoke(New Action(Sub() Field(Of Button)(f, strButton).PerformClick()))
     End Sub
 #End Region
 
@@ -85,5 +86,34 @@ Public Class StudioProjectTests
                                                End Function)
         Assert.Contains("frmOpenProjectList", listSeen)
         Assert.True(intLocal >= 0)
+    End Sub
+    ''' <summary>File > New Project behind the licence check: the dialog answered with a type and a name.</summary>
+    Private Function NewProject(strName As String, intType As VeltaLiaProjectType) As List(Of String)
+        Return Try_(Sub() Main().ShowNewProjectList(),
+                    Function(f)
+                        If Not TypeOf f Is Aldenor.Qt.Projects.VeltaLiaFormNewProject Then Return False
+                        Dim frm As Aldenor.Qt.Projects.VeltaLiaFormNewProject = CType(f, Aldenor.Qt.Projects.VeltaLiaFormNewProject)
+                        frm.SelectedProjectType = intType
+                        Field(Of TextBox)(frm, "txtProjectName").Text = strName
+                        Click(frm, "btnCreate")
+                        Return True
+                    End Function)
+    End Function
+
+    <Fact>
+    Public Sub NewProject_RefusesAnEmptyName_AndCreatesFolderSspIniAndRecentShortcut()
+        Dim listSeen As List(Of String) = NewProject("", VeltaLiaProjectType.Job)
+        Assert.Contains(listSeen, Function(strWin) strWin.Contains("Please Enter a Project Name"))
+
+        Dim strName As String = "Try26 New " & Now.Ticks
+        listSeen = NewProject(strName, VeltaLiaProjectType.Job)
+        Dim project As VeltaLiaProject = VeltaLiaGlobals.Current.CurrentProject
+        Assert.True(project IsNot Nothing, String.Join(" | ", listSeen))
+        Assert.Equal(strName, project.ProjectName)
+        Dim strFolder As String = project.GetProjectFolderName(True)
+        Assert.True(File.Exists(project.GetSspFileFullPath()), project.GetSspFileFullPath())
+        Assert.Equal("Job", project.IniFile.ReadEntry("ProjectData", "ProjectType", "", False))
+        Assert.Equal(strName, project.IniFile.ReadEntry("ProjectData", "ProjectName", "", False))
+        Assert.True(Directory.GetFiles(VeltaLiaGlobals.Current.AppDataPath(True) & "Studio Shortcuts/Recent", "*.stcmd").Any(Function(f) File.ReadAllText(f).Contains(strName)))
     End Sub
 End Class
