@@ -116,4 +116,29 @@ Public Class StudioProjectTests
         Assert.Equal(strName, project.IniFile.ReadEntry("ProjectData", "ProjectName", "", False))
         Assert.True(Directory.GetFiles(VeltaLiaGlobals.Current.AppDataPath(True) & "Studio Shortcuts/Recent", "*.stcmd").Any(Function(f) File.ReadAllText(f).Contains(strName)))
     End Sub
+    <Fact>
+    Public Sub TwoStudios_TheOtherStudioProcessIsFound_AndAnswersWhichProjectIsOpen()
+        Dim strExe As String = Path.Combine(Path.GetDirectoryName(GetType(frmStudio).Assembly.Location), "Aldenor Studio.exe")
+        Dim psi As New ProcessStartInfo("mono", """" & strExe & """") With {.UseShellExecute = False, .WorkingDirectory = Path.GetDirectoryName(strExe)}
+        psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        Dim other As Process = Process.Start(psi)
+        Try
+            Threading.Thread.Sleep(3000)
+            Assert.Contains(other.Id, Aldenor.Qt.Ipc.VeltaLiaIpc.GetStudioProcesses().Select(Function(p) p.Id))
+            Assert.DoesNotContain(Process.GetCurrentProcess().Id, Aldenor.Qt.Ipc.VeltaLiaIpc.GetStudioProcesses().Select(Function(p) p.Id))
+        Finally
+            other.Kill()
+        End Try
+
+        ' The question the Open Project list asks each other Studio, answered by this one's IPC service.
+        If VeltaLiaGlobals.Current.CurrentProject Is Nothing Then NewProject("Try26 Ipc " & Now.Ticks, VeltaLiaProjectType.Job)
+        S.OnUi(Function()
+                   Aldenor.Qt.Ipc.VeltaLiaIpc.RegisterIpc()
+                   Return True
+               End Function)
+        Dim strError As String = String.Empty
+        Dim params = Aldenor.Qt.Ipc.VeltaLiaIpc.CheckOpenProject(Process.GetCurrentProcess().Id, strError)
+        Assert.Equal("", strError)
+        Assert.Equal(VeltaLiaGlobals.Current.CurrentProject.ProjectName, params.GetParameterString("ProjectName", ""))
+    End Sub
 End Class
