@@ -57,7 +57,14 @@ Public Class StudioProjectTests
                                                        End If
                                                        listAnswered.Add(f)
                                                        listSeen.Add(f.GetType().Name & If(f.GetType().Name = "MessageBoxForm", ":" & Field(Of String)(f, "msgbox_text"), ""))
-                                                       If answer Is Nothing OrElse Not answer(f) Then f.Close()
+                                                       Try
+                                                           If answer IsNot Nothing AndAlso answer(f) Then Continue For
+                                                       Catch ex As Exception
+                                                           listSeen.Add("answer failed: " & ex.Message)
+                                                       End Try
+                                                       ' A question is answered OK/Yes, as a user goes on with the job.
+                                                       Dim btnYes As Button = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.DialogResult = DialogResult.OK OrElse b.DialogResult = DialogResult.Yes)
+                                                       If f.GetType().Name = "MessageBoxForm" AndAlso btnYes IsNot Nothing Then f.BeginInvoke(New Action(AddressOf btnYes.PerformClick)) Else f.Close()
                                                    Next
                                                End Sub
                           tmr.Start()
@@ -73,6 +80,12 @@ Public Class StudioProjectTests
     ''' <summary>Clicks the button after the answering tick has ended, so that a window the click opens is answered too.</summary>
     Private Shared Sub Click(f As Form, strButton As String)
         f.BeginInvoke(New Action(Sub() Field(Of Button)(f, strButton).PerformClick()))
+    End Sub
+
+    ''' <summary>Raises a window's event handler (a double click on a list, a menu item) as Click does.</summary>
+    Private Shared Sub Raise(f As Form, strHandler As String, Optional sender As Object = Nothing)
+        Dim m As MethodInfo = f.GetType().GetMethod(strHandler, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic)
+        f.BeginInvoke(New Action(Sub() m.Invoke(f, {sender, EventArgs.Empty})))
     End Sub
 #End Region
 
@@ -140,5 +153,51 @@ Public Class StudioProjectTests
         Dim params = Aldenor.Qt.Ipc.VeltaLiaIpc.CheckOpenProject(Process.GetCurrentProcess().Id, strError)
         Assert.Equal("", strError)
         Assert.Equal(VeltaLiaGlobals.Current.CurrentProject.ProjectName, params.GetParameterString("ProjectName", ""))
+    End Sub
+    ''' <summary>The local project of that name opened from the Open Project list (select it, click Open).</summary>
+    Private Function OpenLocal(strName As String) As List(Of String)
+        Return Try_(Sub() Main().ShowOpenProjectList(True),
+                    Function(f)
+                        If Not TypeOf f Is frmOpenProjectList Then Return False
+                        Dim lv As ListView = Field(Of ListView)(f, "lvLocalProjects")
+                        lv.Items.Cast(Of ListViewItem).First(Function(li) li.Text = strName).Selected = True
+                        Raise(f, "lvLocalProjects_DoubleClick")
+                        Return True
+                    End Function)
+    End Function
+
+    Private Function ProjectTree() As Aldenor.Qt.UI.Tree.VeltaLiaTreeView
+        Return S.Studio.ProjectTreeView
+    End Function
+
+    <Fact>
+    Public Sub ProjectTree_RootMenuAddsAFolder_SaveAndReopenKeepIt()
+        Dim strName As String = "Try26 Tree " & Now.Ticks
+        NewProject(strName, VeltaLiaProjectType.Job)
+        Dim listSeen As List(Of String) = Try_(Sub()
+                                                   Dim tnRoot As TreeNode = ProjectTree().Nodes(0)
+                                                   Dim mgr As Aldenor.Qt.UI.Tree.VeltaLiaProjectTreeViewManager = Field(Of Aldenor.Qt.UI.Tree.VeltaLiaProjectTreeViewManager)(S.Studio, "mvarProjectViewManager")
+                                                   mgr.tvManagedTree_MouseClicked(ProjectTree(), New MouseEventArgs(MouseButtons.Right, 1, tnRoot.Bounds.X + 2, tnRoot.Bounds.Y + 2, 0))
+                                                   Dim mnuAdd As ToolStripMenuItem = tnRoot.ContextMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.DropDownItems.Count > 0 AndAlso m.Text.Contains("Add"))
+                                                   Dim fnAll As Func(Of ToolStripMenuItem, IEnumerable(Of ToolStripMenuItem)) = Nothing
+                                                   fnAll = Function(m) {m}.Concat(m.DropDownItems.OfType(Of ToolStripMenuItem).SelectMany(fnAll))
+                                                   fnAll(mnuAdd).First(Function(m) m.Text = "Folder").PerformClick()
+                                               End Sub)
+        Dim project As VeltaLiaProject = VeltaLiaGlobals.Current.CurrentProject
+        Assert.True(project.ProjectGraph.RootProject.GetChildNodes().Any(Function(n) n.StencilMaster.StencilMasterName = "Folder"), String.Join(" | ", listSeen))
+
+        ' Each tab of the new node opens (Properties, Emails, Tasks, Permissions).
+        listSeen.AddRange(Try_(Sub() ProjectTree().SelectedNode = ProjectTree().Nodes(0).Nodes(0)))
+        Assert.DoesNotContain(listSeen, Function(w) w.StartsWith("frmApplicationException"))
+
+        listSeen.AddRange(S.Click("mnuFileSaveProject"))
+        Assert.Contains("StencilMasterName=""Folder""", File.ReadAllText(project.GetSspFileFullPath()))
+        listSeen.AddRange(Try_(Sub() S.Studio.CloseProject(True)))
+        Assert.Null(VeltaLiaGlobals.Current.CurrentProject)
+
+        listSeen.AddRange(OpenLocal(strName))
+        Assert.True(VeltaLiaGlobals.Current.CurrentProject IsNot Nothing, String.Join(" | ", listSeen))
+        Assert.Equal(strName, VeltaLiaGlobals.Current.CurrentProject.ProjectName)
+        Assert.Contains("Folder", S.OnUi(Function() ProjectTree().Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToList()))
     End Sub
 End Class

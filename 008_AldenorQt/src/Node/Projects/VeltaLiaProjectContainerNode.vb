@@ -115,7 +115,8 @@ Public Class VeltaLiaProjectContainerNode
     ''' Each value is copied from the project before its handler is attached, so the initial
     ''' assignment is not pushed back into the project.
     ''' </summary>
-    Public Sub SetProject(ByVal qtProject As VeltaLiaProject)
+    Public Overrides Sub SetProject(ByVal qtProject As VeltaLiaProject)
+        MyBase.SetProject(qtProject)
         Project = qtProject
         Name.Value = qtProject.ProjectName
         Name.AddValueChangedHandler(AddressOf ProjectName_Changed)

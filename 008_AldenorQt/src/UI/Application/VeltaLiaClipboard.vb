@@ -39,6 +39,8 @@ Public Class VeltaLiaClipboard
     ''' </summary>
     Public Shared Function GetDataObjectType(ByVal data As System.Windows.Forms.IDataObject) As VeltaLiaDataObjectType
         Dim blnFound As Boolean = False
+        ' Under Mono an empty clipboard gives Nothing where Windows gives an empty data object.
+        If data Is Nothing Then Return VeltaLiaDataObjectType.Unknown
 
         Dim data2 As String()
         ' True also lists formats the data can be converted to.
