@@ -63,8 +63,14 @@ Public Class StudioProjectTests
                                                            listSeen.Add("answer failed: " & ex.Message)
                                                        End Try
                                                        ' A question is answered OK/Yes, as a user goes on with the job.
-                                                       Dim btnYes As Button = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.DialogResult = DialogResult.OK OrElse b.DialogResult = DialogResult.Yes)
-                                                       If f.GetType().Name = "MessageBoxForm" AndAlso btnYes IsNot Nothing Then f.BeginInvoke(New Action(AddressOf btnYes.PerformClick)) Else f.Close()
+                                                       Dim btnYes As Button = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "OK" OrElse b.Text.Replace("&", "") = "Yes")
+                                                       If TypeOf f Is frmCloseProjectOptions Then
+                                                           Click(f, "btnOK")
+                                                       ElseIf f.GetType().Name = "MessageBoxForm" AndAlso btnYes IsNot Nothing Then
+                                                           f.BeginInvoke(New Action(AddressOf btnYes.PerformClick))
+                                                       Else
+                                                           f.Close()
+                                                       End If
                                                    Next
                                                End Sub
                           tmr.Start()
@@ -122,7 +128,7 @@ Public Class StudioProjectTests
         listSeen = NewProject(strName, VeltaLiaProjectType.Job)
         Dim project As VeltaLiaProject = VeltaLiaGlobals.Current.CurrentProject
         Assert.True(project IsNot Nothing, String.Join(" | ", listSeen))
-        Assert.Equal(strName, project.ProjectName)
+        Assert.True(strName = project.ProjectName, String.Join(" | ", listSeen))
         Dim strFolder As String = project.GetProjectFolderName(True)
         Assert.True(File.Exists(project.GetSspFileFullPath()), project.GetSspFileFullPath())
         Assert.Equal("Job", project.IniFile.ReadEntry("ProjectData", "ProjectType", "", False))
