@@ -35,3 +35,47 @@ CREATE TABLE IF NOT EXISTS VeltaLiaFiles (FileId INT AUTO_INCREMENT PRIMARY KEY,
   VersionNumber INT, Status INT, LastModifiedDate DATETIME, LastUpdated DATETIME, PropertiesLastUpdated DATETIME, ServerDate DATETIME,
   ServerFileST DATETIME, ServerPropertiesST DATETIME, UpdatedBy INT, RestoredFrom VARCHAR(255), RestoredFileDate DATETIME, RestoredCurrent BIT);
 CREATE TABLE IF NOT EXISTS VeltaLiaEmails (EmailId INT AUTO_INCREMENT PRIMARY KEY INVISIBLE, NodeId INT, ProjectId INT, ToAddress VARCHAR(255), FromAddress VARCHAR(255), Subject VARCHAR(255), FileName VARCHAR(255), ReceivedDate DATETIME, EmailSize FLOAT);
+
+-- Project server jobs (add to server, check out / in, delete): the columns and procedures the Studio's Execute calls name.
+ALTER TABLE VeltaLiaGraphNodes ADD COLUMN IF NOT EXISTS Description VARCHAR(1000);
+ALTER TABLE VeltaLiaGraphNodes ADD COLUMN IF NOT EXISTS Status VARCHAR(50);
+ALTER TABLE VeltaLiaProjects ALTER COLUMN Status SET DEFAULT 'Normal';
+CREATE TABLE IF NOT EXISTS VeltaLiaProjectViewHistory (ProjectId INT, UserId INT, ViewDate DATETIME, Action VARCHAR(50));
+DELIMITER //
+CREATE OR REPLACE PROCEDURE UpdateGraphNode(pQtnid INT, pProjectId INT, pName VARCHAR(255), pDescription VARCHAR(1000), pStatus VARCHAR(50))
+BEGIN
+  IF EXISTS (SELECT 1 FROM VeltaLiaGraphNodes WHERE QTNID = pQtnid AND ProjectId = pProjectId) THEN
+    UPDATE VeltaLiaGraphNodes SET Name = pName, Description = pDescription, Status = pStatus, LastModified = NOW() WHERE QTNID = pQtnid AND ProjectId = pProjectId;
+  ELSE
+    INSERT INTO VeltaLiaGraphNodes (QTNID, ProjectId, Name, Description, Status, LastModified) VALUES (pQtnid, pProjectId, pName, pDescription, pStatus, NOW());
+  END IF;
+END //
+-- Returns '' when the user holds the checkout now, else who holds it.
+CREATE OR REPLACE PROCEDURE CheckOutProject(pProjectId INT, pUserId INT, pComputerName VARCHAR(100))
+BEGIN
+  DECLARE strBy VARCHAR(400) DEFAULT IFNULL((SELECT CONCAT('The project is checked out by ', IFNULL(CONCAT(u.FirstName, ' ', u.LastName), 'another user'), ' on ', IFNULL(c.ComputerName, ''))
+    FROM VeltaLiaProjectCheckOutHistory c LEFT JOIN VeltaLiaUsers u ON u.UserId = c.UserId WHERE c.ProjectId = pProjectId AND c.IsCheckedOut = 1 AND c.UserId <> pUserId LIMIT 1), '');
+  IF strBy = '' AND NOT EXISTS (SELECT 1 FROM VeltaLiaProjectCheckOutHistory WHERE ProjectId = pProjectId AND IsCheckedOut = 1) THEN
+    INSERT INTO VeltaLiaProjectCheckOutHistory (ProjectId, UserId, ComputerName, CheckOutDate, IsCheckedOut) VALUES (pProjectId, pUserId, pComputerName, NOW(), 1);
+  END IF;
+  SELECT strBy;
+END //
+CREATE OR REPLACE PROCEDURE CheckInProject(pProjectId INT, pUserId INT)
+BEGIN
+  UPDATE VeltaLiaProjectCheckOutHistory SET IsCheckedOut = 0, CheckInDate = NOW() WHERE ProjectId = pProjectId AND UserId = pUserId AND IsCheckedOut = 1;
+END //
+CREATE OR REPLACE PROCEDURE OverrideCheckout(pProjectId INT, pUserId INT)
+BEGIN
+  UPDATE VeltaLiaProjectCheckOutHistory SET IsCheckedOut = 0, CheckInDate = NOW(), LogMessage = 'Checkout overridden' WHERE ProjectId = pProjectId AND IsCheckedOut = 1;
+  INSERT INTO VeltaLiaProjectCheckOutHistory (ProjectId, UserId, CheckOutDate, IsCheckedOut) VALUES (pProjectId, pUserId, NOW(), 1);
+  SELECT '';
+END //
+CREATE OR REPLACE PROCEDURE DeleteProject(pProjectId INT)
+BEGIN
+  DELETE FROM VeltaLiaGraphNodes WHERE ProjectId = pProjectId;
+  DELETE FROM VeltaLiaGraphNodeAliases WHERE ProjectId = pProjectId;
+  DELETE FROM VeltaLiaFiles WHERE ProjectId = pProjectId;
+  DELETE FROM VeltaLiaProjectCheckOutHistory WHERE ProjectId = pProjectId;
+  DELETE FROM VeltaLiaProjects WHERE ProjectId = pProjectId;
+END //
+DELIMITER ;

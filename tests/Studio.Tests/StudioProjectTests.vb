@@ -56,7 +56,7 @@ Public Class StudioProjectTests
                                                            Continue For
                                                        End If
                                                        listAnswered.Add(f)
-                                                       listSeen.Add(f.GetType().Name & If(f.GetType().Name = "MessageBoxForm", ":" & Field(Of String)(f, "msgbox_text"), ""))
+                                                       listSeen.Add(f.GetType().Name & If(f.GetType().Name = "MessageBoxForm", ":" & Field(Of String)(f, "msgbox_text"), If(TypeOf f Is VeltaLiaMessageCollectionViewer, ":" & Field(Of RichTextBox)(f, "rtfResults").Text, "")))
                                                        Try
                                                            If answer IsNot Nothing AndAlso answer(f) Then Continue For
                                                        Catch ex As Exception
@@ -64,7 +64,7 @@ Public Class StudioProjectTests
                                                        End Try
                                                        ' A question is answered OK/Yes, as a user goes on with the job.
                                                        Dim btnYes As Button = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "OK" OrElse b.Text.Replace("&", "") = "Yes")
-                                                       If TypeOf f Is frmCloseProjectOptions Then
+                                                       If TypeOf f Is frmCloseProjectOptions OrElse TypeOf f Is VeltaLiaMessageCollectionViewer Then
                                                            Click(f, "btnOK")
                                                        ElseIf f.GetType().Name = "MessageBoxForm" AndAlso btnYes IsNot Nothing Then
                                                            f.BeginInvoke(New Action(AddressOf btnYes.PerformClick))
@@ -170,6 +170,62 @@ Public Class StudioProjectTests
                         Raise(f, "lvLocalProjects_DoubleClick")
                         Return True
                     End Function)
+    End Function
+
+    ''' <summary>A File menu handler of the Studio called as its (licence-guarded) menu item calls it.</summary>
+    Private Function Menu(strHandler As String) As List(Of String)
+        Dim m As MethodInfo = GetType(frmStudio).GetMethod(strHandler, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
+        Return Try_(Sub() m.Invoke(S.Studio, {Nothing, EventArgs.Empty}))
+    End Function
+
+    <Fact>
+    Public Sub Server_AddProject_OpenIt_CheckOutUploadRefreshDownloadCheckIn()
+        Dim strName As String = "Try26 Server " & Now.Ticks
+        NewProject(strName, VeltaLiaProjectType.Job)
+        Dim listSeen As List(Of String) = Menu("mnuFileAddProjectServer_Click")
+        Dim fnRow = Function(strSql As String)
+                        Using conn As New System.Data.Odbc.OdbcConnection(Aldenor.Qt.Server.VeltaLiaDatabase.GetConnection().ConnectionString)
+                            conn.Open()
+                            Dim cmd As New System.Data.Odbc.OdbcCommand(strSql, conn)
+                            cmd.Parameters.AddWithValue("n", strName)
+                            Return If(cmd.ExecuteScalar(), "").ToString()
+                        End Using
+                    End Function
+        Dim intId As Integer = CInt(fnRow("SELECT ProjectId FROM VeltaLiaProjects WHERE ProjectName = ?"))
+        Assert.True(intId > 0, String.Join(" | ", listSeen))
+        Assert.Equal(strName, fnRow("SELECT Name FROM VeltaLiaGraphNodes WHERE QTNID = 1 AND ProjectId = (SELECT ProjectId FROM VeltaLiaProjects WHERE ProjectName = ?)"))
+
+        ' Open it from the server list, connected and checked out.
+        listSeen = Try_(Sub() Main().ShowOpenProjectList(False),
+                        Function(f)
+                            If TypeOf f Is frmOpenProjectList Then
+                                Dim lvS As ListView = Field(Of ListView)(f, "lvServerProjects")
+                                If Not lvS.Items.Cast(Of ListViewItem).Any(Function(li) li.Text = strName) Then Throw New Exception(DebugServer() & lvS.Items.Count & ": " & String.Join(",", lvS.Items.Cast(Of ListViewItem).Take(5).Select(Function(li) li.Text)))
+                                lvS.Items.Cast(Of ListViewItem).First(Function(li) li.Text = strName).Selected = True
+                                Raise(f, "lvlvServerProjects_DoubleClick")
+                                Return True
+                            ElseIf TypeOf f Is frmOpenProjectOptions Then
+                                Click(f, "btnOpenProject")
+                                Return True
+                            End If
+                            Return False
+                        End Function)
+        Dim project As VeltaLiaProject = VeltaLiaGlobals.Current.CurrentProject
+        Assert.True(project IsNot Nothing AndAlso project.ProjectName = strName, String.Join(" | ", listSeen))
+
+        For Each strMenu As String In {"mnuFileCheckOut_Click", "mnuFileUploadAllFiles_Click", "mnuFileRefreshIndexes_Click", "mnuFileDownloadAllFiles_Click"}
+            listSeen = Menu(strMenu)
+            Assert.False(listSeen.Any(Function(w) w.Contains("Unable")), strMenu & ": " & String.Join(" | ", listSeen))
+        Next
+        Assert.Equal("1", fnRow("SELECT IsCheckedOut FROM VeltaLiaProjectCheckOutHistory h JOIN VeltaLiaProjects p ON p.ProjectId = h.ProjectId WHERE p.ProjectName = ? AND IsCheckedOut = 1"))
+        listSeen = Menu("mnuFileCheckIn_Click")
+        Assert.Equal("", fnRow("SELECT IsCheckedOut FROM VeltaLiaProjectCheckOutHistory h JOIN VeltaLiaProjects p ON p.ProjectId = h.ProjectId WHERE p.ProjectName = ? AND IsCheckedOut = 1"))
+    End Sub
+
+    Private Function DebugServer() As String
+        Dim e As String = ""
+        Dim l = VeltaLiaProjectList.GetServerProjectList(e)
+        Return "err=" & e & " n=" & If(l Is Nothing, -1, l.Count) & " net=" & VeltaLiaGlobals.Current.NetworkAvailable & " "
     End Function
 
     Private Function ProjectTree() As Aldenor.Qt.UI.Tree.VeltaLiaTreeView

@@ -1084,21 +1084,21 @@ Public Class VeltaLiaProject
     ' File layout: AldenorStudioData (FileType, Version) contains Project (ID), which holds
     ' ProjectProperties, then the graph, then the task sets.
     xmlChild = xmlDocParent.CreateElement("AldenorStudioData")
-    SwXml.SetAttributeValue(xmlChild, "FileType", "Project")
-    SwXml.SetAttributeValue(xmlChild, "Version", SspFileVersionNumber.ToString)
+    SwXml.SetAttributeValue(xmlChild, "FileType", "Project", True)
+    SwXml.SetAttributeValue(xmlChild, "Version", SspFileVersionNumber.ToString, True)
 
     '-- Project --'
     xmlNode = SwXml.CreateChildElementNode(xmlChild, "Project")
-    SwXml.SetAttributeValue(xmlNode, "ID", ProjectID.ToString)
+    SwXml.SetAttributeValue(xmlNode, "ID", ProjectID.ToString, True)
 
     '-- Project Properties --'
     Dim xmlProps As XmlElement = SwXml.CreateChildElementNode(xmlNode, "ProjectProperties")
-    SwXml.SetChildNodeText(xmlProps, "ProjectName", ProjectName)
-    SwXml.SetChildNodeText(xmlProps, "ProjectManager", ProjectManager)
-    SwXml.SetChildNodeText(xmlProps, "CustomerName", CustomerName)
-    SwXml.SetChildNodeText(xmlProps, "JobNumber", JobNumber)
-    SwXml.SetChildNodeText(xmlProps, "QuoteNumber", QuoteNumber)
-    SwXml.SetChildNodeText(xmlProps, "ProjectType", ProjectType.ToString())
+    SwXml.SetChildNodeText(xmlProps, "ProjectName", ProjectName, True)
+    SwXml.SetChildNodeText(xmlProps, "ProjectManager", ProjectManager, True)
+    SwXml.SetChildNodeText(xmlProps, "CustomerName", CustomerName, True)
+    SwXml.SetChildNodeText(xmlProps, "JobNumber", JobNumber, True)
+    SwXml.SetChildNodeText(xmlProps, "QuoteNumber", QuoteNumber, True)
+    SwXml.SetChildNodeText(xmlProps, "ProjectType", ProjectType.ToString(), True)
 
     '-- Project Graph --'
     ProjectGraph.SaveToXml(xmlNode)

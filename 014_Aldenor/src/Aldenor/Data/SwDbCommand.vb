@@ -273,6 +273,8 @@ Namespace Aldenor.Data
         End If
         If boolMy Then t = Regex.Replace(t, "\bIIf\s*\(", "IF(", O)
         If boolMaria Then t = Regex.Replace(t, "\bISNULL\s*\(", "IFNULL(", O)
+        ' T-SQL's Execute Proc a, b: MariaDB's CALL Proc(a, b).
+        If boolMaria Then t = Regex.Replace(t, "^\s*EXEC(?:UTE)?\s+(\w+)\s*(.*?)\s*$", "CALL $1($2)", O)
         If boolMySql Then t = Regex.Replace(t, "@@IDENTITY\b", "LAST_INSERT_ID()", O)
         If boolNoAs AndAlso Regex.IsMatch(t, "^\s*SELECT\b", O) Then t = DropAsKeyword(t)
         listOut.Add(t)

@@ -79,7 +79,7 @@ Public Class SwDbConnection
         If NetProvider = SwDbNetProvider.AccessOleDb Then Return "Driver=SQLite3;Database=" & (FileName & "").Replace("\", "/") & ";NoCreat=1"
       Case SwDbBaseNetProvider.Sql
         Dim csb As New System.Data.SqlClient.SqlConnectionStringBuilder(If(mvarConnectionStringHardcoded <> "", mvarConnectionStringHardcoded, SqlConnectionString()))
-        Return String.Format("Driver=MariaDB Unicode;Server={0};Database={1};User={2};Password={3};InitStmt=SET sql_mode='MSSQL'",
+        Return String.Format("Driver=MariaDB Unicode;Server={0};Database={1};User={2};Password={3};InitStmt=SET sql_mode='MSSQL,NO_BACKSLASH_ESCAPES'",
                              StandInServer, csb.InitialCatalog, If(csb.UserID <> "", csb.UserID, StandInUser), If(csb.UserID <> "", csb.Password, StandInPassword))
     End Select
     Return String.Empty
