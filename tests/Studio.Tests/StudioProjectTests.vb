@@ -200,7 +200,6 @@ Public Class StudioProjectTests
                         Function(f)
                             If TypeOf f Is frmOpenProjectList Then
                                 Dim lvS As ListView = Field(Of ListView)(f, "lvServerProjects")
-                                If Not lvS.Items.Cast(Of ListViewItem).Any(Function(li) li.Text = strName) Then Throw New Exception(DebugServer() & lvS.Items.Count & ": " & String.Join(",", lvS.Items.Cast(Of ListViewItem).Take(5).Select(Function(li) li.Text)))
                                 lvS.Items.Cast(Of ListViewItem).First(Function(li) li.Text = strName).Selected = True
                                 Raise(f, "lvlvServerProjects_DoubleClick")
                                 Return True
@@ -217,16 +216,10 @@ Public Class StudioProjectTests
             listSeen = Menu(strMenu)
             Assert.False(listSeen.Any(Function(w) w.Contains("Unable")), strMenu & ": " & String.Join(" | ", listSeen))
         Next
-        Assert.Equal("1", fnRow("SELECT IsCheckedOut FROM VeltaLiaProjectCheckOutHistory h JOIN VeltaLiaProjects p ON p.ProjectId = h.ProjectId WHERE p.ProjectName = ? AND IsCheckedOut = 1"))
+        Assert.Equal("True", fnRow("SELECT IsCheckedOut FROM VeltaLiaProjectCheckOutHistory h JOIN VeltaLiaProjects p ON p.ProjectId = h.ProjectId WHERE p.ProjectName = ? AND IsCheckedOut = 1"))
         listSeen = Menu("mnuFileCheckIn_Click")
         Assert.Equal("", fnRow("SELECT IsCheckedOut FROM VeltaLiaProjectCheckOutHistory h JOIN VeltaLiaProjects p ON p.ProjectId = h.ProjectId WHERE p.ProjectName = ? AND IsCheckedOut = 1"))
     End Sub
-
-    Private Function DebugServer() As String
-        Dim e As String = ""
-        Dim l = VeltaLiaProjectList.GetServerProjectList(e)
-        Return "err=" & e & " n=" & If(l Is Nothing, -1, l.Count) & " net=" & VeltaLiaGlobals.Current.NetworkAvailable & " "
-    End Function
 
     Private Function ProjectTree() As Aldenor.Qt.UI.Tree.VeltaLiaTreeView
         Return S.Studio.ProjectTreeView

@@ -66,9 +66,10 @@ Namespace Node.Projects
             If Me.ProjectRoot <> String.Empty Then
                 Dim boolMoveProject As Boolean = False
                 Dim strProjectRoot As String = SwFile.FileSpecWithTrailingSlash(VeltaLiaGlobals.Current.MappedLocalProjectPath) & strProjectFolderName
-                ' The comparison ignores case and trailing slashes, so a change in only those is
+                ' The comparison ignores case, trailing slashes and the kind of separator (Mono's
+                ' folder lists give / where the path was built with \), so a change in only those is
                 ' not treated as a rename.
-                If SwFile.FileSpecWithTrailingSlash(Me.ProjectRoot).ToLower <> SwFile.FileSpecWithTrailingSlash(strProjectRoot).ToLower Then
+                If SwFile.FileSpecWithTrailingSlash(Me.ProjectRoot).ToLower.Replace("/", "\") <> SwFile.FileSpecWithTrailingSlash(strProjectRoot).ToLower.Replace("/", "\") Then
                     If Me.ParentProject.ProjectLocale = VeltaLiaProjectLocale.LocalAndServer Then
                         boolMoveProject = True
                     ElseIf Me.ParentProject.ProjectLocale = VeltaLiaProjectLocale.LocalOnly Then
