@@ -221,6 +221,50 @@ Public Class StudioProjectTests
         Assert.Equal("", fnRow("SELECT IsCheckedOut FROM VeltaLiaProjectCheckOutHistory h JOIN VeltaLiaProjects p ON p.ProjectId = h.ProjectId WHERE p.ProjectName = ? AND IsCheckedOut = 1"))
     End Sub
 
+    <Fact>
+    Public Sub EstimateBar_AddsAreaAndSystem_BackForwardRefresh_AndViewItems()
+        NewProject("Try26 Estimate " & Now.Ticks, VeltaLiaProjectType.Estimate)
+        Dim estimate As Aldenor.Qt.Node.Graph.VeltaLiaGraphNode = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject
+        Dim listSeen As New List(Of String)
+        Dim fnSelect = Sub(n As Aldenor.Qt.Node.Graph.VeltaLiaGraphNode) listSeen.AddRange(Try_(Sub() SelectNode(n.TreeNode)))
+        fnSelect(estimate)
+        listSeen.AddRange(Menu("tsbEstimateAddArea_Click"))
+        Dim area As Aldenor.Qt.Node.Graph.VeltaLiaGraphNode = estimate.GetChildNodes().Single()
+        Assert.Equal("Area", area.StencilMaster.StencilMasterName)
+        fnSelect(area)
+        listSeen.AddRange(Menu("tsbEstimateAddSystem_Click"))
+        Assert.Equal("System", area.GetChildNodes().Single().StencilMaster.StencilMasterName)
+        listSeen.AddRange(Menu("tsbEstimateSummary_Click"))
+
+        ' Back leaves the node shown last, Forward returns to it.
+        Dim fnShown = Function() S.OnUi(Function() S.Studio.TabManager.CurrentNode)
+        listSeen.AddRange(Try_(Sub() SelectNode(Nothing)))
+        Dim shown As Aldenor.Qt.Node.Base.VeltaLiaNode = fnShown()
+        listSeen.AddRange(Try_(Sub() Menu("tsbBack_Click")))
+        listSeen.AddRange(Try_(Sub() SelectNode(Nothing)))
+        Assert.NotSame(shown, fnShown())
+        listSeen.AddRange(Try_(Sub() Menu("tsbForward_Click")))
+        listSeen.AddRange(Try_(Sub() SelectNode(Nothing)))
+        Assert.Same(shown, fnShown())
+        listSeen.AddRange(Menu("tsbRefresh_Click"))
+
+        Assert.Contains("VeltaLiaFormDeviceFormatStrings", Menu("mnuViewDeviceDisplayFormats_Click"))
+        listSeen.AddRange(Menu("mnuViewCustomScheduleRowNodes_Click"))
+        Assert.True(VeltaLiaGlobals.Current.ShowCustomScheduleRowsInTreeView)
+        listSeen.AddRange(Menu("mnuViewCustomScheduleRowNodes_Click"))
+        Assert.DoesNotContain(listSeen, Function(w) w.StartsWith("frmApplicationException") OrElse w.StartsWith("MessageBoxForm"))
+    End Sub
+
+    ''' <summary>Selects a tree node (Nothing: keeps the selection) and waits while the tree's timer hands it to the property tabs.</summary>
+    Private Sub SelectNode(tn As TreeNode)
+        If tn IsNot Nothing Then ProjectTree().SelectedNode = tn
+        Dim dtEnd As Date = Now.AddMilliseconds(500)
+        While Now < dtEnd
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+    End Sub
+
     Private Function ProjectTree() As Aldenor.Qt.UI.Tree.VeltaLiaTreeView
         Return S.Studio.ProjectTreeView
     End Function
@@ -242,7 +286,7 @@ Public Class StudioProjectTests
         Assert.True(project.ProjectGraph.RootProject.GetChildNodes().Any(Function(n) n.StencilMaster.StencilMasterName = "Folder"), String.Join(" | ", listSeen))
 
         ' Each tab of the new node opens (Properties, Emails, Tasks, Permissions).
-        listSeen.AddRange(Try_(Sub() ProjectTree().SelectedNode = ProjectTree().Nodes(0).Nodes(0)))
+        listSeen.AddRange(Try_(Sub() SelectNode(ProjectTree().Nodes(0).Nodes(0))))
         Assert.DoesNotContain(listSeen, Function(w) w.StartsWith("frmApplicationException"))
 
         listSeen.AddRange(S.Click("mnuFileSaveProject"))

@@ -1161,7 +1161,7 @@ Namespace Node.Graph
                 Case VeltaLiaNodeMovePosition.Bottom
                     ChildNodes.Add(qtNodeToAdd)
 
-                Case VeltaLiaNodeMovePosition.None
+                Case VeltaLiaNodeMovePosition.None, VeltaLiaNodeMovePosition.Child
                     ChildNodes.Add(qtNodeToAdd)
 
             End Select

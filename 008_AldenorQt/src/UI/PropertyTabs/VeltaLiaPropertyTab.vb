@@ -265,6 +265,8 @@ Namespace UI.PropertyTabs
 
             Me.CurrentNode = qtnCurrent
             Me.CurrentTreeNode = tnCurrent
+            ' Each node the studio's tabs show is a visit for its Back and Forward buttons.
+            If VeltaLiaGlobals.Current.IStudioForm IsNot Nothing AndAlso VeltaLiaGlobals.Current.IStudioForm.TabManager Is Me Then VeltaLiaGlobals.Current.IStudioForm.TreeHistoryManager.AddNode(qtnCurrent)
             If Me.CurrentTreeNode Is Nothing = False Then Me.CurrentTreeNode.TreeView.HideSelection = False
 
             ' Set the title bar
