@@ -222,6 +222,31 @@ Public Class StudioProjectTests
     End Sub
 
     <Fact>
+    Public Sub OpenProjectList_DuplicatesALocalProjectWithItsFiles()
+        Dim strName As String = "Try26 Source " & Now.Ticks
+        NewProject(strName, VeltaLiaProjectType.Job)
+        Dim strSourceFolder As String = Path.GetDirectoryName(VeltaLiaGlobals.Current.CurrentProject.GetSspFileFullPath())
+        File.WriteAllText(Path.Combine(strSourceFolder, "File System", "note26.txt"), "kept")
+        Dim listSeen As List(Of String) = Try_(Sub() Main().ShowOpenProjectList(True),
+                                               Function(f)
+                                                   If TypeOf f Is frmOpenProjectList Then
+                                                       Field(Of ListView)(f, "lvLocalProjects").Items.Cast(Of ListViewItem).First(Function(li) li.Text = strName).Selected = True
+                                                       Raise(f, "DuplicateLocalProject")
+                                                       Return True
+                                                   ElseIf TypeOf f Is VeltaLiaFormDuplicateProject Then
+                                                       Field(Of TextBox)(f, "txtProjectName").Text = strName & " Copy"
+                                                       Click(f, "btnDuplicate")
+                                                       Return True
+                                                   End If
+                                                   Return False
+                                               End Function)
+        Dim strCopy As String = Directory.GetDirectories(Path.GetDirectoryName(strSourceFolder), strName & " Copy*").SingleOrDefault()
+        Assert.True(strCopy IsNot Nothing, String.Join(" | ", listSeen))
+        Assert.Equal("kept", File.ReadAllText(Path.Combine(strCopy, "File System", "note26.txt")))
+        Assert.Contains("<ProjectName>" & strName & " Copy</ProjectName>", File.ReadAllText(Path.Combine(strCopy, "_~Project.ssp")))
+    End Sub
+
+    <Fact>
     Public Sub EstimateBar_AddsAreaAndSystem_BackForwardRefresh_AndViewItems()
         NewProject("Try26 Estimate " & Now.Ticks, VeltaLiaProjectType.Estimate)
         Dim estimate As Aldenor.Qt.Node.Graph.VeltaLiaGraphNode = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject

@@ -159,18 +159,6 @@ Public Class VeltaLiaFormChangeLocalFolderPath
     End Sub
 End Class
 
-Public Class VeltaLiaFormDuplicateProject
-    Inherits VeltaLiaFormStudioTool
-
-    Public Property RefreshLocal As Boolean = True
-
-    Public Overloads Function Initialize(qtProject As VeltaLiaProject) As String
-        If qtProject Is Nothing Then Return "No project is selected."
-        Me.Text = "Duplicate Project - " & qtProject.ProjectName
-        Return String.Empty
-    End Function
-End Class
-
 Public Class VeltaLiaFormImportDs2005Project
     Inherits VeltaLiaFormStudioTool
 

@@ -53,14 +53,38 @@ Namespace Node.Projects
             End Try
         End Function
 
-        ''' <summary>A new local project named strName that starts from the data of qtSource.</summary>
+        ''' <summary>
+        ''' A new local project named strName that starts from the data of qtSource (its local copy, else its folder on the
+        ''' server). boolCopyFiles copies the source's files too; without boolKeepIds the copied file lists lose their
+        ''' server file ids, so that the files upload as new ones of the new project.
+        ''' </summary>
         Public Shared Function DuplicateServerProjectAsNewLocalProject(qtSource As VeltaLiaProject, strName As String, props As VeltaLiaProjectCreateNewProjectProperties, boolCopyFiles As Boolean, boolKeepIds As Boolean, ByRef strError As String) As VeltaLiaProject
             Dim qtNew As VeltaLiaProject = CreateNewLocalProject(props, strError)
             If qtNew Is Nothing Then Return Nothing
-            qtNew.ProjectName = strName
             Dim strSourceSsp As String = qtSource.GetSspFileFullPath()
+            If Not SwFile.FileExists(strSourceSsp) Then strSourceSsp = SwFile.FileSpecWithTrailingSlash(VeltaLiaGlobals.Current.MappedNetworkProjectPath) & qtSource.GetProjectFolderName(True) & qtSource.GetSspFileName()
             If SwFile.FileExists(strSourceSsp) Then strError = qtNew.LoadSspFile(strSourceSsp)
             If strError <> String.Empty Then Return Nothing
+            qtNew.ProjectName = strName
+            If boolCopyFiles AndAlso SwFile.FileExists(strSourceSsp) Then
+                Dim strFrom As String = System.IO.Path.GetDirectoryName(strSourceSsp)
+                Dim strTo As String = System.IO.Path.GetDirectoryName(qtNew.GetSspFileFullPath())
+                For Each strFile As String In System.IO.Directory.GetFiles(strFrom, "*", System.IO.SearchOption.AllDirectories)
+                    Dim strRelative As String = strFile.Substring(strFrom.Length + 1)
+                    If strRelative = qtSource.GetSspFileName() OrElse strRelative.EndsWith(".ini", StringComparison.OrdinalIgnoreCase) Then Continue For
+                    Dim strTarget As String = System.IO.Path.Combine(strTo, strRelative)
+                    System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(strTarget))
+                    System.IO.File.Copy(strFile, strTarget, True)
+                    If Not boolKeepIds AndAlso System.IO.Path.GetFileName(strTarget) = "_~Files.xml" Then
+                        Dim xmlFiles As New System.Xml.XmlDocument
+                        xmlFiles.Load(strTarget)
+                        For Each xmlId As System.Xml.XmlNode In xmlFiles.SelectNodes("//FileId")
+                            xmlId.InnerText = "0"
+                        Next
+                        xmlFiles.Save(strTarget)
+                    End If
+                Next
+            End If
             Return qtNew
         End Function
 
