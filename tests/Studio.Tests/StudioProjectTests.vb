@@ -247,6 +247,34 @@ Public Class StudioProjectTests
     End Sub
 
     <Fact>
+    Public Sub ServerProjectPermissions_DeniedActionsAreSavedPerUser()
+        Dim strName As String = "Try26 Permissions " & Now.Ticks
+        NewProject(strName, VeltaLiaProjectType.Job)
+        Menu("mnuFileAddProjectServer_Click")
+        Dim intId As Integer = 0
+        Dim listSeen As List(Of String) = Try_(Sub() Main().ShowOpenProjectList(False),
+                                               Function(f)
+                                                   If TypeOf f Is frmOpenProjectList Then
+                                                       Dim li As ListViewItem = Field(Of ListView)(f, "lvServerProjects").Items.Cast(Of ListViewItem).First(Function(i) i.Text = strName)
+                                                       li.Selected = True
+                                                       intId = CType(li.Tag, VeltaLiaProject).ProjectID
+                                                       Raise(f, "mnuEditProjectPermissions")
+                                                       Return True
+                                                   ElseIf TypeOf f Is VeltaLiaFormPermissionsProjectLevel Then
+                                                       Dim dgv As DataGridView = Field(Of DataGridView)(f, "dgvPermissions")
+                                                       dgv.Rows(0).Cells("UploadData").Value = True
+                                                       Click(f, "btnSave")
+                                                       Return True
+                                                   End If
+                                                   Return False
+                                               End Function)
+        Dim listDenied As VeltaLiaProjectPermissions = VeltaLiaProjectPermissions.GetIdentityProjectPermissionsListFromDatabase("")
+        Dim user As VeltaLiaUserNode = VeltaLiaGlobals.Current.UserList(0)
+        Assert.True(listDenied.Exists(Function(p) p.ProjectId = intId AndAlso p.Action = VeltaLiaProjectPermissionAction.UploadData AndAlso p.UserNumber = user.CustomerUserNumber.Value), String.Join(" | ", listSeen))
+        Assert.False(listDenied.Exists(Function(p) p.ProjectId = intId AndAlso p.Action = VeltaLiaProjectPermissionAction.Read))
+    End Sub
+
+    <Fact>
     Public Sub EstimateBar_AddsAreaAndSystem_BackForwardRefresh_AndViewItems()
         NewProject("Try26 Estimate " & Now.Ticks, VeltaLiaProjectType.Estimate)
         Dim estimate As Aldenor.Qt.Node.Graph.VeltaLiaGraphNode = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject

@@ -196,19 +196,6 @@ Public Class VeltaLiaFormFileSubscriptionManger
     End Sub
 End Class
 
-Public Class VeltaLiaFormPermissionsProjectLevel
-    Inherits VeltaLiaFormStudioTool
-    Public Sub New()
-        Me.Text = "Project Permissions"
-    End Sub
-    Public Sub InitializeForProject(qtProject As VeltaLiaProject)
-        If qtProject IsNot Nothing Then Me.Text = "Project Permissions - " & qtProject.ProjectName
-    End Sub
-    Public Sub InitializeForProjectType()
-        Me.Text = "Project Type Permissions"
-    End Sub
-End Class
-
 Public Class VeltaLiaFormPermissionsManagement
     Inherits VeltaLiaFormStudioTool
     Public Sub New()
