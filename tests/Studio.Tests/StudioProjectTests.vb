@@ -275,6 +275,32 @@ Public Class StudioProjectTests
     End Sub
 
     <Fact>
+    Public Sub OpenProjectList_ImportsADesignerSuite2005Folder()
+        Dim strFolder As String = Path.Combine(Path.GetTempPath(), "Try26 Ds2005 " & Now.Ticks)
+        Directory.CreateDirectory(Path.Combine(strFolder, "01Drawings"))
+        File.WriteAllText(Path.Combine(strFolder, "Sample.ds2"), "ds2")
+        File.WriteAllText(Path.Combine(strFolder, "01Drawings", "Page1.vsd"), "vsd")
+        Dim listSeen As List(Of String) = Try_(Sub() Main().ShowOpenProjectList(True),
+                                               Function(f)
+                                                   If TypeOf f Is frmOpenProjectList Then
+                                                       Raise(f, "btnImportDs2005_Click")
+                                                       Return True
+                                                   ElseIf TypeOf f Is VeltaLiaFormImportDs2005Project Then
+                                                       Field(Of TextBox)(f, "txtFolder").Text = strFolder
+                                                       Click(f, "btnImport")
+                                                       Return True
+                                                   End If
+                                                   Return False
+                                               End Function)
+        Dim project As VeltaLiaProject = VeltaLiaGlobals.Current.CurrentProject
+        Assert.True(project IsNot Nothing AndAlso project.ProjectName = Path.GetFileName(strFolder), String.Join(" | ", listSeen))
+        Assert.Equal(VeltaLiaProjectType.DesignerSuite, project.ProjectType)
+        Assert.True(File.Exists(project.ProjectGraph.RootProject.FileManager.GetNodeFolderPath() & "Sample.ds2"))
+        Dim drawings As Aldenor.Qt.Node.Graph.VeltaLiaGraphNode = project.ProjectGraph.RootProject.GetChildNodes().Single(Function(n) n.Name.Value = "01Drawings")
+        Assert.Equal("vsd", File.ReadAllText(drawings.FileManager.GetNodeFolderPath() & "Page1.vsd"))
+    End Sub
+
+    <Fact>
     Public Sub EstimateBar_AddsAreaAndSystem_BackForwardRefresh_AndViewItems()
         NewProject("Try26 Estimate " & Now.Ticks, VeltaLiaProjectType.Estimate)
         Dim estimate As Aldenor.Qt.Node.Graph.VeltaLiaGraphNode = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject

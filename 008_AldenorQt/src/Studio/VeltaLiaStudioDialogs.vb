@@ -159,16 +159,6 @@ Public Class VeltaLiaFormChangeLocalFolderPath
     End Sub
 End Class
 
-Public Class VeltaLiaFormImportDs2005Project
-    Inherits VeltaLiaFormStudioTool
-
-    Public Property Project As VeltaLiaProject
-
-    Public Sub New()
-        Me.Text = "Import Designer Suite 2005 Project"
-    End Sub
-End Class
-
 Public Class VeltaLiaFormRemoteLogIn
     Inherits VeltaLiaFormStudioTool
 
