@@ -411,6 +411,7 @@ Partial Public Class frmOpenProjectList
         ' Hover is suppressed while the modal dialog is open.
         DisableHover = True
         Dim form As New VeltaLiaFormNewProject
+        mvarNewProjectForm = form
         form.Initialize(lvLocalProjects.SmallImageList)
         Dim dr As DialogResult = form.ShowDialog
         If dr <> DialogResult.OK Then

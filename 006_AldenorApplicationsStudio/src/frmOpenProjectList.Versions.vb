@@ -4,10 +4,12 @@ Imports Aldenor.Qt.Node.Projects
 Partial Public Class frmOpenProjectList
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>The estimate template chosen for a new project; the New Project dialog of this version offers none.</summary>
+    Private mvarNewProjectForm As Aldenor.Qt.Projects.VeltaLiaFormNewProject
+
+    ''' <summary>The template the last New Project dialog started the new project from; empty when none.</summary>
     Private ReadOnly Property CreateNewEstimateTemplateName As String
         Get
-            Return String.Empty
+            Return If(mvarNewProjectForm Is Nothing, String.Empty, mvarNewProjectForm.TemplateName)
         End Get
     End Property
 

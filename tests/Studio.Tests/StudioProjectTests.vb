@@ -301,6 +301,39 @@ Public Class StudioProjectTests
     End Sub
 
     <Fact>
+    Public Sub NewProject_FromATemplateDuplicatesTheServerTemplate()
+        Dim strTemplate As String = "Try26 Template " & Now.Ticks
+        NewProject(strTemplate, VeltaLiaProjectType.Estimate)
+        Try_(Sub() SelectNode(ProjectTree().Nodes(0)))
+        Menu("tsbEstimateAddArea_Click")
+        Menu("mnuFileAddProjectServer_Click")
+        Try_(Sub() Main().ShowOpenProjectList(False),
+             Function(f)
+                 If Not TypeOf f Is frmOpenProjectList Then Return False
+                 Dim qtTemplate As Object = Field(Of ListView)(f, "lvServerProjects").Items.Cast(Of ListViewItem).First(Function(li) li.Text = strTemplate).Tag
+                 f.GetType().GetMethod("mnuMakeProjectNewProjectTemplate", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {qtTemplate})
+                 Return False
+             End Function)
+
+        Dim strName As String = "Try26 From Template " & Now.Ticks
+        Dim listSeen As List(Of String) = Try_(Sub() Main().ShowNewProjectList(),
+                                               Function(f)
+                                                   If Not TypeOf f Is Aldenor.Qt.Projects.VeltaLiaFormNewProject Then Return False
+                                                   Dim frm As Aldenor.Qt.Projects.VeltaLiaFormNewProject = CType(f, Aldenor.Qt.Projects.VeltaLiaFormNewProject)
+                                                   frm.SelectedProjectType = VeltaLiaProjectType.Estimate
+                                                   Field(Of TextBox)(frm, "txtProjectName").Text = strName
+                                                   Dim cbx As ComboBox = Field(Of ComboBox)(frm, "cbxTemplate")
+                                                   cbx.SelectedItem = cbx.Items.OfType(Of VeltaLiaProject).First(Function(p) p.ProjectName = strTemplate)
+                                                   Click(frm, "btnCreate")
+                                                   Return True
+                                               End Function)
+        Dim project As VeltaLiaProject = VeltaLiaGlobals.Current.CurrentProject
+        Assert.True(project IsNot Nothing AndAlso project.ProjectName = strName, String.Join(" | ", listSeen))
+        Assert.Equal("Area", project.ProjectGraph.RootProject.GetChildNodes().Single().StencilMaster.StencilMasterName)
+        Assert.True(CType(project.ProjectGraph.RootProject, Aldenor.Qt.Node.Engineering.VeltaLiaEstimateNode).OverrideDefaultEstimateModel.Value)
+    End Sub
+
+    <Fact>
     Public Sub EstimateBar_AddsAreaAndSystem_BackForwardRefresh_AndViewItems()
         NewProject("Try26 Estimate " & Now.Ticks, VeltaLiaProjectType.Estimate)
         Dim estimate As Aldenor.Qt.Node.Graph.VeltaLiaGraphNode = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject

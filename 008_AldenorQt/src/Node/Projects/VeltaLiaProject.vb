@@ -599,6 +599,7 @@ Public Class VeltaLiaProject
     ProjectType = SwEnum.Parse(Of VeltaLiaProjectType)(SwDataRow.GetStringValue(dr, "ProjectType"), VeltaLiaProjectType.CustomerSite)
     ProjectID = SwDataRow.GetIntegerValue(dr, "ProjectId")
     ProjectStatus = SwDataRow.GetStringValue(dr, "Status")
+    IsNewProjectTemplate = SwDataRow.GetBooleanValue(dr, "IsNewProjectTemplate")
     ' Set on every server load; the property still reads False for local-only projects.
     WorkConnected = True 'Coming from the server, must be shared.
     ServerLastModifiedNodeDate = SwDataRow.GetDateValue(dr, "LastModifiedNodeDate")

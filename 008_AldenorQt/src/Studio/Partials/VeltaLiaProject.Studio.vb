@@ -96,8 +96,19 @@ Namespace Node.Projects
             AutoSaveStart()
         End Sub
 
-        ''' <summary>The New Project dialog of this version offers no estimate model, so there is nothing to overlay.</summary>
+        ''' <summary>
+        ''' The estimates of a project made from a template take the default estimate model as their own copy (kept with
+        ''' the project, as an override of the default), in place of the model the template carried.
+        ''' </summary>
         Public Sub OverlaySelectedEstimateModelForNewProject()
+            For Each qtNode As Graph.VeltaLiaGraphNode In ProjectGraph.Nodes.Values
+                Dim qtEstimate As Engineering.VeltaLiaEstimateNode = TryCast(qtNode, Engineering.VeltaLiaEstimateNode)
+                If qtEstimate Is Nothing Then Continue For
+                Dim model As New VeltaLiaEstimateModel
+                model.Initialize()
+                qtEstimate.EstimateModel = model
+                qtEstimate.OverrideDefaultEstimateModel.Value = True
+            Next
         End Sub
 
         Public Function ReloadProject(boolKeepExpandedNodes As Boolean) As String

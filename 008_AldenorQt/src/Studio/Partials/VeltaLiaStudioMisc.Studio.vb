@@ -111,9 +111,14 @@ Partial Public Class VeltaLiaUserNode
 End Class
 
 Partial Public Class VeltaLiaUserList
-    ''' <summary>Files record who changed them by a guid that no user carries, so no user matches.</summary>
+    ''' <summary>
+    ''' A user whose id is held in a guid (the id in its first four bytes, the rest zero), as a record that keeps who
+    ''' changed it by a guid does; any other guid matches no user.
+    ''' </summary>
     Public Function FindByUserId(ByVal guidUser As Guid) As VeltaLiaUserNode
-        Return Nothing
+        Dim bytes() As Byte = guidUser.ToByteArray()
+        If guidUser = Guid.Empty OrElse bytes.Skip(4).Any(Function(b) b <> 0) Then Return Nothing
+        Return FindByUserId(BitConverter.ToInt32(bytes, 0))
     End Function
 End Class
 
@@ -124,13 +129,3 @@ Namespace UI.PropertyTabs
     End Class
 End Namespace
 
-Namespace Projects
-    Partial Public Class VeltaLiaFormNewProject
-        ''' <summary>The server project to copy; this dialog only makes new projects, so it is always 0.</summary>
-        Public ReadOnly Property ProjectIdToDuplicate As Integer
-            Get
-                Return 0
-            End Get
-        End Property
-    End Class
-End Namespace
