@@ -334,6 +334,30 @@ Public Class StudioProjectTests
     End Sub
 
     <Fact>
+    Public Sub RecentAndFavouriteProjects_OpenFromTheFileMenu()
+        Dim strName As String = "Try26 Favourite " & Now.Ticks
+        NewProject(strName, VeltaLiaProjectType.CustomerSite)
+        Dim listSeen As List(Of String) = Try_(Sub() Main().ShowOpenProjectList(True),
+                                               Function(f)
+                                                   If Not TypeOf f Is frmOpenProjectList Then Return False
+                                                   Field(Of ListView)(f, "lvLocalProjects").Items.Cast(Of ListViewItem).First(Function(li) li.Text = strName).Selected = True
+                                                   Raise(f, "mnuLocalProjectContext_AddToFavorites")
+                                                   Return True
+                                               End Function)
+        Assert.Contains(listSeen, Function(w) w.Contains("Project Added to Favorites List."))
+
+        For Each strList As String In {"Recent", "Favorite"}
+            listSeen = Try_(Sub() S.Studio.CloseProject(True))
+            Assert.Null(VeltaLiaGlobals.Current.CurrentProject)
+            listSeen.AddRange(Try_(Sub()
+                                       GetType(frmStudio).GetMethod("Create" & strList & "ProjectMenuItems", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(S.Studio, Nothing)
+                                       S.Member(Of ToolStripMenuItem)("mnuFile" & strList & "Projects").DropDownItems.Cast(Of ToolStripItem).First(Function(m) m.Text.EndsWith("  " & strName)).PerformClick()
+                                   End Sub))
+            Assert.True(VeltaLiaGlobals.Current.CurrentProject IsNot Nothing AndAlso VeltaLiaGlobals.Current.CurrentProject.ProjectName = strName, strList & ": " & String.Join(" | ", listSeen))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub EstimateBar_AddsAreaAndSystem_BackForwardRefresh_AndViewItems()
         NewProject("Try26 Estimate " & Now.Ticks, VeltaLiaProjectType.Estimate)
         Dim estimate As Aldenor.Qt.Node.Graph.VeltaLiaGraphNode = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject
