@@ -174,9 +174,12 @@ Public Class StudioProjectTests
 
     ''' <summary>A File menu handler of the Studio called as its (licence-guarded) menu item calls it.</summary>
     Private Function Menu(strHandler As String) As List(Of String)
-        Dim m As MethodInfo = GetType(frmStudio).GetMethod(strHandler, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
-        Return Try_(Sub() m.Invoke(S.Studio, {Nothing, EventArgs.Empty}))
+        Return Try_(Sub() CallHandler(strHandler))
     End Function
+
+    Private Sub CallHandler(strHandler As String)
+        GetType(frmStudio).GetMethod(strHandler, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(S.Studio, {Nothing, EventArgs.Empty})
+    End Sub
 
     <Fact>
     Public Sub Server_AddProject_OpenIt_CheckOutUploadRefreshDownloadCheckIn()
@@ -357,6 +360,45 @@ Public Class StudioProjectTests
         Next
     End Sub
 
+    Private Function AddFolderToRoot() As List(Of String)
+        Return Try_(Sub()
+                        Dim tnRoot As TreeNode = ProjectTree().Nodes(0)
+                        Dim mgr As Aldenor.Qt.UI.Tree.VeltaLiaProjectTreeViewManager = Field(Of Aldenor.Qt.UI.Tree.VeltaLiaProjectTreeViewManager)(S.Studio, "mvarProjectViewManager")
+                        mgr.tvManagedTree_MouseClicked(ProjectTree(), New MouseEventArgs(MouseButtons.Right, 1, tnRoot.Bounds.X + 2, tnRoot.Bounds.Y + 2, 0))
+                        Dim mnuAdd As ToolStripMenuItem = tnRoot.ContextMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.DropDownItems.Count > 0 AndAlso m.Text.Contains("Add"))
+                        Dim fnAll As Func(Of ToolStripMenuItem, IEnumerable(Of ToolStripMenuItem)) = Nothing
+                        fnAll = Function(m) {m}.Concat(m.DropDownItems.OfType(Of ToolStripMenuItem).SelectMany(fnAll))
+                        fnAll(mnuAdd).First(Function(m) m.Text = "Folder").PerformClick()
+                    End Sub)
+    End Function
+
+    <Fact>
+    Public Sub RecycleBin_ListsADeletedFolder_AndPurgesIt()
+        NewProject("Try26 Recycle " & Now.Ticks, VeltaLiaProjectType.Job)
+        Dim listSeen As List(Of String) = AddFolderToRoot()
+        Dim graph As Aldenor.Qt.Node.Projects.VeltaLiaProjectGraph = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph
+        listSeen.AddRange(Try_(Sub()
+                                   SelectNode(ProjectTree().Nodes(0).Nodes(0))
+                                   Field(Of Aldenor.Qt.UI.Tree.VeltaLiaProjectTreeViewManager)(S.Studio, "mvarProjectViewManager").tvManagedTree_KeyPressed(ProjectTree(), New KeyEventArgs(Keys.Delete))
+                               End Sub))
+        Assert.Equal(1, graph.RecycledNodes.Count)
+        Dim listRecycled As New List(Of String)
+        listSeen.AddRange(Try_(Sub()
+                                   CallHandler("mnuViewRecycledItems_Click")
+                                   SelectNode(Nothing)
+                               End Sub,
+                               Function(f)
+                                   If Not TypeOf f Is frmRecycleBin Then Return False
+                                   listRecycled.AddRange(Field(Of ListView)(f, "lvRecycledItems").Items.Cast(Of ListViewItem).Select(Function(li) li.Text))
+                                   Field(Of TabControl)(f, "tcDeletedItems").SelectedTab = Field(Of TabPage)(f, "tpDeletedFolders")
+                                   Click(f, "btnSelect")
+                                   Click(f, "btnDelete")
+                                   Return True
+                               End Function))
+        Assert.True(listRecycled.SequenceEqual({"Folder"}), String.Join(" | ", listSeen))
+        Assert.True(graph.RecycledNodes.Count = 0, String.Join(" | ", listSeen))
+    End Sub
+
     <Fact>
     Public Sub EstimateBar_AddsAreaAndSystem_BackForwardRefresh_AndViewItems()
         NewProject("Try26 Estimate " & Now.Ticks, VeltaLiaProjectType.Estimate)
@@ -409,15 +451,7 @@ Public Class StudioProjectTests
     Public Sub ProjectTree_RootMenuAddsAFolder_SaveAndReopenKeepIt()
         Dim strName As String = "Try26 Tree " & Now.Ticks
         NewProject(strName, VeltaLiaProjectType.Job)
-        Dim listSeen As List(Of String) = Try_(Sub()
-                                                   Dim tnRoot As TreeNode = ProjectTree().Nodes(0)
-                                                   Dim mgr As Aldenor.Qt.UI.Tree.VeltaLiaProjectTreeViewManager = Field(Of Aldenor.Qt.UI.Tree.VeltaLiaProjectTreeViewManager)(S.Studio, "mvarProjectViewManager")
-                                                   mgr.tvManagedTree_MouseClicked(ProjectTree(), New MouseEventArgs(MouseButtons.Right, 1, tnRoot.Bounds.X + 2, tnRoot.Bounds.Y + 2, 0))
-                                                   Dim mnuAdd As ToolStripMenuItem = tnRoot.ContextMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.DropDownItems.Count > 0 AndAlso m.Text.Contains("Add"))
-                                                   Dim fnAll As Func(Of ToolStripMenuItem, IEnumerable(Of ToolStripMenuItem)) = Nothing
-                                                   fnAll = Function(m) {m}.Concat(m.DropDownItems.OfType(Of ToolStripMenuItem).SelectMany(fnAll))
-                                                   fnAll(mnuAdd).First(Function(m) m.Text = "Folder").PerformClick()
-                                               End Sub)
+        Dim listSeen As List(Of String) = AddFolderToRoot()
         Dim project As VeltaLiaProject = VeltaLiaGlobals.Current.CurrentProject
         Assert.True(project.ProjectGraph.RootProject.GetChildNodes().Any(Function(n) n.StencilMaster.StencilMasterName = "Folder"), String.Join(" | ", listSeen))
 
