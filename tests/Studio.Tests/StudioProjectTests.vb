@@ -222,6 +222,11 @@ Public Class StudioProjectTests
         Assert.Equal("True", fnRow("SELECT IsCheckedOut FROM VeltaLiaProjectCheckOutHistory h JOIN VeltaLiaProjects p ON p.ProjectId = h.ProjectId WHERE p.ProjectName = ? AND IsCheckedOut = 1"))
         listSeen = Menu("mnuFileCheckIn_Click")
         Assert.Equal("", fnRow("SELECT IsCheckedOut FROM VeltaLiaProjectCheckOutHistory h JOIN VeltaLiaProjects p ON p.ProjectId = h.ProjectId WHERE p.ProjectName = ? AND IsCheckedOut = 1"))
+
+        ' Closing a server project while online asks through frmCloseProjectOptions.
+        listSeen = Menu("mnuFileCloseProject_Click")
+        Assert.Contains("frmCloseProjectOptions", listSeen)
+        Assert.Null(VeltaLiaGlobals.Current.CurrentProject)
     End Sub
 
     <Fact>
@@ -397,6 +402,26 @@ Public Class StudioProjectTests
                                End Function))
         Assert.True(listRecycled.SequenceEqual({"Folder"}), String.Join(" | ", listSeen))
         Assert.True(graph.RecycledNodes.Count = 0, String.Join(" | ", listSeen))
+    End Sub
+
+    <Fact>
+    Public Sub Options_OpenProjectListAndTreeToolTipsFollowTheOptionsDialog()
+        Dim fnSetOptions = Sub(boolShowList As Boolean, boolHideTips As Boolean)
+                               Try_(Sub() S.Member(Of ToolStripItem)("mnuToolsOptions").PerformClick(),
+                                    Function(f)
+                                        If Not TypeOf f Is frmStudioOptions Then Return False
+                                        Field(Of CheckBox)(f, "chkShowOpenProjectOnStartup").Checked = boolShowList
+                                        Field(Of CheckBox)(f, "chkHideTreeToolTips").Checked = boolHideTips
+                                        Click(f, "btnOK")
+                                        Return True
+                                    End Function)
+                           End Sub
+        fnSetOptions(False, True)
+        Assert.False(VeltaLiaGlobals.Current.ShowOpenProjectList)
+        Assert.False(S.OnUi(Function() S.Studio.NetworkTreeView.ShowNodeToolTips))
+        fnSetOptions(True, False)
+        Assert.True(VeltaLiaGlobals.Current.ShowOpenProjectList)
+        Assert.True(S.OnUi(Function() S.Studio.NetworkTreeView.ShowNodeToolTips))
     End Sub
 
     <Fact>
