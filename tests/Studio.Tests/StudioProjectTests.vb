@@ -44,7 +44,7 @@ Public Class StudioProjectTests
     ''' </summary>
     Private Function Try_(act As Action, Optional answer As Func(Of Form, Boolean) = Nothing) As List(Of String)
         Return S.OnUi(Function()
-                          Dim listBefore As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList()
+                          Dim listBefore As List(Of Form) = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).ToList()
                           Dim listSeen As New List(Of String)
                           Dim listAnswered As New List(Of Form)
                           Dim tmr As New Timer With {.Interval = 300}
@@ -422,6 +422,23 @@ Public Class StudioProjectTests
         fnSetOptions(True, False)
         Assert.True(VeltaLiaGlobals.Current.ShowOpenProjectList)
         Assert.True(S.OnUi(Function() S.Studio.NetworkTreeView.ShowNodeToolTips))
+    End Sub
+
+    <Fact>
+    Public Sub OpenProjectList_AfterAClose_OpensAndFiltersTheLocalListByText()
+        Dim strName As String = "Try26 Filter " & Now.Ticks
+        NewProject(strName, VeltaLiaProjectType.Job)
+        Try_(Sub() SelectNode(ProjectTree().Nodes(0)))
+        Try_(Sub() S.Studio.CloseProject(True))
+        Dim listFiltered As New List(Of String)
+        Dim listSeen As List(Of String) = Try_(Sub() Main().ShowOpenProjectList(True),
+                                               Function(f)
+                                                   If Not TypeOf f Is frmOpenProjectList Then Return False
+                                                   Field(Of TextBox)(f, "txtFilterLocalProjects").Text = strName
+                                                   listFiltered.AddRange(Field(Of ListView)(f, "lvLocalProjects").Items.Cast(Of ListViewItem).Select(Function(li) li.Text))
+                                                   Return False
+                                               End Function)
+        Assert.True(listFiltered.SequenceEqual({strName}), String.Join(" | ", listSeen))
     End Sub
 
     <Fact>

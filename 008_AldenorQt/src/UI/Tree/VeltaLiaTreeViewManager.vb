@@ -294,7 +294,7 @@ Namespace UI.Tree
         ''' </summary>
         Protected Sub SetPropertyTabNode_Tick(sender As Object, e As EventArgs)
             Dim tnTimerNode As VeltaLiaTreeNode = CType(SelectNodeTimer.Tag, VeltaLiaTreeNode)
-            If Not tnTimerNode.Equals(ManagedTree.VeltaLiaSelectedNode) Then
+            If Not Object.Equals(tnTimerNode, ManagedTree.VeltaLiaSelectedNode) Then
                 'It's changed
                 StartSetPropertyTabNodeTimer()
             Else
