@@ -159,45 +159,10 @@ Public Class VeltaLiaFormChangeLocalFolderPath
     End Sub
 End Class
 
-Public Class VeltaLiaFormDuplicateProject
-    Inherits VeltaLiaFormStudioTool
-
-    Public Property RefreshLocal As Boolean = True
-
-    Public Overloads Function Initialize(qtProject As VeltaLiaProject) As String
-        If qtProject Is Nothing Then Return "No project is selected."
-        Me.Text = "Duplicate Project - " & qtProject.ProjectName
-        Return String.Empty
-    End Function
-End Class
-
-Public Class VeltaLiaFormImportDs2005Project
-    Inherits VeltaLiaFormStudioTool
-
-    Public Property Project As VeltaLiaProject
-
-    Public Sub New()
-        Me.Text = "Import Designer Suite 2005 Project"
-    End Sub
-End Class
-
 Public Class VeltaLiaFormServerBackdoor
     Inherits VeltaLiaFormStudioTool
     Public Sub New()
         Me.Text = "Server Backdoor"
-    End Sub
-End Class
-
-Public Class VeltaLiaFormPermissionsProjectLevel
-    Inherits VeltaLiaFormStudioTool
-    Public Sub New()
-        Me.Text = "Project Permissions"
-    End Sub
-    Public Sub InitializeForProject(qtProject As VeltaLiaProject)
-        If qtProject IsNot Nothing Then Me.Text = "Project Permissions - " & qtProject.ProjectName
-    End Sub
-    Public Sub InitializeForProjectType()
-        Me.Text = "Project Type Permissions"
     End Sub
 End Class
 

@@ -13,7 +13,7 @@ INSERT INTO VeltaLiaUsers (FirstName, LastName, CustomerUserNumber, CustomerAcco
 
 CREATE TABLE IF NOT EXISTS VeltaLiaProjects (ProjectId INT AUTO_INCREMENT PRIMARY KEY, ProjectName VARCHAR(255), ProjectType VARCHAR(50),
   CustomerName VARCHAR(255), ProjectManager VARCHAR(100), JobNumber VARCHAR(50), QuoteNumber VARCHAR(50), ProjectPath VARCHAR(255),
-  Status VARCHAR(50), LastModifiedNodeDate DATETIME, IsNewProjectTemplate BIT, RestoredFrom VARCHAR(255), RestoredFileDate DATETIME);
+  Status VARCHAR(50) DEFAULT 'Normal', LastModifiedNodeDate DATETIME, IsNewProjectTemplate BIT, RestoredFrom VARCHAR(255), RestoredFileDate DATETIME);
 CREATE TABLE IF NOT EXISTS VeltaLiaProjectCheckOutHistory (CheckoutId INT AUTO_INCREMENT PRIMARY KEY, ProjectId INT, UserId INT,
   ComputerName VARCHAR(100), CheckOutDate DATETIME, CheckInDate DATETIME, IsCheckedOut BIT, LogMessage VARCHAR(1000));
 CREATE OR REPLACE VIEW qryVeltaLiaProjectsEx AS
@@ -26,7 +26,7 @@ CREATE TABLE IF NOT EXISTS VeltaLiaProjectGroups (GroupId INT AUTO_INCREMENT PRI
   DisplayOrder INT, Path VARCHAR(1000));
 CREATE TABLE IF NOT EXISTS VeltaLiaProjectGroupAssociations (ProjectGroupId INT, ProjectId INT);
 
-CREATE TABLE IF NOT EXISTS VeltaLiaGraphNodes (QTNID INT, ProjectId INT, Name VARCHAR(255), LastModified DATETIME, ModifiedBy INT,
+CREATE TABLE IF NOT EXISTS VeltaLiaGraphNodes (QTNID INT, ProjectId INT, Name VARCHAR(255), Description VARCHAR(1000), LastModified DATETIME, ModifiedBy INT,
   Status VARCHAR(50) DEFAULT 'Normal');
 CREATE TABLE IF NOT EXISTS VeltaLiaGraphNodeAliases (NodeId INT, ProjectId INT, Alias VARCHAR(255), Description VARCHAR(1000));
 CREATE TABLE IF NOT EXISTS VeltaLiaFiles (FileId INT AUTO_INCREMENT PRIMARY KEY, ProjectId INT, NodeId INT, ParentNodeId INT,
@@ -48,3 +48,6 @@ CREATE TABLE IF NOT EXISTS VeltaLiaUserGroupMembers (GroupId INT, UserId INT);
 CREATE TABLE IF NOT EXISTS VeltaLiaFileSubscriptions (SubscriptionId INT AUTO_INCREMENT PRIMARY KEY, UserId INT, ProjectId INT, NodeId INT, FileId INT, LastNotified DATETIME);
 -- The project tasks on the company server that the Studio's Task Tracking Report lists (VeltaLiaNetworkDataTransfer columns).
 CREATE TABLE IF NOT EXISTS VeltaLiaTasks (TaskId INT AUTO_INCREMENT PRIMARY KEY, NodeId INT, ProjectId INT, Description VARCHAR(255), Note TEXT, IsTask BIT DEFAULT 1, IsComplete BIT DEFAULT 0, Status VARCHAR(50), Priority VARCHAR(50), DueDate DATETIME, CompletionDate DATETIME, AssignedTo VARCHAR(255), CreatedBy VARCHAR(255), CreationDate DATETIME, LastUpdated DATETIME, DisplayOrder INT, ChecklistItemId INT, IsChecklistTask BIT DEFAULT 0);
+
+-- Project server jobs (add to server, check out / in, delete): the project view history; the procedures are in CreateSprocs.sql.
+CREATE TABLE IF NOT EXISTS VeltaLiaProjectViewHistory (ProjectId INT, UserId INT, ViewDate DATETIME, Action VARCHAR(50));

@@ -1,0 +1,538 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Aldenor.Qt
+Imports Aldenor.Qt.Node.Projects
+Imports Aldenor.Applications.Studio
+Imports Xunit
+
+''' <summary>
+''' Project jobs of the started Studio (issue 26), each begun just behind the licence check: the handlers that the
+''' File menu's New/Open Project guard, with the windows they open answered as a user would.
+''' </summary>
+Public Class StudioProjectTests
+    Implements IClassFixture(Of StudioProjectTests.SharedStudio)
+
+    Private ReadOnly S As SharedStudio
+
+    ''' <summary>
+    ''' The Studio this test process runs already (started by another class's StudioFixture), else a new StudioFixture:
+    ''' Mono's Windows Forms keeps one UI thread per process, and a second Studio on a second thread crashes it.
+    ''' </summary>
+    Public Class SharedStudio
+        Public ReadOnly Property Studio As frmStudio
+
+        Public Sub New()
+            If VeltaLiaGlobals.Current IsNot Nothing AndAlso TypeOf VeltaLiaGlobals.Current.StudioForm Is frmStudio Then
+                Studio = CType(VeltaLiaGlobals.Current.StudioForm, frmStudio)
+            Else
+                Studio = New StudioFixture().Studio
+            End If
+        End Sub
+
+        Public Function Member(Of T)(strName As String) As T
+            Return CType(GetType(frmStudio).GetProperty(strName, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(Studio), T)
+        End Function
+
+        Public Function OnUi(Of T)(fn As Func(Of T)) As T
+            Return CType(Studio.Invoke(fn), T)
+        End Function
+    End Class
+
+    Public Sub New(fixture As SharedStudio)
+        S = fixture
+    End Sub
+
+#Region "Try helpers"
+    Private Function Main() As frmMain
+        Dim objForms As Object = GetType(frmStudio).Assembly.GetType("Aldenor.Applications.Studio.My.MyProject").GetProperty("Forms", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
+        Return CType(objForms.GetType().GetProperty("frmMain").GetValue(objForms), frmMain)
+    End Function
+
+    Private Shared Function Field(Of T)(o As Object, strName As String) As T
+        Dim ty As Type = o.GetType()
+        While ty IsNot Nothing
+            Dim p As PropertyInfo = ty.GetProperty(strName, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly)
+            If p IsNot Nothing Then Return CType(p.GetValue(o), T)
+            Dim f As FieldInfo = ty.GetField(strName, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly)
+            If f IsNot Nothing Then Return CType(f.GetValue(o), T)
+            ty = ty.BaseType
+        End While
+        Throw New MissingMemberException(o.GetType().Name, strName)
+    End Function
+
+    ''' <summary>
+    ''' Runs act on the UI thread. Each window it opens is handed once to answer (which may click its buttons); a window
+    ''' still open after its answer (or after a second look) is closed. Returns the type names (and texts of message
+    ''' boxes) of the windows seen.
+    ''' </summary>
+    Private Function Try_(act As Action, Optional answer As Func(Of Form, Boolean) = Nothing) As List(Of String)
+        Return S.OnUi(Function()
+                          Dim listBefore As List(Of Form) = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).ToList()
+                          Dim listSeen As New List(Of String)
+                          Dim listAnswered As New List(Of Form)
+                          Dim tmr As New Timer With {.Interval = 300}
+                          AddHandler tmr.Tick, Sub()
+                                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                                       If listBefore.Contains(f) OrElse Not f.Visible Then Continue For
+                                                       If listAnswered.Contains(f) Then
+                                                           f.Close()
+                                                           Continue For
+                                                       End If
+                                                       listAnswered.Add(f)
+                                                       listSeen.Add(f.GetType().Name & If(f.GetType().Name = "MessageBoxForm", ":" & Field(Of String)(f, "msgbox_text"), If(TypeOf f Is VeltaLiaMessageCollectionViewer, ":" & Field(Of RichTextBox)(f, "rtfResults").Text, "")))
+                                                       Try
+                                                           If answer IsNot Nothing AndAlso answer(f) Then Continue For
+                                                       Catch ex As Exception
+                                                           listSeen.Add("answer failed: " & ex.Message)
+                                                       End Try
+                                                       ' A question is answered OK/Yes, as a user goes on with the job.
+                                                       Dim btnYes As Button = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "OK" OrElse b.Text.Replace("&", "") = "Yes")
+                                                       If TypeOf f Is frmCloseProjectOptions OrElse TypeOf f Is VeltaLiaMessageCollectionViewer Then
+                                                           Click(f, "btnOK")
+                                                       ElseIf f.GetType().Name = "MessageBoxForm" AndAlso btnYes IsNot Nothing Then
+                                                           f.BeginInvoke(New Action(AddressOf btnYes.PerformClick))
+                                                       Else
+                                                           f.Close()
+                                                       End If
+                                                   Next
+                                               End Sub
+                          tmr.Start()
+                          Try
+                              act()
+                          Finally
+                              tmr.Dispose()
+                          End Try
+                          Return listSeen
+                      End Function)
+    End Function
+
+    ''' <summary>Clicks the button after the answering tick has ended, so that a window the click opens is answered too.</summary>
+    Private Shared Sub Click(f As Form, strButton As String)
+        f.BeginInvoke(New Action(Sub() Field(Of Button)(f, strButton).PerformClick()))
+    End Sub
+
+    ''' <summary>Raises a window's event handler (a double click on a list, a menu item) as Click does.</summary>
+    Private Shared Sub Raise(f As Form, strHandler As String, Optional sender As Object = Nothing)
+        Dim m As MethodInfo = f.GetType().GetMethod(strHandler, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic)
+        f.BeginInvoke(New Action(Sub() m.Invoke(f, {sender, EventArgs.Empty})))
+    End Sub
+#End Region
+
+    <Fact>
+    Public Sub OpenProjectList_OpensAndListsTheLocalProjects()
+        Dim intLocal As Integer = -1
+        Dim listSeen As List(Of String) = Try_(Sub() Main().ShowOpenProjectList(True),
+                                               Function(f)
+                                                   If TypeOf f Is frmOpenProjectList Then intLocal = Field(Of ListView)(f, "lvLocalProjects").Items.Count
+                                                   Return False
+                                               End Function)
+        Assert.Contains("frmOpenProjectList", listSeen)
+        Assert.True(intLocal >= 0)
+    End Sub
+    ''' <summary>File > New Project behind the licence check: the dialog answered with a type and a name.</summary>
+    Private Function NewProject(strName As String, intType As VeltaLiaProjectType) As List(Of String)
+        Return Try_(Sub() Main().ShowNewProjectList(),
+                    Function(f)
+                        If Not TypeOf f Is Aldenor.Qt.Projects.VeltaLiaFormNewProject Then Return False
+                        Dim frm As Aldenor.Qt.Projects.VeltaLiaFormNewProject = CType(f, Aldenor.Qt.Projects.VeltaLiaFormNewProject)
+                        frm.SelectedProjectType = intType
+                        Field(Of TextBox)(frm, "txtProjectName").Text = strName
+                        Click(frm, "btnCreate")
+                        Return True
+                    End Function)
+    End Function
+
+    <Fact>
+    Public Sub NewProject_RefusesAnEmptyName_AndCreatesFolderSspIniAndRecentShortcut()
+        Dim listSeen As List(Of String) = NewProject("", VeltaLiaProjectType.Job)
+        Assert.Contains(listSeen, Function(strWin) strWin.Contains("Please Enter a Project Name"))
+
+        Dim strName As String = "Try26 New " & Now.Ticks
+        listSeen = NewProject(strName, VeltaLiaProjectType.Job)
+        Dim project As VeltaLiaProject = VeltaLiaGlobals.Current.CurrentProject
+        Assert.True(project IsNot Nothing, String.Join(" | ", listSeen))
+        Assert.True(strName = project.ProjectName, String.Join(" | ", listSeen))
+        Dim strFolder As String = project.GetProjectFolderName(True)
+        Assert.True(File.Exists(project.GetSspFileFullPath()), project.GetSspFileFullPath())
+        Assert.Equal("Job", project.IniFile.ReadEntry("ProjectData", "ProjectType", "", False))
+        Assert.Equal(strName, project.IniFile.ReadEntry("ProjectData", "ProjectName", "", False))
+        Assert.True(Directory.GetFiles(VeltaLiaGlobals.Current.AppDataPath(True) & "Studio Shortcuts/Recent", "*.stcmd").Any(Function(f) File.ReadAllText(f).Contains(strName)))
+    End Sub
+    <Fact>
+    Public Sub TwoStudios_TheOtherStudioProcessIsFound_AndAnswersWhichProjectIsOpen()
+        Dim strExe As String = Path.Combine(Path.GetDirectoryName(GetType(frmStudio).Assembly.Location), "Aldenor Studio.exe")
+        Dim psi As New ProcessStartInfo("mono", """" & strExe & """") With {.UseShellExecute = False, .WorkingDirectory = Path.GetDirectoryName(strExe)}
+        psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        Dim other As Process = Process.Start(psi)
+        Try
+            Threading.Thread.Sleep(3000)
+            Assert.Contains(other.Id, Aldenor.Qt.Ipc.VeltaLiaIpc.GetStudioProcesses().Select(Function(p) p.Id))
+            Assert.DoesNotContain(Process.GetCurrentProcess().Id, Aldenor.Qt.Ipc.VeltaLiaIpc.GetStudioProcesses().Select(Function(p) p.Id))
+        Finally
+            other.Kill()
+        End Try
+
+        ' The question the Open Project list asks each other Studio, answered by this one's IPC service.
+        If VeltaLiaGlobals.Current.CurrentProject Is Nothing Then NewProject("Try26 Ipc " & Now.Ticks, VeltaLiaProjectType.Job)
+        S.OnUi(Function()
+                   Aldenor.Qt.Ipc.VeltaLiaIpc.RegisterIpc()
+                   Return True
+               End Function)
+        Dim strError As String = String.Empty
+        Dim params = Aldenor.Qt.Ipc.VeltaLiaIpc.CheckOpenProject(Process.GetCurrentProcess().Id, strError)
+        Assert.Equal("", strError)
+        Assert.Equal(VeltaLiaGlobals.Current.CurrentProject.ProjectName, params.GetParameterString("ProjectName", ""))
+    End Sub
+    ''' <summary>The local project of that name opened from the Open Project list (select it, click Open).</summary>
+    Private Function OpenLocal(strName As String) As List(Of String)
+        Return Try_(Sub() Main().ShowOpenProjectList(True),
+                    Function(f)
+                        If Not TypeOf f Is frmOpenProjectList Then Return False
+                        Dim lv As ListView = Field(Of ListView)(f, "lvLocalProjects")
+                        lv.Items.Cast(Of ListViewItem).First(Function(li) li.Text = strName).Selected = True
+                        Raise(f, "lvLocalProjects_DoubleClick")
+                        Return True
+                    End Function)
+    End Function
+
+    ''' <summary>A File menu handler of the Studio called as its (licence-guarded) menu item calls it.</summary>
+    Private Function Menu(strHandler As String) As List(Of String)
+        Return Try_(Sub() CallHandler(strHandler))
+    End Function
+
+    Private Sub CallHandler(strHandler As String)
+        GetType(frmStudio).GetMethod(strHandler, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(S.Studio, {Nothing, EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub Server_AddProject_OpenIt_CheckOutUploadRefreshDownloadCheckIn()
+        Dim strName As String = "Try26 Server " & Now.Ticks
+        NewProject(strName, VeltaLiaProjectType.Job)
+        Dim listSeen As List(Of String) = Menu("mnuFileAddProjectServer_Click")
+        Dim fnRow = Function(strSql As String)
+                        Using conn As New System.Data.Odbc.OdbcConnection(Aldenor.Qt.Server.VeltaLiaDatabase.GetConnection().ConnectionString)
+                            conn.Open()
+                            Dim cmd As New System.Data.Odbc.OdbcCommand(strSql, conn)
+                            cmd.Parameters.AddWithValue("n", strName)
+                            Return If(cmd.ExecuteScalar(), "").ToString()
+                        End Using
+                    End Function
+        Dim intId As Integer = CInt(fnRow("SELECT ProjectId FROM VeltaLiaProjects WHERE ProjectName = ?"))
+        Assert.True(intId > 0, String.Join(" | ", listSeen))
+        Assert.Equal(strName, fnRow("SELECT Name FROM VeltaLiaGraphNodes WHERE QTNID = 1 AND ProjectId = (SELECT ProjectId FROM VeltaLiaProjects WHERE ProjectName = ?)"))
+
+        ' Open it from the server list, connected and checked out.
+        listSeen = Try_(Sub() Main().ShowOpenProjectList(False),
+                        Function(f)
+                            If TypeOf f Is frmOpenProjectList Then
+                                Dim lvS As ListView = Field(Of ListView)(f, "lvServerProjects")
+                                lvS.Items.Cast(Of ListViewItem).First(Function(li) li.Text = strName).Selected = True
+                                Raise(f, "lvlvServerProjects_DoubleClick")
+                                Return True
+                            ElseIf TypeOf f Is frmOpenProjectOptions Then
+                                Click(f, "btnOpenProject")
+                                Return True
+                            End If
+                            Return False
+                        End Function)
+        Dim project As VeltaLiaProject = VeltaLiaGlobals.Current.CurrentProject
+        Assert.True(project IsNot Nothing AndAlso project.ProjectName = strName, String.Join(" | ", listSeen))
+
+        For Each strMenu As String In {"mnuFileCheckOut_Click", "mnuFileUploadAllFiles_Click", "mnuFileRefreshIndexes_Click", "mnuFileDownloadAllFiles_Click"}
+            listSeen = Menu(strMenu)
+            Assert.False(listSeen.Any(Function(w) w.Contains("Unable")), strMenu & ": " & String.Join(" | ", listSeen))
+        Next
+        Assert.Equal("True", fnRow("SELECT IsCheckedOut FROM VeltaLiaProjectCheckOutHistory h JOIN VeltaLiaProjects p ON p.ProjectId = h.ProjectId WHERE p.ProjectName = ? AND IsCheckedOut = 1"))
+        listSeen = Menu("mnuFileCheckIn_Click")
+        Assert.Equal("", fnRow("SELECT IsCheckedOut FROM VeltaLiaProjectCheckOutHistory h JOIN VeltaLiaProjects p ON p.ProjectId = h.ProjectId WHERE p.ProjectName = ? AND IsCheckedOut = 1"))
+
+        ' Closing a server project while online asks through frmCloseProjectOptions.
+        listSeen = Menu("mnuFileCloseProject_Click")
+        Assert.Contains("frmCloseProjectOptions", listSeen)
+        Assert.Null(VeltaLiaGlobals.Current.CurrentProject)
+    End Sub
+
+    <Fact>
+    Public Sub OpenProjectList_DuplicatesALocalProjectWithItsFiles()
+        Dim strName As String = "Try26 Source " & Now.Ticks
+        NewProject(strName, VeltaLiaProjectType.Job)
+        Dim strSourceFolder As String = Path.GetDirectoryName(VeltaLiaGlobals.Current.CurrentProject.GetSspFileFullPath())
+        File.WriteAllText(Path.Combine(strSourceFolder, "File System", "note26.txt"), "kept")
+        Dim listSeen As List(Of String) = Try_(Sub() Main().ShowOpenProjectList(True),
+                                               Function(f)
+                                                   If TypeOf f Is frmOpenProjectList Then
+                                                       Field(Of ListView)(f, "lvLocalProjects").Items.Cast(Of ListViewItem).First(Function(li) li.Text = strName).Selected = True
+                                                       Raise(f, "DuplicateLocalProject")
+                                                       Return True
+                                                   ElseIf TypeOf f Is VeltaLiaFormDuplicateProject Then
+                                                       Field(Of TextBox)(f, "txtProjectName").Text = strName & " Copy"
+                                                       Click(f, "btnDuplicate")
+                                                       Return True
+                                                   End If
+                                                   Return False
+                                               End Function)
+        Dim strCopy As String = Directory.GetDirectories(Path.GetDirectoryName(strSourceFolder), strName & " Copy*").SingleOrDefault()
+        Assert.True(strCopy IsNot Nothing, String.Join(" | ", listSeen))
+        Assert.Equal("kept", File.ReadAllText(Path.Combine(strCopy, "File System", "note26.txt")))
+        Assert.Contains("<ProjectName>" & strName & " Copy</ProjectName>", File.ReadAllText(Path.Combine(strCopy, "_~Project.ssp")))
+    End Sub
+
+    <Fact>
+    Public Sub ServerProjectPermissions_DeniedActionsAreSavedPerUser()
+        Dim strName As String = "Try26 Permissions " & Now.Ticks
+        NewProject(strName, VeltaLiaProjectType.Job)
+        Menu("mnuFileAddProjectServer_Click")
+        Dim intId As Integer = 0
+        Dim listSeen As List(Of String) = Try_(Sub() Main().ShowOpenProjectList(False),
+                                               Function(f)
+                                                   If TypeOf f Is frmOpenProjectList Then
+                                                       Dim li As ListViewItem = Field(Of ListView)(f, "lvServerProjects").Items.Cast(Of ListViewItem).First(Function(i) i.Text = strName)
+                                                       li.Selected = True
+                                                       intId = CType(li.Tag, VeltaLiaProject).ProjectID
+                                                       Raise(f, "mnuEditProjectPermissions")
+                                                       Return True
+                                                   ElseIf TypeOf f Is VeltaLiaFormPermissionsProjectLevel Then
+                                                       Dim dgv As DataGridView = Field(Of DataGridView)(f, "dgvPermissions")
+                                                       dgv.Rows(0).Cells("UploadData").Value = True
+                                                       Click(f, "btnSave")
+                                                       Return True
+                                                   End If
+                                                   Return False
+                                               End Function)
+        Dim listDenied As VeltaLiaProjectPermissions = VeltaLiaProjectPermissions.GetIdentityProjectPermissionsListFromDatabase("")
+        Dim user As VeltaLiaUserNode = VeltaLiaGlobals.Current.UserList(0)
+        Assert.True(listDenied.Exists(Function(p) p.ProjectId = intId AndAlso p.Action = VeltaLiaProjectPermissionAction.UploadData AndAlso p.UserNumber = user.CustomerUserNumber.Value), String.Join(" | ", listSeen))
+        Assert.False(listDenied.Exists(Function(p) p.ProjectId = intId AndAlso p.Action = VeltaLiaProjectPermissionAction.Read))
+    End Sub
+
+    <Fact>
+    Public Sub OpenProjectList_ImportsADesignerSuite2005Folder()
+        Dim strFolder As String = Path.Combine(Path.GetTempPath(), "Try26 Ds2005 " & Now.Ticks)
+        Directory.CreateDirectory(Path.Combine(strFolder, "01Drawings"))
+        File.WriteAllText(Path.Combine(strFolder, "Sample.ds2"), "ds2")
+        File.WriteAllText(Path.Combine(strFolder, "01Drawings", "Page1.vsd"), "vsd")
+        Dim listSeen As List(Of String) = Try_(Sub() Main().ShowOpenProjectList(True),
+                                               Function(f)
+                                                   If TypeOf f Is frmOpenProjectList Then
+                                                       Raise(f, "btnImportDs2005_Click")
+                                                       Return True
+                                                   ElseIf TypeOf f Is VeltaLiaFormImportDs2005Project Then
+                                                       Field(Of TextBox)(f, "txtFolder").Text = strFolder
+                                                       Click(f, "btnImport")
+                                                       Return True
+                                                   End If
+                                                   Return False
+                                               End Function)
+        Dim project As VeltaLiaProject = VeltaLiaGlobals.Current.CurrentProject
+        Assert.True(project IsNot Nothing AndAlso project.ProjectName = Path.GetFileName(strFolder), String.Join(" | ", listSeen))
+        Assert.Equal(VeltaLiaProjectType.DesignerSuite, project.ProjectType)
+        Assert.True(File.Exists(project.ProjectGraph.RootProject.FileManager.GetNodeFolderPath() & "Sample.ds2"))
+        Dim drawings As Aldenor.Qt.Node.Graph.VeltaLiaGraphNode = project.ProjectGraph.RootProject.GetChildNodes().Single(Function(n) n.Name.Value = "01Drawings")
+        Assert.Equal("vsd", File.ReadAllText(drawings.FileManager.GetNodeFolderPath() & "Page1.vsd"))
+    End Sub
+
+    <Fact>
+    Public Sub NewProject_FromATemplateDuplicatesTheServerTemplate()
+        Dim strTemplate As String = "Try26 Template " & Now.Ticks
+        NewProject(strTemplate, VeltaLiaProjectType.Estimate)
+        Try_(Sub() SelectNode(ProjectTree().Nodes(0)))
+        Menu("tsbEstimateAddArea_Click")
+        Menu("mnuFileAddProjectServer_Click")
+        Try_(Sub() Main().ShowOpenProjectList(False),
+             Function(f)
+                 If Not TypeOf f Is frmOpenProjectList Then Return False
+                 Dim qtTemplate As Object = Field(Of ListView)(f, "lvServerProjects").Items.Cast(Of ListViewItem).First(Function(li) li.Text = strTemplate).Tag
+                 f.GetType().GetMethod("mnuMakeProjectNewProjectTemplate", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {qtTemplate})
+                 Return False
+             End Function)
+
+        Dim strName As String = "Try26 From Template " & Now.Ticks
+        Dim listSeen As List(Of String) = Try_(Sub() Main().ShowNewProjectList(),
+                                               Function(f)
+                                                   If Not TypeOf f Is Aldenor.Qt.Projects.VeltaLiaFormNewProject Then Return False
+                                                   Dim frm As Aldenor.Qt.Projects.VeltaLiaFormNewProject = CType(f, Aldenor.Qt.Projects.VeltaLiaFormNewProject)
+                                                   frm.SelectedProjectType = VeltaLiaProjectType.Estimate
+                                                   Field(Of TextBox)(frm, "txtProjectName").Text = strName
+                                                   Dim cbx As ComboBox = Field(Of ComboBox)(frm, "cbxTemplate")
+                                                   cbx.SelectedItem = cbx.Items.OfType(Of VeltaLiaProject).First(Function(p) p.ProjectName = strTemplate)
+                                                   Click(frm, "btnCreate")
+                                                   Return True
+                                               End Function)
+        Dim project As VeltaLiaProject = VeltaLiaGlobals.Current.CurrentProject
+        Assert.True(project IsNot Nothing AndAlso project.ProjectName = strName, String.Join(" | ", listSeen))
+        Assert.Equal("Area", project.ProjectGraph.RootProject.GetChildNodes().Single().StencilMaster.StencilMasterName)
+        Assert.True(CType(project.ProjectGraph.RootProject, Aldenor.Qt.Node.Engineering.VeltaLiaEstimateNode).OverrideDefaultEstimateModel.Value)
+    End Sub
+
+    <Fact>
+    Public Sub RecentAndFavouriteProjects_OpenFromTheFileMenu()
+        Dim strName As String = "Try26 Favourite " & Now.Ticks
+        NewProject(strName, VeltaLiaProjectType.CustomerSite)
+        Dim listSeen As List(Of String) = Try_(Sub() Main().ShowOpenProjectList(True),
+                                               Function(f)
+                                                   If Not TypeOf f Is frmOpenProjectList Then Return False
+                                                   Field(Of ListView)(f, "lvLocalProjects").Items.Cast(Of ListViewItem).First(Function(li) li.Text = strName).Selected = True
+                                                   Raise(f, "mnuLocalProjectContext_AddToFavorites")
+                                                   Return True
+                                               End Function)
+        Assert.Contains(listSeen, Function(w) w.Contains("Project Added to Favorites List."))
+
+        For Each strList As String In {"Recent", "Favorite"}
+            listSeen = Try_(Sub() S.Studio.CloseProject(True))
+            Assert.Null(VeltaLiaGlobals.Current.CurrentProject)
+            listSeen.AddRange(Try_(Sub()
+                                       GetType(frmStudio).GetMethod("Create" & strList & "ProjectMenuItems", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(S.Studio, Nothing)
+                                       S.Member(Of ToolStripMenuItem)("mnuFile" & strList & "Projects").DropDownItems.Cast(Of ToolStripItem).First(Function(m) m.Text.EndsWith("  " & strName)).PerformClick()
+                                   End Sub))
+            Assert.True(VeltaLiaGlobals.Current.CurrentProject IsNot Nothing AndAlso VeltaLiaGlobals.Current.CurrentProject.ProjectName = strName, strList & ": " & String.Join(" | ", listSeen))
+        Next
+    End Sub
+
+    Private Function AddFolderToRoot() As List(Of String)
+        Return Try_(Sub()
+                        Dim tnRoot As TreeNode = ProjectTree().Nodes(0)
+                        Dim mgr As Aldenor.Qt.UI.Tree.VeltaLiaProjectTreeViewManager = Field(Of Aldenor.Qt.UI.Tree.VeltaLiaProjectTreeViewManager)(S.Studio, "mvarProjectViewManager")
+                        mgr.tvManagedTree_MouseClicked(ProjectTree(), New MouseEventArgs(MouseButtons.Right, 1, tnRoot.Bounds.X + 2, tnRoot.Bounds.Y + 2, 0))
+                        Dim mnuAdd As ToolStripMenuItem = tnRoot.ContextMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.DropDownItems.Count > 0 AndAlso m.Text.Contains("Add"))
+                        Dim fnAll As Func(Of ToolStripMenuItem, IEnumerable(Of ToolStripMenuItem)) = Nothing
+                        fnAll = Function(m) {m}.Concat(m.DropDownItems.OfType(Of ToolStripMenuItem).SelectMany(fnAll))
+                        fnAll(mnuAdd).First(Function(m) m.Text = "Folder").PerformClick()
+                    End Sub)
+    End Function
+
+    <Fact>
+    Public Sub RecycleBin_ListsADeletedFolder_AndPurgesIt()
+        NewProject("Try26 Recycle " & Now.Ticks, VeltaLiaProjectType.Job)
+        Dim listSeen As List(Of String) = AddFolderToRoot()
+        Dim graph As Aldenor.Qt.Node.Projects.VeltaLiaProjectGraph = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph
+        listSeen.AddRange(Try_(Sub()
+                                   SelectNode(ProjectTree().Nodes(0).Nodes(0))
+                                   Field(Of Aldenor.Qt.UI.Tree.VeltaLiaProjectTreeViewManager)(S.Studio, "mvarProjectViewManager").tvManagedTree_KeyPressed(ProjectTree(), New KeyEventArgs(Keys.Delete))
+                               End Sub))
+        Assert.Equal(1, graph.RecycledNodes.Count)
+        Dim listRecycled As New List(Of String)
+        listSeen.AddRange(Try_(Sub()
+                                   CallHandler("mnuViewRecycledItems_Click")
+                                   SelectNode(Nothing)
+                               End Sub,
+                               Function(f)
+                                   If Not TypeOf f Is frmRecycleBin Then Return False
+                                   listRecycled.AddRange(Field(Of ListView)(f, "lvRecycledItems").Items.Cast(Of ListViewItem).Select(Function(li) li.Text))
+                                   Field(Of TabControl)(f, "tcDeletedItems").SelectedTab = Field(Of TabPage)(f, "tpDeletedFolders")
+                                   Click(f, "btnSelect")
+                                   Click(f, "btnDelete")
+                                   Return True
+                               End Function))
+        Assert.True(listRecycled.SequenceEqual({"Folder"}), String.Join(" | ", listSeen))
+        Assert.True(graph.RecycledNodes.Count = 0, String.Join(" | ", listSeen))
+    End Sub
+
+    <Fact>
+    Public Sub Options_OpenProjectListAndTreeToolTipsFollowTheOptionsDialog()
+        Dim fnSetOptions = Sub(boolShowList As Boolean, boolHideTips As Boolean)
+                               Try_(Sub() S.Member(Of ToolStripItem)("mnuToolsOptions").PerformClick(),
+                                    Function(f)
+                                        If Not TypeOf f Is frmStudioOptions Then Return False
+                                        Field(Of CheckBox)(f, "chkShowOpenProjectOnStartup").Checked = boolShowList
+                                        Field(Of CheckBox)(f, "chkHideTreeToolTips").Checked = boolHideTips
+                                        Click(f, "btnOK")
+                                        Return True
+                                    End Function)
+                           End Sub
+        fnSetOptions(False, True)
+        Assert.False(VeltaLiaGlobals.Current.ShowOpenProjectList)
+        Assert.False(S.OnUi(Function() S.Studio.NetworkTreeView.ShowNodeToolTips))
+        fnSetOptions(True, False)
+        Assert.True(VeltaLiaGlobals.Current.ShowOpenProjectList)
+        Assert.True(S.OnUi(Function() S.Studio.NetworkTreeView.ShowNodeToolTips))
+    End Sub
+
+    <Fact>
+    Public Sub OpenProjectList_AfterAClose_OpensAndFiltersTheLocalListByText()
+        Dim strName As String = "Try26 Filter " & Now.Ticks
+        NewProject(strName, VeltaLiaProjectType.Job)
+        Try_(Sub() SelectNode(ProjectTree().Nodes(0)))
+        Try_(Sub() S.Studio.CloseProject(True))
+        Dim listFiltered As New List(Of String)
+        Dim listSeen As List(Of String) = Try_(Sub() Main().ShowOpenProjectList(True),
+                                               Function(f)
+                                                   If Not TypeOf f Is frmOpenProjectList Then Return False
+                                                   Field(Of TextBox)(f, "txtFilterLocalProjects").Text = strName
+                                                   listFiltered.AddRange(Field(Of ListView)(f, "lvLocalProjects").Items.Cast(Of ListViewItem).Select(Function(li) li.Text))
+                                                   Return False
+                                               End Function)
+        Assert.True(listFiltered.SequenceEqual({strName}), String.Join(" | ", listSeen))
+    End Sub
+
+    <Fact>
+    Public Sub EstimateBar_AddsAreaAndSystem_BackForwardRefresh_AndViewItems()
+        NewProject("Try26 Estimate " & Now.Ticks, VeltaLiaProjectType.Estimate)
+        Dim estimate As Aldenor.Qt.Node.Graph.VeltaLiaGraphNode = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject
+        Dim listSeen As New List(Of String)
+        Dim fnSelect = Sub(n As Aldenor.Qt.Node.Graph.VeltaLiaGraphNode) listSeen.AddRange(Try_(Sub() SelectNode(n.TreeNode)))
+        fnSelect(estimate)
+        listSeen.AddRange(Menu("tsbEstimateAddArea_Click"))
+        Dim area As Aldenor.Qt.Node.Graph.VeltaLiaGraphNode = estimate.GetChildNodes().Single()
+        Assert.Equal("Area", area.StencilMaster.StencilMasterName)
+        fnSelect(area)
+        listSeen.AddRange(Menu("tsbEstimateAddSystem_Click"))
+        Assert.Equal("System", area.GetChildNodes().Single().StencilMaster.StencilMasterName)
+        listSeen.AddRange(Menu("tsbEstimateSummary_Click"))
+
+        ' Back leaves the node shown last, Forward returns to it.
+        Dim fnShown = Function() S.OnUi(Function() S.Studio.TabManager.CurrentNode)
+        listSeen.AddRange(Try_(Sub() SelectNode(Nothing)))
+        Dim shown As Aldenor.Qt.Node.Base.VeltaLiaNode = fnShown()
+        listSeen.AddRange(Try_(Sub() Menu("tsbBack_Click")))
+        listSeen.AddRange(Try_(Sub() SelectNode(Nothing)))
+        Assert.NotSame(shown, fnShown())
+        listSeen.AddRange(Try_(Sub() Menu("tsbForward_Click")))
+        listSeen.AddRange(Try_(Sub() SelectNode(Nothing)))
+        Assert.Same(shown, fnShown())
+        listSeen.AddRange(Menu("tsbRefresh_Click"))
+
+        Assert.Contains("VeltaLiaFormDeviceFormatStrings", Menu("mnuViewDeviceDisplayFormats_Click"))
+        listSeen.AddRange(Menu("mnuViewCustomScheduleRowNodes_Click"))
+        Assert.True(VeltaLiaGlobals.Current.ShowCustomScheduleRowsInTreeView)
+        listSeen.AddRange(Menu("mnuViewCustomScheduleRowNodes_Click"))
+        Assert.DoesNotContain(listSeen, Function(w) w.StartsWith("frmApplicationException") OrElse w.StartsWith("MessageBoxForm"))
+    End Sub
+
+    ''' <summary>Selects a tree node (Nothing: keeps the selection) and waits while the tree's timer hands it to the property tabs.</summary>
+    Private Sub SelectNode(tn As TreeNode)
+        If tn IsNot Nothing Then ProjectTree().SelectedNode = tn
+        Dim dtEnd As Date = Now.AddMilliseconds(500)
+        While Now < dtEnd
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+    End Sub
+
+    Private Function ProjectTree() As Aldenor.Qt.UI.Tree.VeltaLiaTreeView
+        Return S.Studio.ProjectTreeView
+    End Function
+
+    <Fact>
+    Public Sub ProjectTree_RootMenuAddsAFolder_SaveAndReopenKeepIt()
+        Dim strName As String = "Try26 Tree " & Now.Ticks
+        NewProject(strName, VeltaLiaProjectType.Job)
+        Dim listSeen As List(Of String) = AddFolderToRoot()
+        Dim project As VeltaLiaProject = VeltaLiaGlobals.Current.CurrentProject
+        Assert.True(project.ProjectGraph.RootProject.GetChildNodes().Any(Function(n) n.StencilMaster.StencilMasterName = "Folder"), String.Join(" | ", listSeen))
+
+        ' Each tab of the new node opens (Properties, Emails, Tasks, Permissions).
+        listSeen.AddRange(Try_(Sub() SelectNode(ProjectTree().Nodes(0).Nodes(0))))
+        Assert.DoesNotContain(listSeen, Function(w) w.StartsWith("frmApplicationException"))
+
+        listSeen.AddRange(Try_(Sub() S.Member(Of ToolStripItem)("mnuFileSaveProject").PerformClick()))
+        Assert.Contains("StencilMasterName=""Folder""", File.ReadAllText(project.GetSspFileFullPath()))
+        listSeen.AddRange(Try_(Sub() S.Studio.CloseProject(True)))
+        Assert.Null(VeltaLiaGlobals.Current.CurrentProject)
+
+        listSeen.AddRange(OpenLocal(strName))
+        Assert.True(VeltaLiaGlobals.Current.CurrentProject IsNot Nothing, String.Join(" | ", listSeen))
+        Assert.Equal(strName, VeltaLiaGlobals.Current.CurrentProject.ProjectName)
+        Assert.Contains("Folder", S.OnUi(Function() ProjectTree().Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToList()))
+    End Sub
+End Class
