@@ -10,8 +10,8 @@ Imports Xunit
 ''' The admin, tools, view and developer dialogs of issue 19: each opens from its Studio menu and does
 ''' its job on rows, files or settings made here (names hold "Issue19").
 ''' </summary>
+<Collection("Studio")>
 Public Class StudioAdminDialogTests
-    Implements IClassFixture(Of StudioFixture)
 
     Private ReadOnly S As StudioFixture
 

@@ -7,8 +7,8 @@ Imports Xunit
 ''' Issue 18: the Studio's cloud functions as a service launch file names them (modMain runs
 ''' VeltaLiaStudioAutomationHelper.ProcessCloudCommand with the launch commands), on a server file of a project made here.
 ''' </summary>
+<Collection("Studio")>
 Public Class StudioCloudTests
-    Implements IClassFixture(Of StudioFixture)
 
     Public Sub New(fixture As StudioFixture)
     End Sub

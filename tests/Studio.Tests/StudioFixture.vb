@@ -90,3 +90,9 @@ Public Class StudioFixture
         Return listOpened
     End Function
 End Class
+
+''' <summary>One Studio for every test class of this project: Mono's Windows Forms keeps one UI thread per process.</summary>
+<Xunit.CollectionDefinition("Studio")>
+Public Class StudioCollection
+    Implements Xunit.ICollectionFixture(Of StudioFixture)
+End Class

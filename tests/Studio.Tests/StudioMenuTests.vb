@@ -3,8 +3,8 @@ Imports Aldenor.Qt
 Imports Xunit
 
 ''' <summary>Each menu area of frmStudio: a click reaches its handler, which runs through the Studio's own classes.</summary>
+<Collection("Studio")>
 Public Class StudioMenuTests
-    Implements IClassFixture(Of StudioFixture)
 
     Private ReadOnly S As StudioFixture
 

@@ -10,8 +10,8 @@ Imports Xunit
 ''' Issue 20: the parts tools, part browsers, stencil utilities and developer tools, each reached through the
 ''' Studio's own menu handler (behind the licence check), on rows and files made here (named i20).
 ''' </summary>
+<Collection("Studio")>
 Public Class StudioPartsToolsTests
-    Implements IClassFixture(Of StudioFixture)
 
     Private ReadOnly S As StudioFixture
 

@@ -10,36 +10,12 @@ Imports Xunit
 ''' Project jobs of the started Studio (issue 26), each begun just behind the licence check: the handlers that the
 ''' File menu's New/Open Project guard, with the windows they open answered as a user would.
 ''' </summary>
+<Collection("Studio")>
 Public Class StudioProjectTests
-    Implements IClassFixture(Of StudioProjectTests.SharedStudio)
 
-    Private ReadOnly S As SharedStudio
+    Private ReadOnly S As StudioFixture
 
-    ''' <summary>
-    ''' The Studio this test process runs already (started by another class's StudioFixture), else a new StudioFixture:
-    ''' Mono's Windows Forms keeps one UI thread per process, and a second Studio on a second thread crashes it.
-    ''' </summary>
-    Public Class SharedStudio
-        Public ReadOnly Property Studio As frmStudio
-
-        Public Sub New()
-            If VeltaLiaGlobals.Current IsNot Nothing AndAlso TypeOf VeltaLiaGlobals.Current.StudioForm Is frmStudio Then
-                Studio = CType(VeltaLiaGlobals.Current.StudioForm, frmStudio)
-            Else
-                Studio = New StudioFixture().Studio
-            End If
-        End Sub
-
-        Public Function Member(Of T)(strName As String) As T
-            Return CType(GetType(frmStudio).GetProperty(strName, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(Studio), T)
-        End Function
-
-        Public Function OnUi(Of T)(fn As Func(Of T)) As T
-            Return CType(Studio.Invoke(fn), T)
-        End Function
-    End Class
-
-    Public Sub New(fixture As SharedStudio)
+    Public Sub New(fixture As StudioFixture)
         S = fixture
     End Sub
 

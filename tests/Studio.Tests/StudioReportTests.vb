@@ -9,8 +9,8 @@ Imports Xunit
 ''' Issue 18: the Studio's signature report, update check and server file sizes, from the started Studio; the windows a
 ''' job opens are closed and named (a message box is Mono's MessageBoxForm).
 ''' </summary>
+<Collection("Studio")>
 Public Class StudioReportTests
-    Implements IClassFixture(Of StudioFixture)
 
     Private ReadOnly S As StudioFixture
 

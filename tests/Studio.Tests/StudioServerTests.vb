@@ -9,8 +9,8 @@ Imports Xunit
 ''' Issue 18: the Studio's server jobs (backup, server wizard, developer reports) on the MariaDB stand-in, from the
 ''' started Studio.
 ''' </summary>
+<Collection("Studio")>
 Public Class StudioServerTests
-    Implements IClassFixture(Of StudioFixture)
 
     Private ReadOnly S As StudioFixture
 

@@ -9,8 +9,9 @@ Imports Xunit
 ''' this machine: users it is given come back in the account's user list (Help - Email Admins, Users and Licenses);
 ''' licence actions are refused.
 ''' </summary>
+<Collection("Studio")>
 Public Class StudioSwtTests
-    Implements IClassFixture(Of StudioFixture), IDisposable
+    Implements IDisposable
 
     Private ReadOnly mvarServer As Process
 
