@@ -9,7 +9,7 @@ Imports Aldenor.Qt.Node.Projects
 ''' The one set of settings and state a Studio process (or the service, or a drawing) shares.
 ''' Local settings come from "Aldenor Studio.ini" beside the program; the file server root from
 ''' "site.ini" beside the program; the SQL Server connection string from "site.ini" in the file
-''' server root.
+''' server root, or the company's that a service launch file names.
 ''' </summary>
 Public Class VeltaLiaGlobals
     Inherits SwApplicationGlobals
@@ -625,6 +625,7 @@ Public Class VeltaLiaGlobals
 
     Public ReadOnly Property SqlServerConnectionString As String
         Get
+            If Me.LaunchCommands.CompanyConnectionInfo IsNot Nothing Then Return Me.LaunchCommands.CompanyConnectionInfo.ConnectionString
             If NetworkRootPath(False) = String.Empty Then Return String.Empty
             Return New SwIniFile(GetSiteIniPath(False)).ReadEntry("Database", "ConnectionString", "", False)
         End Get

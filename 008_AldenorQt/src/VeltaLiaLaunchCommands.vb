@@ -73,6 +73,7 @@ Public Class VeltaLiaLaunchCommands
             ini.WriteEntry(SECTION, "FileTempLocation", Me.FileTempLocation)
             ini.WriteEntry(SECTION, "UserId", Me.UserId.ToString)
             ini.WriteEntry(SECTION, "TempProjectTitleText", Me.TempProjectTitleText)
+            If Me.CompanyConnectionInfo IsNot Nothing Then ini.WriteEntry(SECTION, "ConnectionString", Me.CompanyConnectionInfo.ConnectionString)
         Catch ex As Exception
             strError = "Unable to save the launch commands to '" & strFileName & "': " & ex.Message
         End Try
@@ -104,6 +105,8 @@ Public Class VeltaLiaLaunchCommands
         Me.FileTempLocation = ini.ReadEntry(SECTION, "FileTempLocation", "", False)
         Me.UserId = ini.ReadInteger(SECTION, "UserId", 0)
         Me.TempProjectTitleText = ini.ReadEntry(SECTION, "TempProjectTitleText", "", False)
+        Dim strConnectionString As String = ini.ReadEntry(SECTION, "ConnectionString", "", False)
+        If strConnectionString <> String.Empty Then Me.CompanyConnectionInfo = New VeltaLiaCompanyConnectionInfo With {.CustomerAccountNumber = Me.AccountNumber, .ConnectionString = strConnectionString}
         Me.LaunchFileName = strFileName
         Return strError
     End Function
