@@ -17,3 +17,5 @@ CREATE TABLE IF NOT EXISTS Pz_Parts_Actuators (PartUID INT PRIMARY KEY, ImportSo
 CREATE TABLE IF NOT EXISTS Pz_Parts_ValveAssemblies (PartUID INT PRIMARY KEY, ImportSourceID INT);
 CREATE TABLE IF NOT EXISTS Pz_Parts_Sensors (PartUID INT PRIMARY KEY, ImportSourceID INT);
 INSERT IGNORE INTO Pz_Schema_Tables (TableName, PrimaryKey, DisplayOrder, IsImportable) VALUES ('Pz_Parts', 'PartUID', 1, 1), ('Pz_Parts_Vendors', 'PartUID', 2, 1), ('Pz_Parts_PdfFiles', 'PartUID', 3, 1), ('Pz_Parts_DsFields', 'PartUID', 4, 1), ('Pz_Parts_ValveBodies', 'PartUID', 5, 1), ('Pz_Parts_Actuators', 'PartUID', 6, 1), ('Pz_Parts_ValveAssemblies', 'PartUID', 7, 1), ('Pz_Parts_Sensors', 'PartUID', 8, 1), ('Pz_Schema_ImportSources', 'ImportSourceID', 9, 0);
+-- The TAC pricing tool's parts (Developer > Import TAC Part Data), merged into Pz_Parts from here.
+CREATE TABLE IF NOT EXISTS Src_TacPricingToolParts (PartNumber VARCHAR(40), Description VARCHAR(255), ListPrice DOUBLE, WorksheetName VARCHAR(100), ProductCategory VARCHAR(255), Supplier VARCHAR(100), PartUID INT);

@@ -71,7 +71,7 @@ Partial Public Class VeltaLiaFormPartsDatabaseTest1
 
     Public Function PzConnection() As SwDbConnection
         ' Every call makes a new connection object, so each caller opens and closes its own.
-        Return New SwDbConnection("IC", "Pz", True)
+        Return VeltaLiaPzMgr.PzConnection()
     End Function
 
     Public Sub SetStatusText( _

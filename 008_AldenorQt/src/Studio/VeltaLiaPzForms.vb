@@ -80,13 +80,6 @@ Public Class VeltaLiaFormPzMgrCacheToDsMdb
     End Sub
 End Class
 
-Public Class VeltaLiaFormPzMgrImportTac
-    Inherits VeltaLiaFormPzMgrTool
-    Public Sub New()
-        Me.Text = "Import TAC Parts"
-    End Sub
-End Class
-
 Public Class VeltaLiaFormPzMgrDevExportToExcel
     Inherits VeltaLiaFormPzMgrExportToExcel
     Public Overloads Function Initialize(cn As SwDbConnection) As String

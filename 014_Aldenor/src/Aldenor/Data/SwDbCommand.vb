@@ -230,6 +230,47 @@ Namespace Aldenor.Data
       Return True
     End Function
 
+    ''' <summary>
+    ''' A workbook opened as a Jet Excel database on the stand-in: a SQLite file made from it in the temp folder (made
+    ''' again when the workbook changes), each sheet a table [name$] whose first row names the columns, empty cells NULL,
+    ''' as Jet reads them; the workbook is read through the FlexCel stand-in (.xls, .xlsx). Returns the SQLite file.
+    ''' </summary>
+    Public Shared Function WorkbookAsSqlite(strWorkbook As String) As String
+      Dim fi As New System.IO.FileInfo((strWorkbook & "").Replace("\", "/"))
+      If Not fi.Exists Then Return fi.FullName
+      Dim strDb As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "Aldenor Workbooks", fi.FullName.GetHashCode().ToString("X8") & "-" & fi.LastWriteTimeUtc.Ticks & ".db")
+      If System.IO.File.Exists(strDb) Then Return strDb
+      System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(strDb))
+      Dim xls As New FlexCel.XlsAdapter.XlsFile(fi.FullName, False)
+      Dim strTemp As String = strDb & "." & Guid.NewGuid.ToString("N")
+      Using conn As New System.Data.Odbc.OdbcConnection("Driver=SQLite3;Database=" & strTemp), cmd As System.Data.Odbc.OdbcCommand = conn.CreateCommand()
+        conn.Open()
+        For intSheet As Integer = 1 To xls.SheetCount
+          xls.ActiveSheet = intSheet
+          Dim intCols As Integer = xls.ColCount
+          If intCols = 0 Then Continue For
+          Dim listColumns As New List(Of String)
+          For intCol As Integer = 1 To intCols
+            listColumns.Add("[" & CStr(If(xls.GetCellValue(1, intCol), "F" & intCol)).Replace("]", "]]") & "]")
+          Next
+          Dim strTable As String = "[" & xls.SheetName.Replace("]", "]]") & "$]"
+          cmd.CommandText = "CREATE TABLE " & strTable & " (" & String.Join(", ", listColumns) & ")"
+          cmd.ExecuteNonQuery()
+          cmd.CommandText = "INSERT INTO " & strTable & " VALUES (" & String.Join(", ", listColumns.Select(Function(c) "?")) & ")"
+          For intRow As Integer = 2 To xls.RowCount
+            cmd.Parameters.Clear()
+            For intCol As Integer = 1 To intCols
+              Dim objValue As Object = xls.GetCellValue(intRow, intCol)
+              cmd.Parameters.AddWithValue("p" & intCol, If(objValue Is Nothing OrElse TypeOf objValue Is FlexCel.Core.TFormula, DBNull.Value, objValue))
+            Next
+            cmd.ExecuteNonQuery()
+          Next
+        Next
+      End Using
+      System.IO.File.Move(strTemp, strDb)
+      Return strDb
+    End Function
+
     Private Shared Function NewAdapter(cmd As DbCommand) As DbDataAdapter
       If TypeOf cmd Is System.Data.Odbc.OdbcCommand Then Return New System.Data.Odbc.OdbcDataAdapter(CType(cmd, System.Data.Odbc.OdbcCommand))
       If TypeOf cmd Is System.Data.SqlClient.SqlCommand Then Return New System.Data.SqlClient.SqlDataAdapter(CType(cmd, System.Data.SqlClient.SqlCommand))

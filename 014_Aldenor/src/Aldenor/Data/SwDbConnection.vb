@@ -77,6 +77,7 @@ Public Class SwDbConnection
     Select Case SwDbNetProviderInfo.GetBaseNetProvider(NetProvider)
       Case SwDbBaseNetProvider.OleDb
         If NetProvider = SwDbNetProvider.AccessOleDb Then Return "Driver=SQLite3;Database=" & (FileName & "").Replace("\", "/") & ";NoCreat=1"
+        If NetProvider = SwDbNetProvider.ExcelOleDb OrElse NetProvider = SwDbNetProvider.ExcelXlsxOleDb Then Return "Driver=SQLite3;Database=" & SwDbCommand.WorkbookAsSqlite(FileName) & ";NoCreat=1"
       Case SwDbBaseNetProvider.Sql
         ' A string this function gave already (read back from ConnectionString and set again) stays as it is.
         If (mvarConnectionStringHardcoded & "").StartsWith("Driver=MariaDB", StringComparison.OrdinalIgnoreCase) Then Return mvarConnectionStringHardcoded
