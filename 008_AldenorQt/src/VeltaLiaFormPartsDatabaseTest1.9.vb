@@ -401,7 +401,7 @@ Partial Public Class VeltaLiaFormPartsDatabaseTest1
                         Continue For
                     End If
 
-                    dt.Rows.Add(partNumber, productCategory, listPrice, WorksheetName, description, supplier)
+                    dt.Rows.Add(partNumber, description, listPrice, WorksheetName, productCategory, supplier)
                 Next
             Next
 

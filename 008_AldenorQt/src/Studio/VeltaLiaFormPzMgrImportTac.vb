@@ -26,12 +26,6 @@ Public Class VeltaLiaFormPzMgrImportTac
         btnClose.SetBounds(680, 490, 75, 23)
     End Sub
 
-    Public ReadOnly Property Workbench As VeltaLiaFormPartsDatabaseTest1
-        Get
-            Return mvarWorkbench
-        End Get
-    End Property
-
     Protected Overrides Sub Dispose(disposing As Boolean)
         If disposing Then mvarWorkbench.Dispose()
         MyBase.Dispose(disposing)
