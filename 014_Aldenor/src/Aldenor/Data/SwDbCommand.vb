@@ -233,7 +233,8 @@ Namespace Aldenor.Data
     ''' <summary>
     ''' A workbook opened as a Jet Excel database on the stand-in: a SQLite file made from it in the temp folder (made
     ''' again when the workbook changes), each sheet a table [name$] whose first row names the columns, empty cells NULL,
-    ''' as Jet reads them; the workbook is read through the FlexCel stand-in (.xls, .xlsx). Returns the SQLite file.
+    ''' as Jet reads them. A real workbook (.xls, .xlsx) is read through the FlexCel stand-in, else the Excel stand-in's
+    ''' own file through the Excel stand-in. Returns the SQLite file.
     ''' </summary>
     Public Shared Function WorkbookAsSqlite(strWorkbook As String) As String
       Dim fi As New System.IO.FileInfo((strWorkbook & "").Replace("\", "/"))
@@ -241,27 +242,56 @@ Namespace Aldenor.Data
       Dim strDb As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "Aldenor Workbooks", fi.FullName.GetHashCode().ToString("X8") & "-" & fi.LastWriteTimeUtc.Ticks & ".db")
       If System.IO.File.Exists(strDb) Then Return strDb
       System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(strDb))
-      Dim xls As New FlexCel.XlsAdapter.XlsFile(fi.FullName, False)
+      Dim listSheets As New List(Of KeyValuePair(Of String, Object(,)))
+      Try
+        Dim xls As New FlexCel.XlsAdapter.XlsFile(fi.FullName, False)
+        For intSheet As Integer = 1 To xls.SheetCount
+          xls.ActiveSheet = intSheet
+          Dim aobjCells(xls.RowCount, xls.ColCount) As Object
+          For intRow As Integer = 1 To xls.RowCount
+            For intCol As Integer = 1 To xls.ColCount
+              Dim objValue As Object = xls.GetCellValue(intRow, intCol)
+              If Not TypeOf objValue Is FlexCel.Core.TFormula Then aobjCells(intRow, intCol) = objValue
+            Next
+          Next
+          listSheets.Add(New KeyValuePair(Of String, Object(,))(xls.SheetName, aobjCells))
+        Next
+      Catch ex As Exception
+        Dim strError As String = String.Empty
+        Dim xlBook As Microsoft.Office.Interop.Excel.Workbook = Global.Aldenor.Office.SwExcel.Application.OpenWorkbook(fi.FullName, True, strError)
+        If xlBook Is Nothing Then Throw New System.IO.IOException(strError)
+        For Each strSheet As String In Global.Aldenor.Office.SwExcel.Workbook.GetWorksheetList(xlBook)
+          Dim xlSheet As Microsoft.Office.Interop.Excel.Worksheet = Global.Aldenor.Office.SwExcel.Workbook.GetWorksheetByName(xlBook, strSheet)
+          Dim intLeft, intRight, intTop, intBottom As Integer
+          Global.Aldenor.Office.SwExcel.Worksheet.GetUsedArea(xlSheet, intLeft, intRight, intTop, intBottom)
+          Dim aobjCells(intBottom, intRight) As Object
+          For intRow As Integer = 1 To intBottom
+            For intCol As Integer = 1 To intRight
+              aobjCells(intRow, intCol) = Global.Aldenor.Office.SwExcel.Cell.GetCellAsRange(xlSheet, intRow, intCol).Value
+            Next
+          Next
+          listSheets.Add(New KeyValuePair(Of String, Object(,))(strSheet, aobjCells))
+        Next
+        Global.Aldenor.Office.SwExcel.Application.ShutdownApplication(xlBook.Application)
+      End Try
       Dim strTemp As String = strDb & "." & Guid.NewGuid.ToString("N")
       Using conn As New System.Data.Odbc.OdbcConnection("Driver=SQLite3;Database=" & strTemp), cmd As System.Data.Odbc.OdbcCommand = conn.CreateCommand()
         conn.Open()
-        For intSheet As Integer = 1 To xls.SheetCount
-          xls.ActiveSheet = intSheet
-          Dim intCols As Integer = xls.ColCount
-          If intCols = 0 Then Continue For
+        For Each kvSheet As KeyValuePair(Of String, Object(,)) In listSheets
+          Dim aobjCells As Object(,) = kvSheet.Value
+          If aobjCells.GetLength(1) < 2 Then Continue For
           Dim listColumns As New List(Of String)
-          For intCol As Integer = 1 To intCols
-            listColumns.Add("[" & CStr(If(xls.GetCellValue(1, intCol), "F" & intCol)).Replace("]", "]]") & "]")
+          For intCol As Integer = 1 To aobjCells.GetLength(1) - 1
+            listColumns.Add("[" & CStr(If(aobjCells(1, intCol), "F" & intCol)).Replace("]", "]]") & "]")
           Next
-          Dim strTable As String = "[" & xls.SheetName.Replace("]", "]]") & "$]"
+          Dim strTable As String = "[" & kvSheet.Key.Replace("]", "]]") & "$]"
           cmd.CommandText = "CREATE TABLE " & strTable & " (" & String.Join(", ", listColumns) & ")"
           cmd.ExecuteNonQuery()
           cmd.CommandText = "INSERT INTO " & strTable & " VALUES (" & String.Join(", ", listColumns.Select(Function(c) "?")) & ")"
-          For intRow As Integer = 2 To xls.RowCount
+          For intRow As Integer = 2 To aobjCells.GetLength(0) - 1
             cmd.Parameters.Clear()
-            For intCol As Integer = 1 To intCols
-              Dim objValue As Object = xls.GetCellValue(intRow, intCol)
-              cmd.Parameters.AddWithValue("p" & intCol, If(objValue Is Nothing OrElse TypeOf objValue Is FlexCel.Core.TFormula, DBNull.Value, objValue))
+            For intCol As Integer = 1 To listColumns.Count
+              cmd.Parameters.AddWithValue("p" & intCol, If(aobjCells(intRow, intCol), DBNull.Value))
             Next
             cmd.ExecuteNonQuery()
           Next
