@@ -694,8 +694,14 @@ Public Class VeltaLiaGlobals
         Me.IniFile.WriteEntry("Settings", "LocalProjectPath", SwFile.FileSpecWithTrailingSlash(strPath, False))
     End Sub
 
+    ''' <summary>
+    ''' The project folder's root as projects are reached (ending in a separator). Where paths have drive letters it is
+    ''' the local path itself, which VeltaLiaProject maps onto a SUBST drive when it needs one; where they have none
+    ''' (a Unix file system) there is no drive to map it onto, and the folder is reached through its own path.
+    ''' </summary>
     Public ReadOnly Property MappedLocalProjectPath As String
         Get
+            If System.IO.Path.DirectorySeparatorChar = "/"c Then Return SwFile.FileSpecWithoutTrailingSlash(Me.LocalProjectPath) & "/"
             Return Me.LocalProjectPath
         End Get
     End Property

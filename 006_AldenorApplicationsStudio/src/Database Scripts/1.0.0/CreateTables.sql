@@ -47,7 +47,17 @@ CREATE TABLE IF NOT EXISTS VeltaLiaUserGroups (GroupId INT AUTO_INCREMENT PRIMAR
 CREATE TABLE IF NOT EXISTS VeltaLiaUserGroupMembers (GroupId INT, UserId INT);
 CREATE TABLE IF NOT EXISTS VeltaLiaFileSubscriptions (SubscriptionId INT AUTO_INCREMENT PRIMARY KEY, UserId INT, ProjectId INT, NodeId INT, FileId INT, LastNotified DATETIME);
 -- The project tasks on the company server that the Studio's Task Tracking Report lists (VeltaLiaNetworkDataTransfer columns).
-CREATE TABLE IF NOT EXISTS VeltaLiaTasks (TaskId INT AUTO_INCREMENT PRIMARY KEY, NodeId INT, ProjectId INT, Description VARCHAR(255), Note TEXT, IsTask BIT DEFAULT 1, IsComplete BIT DEFAULT 0, Status VARCHAR(50), Priority VARCHAR(50), DueDate DATETIME, CompletionDate DATETIME, AssignedTo VARCHAR(255), CreatedBy VARCHAR(255), CreationDate DATETIME, LastUpdated DATETIME, DisplayOrder INT, ChecklistItemId INT, IsChecklistTask BIT DEFAULT 0);
+CREATE TABLE IF NOT EXISTS VeltaLiaTasks (TaskId INT AUTO_INCREMENT PRIMARY KEY, NodeId INT, ProjectId INT, Description VARCHAR(255), Note TEXT, IsTask BIT DEFAULT 1, IsComplete BIT DEFAULT 0, Status VARCHAR(50), Priority VARCHAR(50), DueDate DATETIME, CompletionDate DATETIME, AssignedTo VARCHAR(255), CreatedBy VARCHAR(255), CreationDate DATETIME, LastUpdated DATETIME, DisplayOrder INT, ChecklistItemId INT, IsChecklistTask BIT DEFAULT 0, UpdatedBy INT);
 
 -- Project server jobs (add to server, check out / in, delete): the project view history; the procedures are in CreateSprocs.sql.
 CREATE TABLE IF NOT EXISTS VeltaLiaProjectViewHistory (ProjectId INT, UserId INT, ViewDate DATETIME, Action VARCHAR(50));
+
+-- A server file's versions (one row a version: who made it and when, and the conflict it met), and the passwords kept
+-- on items (a user name with its encrypted passwords, the active one current; each view or change logged).
+CREATE TABLE IF NOT EXISTS VeltaLiaFileVersions (FileVersionId INT AUTO_INCREMENT PRIMARY KEY, FileId INT, VersionNumber INT, FileName VARCHAR(255),
+  VersionLabel VARCHAR(255), VersionDate DATETIME, ModifiedBy INT, ConflictStatus VARCHAR(50), ActionMessage VARCHAR(1000));
+CREATE TABLE IF NOT EXISTS VeltaLiaPasswordUsers (PasswordUserId INT AUTO_INCREMENT PRIMARY KEY, NodeId INT, ProjectId INT, Username VARCHAR(255),
+  Description VARCHAR(1000), ActiveUser BIT DEFAULT 1);
+CREATE TABLE IF NOT EXISTS VeltaLiaPasswords (PasswordId INT AUTO_INCREMENT PRIMARY KEY, PasswordUserId INT, EncryptedPassword VARCHAR(1000),
+  Active BIT DEFAULT 1, CreatedBy INT, CreationDate DATETIME);
+CREATE TABLE IF NOT EXISTS VeltaLiaPasswordLog (PasswordId INT, UserId INT, Action VARCHAR(50), ActionDate DATETIME);

@@ -24,12 +24,12 @@ Namespace Node.ServerFiles
         End Function
 
         Public Function RestoreDeletedFile() As String
-            Return VeltaLiaStudioSql.ExecuteNonQuery(VeltaLiaDatabase.GetConnection, "UPDATE VeltaLiaFiles SET Status = ? WHERE FileId = ?", CInt(VeltaLiaServerFileStatus.Normal), FileId.Value)
+            Return VeltaLiaStudioSql.ExecuteNonQuery(VeltaLiaDatabase.GetConnection, "UPDATE VeltaLiaFiles SET Status = ? WHERE FileId = ?", VeltaLiaServerFileStatus.Normal.ToString(), FileId.Value)
         End Function
 
         ''' <summary>Restores a deleted file into another folder (used when its own folder is gone).</summary>
         Public Function RestoreDeletedFileToNode(qtNode As VeltaLiaGraphNode) As String
-            Return VeltaLiaStudioSql.ExecuteNonQuery(VeltaLiaDatabase.GetConnection, "UPDATE VeltaLiaFiles SET Status = ?, NodeId = ? WHERE FileId = ?", CInt(VeltaLiaServerFileStatus.Normal), qtNode.Qtnid.Value, FileId.Value)
+            Return VeltaLiaStudioSql.ExecuteNonQuery(VeltaLiaDatabase.GetConnection, "UPDATE VeltaLiaFiles SET Status = ?, NodeId = ? WHERE FileId = ?", VeltaLiaServerFileStatus.Normal.ToString(), qtNode.Qtnid.Value, FileId.Value)
         End Function
 
     End Class
@@ -41,7 +41,7 @@ Namespace Server
         ''' <summary>The deleted files of a project.</summary>
         Public Function GetDeletedFileList(intProjectId As Integer, ByRef strError As String) As Node.ServerFiles.VeltaLiaServerFileList
             Dim list As New Node.ServerFiles.VeltaLiaServerFileList
-            Dim dt As DataTable = VeltaLiaStudioSql.ExecuteDataTable(VeltaLiaDatabase.GetConnection, "SELECT * FROM VeltaLiaFiles WHERE ProjectId = ? AND Status = ?", strError, intProjectId, CInt(Node.ServerFiles.VeltaLiaServerFileStatus.Deleted))
+            Dim dt As DataTable = VeltaLiaStudioSql.ExecuteDataTable(VeltaLiaDatabase.GetConnection, "SELECT * FROM VeltaLiaFiles WHERE ProjectId = ? AND Status = ?", strError, intProjectId, Node.ServerFiles.VeltaLiaServerFileStatus.Deleted.ToString())
             If dt Is Nothing Then Return list
             For Each dr As DataRow In dt.Rows
                 Dim qtFile As New Node.ServerFiles.VeltaLiaServerFileNode

@@ -196,6 +196,7 @@ Namespace Aldenor.Data
         Else
           listStatements = SplitSql(ConvertSql(strSql, flags))
           If listStatements.Count = 0 Then Return Nothing
+          If (flags And SqlSyntaxFlags.ConvertSqlServerToMariaDb) <> 0 Then listStatements = listStatements.Select(Function(st) WithOmittedArguments(cmd, st)).ToList
         End If
         For intIndex As Integer = 0 To listStatements.Count - 2
           cmd.CommandText = listStatements(intIndex)
@@ -207,6 +208,31 @@ Namespace Aldenor.Data
         strError = ex.Message
         Return Nothing
       End Try
+    End Function
+
+    ''' <summary>
+    ''' A T-SQL call may leave out the trailing parameters that have defaults; a MariaDB procedure takes each of its
+    ''' parameters, so a CALL with fewer arguments gets NULL for each one left out (the procedure reads NULL as the default).
+    ''' </summary>
+    Private Shared Function WithOmittedArguments(cmd As DbCommand, strStatement As String) As String
+      Dim m As Match = Regex.Match(strStatement, "^\s*CALL\s+(\w+)\((.*)\)\s*$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+      If Not m.Success Then Return strStatement
+      ' Top-level commas count the arguments: literals and bracketed calls are emptied first.
+      Dim strArgs As String = Regex.Replace(m.Groups(2).Value, "'(?:[^']|'')*'", "''")
+      While Regex.IsMatch(strArgs, "\([^()]*\)")
+        strArgs = Regex.Replace(strArgs, "\([^()]*\)", "")
+      End While
+      Dim intArgs As Integer = If(strArgs.Trim = "", 0, strArgs.Split(","c).Length)
+      Using cmdCount As DbCommand = cmd.Connection.CreateCommand()
+        cmdCount.Transaction = cmd.Transaction
+        cmdCount.CommandText = "SELECT COUNT(*) FROM information_schema.PARAMETERS WHERE SPECIFIC_SCHEMA = DATABASE() AND SPECIFIC_NAME = ? AND ROUTINE_TYPE = 'PROCEDURE'"
+        Dim p As DbParameter = cmdCount.CreateParameter()
+        p.Value = m.Groups(1).Value
+        cmdCount.Parameters.Add(p)
+        Dim intParams As Integer = CInt(cmdCount.ExecuteScalar())
+        If intArgs >= intParams Then Return strStatement
+        Return "CALL " & m.Groups(1).Value & "(" & m.Groups(2).Value & If(intArgs = 0, "", ", ") & String.Join(", ", Enumerable.Repeat("NULL", intParams - intArgs)) & ")"
+      End Using
     End Function
 
     ''' <summary>
