@@ -1,0 +1,70 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Aldenor.Qt
+Imports Aldenor.Qt.Node.Projects
+Imports Aldenor.Applications.Studio
+Imports Xunit
+
+''' <summary>
+''' Project jobs with files on the server (issue 26), run from the started Studio on a server project made for the try:
+''' upload and download of files, check out / in, the recycle bin's deleted files, the Open Project list's Upload All,
+''' Clean Up and server delete, project group associations; each read back from the server rows and folder.
+''' </summary>
+Partial Public Class StudioProjectTests
+
+    ''' <summary>A scalar of the server database, with the values bound to its "?" placeholders.</summary>
+    Private Shared Function ServerValue(strSql As String, ParamArray values() As Object) As String
+        Using conn As New System.Data.Odbc.OdbcConnection(Aldenor.Qt.Server.VeltaLiaDatabase.GetConnection().ConnectionString)
+            conn.Open()
+            Dim cmd As New System.Data.Odbc.OdbcCommand(strSql, conn)
+            For Each value As Object In values
+                cmd.Parameters.AddWithValue("p", value)
+            Next
+            Return If(cmd.ExecuteScalar(), "").ToString()
+        End Using
+    End Function
+
+    ''' <summary>A new Job project added to the server, opened from the server list and checked out; its server id.</summary>
+    Private Function NewServerProject(strName As String) As Integer
+        NewProject(strName, VeltaLiaProjectType.Job)
+        Menu("mnuFileAddProjectServer_Click")
+        Dim listSeen As List(Of String) = Try_(Sub() Main().ShowOpenProjectList(False),
+                                               Function(f)
+                                                   If TypeOf f Is frmOpenProjectList Then
+                                                       Field(Of ListView)(f, "lvServerProjects").Items.Cast(Of ListViewItem).First(Function(li) li.Text = strName).Selected = True
+                                                       Raise(f, "lvlvServerProjects_DoubleClick")
+                                                       Return True
+                                                   ElseIf TypeOf f Is frmOpenProjectOptions Then
+                                                       Click(f, "btnOpenProject")
+                                                       Return True
+                                                   End If
+                                                   Return False
+                                               End Function)
+        listSeen.AddRange(Menu("mnuFileCheckOut_Click"))
+        Assert.True(VeltaLiaGlobals.Current.CurrentProject IsNot Nothing AndAlso VeltaLiaGlobals.Current.CurrentProject.ProjectName = strName, String.Join(" | ", listSeen))
+        Return CInt(ServerValue("SELECT ProjectId FROM VeltaLiaProjects WHERE ProjectName = ?", strName))
+    End Function
+
+    Private Function RootFolder() As String
+        Return VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject.FileManager.GetNodeFolderPath(True)
+    End Function
+
+    <Fact>
+    Public Sub ServerFiles_UploadChangedFiles_KeepsVersionsAndTheServerCopy()
+        Dim strName As String = "Try26 Files " & Now.Ticks
+        Dim intId As Integer = NewServerProject(strName)
+        File.WriteAllText(RootFolder() & "spec26.txt", "first")
+        Dim listSeen As List(Of String) = Menu("mnuFileUploadAllFiles_Click")
+        Dim strFileId As String = ServerValue("SELECT FileId FROM VeltaLiaFiles WHERE ProjectId = ? AND FileName = 'spec26.txt'", intId)
+        Assert.True(strFileId <> "", String.Join(" | ", listSeen))
+        Dim strServerFile As String = Aldenor.Qt.Server.VeltaLiaServerSynch.GetFilePath(CInt(strFileId))
+        Assert.Equal("first", File.ReadAllText(strServerFile))
+
+        File.WriteAllText(RootFolder() & "spec26.txt", "second")
+        File.SetLastWriteTime(RootFolder() & "spec26.txt", Now.AddMinutes(1))
+        listSeen.AddRange(Menu("mnuFileUploadAllFiles_Click"))
+        Assert.True("2" = ServerValue("SELECT VersionNumber FROM VeltaLiaFiles WHERE FileId = ?", strFileId), String.Join(" | ", listSeen))
+        Assert.Equal("second", File.ReadAllText(strServerFile))
+        Assert.Equal("2", ServerValue("SELECT COUNT(*) FROM VeltaLiaFileVersions WHERE FileId = ?", strFileId))
+    End Sub
+End Class
