@@ -67,4 +67,63 @@ Partial Public Class StudioProjectTests
         Assert.Equal("second", File.ReadAllText(strServerFile))
         Assert.Equal("2", ServerValue("SELECT COUNT(*) FROM VeltaLiaFileVersions WHERE FileId = ?", strFileId))
     End Sub
+    ''' <summary>The Open Project list with the server project of that name selected, handed to act (a project it opens is opened).</summary>
+    Private Function OnServerList(strName As String, act As Action(Of Form)) As List(Of String)
+        Return Try_(Sub() Main().ShowOpenProjectList(False),
+                    Function(f)
+                        If TypeOf f Is frmOpenProjectOptions Then Click(f, "btnOpenProject")
+                        If Not TypeOf f Is frmOpenProjectList Then Return TypeOf f Is frmOpenProjectOptions
+                        Field(Of ListView)(f, "lvServerProjects").Items.Cast(Of ListViewItem).First(Function(li) li.Text = strName).Selected = True
+                        act(f)
+                        Return False
+                    End Function)
+    End Function
+
+    <Fact>
+    Public Sub OpenProjectList_CleanUpDeletesTheLocalCopyOnly()
+        Dim strName As String = "Try26 Cleanup " & Now.Ticks
+        Dim intId As Integer = NewServerProject(strName)
+        File.WriteAllText(RootFolder() & "plan26.txt", "kept on the server")
+        Menu("mnuFileUploadAllFiles_Click")
+        Menu("mnuFileCheckIn_Click")
+        Dim strLocal As String = Path.GetDirectoryName(VeltaLiaGlobals.Current.CurrentProject.GetSspFileFullPath())
+        Try_(Sub() S.Studio.CloseProject(True))
+        Dim listSeen As List(Of String) = OnServerList(strName, Sub(f) f.BeginInvoke(New Action(Sub() f.GetType().GetMethod("CleanupLocalFiles", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, {GetType(Boolean)}, Nothing).Invoke(f, {False}))))
+        Assert.False(Directory.Exists(strLocal), String.Join(" | ", listSeen))
+        Dim strFileId As String = ServerValue("SELECT FileId FROM VeltaLiaFiles WHERE ProjectId = ? AND FileName = 'plan26.txt'", intId)
+        Assert.Equal("kept on the server", File.ReadAllText(Aldenor.Qt.Server.VeltaLiaServerSynch.GetFilePath(CInt(strFileId))))
+    End Sub
+
+    <Fact>
+    Public Sub OpenProjectList_DeletesAServerProject_RowsAndServerFolder()
+        Dim strName As String = "Try26 Delete Server " & Now.Ticks
+        Dim intId As Integer = NewServerProject(strName)
+        File.WriteAllText(RootFolder() & "gone26.txt", "x")
+        Menu("mnuFileUploadAllFiles_Click")
+        Dim strServerFolder As String = Aldenor.Qt.Server.VeltaLiaServerSynch.GetProjectFolder(intId, "")
+        Assert.True(Directory.Exists(strServerFolder), strServerFolder)
+        Menu("mnuFileCheckIn_Click")
+        Try_(Sub() S.Studio.CloseProject(True))
+        Dim listSeen As List(Of String) = OnServerList(strName, Sub(f) Raise(f, "DeleteServerProject"))
+        Assert.True(listSeen.Any(Function(w) w.Contains("The project has been deleted.")), String.Join(" | ", listSeen))
+        Assert.Equal("0", ServerValue("SELECT COUNT(*) FROM qryVeltaLiaProjectsEx WHERE ProjectId = ? AND Status = 'Normal'", intId))
+        Assert.Equal("0", ServerValue("SELECT COUNT(*) FROM VeltaLiaFiles WHERE ProjectId = ?", intId))
+        Assert.False(Directory.Exists(strServerFolder))
+    End Sub
+
+    <Fact>
+    Public Sub OpenProjectList_DeletesALocalProjectFolder()
+        Dim strName As String = "Try26 Delete Local " & Now.Ticks
+        NewProject(strName, VeltaLiaProjectType.Job)
+        Dim strLocal As String = Path.GetDirectoryName(VeltaLiaGlobals.Current.CurrentProject.GetSspFileFullPath())
+        Try_(Sub() S.Studio.CloseProject(True))
+        Dim listSeen As List(Of String) = Try_(Sub() Main().ShowOpenProjectList(True),
+                                               Function(f)
+                                                   If Not TypeOf f Is frmOpenProjectList Then Return False
+                                                   Field(Of ListView)(f, "lvLocalProjects").Items.Cast(Of ListViewItem).First(Function(li) li.Text = strName).Selected = True
+                                                   Raise(f, "DeleteLocalProject")
+                                                   Return False
+                                               End Function)
+        Assert.False(Directory.Exists(strLocal), String.Join(" | ", listSeen))
+    End Sub
 End Class

@@ -49,13 +49,20 @@ BEGIN
   SELECT '';
 END
 GO
+-- DeleteProject ProjectId: the project's rows go; the project's own row stays, marked Deleted, as the caller reads its
+-- ProjectPath afterwards to remove the server folder.
 CREATE OR REPLACE PROCEDURE DeleteProject(pProjectId INT)
 BEGIN
   DELETE FROM VeltaLiaGraphNodes WHERE ProjectId = pProjectId;
   DELETE FROM VeltaLiaGraphNodeAliases WHERE ProjectId = pProjectId;
+  DELETE FROM VeltaLiaFileVersions WHERE FileId IN (SELECT FileId FROM VeltaLiaFiles WHERE ProjectId = pProjectId);
   DELETE FROM VeltaLiaFiles WHERE ProjectId = pProjectId;
+  DELETE FROM VeltaLiaTasks WHERE ProjectId = pProjectId;
+  DELETE FROM VeltaLiaEmails WHERE ProjectId = pProjectId;
+  DELETE FROM VeltaLiaPasswords WHERE PasswordUserId IN (SELECT PasswordUserId FROM VeltaLiaPasswordUsers WHERE ProjectId = pProjectId);
+  DELETE FROM VeltaLiaPasswordUsers WHERE ProjectId = pProjectId;
   DELETE FROM VeltaLiaProjectCheckOutHistory WHERE ProjectId = pProjectId;
-  DELETE FROM VeltaLiaProjects WHERE ProjectId = pProjectId;
+  UPDATE VeltaLiaProjects SET Status = 'Deleted' WHERE ProjectId = pProjectId;
 END
 GO
 -- Server files. UpdateFile FileId, FileName, UpdatedBy, Status[, Message]: the file's next version (the one before kept

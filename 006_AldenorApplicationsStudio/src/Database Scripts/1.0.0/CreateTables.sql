@@ -1,5 +1,7 @@
 -- The Studio's server database (SQL Server in the code; MariaDB here, loaded by .ci/mariadb and the start):
--- the tables its start and project list read, with the columns the code reads and writes.
+-- the tables its start and project list read, with the columns the code reads and writes. A live project's Status is
+-- NULL (the recovery and the web service list those; the project list reads it 'Normal' through qryVeltaLiaProjectsEx);
+-- DeleteProject marks a deleted one 'Deleted'.
 -- @login (set by .ci/mariadb; unset when the Server Wizard installs) is the login name that the Studio's user lookup matches to WindowsUserName.
 CREATE TABLE IF NOT EXISTS AldenorStudioVersionHistory (VersionNumber VARCHAR(20), MinimumApplicationVersion VARCHAR(20));
 INSERT INTO AldenorStudioVersionHistory SELECT '1.1.22', '0.0.0' FROM DUAL WHERE NOT EXISTS (SELECT * FROM AldenorStudioVersionHistory);
@@ -13,11 +15,11 @@ INSERT INTO VeltaLiaUsers (FirstName, LastName, CustomerUserNumber, CustomerAcco
 
 CREATE TABLE IF NOT EXISTS VeltaLiaProjects (ProjectId INT AUTO_INCREMENT PRIMARY KEY, ProjectName VARCHAR(255), ProjectType VARCHAR(50),
   CustomerName VARCHAR(255), ProjectManager VARCHAR(100), JobNumber VARCHAR(50), QuoteNumber VARCHAR(50), ProjectPath VARCHAR(255),
-  Status VARCHAR(50) DEFAULT 'Normal', LastModifiedNodeDate DATETIME, IsNewProjectTemplate BIT, RestoredFrom VARCHAR(255), RestoredFileDate DATETIME);
+  Status VARCHAR(50), LastModifiedNodeDate DATETIME, IsNewProjectTemplate BIT, RestoredFrom VARCHAR(255), RestoredFileDate DATETIME);
 CREATE TABLE IF NOT EXISTS VeltaLiaProjectCheckOutHistory (CheckoutId INT AUTO_INCREMENT PRIMARY KEY, ProjectId INT, UserId INT,
   ComputerName VARCHAR(100), CheckOutDate DATETIME, CheckInDate DATETIME, IsCheckedOut BIT, LogMessage VARCHAR(1000));
 CREATE OR REPLACE VIEW qryVeltaLiaProjectsEx AS
-  SELECT p.ProjectId, p.ProjectName, p.ProjectType, p.CustomerName, p.ProjectManager, p.JobNumber, p.QuoteNumber, p.ProjectPath, p.Status,
+  SELECT p.ProjectId, p.ProjectName, p.ProjectType, p.CustomerName, p.ProjectManager, p.JobNumber, p.QuoteNumber, p.ProjectPath, IFNULL(p.Status, 'Normal') AS Status,
     p.LastModifiedNodeDate, p.IsNewProjectTemplate, c.IsCheckedOut, c.UserId, c.ComputerName, c.CheckOutDate,
     (SELECT MAX(h.CheckInDate) FROM VeltaLiaProjectCheckOutHistory h WHERE h.ProjectId = p.ProjectId) AS CheckInDate
   FROM VeltaLiaProjects p LEFT JOIN VeltaLiaProjectCheckOutHistory c ON c.ProjectId = p.ProjectId AND c.IsCheckedOut = 1;
@@ -51,6 +53,8 @@ CREATE TABLE IF NOT EXISTS VeltaLiaTasks (TaskId INT AUTO_INCREMENT PRIMARY KEY,
 
 -- Project server jobs (add to server, check out / in, delete): the project view history; the procedures are in CreateSprocs.sql.
 CREATE TABLE IF NOT EXISTS VeltaLiaProjectViewHistory (ProjectId INT, UserId INT, ViewDate DATETIME, Action VARCHAR(50));
+-- SQL Server matches a name in any case; a server project's delete writes this table as VeltaliaProjectViewHistory.
+CREATE OR REPLACE VIEW VeltaliaProjectViewHistory AS SELECT * FROM VeltaLiaProjectViewHistory;
 
 -- A server file's versions (one row a version: who made it and when, and the conflict it met), and the passwords kept
 -- on items (a user name with its encrypted passwords, the active one current; each view or change logged).
