@@ -126,4 +126,45 @@ Partial Public Class StudioProjectTests
                                                End Function)
         Assert.False(Directory.Exists(strLocal), String.Join(" | ", listSeen))
     End Sub
+    <Fact>
+    Public Sub RecycleBin_ADeletedFileIsListedOpenedAndUndeleted()
+        Dim strName As String = "Try26 Recycle File " & Now.Ticks
+        Dim intId As Integer = NewServerProject(strName)
+        File.WriteAllText(RootFolder() & "old26.txt", "deleted once")
+        Menu("mnuFileUploadAllFiles_Click")
+        Dim strFileId As String = ServerValue("SELECT FileId FROM VeltaLiaFiles WHERE ProjectId = ? AND FileName = 'old26.txt'", intId)
+        Dim strDiag As String = ""
+        Dim listSeen As List(Of String) = Try_(Sub()
+                                                   Dim mgr As Aldenor.Qt.Node.Files.VeltaLiaFileManager = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject.FileManager
+                                                   Dim strBefore As String = File.ReadAllText(mgr.GetNodeManagedFile("_~Files.xml"))
+                                                   Dim q = mgr.FindFileByName("old26.txt")
+                                                   strDiag = If(q Is Nothing, "none", q.FileId.Value & "/" & q.FileStatus.Value.ToString & ":" & mgr.DeleteFile(q))
+                                                   strDiag &= " xml=" & File.ReadAllText(mgr.GetNodeManagedFile("_~Files.xml")) & " before=" & strBefore
+                                                   Dim ms As New Aldenor.Types.SwMessageCollection
+                                                   strDiag &= " changed=" & mgr.CheckDirectoryChanged() & " size=" & mgr.GetTotalUploadSize(ms, 0, "") & " " & String.Join(",", Directory.GetFiles(mgr.GetNodeFolderPath()))
+                                               End Sub)
+        strDiag &= "/" & String.Join(";", VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject.FileManager.GetFileList().Cast(Of Aldenor.Qt.Node.Files.VeltaLiaFileNode).Select(Function(q) q.Name.Value & "/" & q.FileStatus.Value.ToString & "/" & q.FileId.Value))
+        listSeen.AddRange(Menu("mnuFileUploadAllFiles_Click"))
+        Assert.True("Deleted" = ServerValue("SELECT Status FROM VeltaLiaFiles WHERE FileId = ?", strFileId), strDiag & String.Join(" | ", listSeen))
+
+        Dim listDeleted As New List(Of String)
+        Dim strOpened As String = ""
+        listSeen.AddRange(Try_(Sub()
+                                   CallHandler("mnuViewRecycledItems_Click")
+                                   SelectNode(Nothing)
+                               End Sub,
+                               Function(f)
+                                   If Not TypeOf f Is frmRecycleBin Then Return False
+                                   Dim lv As ListView = Field(Of ListView)(f, "lvDeletedFiles")
+                                   listDeleted.AddRange(lv.Items.Cast(Of ListViewItem).Select(Function(li) li.Text))
+                                   lv.Items(0).Selected = True
+                                   CType(f, frmRecycleBin).Open_Click(Nothing, EventArgs.Empty)
+                                   strOpened = Directory.GetFiles(VeltaLiaGlobals.Current.CurrentProject.FileManager.GetTempFolder(True, True), "old26 {" & strFileId & "_*}.txt").Select(Function(p) File.ReadAllText(p)).FirstOrDefault()
+                                   CType(f, frmRecycleBin).UndeleteFile_Click(Nothing, EventArgs.Empty)
+                                   Return False
+                               End Function))
+        Assert.True(listDeleted.SequenceEqual({"old26.txt"}), String.Join(" | ", listSeen))
+        Assert.Equal("deleted once", strOpened)
+        Assert.Equal("Normal", ServerValue("SELECT Status FROM VeltaLiaFiles WHERE FileId = ?", strFileId))
+    End Sub
 End Class

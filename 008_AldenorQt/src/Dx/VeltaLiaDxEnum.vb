@@ -138,6 +138,11 @@ Namespace Dx
             Return New VeltaLiaDxEnum(Of T)(mvarValue, mvarOtherText)
         End Function
 
+        ''' <summary>The member's name, as SaveToXml and ToSqlString write it and ParseObject reads it back.</summary>
+        Public Overrides Function ToString() As String
+            Return mvarValue.ToString()
+        End Function
+
 #Region " XML Functions "
         Public Overrides Function SaveToXml(ByVal xmlProperties As XmlElement) As String
             Dim xmlProp As XmlElement = SwXml.CreateChildElementNode(xmlProperties, Me.OwnerNodeProperty.PropertyDefintion.PropertyName)

@@ -748,9 +748,10 @@ Public Class VeltaLiaNetworkDataTransfer
     End Function
 
     ''' <summary>
-    ''' A missing server record returns no error. A server copy that was deleted or modified gets
+    ''' A missing server record returns no error. A server copy that is unchanged or modified gets
     ''' its record marked Deleted and is moved to the versioned folder. If it was modified and
-    ''' conflicts are not ignored, a DeleteConflict is also recorded before that move.
+    ''' conflicts are not ignored, a DeleteConflict is also recorded before that move. A copy the
+    ''' server deleted already only gives the file its stamps.
     ''' </summary>
     Private Function DeleteFile(ByVal qtFile As VeltaLiaFileNode, ByRef strConflictMessage As String) As String
         Dim strError As String = String.Empty
@@ -760,7 +761,7 @@ Public Class VeltaLiaNetworkDataTransfer
         Else
             Dim svsChangeStatus As VeltaLiaServerFileChangeStatus = qtServerFile.GetFileChangeStatus(qtFile)
             Select Case svsChangeStatus
-                Case VeltaLiaServerFileChangeStatus.Deleted, VeltaLiaServerFileChangeStatus.Modified
+                Case VeltaLiaServerFileChangeStatus.NoChange, VeltaLiaServerFileChangeStatus.Modified
                     qtServerFile.Status.Value = VeltaLiaServerFileStatus.Deleted
                     Dim cnDb As SwDbConnection = VeltaLiaDatabase.GetConnection
                     ' Status.Description carries the Deleted status text set just above, as the
@@ -793,7 +794,7 @@ Public Class VeltaLiaNetworkDataTransfer
                             'Do nothing
                         End If
                     End If
-                Case VeltaLiaServerFileChangeStatus.NoChange
+                Case VeltaLiaServerFileChangeStatus.Deleted
                     qtFile.LocalFileST.Value = qtServerFile.ServerFileST.Value
                     qtFile.ServerFileST.Value = qtServerFile.ServerFileST.Value
             End Select
