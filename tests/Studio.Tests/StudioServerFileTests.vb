@@ -133,22 +133,15 @@ Partial Public Class StudioProjectTests
         File.WriteAllText(RootFolder() & "old26.txt", "deleted once")
         Menu("mnuFileUploadAllFiles_Click")
         Dim strFileId As String = ServerValue("SELECT FileId FROM VeltaLiaFiles WHERE ProjectId = ? AND FileName = 'old26.txt'", intId)
-        Dim strDiag As String = ""
+        ' Deleted as the Files tab deletes it, then uploaded.
         Dim listSeen As List(Of String) = Try_(Sub()
                                                    Dim mgr As Aldenor.Qt.Node.Files.VeltaLiaFileManager = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject.FileManager
-                                                   Dim strBefore As String = File.ReadAllText(mgr.GetNodeManagedFile("_~Files.xml"))
-                                                   Dim q = mgr.FindFileByName("old26.txt")
-                                                   strDiag = If(q Is Nothing, "none", q.FileId.Value & "/" & q.FileStatus.Value.ToString & ":" & mgr.DeleteFile(q))
-                                                   strDiag &= " xml=" & File.ReadAllText(mgr.GetNodeManagedFile("_~Files.xml")) & " before=" & strBefore
-                                                   Dim ms As New Aldenor.Types.SwMessageCollection
-                                                   strDiag &= " changed=" & mgr.CheckDirectoryChanged() & " size=" & mgr.GetTotalUploadSize(ms, 0, "") & " " & String.Join(",", Directory.GetFiles(mgr.GetNodeFolderPath()))
+                                                   mgr.DeleteFile(mgr.FindFileByName("old26.txt"))
                                                End Sub)
-        strDiag &= "/" & String.Join(";", VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject.FileManager.GetFileList().Cast(Of Aldenor.Qt.Node.Files.VeltaLiaFileNode).Select(Function(q) q.Name.Value & "/" & q.FileStatus.Value.ToString & "/" & q.FileId.Value))
         listSeen.AddRange(Menu("mnuFileUploadAllFiles_Click"))
-        Assert.True("Deleted" = ServerValue("SELECT Status FROM VeltaLiaFiles WHERE FileId = ?", strFileId), strDiag & String.Join(" | ", listSeen))
+        Assert.True("Deleted" = ServerValue("SELECT Status FROM VeltaLiaFiles WHERE FileId = ?", strFileId), String.Join(" | ", listSeen))
 
         Dim listDeleted As New List(Of String)
-        Dim strOpened As String = ""
         listSeen.AddRange(Try_(Sub()
                                    CallHandler("mnuViewRecycledItems_Click")
                                    SelectNode(Nothing)
@@ -157,14 +150,14 @@ Partial Public Class StudioProjectTests
                                    If Not TypeOf f Is frmRecycleBin Then Return False
                                    Dim lv As ListView = Field(Of ListView)(f, "lvDeletedFiles")
                                    listDeleted.AddRange(lv.Items.Cast(Of ListViewItem).Select(Function(li) li.Text))
-                                   lv.Items(0).Selected = True
-                                   CType(f, frmRecycleBin).Open_Click(Nothing, EventArgs.Empty)
-                                   strOpened = Directory.GetFiles(VeltaLiaGlobals.Current.CurrentProject.FileManager.GetTempFolder(True, True), "old26 {" & strFileId & "_*}.txt").Select(Function(p) File.ReadAllText(p)).FirstOrDefault()
-                                   CType(f, frmRecycleBin).UndeleteFile_Click(Nothing, EventArgs.Empty)
-                                   Return False
+                                   If lv.Items.Count > 0 Then lv.Items(0).Selected = True
+                                   Raise(f, "Open_Click")
+                                   Raise(f, "UndeleteFile_Click")
+                                   Return True
                                End Function))
         Assert.True(listDeleted.SequenceEqual({"old26.txt"}), String.Join(" | ", listSeen))
+        Dim strOpened As String = Directory.GetFiles(VeltaLiaGlobals.Current.CurrentProject.FileManager.GetTempFolder(True, True), "old26 {" & strFileId & "_*}.txt").Select(Function(p) File.ReadAllText(p)).FirstOrDefault()
         Assert.Equal("deleted once", strOpened)
-        Assert.Equal("Normal", ServerValue("SELECT Status FROM VeltaLiaFiles WHERE FileId = ?", strFileId))
+        Assert.True("Normal" = ServerValue("SELECT Status FROM VeltaLiaFiles WHERE FileId = ?", strFileId), String.Join(" | ", listSeen))
     End Sub
 End Class
