@@ -92,6 +92,7 @@ Partial Public Class StudioProjectTests
         Assert.False(Directory.Exists(strLocal), String.Join(" | ", listSeen))
         Dim strFileId As String = ServerValue("SELECT FileId FROM VeltaLiaFiles WHERE ProjectId = ? AND FileName = 'plan26.txt'", intId)
         Assert.Equal("kept on the server", File.ReadAllText(Aldenor.Qt.Server.VeltaLiaServerSynch.GetFilePath(CInt(strFileId))))
+
     End Sub
 
     <Fact>
@@ -159,5 +160,34 @@ Partial Public Class StudioProjectTests
         Dim strOpened As String = Directory.GetFiles(VeltaLiaGlobals.Current.CurrentProject.FileManager.GetTempFolder(True, True), "old26 {" & strFileId & "_*}.txt").Select(Function(p) File.ReadAllText(p)).FirstOrDefault()
         Assert.Equal("deleted once", strOpened)
         Assert.True("Normal" = ServerValue("SELECT Status FROM VeltaLiaFiles WHERE FileId = ?", strFileId), String.Join(" | ", listSeen))
+    End Sub
+    <Fact>
+    Public Sub ServerProject_APurgedFolderIsMarkedDeletedOnTheServer()
+        Dim strName As String = "Try26 Purge " & Now.Ticks
+        Dim intId As Integer = NewServerProject(strName)
+        Dim listSeen As List(Of String) = AddFolderToRoot()
+        Dim graph As VeltaLiaProjectGraph = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph
+        Dim intFolder As Integer = graph.RootProject.GetChildNodes().Single().QTNID.Value
+        listSeen.AddRange(Menu("mnuFileUploadAllFiles_Click"))
+        Assert.True("Normal" = ServerValue("SELECT Status FROM VeltaLiaGraphNodes WHERE ProjectId = ? AND QTNID = ?", intId, intFolder), String.Join(" | ", listSeen))
+
+        graph = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph
+        listSeen.AddRange(Try_(Sub()
+                                   SelectNode(ProjectTree().Nodes(0).Nodes(0))
+                                   Field(Of Aldenor.Qt.UI.Tree.VeltaLiaProjectTreeViewManager)(S.Studio, "mvarProjectViewManager").tvManagedTree_KeyPressed(ProjectTree(), New KeyEventArgs(Keys.Delete))
+                               End Sub))
+        listSeen.AddRange(Try_(Sub()
+                                   CallHandler("mnuViewRecycledItems_Click")
+                                   SelectNode(Nothing)
+                               End Sub,
+                               Function(f)
+                                   If Not TypeOf f Is frmRecycleBin Then Return False
+                                   Field(Of TabControl)(f, "tcDeletedItems").SelectedTab = Field(Of TabPage)(f, "tpDeletedFolders")
+                                   Click(f, "btnSelect")
+                                   Click(f, "btnDelete")
+                                   Return True
+                               End Function))
+        listSeen.AddRange(Menu("mnuFileUploadAllFiles_Click"))
+        Assert.True("Deleted" = ServerValue("SELECT Status FROM VeltaLiaGraphNodes WHERE ProjectId = ? AND QTNID = ?", intId, intFolder), String.Join(" | ", listSeen))
     End Sub
 End Class
