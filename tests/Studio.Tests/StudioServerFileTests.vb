@@ -7,8 +7,8 @@ Imports Xunit
 
 ''' <summary>
 ''' Project jobs with files on the server (issue 26), run from the started Studio on a server project made for the try:
-''' upload and download of files, check out / in, the recycle bin's deleted files, the Open Project list's Upload All,
-''' Clean Up and server delete, project group associations; each read back from the server rows and folder.
+''' upload of changed files, the recycle bin's deleted files and purged folders, the Open Project list's Clean Up and
+''' server and local delete; each read back from the server rows and folder.
 ''' </summary>
 Partial Public Class StudioProjectTests
 
