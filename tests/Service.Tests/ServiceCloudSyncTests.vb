@@ -34,7 +34,7 @@ Partial Public Class ServiceJobsTests
             run.Start()
             Dim strCloudSpec As String = Path.Combine(strBox, "files", "1", "spec.txt")
             Dim fnRow = Function() String.Join(" ", Query("SELECT VersionNumber, FileSize, UpdatedBy FROM VeltaLiaFiles WHERE FileId = 2").Rows(0).ItemArray)
-            Assert.True(WaitFor(120, Function() File.Exists(strCloudSpec) AndAlso fnRow() = "2 11 3"), "Not synced: " & fnRow() & "; mails: " & String.Join(vbLf, run.Sink.Mails))
+            Assert.True(ServiceTests.WaitFor(120, Function() File.Exists(strCloudSpec) AndAlso fnRow() = "2 11 3"), "Not synced: " & fnRow() & "; mails: " & String.Join(vbLf, run.Sink.Mails))
             Assert.Equal("studio spec", File.ReadAllText(strCloudSpec))
             Assert.Equal("cloud plan!", File.ReadAllText(Path.Combine(strNode, "plan.txt")))
             Assert.Empty(run.Sink.Mails)

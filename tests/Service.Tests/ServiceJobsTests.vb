@@ -22,7 +22,7 @@ Public Class ServiceJobsTests
     Public Sub StartAndStopAreLogged()
         Using run As New ServiceRun(New VeltaLiaServiceSettings)
             Dim strLog As String = Path.Combine(run.Root, "data", "Aldenor Studio", "Config", "Service Log.txt")
-            Assert.True(WaitFor(30, Function() File.Exists(strLog) AndAlso File.ReadAllText(strLog).Contains("Initialiization Complete")), "No service log")
+            Assert.True(ServiceTests.WaitFor(30, Function() File.Exists(strLog) AndAlso File.ReadAllText(strLog).Contains("Initialiization Complete")), "No service log")
             run.StopService()
             Dim strText As String = File.ReadAllText(strLog)
             Assert.Contains("Service Starting", strText)
@@ -43,7 +43,7 @@ Public Class ServiceJobsTests
             Sql("INSERT INTO VeltaLiaScheduledTasks (Program, Arguments, IntervalMinutes, NextRunTime) VALUES (?, ?, ?, ?)", "/bin/sh", "-c ""echo ran >> " & strFuture & """", 30, dtFuture)
             Sql("INSERT INTO VeltaLiaScheduledTasks (Program, Arguments, IntervalMinutes, NextRunTime) VALUES (?, ?, ?, ?)", "/no/such/program24", "", 30, Date.Now.AddMinutes(-5))
             run.Start()
-            Assert.True(WaitFor(40, Function() run.Sink.Mails.Any(Function(m) m.Contains("/no/such/program24"))), "No error mail: " & String.Join(vbLf, run.Sink.Mails))
+            Assert.True(ServiceTests.WaitFor(40, Function() run.Sink.Mails.Any(Function(m) m.Contains("/no/such/program24"))), "No error mail: " & String.Join(vbLf, run.Sink.Mails))
             Assert.Equal("ran" & vbLf, File.ReadAllText(strDue))
             Assert.False(File.Exists(strFuture))
             Dim dt As DataTable = Query("SELECT Program, NextRunTime FROM VeltaLiaScheduledTasks ORDER BY TaskId")
@@ -61,7 +61,7 @@ Public Class ServiceJobsTests
             File.Move(Path.Combine(run.Root, "x"), Path.Combine(run.Drop, "[other]valves.txt"))
             Dim strServerFile As String = Path.Combine(run.Server, "Projects", "P1", "File System", "Job {7}", "valves.txt")
             ' The monitor scans every 60 s; its first pass comes before the status reporter exists and reads no folder.
-            Assert.True(WaitFor(150, Function() File.Exists(strServerFile) AndAlso Directory.GetFiles(run.Drop).Length = 0),
+            Assert.True(ServiceTests.WaitFor(150, Function() File.Exists(strServerFile) AndAlso Directory.GetFiles(run.Drop).Length = 0),
                         "Not filed; mails: " & String.Join(vbLf, run.Sink.Mails))
             Assert.Equal("valve list", File.ReadAllText(strServerFile))
             Dim dt As DataTable = Query("SELECT NodeId, ProjectId, FileName, Status, VersionNumber, FileSize FROM VeltaLiaFiles")
@@ -86,7 +86,7 @@ Public Class ServiceJobsTests
             Sql("INSERT INTO VeltaLiaFiles (NodeId, ProjectId, FileName, VersionNumber) VALUES (?, ?, ?, ?)", 7, 1, "spec.pdf", 1)
             Sql("INSERT INTO VeltaLiaFiles (NodeId, ProjectId, FileName, VersionNumber, Status) VALUES (?, ?, ?, ?, ?)", 7, 1, "old.pdf", 1, "Deleted")
             run.Start()
-            Assert.True(WaitFor(40, Function() Query("SELECT * FROM VeltaLiaCloudShares").Rows.Count > 0), "No share")
+            Assert.True(ServiceTests.WaitFor(40, Function() Query("SELECT * FROM VeltaLiaCloudShares").Rows.Count > 0), "No share")
             Assert.True(Directory.Exists(Path.Combine(strBox, "files", "4")))
             Dim dt As DataTable = Query("SELECT f.FileName, s.ShareFileType, s.CloudFileShareID FROM VeltaLiaCloudShares s JOIN VeltaLiaFiles f ON f.FileId = s.FileID")
             Assert.Equal("spec.pdf File 5", String.Join(" ", Assert.Single(dt.Rows.Cast(Of DataRow)).ItemArray))
@@ -114,7 +114,7 @@ Public Class ServiceJobsTests
             Dim client As VeltaLiaMobileWebServiceClient = VeltaLiaMobileWebServiceClient.CreateServiceClient("127.0.0.1", Port)
             Dim graph As VeltaLiaProjectGraphContract = Nothing
             Dim strLast As String = ""
-            Assert.True(WaitFor(30, Function()
+            Assert.True(ServiceTests.WaitFor(30, Function()
                                         Try
                                             graph = client.GetProjectGraph(1, 1, 1).Result
                                             Return True
@@ -170,7 +170,7 @@ Public Class ServiceJobsTests
             psi.EnvironmentVariables("MONO_IOMAP") = "all"
             psi.EnvironmentVariables("XDG_DATA_HOME") = Path.Combine(Root, "data")
             mvarProcess = Process.Start(psi)
-            Assert.True(WaitFor(30, Function() File.Exists(LockFile) AndAlso File.ReadAllText(LockFile).Trim() <> ""), "The service did not start")
+            Assert.True(ServiceTests.WaitFor(30, Function() File.Exists(LockFile) AndAlso File.ReadAllText(LockFile).Trim() <> ""), "The service did not start")
         End Sub
 
         Public Sub StopService()
@@ -202,7 +202,7 @@ Public Class ServiceJobsTests
     End Sub
 
     Private Shared Sub Sql(strSql As String, ParamArray values() As Object)
-        Using conn As OdbcConnection = Open(), cmd As New OdbcCommand(strSql, conn)
+        Using conn As OdbcConnection = ServiceTests.Open(ServerDb), cmd As New OdbcCommand(strSql, conn)
             For Each value As Object In values
                 cmd.Parameters.AddWithValue("", value)
             Next
@@ -212,25 +212,11 @@ Public Class ServiceJobsTests
 
     Private Shared Function Query(strSql As String) As DataTable
         Dim dt As New DataTable
-        Using conn As OdbcConnection = Open(), da As New OdbcDataAdapter(strSql, conn)
+        Using conn As OdbcConnection = ServiceTests.Open(ServerDb), da As New OdbcDataAdapter(strSql, conn)
             da.Fill(dt)
         End Using
         Return dt
     End Function
 
-    Private Shared Function Open() As OdbcConnection
-        Dim conn As New OdbcConnection(New SwDbConnection(SwDbNetProvider.Sql, ServerDb).ConnectionString)
-        conn.Open()
-        Return conn
-    End Function
-
-    Private Shared Function WaitFor(intSeconds As Integer, fn As Func(Of Boolean)) As Boolean
-        Dim sw As Stopwatch = Stopwatch.StartNew()
-        While Not fn()
-            If sw.Elapsed.TotalSeconds > intSeconds Then Return False
-            Thread.Sleep(1000)
-        End While
-        Return True
-    End Function
 #End Region
 End Class

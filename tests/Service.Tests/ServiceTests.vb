@@ -111,13 +111,13 @@ Public Class ServiceTests
         End Using
     End Sub
 
-    Private Shared Function Open(strConnectionString As String) As OdbcConnection
+    Friend Shared Function Open(strConnectionString As String) As OdbcConnection
         Dim conn As New OdbcConnection(New SwDbConnection(SwDbNetProvider.Sql, strConnectionString).ConnectionString)
         conn.Open()
         Return conn
     End Function
 
-    Private Shared Function WaitFor(intSeconds As Integer, fn As Func(Of Boolean)) As Boolean
+    Friend Shared Function WaitFor(intSeconds As Integer, fn As Func(Of Boolean)) As Boolean
         Dim sw As Stopwatch = Stopwatch.StartNew()
         While Not fn()
             If sw.Elapsed.TotalSeconds > intSeconds Then Return False
