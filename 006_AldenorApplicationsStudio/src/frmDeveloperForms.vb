@@ -19,6 +19,21 @@ Public Class frmDeveloperTestForm
         strError = String.Empty
         If cn Is Nothing Then strError = "No database connection."
     End Sub
+
+    ''' <summary>The cloud account service on the company database; Nothing, with strError set, when it can't be had.</summary>
+    Protected Shared Function OpenCloudFileManager(cn As SwDbConnection, boolInteractive As Boolean, ByRef strError As String) As Aldenor.Qt.Server.VeltaLiaCloudFileManager
+        strError = String.Empty
+        If cn Is Nothing Then
+            strError = "No database connection."
+            Return Nothing
+        End If
+        Try
+            Return New Aldenor.Qt.Server.VeltaLiaCloudFileManager(cn, boolInteractive)
+        Catch ex As Exception
+            strError = "The cloud account service could not be started: " & ex.Message
+            Return Nothing
+        End Try
+    End Function
 End Class
 
 Public Class frmSteve3

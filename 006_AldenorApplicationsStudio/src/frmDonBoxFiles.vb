@@ -31,17 +31,8 @@ Public Class frmDonBoxFiles
     End Property
 
     Public Shadows Sub Initialize(cn As Aldenor.Data.SwDbConnection, ByRef strError As String)
-        strError = String.Empty
-        If cn Is Nothing Then
-            strError = "No database connection."
-            Exit Sub
-        End If
-        Try
-            mvarCloud = New Aldenor.Qt.Server.VeltaLiaCloudFileManager(cn, True)
-        Catch ex As Exception
-            strError = "The cloud account service could not be started: " & ex.Message
-            Exit Sub
-        End Try
+        mvarCloud = OpenCloudFileManager(cn, True, strError)
+        If mvarCloud Is Nothing Then Exit Sub
         mvarFiles = mvarCloud.GetCloudShares(strError).ToList
         If strError <> String.Empty Then Exit Sub
         Dim dt As New DataTable("Files")

@@ -27,17 +27,8 @@ Public Class frmDonCloudObjectsForServiceTest
     End Property
 
     Public Shadows Sub Initialize(cn As Aldenor.Data.SwDbConnection, ByRef strError As String)
-        strError = String.Empty
-        If cn Is Nothing Then
-            strError = "No database connection."
-            Exit Sub
-        End If
-        Try
-            mvarCloud = New Aldenor.Qt.Server.VeltaLiaCloudFileManager(cn, False)
-        Catch ex As Exception
-            strError = "The cloud account service could not be started: " & ex.Message
-            Exit Sub
-        End Try
+        mvarCloud = OpenCloudFileManager(cn, False, strError)
+        If mvarCloud Is Nothing Then Exit Sub
         strError = LoadObjects()
     End Sub
 
