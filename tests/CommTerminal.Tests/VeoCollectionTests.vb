@@ -9,26 +9,10 @@ Imports Xunit
 ''' Get Block Data to its end against the stand-in controller holding titled VEO labels: the VEO groups and the
 ''' current status data (group 0) go into the .blk, on the current revision's screens and on the older revision's.
 ''' </summary>
-Public Class VeoCollectionTests
-    Implements IDisposable
-
-    Private ReadOnly mvarAppPath As String = System.IO.Path.GetDirectoryName(GetType(VeoCollectionTests).Assembly.Location)
-    Private ReadOnly mvarDialogs As New List(Of String)
-    Private ReadOnly mvarGuard As New Timer With {.Interval = 500}
-    Private mvarTerminal As frmCommTerminal
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mvarGuard.Stop()
-        If mvarTerminal IsNot Nothing Then mvarTerminal.Hide()
-    End Sub
-
-    Private Shared Function Query(ByVal strBlk As String, ByVal strSql As String) As String()
-        Dim dbc As New SwDbConnection(SwDbNetProvider.AccessOleDb, "")
-        Dim strError As String = String.Empty
-        dbc.FileName = strBlk
-        Dim dt As DataTable = dbc.ExecuteDataTable(strSql, strError)
-        Assert.Equal("", strError)
-        Return dt.Rows.Cast(Of DataRow).Select(Function(dr) String.Join(" ", dr.ItemArray.Select(Function(o) o.ToString))).ToArray
+Partial Public Class CommTerminalTests
+    ' The rows of a query on the .blk file, each as its values joined by spaces.
+    Private Shared Function QueryRows(ByVal strBlk As String, ByVal strSql As String) As String()
+        Return Query(strBlk, strSql).Rows.Cast(Of DataRow).Select(Function(dr) String.Join(" ", dr.ItemArray.Select(Function(o) o.ToString))).ToArray
     End Function
 
     <Theory>
@@ -47,36 +31,18 @@ Public Class VeoCollectionTests
         controller.VeoPoints.Add("LABEL:VEO00:ATT1", "AI:OAT:VALUE")
         controller.VeoPoints.Add("LABEL:VEO01:ATT1", "AI:OAT:VALUE")
         controller.VeoPoints.Add("LABEL:VEO01:ATT12", "AI:OAT:UNITS")
-        Dim intPort As Integer = controller.Listen(0)
-
-        SwFile.ApplicationPathSet(mvarAppPath)
-        System.IO.File.WriteAllText(System.IO.Path.Combine(mvarAppPath, "Settings.ini"), "[Comm]" & vbCrLf & "TcpAddress=127.0.0.1:" & intPort & vbCrLf)
         Dim strBlk As String = System.IO.Path.Combine(mvarAppPath, "Veo" & boolOlderRevision.ToString & ".blk")
-        System.IO.File.Copy(System.IO.Path.Combine(mvarAppPath, "Resources", "PM Comm Utility Collection Template.mdb"), strBlk, True)
-        mvarTerminal = New frmCommTerminal
-        mvarTerminal.Show()
-        mvarTerminal.SaveFileFullPath = strBlk
-        mvarTerminal.AdminCollectOnlyLabelBlocks = True
-        ' A message box would wait for a click: it is closed and its caption kept, so the test fails.
-        AddHandler mvarGuard.Tick, Sub()
-                                       For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-                                           If Not TypeOf f Is frmCommTerminal Then
-                                               mvarDialogs.Add(f.Text)
-                                               f.Close()
-                                           End If
-                                       Next
-                                   End Sub
-        mvarGuard.Start()
+        OpenTerminal(controller.Listen(0), strBlk).AdminCollectOnlyLabelBlocks = True
 
         GetType(frmCommTerminal).GetMethod("btnGetBlockData_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mvarTerminal, {New Object, EventArgs.Empty})
         controller.Stop()
 
         Assert.Empty(mvarDialogs)
-        Assert.Equal({"0 0 0 PLANT STATUS", "1 1 2 AIR HANDLER 1"}, Query(strBlk, "SELECT VeoGroupNumber, ViewLevel, ChangeLevel, Title FROM VeoGroups ORDER BY VeoGroupNumber"))
+        Assert.Equal({"0 0 0 PLANT STATUS", "1 1 2 AIR HANDLER 1"}, QueryRows(strBlk, "SELECT VeoGroupNumber, ViewLevel, ChangeLevel, Title FROM VeoGroups ORDER BY VeoGroupNumber"))
         Assert.Equal({"0 1 OUTSIDE AIR AI:OAT:VALUE", "1 1 SUPPLY TEMP AI:OAT:VALUE", "1 12 TEMP UNITS AI:OAT:UNITS"},
-                     Query(strBlk, "SELECT VeoGroupNumber, VeoAttributeNumber, Description, AttributeValue FROM VeoGroupAttributes WHERE AttributeValue <> 'NOT DEFINED' ORDER BY VeoGroupNumber, VeoAttributeNumber"))
-        Assert.Equal({"40"}, Query(strBlk, "SELECT COUNT(*) FROM VeoGroupAttributes"))
-        Assert.Equal({"True True"}, Query(strBlk, "SELECT IsVeoGroupsComplete, IsComplete FROM [Parameters]"))
+                     QueryRows(strBlk, "SELECT VeoGroupNumber, VeoAttributeNumber, Description, AttributeValue FROM VeoGroupAttributes WHERE AttributeValue <> 'NOT DEFINED' ORDER BY VeoGroupNumber, VeoAttributeNumber"))
+        Assert.Equal({"40"}, QueryRows(strBlk, "SELECT COUNT(*) FROM VeoGroupAttributes"))
+        Assert.Equal({"True True"}, QueryRows(strBlk, "SELECT IsVeoGroupsComplete, IsComplete FROM [Parameters]"))
         Assert.True(mvarTerminal.IsVeoGroupsComplete)
     End Sub
 
