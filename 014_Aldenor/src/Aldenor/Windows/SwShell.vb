@@ -26,7 +26,9 @@ Namespace Aldenor.Windows
                         Return -1
                     End If
                     strStdOutput = taskOut.Result
-                    strStdError = taskErr.Result
+                    ' Mono's forms write this line themselves in about one start in sixteen (they read the pointer that
+                    ' XSetLocaleModifiers returns as a one-byte bool); it is not the program's error.
+                    strStdError = taskErr.Result.Replace("Could not set X locale modifiers" & vbLf, "")
                     Return proc.ExitCode
                 End Using
             Catch ex As Exception
