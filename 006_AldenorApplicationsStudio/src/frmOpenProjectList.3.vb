@@ -174,6 +174,7 @@ Partial Public Class frmOpenProjectList
                     ' Last Upload happened
                     Dim dateServerLastUploadLocal As Date = VeltaLiaDatabase.ServerDateToLocalDate(dateServerLastUpload)
                     If IsNotEmptyDate(dateLastOpened) AndAlso dateLastOpened > dateServerLastUploadLocal Then
+                        qtProject.NeedsUploading = True
                     End If
                     If qtProject.NeedsUploading Then
                         ' The "* " prefix, like "* NEVER", marks a project with changes to upload,
@@ -186,6 +187,7 @@ Partial Public Class frmOpenProjectList
                     ' Never Uploaded
                     If IsNotEmptyDate(dateLastOpened) Then
                         ' But is currently opened... 
+                        qtProject.NeedsUploading = True
                         lvsiJob = lviProject.SubItems.Add("* NEVER")
                     Else
                         'Never opened, so no uploaded or the current record.
