@@ -1058,7 +1058,7 @@ Namespace Node.Files
             For Each qtFile In listFiles
                 Select Case qtFile.GetFileSynchStatus().Value
                     ' In the conflict case the download overwrites the local copy at FileFullPath.
-                    Case VeltaLiaFileSyncStatus.NeedsDownload, VeltaLiaFileSyncStatus.NeedsUploadConflict
+                    Case VeltaLiaFileSyncStatus.NeedsDownload, VeltaLiaFileSyncStatus.NeedsUploadConflict, VeltaLiaFileSyncStatus.Shadowed
                         qtProgress.IncrementMainProgress()
                         Dim qtServerFile = listServerFiles.FindByFileId(qtFile.FileId.Value)
                         qtProgress.UpdateSubInformation(qtServerFile.FileName.Value, qtServerFile.FileSize.Value)

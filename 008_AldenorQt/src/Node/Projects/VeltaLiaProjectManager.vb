@@ -320,7 +320,7 @@ Namespace Node.Projects
             'Delete all file directories for nodes that no longer exist anywhere in the graph-including recycling bin
             Dim arrFolders() As String = SwDirectory.DirectoryGetDirectories(strProjectRoot, "*{*}")
             For Each strFolderFull As String In arrFolders
-                Dim strId As String = Global.Aldenor.Types.SwString.StrSubStringBetween(strFolderFull, "{", "}")
+                Dim strId As String = Global.Aldenor.Types.SwString.StrSubStringBetween(SwFile.FileSpecFileName(strFolderFull), "{", "}")
                 Dim intId As Integer = 0
                 If Integer.TryParse(strId, intId) Then
                     If qtProject.ProjectGraph.SearchAllNodeCollectionsById(intId) Is Nothing Then
