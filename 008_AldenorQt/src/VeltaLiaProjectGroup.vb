@@ -268,6 +268,7 @@ Public Class VeltaLiaProjectGroup
             grp.SaveGroupToXml(xmlRoot)
         Next
 
+        SwDirectory.DirectoryEnsureExists(VeltaLiaGlobals.Current.NetworkSystemConfigPath(False))
         SwXml.Save(xmlDoc, GetServerXmlPath)
     End Sub
 
@@ -280,10 +281,10 @@ Public Class VeltaLiaProjectGroup
         'Saves an individual project group to XML
         Dim xmlGrp As XmlElement = SwXml.CreateChildElementNode(xmlParent, "ProjectGroup")
 
-        SwXml.SetAttributeValue(xmlGrp, "GroupId", GroupId.ToString)
-        SwXml.SetAttributeValue(xmlGrp, "GroupName", GroupName)
-        SwXml.SetAttributeValue(xmlGrp, "ParentGroupId", ParentGroupId.ToString)
-        SwXml.SetAttributeValue(xmlGrp, "DisplayOrder", DisplayOrder.ToString)
+        SwXml.SetAttributeValue(xmlGrp, "GroupId", GroupId.ToString, True)
+        SwXml.SetAttributeValue(xmlGrp, "GroupName", GroupName, True)
+        SwXml.SetAttributeValue(xmlGrp, "ParentGroupId", ParentGroupId.ToString, True)
+        SwXml.SetAttributeValue(xmlGrp, "DisplayOrder", DisplayOrder.ToString, True)
 
         'add the member projects to XML
         Dim xmlMP As XmlElement = SwXml.CreateChildElementNode(xmlGrp, "MemberProjects")
