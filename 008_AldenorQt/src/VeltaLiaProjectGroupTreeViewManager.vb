@@ -91,7 +91,7 @@ Public Class VeltaLiaProjectGroupTreeViewManager
             tnGroup.Nodes.Add(New VeltaLiaProjectGroupTreeNode(pg))
             ' Loaded groups are also linked under the root group, so SaveGroupsToXml can save the
             ' whole tree starting from the root node's ProjectGroup.
-            g.ChildGroups.Add(pg)
+            g.AddChildGroup(pg)
         Next
 
         TreeView.Nodes.Add(tnGroup)
