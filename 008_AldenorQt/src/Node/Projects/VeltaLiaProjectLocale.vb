@@ -10,7 +10,7 @@ Public Enum VeltaLiaProjectLocale
     ServerOnly
     LocalAndServer
     Local = LocalOnly
-    Server = ServerOnly
+    Server = LocalAndServer
     Network = LocalAndServer
     syncLocalOnly = LocalOnly
     syncDownloadOnly = ServerOnly

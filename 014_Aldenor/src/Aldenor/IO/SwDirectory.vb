@@ -782,6 +782,8 @@ Public Class SwDirectory
       ' "/root" makes Explorer treat the folder as the top of the view. The quotes keep paths with
       ' spaces as one argument.
       Dim objProcessInfo As New ProcessStartInfo("explorer", "/root,""" & strPath & """")
+      ' Mono has no Explorer: there "\" becomes "/" and xdg-open gets the folder.
+      If System.IO.Path.DirectorySeparatorChar = "/"c Then objProcessInfo = New ProcessStartInfo("xdg-open", """" & strPath.Replace("\", "/") & """")
       Process.Start(objProcessInfo)
     Catch ex As Exception
       System.Windows.Forms.MessageBox.Show("Unable to open folder: " & ex.Message, "Unable to Open Folder", System.Windows.Forms.MessageBoxButtons.OK)
