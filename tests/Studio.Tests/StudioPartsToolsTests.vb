@@ -130,7 +130,7 @@ Public Class StudioPartsToolsTests
                "DELETE FROM Parts_Sensors WHERE MfgID LIKE 'I20%'; DELETE FROM Parts_Actuators WHERE MfgID LIKE 'I20%'; DELETE FROM Parts_ValveBodies WHERE MfgID LIKE 'I20%';" &
                "INSERT INTO Companies VALUES ('I20S', 'I20 Sensors', 1, 0), ('I20A', 'I20 Actuators', 1, 0);" &
                "INSERT INTO Parts (MfgID, MfgPartNumber, Description) VALUES ('I20S', 'I20-TS1', 'i20 sensor'), ('I20A', 'I20-ACT1', 'i20 actuator'), ('I20A', 'I20-VB1', 'i20 valve body');" &
-               "INSERT INTO Parts_Sensors VALUES ('I20S', 'I20-TS1', 1); INSERT INTO Parts_Actuators VALUES ('I20A', 'I20-ACT1', 1); INSERT INTO Parts_ValveBodies VALUES ('I20A', 'I20-VB1');")
+               "INSERT INTO Parts_Sensors VALUES ('I20S', 'I20-TS1', 1); INSERT INTO Parts_Actuators (MfgID, MfgPartNumber, ActuatorType) VALUES ('I20A', 'I20-ACT1', 1); INSERT INTO Parts_ValveBodies (MfgID, MfgPartNumber) VALUES ('I20A', 'I20-VB1');")
     End Sub
 
     <Fact>
