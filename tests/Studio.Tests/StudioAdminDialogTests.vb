@@ -185,25 +185,17 @@ Public Class StudioAdminDialogTests
     End Class
 
     ''' <summary>
-    ''' The service's HTTPS listener under Mono takes its certificate from ~/.config/.mono/httplistener/PORT.cer and
-    ''' .pvk (made here with openssl, removed afterwards); the watcher trusts it for the test.
+    ''' The service's HTTPS port gets its certificate from the service start's certificate script, as on the service's host.
     ''' </summary>
     <Fact>
     Public Sub Job6_TaskScheduler_ShowsTheTasksTheServiceReports()
         Const PORT As Integer = 18919
         VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaScheduledTasks WHERE Program = ?", "issue19.sh")
         VeltaLiaStudioSql.ExecuteNonQuery(Db, "INSERT INTO VeltaLiaScheduledTasks (Program, Arguments, IntervalMinutes, NextRunTime) VALUES (?, ?, 60, GetDate())", "issue19.sh", "-x")
-        Dim strCert As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), ".mono", "httplistener", PORT.ToString)
-        Directory.CreateDirectory(Path.GetDirectoryName(strCert))
-        For Each strArgs As String In {"req -x509 -newkey rsa:2048 -nodes -subj /CN=127.0.0.1 -days 1 -keyout """ & strCert & ".pem"" -out """ & strCert & ".crt""",
-                                       "x509 -in """ & strCert & ".crt"" -outform DER -out """ & strCert & ".cer""", "rsa -in """ & strCert & ".pem"" -outform PVK -pvk-none -out """ & strCert & ".pvk"""}
-            Using p As Process = Process.Start(New ProcessStartInfo("openssl", strArgs) With {.UseShellExecute = False, .RedirectStandardError = True})
-                p.StandardError.ReadToEnd()
-                p.WaitForExit()
-            End Using
-        Next
-        Dim callback = System.Net.ServicePointManager.ServerCertificateValidationCallback
-        System.Net.ServicePointManager.ServerCertificateValidationCallback = Function(sender, cert, chain, errors) True
+        Dim strScript As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(StudioAdminDialogTests).Assembly.Location), "..", "..", "..", "..", "012_JalnoTec", "start", "certificate"))
+        Using cert As Process = Process.Start("bash", """" & strScript & """ " & PORT)
+            cert.WaitForExit()
+        End Using
         VeltaLiaStudioCustomerWebSevice.Port = PORT
         VeltaLiaStudioCustomerWebSevice.Start(New MobileHost)
         Try
@@ -213,13 +205,9 @@ Public Class StudioAdminDialogTests
                                                  form.Initialize("127.0.0.1", PORT, msg)
                                                  Return msg & String.Join(";", Ctl(Of ListView)(form, "lvTasks").Items.Cast(Of ListViewItem).Select(Function(lvi) lvi.Text & " " & lvi.SubItems(1).Text & " " & lvi.SubItems(2).Text))
                                              End Function)
-            Assert.Contains("issue19.sh -x 60", strResult)
+            Assert.True(strResult.Contains("issue19.sh -x 60"), strResult)
         Finally
             VeltaLiaStudioCustomerWebSevice.Stop()
-            System.Net.ServicePointManager.ServerCertificateValidationCallback = callback
-            For Each strExt As String In {".pem", ".crt", ".cer", ".pvk"}
-                File.Delete(strCert & strExt)
-            Next
             VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaScheduledTasks WHERE Program = ?", "issue19.sh")
         End Try
     End Sub
