@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports Aldenor.Qt
 Imports Aldenor.Qt.Node.Projects
@@ -10,22 +9,7 @@ Imports Xunit
 ''' in the Project Groups window, a server project associated with it through the list's context menu, and the list's
 ''' group filter.
 ''' </summary>
-<Collection("Studio")>
-Public Class StudioProjectGroupTests
-
-    Private ReadOnly S As StudioFixture
-
-    Public Sub New(fixture As StudioFixture)
-        S = fixture
-    End Sub
-
-    Private Shared Function Field(Of T)(o As Object, strName As String) As T
-        Return CType(o.GetType().GetProperty(strName, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(o), T)
-    End Function
-
-    Private Shared Sub Later(f As Form, act As Action)
-        f.BeginInvoke(act)
-    End Sub
+Partial Public Class StudioProjectTests
 
     ''' <summary>
     ''' Runs act on the UI thread. Each window it opens goes to answer on every tick until answer returns False, and is
@@ -46,7 +30,7 @@ Public Class StudioProjectGroupTests
                                                        Dim btnYes As Button = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "OK" OrElse b.Text.Replace("&", "") = "Yes")
                                                        If TypeOf f Is VeltaLiaMessageCollectionViewer Then btnYes = Field(Of Button)(f, "btnOK")
                                                        If f.GetType().Name = "MessageBoxForm" OrElse TypeOf f Is VeltaLiaMessageCollectionViewer Then
-                                                           Later(f, AddressOf btnYes.PerformClick)
+                                                           f.BeginInvoke(New Action(AddressOf btnYes.PerformClick))
                                                            listDone.Add(f)
                                                        Else
                                                            Try
@@ -68,23 +52,12 @@ Public Class StudioProjectGroupTests
                       End Function)
     End Function
 
-    Private Function Main() As frmMain
-        Dim objForms As Object = GetType(frmStudio).Assembly.GetType("Aldenor.Applications.Studio.My.MyProject").GetProperty("Forms", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
-        Return CType(objForms.GetType().GetProperty("frmMain").GetValue(objForms), frmMain)
-    End Function
-
     <Fact>
     Public Sub ProjectGroups_AGroupMadeAndAssociated_FiltersTheServerList()
         Dim strName As String = "Try26 Grouped " & Now.Ticks
         Dim strGroup As String = "Try26 Group " & Now.Ticks
-        Dim listSeen As List(Of String) = Drive(Sub() Main().ShowNewProjectList(),
-                                                Function(f)
-                                                    CType(f, Aldenor.Qt.Projects.VeltaLiaFormNewProject).SelectedProjectType = VeltaLiaProjectType.Job
-                                                    Field(Of TextBox)(f, "txtProjectName").Text = strName
-                                                    Later(f, AddressOf Field(Of Button)(f, "btnCreate").PerformClick)
-                                                    Return False
-                                                End Function)
-        listSeen.AddRange(Drive(Sub() GetType(frmStudio).GetMethod("mnuFileAddProjectServer_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(S.Studio, {Nothing, EventArgs.Empty}), Function(f) False))
+        Dim listSeen As List(Of String) = NewProject(strName, VeltaLiaProjectType.Job)
+        listSeen.AddRange(Menu("mnuFileAddProjectServer_Click"))
 
         ' The list's steps: show the groups and edit them (1), associate the project (2), filter by the group (3).
         Dim intStep As Integer = 0
@@ -112,7 +85,7 @@ Public Class StudioProjectGroupTests
                         Return False
                     ElseIf TypeOf f Is VeltaLiaFormAddProjectToGroups Then
                         fnGroupNode(Field(Of TreeView)(f, "tvGroups")).Checked = True
-                        Later(f, AddressOf Field(Of Button)(f, "btnDone").PerformClick)
+                        Click(f, "btnDone")
                         Return False
                     ElseIf Application.OpenForms.Cast(Of Form).Count(Function(o) o.Visible AndAlso o.Modal) > 1 Then
                         Return True
@@ -120,11 +93,11 @@ Public Class StudioProjectGroupTests
                     intStep += 1
                     If intStep = 1 Then
                         Field(Of CheckBox)(f, "chkShowProjectGroups").Checked = True
-                        Later(f, AddressOf Field(Of Button)(f, "btnProjectGroups").PerformClick)
+                        Click(f, "btnProjectGroups")
                     ElseIf intStep = 2 Then
                         fnFilter(f, False)
                         Field(Of ListView)(f, "lvServerProjects").Items.Cast(Of ListViewItem).First(Function(li) li.Text = strName).Selected = True
-                        Later(f, Sub() f.GetType().GetMethod("mnuEditProjectGroupAssociations", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {Nothing, EventArgs.Empty}))
+                        Raise(f, "mnuEditProjectGroupAssociations")
                     Else
                         fnFilter(f, True)
                         listShown = Field(Of ListView)(f, "lvServerProjects").Items.Cast(Of ListViewItem).Select(Function(li) li.Text).ToList()
