@@ -71,4 +71,17 @@ Public Class DrawingMacroToolTests
     Assert.StartsWith("Ds.Shape.SmartClone", Aldenor.Office.SwVisioShape.GetCellStringValue(visApp.ActivePage.Shapes(1), "Prop.DsShapeClassName"))
     visApp.Quit()
   End Sub
+
+  <Fact>
+  Public Sub SxwModuleOrderWritesTheModulesOrderIntoTheirShapes()
+    Dim ds As DsStart = DsStart.Open("i34sxw")
+    Dim visApp As New Visio.Application
+    visApp.Documents.Open(Path.Combine(DsStart.RepoRoot, "examples", "DrawingMacrosHost", "SxwModules.vsd"))
+    Assert.Equal("", RunClicking(Function() New DsForDrawings35().CallDs5(visApp, "SxwModuleOrder", ds.Globals.Project.ProjectDbFullPath(), 1, DsStart.StartBin & "/", "", 0, ""),
+                                 "DsUcFormSxwModuleOrder:btnOK"))
+    ' The AS (position 1) is the base of the power supply after it; the I/O module without a position is not in use.
+    Assert.Equal("From: 01:AS-1", Aldenor.Office.SwVisioShape.GetCellStringValue(visApp.ActivePage.Shapes(2), "User.SxwFromModuleName"))
+    Assert.Equal("?? : IO-2", Aldenor.Office.SwVisioShape.GetCellStringValue(visApp.ActivePage.Shapes(4), "User.SxwModuleName"))
+    visApp.Quit()
+  End Sub
 End Class
