@@ -5,7 +5,7 @@ Imports Aldenor.Qt.Server
 
 ''' <summary>
 ''' Every 5 minutes, mails each user who subscribed to a file (or to a folder, FileId empty) the
-''' files changed since the last notice, then records the notice.
+''' files changed since the last notice (deleted files left out), then records the notice.
 ''' </summary>
 Public Class SwFileNotificationProcessor
     Inherits SwStudioServiceThread
@@ -35,7 +35,7 @@ Public Class SwFileNotificationProcessor
         Dim dt As DataTable = conn.ExecuteDataTable("SELECT s.SubscriptionId, u.EmailAddress, f.FileName FROM VeltaLiaFileSubscriptions s" &
                                                     " INNER JOIN VeltaLiaUsers u ON u.UserId = s.UserId" &
                                                     " INNER JOIN VeltaLiaFiles f ON (f.FileId = s.FileId OR (s.FileId IS NULL AND f.NodeId = s.NodeId AND f.ProjectId = s.ProjectId))" &
-                                                    " WHERE f.LastUpdated > s.LastNotified OR s.LastNotified IS NULL", strError)
+                                                    " WHERE (f.LastUpdated > s.LastNotified OR s.LastNotified IS NULL) AND f.Status <> 'Deleted'", strError)
         HandleError(strError)
 
         For Each userRows In dt.Rows.Cast(Of DataRow).GroupBy(Function(dr) SwDataRow.GetStringValue(dr, "EmailAddress", "", ""))

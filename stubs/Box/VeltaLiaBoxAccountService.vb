@@ -1,4 +1,5 @@
-' Stand-in for the Box cloud account: keeps the shares in <folder>\shares.xml and their files in <folder>\files\<ShareId>\ ([Cloud] Folder in the ini).
+' Stand-in for the Box cloud account: keeps the shares in <folder>\shares.xml and their files in <folder>\files\<ShareId>\ ([Cloud] Folder in the ini);
+' a file shared with a folder share is kept in that share's folder.
 Imports System.IO
 Imports System.Xml.Serialization
 Imports Aldenor.Data
@@ -8,6 +9,7 @@ Imports Aldenor.Qt.Server
 Public Class BoxShare
     Public Property ShareId As Integer
     Public Property ShareFileType As String = "File"
+    Public Property FolderShareId As Integer
     Public Property FileId As Integer
     Public Property NodeId As Integer
     Public Property ProjectId As Integer
@@ -44,7 +46,7 @@ Public Class VeltaLiaBoxAccountService
     End Property
 
     Friend Function ShareFolder(share As BoxShare) As String
-        Return Path.Combine(Folder, "files", share.ShareId.ToString)
+        Return Path.Combine(Folder, "files", If(share.FolderShareId = 0, share.ShareId, share.FolderShareId).ToString)
     End Function
 
     Friend Function FilePath(share As BoxShare) As String
@@ -66,6 +68,7 @@ Public Class VeltaLiaBoxAccountService
         Dim share As New BoxShare With {.ShareId = If(Shares.Count = 0, 1, Shares.Max(Function(s) s.ShareId) + 1), .SharedBy = intSharedBy, .UpdatedBy = intSharedBy,
             .FileId = SwDataRow.GetIntegerValue(drStudioFile, "FileId", 0, 0), .NodeId = SwDataRow.GetIntegerValue(drStudioFile, "NodeId", 0, 0),
             .ProjectId = SwDataRow.GetIntegerValue(drStudioFile, "ProjectId", 0, 0), .FileName = SwDataRow.GetStringValue(drStudioFile, "FileName", "", "")}
+        share.FolderShareId = Shares.Where(Function(s) s.ShareFileType = "Folder" AndAlso Not s.Removed AndAlso s.NodeId = share.NodeId AndAlso s.ProjectId = share.ProjectId).Select(Function(s) s.ShareId).FirstOrDefault
         strError = VeltaLiaStudioSql.ExecuteNonQuery(Conn, "INSERT INTO VeltaLiaCloudShares (FileID, ShareFileType, SharedBy, CloudFileShareID) VALUES (?, 'File', ?, ?)", share.FileId, intSharedBy, share.ShareId.ToString)
         If strError <> String.Empty Then Exit Sub
         Shares.Add(share)
@@ -93,7 +96,11 @@ Public Class VeltaLiaBoxAccountService
             strError = VeltaLiaStudioSql.ExecuteNonQuery(Conn, "UPDATE VeltaLiaCloudShares SET ShareRemoved = GetDate() WHERE CloudFileShareID = ?", share.ShareId.ToString)
             If strError <> String.Empty Then Exit For
             share.Removed = True
-            If Directory.Exists(ShareFolder(share)) Then Directory.Delete(ShareFolder(share), True)
+            If share.FolderShareId <> 0 Then
+                If File.Exists(FilePath(share)) Then File.Delete(FilePath(share))
+            ElseIf Directory.Exists(ShareFolder(share)) Then
+                Directory.Delete(ShareFolder(share), True)
+            End If
         Next
         Save()
     End Sub

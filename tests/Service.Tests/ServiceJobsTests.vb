@@ -71,7 +71,8 @@ Public Class ServiceJobsTests
     End Sub
 
     ''' <summary>
-    ''' A new folder share gets its own folder in the Box stand-in, and the node's Normal files get a share each.
+    ''' A new folder share gets its own folder in the Box stand-in, and the node's Normal files get a share each, whose
+    ''' file the Studio puts in the folder share's folder (the one its invitation links to).
     ''' </summary>
     <Fact>
     Public Sub FolderShareIsMadeInTheCloudWithItsFiles()
@@ -83,19 +84,50 @@ Public Class ServiceJobsTests
             Using writer As New StreamWriter(Path.Combine(strBox, "shares.xml"))
                 Call New XmlSerializer(GetType(List(Of BoxShare))).Serialize(writer, New List(Of BoxShare) From {New BoxShare With {.ShareId = 4, .ShareFileType = "Folder", .NodeId = 7, .ProjectId = 1, .SharedBy = 1}})
             End Using
+            File.WriteAllText(Path.Combine(Directory.CreateDirectory(Path.Combine(run.Server, "Projects", "P1", "File System", "Job {7}")).FullName, "spec.pdf"), "studio spec")
             Sql("INSERT INTO VeltaLiaFiles (NodeId, ProjectId, FileName, VersionNumber) VALUES (?, ?, ?, ?)", 7, 1, "spec.pdf", 1)
             Sql("INSERT INTO VeltaLiaFiles (NodeId, ProjectId, FileName, VersionNumber, Status) VALUES (?, ?, ?, ?, ?)", 7, 1, "old.pdf", 1, "Deleted")
             run.Start()
-            Assert.True(ServiceTests.WaitFor(40, Function() Query("SELECT * FROM VeltaLiaCloudShares").Rows.Count > 0), "No share")
-            Assert.True(Directory.Exists(Path.Combine(strBox, "files", "4")))
+            Dim strCloudSpec As String = Path.Combine(strBox, "files", "4", "spec.pdf")
+            Assert.True(ServiceTests.WaitFor(120, Function() File.Exists(strCloudSpec)), "Not in the folder share; mails: " & String.Join(vbLf, run.Sink.Mails))
+            Assert.Equal("studio spec", File.ReadAllText(strCloudSpec))
+            Assert.Equal({Path.Combine(strBox, "files", "4")}, Directory.GetDirectories(Path.Combine(strBox, "files")))
             Dim dt As DataTable = Query("SELECT f.FileName, s.ShareFileType, s.CloudFileShareID FROM VeltaLiaCloudShares s JOIN VeltaLiaFiles f ON f.FileId = s.FileID")
             Assert.Equal("spec.pdf File 5", String.Join(" ", Assert.Single(dt.Rows.Cast(Of DataRow)).ItemArray))
         End Using
     End Sub
 
+    ''' <summary>Each cloud share pass records the service's ping in the server's Constants row.</summary>
+    <Fact>
+    Public Sub CloudPassRecordsTheServicePing()
+        Dim settings As New VeltaLiaServiceSettings With {.CloudShareProcessorEnabled = True}
+        settings.CloudConnectionSettingsList.Add(New VeltaLiaCompanyConnectionInfo With {.CustomerAccountNumber = 1, .ConnectionString = ServerDb})
+        Using run As New ServiceRun(settings)
+            Assert.True(ServiceTests.WaitFor(40, Function() Query("SELECT * FROM Constants WHERE LastServicePing IS NOT NULL").Rows.Count = 1), "No ping")
+        End Using
+    End Sub
+
+    ''' <summary>A folder subscriber's mail lists the node's changed files, its deleted ones left out.</summary>
+    <Fact>
+    Public Sub FileNotificationLeavesDeletedFilesOut()
+        Using run As New ServiceRun(New VeltaLiaServiceSettings With {.FileNotificationProcessorEnabled = True}, False)
+            Sql("INSERT INTO VeltaLiaUsers (UserId, FirstName, EmailAddress) VALUES (?, ?, ?)", 5, "Bob", "bob@localhost")
+            Sql("INSERT INTO VeltaLiaFileSubscriptions (UserId, ProjectId, NodeId) VALUES (?, ?, ?)", 5, 1, 7)
+            Sql("INSERT INTO VeltaLiaFiles (NodeId, ProjectId, FileName) VALUES (?, ?, ?)", 7, 1, "spec.pdf")
+            Sql("INSERT INTO VeltaLiaFiles (NodeId, ProjectId, FileName, Status) VALUES (?, ?, ?, ?)", 7, 1, "gone.txt", "Deleted")
+            run.Start()
+            Assert.True(ServiceTests.WaitFor(40, Function() run.Sink.Mails.Count > 0), "No mail")
+            Dim strMail As String = Assert.Single(run.Sink.Mails)
+            Assert.Contains("RCPT TO:<bob@localhost>", strMail)
+            Assert.Contains("spec.pdf", strMail)
+            Assert.DoesNotContain("gone.txt", strMail)
+        End Using
+    End Sub
+
     ''' <summary>
     ''' The mobile web service answers 018's client over HTTPS on the port that the service start's certificate script
-    ''' set up, with the project's graph (deleted nodes left out).
+    ''' set up, with the project's graph (its root node 1 holding the others, deleted nodes and files left out), its
+    ''' project list (job or quote number) and the server's user groups.
     ''' </summary>
     <Fact>
     Public Sub MobileClientGetsTheProjectGraphOverHttps()
@@ -109,7 +141,13 @@ Public Class ServiceJobsTests
         End Using
         Using run As New ServiceRun(settings, False)
             Sql("INSERT INTO VeltaLiaGraphNodes (QTNID, ProjectId, Name, Status) VALUES (?, ?, ?, ?)", 8, 1, "Gone", "Deleted")
+            Sql("INSERT INTO VeltaLiaGraphNodes (QTNID, ProjectId, Name) VALUES (?, ?, ?)", 1, 1, "P1")
             Sql("INSERT INTO VeltaLiaFiles (NodeId, ProjectId, FileName) VALUES (?, ?, ?)", 7, 1, "spec.pdf")
+            Sql("INSERT INTO VeltaLiaFiles (NodeId, ProjectId, FileName, Status) VALUES (?, ?, ?, ?)", 7, 1, "gone.pdf", "Deleted")
+            Sql("UPDATE VeltaLiaProjects SET JobNumber = ?", "J-100")
+            Sql("INSERT INTO VeltaLiaUsers (UserId, LastName) VALUES (?, ?)", 5, "Smith")
+            Sql("INSERT INTO VeltaLiaUserGroups (GroupName) VALUES (?), (?)", "Site crew", "Office")
+            Sql("INSERT INTO VeltaLiaUserGroupMembers (GroupId, UserId) VALUES (?, ?)", 1, 5)
             run.Start()
             Dim client As VeltaLiaMobileWebServiceClient = VeltaLiaMobileWebServiceClient.CreateServiceClient("127.0.0.1", Port)
             Dim graph As VeltaLiaProjectGraphContract = Nothing
@@ -124,8 +162,11 @@ Public Class ServiceJobsTests
                                         End Try
                                     End Function), "No answer: " & strLast & "; mails: " & String.Join(vbLf, run.Sink.Mails))
             Assert.Equal("", graph.ErrorMessage)
+            Assert.Equal("1 P1", graph.ProjectTreeRoot.Qtnid & " " & graph.ProjectTreeRoot.Name)
             Dim node As VeltaLiaProjectGraphNodeContract = Assert.Single(graph.ProjectTreeRoot.Children)
             Assert.Equal("7 Job 1", node.Qtnid & " " & node.Name & " " & node.FileCount)
+            Assert.Equal("J-100", Assert.Single(client.GetProjectList(1, 1).Result.ProjectList).JobQuote)
+            Assert.Equal("Office: Site crew:Smith", String.Join(" ", client.GetEmployeeGroups(1, 1).Result.EmployeeGroups.Select(Function(g) g.GroupName & ":" & String.Join(",", g.EmployeeList.Select(Function(e) e.LastName)))))
         End Using
     End Sub
 

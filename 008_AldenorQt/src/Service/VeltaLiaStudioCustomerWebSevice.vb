@@ -172,9 +172,12 @@ Public Class VeltaLiaStudioCustomerWebSevice
         Return BeginCall(Function()
                              Dim result As New VeltaLiaEmployeeGroupListContract
                              Try
-                                 Dim employees = ExecuteDataTable(GetConnection(customerAccountNumber), "SELECT UserId, FirstName, LastName FROM VeltaLiaUsers ORDER BY LastName, FirstName").Rows.Cast(Of DataRow).Select(
-                                     Function(dr) New VeltaLiaEmployeeContract With {.EmployeeId = SwDataRow.GetIntegerValue(dr, "UserId", 0, 0), .FirstName = SwDataRow.GetStringValue(dr, "FirstName", "", ""), .LastName = SwDataRow.GetStringValue(dr, "LastName", "", "")}).ToList
-                                 result.EmployeeGroups = {New VeltaLiaEmployeeGroupContract With {.GroupId = 0, .GroupName = "All Employees", .EmployeeList = employees}}
+                                 Dim conn As SwDbConnection = GetConnection(customerAccountNumber)
+                                 Dim members As DataRow() = ExecuteDataTable(conn, "SELECT m.GroupId, u.UserId, u.FirstName, u.LastName FROM VeltaLiaUserGroupMembers m INNER JOIN VeltaLiaUsers u ON u.UserId = m.UserId ORDER BY u.LastName, u.FirstName").Select()
+                                 result.EmployeeGroups = ExecuteDataTable(conn, "SELECT GroupId, GroupName FROM VeltaLiaUserGroups ORDER BY GroupName").Rows.Cast(Of DataRow).Select(
+                                     Function(g) New VeltaLiaEmployeeGroupContract With {.GroupId = SwDataRow.GetIntegerValue(g, "GroupId", 0, 0), .GroupName = SwDataRow.GetStringValue(g, "GroupName", "", ""),
+                                         .EmployeeList = members.Where(Function(dr) SwDataRow.GetIntegerValue(dr, "GroupId", 0, 0) = SwDataRow.GetIntegerValue(g, "GroupId", 0, 0)).Select(
+                                             Function(dr) New VeltaLiaEmployeeContract With {.EmployeeId = SwDataRow.GetIntegerValue(dr, "UserId", 0, 0), .FirstName = SwDataRow.GetStringValue(dr, "FirstName", "", ""), .LastName = SwDataRow.GetStringValue(dr, "LastName", "", "")}).ToList}).ToList
                              Catch ex As Exception
                                  result.ErrorMessage = ex.Message
                              End Try
@@ -221,7 +224,7 @@ Public Class VeltaLiaStudioCustomerWebSevice
         Return BeginCall(Function()
                              Dim result As New VeltaLiaProjectListContract
                              Try
-                                 result.ProjectList = ExecuteDataTable(GetConnection(customerAccountNumber), "SELECT * FROM VeltaLiaProjects WHERE Status IS NULL ORDER BY ProjectName").Rows.Cast(Of DataRow).Select(
+                                 result.ProjectList = ExecuteDataTable(GetConnection(customerAccountNumber), "SELECT *, COALESCE(NULLIF(JobNumber, ''), QuoteNumber) AS JobQuote FROM VeltaLiaProjects WHERE Status IS NULL ORDER BY ProjectName").Rows.Cast(Of DataRow).Select(
                                      Function(dr) New VeltaLiaProjectItem With {.Id = SwDataRow.GetIntegerValue(dr, "ProjectId", 0, 0), .Name = SwDataRow.GetStringValue(dr, "ProjectName", "", ""),
                                                                                   .Type = SwDataRow.GetStringValue(dr, "ProjectType", "", ""), .JobQuote = SwDataRow.GetStringValue(dr, "JobQuote", "", ""),
                                                                                   .ImageName = VeltaLiaProjectItem.GetImageName(SwDataRow.GetStringValue(dr, "ProjectType", "", ""), VeltaLiaGlobals.Current.IsStudio360)}).ToList
@@ -243,10 +246,14 @@ Public Class VeltaLiaStudioCustomerWebSevice
                                  Dim conn As SwDbConnection = GetConnection(customerAccountNumber)
                                  Dim drProject As DataRow = ExecuteDataTable(conn, "SELECT * FROM VeltaLiaProjects WHERE ProjectId = ?", projectId).Rows.Cast(Of DataRow).FirstOrDefault
                                  If drProject Is Nothing Then Throw New ApplicationException("The project " & projectId.ToString & " does not exist.")
-                                 result.ProjectTreeRoot = New VeltaLiaProjectGraphNodeContract With {.Name = SwDataRow.GetStringValue(drProject, "ProjectName", "", ""), .ProjectId = projectId}
-                                 For Each dr As DataRow In ExecuteDataTable(conn, "SELECT QTNID, Name, (SELECT COUNT(*) FROM VeltaLiaFiles f WHERE f.NodeId = n.QTNID AND f.ProjectId = n.ProjectId) AS FileCount, (SELECT COUNT(*) FROM VeltaLiaEmails e WHERE e.NodeId = n.QTNID AND e.ProjectId = n.ProjectId) AS EmailCount FROM VeltaLiaGraphNodes n WHERE n.ProjectId = ? AND n.Status <> 'Deleted'", projectId).Rows
-                                     result.ProjectTreeRoot.Children.Add(New VeltaLiaProjectGraphNodeContract With {.Qtnid = SwDataRow.GetIntegerValue(dr, "QTNID", 0, 0), .Name = SwDataRow.GetStringValue(dr, "Name", "", ""), .ProjectId = projectId,
-                                                                        .FileCount = SwDataRow.GetIntegerValue(dr, "FileCount", 0, 0), .EmailCount = SwDataRow.GetIntegerValue(dr, "EmailCount", 0, 0), .Parent = result.ProjectTreeRoot})
+                                 Dim nodes As List(Of VeltaLiaProjectGraphNodeContract) = ExecuteDataTable(conn, "SELECT QTNID, Name, (SELECT COUNT(*) FROM VeltaLiaFiles f WHERE f.NodeId = n.QTNID AND f.ProjectId = n.ProjectId AND f.Status = 'Normal') AS FileCount, (SELECT COUNT(*) FROM VeltaLiaEmails e WHERE e.NodeId = n.QTNID AND e.ProjectId = n.ProjectId) AS EmailCount FROM VeltaLiaGraphNodes n WHERE n.ProjectId = ? AND n.Status <> 'Deleted'", projectId).Rows.Cast(Of DataRow).Select(
+                                     Function(dr) New VeltaLiaProjectGraphNodeContract With {.Qtnid = SwDataRow.GetIntegerValue(dr, "QTNID", 0, 0), .Name = SwDataRow.GetStringValue(dr, "Name", "", ""), .ProjectId = projectId,
+                                                                                              .FileCount = SwDataRow.GetIntegerValue(dr, "FileCount", 0, 0), .EmailCount = SwDataRow.GetIntegerValue(dr, "EmailCount", 0, 0)}).ToList
+                                 ' The project's root node is the graph's first node (VeltaLiaProjectGraph.CreateDefaultGraph); the others are its children.
+                                 result.ProjectTreeRoot = If(nodes.FirstOrDefault(Function(n) n.Qtnid = 1), New VeltaLiaProjectGraphNodeContract With {.Name = SwDataRow.GetStringValue(drProject, "ProjectName", "", ""), .ProjectId = projectId})
+                                 For Each node As VeltaLiaProjectGraphNodeContract In nodes.Where(Function(n) n IsNot result.ProjectTreeRoot)
+                                     node.Parent = result.ProjectTreeRoot
+                                     result.ProjectTreeRoot.Children.Add(node)
                                  Next
                              Catch ex As Exception
                                  result.ErrorMessage = ex.Message

@@ -65,3 +65,7 @@ CREATE TABLE IF NOT EXISTS VeltaLiaPasswordUsers (PasswordUserId INT AUTO_INCREM
 CREATE TABLE IF NOT EXISTS VeltaLiaPasswords (PasswordId INT AUTO_INCREMENT PRIMARY KEY, PasswordUserId INT, EncryptedPassword VARCHAR(1000),
   Active BIT DEFAULT 1, CreatedBy INT, CreationDate DATETIME);
 CREATE TABLE IF NOT EXISTS VeltaLiaPasswordLog (PasswordId INT, UserId INT, Action VARCHAR(50), ActionDate DATETIME);
+
+-- The service's ping: each cloud share pass sets LastServicePing in the one row of Constants.
+CREATE TABLE IF NOT EXISTS Constants (LastServicePing DATETIME);
+INSERT INTO Constants SELECT NULL FROM DUAL WHERE NOT EXISTS (SELECT * FROM Constants);
