@@ -88,21 +88,40 @@ Public Class frmProjectExplorer
     End Sub
 
     ''' <summary>
-    ''' The bill of materials dialog in report mode; its Run Report reads the project's parts, and
-    ''' the report is written from the BOM template (its detail section by the dialog) and shown in Excel.
+    ''' The bill of materials dialog in report mode; its Run Report reads the project's parts (every
+    ''' drawing and system is marked for the report while it runs), and the report is written from the
+    ''' BOM template (its detail section by the dialog) and shown in Excel.
     ''' </summary>
     Private Sub mnuProjectBillOfMaterials_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuProjectBillOfMaterials.Click
+        Dim strError As String = RunProjectDbCommands(ProjectDb.qryVsdFiles_SetIsDsreInReport, ProjectDb.qryVsdSystems_SetIsDsreInReport)
+        If strError <> "" Then MessageBox.Show(strError, mvarDsGlobals.Application.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Error) : Exit Sub
         Using frm As New frmBillOfMaterials
             frm.Initialize(mvarDsGlobals)
-            If frm.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
-            Dim dse As New Aldenor.Office.DseReports.DseReport(mvarDsGlobals.Application.GetTemplateFileName("ExcelBom"), New DataTable)
-            AddHandler dse.OnDetailSectionGenerate, Sub(objSender As Object, ev As Aldenor.Office.DseReports.DseReportRunReportEventArgs)
-                                                        frm.GenerateBomReportLines(dse)
-                                                        ev.WasHandled = True
-                                                    End Sub
-            BillOfMaterialsReport = dse.RunReport(Aldenor.Office.DseReports.DseReportFlags.StandAloneReport)
+            If frm.ShowDialog(Me) = DialogResult.OK Then
+                Dim dse As New Aldenor.Office.DseReports.DseReport(mvarDsGlobals.Application.GetTemplateFileName("ExcelBom"), New DataTable)
+                AddHandler dse.OnDetailSectionGenerate, Sub(objSender As Object, ev As Aldenor.Office.DseReports.DseReportRunReportEventArgs)
+                                                            frm.GenerateBomReportLines(dse)
+                                                            ev.WasHandled = True
+                                                        End Sub
+                BillOfMaterialsReport = dse.RunReport(Aldenor.Office.DseReports.DseReportFlags.StandAloneReport)
+            End If
         End Using
+        RunProjectDbCommands(ProjectDb.qryVsdFiles_ResetIsDsreInReport, ProjectDb.qryVsdSystems_ResetIsDsreInReport)
     End Sub
+
+    ''' <summary>Runs the commands on the project database in turn; "" or the first error.</summary>
+    Private Function RunProjectDbCommands(ByVal ParamArray astrSql As String()) As String
+        Dim pdb As New ProjectDb(mvarDsGlobals)
+        Dim boolWasAlreadyOpen As Boolean
+        Dim strError As String = String.Empty
+        Dim cmd As Aldenor.Data.SwDbCommand = pdb.DbOpen(boolWasAlreadyOpen, strError)
+        If cmd Is Nothing Then Return "Unable to open Project Database: " & strError
+        For Each strSql As String In astrSql
+            If strError = "" Then cmd.ExecuteNonQuery(strSql, strError)
+        Next
+        pdb.DbClose(boolWasAlreadyOpen)
+        Return strError
+    End Function
 
     Private Sub mnuToolsImportScripts_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuToolsImportScripts.Click
         Using frm As New Aldenor.DbManager.frmImportScripts

@@ -356,8 +356,12 @@ Namespace Microsoft.Office.Interop.Excel
                 Return C1
             End Get
         End Property
+        ''' <summary>"R" or "C" when taken as Rows or Columns: Count then counts rows or columns.</summary>
+        Friend mCountBy As String
         Public ReadOnly Property Count As Integer
             Get
+                If mCountBy = "R" Then Return R2 - R1 + 1
+                If mCountBy = "C" Then Return C2 - C1 + 1
                 Return CInt(Math.Min(CLng(R2 - R1 + 1) * (C2 - C1 + 1), Integer.MaxValue))
             End Get
         End Property
@@ -469,13 +473,13 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
         Public ReadOnly Property Rows(Optional index As Object = Nothing) As Range
             Get
-                If index Is Nothing Then Return Me
+                If index Is Nothing Then Return New Range(mSheet, R1, C1, R2, C2) With {.mCountBy = "R"}
                 Return New Range(mSheet, R1 + CInt(index) - 1, C1, R1 + CInt(index) - 1, C2)
             End Get
         End Property
         Public ReadOnly Property Columns(Optional index As Object = Nothing) As Range
             Get
-                If index Is Nothing Then Return Me
+                If index Is Nothing Then Return New Range(mSheet, R1, C1, R2, C2) With {.mCountBy = "C"}
                 Return New Range(mSheet, R1, C1 + CInt(index) - 1, R2, C1 + CInt(index) - 1)
             End Get
         End Property
