@@ -58,6 +58,31 @@ Public Class ProjectExplorerMenuTests
   End Sub
 
   <Fact>
+  Public Sub ImportWizardRunUpdatesAddsTheSetsDatabaseName()
+    Dim ds As DsStart = DsStart.Open("i31wizard")
+    ' The start's Parts import set, run on a copy of the start's parts database as the current one.
+    Dim strDb As String = IO.Path.Combine(ds.ProjectDir, "Parts.mdb")
+    IO.File.Copy(IO.Path.Combine(DsStart.StartBin, "Db", "Parts.mdb"), strDb)
+    ds.Globals.Application.PartsDatabasePath = strDb
+    ds.Globals.Application.DbManagerPath = ds.ProjectDir & "/DbManager/"
+    IO.Directory.CreateDirectory(ds.ProjectDir & "/DbManager/Parts")
+    IO.File.Copy(IO.Path.Combine(DsStart.StartBin, "DbManager", "Parts", "ImportWizard.xml"), ds.ProjectDir & "/DbManager/Parts/ImportWizard.xml")
+    ds.Explorer.Show()
+    ' Tools > Import Wizard...: the set is ticked and Run Updates clicked; the log it shows is read.
+    ClickShows(Of Aldenor.DbManager.frmImportWizard)(MenuItem(ds, "mnuTools", "mnuToolsImportWizard"),
+                                                    Function(frm)
+                                                      CType(frm.Controls.Find("lvImportSets", True)(0), ListView).Items(0).Checked = True
+                                                      CType(frm.Controls.Find("btnRunUpdates", True)(0), Button).PerformClick()
+                                                      Return ""
+                                                    End Function)
+    Dim frmLog As Form = Application.OpenForms.OfType(Of Aldenor.DbManager.frmImportWizardOutputLog)().Single()
+    Assert.Equal("The Import Wizard completed successfully", frmLog.Controls.Find("lblResultHeader", True)(0).Text)
+    Assert.Equal(1L, Query(strDb, "SELECT DatabaseSearchPriority FROM DatabaseNames WHERE DatabaseName = 'Parts'"))
+    frmLog.Dispose()
+    ds.Explorer.Dispose()
+  End Sub
+
+  <Fact>
   Public Sub ScanWritesTheDrawingsPagesAndTheSchedulesPartsIntoTheProjectDatabase()
     Dim ds As DsStart = DsStart.Open("i21scan")
     ' A valve schedule from the start's template with one valve in its first data row.

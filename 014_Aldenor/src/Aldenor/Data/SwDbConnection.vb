@@ -76,7 +76,7 @@ Public Class SwDbConnection
     If Not UseOdbcStandIns Then Return String.Empty
     Select Case SwDbNetProviderInfo.GetBaseNetProvider(NetProvider)
       Case SwDbBaseNetProvider.OleDb
-        If NetProvider = SwDbNetProvider.AccessOleDb Then Return "Driver=SQLite3;Database=" & (FileName & "").Replace("\", "/") & ";NoCreat=1"
+        If NetProvider = SwDbNetProvider.AccessOleDb Then Return "Driver=SQLite3;Database=" & SwFile.FileSpecRealCase(FileName & "") & ";NoCreat=1"
         If NetProvider = SwDbNetProvider.ExcelOleDb OrElse NetProvider = SwDbNetProvider.ExcelXlsxOleDb Then Return "Driver=SQLite3;Database=" & SwDbCommand.WorkbookAsSqlite(FileName) & ";NoCreat=1"
       Case SwDbBaseNetProvider.Sql
         ' A string this function gave already (read back from ConnectionString and set again) stays as it is.
@@ -946,9 +946,9 @@ Public Class SwDbConnection
     End If
 
     If UseOdbcStandIns Then
-      intFileSizeStart = SwFile.FileSize(FileName)
+      intFileSizeStart = SwFile.FileSize(SwFile.FileSpecRealCase(FileName))
       ExecuteNonQuery("VACUUM", strError)
-      intFileSizeEnd = SwFile.FileSize(FileName)
+      intFileSizeEnd = SwFile.FileSize(SwFile.FileSpecRealCase(FileName))
       Return strError
     End If
 

@@ -1129,6 +1129,24 @@ Public Class SwFile
         End If
     End Function
 
+    ''' <summary>
+    ''' The file spec with / separators, each part that exists on disk only in another case under the
+    ''' case it has there: "/APP/DB/PARTS.MDB" gives "/app/Db/Parts.mdb" on a case-sensitive file system,
+    ''' the file Windows would open. Parts found in no case stay as given.
+    ''' </summary>
+    Public Shared Function FileSpecRealCase(ByVal strFileSpec As String) As String
+        Dim strReal As String = Nothing
+        For Each strPart As String In strFileSpec.Replace("\", "/").Split("/"c)
+            Dim strDir As String = If(strReal Is Nothing, ".", If(strReal = "", "/", strReal))
+            Dim strFound As String = strPart
+            If strPart <> "" AndAlso Not File.Exists(Path.Combine(strDir, strPart)) AndAlso Not Directory.Exists(Path.Combine(strDir, strPart)) AndAlso Directory.Exists(strDir) Then
+                strFound = If(Directory.GetFileSystemEntries(strDir).Select(Function(s) Path.GetFileName(s)).FirstOrDefault(Function(s) String.Equals(s, strPart, StringComparison.OrdinalIgnoreCase)), strPart)
+            End If
+            strReal = If(strReal Is Nothing, strFound, strReal & "/" & strFound)
+        Next
+        Return strReal
+    End Function
+
     Public Shared Function FileSpecRelativeTo(ByVal strFileSpec As String, ByVal strFileSpecAncestor As String, Optional ByRef boolIsValidAncestor As Boolean = False) As String
         '
         ' Returns the the relative path of a file, given an "ancestor" path. For example,
