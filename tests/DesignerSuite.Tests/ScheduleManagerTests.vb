@@ -57,6 +57,12 @@ Public Class ScheduleManagerTests
     CType(frm.PartFindForm.Controls.Find("chkCvRange", True)(0), CheckBox).Checked = True
     Assert.True(ClickShows(CType(frm.PartFindForm.Controls.Find("btnCvCalc", True)(0), Button), GetType(frmValveCvCalculator)))
     Assert.True(ClickShows(CType(frm.PartFindForm.Controls.Find("btnOptions", True)(0), Button), GetType(frmValveOptions)))
+    ' A Cv range that matches no valve, then the range unticked: the valve is listed again and can be picked.
+    frm.PartFindForm.Controls.Find("txtCv", True)(0).Text = "999"
+    Assert.Equal("Matches: 0", frm.PartFindForm.Controls.Find("lblMatchCount", True)(0).Text)
+    CType(frm.PartFindForm.Controls.Find("chkCvRange", True)(0), CheckBox).Checked = False
+    Assert.Equal("Matches: 1", frm.PartFindForm.Controls.Find("lblMatchCount", True)(0).Text)
+    frm.PartFindForm.DataGridIncrementalSearchWrapper.SelectedRow = 0
     ExcelMenuEvent(frm, "ShowHelp")
     Dim frmHelp As frmRtfFileWindow = System.Windows.Forms.Application.OpenForms.OfType(Of frmRtfFileWindow)().Single()
     frmHelp.Dispose()

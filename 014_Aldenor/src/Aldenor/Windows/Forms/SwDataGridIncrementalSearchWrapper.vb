@@ -41,6 +41,9 @@ Namespace Aldenor.Windows.Forms
             Set(value As Integer)
                 If DataView Is Nothing OrElse DataView.Count = 0 Then Exit Property
                 If value < 0 Then
+                    ' The grid re-reads the view first: Mono's grid misses a view refiltered from no rows to
+                    ' all of them and would hold none (a stale row index here).
+                    CType(DataGrid.BindingContext(DataGrid.DataSource, DataGrid.DataMember), CurrencyManager).Refresh()
                     DataGrid.UnSelect(DataGrid.CurrentRowIndex)
                 Else
                     DataGrid.CurrentRowIndex = value
