@@ -1008,6 +1008,10 @@
             PropertiesWorksheet = Aldenor.Office.SwExcel.Workbook.GetWorksheetByName(xlBook, "DsScheduleProperties")
             DataWorksheet = CType(xlBook.Worksheets(1), ExcelInterop.Worksheet)
             SetupToolsMenu()
+            ' With a schedule open the manager switches to it and its part selector, and takes its options.
+            chkAutoLookupPartInfo.Checked = props.DataAutoLookupPartDetail
+            grpSwitchTo.Enabled = True
+            grpOptions.Enabled = True
             ScheduleOpened = True
             RaiseEvent AfterScheduleOpened(Me, New System.EventArgs)
             Return String.Empty

@@ -72,6 +72,20 @@ Public Class ScheduleManagerTests
   End Sub
 
   <Fact>
+  Public Sub OpenValveScheduleSwitchesToTheSelectorFromItsManager()
+    Dim ds As DsStart = DsStart.Open("i31switch")
+    Dim strFile As String = NewSchedule(ds, "Valve Schedule.xls")
+    Assert.Equal("", DsSchedule.OpenSchedule(ds.Globals, strFile, SwOleFileProperties.GetCustomPropertyValueString(strFile, "DsScheduleClassName")))
+    Dim frm As frmDsScheduleManagerValves = System.Windows.Forms.Application.OpenForms.OfType(Of frmDsScheduleManagerValves)().Single()
+    ' Switch To > Show Valve Selector on the manager's own window; its options can be set.
+    CType(frm.Controls.Find("btnShowFindPart", True)(0), Button).PerformClick()
+    Assert.True(frm.PartFindForm.Visible)
+    Assert.True(frm.Controls.Find("chkAutoLookupPartInfo", True)(0).CanSelect)
+    frm.PartFindForm.Dispose()
+    frm.Dispose()
+  End Sub
+
+  <Fact>
   Public Sub GenericScheduleTakesTheProjectPropertiesFromItsExcelMenu()
     Dim ds As DsStart = DsStart.Open("i21generic")
     Dim strFile As String = NewSchedule(ds, "Damper Schedule.xls")
