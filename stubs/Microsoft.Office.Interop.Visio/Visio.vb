@@ -1241,7 +1241,7 @@ Namespace Microsoft.Office.Interop.Visio
         End Property
         Public ReadOnly Property VBProject As Microsoft.Vbe.Interop.VBProject
             Get
-                If mVBProject Is Nothing Then mVBProject = New Microsoft.Vbe.Interop.VBProject()
+                If mVBProject Is Nothing Then mVBProject = New Microsoft.Vbe.Interop.VBProject("ThisDocument")
                 Return mVBProject
             End Get
         End Property

@@ -4,6 +4,7 @@ Namespace Microsoft.Vbe.Interop
     Public Enum vbext_ComponentType
         vbext_ct_StdModule = 1
         vbext_ct_ClassModule = 2
+        vbext_ct_Document = 100
     End Enum
 
     Public Enum vbext_ProcKind
@@ -14,6 +15,10 @@ Namespace Microsoft.Vbe.Interop
         Public Property Name As String = "VBAProject"
         Public ReadOnly Property References As New References
         Public ReadOnly Property VBComponents As New VBComponents
+        ''' <summary>A document's project; the host names the document's own module (Visio's ThisDocument), there from the start.</summary>
+        Public Sub New(Optional documentModuleName As String = Nothing)
+            If documentModuleName IsNot Nothing Then VBComponents.Items.Add(New VBComponent With {.Name = documentModuleName, .Type = vbext_ComponentType.vbext_ct_Document})
+        End Sub
     End Class
 
     Public Class Reference
@@ -111,7 +116,7 @@ Namespace Microsoft.Vbe.Interop
 
     Public Class VBComponents
         Implements IEnumerable
-        Private ReadOnly Items As New List(Of VBComponent)
+        Friend ReadOnly Items As New List(Of VBComponent)
         Public ReadOnly Property Count As Integer
             Get
                 Return Items.Count

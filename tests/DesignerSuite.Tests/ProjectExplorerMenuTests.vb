@@ -83,6 +83,30 @@ Public Class ProjectExplorerMenuTests
   End Sub
 
   <Fact>
+  Public Sub DrawingOpenedFromTheExplorerTakesItsMacroCode()
+    Dim ds As DsStart = DsStart.Open("i31drawing")
+    ds.Explorer.Show()
+    ' The drawings folder selected and its drawing double-clicked; no message box comes on the way (one would be answered).
+    ds.Explorer.ProjectTreeView.SelectedNode = ds.Explorer.ProjectTreeView.Nodes(0).Nodes(0)
+    Dim lv As ListView = CType(ds.Explorer.Controls.Find("lvFiles", True)(0), ListView)
+    lv.Items(0).Selected = True
+    Dim strBox As String = ""
+    Using tmr As New Timer With {.Interval = 300}
+      AddHandler tmr.Tick, Sub()
+                             For Each frm As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType.Name = "MessageBoxForm").ToArray()
+                               strBox &= frm.Text : frm.Close()
+                             Next
+                           End Sub
+      tmr.Start()
+      GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(lv, {EventArgs.Empty})
+    End Using
+    Assert.Equal("", strBox)
+    ' Written once the drawing's ThisDocument has its code, just before its load hook is called.
+    Assert.Equal(ds.ProjectDir & "/Sample.ds2", ds.Globals.Application.IniFile.ReadEntry("temp", "CurrentDs2File", "", False))
+    ds.Explorer.Dispose()
+  End Sub
+
+  <Fact>
   Public Sub ScanWritesTheDrawingsPagesAndTheSchedulesPartsIntoTheProjectDatabase()
     Dim ds As DsStart = DsStart.Open("i21scan")
     ' A valve schedule from the start's template with one valve in its first data row.
