@@ -15,6 +15,14 @@ Public Class ScheduleManagerTests
     Return strFile
   End Function
 
+  ''' <summary>A project with a new schedule from the start's template, opened as the explorer opens it; its manager window.</summary>
+  Private Shared Function OpenManager(Of T As frmDsScheduleManager)(strTag As String, strTemplate As String, Optional ByRef ds As DsStart = Nothing) As T
+    ds = DsStart.Open(strTag)
+    Dim strFile As String = NewSchedule(ds, strTemplate)
+    Assert.Equal("", DsSchedule.OpenSchedule(ds.Globals, strFile, SwOleFileProperties.GetCustomPropertyValueString(strFile, "DsScheduleClassName")))
+    Return System.Windows.Forms.Application.OpenForms.OfType(Of T)().Single()
+  End Function
+
   ''' <summary>What Excel does when the workbook's menu macro writes an event name into the properties sheet and clears it.</summary>
   Private Shared Sub ExcelMenuEvent(frm As frmDsScheduleManager, strEventName As String)
     Dim rng As Excel.Range = CType(frm.PropertiesWorksheet.Cells(1, 5), Excel.Range)
@@ -42,10 +50,7 @@ Public Class ScheduleManagerTests
 
   <Fact>
   Public Sub ValveScheduleOpensItsManagerAndTheValveSelector()
-    Dim ds As DsStart = DsStart.Open("i21valves")
-    Dim strFile As String = NewSchedule(ds, "Valve Schedule.xls")
-    Assert.Equal("", DsSchedule.OpenSchedule(ds.Globals, strFile, SwOleFileProperties.GetCustomPropertyValueString(strFile, "DsScheduleClassName")))
-    Dim frm As frmDsScheduleManagerValves = System.Windows.Forms.Application.OpenForms.OfType(Of frmDsScheduleManagerValves)().Single()
+    Dim frm As frmDsScheduleManagerValves = OpenManager(Of frmDsScheduleManagerValves)("i21valves", "Valve Schedule.xls")
     Assert.True(frm.Visible)
     ' A right click on a data row, as Excel reports it.
     frm.DataWorksheet_BeforeRightClick(CType(frm.DataWorksheet.Cells(6, 2), Excel.Range), False)
@@ -73,10 +78,7 @@ Public Class ScheduleManagerTests
 
   <Fact>
   Public Sub OpenValveScheduleSwitchesToTheSelectorFromItsManager()
-    Dim ds As DsStart = DsStart.Open("i31switch")
-    Dim strFile As String = NewSchedule(ds, "Valve Schedule.xls")
-    Assert.Equal("", DsSchedule.OpenSchedule(ds.Globals, strFile, SwOleFileProperties.GetCustomPropertyValueString(strFile, "DsScheduleClassName")))
-    Dim frm As frmDsScheduleManagerValves = System.Windows.Forms.Application.OpenForms.OfType(Of frmDsScheduleManagerValves)().Single()
+    Dim frm As frmDsScheduleManagerValves = OpenManager(Of frmDsScheduleManagerValves)("i31switch", "Valve Schedule.xls")
     ' Switch To > Show Valve Selector on the manager's own window; its options can be set.
     CType(frm.Controls.Find("btnShowFindPart", True)(0), Button).PerformClick()
     Assert.True(frm.PartFindForm.Visible)
@@ -87,10 +89,8 @@ Public Class ScheduleManagerTests
 
   <Fact>
   Public Sub GenericScheduleTakesTheProjectPropertiesFromItsExcelMenu()
-    Dim ds As DsStart = DsStart.Open("i21generic")
-    Dim strFile As String = NewSchedule(ds, "Damper Schedule.xls")
-    Assert.Equal("", DsSchedule.OpenSchedule(ds.Globals, strFile, SwOleFileProperties.GetCustomPropertyValueString(strFile, "DsScheduleClassName")))
-    Dim frm As frmDsScheduleManagerGeneric = System.Windows.Forms.Application.OpenForms.OfType(Of frmDsScheduleManagerGeneric)().Single()
+    Dim ds As DsStart = Nothing
+    Dim frm As frmDsScheduleManagerGeneric = OpenManager(Of frmDsScheduleManagerGeneric)("i21generic", "Damper Schedule.xls", ds)
     Assert.True(frm.Visible)
     ds.Globals.Project.ProjectName = "School 21"
     ExcelMenuEvent(frm, "InsertProjectProperties")
