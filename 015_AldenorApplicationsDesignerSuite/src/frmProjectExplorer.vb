@@ -97,16 +97,17 @@ Public Class frmProjectExplorer
         If strError <> "" Then MessageBox.Show(strError, mvarDsGlobals.Application.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Error) : Exit Sub
         Using frm As New frmBillOfMaterials
             frm.Initialize(mvarDsGlobals)
-            If frm.ShowDialog(Me) = DialogResult.OK Then
-                Dim dse As New Aldenor.Office.DseReports.DseReport(mvarDsGlobals.Application.GetTemplateFileName("ExcelBom"), New DataTable)
-                AddHandler dse.OnDetailSectionGenerate, Sub(objSender As Object, ev As Aldenor.Office.DseReports.DseReportRunReportEventArgs)
-                                                            frm.GenerateBomReportLines(dse)
-                                                            ev.WasHandled = True
-                                                        End Sub
-                BillOfMaterialsReport = dse.RunReport(Aldenor.Office.DseReports.DseReportFlags.StandAloneReport)
-            End If
+            ' Run Report has read the parts when the dialog closes; the marks go again.
+            Dim dlgResult As DialogResult = frm.ShowDialog(Me)
+            RunProjectDbCommands(ProjectDb.qryVsdFiles_ResetIsDsreInReport, ProjectDb.qryVsdSystems_ResetIsDsreInReport)
+            If dlgResult <> DialogResult.OK Then Exit Sub
+            Dim dse As New Aldenor.Office.DseReports.DseReport(mvarDsGlobals.Application.GetTemplateFileName("ExcelBom"), New DataTable)
+            AddHandler dse.OnDetailSectionGenerate, Sub(objSender As Object, ev As Aldenor.Office.DseReports.DseReportRunReportEventArgs)
+                                                        frm.GenerateBomReportLines(dse)
+                                                        ev.WasHandled = True
+                                                    End Sub
+            BillOfMaterialsReport = dse.RunReport(Aldenor.Office.DseReports.DseReportFlags.StandAloneReport)
         End Using
-        RunProjectDbCommands(ProjectDb.qryVsdFiles_ResetIsDsreInReport, ProjectDb.qryVsdSystems_ResetIsDsreInReport)
     End Sub
 
     ''' <summary>Runs the commands on the project database in turn; "" or the first error.</summary>
