@@ -1033,7 +1033,7 @@
             ' The setting is kept in memory and also written to the properties sheet, so
             ' ScheduleProperties and PropertiesWorksheet must already be set.
             ScheduleProperties.DataAutoLookupPartDetail = chkAutoLookupPartInfo.Checked
-            ScheduleProperties.SetPropertyValue(PropertiesWorksheet, "Data.AutoLookupPartInfo", chkAutoLookupPartInfo.Checked)
+            ScheduleProperties.SetPropertyValue(PropertiesWorksheet, "Data.AutoLookupPartDetail", chkAutoLookupPartInfo.Checked)
         End Sub
         Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) _
                 Handles btnHelp.Click

@@ -82,7 +82,11 @@ Public Class ScheduleManagerTests
     ' Switch To > Show Valve Selector on the manager's own window; its options can be set.
     CType(frm.Controls.Find("btnShowFindPart", True)(0), Button).PerformClick()
     Assert.True(frm.PartFindForm.Visible)
-    Assert.True(frm.Controls.Find("chkAutoLookupPartInfo", True)(0).CanSelect)
+    CType(frm.Controls.Find("chkAutoLookupPartInfo", True)(0), CheckBox).Checked = True
+    ' The option is written where the schedule's properties are read from.
+    Dim props As New DsScheduleProperties
+    Assert.Equal("", props.LoadPropertyTable(CType(frm.PropertiesWorksheet.Parent, Excel.Workbook)))
+    Assert.True(props.DataAutoLookupPartDetail)
     frm.PartFindForm.Dispose()
     frm.Dispose()
   End Sub
