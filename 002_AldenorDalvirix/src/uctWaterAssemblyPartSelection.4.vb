@@ -338,6 +338,7 @@ Partial Public Class uctWaterAssemblyPartSelection
         ' then can the actuator be found, because actuators load from the selected valve.
         FilterValves()
         SelectValve(sRow.ValveRow)
+        LoadActuators()
         SelectActuator(sRow.ActuatorMfgPartNumber)
 
         btnUpdateSchedule.Enabled = True
