@@ -364,11 +364,11 @@ Public Class DalvirixProject
 
       ' Properties
       propertiesElement = Aldenor.Xml.SwXml.CreateChildElementNode(rootElement, "Properties")
-      Aldenor.Xml.SwXml.SetChildNodeText(propertiesElement, "ProjectName", ProjectName)
-      Aldenor.Xml.SwXml.SetChildNodeText(propertiesElement, "ProjectReference", ProjectReference)
-      Aldenor.Xml.SwXml.SetChildNodeText(propertiesElement, "CreatedBy", ProjectCreatedBy)
-      Aldenor.Xml.SwXml.SetChildNodeText(propertiesElement, "WaterDiscountMultiplier", DalvirixGlobals.Current.WaterDiscountMultiplier.ToString)
-      Aldenor.Xml.SwXml.SetChildNodeText(propertiesElement, "AirDiscountMultiplier", DalvirixGlobals.Current.AirDiscountMultiplier.ToString)
+      Aldenor.Xml.SwXml.SetChildNodeText(propertiesElement, "ProjectName", ProjectName, True)
+      Aldenor.Xml.SwXml.SetChildNodeText(propertiesElement, "ProjectReference", ProjectReference, True)
+      Aldenor.Xml.SwXml.SetChildNodeText(propertiesElement, "CreatedBy", ProjectCreatedBy, True)
+      Aldenor.Xml.SwXml.SetChildNodeText(propertiesElement, "WaterDiscountMultiplier", DalvirixGlobals.Current.WaterDiscountMultiplier.ToString, True)
+      Aldenor.Xml.SwXml.SetChildNodeText(propertiesElement, "AirDiscountMultiplier", DalvirixGlobals.Current.AirDiscountMultiplier.ToString, True)
 
       ' Schedules
       If DataManager IsNot Nothing Then
