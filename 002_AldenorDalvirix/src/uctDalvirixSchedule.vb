@@ -736,6 +736,7 @@ Public Class uctDalvirixSchedule
             mvarIgnoreDatabinding = False
             mvarIgnoreCellValidating = False
             dgv_DataBindingComplete(dgv, Nothing)
+            UpdatePrices()
             dgv.ResumeLayout()
         ElseIf t = "Edit" Then
             ' Accessory rows show no Edit button and are never sent to the sizer for editing.
