@@ -63,8 +63,7 @@ ExitFunction:
         Dim strExcludeDirectory As String
         strExcludeDirectory = SwFile.ApplicationPath(2) 'app is running from bin folder
         strExcludeDirectory = strExcludeDirectory.ToLower()
-        strCopyTo = strCopyTo.ToLower()
-        If strCopyTo.StartsWith(strExcludeDirectory) Then
+        If strCopyTo.ToLower().StartsWith(strExcludeDirectory) Then
             Return String.Empty
         End If
         strError = SwDirectory.DirectoryCopy(strCopyFrom, strCopyTo, False)

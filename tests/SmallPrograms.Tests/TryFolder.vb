@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.IO.Compression
 Imports System.Windows.Forms
 
-' A fresh folder per test (lower-case name, as the updater lower-cases its destination) and helpers to build its files.
+' A fresh folder per test and helpers to build its files.
 Friend Class TryFolder
   Implements IDisposable
 

@@ -64,6 +64,22 @@ Public Class UpdaterTests
     End Using
   End Sub
 
+  ' Issue 32: the update's folders land under their own names in a destination named in mixed case.
+  <Fact>
+  Public Sub CopiedFoldersKeepTheirNames()
+    Using t As New TryFolder, closer As New MessageBoxCloser
+      Dim zip As String = Path.Combine(t.Path, "update.zip")
+      TryFolder.MakeZip(zip, "selectpro/Docs/readme.txt")
+      Dim dest As String = Path.Combine(t.Path, "Dest")
+      SwFile.ApplicationPathSet(t.Folder("app"))
+      Using server As New LoopbackServer(File.ReadAllBytes(zip)), frm As New WelraDex.frmSelectProUpdater
+        frm.Show()
+        frm.DownloadFile(server.Url & "update.zip", CInt(New FileInfo(zip).Length), dest)
+      End Using
+      Assert.Equal({"Docs"}, Directory.GetDirectories(dest).Select(Function(d) Path.GetFileName(d)))
+    End Using
+  End Sub
+
   <Fact>
   Public Sub AFailedDownloadCopiesNothing()
     Using t As New TryFolder, closer As New MessageBoxCloser
