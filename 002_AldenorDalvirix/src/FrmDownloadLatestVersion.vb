@@ -75,7 +75,7 @@ Public Class frmDownloadLatestVersion
             If Not Types.SwString.StrVersionNumberIsLater(myVersion, version) Then Continue For
 
             ' If we don't already have a later version, or if this one is later than the version already obtained, make this the fileVersionInfo object
-            If fileVersionInfo Is Nothing OrElse Not Types.SwString.StrVersionNumberIsLater(LatestVersionNumber, version) Then
+            If fileVersionInfo Is Nothing OrElse Types.SwString.StrVersionNumberIsLater(LatestVersionNumber, version) Then
                 fileVersionInfo = fileItem
                 LatestVersionNumber = version
             End If
