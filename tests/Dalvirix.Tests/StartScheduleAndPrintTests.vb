@@ -32,8 +32,8 @@ Public Class StartScheduleAndPrintTests
     End Function
 
     ' Types a flow and pressure drop into the water selector, waits for its Cv and picks a valve in its grid.
-    Private Shared Sub ChooseWaterValve(ByVal selector As uctWaterAssemblyPartSelection, ByVal strValve As String)
-        selector.Flow = 10
+    Private Shared Sub ChooseWaterValve(ByVal selector As uctWaterAssemblyPartSelection, ByVal strValve As String, Optional ByVal dblFlow As Double = 10)
+        selector.Flow = dblFlow
         selector.DifferentialPressure = 4
         Dim dtmUntil As Date = Now.AddSeconds(10)
         Do While selector.CvKvs = 0 AndAlso Now < dtmUntil
@@ -48,6 +48,15 @@ Public Class StartScheduleAndPrintTests
         Next
         Application.DoEvents()
     End Sub
+
+    ' Opens the sizer and puts the valve, sized at the given flow, on the water schedule.
+    Private Shared Function AddWaterRow(ByVal frm As frmValveSizer, ByVal strValve As String, Optional ByVal dblFlow As Double = 10) As uctWaterAssemblyPartSelection
+        frm.Initialize()
+        frm.Show()
+        ChooseWaterValve(frm.WaterAssemblyPartSelector, strValve, dblFlow)
+        frm.WaterAssemblyPartSelector.ScheduleManager.AddWaterValveToSchedule(frm.WaterAssemblyPartSelector)
+        Return frm.WaterAssemblyPartSelector
+    End Function
 
     <Fact>
     Public Sub TwoAddedWaterRowsGiveTheirSumAndLinkTheirAccessoryCells()
@@ -120,6 +129,55 @@ Public Class StartScheduleAndPrintTests
             selector.ScheduleManager.dgv_CellClick(dgv, New DataGridViewCellEventArgs(dgv.Columns("Edit").Index, 0))
             Application.DoEvents()
             Assert.Equal("B225", selector.SelectedValveMfgPartNumber)
+        End Using
+    End Sub
+
+    ' Issue 32: at Cv 2 the grid lists B215 before B217, and Edit loads the B217 row's own actuators (B217+LF24 lists at 320, B215+LF24 at 310).
+    <Fact>
+    Public Sub UpdatingAnEditedRowTakesTheActuatorOfItsOwnValve()
+        CreateGlobals("")
+        Using frm As New frmValveSizer
+            Dim selector As uctWaterAssemblyPartSelection = AddWaterRow(frm, "B217", 4)
+            Dim dgv As DataGridView = FindControl(Of DataGridView)(selector.ScheduleManager, "dgvScheduleWater")
+            dgv.Rows(0).Selected = True
+            selector.ScheduleManager.dgv_CellClick(dgv, New DataGridViewCellEventArgs(dgv.Columns("Edit").Index, 0))
+            Dim dgvActuators As DataGridView = FindControl(Of DataGridView)(selector, "dgvActuators")
+            dgvActuators.CurrentCell = dgvActuators.Rows(1).Cells(0)
+            FindControl(Of Button)(selector, "btnUpdateSchedule").PerformClick()
+            Dim row As New ScheduleRow(selector.ScheduleManager.GetDataRows(ScheduleTableName.Water).Single())
+            Assert.Equal(320.0, row.NetPrice)
+        End Using
+    End Sub
+
+    ' Issue 32: File > Save writes the project fields, and opening the .bel reads them back.
+    <Fact>
+    Public Sub SavedProjectFieldsComeBackWhenTheBelIsOpened()
+        CreateGlobals("")
+        Dim strBel As String = Path.Combine(mstrFolder, "Try 32.bel")
+        Using frm As New frmValveSizer
+            frm.Initialize()
+            frm.ProjectName = "Try 32 Plant"
+            DalvirixGlobals.Current.SaveAsFullPath = strBel
+            ClickMenu(frm, "mnuFileSave")
+        End Using
+        Assert.Contains("<ProjectName>Try 32 Plant</ProjectName>", File.ReadAllText(strBel))
+        Using frm As New frmValveSizer
+            frm.Initialize()
+            frm.LoadBelFile(strBel)
+            Assert.Equal("Try 32 Plant", frm.ProjectName)
+        End Using
+    End Sub
+
+    ' Issue 32: deleting a row through its Del button recomputes the totals.
+    <Fact>
+    Public Sub DeletingARowRecomputesTheTotals()
+        CreateGlobals("[Application]" & vbCrLf & "IgnoreConfirmDelete=True" & vbCrLf)
+        Using frm As New frmValveSizer
+            Dim selector As uctWaterAssemblyPartSelection = AddWaterRow(frm, "B220")
+            Dim dgv As DataGridView = FindControl(Of DataGridView)(selector.ScheduleManager, "dgvScheduleWater")
+            selector.ScheduleManager.dgv_CellClick(dgv, New DataGridViewCellEventArgs(dgv.Columns("Del").Index, 0))
+            Assert.Equal("$0.00", FindControl(Of TextBox)(selector.ScheduleManager, "txtGrandTotal").Text)
+            Assert.Equal("$0.00", FindControl(Of TextBox)(selector.ScheduleManager, "txtApplicationTotal").Text)
         End Using
     End Sub
 
@@ -238,6 +296,17 @@ Public Class StartScheduleAndPrintTests
             Dim strError As String = String.Empty
             Assert.True(frm.Initialize("CheckAfterDate", "Download PDF Cutsheets", strError, False))
             Assert.Matches("^Available Space: [0-9,]+ MB$", FindControl(Of Label)(frm, "lblAvailableSpace").Text)
+        End Using
+    End Sub
+
+    ' Issue 32: with 1.0.151 listed before 1.0.150 the check offers 1.0.151.
+    <Fact>
+    Public Sub TheUpdateCheckOffersTheLatestListedVersion()
+        CreateGlobals("")
+        Dim dictFiles As New Dictionary(Of String, Byte()) From {{"/Downloads/FileList.aspx", Text.Encoding.ASCII.GetBytes("Dalvirix SelectPro v.1.0.151.zip,10,2026-12-02<br/>Dalvirix SelectPro v.1.0.150.zip,10,2026-12-01<br/>")}}
+        Using server As New LoopbackFiles(dictFiles), frm As New frmDownloadLatestVersion
+            Assert.True(frm.CheckForUpdates())
+            Assert.Equal("1.0.151", frm.LatestVersionNumber)
         End Using
     End Sub
 
