@@ -632,6 +632,7 @@ Public Class VeltaLiaGlobals
     End Property
 
     Public Sub SetSqlConnectionString(ByVal strConnectionString As String)
+        SwDirectory.DirectoryEnsureExists(NetworkRootPath(False))
         Dim ini As New SwIniFile(GetSiteIniPath(False))
         ini.WriteEntry("Database", "ConnectionString", strConnectionString)
         Me.Connectivity.Reset()

@@ -1,4 +1,4 @@
-' Stand-in for Microsoft Excel (no Excel here): workbooks hold sheets, sheets hold cell values, formulas and formats, saved and opened as plain XML (CSV when asked); formulas are kept, not calculated, and nothing is printed.
+' Stand-in for Microsoft Excel (no Excel here): workbooks hold sheets, sheets hold cell values, formulas and formats, saved and opened as plain XML (CSV when asked); formulas are kept, not calculated, and nothing is printed; a workbook shown (Application.Visible) is written to the temp folder "Excel".
 Imports System.Globalization
 Imports System.Runtime.InteropServices
 Imports System.Xml.Linq
@@ -1272,7 +1272,22 @@ Namespace Microsoft.Office.Interop.Excel
         Public Sub New()
             mWorkbooks.mApplication = DirectCast(Me, Application)
         End Sub
+        Private mVisible As Boolean
+        ''' <summary>Made visible, each open workbook is written (as SaveCopyAs writes it) to the temp folder "Excel", where the user opens it.</summary>
         Public Property Visible As Boolean
+            Get
+                Return mVisible
+            End Get
+            Set(value As Boolean)
+                mVisible = value
+                If Not value Then Return
+                Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "Excel")
+                IO.Directory.CreateDirectory(folder)
+                For Each wb In mWorkbooks.Items
+                    wb.SaveCopyAs(IO.Path.Combine(folder, IO.Path.GetFileNameWithoutExtension(wb.Name) & ".xml"))
+                Next
+            End Set
+        End Property
         Public Property DisplayAlerts As Boolean = True
         Public Property ScreenUpdating As Boolean = True
         Public Property Interactive As Boolean = True

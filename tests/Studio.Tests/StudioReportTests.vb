@@ -29,8 +29,12 @@ Public Class StudioReportTests
         Directory.CreateDirectory(Path.GetDirectoryName(strTemplate))
         File.Copy(Path.Combine(Path.GetDirectoryName(GetType(StudioReportTests).Assembly.Location), "Reports/Admin/Signatures.xls"), strTemplate, True)
         VeltaLiaGlobals.Current.CurrentProject = New Aldenor.Qt.Node.Projects.VeltaLiaProject With {.ProjectID = intProjectId}
+        ' The workbook the report shows is written into the temp folder Excel.
+        Dim strShown As String = Path.Combine(Path.GetTempPath(), "Excel")
+        If Directory.Exists(strShown) Then Directory.Delete(strShown, True)
         Try
             Assert.DoesNotContain("MessageBoxForm", S.Click("mnuToolsReportsSignatures"))
+            Assert.Contains(Directory.GetFiles(strShown), Function(f) File.ReadAllText(f).Contains("V=""Checked 18"""))
         Finally
             VeltaLiaGlobals.Current.CurrentProject = Nothing
             VeltaLiaStudioSql.ExecuteNonQuery(conn, "DELETE FROM VeltaLiaSignatures WHERE ProjectID = ?", intProjectId)
@@ -43,10 +47,18 @@ Public Class StudioReportTests
         Dim strFolder As String = VeltaLiaGlobals.Current.NetworkSystemConfigPath(True)
         Directory.CreateDirectory(strFolder)
         File.WriteAllText(strFolder & "Aldenor Studio Setup_v9.18.0.msi", "setup 18")
+        ' The Windows Installer stand-in, on PATH as the Studio's start puts it.
+        Environment.SetEnvironmentVariable("PATH", Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(StudioReportTests).Assembly.Location), "../../../../stubs/msiexec")) & ":" & Environment.GetEnvironmentVariable("PATH"))
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Update", "MustUpdateBy", Now.AddDays(3).ToString)
+        Dim strLog As String = Path.Combine(Aldenor.IO.SwFile.ApplicationPath, "Temp", "installLog_v9.18.0.txt")
+        File.Delete(strLog)
         Try
             Dim listOpened As List(Of String) = S.Click("mnuToolsCheckForUpdates")
             Assert.Contains("VeltaLiaFormApplicationUpdater", listOpened)
             Assert.Equal("setup 18", File.ReadAllText(Path.Combine(Aldenor.IO.SwFile.ApplicationPath, "Temp", "Aldenor Studio Setup_v9.18.0.msi")))
+            Assert.Equal("", VeltaLiaGlobals.Current.IniFile.ReadEntry("Update", "MustUpdateBy", "", False))
+            Assert.True(Threading.SpinWait.SpinUntil(Function() File.Exists(strLog), 5000))
+            Assert.Contains("Temp/Aldenor Studio Setup_v9.18.0.msi requested", File.ReadAllText(strLog))
         Finally
             File.Delete(strFolder & "Aldenor Studio Setup_v9.18.0.msi")
         End Try
@@ -54,21 +66,44 @@ Public Class StudioReportTests
 
     <Fact>
     Public Sub ServerConfiguration_CalculateFileSizeShowsTheProjectsSizes()
-        Dim listOpened As List(Of String) = S.OnUi(Function()
-                                                       Dim form As New VeltaLiaFormServerConfiguration()
-                                                       form.Initialize(False)
-                                                       form.Show()
-                                                       Try
-                                                           Return ClosingNewWindows(Sub() CType(form.Controls.Find("btnCalculateFileSize", True)(0), Button).PerformClick())
-                                                       Finally
-                                                           form.Close()
-                                                       End Try
-                                                   End Function)
-        Assert.Equal({"VeltaLiaFormServerFileSize"}, listOpened)
+        Assert.Equal({"VeltaLiaFormServerFileSize"}, OnServerConfiguration("btnCalculateFileSize"))
     End Sub
 
+    <Fact>
+    Public Sub ServerConfiguration_UpdateEmailSizeInfoSetsTheSizeOfEachEmailOnTheServer()
+        Dim conn As SwDbConnection = Aldenor.Qt.Server.VeltaLiaDatabase.GetConnection()
+        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(conn, "INSERT INTO VeltaLiaProjects (ProjectName, ProjectPath) VALUES (?, ?)", "Emails30", "Emails30"))
+        Dim strError As String = ""
+        Dim intProjectId As Integer = conn.ExecuteScalarInteger("SELECT MAX(ProjectId) FROM VeltaLiaProjects", strError)
+        Try
+            Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(conn, "INSERT INTO VeltaLiaGraphNodes (QTNID, ProjectId, Name) VALUES (?, ?, ?)", 30, intProjectId, "Job"))
+            File.WriteAllText(New Aldenor.Qt.Server.VeltaLiaNetworkDataTransfer().GetServerEmailFolder(30, intProjectId, strError, True) & "mail30.eml", "Subject: 30")
+            Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(conn, "INSERT INTO VeltaLiaEmails (NodeId, ProjectId, FileName) VALUES (?, ?, ?)", 30, intProjectId, "mail30.eml"))
+            Assert.Empty(OnServerConfiguration("btnUpdateEmailSizeInfo"))
+            Assert.Equal(11, conn.ExecuteScalarInteger("SELECT EmailSize FROM VeltaLiaEmails WHERE ProjectId = " & intProjectId, strError))
+        Finally
+            VeltaLiaStudioSql.ExecuteNonQuery(conn, "DELETE FROM VeltaLiaEmails WHERE ProjectId = ?", intProjectId)
+            VeltaLiaStudioSql.ExecuteNonQuery(conn, "DELETE FROM VeltaLiaGraphNodes WHERE ProjectId = ?", intProjectId)
+            VeltaLiaStudioSql.ExecuteNonQuery(conn, "DELETE FROM VeltaLiaProjects WHERE ProjectId = ?", intProjectId)
+        End Try
+    End Sub
+
+    ''' <summary>Clicks the button on a new Server Configuration window; returns the type names of the windows it opened (closed).</summary>
+    Private Function OnServerConfiguration(strButton As String) As List(Of String)
+        Return S.OnUi(Function()
+                          Dim form As New VeltaLiaFormServerConfiguration()
+                          form.Initialize(False)
+                          form.Show()
+                          Try
+                              Return ClosingNewWindows(Sub() CType(form.Controls.Find(strButton, True)(0), Button).PerformClick())
+                          Finally
+                              form.Close()
+                          End Try
+                      End Function)
+    End Function
+
     ''' <summary>Runs act on the UI thread, closing each window it opens; returns their type names.</summary>
-    Private Shared Function ClosingNewWindows(act As Action) As List(Of String)
+    Friend Shared Function ClosingNewWindows(act As Action) As List(Of String)
         Dim listBefore As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList()
         Dim listOpened As New List(Of String)
         Using tmr As New Timer With {.Interval = 500}

@@ -45,12 +45,14 @@ Public Class StudioServerTests
     End Sub
 
     <Fact>
-    Public Sub ServerWizard_OpensAndItsInstallerCreatesANewServerDatabase()
-        Assert.Equal("Server Setup Wizard", S.OnUi(Function()
-                                                       Using form As New VeltaLiaFormServerWizard()
-                                                           Return form.Text
-                                                       End Using
-                                                   End Function))
+    Public Sub ServerWizard_TestsItsConnectionOnMaster_ItsInstallerCreatesANewServerDatabase_AndSiteIniGoesIntoANewFolder()
+        Assert.True(S.OnUi(Function()
+                               Using form As New VeltaLiaFormServerWizard()
+                                   form.Controls.Find("cmbServer", True)(0).Text = "127.0.0.1"
+                                   StudioReportTests.ClosingNewWindows(Sub() GetType(VeltaLiaFormServerWizard).GetMethod("btnTestConnection_Click", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(form, {Nothing, EventArgs.Empty}))
+                                   Return form.DatabaseTested
+                               End Using
+                           End Function))
         Dim installer As New VeltaLiaDatabaseInstaller()
         Dim strError As String = installer.InstallDb("Data Source=127.0.0.1;Initial Catalog=master;Integrated Security=True;Connect Timeout=6;",
                                                      "Aldenor18 Wizard", "aldenor18", "pw18", New Aldenor.Types.SwMessageCollection)
@@ -59,6 +61,16 @@ Public Class StudioServerTests
         Assert.Equal(0, conn.ExecuteScalarInteger("SELECT COUNT(*) FROM VeltaLiaCloudAccounts", strError))
         Assert.Equal("", strError)
         Assert.NotEqual(Nothing, conn.ExecuteScalarDate("SELECT GetDate()", strError))
+        Dim strRoot As String = VeltaLiaGlobals.Current.NetworkRootPath()
+        Dim strNew As String = Path.Combine(Path.GetTempPath(), "Server30 " & Now.Ticks, "Aldenor Studio")
+        Try
+            VeltaLiaGlobals.Current.SetNetworkRoot(strNew)
+            VeltaLiaGlobals.Current.SetSqlConnectionString("Data Source=127.0.0.1;Initial Catalog=Aldenor18 Wizard")
+            Assert.True(File.Exists(Path.Combine(strNew, "site.ini")))
+            Assert.Equal("Data Source=127.0.0.1;Initial Catalog=Aldenor18 Wizard", VeltaLiaGlobals.Current.SqlServerConnectionString)
+        Finally
+            VeltaLiaGlobals.Current.SetNetworkRoot(strRoot)
+        End Try
     End Sub
 
     <Fact>
@@ -67,7 +79,7 @@ Public Class StudioServerTests
         Directory.CreateDirectory(VeltaLiaGlobals.Current.TempFilePath(False))
         If File.Exists(strFile) Then File.Delete(strFile)
         S.Click("mnuDeveloperStencilReports")
-        Assert.True(File.Exists(strFile))
+        Assert.Contains("CustomerSite" & vbTab & "VeltaLiaProjectContainerNode" & vbTab & "CustomerSite" & vbTab, File.ReadAllLines(strFile))
     End Sub
 
     <Fact>

@@ -35,7 +35,7 @@ CREATE TABLE IF NOT EXISTS VeltaLiaFiles (FileId INT AUTO_INCREMENT PRIMARY KEY,
   FileName VARCHAR(255), Description VARCHAR(1000), Details VARCHAR(1000), ExtendedProperties TEXT, FileSize BIGINT, IsVersioned BIT,
   VersionNumber INT, Status VARCHAR(50) DEFAULT 'Normal', LastModifiedDate DATETIME, LastUpdated DATETIME, PropertiesLastUpdated DATETIME, ServerDate DATETIME,
   ServerFileST DATETIME, ServerPropertiesST DATETIME, UpdatedBy INT, RestoredFrom VARCHAR(255), RestoredFileDate DATETIME, RestoredCurrent BIT);
-CREATE TABLE IF NOT EXISTS VeltaLiaEmails (EmailId INT AUTO_INCREMENT PRIMARY KEY INVISIBLE, NodeId INT, ProjectId INT, ToAddress VARCHAR(255), FromAddress VARCHAR(255), Subject VARCHAR(255), FileName VARCHAR(255), ReceivedDate DATETIME, EmailSize FLOAT);
+CREATE TABLE IF NOT EXISTS VeltaLiaEmails (EmailId INT AUTO_INCREMENT PRIMARY KEY, NodeId INT, ProjectId INT, ToAddress VARCHAR(255), FromAddress VARCHAR(255), Subject VARCHAR(255), FileName VARCHAR(255), ReceivedDate DATETIME, EmailSize FLOAT);
 CREATE TABLE IF NOT EXISTS VeltaLiaCloudAccounts (CloudAccountID INT AUTO_INCREMENT PRIMARY KEY, AccountType VARCHAR(50), AccountUserID VARCHAR(255), AccountUserName VARCHAR(255), AccountPassword VARCHAR(255), AccountName VARCHAR(255), UnknownUserId INT, TokenAccess VARCHAR(4000), TokenRenewal VARCHAR(4000), AccessExpireDate DATETIME, NextStreamPosition VARCHAR(255), TokenType VARCHAR(50));
 CREATE TABLE IF NOT EXISTS VeltaLiaSignatures (SignatureID INT AUTO_INCREMENT PRIMARY KEY, FileID INT, NodeID INT, ProjectID INT, SignUserID INT,
   SignDate DATETIME, SignComment VARCHAR(1000), UnsignUserID INT, UnsignDate DATETIME, UnsignComment VARCHAR(1000));

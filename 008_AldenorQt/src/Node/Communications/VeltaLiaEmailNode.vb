@@ -39,13 +39,13 @@ Public Class VeltaLiaEmailNode
         MyBase.InitializePropertyDefinitions(listDefinitions)
 
         listDefinitions.AddPropertyDefinition("EmailId", "", VeltaLiaNodePropertyFlags.InDatabase, "", "", "")
-        listDefinitions.AddPropertyDefinition("FileName", "File Name", , "", "", "")
-        listDefinitions.AddPropertyDefinition("ToAddress", "", , "", "", "")
-        listDefinitions.AddPropertyDefinition("From", "", , "FromAddress", "", "")
-        listDefinitions.AddPropertyDefinition("Subject", "", , "", "", "")
-        listDefinitions.AddPropertyDefinition("ReceivedDate", "", , "", "", "")
+        listDefinitions.AddPropertyDefinition("FileName", "File Name", VeltaLiaNodePropertyFlags.InDatabase, "", "", "")
+        listDefinitions.AddPropertyDefinition("ToAddress", "", VeltaLiaNodePropertyFlags.InDatabase, "", "", "")
+        listDefinitions.AddPropertyDefinition("From", "", VeltaLiaNodePropertyFlags.InDatabase, "FromAddress", "", "")
+        listDefinitions.AddPropertyDefinition("Subject", "", VeltaLiaNodePropertyFlags.InDatabase, "", "", "")
+        listDefinitions.AddPropertyDefinition("ReceivedDate", "", VeltaLiaNodePropertyFlags.InDatabase, "", "", "")
         listDefinitions.AddPropertyDefinition("EmailStatus", "", VeltaLiaNodePropertyFlags.InXml, "", "", "")
-        listDefinitions.AddPropertyDefinition("EmailSize", "", , "", "", "")
+        listDefinitions.AddPropertyDefinition("EmailSize", "", VeltaLiaNodePropertyFlags.InDatabase, "", "", "")
 
     End Sub
 

@@ -187,12 +187,18 @@ End Namespace
 
 Namespace Node.Stencils
     Partial Public Class VeltaLiaStencilMasterList
-        ''' <summary>Writes one line per stencil master (name and part number) to a report in the temp folder and opens it.</summary>
+        ''' <summary>Writes one line per stencil master (name, class, display name and part numbers, tab-separated) to a report in the temp folder and opens it.</summary>
         Public Sub GenerateDeviceReports()
             Dim strFile As String = VeltaLiaGlobals.Current.TempFilePath(True) & "Stencil Device Report.txt"
             Using writer As New Global.System.IO.StreamWriter(strFile, False)
                 For Each master As VeltaLiaStencilMaster In Me
-                    writer.WriteLine(master.ToString)
+                    Dim listParts As New List(Of String)
+                    If master.XmlDefaultProperties IsNot Nothing Then
+                        For Each xmlPart As Global.System.Xml.XmlNode In master.XmlDefaultProperties.SelectNodes("Properties/PartNumber[not(Item)]|Properties/PartNumber/Item")
+                            listParts.Add(xmlPart.InnerText)
+                        Next
+                    End If
+                    writer.WriteLine(String.Join(vbTab, master.StencilMasterName, master.ClassName, master.DisplayName, String.Join(", ", listParts)))
                 Next
             End Using
             Aldenor.IO.SwFile.ShellExecute(0, "open", strFile, "", "", 1)

@@ -196,7 +196,7 @@ Namespace Aldenor.Data
         Else
           listStatements = SplitSql(ConvertSql(strSql, flags))
           If listStatements.Count = 0 Then Return Nothing
-          If (flags And SqlSyntaxFlags.ConvertSqlServerToMariaDb) <> 0 Then listStatements = listStatements.Select(Function(st) WithOmittedArguments(cmd, st)).ToList
+          If (flags And SqlSyntaxFlags.ConvertSqlServerToMariaDb) <> 0 Then listStatements = listStatements.Select(Function(st) WithOmittedArguments(cmd, WithoutIdentityColumn(cmd, st))).ToList
         End If
         For intIndex As Integer = 0 To listStatements.Count - 2
           cmd.CommandText = listStatements(intIndex)
@@ -232,6 +232,25 @@ Namespace Aldenor.Data
         Dim intParams As Integer = CInt(cmdCount.ExecuteScalar())
         If intArgs >= intParams Then Return strStatement
         Return "CALL " & m.Groups(1).Value & "(" & m.Groups(2).Value & If(intArgs = 0, "", ", ") & String.Join(", ", Enumerable.Repeat("NULL", intParams - intArgs)) & ")"
+      End Using
+    End Function
+
+    ''' <summary>
+    ''' T-SQL's INSERT INTO t VALUES (…) without a column list leaves out t's identity column; on MariaDB the statement
+    ''' names t's other columns.
+    ''' </summary>
+    Private Shared Function WithoutIdentityColumn(cmd As DbCommand, strStatement As String) As String
+      Dim m As Match = Regex.Match(strStatement, "^\s*INSERT\s+INTO\s+(\w+)\s+(?=VALUES\b)", RegexOptions.IgnoreCase)
+      If Not m.Success Then Return strStatement
+      Using cmdColumns As DbCommand = cmd.Connection.CreateCommand()
+        cmdColumns.Transaction = cmd.Transaction
+        cmdColumns.CommandText = "SELECT GROUP_CONCAT(COLUMN_NAME ORDER BY ORDINAL_POSITION) FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = DATABASE() AND TABLE_NAME = ? AND EXTRA NOT LIKE '%auto_increment%'"
+        Dim p As DbParameter = cmdColumns.CreateParameter()
+        p.Value = m.Groups(1).Value
+        cmdColumns.Parameters.Add(p)
+        Dim objColumns As Object = cmdColumns.ExecuteScalar()
+        If TypeOf objColumns Is DBNull OrElse objColumns Is Nothing Then Return strStatement
+        Return m.Value & "(" & CStr(objColumns) & ") " & strStatement.Substring(m.Length)
       End Using
     End Function
 

@@ -82,9 +82,8 @@ Public Class SwDbConnection
         ' A string this function gave already (read back from ConnectionString and set again) stays as it is.
         If (mvarConnectionStringHardcoded & "").StartsWith("Driver=MariaDB", StringComparison.OrdinalIgnoreCase) Then Return mvarConnectionStringHardcoded
         Dim csb As New System.Data.SqlClient.SqlConnectionStringBuilder(If(mvarConnectionStringHardcoded <> "", mvarConnectionStringHardcoded, SqlConnectionString()))
-        ' SQL Server's master catalog (the installer's) is no database on MariaDB.
         Return String.Format("Driver=MariaDB Unicode;Server={0};Database={1};User={2};Password={3};InitStmt=SET sql_mode='MSSQL,NO_BACKSLASH_ESCAPES'",
-                             StandInServer, If(String.Compare(csb.InitialCatalog, "master", True) = 0, "", csb.InitialCatalog), If(csb.UserID <> "", csb.UserID, StandInUser), If(csb.UserID <> "", csb.Password, StandInPassword))
+                             StandInServer, csb.InitialCatalog, If(csb.UserID <> "", csb.UserID, StandInUser), If(csb.UserID <> "", csb.Password, StandInPassword))
     End Select
     Return String.Empty
   End Function
