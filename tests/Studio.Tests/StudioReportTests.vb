@@ -82,9 +82,9 @@ Public Class StudioReportTests
             Assert.Empty(OnServerConfiguration("btnUpdateEmailSizeInfo"))
             Assert.Equal(11, conn.ExecuteScalarInteger("SELECT EmailSize FROM VeltaLiaEmails WHERE ProjectId = " & intProjectId, strError))
         Finally
-            VeltaLiaStudioSql.ExecuteNonQuery(conn, "DELETE FROM VeltaLiaEmails WHERE ProjectId = ?", intProjectId)
-            VeltaLiaStudioSql.ExecuteNonQuery(conn, "DELETE FROM VeltaLiaGraphNodes WHERE ProjectId = ?", intProjectId)
-            VeltaLiaStudioSql.ExecuteNonQuery(conn, "DELETE FROM VeltaLiaProjects WHERE ProjectId = ?", intProjectId)
+            For Each strTable As String In {"VeltaLiaEmails", "VeltaLiaGraphNodes", "VeltaLiaProjects"}
+                VeltaLiaStudioSql.ExecuteNonQuery(conn, "DELETE FROM " & strTable & " WHERE ProjectId = ?", intProjectId)
+            Next
         End Try
     End Sub
 

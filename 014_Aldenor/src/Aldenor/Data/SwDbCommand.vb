@@ -223,16 +223,9 @@ Namespace Aldenor.Data
         strArgs = Regex.Replace(strArgs, "\([^()]*\)", "")
       End While
       Dim intArgs As Integer = If(strArgs.Trim = "", 0, strArgs.Split(","c).Length)
-      Using cmdCount As DbCommand = cmd.Connection.CreateCommand()
-        cmdCount.Transaction = cmd.Transaction
-        cmdCount.CommandText = "SELECT COUNT(*) FROM information_schema.PARAMETERS WHERE SPECIFIC_SCHEMA = DATABASE() AND SPECIFIC_NAME = ? AND ROUTINE_TYPE = 'PROCEDURE'"
-        Dim p As DbParameter = cmdCount.CreateParameter()
-        p.Value = m.Groups(1).Value
-        cmdCount.Parameters.Add(p)
-        Dim intParams As Integer = CInt(cmdCount.ExecuteScalar())
-        If intArgs >= intParams Then Return strStatement
-        Return "CALL " & m.Groups(1).Value & "(" & m.Groups(2).Value & If(intArgs = 0, "", ", ") & String.Join(", ", Enumerable.Repeat("NULL", intParams - intArgs)) & ")"
-      End Using
+      Dim intParams As Integer = CInt(SchemaValue(cmd, "SELECT COUNT(*) FROM information_schema.PARAMETERS WHERE SPECIFIC_SCHEMA = DATABASE() AND SPECIFIC_NAME = ? AND ROUTINE_TYPE = 'PROCEDURE'", m.Groups(1).Value))
+      If intArgs >= intParams Then Return strStatement
+      Return "CALL " & m.Groups(1).Value & "(" & m.Groups(2).Value & If(intArgs = 0, "", ", ") & String.Join(", ", Enumerable.Repeat("NULL", intParams - intArgs)) & ")"
     End Function
 
     ''' <summary>
@@ -242,15 +235,20 @@ Namespace Aldenor.Data
     Private Shared Function WithoutIdentityColumn(cmd As DbCommand, strStatement As String) As String
       Dim m As Match = Regex.Match(strStatement, "^\s*INSERT\s+INTO\s+(\w+)\s+(?=VALUES\b)", RegexOptions.IgnoreCase)
       If Not m.Success Then Return strStatement
-      Using cmdColumns As DbCommand = cmd.Connection.CreateCommand()
-        cmdColumns.Transaction = cmd.Transaction
-        cmdColumns.CommandText = "SELECT GROUP_CONCAT(COLUMN_NAME ORDER BY ORDINAL_POSITION) FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = DATABASE() AND TABLE_NAME = ? AND EXTRA NOT LIKE '%auto_increment%'"
-        Dim p As DbParameter = cmdColumns.CreateParameter()
-        p.Value = m.Groups(1).Value
-        cmdColumns.Parameters.Add(p)
-        Dim objColumns As Object = cmdColumns.ExecuteScalar()
-        If TypeOf objColumns Is DBNull OrElse objColumns Is Nothing Then Return strStatement
-        Return m.Value & "(" & CStr(objColumns) & ") " & strStatement.Substring(m.Length)
+      Dim objColumns As Object = SchemaValue(cmd, "SELECT GROUP_CONCAT(COLUMN_NAME ORDER BY ORDINAL_POSITION) FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = DATABASE() AND TABLE_NAME = ? AND EXTRA NOT LIKE '%auto_increment%'", m.Groups(1).Value)
+      If TypeOf objColumns Is DBNull OrElse objColumns Is Nothing Then Return strStatement
+      Return m.Value & "(" & CStr(objColumns) & ") " & strStatement.Substring(m.Length)
+    End Function
+
+    ' The first value of an information_schema query on cmd's connection, with strName bound to its "?".
+    Private Shared Function SchemaValue(cmd As DbCommand, strSql As String, strName As String) As Object
+      Using cmdSchema As DbCommand = cmd.Connection.CreateCommand()
+        cmdSchema.Transaction = cmd.Transaction
+        cmdSchema.CommandText = strSql
+        Dim p As DbParameter = cmdSchema.CreateParameter()
+        p.Value = strName
+        cmdSchema.Parameters.Add(p)
+        Return cmdSchema.ExecuteScalar()
       End Using
     End Function
 
