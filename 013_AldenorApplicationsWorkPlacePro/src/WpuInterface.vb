@@ -287,7 +287,7 @@ End Function
    Dim arAddressList As String()
 
       arAddressList = SwString.SplitLines(strAddressList, True)
-      frmDcu.Initialize(arAddressList, strWpcFileName, boolAutoRun, strEmailWebServiceUrl, strSmtpServer, intClaptonAccountNumber, strClaptonMachineCode, Me.ApplicationTitle)
+      LaunchDataCollectionUtility = frmDcu.Initialize(arAddressList, strWpcFileName, boolAutoRun, strEmailWebServiceUrl, strSmtpServer, intClaptonAccountNumber, strClaptonMachineCode, Me.ApplicationTitle)
       If boolAutoRun Then
          frmDcu.Dispose()
       Else

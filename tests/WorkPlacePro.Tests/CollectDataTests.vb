@@ -40,6 +40,13 @@ Public Class CollectDataTests
     End Sub
 
     <Fact>
+    Public Sub AWpcItsSchemaRefusesIsReportedToTheHost()
+        Dim strWpc As String = WriteWpc(Logs)
+        File.WriteAllText(strWpc, File.ReadAllText(strWpc).Replace("nodes>", "nodez>"))
+        Assert.Contains("'nodez'", New WpuInterface().LaunchDataCollectionUtility(AddressList("secret"), strWpc, True, "", "", 0, ""))
+    End Sub
+
+    <Fact>
     Public Sub LogViewShowsTheLocalRowsOfTheSelectedLog()
         RunHost(WriteWpc(Logs), "CollectData")
         Call New WpuInterface().LaunchDataCollectionUtility(AddressList("secret"), WriteWpc(Logs), False, "", "", 0, "")
