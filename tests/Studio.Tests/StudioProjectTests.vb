@@ -475,6 +475,37 @@ Public Class StudioProjectTests
         Assert.DoesNotContain(listSeen, Function(w) w.StartsWith("frmApplicationException") OrElse w.StartsWith("MessageBoxForm"))
     End Sub
 
+    <Fact>
+    Public Sub SignalDatabase_ImportsABackupsMonitorListIntoTheShippedTemplate()
+        NewProject("Try33 Signal " & Now.Ticks, VeltaLiaProjectType.Job)
+        ' A Signal backup zip among the node's files: its monitor screen list as the Btrieve stand-in's CSV.
+        Dim strBackup As String = Path.Combine(Path.GetTempPath(), "Try33 Signal " & Now.Ticks)
+        Directory.CreateDirectory(strBackup)
+        File.WriteAllText(Path.Combine(strBackup, "DS_LIST.DAT"), "FileName,Description" & vbLf & "LOBBY.SSF,Main lobby" & vbLf)
+        IO.Compression.ZipFile.CreateFromDirectory(strBackup, strBackup & ".zip")
+        Dim node As Aldenor.Qt.Node.Devices.Signal.VeltaLiaSignalSystemNode = Nothing
+        Dim listSeen As List(Of String) = Try_(Sub()
+                                                   ' Studio.sss has no Signal master (nothing creates one by name): the node comes from a master as a stencil file holds it.
+                                                   Dim xml As New Xml.XmlDocument
+                                                   xml.LoadXml("<QtStencilMaster Name=""Signal""><MasterInfo BaseNameSpace=""Aldenor.Qt.Node.Devices.Signal"" ClassName=""VeltaLiaSignalSystemNode"" NodeType=""Device"" /></QtStencilMaster>")
+                                                   Dim graph As VeltaLiaProjectGraph = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph
+                                                   node = CType(graph.CreateNode(New Aldenor.Qt.Node.Stencils.VeltaLiaStencilMaster(xml.DocumentElement)), Aldenor.Qt.Node.Devices.Signal.VeltaLiaSignalSystemNode)
+                                                   graph.RootProject.AddChildNode(node)
+                                                   node.AddFile(strBackup & ".zip", Nothing, True)
+                                                   Field(Of Button)(New Aldenor.Qt.Node.Devices.Signal.VeltaLiaTabPageUctSignalDatabase With {.QtNode = node}, "btnOpenSignalWizard").PerformClick()
+                                                   SelectNode(Nothing)
+                                                   SelectNode(Nothing)
+                                               End Sub,
+                                               Function(f)
+                                                   If Not TypeOf f Is Aldenor.Qt.Node.Devices.Signal.VeltaLiaFormSignalDatabase Then Return False
+                                                   Click(f, "btnImportBackupFile")
+                                                   Return True
+                                               End Function)
+        Assert.Contains("MessageBoxForm:Signal Backup Imported Successfully", listSeen)
+        Dim strError As String = String.Empty
+        Assert.Equal("LOBBY.SSF|Main lobby", New Aldenor.Data.SwDbConnection(node.SignalDatabaseFullPath).ExecuteScalarString("SELECT FileName || '|' || Description FROM DSLIST", strError) & strError)
+    End Sub
+
     ''' <summary>Selects a tree node (Nothing: keeps the selection) and waits while the tree's timer hands it to the property tabs.</summary>
     Private Sub SelectNode(tn As TreeNode)
         If tn IsNot Nothing Then ProjectTree().SelectedNode = tn

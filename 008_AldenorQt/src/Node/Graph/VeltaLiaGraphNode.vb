@@ -721,9 +721,10 @@ Namespace Node.Graph
         End Function
 
         ''' <summary>
-        ''' With boolOnlyRealFiles, only NewFileCreated, MovedFromLocalServer and UploadedToServer
-        ''' files are kept. Every other status, including ones not listed, is dropped. A non-empty
-        ''' strFileType keeps exact matches only and may return an empty list.
+        ''' With boolOnlyRealFiles, only the files here (NewFile, Normal) and NewFileCreated,
+        ''' MovedFromLocalServer and UploadedToServer files are kept. Every other status, including
+        ''' ones not listed, is dropped. A non-empty strFileType keeps exact matches only and may
+        ''' return an empty list.
         ''' </summary>
         Function GetFileList( _
             Optional ByVal boolOnlyRealFiles As Boolean = False, _
@@ -754,7 +755,7 @@ Namespace Node.Graph
 
                             ' Do nothing, it's not really here
 
-                        Case VeltaLiaFileStatus.NewFileCreated, _
+                        Case VeltaLiaFileStatus.NewFile, VeltaLiaFileStatus.Normal, VeltaLiaFileStatus.NewFileCreated, _
                              VeltaLiaFileStatus.MovedFromLocalServer, _
                              VeltaLiaFileStatus.UploadedToServer
 
