@@ -127,39 +127,82 @@ Partial Public Class StudioProjectTests
                                                End Function)
         Assert.False(Directory.Exists(strLocal), String.Join(" | ", listSeen))
     End Sub
-    <Fact>
-    Public Sub RecycleBin_ADeletedFileIsListedOpenedAndUndeleted()
-        Dim strName As String = "Try26 Recycle File " & Now.Ticks
+    ''' <summary>A file uploaded to a new server project (into a folder of its root), deleted as the Files tab deletes it and uploaded again; its file id.</summary>
+    Private Function DeletedServerFile(strName As String, strFile As String, Optional boolInAFolder As Boolean = False) As String
         Dim intId As Integer = NewServerProject(strName)
-        File.WriteAllText(RootFolder() & "old26.txt", "deleted once")
+        If boolInAFolder Then AddFolderToRoot()
+        Dim mgr As Aldenor.Qt.Node.Files.VeltaLiaFileManager = If(boolInAFolder, VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject.GetChildNodes().Single(), VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject).FileManager
+        File.WriteAllText(mgr.GetNodeFolderPath(True) & strFile, "deleted once")
         Menu("mnuFileUploadAllFiles_Click")
-        Dim strFileId As String = ServerValue("SELECT FileId FROM VeltaLiaFiles WHERE ProjectId = ? AND FileName = 'old26.txt'", intId)
-        ' Deleted as the Files tab deletes it, then uploaded.
-        Dim listSeen As List(Of String) = Try_(Sub()
-                                                   Dim mgr As Aldenor.Qt.Node.Files.VeltaLiaFileManager = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject.FileManager
-                                                   mgr.DeleteFile(mgr.FindFileByName("old26.txt"))
-                                               End Sub)
+        Dim strFileId As String = ServerValue("SELECT FileId FROM VeltaLiaFiles WHERE ProjectId = ? AND FileName = ?", intId, strFile)
+        Dim listSeen As List(Of String) = Try_(Sub() mgr.DeleteFile(mgr.FindFileByName(strFile)))
         listSeen.AddRange(Menu("mnuFileUploadAllFiles_Click"))
         Assert.True("Deleted" = ServerValue("SELECT Status FROM VeltaLiaFiles WHERE FileId = ?", strFileId), String.Join(" | ", listSeen))
+        Return strFileId
+    End Function
 
+    ''' <summary>View → Recycle Bin, its first deleted file selected and the bin handed to act; the windows seen.</summary>
+    Private Function InRecycleBin(act As Action(Of Form, ListView)) As List(Of String)
+        Return Try_(Sub()
+                        CallHandler("mnuViewRecycledItems_Click")
+                        SelectNode(Nothing)
+                    End Sub,
+                    Function(f)
+                        If Not TypeOf f Is frmRecycleBin Then Return False
+                        Dim lv As ListView = Field(Of ListView)(f, "lvDeletedFiles")
+                        If lv.Items.Count > 0 Then lv.Items(0).Selected = True
+                        act(f, lv)
+                        Return True
+                    End Function)
+    End Function
+
+    <Fact>
+    Public Sub RecycleBin_ADeletedFileIsListedOpenedAndUndeleted()
+        Dim strFileId As String = DeletedServerFile("Try26 Recycle File " & Now.Ticks, "old26.txt")
         Dim listDeleted As New List(Of String)
-        listSeen.AddRange(Try_(Sub()
-                                   CallHandler("mnuViewRecycledItems_Click")
-                                   SelectNode(Nothing)
-                               End Sub,
-                               Function(f)
-                                   If Not TypeOf f Is frmRecycleBin Then Return False
-                                   Dim lv As ListView = Field(Of ListView)(f, "lvDeletedFiles")
-                                   listDeleted.AddRange(lv.Items.Cast(Of ListViewItem).Select(Function(li) li.Text))
-                                   If lv.Items.Count > 0 Then lv.Items(0).Selected = True
-                                   Raise(f, "Open_Click")
-                                   Raise(f, "UndeleteFile_Click")
-                                   Return True
-                               End Function))
-        Assert.True(listDeleted.SequenceEqual({"old26.txt"}), String.Join(" | ", listSeen))
+        Dim listSeen As List(Of String) = InRecycleBin(Sub(f, lv)
+                                                           listDeleted.AddRange(lv.Items.Cast(Of ListViewItem).Select(Function(li) li.Text & "|" & li.SubItems(5).Text))
+                                                           Raise(f, "Open_Click")
+                                                           Raise(f, "UndeleteFile_Click")
+                                                       End Sub)
+        Assert.True(listDeleted.SequenceEqual({"old26.txt|" & VeltaLiaGlobals.Current.CurrentUser.GetDisplayName()}), String.Join(" | ", listSeen.Concat(listDeleted)))
         Dim strOpened As String = Directory.GetFiles(VeltaLiaGlobals.Current.CurrentProject.FileManager.GetTempFolder(True, True), "old26 {" & strFileId & "_*}.txt").Select(Function(p) File.ReadAllText(p)).FirstOrDefault()
         Assert.Equal("deleted once", strOpened)
         Assert.True("Normal" = ServerValue("SELECT Status FROM VeltaLiaFiles WHERE FileId = ?", strFileId), String.Join(" | ", listSeen))
+        RestoredAndDownloaded(strFileId, "old26.txt", listSeen)
+    End Sub
+
+    ''' <summary>A restored file is back on the server where its node's files are read from, and so downloaded again.</summary>
+    Private Sub RestoredAndDownloaded(strFileId As String, strFile As String, listSeen As List(Of String))
+        Assert.Equal("deleted once", File.ReadAllText(Aldenor.Qt.Server.VeltaLiaServerSynch.GetFilePath(CInt(strFileId))))
+        listSeen.AddRange(Menu("mnuFileDownloadAllFiles_Click"))
+        Assert.True(File.Exists(RootFolder() & strFile), String.Join(" | ", listSeen))
+    End Sub
+
+    <Fact>
+    Public Sub RecycleBin_APermanentlyDeletedFileLeavesNoServerCopy()
+        Dim strFileId As String = DeletedServerFile("Try35 Purge File " & Now.Ticks, "gone35.txt")
+        Dim strFolder As String = Aldenor.Qt.Server.VeltaLiaServerSynch.GetNodeFolder(1, CInt(ServerValue("SELECT ProjectId FROM VeltaLiaFiles WHERE FileId = ?", strFileId)))
+        Assert.NotEmpty(Directory.GetFileSystemEntries(strFolder, "gone35.txt*"))
+        Dim listSeen As List(Of String) = InRecycleBin(Sub(f, lv) Raise(f, "PurgeFile_Click"))
+        Assert.True("0" = ServerValue("SELECT COUNT(*) FROM VeltaLiaFiles WHERE FileId = ?", strFileId), String.Join(" | ", listSeen))
+        Assert.Empty(Directory.GetFileSystemEntries(strFolder, "gone35.txt*"))
+    End Sub
+    ''' <summary>The root's first folder deleted in the project tree (it goes to the Recycle Bin).</summary>
+    Private Function DeleteFirstFolder() As List(Of String)
+        Return Try_(Sub()
+                        SelectNode(ProjectTree().Nodes(0).Nodes(0))
+                        Field(Of Aldenor.Qt.UI.Tree.VeltaLiaProjectTreeViewManager)(S.Studio, "mvarProjectViewManager").tvManagedTree_KeyPressed(ProjectTree(), New KeyEventArgs(Keys.Delete))
+                    End Sub)
+    End Function
+
+    <Fact>
+    Public Sub RecycleBin_ADeletedFileOfADeletedFolderIsRestoredToTheRoot()
+        Dim strFileId As String = DeletedServerFile("Try35 Restore Root " & Now.Ticks, "moved35.txt", True)
+        Dim listSeen As List(Of String) = DeleteFirstFolder()
+        listSeen.AddRange(InRecycleBin(Sub(f, lv) Raise(f, "UndeleteFile_Click")))
+        Assert.True("1 Normal" = ServerValue("SELECT CONCAT(NodeId, ' ', Status) FROM VeltaLiaFiles WHERE FileId = ?", strFileId), String.Join(" | ", listSeen))
+        RestoredAndDownloaded(strFileId, "moved35.txt", listSeen)
     End Sub
     <Fact>
     Public Sub ServerProject_APurgedFolderIsMarkedDeletedOnTheServer()
@@ -172,21 +215,12 @@ Partial Public Class StudioProjectTests
         Assert.True("Normal" = ServerValue("SELECT Status FROM VeltaLiaGraphNodes WHERE ProjectId = ? AND QTNID = ?", intId, intFolder), String.Join(" | ", listSeen))
 
         graph = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph
-        listSeen.AddRange(Try_(Sub()
-                                   SelectNode(ProjectTree().Nodes(0).Nodes(0))
-                                   Field(Of Aldenor.Qt.UI.Tree.VeltaLiaProjectTreeViewManager)(S.Studio, "mvarProjectViewManager").tvManagedTree_KeyPressed(ProjectTree(), New KeyEventArgs(Keys.Delete))
-                               End Sub))
-        listSeen.AddRange(Try_(Sub()
-                                   CallHandler("mnuViewRecycledItems_Click")
-                                   SelectNode(Nothing)
-                               End Sub,
-                               Function(f)
-                                   If Not TypeOf f Is frmRecycleBin Then Return False
-                                   Field(Of TabControl)(f, "tcDeletedItems").SelectedTab = Field(Of TabPage)(f, "tpDeletedFolders")
-                                   Click(f, "btnSelect")
-                                   Click(f, "btnDelete")
-                                   Return True
-                               End Function))
+        listSeen.AddRange(DeleteFirstFolder())
+        listSeen.AddRange(InRecycleBin(Sub(f, lv)
+                                           Field(Of TabControl)(f, "tcDeletedItems").SelectedTab = Field(Of TabPage)(f, "tpDeletedFolders")
+                                           Click(f, "btnSelect")
+                                           Click(f, "btnDelete")
+                                       End Sub))
         listSeen.AddRange(Menu("mnuFileUploadAllFiles_Click"))
         Assert.True("Deleted" = ServerValue("SELECT Status FROM VeltaLiaGraphNodes WHERE ProjectId = ? AND QTNID = ?", intId, intFolder), String.Join(" | ", listSeen))
     End Sub

@@ -220,11 +220,11 @@ Public Class VeltaLiaServerFileNode
     ''' Reference to the last user to update the server-side version of this file
     ''' </summary>
     ''' <remarks></remarks>
-    Private mvarUpdatedBy As VeltaLiaDxGuid
-    Public ReadOnly Property UpdatedBy() As VeltaLiaDxGuid
+    Private mvarUpdatedBy As VeltaLiaDxInteger
+    Public ReadOnly Property UpdatedBy() As VeltaLiaDxInteger
         Get
             If mvarUpdatedBy Is Nothing Then
-                mvarUpdatedBy = New VeltaLiaDxGuid
+                mvarUpdatedBy = New VeltaLiaDxInteger
             End If
             UpdatedBy = mvarUpdatedBy
         End Get

@@ -14,22 +14,38 @@ Namespace Node.ServerFiles
             End Get
         End Property
 
-        ''' <summary>Removes a deleted file for good: its server copy and its record.</summary>
+        ''' <summary>Removes a deleted file for good: its server copies (its versioned folder too) and its record.</summary>
         Public Function PurgeDeletedFile() As String
             Dim strError As String = String.Empty
             Dim strPath As String = GetFilePath(strError)
             If strError <> String.Empty Then Return strError
             If SwFile.FileExists(strPath) Then SwFile.FileDelete(strPath)
+            strError = SwDirectory.DirectoryDelete(GetVersionFolder(), True)
+            If strError <> String.Empty Then Return strError
             Return VeltaLiaStudioSql.ExecuteNonQuery(VeltaLiaDatabase.GetConnection, "DELETE FROM VeltaLiaFiles WHERE FileId = ?", FileId.Value)
         End Function
 
         Public Function RestoreDeletedFile() As String
+            Dim strError As String = RestoreServerFile(ParentNodeId.Value)
+            If strError <> String.Empty Then Return strError
             Return VeltaLiaStudioSql.ExecuteNonQuery(VeltaLiaDatabase.GetConnection, "UPDATE VeltaLiaFiles SET Status = ? WHERE FileId = ?", VeltaLiaServerFileStatus.Normal.ToString(), FileId.Value)
         End Function
 
         ''' <summary>Restores a deleted file into another folder (used when its own folder is gone).</summary>
         Public Function RestoreDeletedFileToNode(qtNode As VeltaLiaGraphNode) As String
+            Dim strError As String = RestoreServerFile(qtNode.Qtnid.Value)
+            If strError <> String.Empty Then Return strError
             Return VeltaLiaStudioSql.ExecuteNonQuery(VeltaLiaDatabase.GetConnection, "UPDATE VeltaLiaFiles SET Status = ?, NodeId = ? WHERE FileId = ?", VeltaLiaServerFileStatus.Normal.ToString(), qtNode.Qtnid.Value, FileId.Value)
+        End Function
+
+        ''' <summary>Moves the copy that the delete put in the versioned folder back into the node's server folder.</summary>
+        Private Function RestoreServerFile(intNodeId As Integer) As String
+            Dim strError As String = String.Empty
+            Dim strFolder As String = VeltaLiaServerSynch.GetNodeFolder(intNodeId, ProjectId.Value, True, True, strError)
+            If strError <> String.Empty Then Return strError
+            Dim strVersionFile As String = GetVersionFileFP(VersionNumber.Value)
+            If Not SwFile.FileExists(strVersionFile) Then Return String.Empty
+            Return SwFile.FileMove(strVersionFile, strFolder & FileName.Value)
         End Function
 
     End Class

@@ -110,18 +110,6 @@ Partial Public Class VeltaLiaUserNode
     End Property
 End Class
 
-Partial Public Class VeltaLiaUserList
-    ''' <summary>
-    ''' A user whose id is held in a guid (the id in its first four bytes, the rest zero), as a record that keeps who
-    ''' changed it by a guid does; any other guid matches no user.
-    ''' </summary>
-    Public Function FindByUserId(ByVal guidUser As Guid) As VeltaLiaUserNode
-        Dim bytes() As Byte = guidUser.ToByteArray()
-        If guidUser = Guid.Empty OrElse bytes.Skip(4).Any(Function(b) b <> 0) Then Return Nothing
-        Return FindByUserId(BitConverter.ToInt32(bytes, 0))
-    End Function
-End Class
-
 Namespace UI.PropertyTabs
     Partial Public Class VeltaLiaPropertyTabManager
         ''' <summary>Raised when SetCurrentNode has shown another node.</summary>
