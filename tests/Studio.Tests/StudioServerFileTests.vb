@@ -130,7 +130,7 @@ Partial Public Class StudioProjectTests
     ''' <summary>A file uploaded to a new server project (into a folder of its root), deleted as the Files tab deletes it and uploaded again; its file id.</summary>
     Private Function DeletedServerFile(strName As String, strFile As String, Optional boolInAFolder As Boolean = False) As String
         Dim intId As Integer = NewServerProject(strName)
-        If boolInAFolder Then AddNodeToRoot()
+        If boolInAFolder Then AddFolderToRoot()
         Dim mgr As Aldenor.Qt.Node.Files.VeltaLiaFileManager = If(boolInAFolder, VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject.GetChildNodes().Single(), VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject).FileManager
         File.WriteAllText(mgr.GetNodeFolderPath(True) & strFile, "deleted once")
         Menu("mnuFileUploadAllFiles_Click")
@@ -208,7 +208,7 @@ Partial Public Class StudioProjectTests
     Public Sub ServerProject_APurgedFolderIsMarkedDeletedOnTheServer()
         Dim strName As String = "Try26 Purge " & Now.Ticks
         Dim intId As Integer = NewServerProject(strName)
-        Dim listSeen As List(Of String) = AddNodeToRoot()
+        Dim listSeen As List(Of String) = AddFolderToRoot()
         Dim graph As VeltaLiaProjectGraph = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph
         Dim intFolder As Integer = graph.RootProject.GetChildNodes().Single().QTNID.Value
         listSeen.AddRange(Menu("mnuFileUploadAllFiles_Click"))
