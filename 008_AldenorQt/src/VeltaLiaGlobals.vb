@@ -160,9 +160,10 @@ Public Class VeltaLiaGlobals
     End Sub
 
     Public Sub SetShowTreeToolTips()
-        If Me.IStudioForm IsNot Nothing AndAlso Me.IStudioForm.NetworkTreeView IsNot Nothing Then
-            Me.IStudioForm.NetworkTreeView.ShowNodeToolTips = Not Me.IniFile.ReadBoolean("Application", "HideTreeToolTips", False)
-        End If
+        If Me.IStudioForm Is Nothing Then Exit Sub
+        For Each tv As TreeView In {Me.IStudioForm.NetworkTreeView, Me.IStudioForm.ProjectTreeView}
+            If tv IsNot Nothing Then tv.ShowNodeToolTips = Not Me.IniFile.ReadBoolean("Application", "HideTreeToolTips", False)
+        Next
     End Sub
 
     Private mvarFileSystemImageList As FileSystemImageList

@@ -39,6 +39,8 @@ Public Class StudioAdminDialogTests
     Public Sub Job1_AccountManagerLocal_AddsAndEditsAUserRow_AndTheEveryoneGroupHoldsIt()
         Dim intAccount As Integer = VeltaLiaGlobals.Current.CurrentCustomerAccountNumber
         VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaUsers WHERE LastName = ?", "Issue19")
+        ' A user's name with its flags as read back: IsActive, IsAccountManager, IsITAdmin, IsPermissionsAdmin.
+        Dim fnUser = Function(u As VeltaLiaUserNode) u.FirstName.Value & " " & u.LastName.Value & " " & u.IsActive.Value & u.IsAccountManager.Value & u.IsITAdmin.Value & u.IsPermissionsAdmin.Value
         Dim listNames As List(Of String) = S.OnUi(Function()
                                                       Dim edit As New VeltaLiaFormUserEdit
                                                       edit.Initialize(intAccount, Nothing, Nothing)
@@ -46,20 +48,26 @@ Public Class StudioAdminDialogTests
                                                       Ctl(Of TextBox)(edit, "txtLastName").Text = "Issue19"
                                                       Ctl(Of TextBox)(edit, "txtEmail").Text = "ada.issue19@example.com"
                                                       Ctl(Of TextBox)(edit, "txtPassword").Text = "Secret19x"
+                                                      Ctl(Of CheckBox)(edit, "chkITAdmin").Checked = True
                                                       edit.Show()
                                                       Ctl(Of Button)(edit, "btnOK").PerformClick()
                                                       Assert.False(edit.Visible)
                                                       Dim form As New VeltaLiaFormAccountManager
                                                       Assert.Equal(String.Empty, form.Initialize(Db, Db, intAccount, VeltaLiaFormAccountManager.AccountEditMode.Local))
+                                                      Dim user As VeltaLiaUserNode = form.Users.Single(Function(u) u.LastName.Value = "Issue19")
+                                                      Dim strAdded As String = fnUser(user)
                                                       edit = New VeltaLiaFormUserEdit
-                                                      edit.Initialize(intAccount, form.Users.Single(Function(u) u.LastName.Value = "Issue19"), Nothing, Nothing)
+                                                      edit.Initialize(intAccount, user, Nothing, Nothing)
                                                       Ctl(Of TextBox)(edit, "txtFirstName").Text = "Grace"
+                                                      Ctl(Of CheckBox)(edit, "chkITAdmin").Checked = False
+                                                      Ctl(Of CheckBox)(edit, "chkAccountManager").Checked = True
                                                       edit.Show()
                                                       Ctl(Of Button)(edit, "btnOK").PerformClick()
                                                       Assert.Equal(String.Empty, form.Initialize(Db, Db, intAccount, VeltaLiaFormAccountManager.AccountEditMode.Local))
-                                                      Return form.Users.Select(Function(u) u.FirstName.Value & " " & u.LastName.Value).ToList
+                                                      Return form.Users.Select(fnUser).Concat({strAdded}).ToList
                                                   End Function)
-        Assert.Contains("Grace Issue19", listNames)
+        Assert.Contains("Ada Issue19 TrueFalseTrueFalse", listNames)
+        Assert.Contains("Grace Issue19 TrueTrueFalseFalse", listNames)
         Assert.Equal("Secret19x", Scalar("SELECT Password FROM VeltaLiaUsers WHERE LastName = ?", "Issue19"))
 
         VeltaLiaUserManager.ResynchEveryoneGroup()

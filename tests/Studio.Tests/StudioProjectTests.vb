@@ -138,15 +138,18 @@ Public Class StudioProjectTests
     <Fact>
     Public Sub TwoStudios_TheOtherStudioProcessIsFound_AndAnswersWhichProjectIsOpen()
         Dim strExe As String = Path.Combine(Path.GetDirectoryName(GetType(frmStudio).Assembly.Location), "Aldenor Studio.exe")
-        Dim psi As New ProcessStartInfo("mono", """" & strExe & """") With {.UseShellExecute = False, .WorkingDirectory = Path.GetDirectoryName(strExe)}
+        ' Started through a wrapper (timeout), as a start script may: the Studio it runs is listed, the wrapper not.
+        Dim psi As New ProcessStartInfo("timeout", "60 mono """ & strExe & """") With {.UseShellExecute = False, .WorkingDirectory = Path.GetDirectoryName(strExe)}
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
         Dim other As Process = Process.Start(psi)
         Try
             Threading.Thread.Sleep(3000)
-            Assert.Contains(other.Id, Aldenor.Qt.Ipc.VeltaLiaIpc.GetStudioProcesses().Select(Function(p) p.Id))
-            Assert.DoesNotContain(Process.GetCurrentProcess().Id, Aldenor.Qt.Ipc.VeltaLiaIpc.GetStudioProcesses().Select(Function(p) p.Id))
+            Dim listIds As List(Of Integer) = Aldenor.Qt.Ipc.VeltaLiaIpc.GetStudioProcesses().Select(Function(p) p.Id).ToList
+            Assert.Single(listIds.Where(Function(id) File.ReadAllLines("/proc/" & id & "/status").Contains("PPid:" & vbTab & other.Id)))
+            Assert.DoesNotContain(other.Id, listIds)
+            Assert.DoesNotContain(Process.GetCurrentProcess().Id, listIds)
         Finally
-            other.Kill()
+            Process.Start("kill", CStr(other.Id)).WaitForExit()
         End Try
 
         ' The question the Open Project list asks each other Studio, answered by this one's IPC service.
@@ -418,10 +421,10 @@ Public Class StudioProjectTests
                            End Sub
         fnSetOptions(False, True)
         Assert.False(VeltaLiaGlobals.Current.ShowOpenProjectList)
-        Assert.False(S.OnUi(Function() S.Studio.NetworkTreeView.ShowNodeToolTips))
+        Assert.False(S.OnUi(Function() S.Studio.NetworkTreeView.ShowNodeToolTips OrElse S.Studio.ProjectTreeView.ShowNodeToolTips))
         fnSetOptions(True, False)
         Assert.True(VeltaLiaGlobals.Current.ShowOpenProjectList)
-        Assert.True(S.OnUi(Function() S.Studio.NetworkTreeView.ShowNodeToolTips))
+        Assert.True(S.OnUi(Function() S.Studio.NetworkTreeView.ShowNodeToolTips AndAlso S.Studio.ProjectTreeView.ShowNodeToolTips))
     End Sub
 
     <Fact>

@@ -5,7 +5,8 @@ Imports Xunit
 
 ''' <summary>
 ''' The Open Project list's Upload All (issue 26) from the started Studio: a server project opened since its last upload
-''' is marked and uploaded (the new version read back from the server rows and folder), one uploaded since is not.
+''' is marked and uploaded without a question (the new version read back from the server rows and folder), one uploaded
+''' since is not, and one whose file changed on the server too is skipped as one with conflicts (issue 29).
 ''' </summary>
 Partial Public Class StudioProjectTests
 
@@ -22,19 +23,24 @@ Partial Public Class StudioProjectTests
     End Sub
 
     <Fact>
-    Public Sub OpenProjectList_UploadAllUploadsOnlyTheProjectOpenedSinceItsLastUpload()
+    Public Sub OpenProjectList_UploadAllUploadsOnlyTheProjectOpenedSinceItsLastUpload_AndSkipsOneWithConflicts()
         Dim strTag As String = "Try26 UpAll " & Now.Ticks
         NewServerProject(strTag & " same")
         Try_(Sub() S.Studio.CloseProject(True))
-        Dim intId As Integer = NewServerProject(strTag & " changed")
-        File.WriteAllText(RootFolder() & "all26.txt", "first")
-        Menu("mnuFileUploadAllFiles_Click")
-        CloseWithoutUpload()
-        Threading.Thread.Sleep(2100)
-        OnServerList(strTag & " changed", Sub(f) Raise(f, "lvlvServerProjects_DoubleClick"))
-        File.WriteAllText(RootFolder() & "all26.txt", "second")
-        File.SetLastWriteTime(RootFolder() & "all26.txt", Now.AddMinutes(1))
-        CloseWithoutUpload()
+        For Each strKind As String In {" changed", " conflict"}
+            Dim intId As Integer = NewServerProject(strTag & strKind)
+            File.WriteAllText(RootFolder() & "all26.txt", "first")
+            Menu("mnuFileUploadAllFiles_Click")
+            CloseWithoutUpload()
+            ' The conflict project's file is uploaded meanwhile from elsewhere (a newer server stamp).
+            If strKind = " conflict" Then ServerValue("UPDATE VeltaLiaFiles SET LastUpdated = TIMESTAMPADD(MINUTE, 1, LastUpdated) WHERE ProjectId = ?", intId)
+            Threading.Thread.Sleep(2100)
+            OnServerList(strTag & strKind, Sub(f) Raise(f, "lvlvServerProjects_DoubleClick"))
+            Menu("mnuFileRefreshIndexes_Click")
+            File.WriteAllText(RootFolder() & "all26.txt", "second")
+            File.SetLastWriteTime(RootFolder() & "all26.txt", Now.AddMinutes(1))
+            CloseWithoutUpload()
+        Next
 
         Dim listUploaded As New List(Of String)
         Dim listSeen As List(Of String) = Try_(Sub() Main().ShowOpenProjectList(False),
@@ -46,10 +52,13 @@ Partial Public Class StudioProjectTests
                                                    Raise(f, "btnUploadAll_Click")
                                                    Return False
                                                End Function)
-        Assert.Equal({strTag & " changed:True", strTag & " same:False", "button:True"}, listUploaded)
-        Assert.Contains("MessageBoxForm:Files from 1 project uploaded successfully.", listSeen)
-        Dim strFileId As String = ServerValue("SELECT FileId FROM VeltaLiaFiles WHERE ProjectId = ? AND FileName = 'all26.txt'", intId)
-        Assert.Equal("2", ServerValue("SELECT VersionNumber FROM VeltaLiaFiles WHERE FileId = ?", strFileId))
-        Assert.Equal("second", File.ReadAllText(Aldenor.Qt.Server.VeltaLiaServerSynch.GetFilePath(CInt(strFileId))))
+        Assert.Equal({strTag & " changed:True", strTag & " conflict:True", strTag & " same:False", "button:True"}, listUploaded)
+        ' Nothing asked; the project with conflicts is left to upload alone.
+        Assert.DoesNotContain("VeltaLiaMessageCollectionViewer", listSeen, StringComparer.Ordinal)
+        Assert.Contains("MessageBoxForm:Files from 1 project uploaded successfully." & vbCrLf & "You will need to upload 1 project individually to review potential conflicts.", listSeen)
+        Dim fnFile = Function(strKind As String) ServerValue("SELECT FileId FROM VeltaLiaFiles f INNER JOIN VeltaLiaProjects p ON p.ProjectId = f.ProjectId WHERE p.ProjectName = ? AND f.FileName = 'all26.txt'", strTag & strKind)
+        Assert.Equal("2", ServerValue("SELECT VersionNumber FROM VeltaLiaFiles WHERE FileId = ?", fnFile(" changed")))
+        Assert.Equal("second", File.ReadAllText(Aldenor.Qt.Server.VeltaLiaServerSynch.GetFilePath(CInt(fnFile(" changed")))))
+        Assert.Equal("first", File.ReadAllText(Aldenor.Qt.Server.VeltaLiaServerSynch.GetFilePath(CInt(fnFile(" conflict")))))
     End Sub
 End Class

@@ -7,19 +7,22 @@ Namespace Ipc
         Public Shared Function GetStudioProcesses() As List(Of Process)
             Dim current As Process = Process.GetCurrentProcess
             Dim list As New List(Of Process)
-            ' Under Mono every program runs as mono/mono-sgen: a Studio is told by its exe on the command line.
+            ' Under Mono every program runs as mono/mono-sgen: a Studio is this runtime's process whose first argument past
+            ' the runtime's options is the Studio's exe (not a wrapper that starts it: xvfb-run's shell, timeout).
             Dim strExe As String = System.IO.Path.GetFileName(If(VeltaLiaGlobals.Current.StudioForm Is Nothing, Reflection.Assembly.GetEntryAssembly(), VeltaLiaGlobals.Current.StudioForm.GetType().Assembly).Location)
             For Each p As Process In If(Type.GetType("Mono.Runtime") Is Nothing, Process.GetProcessesByName(current.ProcessName), Process.GetProcesses())
                 If p.Id = current.Id Then Continue For
-                If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso Not IsStudioCommandLine(p.Id, strExe) Then Continue For
+                If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso Not IsStudioCommandLine(p, strExe) Then Continue For
                 list.Add(p)
             Next
             Return list
         End Function
 
-        Private Shared Function IsStudioCommandLine(intProcessId As Integer, strExe As String) As Boolean
+        Private Shared Function IsStudioCommandLine(p As Process, strExe As String) As Boolean
             Try
-                Return System.IO.File.ReadAllText("/proc/" & intProcessId & "/cmdline").Split(ChrW(0)).Any(Function(a) System.IO.Path.GetFileName(a).Equals(strExe, StringComparison.OrdinalIgnoreCase))
+                If p.MainModule.FileName <> Process.GetCurrentProcess.MainModule.FileName Then Return False
+                Dim strArg As String = System.IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Split(ChrW(0)).Skip(1).FirstOrDefault(Function(a) Not a.StartsWith("-"))
+                Return strArg IsNot Nothing AndAlso System.IO.Path.GetFileName(strArg).Equals(strExe, StringComparison.OrdinalIgnoreCase)
             Catch ex As Exception
                 Return False
             End Try

@@ -70,7 +70,7 @@ Public Class VeltaLiaFormDsPartBrowse
         End Get
     End Property
 
-    ''' <summary>The sub table of the kind of part browsed; empty for all parts.</summary>
+    ''' <summary>The sub table of the kind of part browsed (several split by ","); empty for all parts.</summary>
     Protected Overridable Function GetSubTableName() As String
         Return String.Empty
     End Function
@@ -102,7 +102,7 @@ Public Class VeltaLiaFormDsPartBrowse
         If lstManufacturers.SelectedIndex > 0 Then strMfgID = mvarManufacturers.Rows(lstManufacturers.SelectedIndex - 1)("MfgID").ToString
         Dim strSubTable As String = GetSubTableName()
         Dim strSql As String = "SELECT qryParts.* FROM qryParts"
-        If strSubTable <> String.Empty Then strSql &= " WHERE EXISTS (SELECT * FROM [" & strSubTable & "] s WHERE s.MfgID = qryParts.MfgID AND s.MfgPartNumber = qryParts.MfgPartNumber)"
+        If strSubTable <> String.Empty Then strSql &= " WHERE (" & String.Join(" OR ", strSubTable.Split(","c).Select(Function(t) "EXISTS (SELECT * FROM [" & t & "] s WHERE s.MfgID = qryParts.MfgID AND s.MfgPartNumber = qryParts.MfgPartNumber)")) & ")"
         If strMfgID <> String.Empty Then strSql &= If(strSubTable <> String.Empty, " AND", " WHERE") & " qryParts.MfgID = ?"
         strSql &= " ORDER BY qryParts.MfgPartNumber"
         Dim dt As DataTable = If(strMfgID <> String.Empty, VeltaLiaStudioSql.ExecuteDataTable(mvarConnection, strSql, strError, strMfgID), VeltaLiaStudioSql.ExecuteDataTable(mvarConnection, strSql, strError))
@@ -144,7 +144,8 @@ Public Class VeltaLiaFormDsPartFindValve2
     Inherits VeltaLiaFormDsPartBrowse
 
     Protected Overrides Function GetSubTableName() As String
-        Return "Parts_ValveBodies"
+        ' Valve bodies and assemblies, as qryParts_ValveMfgIDs lists their makers.
+        Return "Parts_ValveBodies,Parts_ValveAssemblies"
     End Function
 
     Public Overrides Function GetManufacturerListboxQuery() As String

@@ -486,7 +486,7 @@ Namespace Node.Projects
         ''' An abort at any stage ends with the cancel text returned, even when no other error
         ''' occurred.
         ''' </summary>
-        Public Shared Function UploadChangesToServer(ByVal qtProject As VeltaLiaProject, Optional ByVal boolShowProgress As Boolean = True, Optional ByVal boolInteractive As Boolean = True) As String
+        Public Shared Function UploadChangesToServer(ByVal qtProject As VeltaLiaProject, Optional ByVal boolShowProgress As Boolean = True, Optional ByVal boolInteractive As Boolean = True, Optional ByVal boolSilent As Boolean = False) As String
             'Variables
             Dim strError As String = String.Empty
 
@@ -526,7 +526,10 @@ Namespace Node.Projects
                     If boolInteractive Then
                         ' A zero upload size skips the confirmation dialog, and the empty list is
                         ' then handled by UploadNodeDataToServer.
-                        If lngUploadSize <> 0 Then
+                        ' A silent upload asks nothing: a project with conflicts is skipped.
+                        If boolSilent Then
+                            If messages.ErrorCount + messages.WarningCount > 0 Then strError = "Skipped"
+                        ElseIf lngUploadSize <> 0 Then
                             Dim viewer As New VeltaLiaMessageCollectionViewer()
                             viewer(Global.Aldenor.Types.SwMessageType.swInformation) = "The total upload size is " & strFormattedUploadSize
                             viewer(Global.Aldenor.Types.SwMessageType.swError) = "The total upload size is " & strFormattedUploadSize & " with conflicts"

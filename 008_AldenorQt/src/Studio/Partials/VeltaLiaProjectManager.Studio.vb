@@ -9,7 +9,7 @@ Namespace Node.Projects
         End Function
 
         Public Shared Function UploadChangesToServer(qtProject As VeltaLiaProject, boolShowProgress As Boolean, boolInteractive As Boolean, boolSilent As Boolean, progress As Object) As String
-            Return UploadChangesToServer(qtProject, boolShowProgress, boolInteractive)
+            Return UploadChangesToServer(qtProject, boolShowProgress, boolInteractive, boolSilent)
         End Function
 
         Public Shared Function UpdateNodeDataIndexes(qtProject As VeltaLiaProject, listNodes As VeltaLiaGraphNodeList, boolShowProgress As Boolean, boolFirstTime As Boolean, boolRecursive As Boolean) As String

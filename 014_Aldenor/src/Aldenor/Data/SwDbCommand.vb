@@ -196,7 +196,7 @@ Namespace Aldenor.Data
         Else
           listStatements = SplitSql(ConvertSql(strSql, flags))
           If listStatements.Count = 0 Then Return Nothing
-          If (flags And SqlSyntaxFlags.ConvertSqlServerToMariaDb) <> 0 Then listStatements = listStatements.Select(Function(st) WithOmittedArguments(cmd, st)).ToList
+          If (flags And SqlSyntaxFlags.ConvertSqlServerToMariaDb) <> 0 Then listStatements = listStatements.Select(Function(st) WithBitLiterals(cmd, WithOmittedArguments(cmd, st))).ToList
         End If
         For intIndex As Integer = 0 To listStatements.Count - 2
           cmd.CommandText = listStatements(intIndex)
@@ -233,6 +233,57 @@ Namespace Aldenor.Data
         If intArgs >= intParams Then Return strStatement
         Return "CALL " & m.Groups(1).Value & "(" & m.Groups(2).Value & If(intArgs = 0, "", ", ") & String.Join(", ", Enumerable.Repeat("NULL", intParams - intArgs)) & ")"
       End Using
+    End Function
+
+    ''' <summary>
+    ''' SQL Server stores the literal 'True' or 'False' in a BIT column as 1 or 0, and compares a BIT column with it so; MariaDB
+    ''' takes a string's bytes for a BIT (so 'False' is 1) and compares it as a number (0). Such a literal inserted into, set
+    ''' into or compared with a BIT column of the database becomes TRUE or FALSE.
+    ''' </summary>
+    Private Shared Function WithBitLiterals(cmd As DbCommand, strStatement As String) As String
+      Const O As RegexOptions = RegexOptions.IgnoreCase Or RegexOptions.Singleline
+      If Not Regex.IsMatch(strStatement, "'(true|false)'", O) Then Return strStatement
+      Dim setBits As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+      Using cmdBits As DbCommand = cmd.Connection.CreateCommand()
+        cmdBits.Transaction = cmd.Transaction
+        cmdBits.CommandText = "SELECT COLUMN_NAME FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = DATABASE() AND DATA_TYPE = 'bit'"
+        Using rdr As DbDataReader = cmdBits.ExecuteReader()
+          While rdr.Read()
+            setBits.Add(rdr.GetString(0))
+          End While
+        End Using
+      End Using
+      Dim listParts As New List(Of String)
+      Dim s As String = Protect(strStatement, listParts, False)
+      ' A column (name or [name] placeholder) and a literal's placeholder number: the literal, as TRUE/FALSE for a BIT column.
+      Dim fnValue = Function(strColumn As String, strLit As String) As String
+                      Dim m As Match = Regex.Match(strColumn.Trim, "^\x03(\d+)\x04$")
+                      Dim strName As String = If(m.Success, listParts(CInt(m.Groups(1).Value)).Trim("["c, "]"c), strColumn.Trim)
+                      Dim strValue As String = listParts(CInt(strLit))
+                      If setBits.Contains(strName) AndAlso Regex.IsMatch(strValue, "^'(true|false)'$", O) Then Return strValue.Trim("'"c).ToUpper
+                      Return LitOpen & strLit & LitClose
+                    End Function
+      Dim mIns As Match = Regex.Match(s, "^(\s*INSERT\s+INTO\s+\S+\s*\(([^()]*)\)\s*VALUES\s*\()(.*)\)\s*$", O)
+      If mIns.Success Then
+        ' The values at the top level of the list, each beside its column.
+        Dim arrColumns() As String = mIns.Groups(2).Value.Split(","c)
+        Dim strValues As String = mIns.Groups(3).Value
+        Dim listValues As New List(Of String)
+        Dim intDepth As Integer = 0, intStart As Integer = 0
+        For i As Integer = 0 To strValues.Length
+          If i = strValues.Length OrElse (strValues(i) = ","c AndAlso intDepth = 0) Then
+            listValues.Add(strValues.Substring(intStart, i - intStart))
+            intStart = i + 1
+          ElseIf strValues(i) = "("c Then
+            intDepth += 1
+          ElseIf strValues(i) = ")"c Then
+            intDepth -= 1
+          End If
+        Next
+        If listValues.Count = arrColumns.Length Then s = mIns.Groups(1).Value & String.Join(",", listValues.Select(Function(v, i) Regex.Replace(v, "^(\s*)\x01(\d+)\x02(?=\s*$)", Function(mv) mv.Groups(1).Value & fnValue(arrColumns(i), mv.Groups(2).Value)))) & ")"
+      End If
+      s = Regex.Replace(s, "(\w+|\x03\d+\x04)(\s*(?:=|<>|!=)\s*)\x01(\d+)\x02", Function(m) m.Groups(1).Value & m.Groups(2).Value & fnValue(m.Groups(1).Value, m.Groups(3).Value))
+      Return Regex.Replace(s, "[\x01\x03](\d+)[\x02\x04]", Function(m) listParts(CInt(m.Groups(1).Value)))
     End Function
 
     ''' <summary>
