@@ -131,10 +131,12 @@ Partial Public Class StudioProjectTests
     Private Function DeletedServerFile(strName As String, strFile As String, Optional boolInAFolder As Boolean = False) As String
         Dim intId As Integer = NewServerProject(strName)
         If boolInAFolder Then AddFolderToRoot()
-        Dim mgr As Aldenor.Qt.Node.Files.VeltaLiaFileManager = If(boolInAFolder, VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject.GetChildNodes().Single(), VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject).FileManager
-        File.WriteAllText(mgr.GetNodeFolderPath(True) & strFile, "deleted once")
+        ' The upload reloads the project: its file manager is taken again after it.
+        Dim fnMgr = Function() If(boolInAFolder, VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject.GetChildNodes().Single(), VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject).FileManager
+        File.WriteAllText(fnMgr().GetNodeFolderPath(True) & strFile, "deleted once")
         Menu("mnuFileUploadAllFiles_Click")
         Dim strFileId As String = ServerValue("SELECT FileId FROM VeltaLiaFiles WHERE ProjectId = ? AND FileName = ?", intId, strFile)
+        Dim mgr As Aldenor.Qt.Node.Files.VeltaLiaFileManager = fnMgr()
         Dim listSeen As List(Of String) = Try_(Sub() mgr.DeleteFile(mgr.FindFileByName(strFile)))
         listSeen.AddRange(Menu("mnuFileUploadAllFiles_Click"))
         Assert.True("Deleted" = ServerValue("SELECT Status FROM VeltaLiaFiles WHERE FileId = ?", strFileId), String.Join(" | ", listSeen))
