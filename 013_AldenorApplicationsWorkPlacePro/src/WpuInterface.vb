@@ -297,7 +297,7 @@ End Function
 
    Public Function LaunchReportGeneratorUtility(ByVal strWprFileName As String, ByVal boolAutoRun As Boolean, ByVal strEmailWebServiceUrl As String, ByVal strSmtpServer As String, ByVal intClaptonAccountNumber As Integer, ByVal strClaptonMachineCode As String, ByVal strTempDirectory As String) As String Implements IWpuInterface.LaunchReportGeneratorUtility
    Dim frmRgu As New frmReportGeneratorUtility
-      frmRgu.Initialize(strWprFileName, boolAutoRun, strEmailWebServiceUrl, strSmtpServer, intClaptonAccountNumber, strClaptonMachineCode, strTempDirectory, Me.ApplicationTitle)
+      LaunchReportGeneratorUtility = frmRgu.Initialize(strWprFileName, boolAutoRun, strEmailWebServiceUrl, strSmtpServer, intClaptonAccountNumber, strClaptonMachineCode, strTempDirectory, Me.ApplicationTitle)
       If boolAutoRun Then
          frmRgu.Dispose()
       Else
@@ -314,7 +314,7 @@ End Function
 
    Public Function LaunchBatchFileUtility(ByVal strWphFileName As String, ByVal boolAutoRun As Boolean, ByVal strApplicationExeFileName As String) As String Implements IWpuInterface.LaunchBatchFileUtility
    Dim frmBfu As New frmBatchFileUtility
-      frmBfu.Initialize(strWphFileName, boolAutoRun, strApplicationExeFileName, Me.ApplicationTitle)
+      LaunchBatchFileUtility = frmBfu.Initialize(strWphFileName, boolAutoRun, strApplicationExeFileName, Me.ApplicationTitle)
       If boolAutoRun Then
          frmBfu.Dispose()
       Else

@@ -44,6 +44,9 @@ Public Class CollectDataTests
         Dim strWpc As String = WriteWpc(Logs)
         File.WriteAllText(strWpc, File.ReadAllText(strWpc).Replace("nodes>", "nodez>"))
         Assert.Contains("'nodez'", New WpuInterface().LaunchDataCollectionUtility(AddressList("secret"), strWpc, True, "", "", 0, ""))
+        ' A report or batch file that its schema refuses (the .wpc is neither) is reported too.
+        Assert.StartsWith("Unable to load", New WpuInterface().LaunchReportGeneratorUtility(strWpc, True, "", "", 0, "", Path.GetTempPath()))
+        Assert.NotEqual("", New WpuInterface().LaunchBatchFileUtility(strWpc, True, "") & "")
     End Sub
 
     <Fact>
