@@ -260,16 +260,7 @@ Namespace Aldenor.Data
     Private Shared Function WithBitLiterals(cmd As DbCommand, strStatement As String) As String
       Const O As RegexOptions = RegexOptions.IgnoreCase Or RegexOptions.Singleline
       If Not Regex.IsMatch(strStatement, "'(true|false)'", O) Then Return strStatement
-      Dim setBits As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
-      Using cmdBits As DbCommand = cmd.Connection.CreateCommand()
-        cmdBits.Transaction = cmd.Transaction
-        cmdBits.CommandText = "SELECT COLUMN_NAME FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = DATABASE() AND DATA_TYPE = 'bit'"
-        Using rdr As DbDataReader = cmdBits.ExecuteReader()
-          While rdr.Read()
-            setBits.Add(rdr.GetString(0))
-          End While
-        End Using
-      End Using
+      Dim setBits As New HashSet(Of String)(Convert.ToString(SchemaValue(cmd, "SELECT GROUP_CONCAT(DISTINCT COLUMN_NAME) FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = DATABASE() AND DATA_TYPE = ?", "bit")).Split(","c), StringComparer.OrdinalIgnoreCase)
       Dim listParts As New List(Of String)
       Dim s As String = Protect(strStatement, listParts, False)
       ' A column (name or [name] placeholder) and a literal's placeholder number: the literal, as TRUE/FALSE for a BIT column.
