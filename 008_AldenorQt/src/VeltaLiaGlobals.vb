@@ -177,7 +177,17 @@ Public Class VeltaLiaGlobals
 
 #Region "State"
     Public Property CurrentProject As VeltaLiaProject
+    Private mvarCurrentUser As VeltaLiaUserNode
+    ''' <summary>The user logged in; each login loads the project permissions kept in the network configuration folder, which the project checks read.</summary>
     Public Property CurrentUser As VeltaLiaUserNode
+        Get
+            Return mvarCurrentUser
+        End Get
+        Set(value As VeltaLiaUserNode)
+            mvarCurrentUser = value
+            If value IsNot Nothing Then Me.IdentityProjectPermissions = VeltaLiaProjectPermissions.GetIdentityProjectPermissionsListFromDatabase("")
+        End Set
+    End Property
     Public Property UserList As VeltaLiaUserList
     Public Property GroupList As Object
     Public Property IdentityProjectPermissions As Object

@@ -24,7 +24,10 @@ Public Class StudioReportTests
         Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(conn, "INSERT INTO VeltaLiaProjects (ProjectName) VALUES (?)", "Signatures18"))
         Dim strError As String = ""
         Dim intProjectId As Integer = conn.ExecuteScalarInteger("SELECT MAX(ProjectId) FROM VeltaLiaProjects", strError)
-        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(conn, "INSERT INTO VeltaLiaSignatures (ProjectID, NodeID, SignUserID, SignDate, SignComment) VALUES (?, ?, ?, ?, ?)", intProjectId, 1, 1, Now, "Checked 18"))
+        ' Signed by a second user of the server and unsigned by the Studio's user: the report names both (issue 36).
+        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(conn, "INSERT INTO VeltaLiaUsers (FirstName, LastName, CustomerUserNumber) VALUES (?, ?, ?)", "Dana", "Signer36", 36))
+        Dim intSigner As Integer = conn.ExecuteScalarInteger("SELECT MAX(UserId) FROM VeltaLiaUsers", strError)
+        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(conn, "INSERT INTO VeltaLiaSignatures (ProjectID, NodeID, SignUserID, SignDate, SignComment, UnsignUserID) VALUES (?, ?, ?, ?, ?, ?)", intProjectId, 1, intSigner, Now, "Checked 18", 1))
         Dim strTemplate As String = VeltaLiaGlobals.Current.ReportsPath(True) & "Admin/Signatures.xls"
         Directory.CreateDirectory(Path.GetDirectoryName(strTemplate))
         File.Copy(Path.Combine(Path.GetDirectoryName(GetType(StudioReportTests).Assembly.Location), "Reports/Admin/Signatures.xls"), strTemplate, True)
@@ -34,11 +37,12 @@ Public Class StudioReportTests
         If Directory.Exists(strShown) Then Directory.Delete(strShown, True)
         Try
             Assert.DoesNotContain("MessageBoxForm", S.Click("mnuToolsReportsSignatures"))
-            Assert.Contains(Directory.GetFiles(strShown), Function(f) File.ReadAllText(f).Contains("V=""Checked 18"""))
+            Assert.Contains(Directory.GetFiles(strShown), Function(f) File.ReadAllText(f).Contains("V=""Checked 18""") AndAlso File.ReadAllText(f).Contains("V=""Dana Signer36""") AndAlso File.ReadAllText(f).Contains("V=""Studio User"""))
         Finally
             VeltaLiaGlobals.Current.CurrentProject = Nothing
             VeltaLiaStudioSql.ExecuteNonQuery(conn, "DELETE FROM VeltaLiaSignatures WHERE ProjectID = ?", intProjectId)
             VeltaLiaStudioSql.ExecuteNonQuery(conn, "DELETE FROM VeltaLiaProjects WHERE ProjectId = ?", intProjectId)
+            VeltaLiaStudioSql.ExecuteNonQuery(conn, "DELETE FROM VeltaLiaUsers WHERE UserId = ?", intSigner)
         End Try
     End Sub
 
