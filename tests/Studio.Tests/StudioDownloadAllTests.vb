@@ -29,7 +29,6 @@ Partial Public Class StudioProjectTests
     Public Sub Permissions_AKeptDenialRefusesOpenAndDownloadAfterANewLogin()
         Dim strName As String = "Try36 Denied " & Now.Ticks
         Dim intId As Integer = NewServerProject(strName)
-        Menu("mnuFileCheckIn_Click")
         Try_(Sub() S.Studio.CloseProject(True))
         Dim listKept As VeltaLiaProjectPermissions = VeltaLiaProjectPermissions.GetIdentityProjectPermissionsListFromDatabase("")
         listKept.Add(New VeltaLiaProjectPermission With {.UserNumber = VeltaLiaGlobals.Current.CurrentUser.CustomerUserNumber.Value, .ProjectId = intId, .Action = VeltaLiaProjectPermissionAction.OpenProject})
