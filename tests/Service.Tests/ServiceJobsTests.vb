@@ -206,7 +206,7 @@ Public Class ServiceJobsTests
 
         Public Sub Start()
             Dim strBin As String = Path.GetDirectoryName(GetType(AldenorWindowsService).Assembly.Location)
-            Dim psi As New ProcessStartInfo("xvfb-run", "-a mono-service --no-daemon -l:" & LockFile & " " & Path.Combine(strBin, "JalnoTec.exe")) With {
+            Dim psi As New ProcessStartInfo("xvfb-run", "-a -s ""-screen 0 1280x1024x24 -noreset"" mono-service --no-daemon -l:" & LockFile & " " & Path.Combine(strBin, "JalnoTec.exe")) With {
                 .UseShellExecute = False, .WorkingDirectory = Server}
             psi.EnvironmentVariables("MONO_IOMAP") = "all"
             psi.EnvironmentVariables("XDG_DATA_HOME") = Path.Combine(Root, "data")

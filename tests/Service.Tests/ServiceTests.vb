@@ -25,7 +25,7 @@ Public Class ServiceTests
         CreateServerDatabase()
 
         Dim strLock As String = Path.Combine(strRoot, "service.lock")
-        Dim psi As New ProcessStartInfo("xvfb-run", "-a mono-service --no-daemon -l:" & strLock & " " & Path.Combine(strBin, "JalnoTec.exe") & " -p " & strDrop) With {
+        Dim psi As New ProcessStartInfo("xvfb-run", "-a -s ""-screen 0 1280x1024x24 -noreset"" mono-service --no-daemon -l:" & strLock & " " & Path.Combine(strBin, "JalnoTec.exe") & " -p " & strDrop) With {
             .UseShellExecute = False, .WorkingDirectory = strServer}
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
         Using sink As New SmtpSink(), proc As Process = Process.Start(psi)
