@@ -58,7 +58,7 @@ Public Class ProjectExplorerMenuTests
   End Sub
 
   <Fact>
-  Public Sub ImportWizardRunUpdatesAddsTheSetsDatabaseName()
+  Public Sub ImportWizardRunUpdatesAddsTheSetsDatabaseNameAndItsNewParts()
     Dim ds As DsStart = DsStart.Open("i31wizard")
     ' The start's Parts import set, run on a copy of the start's parts database as the current one.
     Dim strDb As String = IO.Path.Combine(ds.ProjectDir, "Parts.mdb")
@@ -66,7 +66,12 @@ Public Class ProjectExplorerMenuTests
     ds.Globals.Application.PartsDatabasePath = strDb
     ds.Globals.Application.DbManagerPath = ds.ProjectDir & "/DbManager/"
     IO.Directory.CreateDirectory(ds.ProjectDir & "/DbManager/Parts")
-    IO.File.Copy(IO.Path.Combine(DsStart.StartBin, "DbManager", "Parts", "ImportWizard.xml"), ds.ProjectDir & "/DbManager/Parts/ImportWizard.xml")
+    ' The set given an Add New Parts action on a table of three parts in its folder, its fields as the wizard names them.
+    Query(ds.ProjectDir & "/DbManager/Parts/NewParts.mdb", "CREATE TABLE NewParts (MfgID TEXT, MfgPartNumber TEXT, Description TEXT); " &
+          "INSERT INTO NewParts VALUES ('ACME', 'NP-1', 'One'), ('ACME', 'NP-2', 'Two'), ('ACME', 'NP-3', 'Three')")
+    Dim strFields As String = String.Concat({"MfgID", "MfgPartNumber", "Description"}.Select(Function(f) "<ImportWizardActionField FieldName=""" & f & """ Value=""" & f & """ IsIncluded=""True"" />"))
+    IO.File.WriteAllText(ds.ProjectDir & "/DbManager/Parts/ImportWizard.xml", IO.File.ReadAllText(IO.Path.Combine(DsStart.StartBin, "DbManager", "Parts", "ImportWizard.xml")).Replace("<Actions>",
+      "<Actions><ImportWizardAction ActionName=""New Parts"" ActionType=""AddNewParts"" IsEnabled=""True"" FileName=""NewParts.mdb"" QueryType=""Table"" TableName=""NewParts"" DatabaseClass=""Database.Part""><Fields>" & strFields & "</Fields></ImportWizardAction>"))
     ds.Explorer.Show()
     ' Tools > Import Wizard...: the set is ticked and Run Updates clicked; the log it shows is read.
     ClickShows(Of Aldenor.DbManager.frmImportWizard)(MenuItem(ds, "mnuTools", "mnuToolsImportWizard"),
@@ -78,6 +83,7 @@ Public Class ProjectExplorerMenuTests
     Dim frmLog As Form = Application.OpenForms.OfType(Of Aldenor.DbManager.frmImportWizardOutputLog)().Single()
     Assert.Equal("The Import Wizard completed successfully", frmLog.Controls.Find("lblResultHeader", True)(0).Text)
     Assert.Equal(1L, Query(strDb, "SELECT DatabaseSearchPriority FROM DatabaseNames WHERE DatabaseName = 'Parts'"))
+    Assert.Equal("NP-1=One;NP-2=Two;NP-3=Three", Query(strDb, "SELECT group_concat(MfgPartNumber || '=' || Description, ';') FROM (SELECT * FROM Parts WHERE DatabaseName = 'Parts' ORDER BY MfgPartNumber)"))
     frmLog.Dispose()
     ds.Explorer.Dispose()
   End Sub

@@ -128,7 +128,7 @@ Public Class StudioPartsToolsTests
                "CREATE VIEW IF NOT EXISTS qryParts_ValveMfgIDs AS SELECT MfgID FROM Parts_ValveBodies GROUP BY MfgID;" &
                "DELETE FROM Companies WHERE PartDbCompanyCode LIKE 'I20%'; DELETE FROM Parts WHERE MfgID LIKE 'I20%';" &
                "DELETE FROM Parts_Sensors WHERE MfgID LIKE 'I20%'; DELETE FROM Parts_Actuators WHERE MfgID LIKE 'I20%'; DELETE FROM Parts_ValveBodies WHERE MfgID LIKE 'I20%'; DELETE FROM Parts_ValveAssemblies WHERE MfgID LIKE 'I20%';" &
-               "INSERT INTO Companies VALUES ('I20S', 'I20 Sensors', 1, 0), ('I20A', 'I20 Actuators', 1, 0), ('I20V', 'I20 Valves', 1, 0);" &
+               "INSERT INTO Companies (PartDbCompanyCode, CompanyName, IsMfg, IsVendor) VALUES ('I20S', 'I20 Sensors', 1, 0), ('I20A', 'I20 Actuators', 1, 0), ('I20V', 'I20 Valves', 1, 0);" &
                "INSERT INTO Parts (MfgID, MfgPartNumber, Description) VALUES ('I20S', 'I20-TS1', 'i20 sensor'), ('I20A', 'I20-ACT1', 'i20 actuator'), ('I20A', 'I20-VB1', 'i20 valve body'), ('I20V', 'I20-VX1', 'i20 valve assembly');" &
                "INSERT INTO Parts_Sensors VALUES ('I20S', 'I20-TS1', 1); INSERT INTO Parts_Actuators (MfgID, MfgPartNumber, ActuatorType) VALUES ('I20A', 'I20-ACT1', 1); INSERT INTO Parts_ValveBodies (MfgID, MfgPartNumber) VALUES ('I20A', 'I20-VB1');" &
                "INSERT INTO Parts_ValveAssemblies (MfgID, MfgPartNumber) VALUES ('I20V', 'I20-VX1');")

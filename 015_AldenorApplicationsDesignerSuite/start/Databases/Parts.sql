@@ -4,11 +4,11 @@ CREATE TABLE Constants (DatabaseVersion INTEGER);
 INSERT INTO Constants VALUES (6);
 CREATE TABLE DatabaseNames (DatabaseName VARCHAR(50) PRIMARY KEY, DatabaseSearchPriority INTEGER);
 INSERT INTO DatabaseNames VALUES ('Standard', 1);
-CREATE TABLE Companies (PartDbCompanyCode VARCHAR(10) PRIMARY KEY, CompanyName VARCHAR(50), IsMfg BIT, IsVendor BIT);
-INSERT INTO Companies VALUES ('ACME', 'Acme Controls', 1, 1), ('INVS', 'Inventory Supply', 0, 1);
+CREATE TABLE Companies (PartDbCompanyCode VARCHAR(10) PRIMARY KEY, CompanyName VARCHAR(50), IsMfg BIT, IsVendor BIT, DatabaseName VARCHAR(50), Locale INTEGER);
+INSERT INTO Companies (PartDbCompanyCode, CompanyName, IsMfg, IsVendor, DatabaseName) VALUES ('ACME', 'Acme Controls', 1, 1, 'Standard'), ('INVS', 'Inventory Supply', 0, 1, 'Standard');
 CREATE TABLE DiscountMultipliers (VendorID VARCHAR(10), DiscountCode VARCHAR(10), DiscountMultiplier DOUBLE);
 INSERT INTO DiscountMultipliers VALUES ('INVS', 'A', 0.45);
-CREATE TABLE Parts (PartUID INTEGER PRIMARY KEY AUTOINCREMENT, DatabaseName VARCHAR(50), MfgID VARCHAR(10), MfgPartNumber VARCHAR(40), MfgListPrice DOUBLE, Description VARCHAR(255), DescriptionShort VARCHAR(100), PDF VARCHAR(60), PdfSubmittal VARCHAR(60), PdfInstall VARCHAR(60), PdfOther VARCHAR(60), VendorID VARCHAR(10), VendorPartNumber VARCHAR(40), VendorMultiplier DOUBLE, IsTopPart BIT, IsTestedPart BIT, AccessoryClass VARCHAR(50), SoccIOType VARCHAR(10), IsAccessory BIT DEFAULT 0, VendorPartIsNotForSale BIT DEFAULT 0, IsNewConstructionPart BIT DEFAULT 0, LocaleInTacXls BIT DEFAULT 1, LocaleInTacIportal BIT DEFAULT 1);
+CREATE TABLE Parts (PartUID INTEGER PRIMARY KEY AUTOINCREMENT, DatabaseName VARCHAR(50), MfgID VARCHAR(10), MfgPartNumber VARCHAR(40), MfgListPrice DOUBLE, Description VARCHAR(255), DescriptionShort VARCHAR(100), PDF VARCHAR(60), PdfSubmittal VARCHAR(60), PdfInstall VARCHAR(60), PdfOther VARCHAR(60), VendorID VARCHAR(10), VendorPartNumber VARCHAR(40), VendorDiscountCode VARCHAR(10), VendorMultiplier DOUBLE, IsTopPart BIT, IsTestedPart BIT, AccessoryClass VARCHAR(50), SoccIOType VARCHAR(10), IsAccessory BIT DEFAULT 0, VendorPartIsNotForSale BIT DEFAULT 0, IsNewConstructionPart BIT DEFAULT 0, LocaleInTacXls BIT DEFAULT 1, LocaleInTacIportal BIT DEFAULT 1);
 INSERT INTO Parts (DatabaseName, MfgID, MfgPartNumber, MfgListPrice, Description, DescriptionShort, VendorID, VendorPartNumber, VendorMultiplier, IsTopPart, IsTestedPart, SoccIOType) VALUES
  ('Standard', 'ACME', 'TS-100', 42.5, 'Duct temperature sensor, 10K thermistor', 'Duct temp sensor', 'INVS', 'TS-100', 0.45, 1, 1, 'AI'),
  ('Standard', 'ACME', 'AC-24', 180, 'Damper actuator, 24 VAC, 2-10 VDC', 'Damper actuator', 'INVS', 'AC-24', 0.45, 1, 1, 'AO'),
