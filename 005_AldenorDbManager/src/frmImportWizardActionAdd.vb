@@ -33,7 +33,7 @@ Partial Public Class frmImportWizardActionAdd
         Return ImportWizardActionType.None
       Else
         ' Each item stores the enum as an integer, so it converts straight back.
-        Return CType(CType(lbxActionTypes.SelectedItems(0), SwListBoxItem).ValueText, ImportWizardActionType)
+        Return CType(CType(lbxActionTypes.SelectedItems(0), SwListBoxItem).ValueInteger, ImportWizardActionType)
       End If
     End Get
   End Property

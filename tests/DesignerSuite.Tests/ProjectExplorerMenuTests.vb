@@ -89,6 +89,20 @@ Public Class ProjectExplorerMenuTests
   End Sub
 
   <Fact>
+  Public Sub ImportWizardAddActionGivesTheChosenTypeAndItsFields()
+    Using frmSet As New Aldenor.DbManager.frmImportWizardSet With {.Actions = New Aldenor.DbManager.ImportWizardActionCollection},
+          frmAdd As New Aldenor.DbManager.frmImportWizardActionAdd
+      frmAdd.Initialize(frmSet)
+      frmAdd.Show()
+      ' Adding Basic Parts is the first group; its third type is Add New Parts.
+      CType(frmAdd.Controls.Find("lbxActionTypes", True)(0), ListBox).SelectedIndex = 2
+      CType(frmAdd.Controls.Find("btnOK", True)(0), Button).PerformClick()
+      Assert.Equal(Aldenor.DbManager.ImportWizardActionType.AddNewParts, frmAdd.Action.ActionType)
+      Assert.Equal("Database.Part", frmAdd.Action.DatabaseClass)
+    End Using
+  End Sub
+
+  <Fact>
   Public Sub DrawingOpenedFromTheExplorerTakesItsMacroCode()
     Dim ds As DsStart = DsStart.Open("i31drawing")
     ds.Explorer.Show()
