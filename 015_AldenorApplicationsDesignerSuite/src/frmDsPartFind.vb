@@ -741,11 +741,15 @@ Partial Public Class frmDsPartFind
         If Not dv Is Nothing Then
             Try
                 ' A filter expression that fails, for example one naming a column missing from the
-                ' query, is ignored. The match count below is still updated.
+                ' query, is ignored. The match count below is still updated. The grid is unbound
+                ' meanwhile and bound again: it takes the refiltered view as a new one (Mono's grid
+                ' fails on a view going from no rows to some and then ignores every selection).
+                dgParts.DataSource = Nothing
                 dv.RowFilter = strRowFilter
             Catch ex As Exception
                 'One of the fields is probably invalid
             End Try
+            dgParts.DataSource = dv
             lblMatchCount.Text = "Matches: " & dv.Count.ToString
         End If
         ' Row positions change under a new filter, so the selection is cleared after every

@@ -77,6 +77,34 @@ Public Class ScheduleManagerTests
   End Sub
 
   <Fact>
+  Public Sub ValveSelectorWritesTheValvePickedAfterACvRangeThatMatchedNone()
+    Dim ds As DsStart = DsStart.Open("i40pick")
+    ' A copy of the start's parts database with a second valve assembly, read by the selector that the schedule opens with.
+    Dim strDb As String = Path.Combine(ds.ProjectDir, "Parts.mdb"), strSql As String = Path.Combine(ds.ProjectDir, "Valve2.sql")
+    File.Copy(Path.Combine(DsStart.StartBin, "Db", "Parts.mdb"), strDb)
+    File.WriteAllText(strSql, "INSERT INTO Parts (DatabaseName, MfgID, MfgPartNumber, MfgListPrice, Description, VendorID, VendorMultiplier, IsTopPart, IsTestedPart) " &
+      "VALUES ('Standard', 'ACME', 'VX-075-24', 310, 'Valve assembly, 3/4 in', 'INVS', 0.45, 1, 1); INSERT INTO Parts_ValveAssemblies VALUES ('ACME', 'VX-075-24', 'VB-050', 'VA-24', 1, '2-10 VDC', '', 50, 50, 0);")
+    DsStart.MakeDb(strSql, strDb)
+    ds.Globals.Application.PartsDatabasePath = strDb
+    Assert.Equal("", DsSchedule.OpenSchedule(ds.Globals, NewSchedule(ds, "Valve Schedule.xls"), "Ds.Schedule.ValveSchedule"))
+    Dim frm As frmDsScheduleManagerValves = System.Windows.Forms.Application.OpenForms.OfType(Of frmDsScheduleManagerValves)().Single()
+    CType(frm.Controls.Find("btnShowFindPart", True)(0), Button).PerformClick()
+    Dim chkCvRange As CheckBox = CType(frm.PartFindForm.Controls.Find("chkCvRange", True)(0), CheckBox)
+    chkCvRange.Checked = True
+    frm.PartFindForm.Controls.Find("txtCv", True)(0).Text = "999"
+    Assert.Equal("Matches: 0", frm.PartFindForm.Controls.Find("lblMatchCount", True)(0).Text)
+    chkCvRange.Checked = False
+    Assert.Equal("Matches: 2", frm.PartFindForm.Controls.Find("lblMatchCount", True)(0).Text)
+    ' The second valve made the grid's current row, as a click or the Down key does; OK writes it into the schedule.
+    CType(frm.PartFindForm.Controls.Find("dgParts", True)(0), DataGrid).CurrentRowIndex = 1
+    CType(frm.PartFindForm.Controls.Find("btnOk", True)(0), Button).PerformClick()
+    Dim intColumn As Integer = frm.ScheduleProperties.Fields.Item("MfgPartNumber").ColumnNumber
+    Assert.Equal("VX-075-24", CType(frm.DataWorksheet.Cells(frm.TargetRowNumber - 1, intColumn), Excel.Range).Value)
+    frm.PartFindForm.Dispose()
+    frm.Dispose()
+  End Sub
+
+  <Fact>
   Public Sub OpenValveScheduleSwitchesToTheSelectorFromItsManager()
     Dim frm As frmDsScheduleManagerValves = OpenManager(Of frmDsScheduleManagerValves)("i31switch", "Valve Schedule.xls")
     ' Switch To > Show Valve Selector on the manager's own window; its options can be set.
