@@ -509,6 +509,21 @@ Public Class StudioProjectTests
         Assert.Equal("LOBBY.SSF|Main lobby", New Aldenor.Data.SwDbConnection(node.SignalDatabaseFullPath).ExecuteScalarString("SELECT FileName || '|' || Description FROM DSLIST", strError) & strError)
     End Sub
 
+    <Fact>
+    Public Sub FileClose_WhileTheTreeLoadsTheTabs_IsRefused_AndClosesWhenAskedAgain()
+        NewProject("Try41 Close " & Now.Ticks, VeltaLiaProjectType.Job)
+        Dim listSeen As List(Of String) = AddFolderToRoot()
+        ' The Close click waits in the queue while the selection timer's load runs: the load's DoEvents (LoadFiles) runs it.
+        listSeen.AddRange(Try_(Sub()
+                                   ProjectTree().SelectedNode = ProjectTree().Nodes(0).Nodes(0)
+                                   S.Studio.BeginInvoke(New Action(Sub() CallHandler("mnuFileCloseProject_Click")))
+                                   Field(Of Aldenor.Qt.UI.Tree.VeltaLiaProjectTreeViewManager)(S.Studio, "mvarProjectViewManager").SetPropertyTabNode(False)
+                               End Sub))
+        Assert.True(VeltaLiaGlobals.Current.CurrentProject IsNot Nothing, String.Join(" | ", listSeen))
+        listSeen.AddRange(Menu("mnuFileCloseProject_Click"))
+        Assert.True(VeltaLiaGlobals.Current.CurrentProject Is Nothing, String.Join(" | ", listSeen))
+    End Sub
+
     ''' <summary>Selects a tree node (Nothing: keeps the selection) and waits while the tree's timer hands it to the property tabs.</summary>
     Private Sub SelectNode(tn As TreeNode)
         If tn IsNot Nothing Then ProjectTree().SelectedNode = tn

@@ -273,7 +273,12 @@ Namespace UI.Tree
                 ' The edit state is read before SetCurrentNode and restored afterwards, so a
                 ' rename in progress continues after the property tabs change.
                 Dim boolIsEditing As Boolean = ManagedTree.SelectedNode.IsEditing
+                ' The project is busy while the tabs load, so that a File > Close run by a DoEvents of the load (LoadFiles) is
+                ' refused; the flag it had before is restored.
+                Dim boolWasBusy As Boolean = CurrentGraph.ParentProject.ProjectIsBusy
+                CurrentGraph.ParentProject.ProjectIsBusy = True
                 PropertyTabManager.SetCurrentNode(ManagedTree.VeltaLiaSelectedNode.DataNode, "", ManagedTree.VeltaLiaSelectedNode)
+                CurrentGraph.ParentProject.ProjectIsBusy = boolWasBusy
                 'No idea why this is necessary, but it is....
                 Me.ManagedTree.Select()
                 pnlParent.IgnoreFocus = False
