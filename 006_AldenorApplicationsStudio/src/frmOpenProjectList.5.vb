@@ -657,7 +657,6 @@ CleanupExit:
 
   Private Function IsProjectOpenInOtherStudio(qtProject As VeltaLiaProject) As Boolean
 
-    Dim ipcResponse As String = String.Empty
     ' When launched with a file ID and without SelectFileOnly, Exit Function returns the default
     ' False, so the cross-instance check is skipped entirely.
     If Not VeltaLiaGlobals.Current.LaunchCommands.FileId = 0 Then
@@ -666,6 +665,7 @@ CleanupExit:
     For Each studioProcess As System.Diagnostics.Process In VeltaLiaIpc.GetStudioProcesses()
       ' The running instance is skipped, or it would always report its own open project.
       If GetCurrentProcess.Id = studioProcess.Id Then Continue For
+      Dim ipcResponse As String = String.Empty
       Dim params As SwParameterCollection = VeltaLiaIpc.CheckOpenProject(studioProcess.Id, ipcResponse)
       ' An instance that does not answer the IPC query is skipped, so it can never block opening
       ' a project.

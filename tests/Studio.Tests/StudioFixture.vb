@@ -44,6 +44,7 @@ Public Class StudioFixture
             Dim boolUser As Boolean
             CloseDialogsDuring(Sub() boolUser = CBool(fnMain("ValidateUser")))
             If Not boolUser Then Throw New InvalidOperationException("No user for this login in VeltaLiaUsers (.ci/mariadb)")
+            Aldenor.Qt.Ipc.VeltaLiaIpc.RegisterIpc()
             Dim objForms As Object = asm.GetType("Aldenor.Applications.Studio.My.MyProject").GetProperty("Forms", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
             CType(objForms.GetType().GetProperty("frmMain").GetValue(objForms), frmMain).Start()
             Studio = CType(VeltaLiaGlobals.Current.StudioForm, frmStudio)

@@ -154,14 +154,31 @@ Public Class StudioProjectTests
 
         ' The question the Open Project list asks each other Studio, answered by this one's IPC service.
         If VeltaLiaGlobals.Current.CurrentProject Is Nothing Then NewProject("Try26 Ipc " & Now.Ticks, VeltaLiaProjectType.Job)
-        S.OnUi(Function()
-                   Aldenor.Qt.Ipc.VeltaLiaIpc.RegisterIpc()
-                   Return True
-               End Function)
         Dim strError As String = String.Empty
         Dim params = Aldenor.Qt.Ipc.VeltaLiaIpc.CheckOpenProject(Process.GetCurrentProcess().Id, strError)
         Assert.Equal("", strError)
         Assert.Equal(VeltaLiaGlobals.Current.CurrentProject.ProjectName, params.GetParameterString("ProjectName", ""))
+    End Sub
+    <Fact>
+    Public Sub ThreeStudios_OneThatDoesNotAnswer_DoesNotHideTheOneThatHoldsTheProject()
+        Dim strName As String = "Try41 Held " & Now.Ticks
+        NewProject(strName, VeltaLiaProjectType.Job)
+        ' Two more Studios left at their licence dialog: the first started never answers; the second's IPC channel is
+        ' served by this Studio's IPC service, so it answers as the Studio that holds this project.
+        Dim strExe As String = Path.Combine(Path.GetDirectoryName(GetType(frmStudio).Assembly.Location), "Aldenor Studio.exe")
+        Dim fnStart = Function() Process.Start(New ProcessStartInfo("mono", """" & strExe & """") With {.UseShellExecute = False, .WorkingDirectory = Path.GetDirectoryName(strExe)})
+        Dim silent As Process = fnStart(), holder As Process = fnStart()
+        Try
+            Threading.Thread.Sleep(2000)
+            Dim channel As New Runtime.Remoting.Channels.Ipc.IpcChannel(New Hashtable From {{"name", "holder"}, {"portName", "AldenorStudio:" & holder.Id}}, Nothing, Nothing)
+            Runtime.Remoting.Channels.ChannelServices.RegisterChannel(channel, False)
+            Dim listSeen As List(Of String) = OpenLocal(strName)
+            Assert.Contains(listSeen, Function(strWin) strWin.Contains("is already open in another instance"))
+        Finally
+            Runtime.Remoting.Channels.ChannelServices.UnregisterChannel(Runtime.Remoting.Channels.ChannelServices.GetChannel("holder"))
+            silent.Kill()
+            holder.Kill()
+        End Try
     End Sub
     ''' <summary>The local project of that name opened from the Open Project list (select it, click Open).</summary>
     Private Function OpenLocal(strName As String) As List(Of String)
