@@ -99,8 +99,6 @@ Public Class frmImportWizardSet
         ' The wrapper limits the priority box to digits.
         swtxtDatabasePriorityWrapper = New SwTextboxWrapper(txtDatabasePriority.TextBox, SwTextboxWrapper.SwTextboxValidationType.aswvtNumberOnly, -1)
 
-        txtDatabasePriority.Text = "2000"
-
         ' Move Up and Down action buttons use the Wingdings font to display alternate characters
         btnMoveActionUp.Text = Chr(233)
         btnMoveActionDown.Text = Chr(234)

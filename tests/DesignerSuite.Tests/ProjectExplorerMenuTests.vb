@@ -66,10 +66,11 @@ Public Class ProjectExplorerMenuTests
     ds.Globals.Application.PartsDatabasePath = strDb
     ds.Globals.Application.DbManagerPath = ds.ProjectDir & "/DbManager/"
     IO.Directory.CreateDirectory(ds.ProjectDir & "/DbManager/Parts")
-    ' The set given an Add New Parts action on a table of three parts in its folder, its fields as the wizard names them.
+    ' The set given an Add New Parts action on a table of three parts in its folder, each field valued with its source column
+    ' in brackets, as the action's copy button writes it.
     Query(ds.ProjectDir & "/DbManager/Parts/NewParts.mdb", "CREATE TABLE NewParts (MfgID TEXT, MfgPartNumber TEXT, Description TEXT); " &
           "INSERT INTO NewParts VALUES ('ACME', 'NP-1', 'One'), ('ACME', 'NP-2', 'Two'), ('ACME', 'NP-3', 'Three')")
-    Dim strFields As String = String.Concat({"MfgID", "MfgPartNumber", "Description"}.Select(Function(f) "<ImportWizardActionField FieldName=""" & f & """ Value=""" & f & """ IsIncluded=""True"" />"))
+    Dim strFields As String = String.Concat({"MfgID", "MfgPartNumber", "Description"}.Select(Function(f) "<ImportWizardActionField FieldName=""" & f & """ Value=""[" & f & "]"" IsIncluded=""True"" />"))
     IO.File.WriteAllText(ds.ProjectDir & "/DbManager/Parts/ImportWizard.xml", IO.File.ReadAllText(IO.Path.Combine(DsStart.StartBin, "DbManager", "Parts", "ImportWizard.xml")).Replace("<Actions>",
       "<Actions><ImportWizardAction ActionName=""New Parts"" ActionType=""AddNewParts"" IsEnabled=""True"" FileName=""NewParts.mdb"" QueryType=""Table"" TableName=""NewParts"" DatabaseClass=""Database.Part""><Fields>" & strFields & "</Fields></ImportWizardAction>"))
     ds.Explorer.Show()
@@ -100,6 +101,21 @@ Public Class ProjectExplorerMenuTests
       Assert.Equal(Aldenor.DbManager.ImportWizardActionType.AddNewParts, frmAdd.Action.ActionType)
       Assert.Equal("Database.Part", frmAdd.Action.DatabaseClass)
     End Using
+  End Sub
+
+  <Fact>
+  Public Sub ImportWizardSetShownAndSavedKeepsItsPriority()
+    Dim strXml As String = IO.Path.Combine(IO.Path.GetTempPath(), "i40cset-" & Guid.NewGuid.ToString("N"), "ImportWizard.xml")
+    IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(strXml))
+    IO.File.Copy(IO.Path.Combine(DsStart.StartBin, "DbManager", "Parts", "ImportWizard.xml"), strXml)
+    Dim iwz As New Aldenor.DbManager.ImportWizard("Designer Suite 2005", Nothing, "", New Aldenor.IO.SwIniFile(strXml & ".ini"), "ImportWizard", "")
+    Using frmSet As New Aldenor.DbManager.frmImportWizardSet
+      frmSet.Initialize(iwz, strXml)
+      frmSet.Show()
+      CType(frmSet.Controls.Find("btnOK", True)(0), Button).PerformClick()
+    End Using
+    ' The start's Parts set has priority 1.
+    Assert.Contains("DatabasePriority=""1""", IO.File.ReadAllText(strXml))
   End Sub
 
   <Fact>

@@ -85,6 +85,16 @@ Namespace Aldenor.Data.Expressions
                     intPos = intEnd + 1
                     queueOut.Enqueue(New LexicalToken(LexicalTokenType.Constant, New SwVariant(dtValue), intStart))
 
+                ElseIf ch = "["c AndAlso (queueOut.Count = 0 OrElse queueOut.Last().TokenType <> LexicalTokenType.ID) Then
+                    ' A name in brackets, such as [Unit Price], is one identifier; after an identifier a bracket opens an index
+                    Dim intEnd As Integer = strExpression.IndexOf("]"c, intPos + 1)
+                    If intEnd < 0 Then
+                        queueOut.Enqueue(New LexicalToken(LexicalTokenType.Error, "Missing closing bracket", intStart))
+                        Exit Do
+                    End If
+                    queueOut.Enqueue(New LexicalToken(LexicalTokenType.ID, strExpression.Substring(intPos + 1, intEnd - intPos - 1), intStart + 1))
+                    intPos = intEnd + 1
+
                 Else
                     Dim strTwo As String = String.Empty
                     If intPos + 1 < intLen Then strTwo = strExpression.Substring(intPos, 2)
