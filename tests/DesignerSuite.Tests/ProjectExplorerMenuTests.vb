@@ -90,6 +90,36 @@ Public Class ProjectExplorerMenuTests
   End Sub
 
   <Fact>
+  Public Sub ImportWizardCreateNewMakesASetFromTheShippedTemplate()
+    Dim ds As DsStart = DsStart.Open("i40create")
+    ds.Globals.Application.DbManagerPath = ds.ProjectDir & "/DbManager/"
+    IO.Directory.CreateDirectory(ds.ProjectDir & "/DbManager/Templates/Parts")
+    IO.File.Copy(IO.Path.Combine(DsStart.StartBin, "DbManager", "Templates", "Parts", "ImportWizard.xml"), ds.ProjectDir & "/DbManager/Templates/Parts/ImportWizard.xml")
+    ds.Explorer.Show()
+    ' Tools > Import Wizard... > Create New...: a set name and database name typed, the start's template picked, OK.
+    Dim strSets As String = ClickShows(Of Aldenor.DbManager.frmImportWizard)(MenuItem(ds, "mnuTools", "mnuToolsImportWizard"),
+      Function(frm)
+        Using tmr As New Timer With {.Interval = 300}
+          AddHandler tmr.Tick, Sub()
+                                 For Each frmAdd In Application.OpenForms.OfType(Of Aldenor.DbManager.frmImportWizardSetAdd)().Where(Function(f) f.Visible).ToArray()
+                                   tmr.Stop()
+                                   frmAdd.Controls.Find("txtImportSetName", True)(0).Text = "Wizard Set"
+                                   frmAdd.Controls.Find("txtDatabaseName", True)(0).Text = "WIZARD"
+                                   CType(frmAdd.Controls.Find("lbxTemplateName", True)(0), ListBox).SelectedIndex = 0
+                                   CType(frmAdd.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                 Next
+                               End Sub
+          tmr.Start()
+          CType(frm.Controls.Find("btnImportSetAdd", True)(0), Button).PerformClick()
+        End Using
+        Return String.Join(";", CType(frm.Controls.Find("lvImportSets", True)(0), ListView).Items.Cast(Of ListViewItem).Select(Function(lvi) lvi.SubItems(1).Text))
+      End Function)
+    Assert.Equal("WIZARD", strSets)
+    Assert.Contains("DatabaseName=""WIZARD""", IO.File.ReadAllText(ds.ProjectDir & "/DbManager/Wizard Set/ImportWizard.xml"))
+    ds.Explorer.Dispose()
+  End Sub
+
+  <Fact>
   Public Sub ImportWizardAddActionGivesTheChosenTypeAndItsFields()
     Using frmSet As New Aldenor.DbManager.frmImportWizardSet With {.Actions = New Aldenor.DbManager.ImportWizardActionCollection},
           frmAdd As New Aldenor.DbManager.frmImportWizardActionAdd
