@@ -149,6 +149,27 @@ Public Class ProjectExplorerMenuTests
   End Sub
 
   <Fact>
+  Public Sub ImportWizardActionListsTheTablesAndViewsOfAnAccessSource()
+    Dim ds As DsStart = DsStart.Open("i44tables")
+    Dim strDb As String = IO.Path.Combine(ds.ProjectDir, "Parts.mdb")
+    IO.File.Copy(IO.Path.Combine(DsStart.StartBin, "Db", "Parts.mdb"), strDb)
+    Dim strXml As String = ds.ProjectDir & "/DbManager/Parts/ImportWizard.xml"
+    IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(strXml))
+    IO.File.Copy(IO.Path.Combine(DsStart.StartBin, "DbManager", "Parts", "ImportWizard.xml"), strXml)
+    Query(IO.Path.GetDirectoryName(strXml) & "/Source.mdb", "CREATE TABLE valves (Id INTEGER PRIMARY KEY AUTOINCREMENT); CREATE TABLE Pumps (Id TEXT); " &
+          "INSERT INTO valves DEFAULT VALUES; CREATE VIEW AllParts AS SELECT Id FROM Pumps")
+    Dim iwz As New Aldenor.DbManager.ImportWizard("Designer Suite 2005", Nothing, strDb, New Aldenor.IO.SwIniFile(strXml & ".ini"), "ImportWizard", ds.ProjectDir & "/DbManager/")
+    Using frmSet As New Aldenor.DbManager.frmImportWizardSet, frmAction As New Aldenor.DbManager.frmImportWizardAction
+      frmSet.Initialize(iwz, strXml)
+      frmAction.Initialize(frmSet, New Aldenor.DbManager.ImportWizardAction With {.ActionName = "New Parts", .ActionType = Aldenor.DbManager.ImportWizardActionType.AddNewParts, .DatabaseClass = "Database.Part"})
+      frmAction.Show()
+      CType(frmAction.Controls.Find("cbxDatabaseFile", True)(0), ComboBox).SelectedItem = "Source.mdb"
+      ' Tables first, then the view (an Access saved query), each sorted without case; SQLite's own sqlite_sequence is left out.
+      Assert.Equal({"Pumps", "valves", "AllParts"}, CType(frmAction.Controls.Find("cbxTableName", True)(0), ComboBox).Items.Cast(Of String).ToArray())
+    End Using
+  End Sub
+
+  <Fact>
   Public Sub DrawingOpenedFromTheExplorerTakesItsMacroCode()
     Dim ds As DsStart = DsStart.Open("i31drawing")
     ds.Explorer.Show()

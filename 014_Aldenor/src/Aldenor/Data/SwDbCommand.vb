@@ -466,6 +466,8 @@ Namespace Aldenor.Data
                 " WHERE (" & mUpd.Groups(3).Value & ")" & If(mUpd.Groups(5).Success, " AND (" & mUpd.Groups(5).Value & ")", "")
           End If
         End If
+        ' Access's catalogue MSysObjects: SQLite's own, tables as Type 1 (Flags 0) and views as Type 5, names sorted as Access does.
+        If boolLite Then t = Regex.Replace(t, "\bMSysObjects\b", "(" & MSysObjectsLite & ") AS MSysObjects", O)
         If boolMy Then t = Regex.Replace(t, "\bIIf\s*\(", "IF(", O)
         If boolMaria Then t = Regex.Replace(t, "\bISNULL\s*\(", "IFNULL(", O)
         If boolMaria Then t = SysCatalogToMariaDb(t)
@@ -489,6 +491,8 @@ Namespace Aldenor.Data
                              Return strPart
                            End Function)
     End Function
+
+    Private Const MSysObjectsLite As String = "SELECT name COLLATE NOCASE AS Name, CASE type WHEN 'view' THEN 5 ELSE 1 END AS Type, 0 AS Flags FROM sqlite_master WHERE type IN ('table', 'view') AND name NOT LIKE 'sqlite!_%' ESCAPE '!'"
 
     ' SQL Server's catalog views, as MariaDB's information_schema gives them (the columns the code reads).
     Private Shared ReadOnly SysCatalogViews As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase) From {
