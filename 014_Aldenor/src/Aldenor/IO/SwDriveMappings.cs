@@ -44,6 +44,8 @@ namespace Aldenor.IO
                     strPathToCompare = "UNC" + strPathToCompare.Substring(1);
 
                 string[] strMappings = GetSubstMappings(ref strError);
+                if (strMappings == null)
+                    return strError;
 
                 for (int n = 0; n < strMappings.Length; n++)
                 {
