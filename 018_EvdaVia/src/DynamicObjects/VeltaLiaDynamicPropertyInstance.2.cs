@@ -18,7 +18,7 @@ namespace EvdaVia.DynamicObjects
             {
                 Value = (T)value;
             }
-            catch (Exception)
+            catch (Exception) when (value == null)
             {
                 Value = default(T);
             }
