@@ -58,7 +58,7 @@ namespace EvdaVia
 				if (returnType == EvdaViaCryptoFunctions.HashReturnType.Base64)
 					strReturn = Convert.ToBase64String(digested);
 				else
-                    strReturn = new System.Text.UnicodeEncoding().GetString(digested, 0, digested.Length);
+                    strReturn = BitConverter.ToString(digested).Replace("-", "").ToLowerInvariant();
 			}
 			return strReturn;
 		}

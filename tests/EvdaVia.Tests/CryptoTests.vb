@@ -18,4 +18,9 @@ Public Class CryptoTests
     Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Function() EvdaViaCryptoFunctions.DecryptData(strCipher))
     Assert.IsType(Type.GetType("Org.BouncyCastle.Crypto.CryptoException, BouncyCastle.Crypto", True), ex)
   End Sub
+
+  <Fact>
+  Public Sub HashOfTheDefaultReturnTypeIsHex()
+    Assert.Equal("900150983cd24fb0d6963f7d28e17f72", EvdaViaCryptoFunctions.MD5String("abc"))
+  End Sub
 End Class
