@@ -24,7 +24,7 @@ Public Class MzPemDocumenter
 
         Dim BlocksWithPageRoots() As VeltaLiaAsdBlockList
         Dim BlockPageRootNodes() As VeltaLiaAsdBlockNode
-        Dim vnyBlockPageRootNodes As VeltaLiaAsdBlockList
+        Dim BlockPageRootNodeList As VeltaLiaAsdBlockList
         Dim VisioDoc As PmVisioDocument
         Dim BlockRootNodes As VeltaLiaAsdBlockList
         Dim i As Integer, k As Integer
@@ -63,7 +63,7 @@ Public Class MzPemDocumenter
         End If
 
 
-        Dim graphMessages As SwMessageCollection = BlocksWithPageRootsTemp.CreateBlockGraph(BlockManager, params.BlockFormat, vnyBlockPageRootNodes, BlockRootNodes)
+        Dim graphMessages As SwMessageCollection = BlocksWithPageRootsTemp.CreateBlockGraph(BlockManager, params.BlockFormat, BlockPageRootNodeList, BlockRootNodes)
 
         Dim visVeoGroupCount As Integer
 
@@ -106,13 +106,13 @@ Public Class MzPemDocumenter
         ' Root groups fill slots 1..Count, and one extra slot is added when there are misc blocks.
         ' Slot 0 is unused. Example: 5 roots plus misc gives arraySize 6, arrays 0..7, and misc in
         ' slot 6.
-        Dim arraySize As Integer = vnyBlockPageRootNodes.Count + Math.Min(1, BlocksWithPageRootsMisc.Count)
+        Dim arraySize As Integer = BlockPageRootNodeList.Count + Math.Min(1, BlocksWithPageRootsMisc.Count)
         ReDim BlocksWithPageRoots(arraySize + 1)
         ReDim BlockPageRootNodes(arraySize + 1)
 
-        For i = 1 To vnyBlockPageRootNodes.Count
-            BlockPageRootNodes(i) = vnyBlockPageRootNodes.Item(i - 1)
-            BlocksWithPageRoots(i) = BlocksWithPageRootsTemp.GetBlocksWithPageRoot(vnyBlockPageRootNodes.Item(i - 1), True)
+        For i = 1 To BlockPageRootNodeList.Count
+            BlockPageRootNodes(i) = BlockPageRootNodeList.Item(i - 1)
+            BlocksWithPageRoots(i) = BlocksWithPageRootsTemp.GetBlocksWithPageRoot(BlockPageRootNodeList.Item(i - 1), True)
         Next i
 
 
@@ -133,12 +133,12 @@ Public Class MzPemDocumenter
         ' Greedily merges consecutive root groups while the running total stays within
         ' MaxBlocksPerPage. Example: counts 10, 15, 30 with a limit of 30 give pages 1-2 (25
         ' blocks) and 3 (30 blocks).
-        For CurrentPageXStart As Integer = 1 To vnyBlockPageRootNodes.Count
+        For CurrentPageXStart As Integer = 1 To BlockPageRootNodeList.Count
             Dim CurrentPageCountTemp As Integer
             EndPage = CurrentPageXStart
             CurrentPageCount = BlocksWithPageRoots(CurrentPageXStart).Count
 
-            For CurrentPageXEnd As Integer = CurrentPageXStart + 1 To vnyBlockPageRootNodes.Count
+            For CurrentPageXEnd As Integer = CurrentPageXStart + 1 To BlockPageRootNodeList.Count
                 CurrentPageCountTemp = CurrentPageCount + BlocksWithPageRoots(CurrentPageXEnd).Count
 
                 ' The limit is checked only when adding a group, so a single group larger than the
@@ -223,9 +223,9 @@ Public Class MzPemDocumenter
             tempPage = Pages.Item(CurrentPageNumber)
             tempPageTitle = "PAGE #" & CurrentPageNumber.ToString
 
-            Dim layoutvisoiearameters As New PmVisioDocument.LayoutVisioPageParameters(params.BlockFormat, BlocksWithPageRootsTemp, BlocksWithPageRoots, BlockPageRootNodes, tempPage.PageIndexStart, tempPage.PageIndexEnd, tempPageTitle, CurrentPageNumber, TotalPageCount, params.SystemName, params.MaximumColumns, params.ShowBlockNotes, params.MinimizeParameters, params.ShowConnectors, params.StatusTextbox, params.PbBlocks, params.DatabaseFileName)
+            Dim pageLayoutParameters As New PmVisioDocument.LayoutVisioPageParameters(params.BlockFormat, BlocksWithPageRootsTemp, BlocksWithPageRoots, BlockPageRootNodes, tempPage.PageIndexStart, tempPage.PageIndexEnd, tempPageTitle, CurrentPageNumber, TotalPageCount, params.SystemName, params.MaximumColumns, params.ShowBlockNotes, params.MinimizeParameters, params.ShowConnectors, params.StatusTextbox, params.PbBlocks, params.DatabaseFileName)
 
-            With layoutvisoiearameters
+            With pageLayoutParameters
                 .TitleBlockJobNumber = params.TitleBlockJobNumber
                 .TitleBlockFileName = params.TitleBlockFileName
                 .TitleBlockSystemName = params.TitleBlockSystemName
@@ -237,8 +237,8 @@ Public Class MzPemDocumenter
             ' VEO tables are loaded only for pages that draw an index. A load failure is logged as
             ' an error, but the page is still laid out.
             If (HasVeoGroupsPage AndAlso (tempPage.PageType = MzPemPage.MzPemPageType.BlockIndexPage OrElse tempPage.PageType = MzPemPage.MzPemPageType.BlockMiscAndIndexPage)) Then
-                layoutvisoiearameters.VeoInfo = New PmToBeMoved.VeoInfo(10)
-                ErrorMessage = layoutvisoiearameters.VeoInfo.LoadFromDatabaseVeoTables(params.DatabaseFileName, False)
+                pageLayoutParameters.VeoInfo = New PmToBeMoved.VeoInfo(10)
+                ErrorMessage = pageLayoutParameters.VeoInfo.LoadFromDatabaseVeoTables(params.DatabaseFileName, False)
                 If (ErrorMessage <> String.Empty) Then
                     m.AddMessage("Unable to Load VEO Tables from database: " & ErrorMessage, SwMessageType.Error)
                 End If
@@ -246,28 +246,28 @@ Public Class MzPemDocumenter
 
             Select Case tempPage.PageType
                 Case MzPemPage.MzPemPageType.BlockPage
-                    Dim m1 As SwMessageCollection = VisioDoc.LayoutVisioPage(layoutvisoiearameters)
+                    Dim m1 As SwMessageCollection = VisioDoc.LayoutVisioPage(pageLayoutParameters)
                     m.AddList(m1)
 
                 Case MzPemPage.MzPemPageType.BlockMiscPage
-                    Dim m2 As SwMessageCollection = VisioDoc.LayoutVisioPage(layoutvisoiearameters)
+                    Dim m2 As SwMessageCollection = VisioDoc.LayoutVisioPage(pageLayoutParameters)
                     m.AddList(m2)
 
                 Case MzPemPage.MzPemPageType.BlockIndexPage
-                    layoutvisoiearameters.AddVeoGroupsToIndexPage = HasVeoGroupsPage
-                    Dim m3 As SwMessageCollection = VisioDoc.LayoutVisioMergedIndexPage(layoutvisoiearameters, tempPage.PageIndexStart)
+                    pageLayoutParameters.AddVeoGroupsToIndexPage = HasVeoGroupsPage
+                    Dim m3 As SwMessageCollection = VisioDoc.LayoutVisioMergedIndexPage(pageLayoutParameters, tempPage.PageIndexStart)
                     m.AddList(m3)
 
                 Case MzPemPage.MzPemPageType.BlockMiscAndIndexPage
                     ' Keeps the right-hand columns free so the index can be drawn beside the misc
                     ' blocks.
-                    layoutvisoiearameters.ReserveRightColumnCount = IndexPagesXCount
-                    Dim m4 As SwMessageCollection = VisioDoc.LayoutVisioPage(layoutvisoiearameters)
+                    pageLayoutParameters.ReserveRightColumnCount = IndexPagesXCount
+                    Dim m4 As SwMessageCollection = VisioDoc.LayoutVisioPage(pageLayoutParameters)
                     m.AddList(m4)
-                    layoutvisoiearameters.AddVeoGroupsToIndexPage = HasVeoGroupsPage
+                    pageLayoutParameters.AddVeoGroupsToIndexPage = HasVeoGroupsPage
                     ' Draws the index, starting at index page 1, onto the same Visio page the misc
                     ' blocks were just placed on.
-                    Dim m5 As SwMessageCollection = VisioDoc.LayoutVisioMergedIndexPage(layoutvisoiearameters, 1, layoutvisoiearameters.VisioPage)
+                    Dim m5 As SwMessageCollection = VisioDoc.LayoutVisioMergedIndexPage(pageLayoutParameters, 1, pageLayoutParameters.VisioPage)
                     m.AddList(m5)
 
             End Select
@@ -276,9 +276,9 @@ Public Class MzPemDocumenter
             ' processed.
             Dim visioProp As New PmToBeMoved.PmAsdBlockDocumenterVisioPageProperties
             visioProp.PageNumber = CurrentPageNumber
-            visioProp.VisioPageID = layoutvisoiearameters.VisioPageID
-            visioProp.TBShapeID = layoutvisoiearameters.TBShapeID
-            visioProp.SubPageCount = layoutvisoiearameters.SubPageCount
+            visioProp.VisioPageID = pageLayoutParameters.VisioPageID
+            visioProp.TBShapeID = pageLayoutParameters.TBShapeID
+            visioProp.SubPageCount = pageLayoutParameters.SubPageCount
             params.VisioPageProperties.Add(visioProp)
 
             GC.Collect()
