@@ -12,12 +12,12 @@ Public Class DalvirixGlobals
         Web = 2
     End Enum
 
-    Private Shared mvarCurrernt As DalvirixGlobals
+    Private Shared mvarCurrent As DalvirixGlobals
     Public Shared Property Current() As DalvirixGlobals
         Get
             ' A value assigned here wins over the web session. Being Shared, it is one per
             ' process, so once set it is returned for every session that runs in that process.
-            If mvarCurrernt IsNot Nothing Then Return mvarCurrernt
+            If mvarCurrent IsNot Nothing Then Return mvarCurrent
             ' Otherwise it uses the copy kept in the session under "DalvirixGlobals". The
             ' result is Nothing outside a web request or when that key is unset.
             If System.Web.HttpContext.Current IsNot Nothing Then Return CType(System.Web.HttpContext.Current.Session("DalvirixGlobals"), DalvirixGlobals)
@@ -25,7 +25,7 @@ Public Class DalvirixGlobals
         End Get
 
         Set(value As DalvirixGlobals)
-            mvarCurrernt = value
+            mvarCurrent = value
         End Set
     End Property
 
