@@ -7,10 +7,10 @@ Partial Public Class uctWaterAssemblyPartSelection
 
     Private Sub CenterRecommendColumn()
         If IsPressureIndependent Then Return
-        Dim Ival As Integer = FindCenterColumn()
-        If Ival < 0 Then Return
+        Dim intCenterColumn As Integer = FindCenterColumn()
+        If intCenterColumn < 0 Then Return
         Dim dgvc0 As DataGridViewColumn = dgvValves.Columns.GetFirstColumn(DataGridViewElementStates.Visible)
-        Dim dgvc1 As DataGridViewColumn = dgvValves.Columns.Item(Ival)
+        Dim dgvc1 As DataGridViewColumn = dgvValves.Columns.Item(intCenterColumn)
         Dim dgvc2 As DataGridViewColumn = dgvValves.Columns.GetPreviousColumn(dgvc1, DataGridViewElementStates.Visible, DataGridViewElementStates.None)
         ' Centering needs at least four visible columns and a recommended column that is not
         ' already the first visible one.
