@@ -664,41 +664,41 @@ ErrorDisplay:
             '
             ' initialize menu
             '
-            Dim sf As ContextMenuStrip = Me.mnuServerProjectContext
+            Dim contextMenu As ContextMenuStrip = Me.mnuServerProjectContext
             ' The strip is cleared and refilled for each selection, so its items always match the
             ' selected project.
-            sf.Items.Clear()
+            contextMenu.Items.Clear()
 
-            sf.Items.Add("Open Project", Nothing, AddressOf OpenSelectedLocalProject)
+            contextMenu.Items.Add("Open Project", Nothing, AddressOf OpenSelectedLocalProject)
             ' project executables - view shortcuts to Studio
-            sf.Items.Add("Create Studio Shortcut", Nothing, AddressOf mnuLocalProjectContext_CreateShortcut)
-            sf.Items.Add("Add to Favorites", Nothing, AddressOf mnuLocalProjectContext_AddToFavorites)
+            contextMenu.Items.Add("Create Studio Shortcut", Nothing, AddressOf mnuLocalProjectContext_CreateShortcut)
+            contextMenu.Items.Add("Add to Favorites", Nothing, AddressOf mnuLocalProjectContext_AddToFavorites)
             ' Adds nothing on an empty menu or after another separator, so no leading or doubled
             ' separators appear.
-            AddToolBarSeparator(sf.Items)
+            AddToolBarSeparator(contextMenu.Items)
 
             ' upload button. Upload is always possible for a local project (if it is to be uploaded)
-            sf.Items.Add("Add Project To Server...", Nothing, AddressOf AddProjectToServer)
-            AddToolBarSeparator(sf.Items)
+            contextMenu.Items.Add("Add Project To Server...", Nothing, AddressOf AddProjectToServer)
+            AddToolBarSeparator(contextMenu.Items)
             ' Local project management operations that create a new local project
 
-            sf.Items.Add("Duplicate Project...", Nothing, AddressOf DuplicateLocalProject)
-            sf.Items.Add("View Previous Project Versions...", Nothing, AddressOf mnuLocalProjectContextVerMgmt_Click)
-            AddToolBarSeparator(sf.Items)
+            contextMenu.Items.Add("Duplicate Project...", Nothing, AddressOf DuplicateLocalProject)
+            contextMenu.Items.Add("View Previous Project Versions...", Nothing, AddressOf mnuLocalProjectContextVerMgmt_Click)
+            AddToolBarSeparator(contextMenu.Items)
             ''-------------------------------------------------------------------------------
             ' Project deletion..., etc.
             ''-------------------------------------------------------------------------------
 
-            sf.Items.Add("Delete Project", Nothing, AddressOf DeleteLocalProject)
+            contextMenu.Items.Add("Delete Project", Nothing, AddressOf DeleteLocalProject)
 
             If Aldenor.Qt.VeltaLiaGlobals.Current.IsSeBranch AndAlso VeltaLiaGlobals.Current.CurrentUser.IsAccountManager.Value Then
 
                 ' START - ADMIN ITEMS
-                AddToolBarSeparator(sf.Items)
+                AddToolBarSeparator(contextMenu.Items)
 
                 ' add new   --- Is only be used to correct badly managed projects.
                 Dim newObjectMenu = New ToolStripMenuItem("Admin")
-                sf.Items.Add(newObjectMenu)
+                contextMenu.Items.Add(newObjectMenu)
 
                 Dim adminObject As ToolStripItem
                 ' The menu text shows the project's current setting. Both entries use the same
@@ -716,11 +716,11 @@ ErrorDisplay:
 
             ' finally, remove unwanted seperator items if necessary
 
-            RemoveDanglingSeperators(sf.Items)
+            RemoveDanglingSeperators(contextMenu.Items)
 
             ' Not reachable with an empty menu here, since "Open Project" is always added.
-            If sf.Items.Count > 0 Then
-                lvLocalProjects.ContextMenuStrip = sf
+            If contextMenu.Items.Count > 0 Then
+                lvLocalProjects.ContextMenuStrip = contextMenu
             Else
                 lvLocalProjects.ContextMenuStrip = Nothing
             End If
