@@ -127,7 +127,7 @@ Partial Public Class frmStudioOptions
 
     Private Sub btnCutePdfInstall_Click(sender As Object, e As EventArgs) Handles btnCutePdfInstall.Click
 
-        Dim nmsMessage As String = String.Empty
+        Dim strError As String = String.Empty
         Dim strUri As String = "https://downloads.example/Public/CuteWriter.exe"
         Dim strFile As String = VeltaLiaGlobals.Current.TempFilePath(True) & "CuteWriter.exe"
 
@@ -139,7 +139,7 @@ Partial Public Class frmStudioOptions
             Nothing, VeltaLiaGlobals.Current.GetProxy(), False)
 
         SwForm.HourglassOn(Me)
-        If Not SwWebRequest.MakeWebRequestToBinaryFile(params, nmsMessage) Then
+        If Not SwWebRequest.MakeWebRequestToBinaryFile(params, strError) Then
             GoTo _Exit_Sub
         End If
         SwForm.HourglassOff(Me, False)
@@ -149,7 +149,7 @@ Partial Public Class frmStudioOptions
             p.WaitForExit()
 
         Catch ex As Exception
-            nmsMessage = "Unable to run CutePDF Writer installer: " & ex.Message
+            strError = "Unable to run CutePDF Writer installer: " & ex.Message
             GoTo _Exit_Sub
         End Try
 
@@ -164,7 +164,7 @@ Partial Public Class frmStudioOptions
 
 _Exit_Sub:
         SwForm.HourglassOff(Me, False)
-        SwMessageBox.ShowError(nmsMessage)
+        SwMessageBox.ShowError(strError)
 
     End Sub
 
