@@ -197,7 +197,7 @@ Public Class VeltaLiaNiagaraUncBusSlotList
     qtnSlotList.Add(New VeltaLiaNiagaraUncBusSlot("Modem", VeltaLiaBusType.Modem, VeltaLiaBusType.Modem))
     qtnSlotList.Add(New VeltaLiaNiagaraUncBusSlot("LonWorks", VeltaLiaBusType.LonWorks, VeltaLiaBusType.LonWorks))
     qtnSlotList.Add(New VeltaLiaNiagaraUncBusSlot("Bacnet IP", VeltaLiaBusType.BacnetIP, VeltaLiaBusType.BacnetIP))
-    qtnSlotList.Add(New VeltaLiaNiagaraUncBusSlot("Bacnet Ethernet", VeltaLiaBusType.BacnetEthernet, VeltaLiaBusType.BacnetEthernet)) '[#4349]: Introduce Bacnet Ethernet Bus
+    qtnSlotList.Add(New VeltaLiaNiagaraUncBusSlot("Bacnet Ethernet", VeltaLiaBusType.BacnetEthernet, VeltaLiaBusType.BacnetEthernet))
     qtnSlotList.Add(New VeltaLiaNiagaraUncBusSlot("Modbus Ethernet TCP", VeltaLiaBusType.ModbusEthernetTcp, VeltaLiaBusType.ModbusEthernetTcp))
 
     ' The port configuration is tested as a bit set. This only marks the fixed Modem slot; the

@@ -355,7 +355,7 @@ Namespace Node.Schedules
             blnAllOn = timeOn.TimeOfDay = Nothing AndAlso timeOff.TimeOfDay = Nothing
             blnAllOff = timeOn.TimeOfDay <> Nothing AndAlso timeOn.TimeOfDay = timeOff.TimeOfDay
 
-            'Ticket #1940
+            'Equal on and off times (not midnight): report the block and leave the schedule always off
             '-----------------------
             If blnAllOff Then
                 Dim attVacTime As Aldenor.Qt.Node.Devices.Asd.AsdBlocks.VeltaLiaAsdBlockAttributeNode
@@ -413,7 +413,7 @@ Namespace Node.Schedules
                 Exit Sub
             End If
 
-            'Ticket #1940
+            'Equal on and off times (not midnight) set no days
             '-----------------------
             If timeOn.TimeOfDay = timeOff.TimeOfDay Then
                 Exit Sub
