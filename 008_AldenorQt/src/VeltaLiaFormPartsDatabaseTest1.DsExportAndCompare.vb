@@ -341,7 +341,7 @@ Done:
       ByVal listIgnore As List(Of String), _
       ByVal intFlags As SwDataRow.CompareValuesFlags) As SwMessageCollection
 
-        Dim foo As New SwMessageCollection()
+        Dim mlMismatches As New SwMessageCollection()
 
         ' Both views are sorted by the key, and rows are paired by position, not looked up by key.
         ' dtB must therefore hold the same keys as dtA. If dtB has fewer rows, dvB.Item throws.
@@ -360,12 +360,12 @@ Done:
             If strError <> String.Empty Then
                 ' Each mismatching row gives one message of the form "KEY=<key>::<column
                 ' differences>".
-                foo.AddMessage("KEY=" & drA(strKeyColumnName).ToString & "::" & strError)
+                mlMismatches.AddMessage("KEY=" & drA(strKeyColumnName).ToString & "::" & strError)
             End If
 
         Next
 
-        Return foo
+        Return mlMismatches
 
     End Function
     ''' <summary>

@@ -28,8 +28,8 @@ Partial Public Class VeltaLiaFormPartsDatabaseTest1
 
 
             sql = "SELECT * FROM vw_PzParts_WithSoccLaborRates"
-            Dim dt2 As DataTable = cn.ExecuteDataTable(sql, "Parts", errMsg)
-            If Not dt2 Is Nothing Then
+            Dim dtPartRates As DataTable = cn.ExecuteDataTable(sql, "Parts", errMsg)
+            If Not dtPartRates Is Nothing Then
 
                 ' Index 0 of both arrays is an empty placeholder, so MasterCategories(1..19) lines
                 ' up with P_TASK1..P_TASK19 and LaborCategories(1..8) with the eight labor
@@ -39,17 +39,17 @@ Partial Public Class VeltaLiaFormPartsDatabaseTest1
 
 
                 ' Open the Code Rates Spreadsheet
-                Dim cn3 As New Data.SwDbConnection(Me.fnbCategoryLaborCodes.FileName)
+                Dim cnLaborCodes As New Data.SwDbConnection(Me.fnbCategoryLaborCodes.FileName)
 
                 ' Read the individual category rates
                 sql = "SELECT LaborCode FROM [LaborCodes$]"
-                Dim ds2 As DataTable = cn3.ExecuteDataTable(sql, errMsg)
-                If Not ds2 Is Nothing Then
+                Dim dtLaborCodes As DataTable = cnLaborCodes.ExecuteDataTable(sql, errMsg)
+                If Not dtLaborCodes Is Nothing Then
                     ' Read the Soccer Labor Code Mappings
                     sql = "SELECT * FROM [SoccLaborCodeMap$]"
-                    Dim ds3 As DataTable = cn3.ExecuteDataTable(sql, errMsg)
-                    If Not ds3 Is Nothing Then
-                        lookupTable = New Data.SwLookupTable(ds3, True)
+                    Dim dtLaborCodeMap As DataTable = cnLaborCodes.ExecuteDataTable(sql, errMsg)
+                    If Not dtLaborCodeMap Is Nothing Then
+                        lookupTable = New Data.SwLookupTable(dtLaborCodeMap, True)
 
                         ' Build the mapping between the socc task index and the task index of the labor category
                         Dim laborTaskMap(20) As Integer
@@ -111,7 +111,7 @@ Partial Public Class VeltaLiaFormPartsDatabaseTest1
                         Dim categoryAvg(20) As Double
 
                         ' Create the view which we will use to filter the parts for each category
-                        Dim dv As New DataView(dt2)
+                        Dim dv As New DataView(dtPartRates)
 
                         ' Write header row and initialize summary data
                         For Each drCategory As DataRow In dt.Rows

@@ -28,33 +28,33 @@ Partial Public Class VeltaLiaFormPrometheus
     Private ac As frmDsPartFindValve
 
     Private Function LoadPartsListTemplate() As String
-        Dim str1 As String = String.Empty
-        Dim str2 As String = ResourcesPath & "Part List.xml"
+        Dim strError As String = String.Empty
+        Dim strXmlFileName As String = ResourcesPath & "Part List.xml"
         Dim list As VeltaLiaPrometheusPartList = Nothing
 
         ' The cached XML is used only when it is at least as new as SystemDataXlsFile. Otherwise
         ' the template is rebuilt from Excel and saved again.
-        If (SwFile.FileExists(str2) AndAlso (SwFile.FileGetLastWriteTime(str2) >= SwFile.FileGetLastWriteTime(SystemDataXlsFile))) Then
+        If (SwFile.FileExists(strXmlFileName) AndAlso (SwFile.FileGetLastWriteTime(strXmlFileName) >= SwFile.FileGetLastWriteTime(SystemDataXlsFile))) Then
             ' Part List XML file already exists.  Load the XML file directly.
-            list = VeltaLiaPrometheusPartList.FromXml(str2, str1)
+            list = VeltaLiaPrometheusPartList.FromXml(strXmlFileName, strError)
             ' On any error the message is returned and PartsList is left unchanged. On first use
             ' it stays Nothing, so the next grid refresh tries to load again.
-            If (str1 <> String.Empty) Then Return str1
+            If (strError <> String.Empty) Then Return strError
         Else
             ' Part List XML file does not exist or is outdated.  Update the template.
-            list = VeltaLiaPrometheusPartList.LoadFromExcel(Me, str1)
-            If (str1 <> String.Empty) Then Return str1
+            list = VeltaLiaPrometheusPartList.LoadFromExcel(Me, strError)
+            If (strError <> String.Empty) Then Return strError
 
             ' Save the template as an XML file.
-            list.ToXml(str2, str1)
-            If (str1 <> String.Empty) Then Return str1
+            list.ToXml(strXmlFileName, strError)
+            If (strError <> String.Empty) Then Return strError
         End If
 
         ' Set the part's list data
         PartsList = list
         ' PartsList is assigned only after the list loaded, and for an Excel rebuild also saved,
         ' without error.
-        Return str1
+        Return strError
     End Function
 
     Private Sub PartListDataTableAddRow(ByVal dtPartList As System.Data.DataTable, _
@@ -352,11 +352,11 @@ GoodBye:
         Dim item As VeltaLiaPrometheusPartListItem = PartListSelectedItem()
         If (item Is Nothing) Then Return
 
-        Dim str1 As String = cbxPartListMfgPartNumber.Text
+        Dim strMfgPartNumber As String = cbxPartListMfgPartNumber.Text
         ' Only the details panel changes here. The item itself takes the chosen part number when
         ' OK is clicked.
-        Dim item2 As VeltaLiaPrometheusPartListItem = item.Alternatives.FindByMfgPartNumber(str1)
-        If (item2 IsNot Nothing) Then PartListDetailsLoad(item2, True)
+        Dim itemAlternative As VeltaLiaPrometheusPartListItem = item.Alternatives.FindByMfgPartNumber(strMfgPartNumber)
+        If (itemAlternative IsNot Nothing) Then PartListDetailsLoad(itemAlternative, True)
     End Sub
 
     Private Sub dgvPartList_SelectionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dgvPartList.SelectionChanged
@@ -420,9 +420,9 @@ GoodBye:
     End Sub
 
     Private Sub btnPartListAddCustomPart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPartListAddCustomPart.Click
-        Dim form1 As New frmCustomPartAdd
-        If (form1.ShowDialog() = DialogResult.Cancel) Then Return
-        PartListEditPartClass = form1.PartClass
+        Dim frmCustomPart As New frmCustomPartAdd
+        If (frmCustomPart.ShowDialog() = DialogResult.Cancel) Then Return
+        PartListEditPartClass = frmCustomPart.PartClass
 
         ' With no row selected, PartListSelectedItem returns Nothing, so the OK button creates a
         ' new user-added item instead of overwriting the selected one.

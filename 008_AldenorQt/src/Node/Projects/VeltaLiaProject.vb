@@ -917,10 +917,10 @@ Public Class VeltaLiaProject
             ' Pulls the locked file's name from the system message. It takes everything from the
             ' first quote to the last quote, both included. Example: "...access the file 'a.dwg'
             ' because it is being used" yields 'a.dwg'.
-            Dim str1 As String = strError.Substring(strError.IndexOf(strSearch) + strSearch.Length)
-            Dim i1 As Integer = str1.IndexOf("'"c)
-            Dim i2 As Integer = str1.LastIndexOf("'"c)
-            Dim strOpenFile As String = str1.Substring(i1, i2 - (i1 - 1))
+            Dim strAfterSearch As String = strError.Substring(strError.IndexOf(strSearch) + strSearch.Length)
+            Dim intFirstQuote As Integer = strAfterSearch.IndexOf("'"c)
+            Dim intLastQuote As Integer = strAfterSearch.LastIndexOf("'"c)
+            Dim strOpenFile As String = strAfterSearch.Substring(intFirstQuote, intLastQuote - (intFirstQuote - 1))
             If VeltaLiaMessageBox.ShowConfirmMessage("The file " & strOpenFile & " is in use and cannot be deleted. Close the file to continue.", MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = DialogResult.Cancel Then
               strError = String.Empty
               Exit Do

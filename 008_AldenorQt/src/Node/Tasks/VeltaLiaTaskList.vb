@@ -75,14 +75,14 @@ Namespace Node.Tasks
             result.AssignedTo.Value = Me(0).AssignedTo.Value
             result.DueDate.Value = Me(0).DueDate.Value
             For i = 1 To Me.Count - 1
-                Dim temp As VeltaLiaTaskNode
-                temp = Me(i)
-                If temp.IsTask.Value = False Then result.IsTask.Value = False
-                If temp.Description.Value <> result.Description.Value Then result.Description.Value = String.Empty
-                If temp.Status.Value <> result.Status.Value Then result.Status.Value = String.Empty
-                If temp.Priority.Value <> result.Priority.Value Then result.Priority.Value = 0
-                If temp.AssignedTo.Value <> result.AssignedTo.Value Then result.AssignedTo.Value = String.Empty
-                If temp.DueDate.Value <> result.DueDate.Value Then result.DueDate.Value = SwDate.EmptyDate
+                Dim taskNode As VeltaLiaTaskNode
+                taskNode = Me(i)
+                If taskNode.IsTask.Value = False Then result.IsTask.Value = False
+                If taskNode.Description.Value <> result.Description.Value Then result.Description.Value = String.Empty
+                If taskNode.Status.Value <> result.Status.Value Then result.Status.Value = String.Empty
+                If taskNode.Priority.Value <> result.Priority.Value Then result.Priority.Value = 0
+                If taskNode.AssignedTo.Value <> result.AssignedTo.Value Then result.AssignedTo.Value = String.Empty
+                If taskNode.DueDate.Value <> result.DueDate.Value Then result.DueDate.Value = SwDate.EmptyDate
             Next
             Return result
         End Function
