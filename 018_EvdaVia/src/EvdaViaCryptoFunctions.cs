@@ -14,7 +14,7 @@ namespace EvdaVia
 			Hex = 1,
 			Base64 = 2
 		}
-		private static string strSaul = "<ENCRYPTION-KEY>";
+		private static string strEncryptionKey = "<ENCRYPTION-KEY>";
 		
 		public static bool IsDeveloper = false;
 
@@ -22,14 +22,14 @@ namespace EvdaVia
 		{
 			BCEngine BCEng = new BCEngine(new AesEngine(), Encoding.Unicode);
 			BCEng.SetPadding(new Pkcs7Padding());
-			return BCEng.Encrypt(strData, strSaul);
+			return BCEng.Encrypt(strData, strEncryptionKey);
 
 		}
 		public static string DecryptData(string strData)
 		{
 			BCEngine BCEng = new BCEngine(new AesEngine(), Encoding.Unicode);
 			BCEng.SetPadding(new Pkcs7Padding());
-			return BCEng.Decrypt(strData, strSaul);
+			return BCEng.Decrypt(strData, strEncryptionKey);
 		}
 
 
