@@ -267,8 +267,8 @@ Partial Public Class frmDsPartFindValve
     ''' </summary>
     Public Sub MergeFieldLists(ByVal fields As ArrayList, ByVal intDataGridContains As DataGridContainsType)
         Dim o As QueryPartsField
-        Dim mvarField As MergedFieldListEntry
-        Dim mvarFieldNew As MergedFieldListEntry
+        Dim entry As MergedFieldListEntry
+        Dim entryNew As MergedFieldListEntry
         Dim blnIsFound As Boolean
 
         For Each o In fields
@@ -276,20 +276,20 @@ Partial Public Class frmDsPartFindValve
             ' Entries are matched by FieldName, and the first match wins. An existing entry keeps
             ' the QueryPartsField from the kind that first added it, so later kinds only set their
             ' In and Show flags and do not replace its settings.
-            For Each mvarField In EntryListMaster
-                If mvarField.Field.FieldName = o.FieldName Then
+            For Each entry In EntryListMaster
+                If entry.Field.FieldName = o.FieldName Then
                     Select Case intDataGridContains
                         Case DataGridContainsType.ValveBodies
-                            mvarField.IsInValveBodies = True
+                            entry.IsInValveBodies = True
                             ' The Show flag is set back to True on every merge, so calling this
                             ' again turns the column on again for this kind.
-                            mvarField.ShowInValveBodies = True
+                            entry.ShowInValveBodies = True
                         Case DataGridContainsType.ValveAssemblies
-                            mvarField.IsInValveAssemblies = True
-                            mvarField.ShowInValveAssemblies = True
+                            entry.IsInValveAssemblies = True
+                            entry.ShowInValveAssemblies = True
                         Case DataGridContainsType.Actuators
-                            mvarField.IsInActuators = True
-                            mvarField.ShowInActuators = True
+                            entry.IsInActuators = True
+                            entry.ShowInActuators = True
                     End Select
                     blnIsFound = True
                     Exit For
@@ -298,21 +298,21 @@ Partial Public Class frmDsPartFindValve
             If Not blnIsFound Then
                 ' A field not yet in the master list is added for the current kind only. With a
                 ' DataGridContainsType other than these three, it is added with no kind flags set.
-                mvarFieldNew = New MergedFieldListEntry
+                entryNew = New MergedFieldListEntry
 
-                mvarFieldNew.Field = o
+                entryNew.Field = o
                 Select Case intDataGridContains
                     Case DataGridContainsType.ValveBodies
-                        mvarFieldNew.IsInValveBodies = True
-                        mvarFieldNew.ShowInValveBodies = True
+                        entryNew.IsInValveBodies = True
+                        entryNew.ShowInValveBodies = True
                     Case DataGridContainsType.ValveAssemblies
-                        mvarFieldNew.IsInValveAssemblies = True
-                        mvarFieldNew.ShowInValveAssemblies = True
+                        entryNew.IsInValveAssemblies = True
+                        entryNew.ShowInValveAssemblies = True
                     Case DataGridContainsType.Actuators
-                        mvarFieldNew.IsInActuators = True
-                        mvarFieldNew.ShowInActuators = True
+                        entryNew.IsInActuators = True
+                        entryNew.ShowInActuators = True
                 End Select
-                EntryListMaster.Add(mvarFieldNew)
+                EntryListMaster.Add(entryNew)
             End If
         Next
     End Sub
