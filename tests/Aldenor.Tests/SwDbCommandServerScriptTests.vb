@@ -2,7 +2,7 @@ Imports Aldenor.Data
 Imports Xunit
 
 ''' <summary>
-''' Issue 18: the MariaDB stand-in's conversions for the Studio's server scripts and system queries.
+''' The MariaDB stand-in's conversions for the Studio's server scripts and system queries.
 ''' </summary>
 Public Class SwDbCommandServerScriptTests
 

@@ -5,7 +5,7 @@ Imports Aldenor.Data
 Imports Aldenor.IO
 Imports Xunit
 
-' Issue 23: the PDF offer and updater at start, schedule totals and links, edit, print, documents, damper selector,
+' The PDF offer and updater at start, schedule totals and links, edit, print, documents, damper selector,
 ' translations and the first-run settings file.
 Public Class StartScheduleAndPrintTests
 
@@ -132,7 +132,7 @@ Public Class StartScheduleAndPrintTests
         End Using
     End Sub
 
-    ' Issue 32: at Cv 2 the grid lists B215 before B217, and Edit loads the B217 row's own actuators (B217+LF24 lists at 320, B215+LF24 at 310).
+    ' At Cv 2 the grid lists B215 before B217, and Edit loads the B217 row's own actuators (B217+LF24 lists at 320, B215+LF24 at 310).
     <Fact>
     Public Sub UpdatingAnEditedRowTakesTheActuatorOfItsOwnValve()
         CreateGlobals("")
@@ -149,7 +149,7 @@ Public Class StartScheduleAndPrintTests
         End Using
     End Sub
 
-    ' Issue 32: File > Save writes the project fields, and opening the .bel reads them back.
+    ' File > Save writes the project fields, and opening the .bel reads them back.
     <Fact>
     Public Sub SavedProjectFieldsComeBackWhenTheBelIsOpened()
         CreateGlobals("")
@@ -168,7 +168,7 @@ Public Class StartScheduleAndPrintTests
         End Using
     End Sub
 
-    ' Issue 32: deleting a row through its Del button recomputes the totals.
+    ' Deleting a row through its Del button recomputes the totals.
     <Fact>
     Public Sub DeletingARowRecomputesTheTotals()
         CreateGlobals("[Application]" & vbCrLf & "IgnoreConfirmDelete=True" & vbCrLf)
@@ -299,7 +299,7 @@ Public Class StartScheduleAndPrintTests
         End Using
     End Sub
 
-    ' Issue 32: with 1.0.151 listed before 1.0.150 the check offers 1.0.151.
+    ' With 1.0.151 listed before 1.0.150 the check offers 1.0.151.
     <Fact>
     Public Sub TheUpdateCheckOffersTheLatestListedVersion()
         CreateGlobals("")

@@ -6,7 +6,7 @@ Imports Xunit
 
 Partial Public Class ServiceJobsTests
     ''' <summary>
-    ''' One pass of the cloud share processor (issue 24 item 4 with issue 18 item 2): a new share of a Studio file reaches
+    ''' One pass of the cloud share processor: a new share of a Studio file reaches
     ''' the Box folder through the Studio's AddNewStudioFile, and a cloud edit of a synced share reaches the Studio's server
     ''' file and its VeltaLiaFiles row through ProcessFileChangeInCloud (the service runs the Studio for each, on the
     ''' company's database).

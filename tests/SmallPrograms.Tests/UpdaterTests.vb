@@ -64,7 +64,7 @@ Public Class UpdaterTests
     End Using
   End Sub
 
-  ' Issue 32: the update's folders land under their own names in a destination named in mixed case.
+  ' The update's folders land under their own names in a destination named in mixed case.
   <Fact>
   Public Sub CopiedFoldersKeepTheirNames()
     Using t As New TryFolder, closer As New MessageBoxCloser

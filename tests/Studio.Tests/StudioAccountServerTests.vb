@@ -9,8 +9,8 @@ Imports Aldenor.Qt.SwtServer
 Imports Xunit
 
 ''' <summary>
-''' Issue 19 jobs 1 and 10 against the account-server stand-in (stubs/SwtServer): Users and Licenses in Network mode and
-''' File - Remote Login's account list. The stand-in is given two offices of account 1919 and the accounts of family 19
+''' Users and Licenses in Network mode and File - Remote Login's account list against the account-server stand-in
+''' (stubs/SwtServer). The stand-in is given two offices of account 1919 and the accounts of family 19
 ''' (this Studio's own among them) and one of another family, as its data file.
 ''' </summary>
 <Collection("Studio")>

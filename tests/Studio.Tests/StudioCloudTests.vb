@@ -4,7 +4,7 @@ Imports Aldenor.Qt
 Imports Xunit
 
 ''' <summary>
-''' Issue 18: the Studio's cloud functions as a service launch file names them (modMain runs
+''' The Studio's cloud functions as a service launch file names them (modMain runs
 ''' VeltaLiaStudioAutomationHelper.ProcessCloudCommand with the launch commands), on a server file of a project made here.
 ''' </summary>
 <Collection("Studio")>

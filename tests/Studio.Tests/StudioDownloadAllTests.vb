@@ -3,7 +3,7 @@ Imports Aldenor.Qt
 Imports Xunit
 
 ''' <summary>
-''' Issue 26: File > Download All Files of a server project whose local copy the Open Project list's Clean Up deleted,
+''' File > Download All Files of a server project whose local copy the Open Project list's Clean Up deleted,
 ''' from the started Studio; the file is read back from the local project and its node's file list.
 ''' </summary>
 Partial Public Class StudioProjectTests
@@ -24,7 +24,7 @@ Partial Public Class StudioProjectTests
         Assert.NotNull(VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject.FileManager.FindFileByName("drawing26.txt"))
     End Sub
 
-    ''' <summary>Issue 36: a denial kept by Admin > Edit Project's Permissions holds after a new login of that user (no IT administrator).</summary>
+    ''' <summary>A denial kept by Admin > Edit Project's Permissions holds after a new login of that user (no IT administrator).</summary>
     <Fact>
     Public Sub Permissions_AKeptDenialRefusesOpenAndDownloadAfterANewLogin()
         Dim strName As String = "Try36 Denied " & Now.Ticks

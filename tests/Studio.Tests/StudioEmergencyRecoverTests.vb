@@ -8,7 +8,7 @@ Imports Aldenor.Qt.Server
 Imports Xunit
 
 ''' <summary>
-''' Issue 18 item 5: Admin - Emergency Recover restores a project's files from backup folders (each holding a copy of the
+''' Admin - Emergency Recover restores a project's files from backup folders (each holding a copy of the
 ''' server's Projects folder), the newest copy of each file, and records where each came from. The recover scans every
 ''' project of the database whose Status is NULL and stops at the first that fails (in the shared database, rows of other
 ''' tests without a ProjectPath), so the Studio works here on a catalog of its own, as a service launch file's company

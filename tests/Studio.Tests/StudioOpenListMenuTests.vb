@@ -7,7 +7,7 @@ Imports Aldenor.Applications.Studio
 Imports Xunit
 
 ''' <summary>
-''' The Open Project list's context menu items and filter buttons (issue 26), clicked in the list of the started Studio
+''' The Open Project list's context menu items and filter buttons, clicked in the list of the started Studio
 ''' on projects made for the try, and read back from the shortcut files, the project's ini and the server rows.
 ''' </summary>
 Partial Public Class StudioProjectTests

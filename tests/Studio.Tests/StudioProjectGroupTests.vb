@@ -5,7 +5,7 @@ Imports Aldenor.Applications.Studio
 Imports Xunit
 
 ''' <summary>
-''' Issue 26: the Open Project list's project groups, as an account manager uses them in the started Studio: a group made
+''' The Open Project list's project groups, as an account manager uses them in the started Studio: a group made
 ''' in the Project Groups window, a server project associated with it through the list's context menu, and the list's
 ''' group filter.
 ''' </summary>

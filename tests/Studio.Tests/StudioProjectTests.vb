@@ -7,7 +7,7 @@ Imports Aldenor.Applications.Studio
 Imports Xunit
 
 ''' <summary>
-''' Project jobs of the started Studio (issue 26), each begun just behind the licence check: the handlers that the
+''' Project jobs of the started Studio, each begun just behind the licence check: the handlers that the
 ''' File menu's New/Open Project guard, with the windows they open answered as a user would.
 ''' </summary>
 <Collection("Studio")>

@@ -6,7 +6,7 @@ Imports Aldenor.Qt.UI.Configuration
 Imports Xunit
 
 ''' <summary>
-''' Issue 18: the Studio's signature report, update check and server file sizes, from the started Studio; the windows a
+''' The Studio's signature report, update check and server file sizes, from the started Studio; the windows a
 ''' job opens are closed and named (a message box is Mono's MessageBoxForm).
 ''' </summary>
 <Collection("Studio")>
@@ -24,7 +24,7 @@ Public Class StudioReportTests
         Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(conn, "INSERT INTO VeltaLiaProjects (ProjectName) VALUES (?)", "Signatures18"))
         Dim strError As String = ""
         Dim intProjectId As Integer = conn.ExecuteScalarInteger("SELECT MAX(ProjectId) FROM VeltaLiaProjects", strError)
-        ' Signed by a second user of the server and unsigned by the Studio's user: the report names both (issue 36).
+        ' Signed by a second user of the server and unsigned by the Studio's user: the report names both.
         Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(conn, "INSERT INTO VeltaLiaUsers (FirstName, LastName, CustomerUserNumber) VALUES (?, ?, ?)", "Dana", "Signer36", 36))
         Dim intSigner As Integer = conn.ExecuteScalarInteger("SELECT MAX(UserId) FROM VeltaLiaUsers", strError)
         Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(conn, "INSERT INTO VeltaLiaSignatures (ProjectID, NodeID, SignUserID, SignDate, SignComment, UnsignUserID) VALUES (?, ?, ?, ?, ?, ?)", intProjectId, 1, intSigner, Now, "Checked 18", 1))

@@ -6,7 +6,7 @@ Imports Aldenor.Applications.Studio
 Imports Xunit
 
 ''' <summary>
-''' Project jobs with files on the server (issue 26), run from the started Studio on a server project made for the try:
+''' Project jobs with files on the server, run from the started Studio on a server project made for the try:
 ''' upload of changed files, the recycle bin's deleted files and purged folders, the Open Project list's Clean Up and
 ''' server and local delete; each read back from the server rows and folder.
 ''' </summary>

@@ -6,7 +6,7 @@ Imports Aldenor.Qt.UI.Configuration
 Imports Xunit
 
 ''' <summary>
-''' Issue 18: the Studio's server jobs (backup, server wizard, developer reports) on the MariaDB stand-in, from the
+''' The Studio's server jobs (backup, server wizard, developer reports) on the MariaDB stand-in, from the
 ''' started Studio.
 ''' </summary>
 <Collection("Studio")>

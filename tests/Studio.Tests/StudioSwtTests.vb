@@ -5,7 +5,7 @@ Imports Aldenor.Qt.SwtServer
 Imports Xunit
 
 ''' <summary>
-''' Issue 18: the Studio's account-server client ([SwtServer] Url) against the SWT stand-in of stubs/SwtServer on
+''' The Studio's account-server client ([SwtServer] Url) against the SWT stand-in of stubs/SwtServer on
 ''' this machine: users it is given come back in the account's user list (Help - Email Admins, Users and Licenses);
 ''' licence actions are refused.
 ''' </summary>

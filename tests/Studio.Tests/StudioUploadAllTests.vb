@@ -4,9 +4,9 @@ Imports Aldenor.Applications.Studio
 Imports Xunit
 
 ''' <summary>
-''' The Open Project list's Upload All (issue 26) from the started Studio: a server project opened since its last upload
+''' The Open Project list's Upload All from the started Studio: a server project opened since its last upload
 ''' is marked and uploaded without a question (the new version read back from the server rows and folder), one uploaded
-''' since is not, and one whose file changed on the server too is skipped as one with conflicts (issue 29).
+''' since is not, and one whose file changed on the server too is skipped as one with conflicts.
 ''' </summary>
 Partial Public Class StudioProjectTests
 
