@@ -16,7 +16,7 @@ Public Class BomReportTests
   <Fact>
   Public Sub BillOfMaterialsReportListsTheProjectsParts()
     ' Project ▸ Bill of Materials, Run Report: the report is written from the start's BOM template.
-    Dim ds As DsStart = DsStart.Open("i21bom")
+    Dim ds As DsStart = DsStart.Open("bom")
     Dim strDb As String = ds.Globals.Project.ProjectDbFullPath()
     ' The rows a scan of a drawing with an actuator on one system and a sensor on another leaves in the
     ' project database (nothing marked for a report).

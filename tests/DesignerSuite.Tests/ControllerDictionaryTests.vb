@@ -4,7 +4,7 @@ Imports Xunit
 Public Class ControllerDictionaryTests
   <Fact>
   Public Sub ShippedControllersLoadWithTheirBaseAndFillTheShapeClassList()
-    DsStart.Open("i21uc")
+    DsStart.Open("controllers")
     Assert.Equal("", DsUcControllerDictionary.Initialize(True))
     Dim strError As String = ""
     Dim ctlr As DsUcController = DsUcControllerDictionary.GetController("UC-8IO", strError)

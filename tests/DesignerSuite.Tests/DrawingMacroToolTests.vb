@@ -34,7 +34,7 @@ Public Class DrawingMacroToolTests
 
   <Fact>
   Public Sub ControllerShapeBuilderDrawsTheShippedControllerOnThePage()
-    Dim ds As DsStart = DsStart.Open("i21ucshape")
+    Dim ds As DsStart = DsStart.Open("controllershape")
     Dim strVsd As String = Path.Combine(ds.ProjectDir, "01Drawings", "Sample Drawing.vsd")
     Dim visApp As New Visio.Application
     Dim visDoc As Visio.Document = visApp.Documents.Open(strVsd)
@@ -48,7 +48,7 @@ Public Class DrawingMacroToolTests
 
   <Fact>
   Public Sub PartPropertiesWriteTheEditedQuantityIntoTheSelectedShape()
-    Dim ds As DsStart = DsStart.Open("i21partprops")
+    Dim ds As DsStart = DsStart.Open("partprops")
     Dim strVsd As String = Path.Combine(ds.ProjectDir, "Sensor.vsd")
     File.Copy(Path.Combine(DsStart.RepoRoot, "examples", "DrawingMacrosHost", "Sample.vsd"), strVsd)
     Dim visApp As New Visio.Application
@@ -62,7 +62,7 @@ Public Class DrawingMacroToolTests
 
   <Fact>
   Public Sub SmartCloneMakesAPlainShapeASmartClone()
-    Dim ds As DsStart = DsStart.Open("i21clone")
+    Dim ds As DsStart = DsStart.Open("smartclone")
     Dim visApp As New Visio.Application
     visApp.Documents.Open(Path.Combine(ds.ProjectDir, "01Drawings", "Sample Drawing.vsd"))
     visApp.ActiveWindow.Select(visApp.ActivePage.DrawRectangle(1, 1, 2, 2), 2)
@@ -74,7 +74,7 @@ Public Class DrawingMacroToolTests
 
   <Fact>
   Public Sub SxwModuleOrderWritesTheModulesOrderIntoTheirShapes()
-    Dim ds As DsStart = DsStart.Open("i34sxw")
+    Dim ds As DsStart = DsStart.Open("sxwmodules")
     Dim visApp As New Visio.Application
     visApp.Documents.Open(Path.Combine(DsStart.RepoRoot, "examples", "DrawingMacrosHost", "SxwModules.vsd"))
     Assert.Equal("", RunClicking(Function() New DsForDrawings35().CallDs5(visApp, "SxwModuleOrder", ds.Globals.Project.ProjectDbFullPath(), 1, DsStart.StartBin & "/", "", 0, ""),

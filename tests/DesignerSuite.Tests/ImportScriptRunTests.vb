@@ -6,7 +6,7 @@ Imports Xunit
 Public Class ImportScriptRunTests
   <Fact>
   Public Sub IndentedScriptBuildsAndFillsAnAccessDatabase()
-    Dim strDir As String = Path.Combine(Path.GetTempPath(), "ImportScript-i21-" & Guid.NewGuid.ToString("N"))
+    Dim strDir As String = Path.Combine(Path.GetTempPath(), "ImportScriptRun-" & Guid.NewGuid.ToString("N"))
     Directory.CreateDirectory(strDir)
     File.WriteAllText(Path.Combine(strDir, "SwQLibrary.xml"),
       "<qlibrary xmlns=""SwQLibrary.xsd"" name=""parts"" version=""3"">" & vbLf &

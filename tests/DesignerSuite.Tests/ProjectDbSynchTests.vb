@@ -15,7 +15,7 @@ Public Class ProjectDbSynchTests
 
   <Fact>
   Public Sub SynchListsTheProjectsDrawingsAndDropsVanishedOnes()
-    Dim ds As DsStart = DsStart.Open("i21synch")
+    Dim ds As DsStart = DsStart.Open("synch")
     Dim strDb As String = ds.Globals.Project.ProjectDbFullPath()
     Query(strDb, "INSERT INTO VsdFiles (FileName, DisplayOrder, IsFileFound) VALUES ('01Drawings\Gone.vsd', 1, 1)")
 
@@ -33,7 +33,7 @@ Public Class ProjectDbSynchTests
 
   <Fact>
   Public Sub UpgradesA401DatabaseToTheCurrentVersion()
-    Dim ds As DsStart = DsStart.Open("i21upgrade")
+    Dim ds As DsStart = DsStart.Open("upgrade")
     Dim strDb As String = ds.Globals.Project.ProjectDbFullPath()
     Query(strDb, "UPDATE Constants SET DatabaseVersion = 4.01")
     Dim pdb As New ProjectDb(ds.Globals)

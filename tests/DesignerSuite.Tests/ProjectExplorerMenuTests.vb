@@ -38,7 +38,7 @@ Public Class ProjectExplorerMenuTests
 
   <Fact>
   Public Sub LicenseDialogShowsTheRefusal()
-    Dim ds As DsStart = DsStart.Open("i21license")
+    Dim ds As DsStart = DsStart.Open("license")
     ds.Explorer.Show()
     ' The licence stand-in refuses every request with its system error.
     Assert.Equal("License Error: " & CStr(&H80041001),
@@ -48,7 +48,7 @@ Public Class ProjectExplorerMenuTests
 
   <Fact>
   Public Sub ImportScriptsAndWizardOpenFromTheToolsMenu()
-    Dim ds As DsStart = DsStart.Open("i21import")
+    Dim ds As DsStart = DsStart.Open("importtools")
     ds.Explorer.Show()
     Assert.Equal("", ClickShows(Of Aldenor.DbManager.frmImportScripts)(MenuItem(ds, "mnuTools", "mnuToolsImportScripts"), Function(frm) frm.Controls.Find("txtFileName", True)(0).Text))
     ' The wizard lists the import sets of the DbManager folder (the start's Parts set).
@@ -59,7 +59,7 @@ Public Class ProjectExplorerMenuTests
 
   <Fact>
   Public Sub ImportWizardRunUpdatesAddsTheSetsDatabaseNameAndItsNewParts()
-    Dim ds As DsStart = DsStart.Open("i31wizard")
+    Dim ds As DsStart = DsStart.Open("importwizardrun")
     ' The start's Parts import set, run on a copy of the start's parts database as the current one.
     Dim strDb As String = IO.Path.Combine(ds.ProjectDir, "Parts.mdb")
     IO.File.Copy(IO.Path.Combine(DsStart.StartBin, "Db", "Parts.mdb"), strDb)
@@ -91,7 +91,7 @@ Public Class ProjectExplorerMenuTests
 
   <Fact>
   Public Sub ImportWizardCreateNewMakesASetFromTheShippedTemplate()
-    Dim ds As DsStart = DsStart.Open("i40create")
+    Dim ds As DsStart = DsStart.Open("importwizardcreate")
     ds.Globals.Application.DbManagerPath = ds.ProjectDir & "/DbManager/"
     IO.Directory.CreateDirectory(ds.ProjectDir & "/DbManager/Templates/Parts")
     IO.File.Copy(IO.Path.Combine(DsStart.StartBin, "DbManager", "Templates", "Parts", "ImportWizard.xml"), ds.ProjectDir & "/DbManager/Templates/Parts/ImportWizard.xml")
@@ -135,7 +135,7 @@ Public Class ProjectExplorerMenuTests
 
   <Fact>
   Public Sub ImportWizardSetShownAndSavedKeepsItsPriority()
-    Dim strXml As String = IO.Path.Combine(IO.Path.GetTempPath(), "i40cset-" & Guid.NewGuid.ToString("N"), "ImportWizard.xml")
+    Dim strXml As String = IO.Path.Combine(IO.Path.GetTempPath(), "ImportWizardSet-" & Guid.NewGuid.ToString("N"), "ImportWizard.xml")
     IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(strXml))
     IO.File.Copy(IO.Path.Combine(DsStart.StartBin, "DbManager", "Parts", "ImportWizard.xml"), strXml)
     Dim iwz As New Aldenor.DbManager.ImportWizard("Designer Suite 2005", Nothing, "", New Aldenor.IO.SwIniFile(strXml & ".ini"), "ImportWizard", "")
@@ -150,7 +150,7 @@ Public Class ProjectExplorerMenuTests
 
   <Fact>
   Public Sub ImportWizardActionListsTheTablesAndViewsOfAnAccessSource()
-    Dim ds As DsStart = DsStart.Open("i44tables")
+    Dim ds As DsStart = DsStart.Open("tablesandviews")
     Dim strDb As String = IO.Path.Combine(ds.ProjectDir, "Parts.mdb")
     IO.File.Copy(IO.Path.Combine(DsStart.StartBin, "Db", "Parts.mdb"), strDb)
     Dim strXml As String = ds.ProjectDir & "/DbManager/Parts/ImportWizard.xml"
@@ -171,7 +171,7 @@ Public Class ProjectExplorerMenuTests
 
   <Fact>
   Public Sub DrawingOpenedFromTheExplorerTakesItsMacroCode()
-    Dim ds As DsStart = DsStart.Open("i31drawing")
+    Dim ds As DsStart = DsStart.Open("drawingmacros")
     ds.Explorer.Show()
     ' The drawings folder selected and its drawing double-clicked; no message box comes on the way (one would be answered).
     ds.Explorer.ProjectTreeView.SelectedNode = ds.Explorer.ProjectTreeView.Nodes(0).Nodes(0)
@@ -195,7 +195,7 @@ Public Class ProjectExplorerMenuTests
 
   <Fact>
   Public Sub ScanWritesTheDrawingsPagesAndTheSchedulesPartsIntoTheProjectDatabase()
-    Dim ds As DsStart = DsStart.Open("i21scan")
+    Dim ds As DsStart = DsStart.Open("scan")
     ' A valve schedule from the start's template with one valve in its first data row.
     Dim strXls As String = IO.Path.Combine(ds.ProjectDir, "02Schedules", "Valves.xls")
     Dim strTemplate As String = IO.Path.Combine(DsStart.StartDir, "Templates", "Spreadsheets", "Valve Schedule.xls")

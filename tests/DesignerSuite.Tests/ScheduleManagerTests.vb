@@ -50,7 +50,7 @@ Public Class ScheduleManagerTests
 
   <Fact>
   Public Sub ValveScheduleOpensItsManagerAndTheValveSelector()
-    Dim frm As frmDsScheduleManagerValves = OpenManager(Of frmDsScheduleManagerValves)("i21valves", "Valve Schedule.xls")
+    Dim frm As frmDsScheduleManagerValves = OpenManager(Of frmDsScheduleManagerValves)("valveschedule", "Valve Schedule.xls")
     Assert.True(frm.Visible)
     ' A right click on a data row, as Excel reports it.
     frm.DataWorksheet_BeforeRightClick(CType(frm.DataWorksheet.Cells(6, 2), Excel.Range), False)
@@ -78,7 +78,7 @@ Public Class ScheduleManagerTests
 
   <Fact>
   Public Sub ValveSelectorWritesTheValvePickedAfterACvRangeThatMatchedNone()
-    Dim ds As DsStart = DsStart.Open("i40pick")
+    Dim ds As DsStart = DsStart.Open("valvepick")
     ' A copy of the start's parts database with a second valve assembly, read by the selector that the schedule opens with.
     Dim strDb As String = Path.Combine(ds.ProjectDir, "Parts.mdb"), strSql As String = Path.Combine(ds.ProjectDir, "Valve2.sql")
     File.Copy(Path.Combine(DsStart.StartBin, "Db", "Parts.mdb"), strDb)
@@ -106,7 +106,7 @@ Public Class ScheduleManagerTests
 
   <Fact>
   Public Sub OpenValveScheduleSwitchesToTheSelectorFromItsManager()
-    Dim frm As frmDsScheduleManagerValves = OpenManager(Of frmDsScheduleManagerValves)("i31switch", "Valve Schedule.xls")
+    Dim frm As frmDsScheduleManagerValves = OpenManager(Of frmDsScheduleManagerValves)("valveswitch", "Valve Schedule.xls")
     ' Switch To > Show Valve Selector on the manager's own window; its options can be set.
     CType(frm.Controls.Find("btnShowFindPart", True)(0), Button).PerformClick()
     Assert.True(frm.PartFindForm.Visible)
@@ -122,7 +122,7 @@ Public Class ScheduleManagerTests
   <Fact>
   Public Sub GenericScheduleTakesTheProjectPropertiesFromItsExcelMenu()
     Dim ds As DsStart = Nothing
-    Dim frm As frmDsScheduleManagerGeneric = OpenManager(Of frmDsScheduleManagerGeneric)("i21generic", "Damper Schedule.xls", ds)
+    Dim frm As frmDsScheduleManagerGeneric = OpenManager(Of frmDsScheduleManagerGeneric)("genericschedule", "Damper Schedule.xls", ds)
     Assert.True(frm.Visible)
     ds.Globals.Project.ProjectName = "School 21"
     ExcelMenuEvent(frm, "InsertProjectProperties")

@@ -6,7 +6,7 @@ Imports Xunit
 Public Class StartTests
   <Fact>
   Public Sub StudioLaunchWithAnAbsoluteLauncherPathOpensTheProject()
-    Dim ds As DsStart = DsStart.Open("i21launch")
+    Dim ds As DsStart = DsStart.Open("studiolaunch")
     ' As the Studio starts the program: "<launcher file>" /AldenorStudio, the launcher's path absolute ("/…").
     Dim astrArgs As String() = {Path.Combine(ds.ProjectDir, "_~DS Launcher.dslaunch"), "/AldenorStudio"}
     Dim strSeen As String = Nothing
@@ -25,6 +25,6 @@ Public Class StartTests
   <Fact>
   Public Sub ProjectTreeLoadsItsFolderImages()
     ' The folder types name their images with a leading backslash (\Pictures\ClosedFolder.bmp).
-    Assert.NotEqual(0, DsStart.Open("i21images").Explorer.ProjectTreeView.ImageList.Images.Count)
+    Assert.NotEqual(0, DsStart.Open("folderimages").Explorer.ProjectTreeView.ImageList.Images.Count)
   End Sub
 End Class
