@@ -7,8 +7,8 @@ Imports Aldenor.Qt.Server
 Imports Xunit
 
 ''' <summary>
-''' The admin, tools, view and developer dialogs of issue 19: each opens from its Studio menu and does
-''' its job on rows, files or settings made here (names hold "Issue19").
+''' The admin, tools, view and developer dialogs: each opens from its Studio menu and does
+''' its job on rows, files or settings made here (names hold "AdminDlg").
 ''' </summary>
 <Collection("Studio")>
 Public Class StudioAdminDialogTests
@@ -38,15 +38,15 @@ Public Class StudioAdminDialogTests
     <Fact>
     Public Sub Job1_AccountManagerLocal_AddsAndEditsAUserRow_AndTheEveryoneGroupHoldsIt()
         Dim intAccount As Integer = VeltaLiaGlobals.Current.CurrentCustomerAccountNumber
-        VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaUsers WHERE LastName = ?", "Issue19")
+        VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaUsers WHERE LastName = ?", "AdminDlg")
         ' A user's name with its flags as read back: IsActive, IsAccountManager, IsITAdmin, IsPermissionsAdmin.
         Dim fnUser = Function(u As VeltaLiaUserNode) u.FirstName.Value & " " & u.LastName.Value & " " & u.IsActive.Value & u.IsAccountManager.Value & u.IsITAdmin.Value & u.IsPermissionsAdmin.Value
         Dim listNames As List(Of String) = S.OnUi(Function()
                                                       Dim edit As New VeltaLiaFormUserEdit
                                                       edit.Initialize(intAccount, Nothing, Nothing)
                                                       Ctl(Of TextBox)(edit, "txtFirstName").Text = "Ada"
-                                                      Ctl(Of TextBox)(edit, "txtLastName").Text = "Issue19"
-                                                      Ctl(Of TextBox)(edit, "txtEmail").Text = "ada.issue19@example.com"
+                                                      Ctl(Of TextBox)(edit, "txtLastName").Text = "AdminDlg"
+                                                      Ctl(Of TextBox)(edit, "txtEmail").Text = "ada.admindlg@example.com"
                                                       Ctl(Of TextBox)(edit, "txtPassword").Text = "Secret19x"
                                                       Ctl(Of CheckBox)(edit, "chkITAdmin").Checked = True
                                                       edit.Show()
@@ -54,7 +54,7 @@ Public Class StudioAdminDialogTests
                                                       Assert.False(edit.Visible)
                                                       Dim form As New VeltaLiaFormAccountManager
                                                       Assert.Equal(String.Empty, form.Initialize(Db, Db, intAccount, VeltaLiaFormAccountManager.AccountEditMode.Local))
-                                                      Dim user As VeltaLiaUserNode = form.Users.Single(Function(u) u.LastName.Value = "Issue19")
+                                                      Dim user As VeltaLiaUserNode = form.Users.Single(Function(u) u.LastName.Value = "AdminDlg")
                                                       Dim strAdded As String = fnUser(user)
                                                       edit = New VeltaLiaFormUserEdit
                                                       edit.Initialize(intAccount, user, Nothing, Nothing)
@@ -66,14 +66,14 @@ Public Class StudioAdminDialogTests
                                                       Assert.Equal(String.Empty, form.Initialize(Db, Db, intAccount, VeltaLiaFormAccountManager.AccountEditMode.Local))
                                                       Return form.Users.Select(fnUser).Concat({strAdded}).ToList
                                                   End Function)
-        Assert.Contains("Ada Issue19 TrueFalseTrueFalse", listNames)
-        Assert.Contains("Grace Issue19 TrueTrueFalseFalse", listNames)
-        Assert.Equal("Secret19x", Scalar("SELECT Password FROM VeltaLiaUsers WHERE LastName = ?", "Issue19"))
+        Assert.Contains("Ada AdminDlg TrueFalseTrueFalse", listNames)
+        Assert.Contains("Grace AdminDlg TrueTrueFalseFalse", listNames)
+        Assert.Equal("Secret19x", Scalar("SELECT Password FROM VeltaLiaUsers WHERE LastName = ?", "AdminDlg"))
 
         VeltaLiaUserManager.ResynchEveryoneGroup()
         Assert.Contains("Everyone", VeltaLiaUserManager.GetGroupsFromDatabase(""))
-        Assert.NotNull(Scalar("SELECT m.UserId FROM VeltaLiaUserGroupMembers m INNER JOIN VeltaLiaUserGroups g ON g.GroupId = m.GroupId INNER JOIN VeltaLiaUsers u ON u.UserId = m.UserId WHERE g.GroupName = 'Everyone' AND u.LastName = ?", "Issue19"))
-        VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaUsers WHERE LastName = ?", "Issue19")
+        Assert.NotNull(Scalar("SELECT m.UserId FROM VeltaLiaUserGroupMembers m INNER JOIN VeltaLiaUserGroups g ON g.GroupId = m.GroupId INNER JOIN VeltaLiaUsers u ON u.UserId = m.UserId WHERE g.GroupName = 'Everyone' AND u.LastName = ?", "AdminDlg"))
+        VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaUsers WHERE LastName = ?", "AdminDlg")
         VeltaLiaUserManager.ResynchEveryoneGroup()
         Assert.Null(Scalar("SELECT m.UserId FROM VeltaLiaUserGroupMembers m WHERE m.UserId NOT IN (SELECT UserId FROM VeltaLiaUsers)"))
     End Sub
@@ -81,14 +81,14 @@ Public Class StudioAdminDialogTests
     <Fact>
     Public Sub Job2_PermissionsManagement_DeniesAnActionOfAUserOnAProject()
         Assert.Contains("VeltaLiaFormPermissionsManagement", S.Click("mnuAdminPermissionsManagement"))
-        VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaProjects WHERE ProjectName = ?", "Issue19 Permissions")
-        VeltaLiaStudioSql.ExecuteNonQuery(Db, "INSERT INTO VeltaLiaProjects (ProjectName) VALUES (?)", "Issue19 Permissions")
-        Dim intProjectId As Integer = CInt(Scalar("SELECT ProjectId FROM VeltaLiaProjects WHERE ProjectName = ?", "Issue19 Permissions"))
+        VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaProjects WHERE ProjectName = ?", "AdminDlg Permissions")
+        VeltaLiaStudioSql.ExecuteNonQuery(Db, "INSERT INTO VeltaLiaProjects (ProjectName) VALUES (?)", "AdminDlg Permissions")
+        Dim intProjectId As Integer = CInt(Scalar("SELECT ProjectId FROM VeltaLiaProjects WHERE ProjectName = ?", "AdminDlg Permissions"))
         Dim strError As String = S.OnUi(Function()
                                             Dim form As New VeltaLiaFormPermissionsManagement
                                             Assert.Equal(String.Empty, form.Initialize())
                                             Dim lstProjects As ListBox = Ctl(Of ListBox)(form, "lstProjects")
-                                            lstProjects.SelectedIndex = Enumerable.Range(0, lstProjects.Items.Count).First(Function(i) lstProjects.GetItemText(lstProjects.Items(i)) = "Issue19 Permissions")
+                                            lstProjects.SelectedIndex = Enumerable.Range(0, lstProjects.Items.Count).First(Function(i) lstProjects.GetItemText(lstProjects.Items(i)) = "AdminDlg Permissions")
                                             Ctl(Of CheckedListBox)(form, "clbActions").SetItemChecked(0, False)
                                             Return form.Save()
                                         End Function)
@@ -102,7 +102,7 @@ Public Class StudioAdminDialogTests
     <Fact>
     Public Sub Job3_Libraries_AddsAFileToADistributionFolder()
         Assert.Contains("VeltaLiaFormServerManageWorkstations", S.Click("mnuAdminLibraries"))
-        Dim strFile As String = Path.Combine(Path.GetTempPath(), "Issue19 Report.txt")
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "AdminDlg Report.txt")
         File.WriteAllText(strFile, "report")
         Dim listFiles As List(Of String) = S.OnUi(Function()
                                                       Dim form As New VeltaLiaFormServerManageWorkstations
@@ -110,8 +110,8 @@ Public Class StudioAdminDialogTests
                                                       Assert.Equal(String.Empty, form.AddFiles({strFile}))
                                                       Return Ctl(Of ListView)(form, "lvFiles").Items.Cast(Of ListViewItem).Select(Function(lvi) lvi.Text).ToList
                                                   End Function)
-        Assert.Contains("Issue19 Report.txt", listFiles)
-        Assert.True(File.Exists(VeltaLiaGlobals.Current.ReportsServerPath(True) & "Issue19 Report.txt"))
+        Assert.Contains("AdminDlg Report.txt", listFiles)
+        Assert.True(File.Exists(VeltaLiaGlobals.Current.ReportsServerPath(True) & "AdminDlg Report.txt"))
     End Sub
 
     <Fact>
@@ -120,9 +120,9 @@ Public Class StudioAdminDialogTests
         S.OnUi(Function()
                    Dim form As New VeltaLiaFormCloudAccountList
                    Assert.Equal(String.Empty, form.Initialize(Db, SwCloudAccountType.Box))
-                   Dim acct As New SwCloudAccount(Db) With {.AccountType = SwCloudAccountType.Box, .AccountName = "Issue19 Box", .UserName = "issue19", .TokenAccess = "token19"}
+                   Dim acct As New SwCloudAccount(Db) With {.AccountType = SwCloudAccountType.Box, .AccountName = "AdminDlg Box", .UserName = "admindlg", .TokenAccess = "token19"}
                    Assert.Equal(String.Empty, form.SaveAccount(acct))
-                   Assert.Contains(form.Accounts, Function(a) a.AccountName = "Issue19 Box")
+                   Assert.Contains(form.Accounts, Function(a) a.AccountName = "AdminDlg Box")
                    Assert.Equal("token19", Scalar("SELECT TokenAccess FROM VeltaLiaCloudAccounts WHERE CloudAccountID = ?", acct.Id))
                    Assert.Equal(String.Empty, form.ResetAuthorization(acct))
                    Assert.Equal("", Scalar("SELECT TokenAccess FROM VeltaLiaCloudAccounts WHERE CloudAccountID = ?", acct.Id))
@@ -147,7 +147,7 @@ Public Class StudioAdminDialogTests
                                             companies.Clear()
                                             Ctl(Of TabControl)(form, "tcSettings").SelectedTab = CType(dgv.Parent, TabPage)
                                             dgv.Parent.Controls.OfType(Of Button).Single(Function(b) b.Tag Is dgv AndAlso b.Text = "Add").PerformClick()
-                                            companies.Single.CompanyName = "Issue19"
+                                            companies.Single.CompanyName = "AdminDlg"
                                             companies.Single.CustomerAccountNumber = 19
                                             msg &= form.Save()
                                             form.Close()
@@ -159,7 +159,7 @@ Public Class StudioAdminDialogTests
         Assert.Equal(String.Empty, strError)
         Assert.Equal("127.0.0.1", settings.SmtpServer.Host)
         Assert.True(settings.ShouldTaskSchedulerRun())
-        Assert.Equal("Issue19", settings.TaskSchedulerServerList.Single.CompanyName)
+        Assert.Equal("AdminDlg", settings.TaskSchedulerServerList.Single.CompanyName)
     End Sub
 
     <Fact>
@@ -198,8 +198,8 @@ Public Class StudioAdminDialogTests
     <Fact>
     Public Sub Job6_TaskScheduler_ShowsTheTasksTheServiceReports()
         Const PORT As Integer = 18919
-        VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaScheduledTasks WHERE Program = ?", "issue19.sh")
-        VeltaLiaStudioSql.ExecuteNonQuery(Db, "INSERT INTO VeltaLiaScheduledTasks (Program, Arguments, IntervalMinutes, NextRunTime) VALUES (?, ?, 60, GetDate())", "issue19.sh", "-x")
+        VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaScheduledTasks WHERE Program = ?", "admindlg.sh")
+        VeltaLiaStudioSql.ExecuteNonQuery(Db, "INSERT INTO VeltaLiaScheduledTasks (Program, Arguments, IntervalMinutes, NextRunTime) VALUES (?, ?, 60, GetDate())", "admindlg.sh", "-x")
         Dim strScript As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(StudioAdminDialogTests).Assembly.Location), "..", "..", "..", "..", "012_JalnoTec", "start", "certificate"))
         Using cert As Process = Process.Start("bash", """" & strScript & """ " & PORT)
             cert.WaitForExit()
@@ -213,18 +213,18 @@ Public Class StudioAdminDialogTests
                                                  form.Initialize("127.0.0.1", PORT, msg)
                                                  Return msg & String.Join(";", Ctl(Of ListView)(form, "lvTasks").Items.Cast(Of ListViewItem).Select(Function(lvi) lvi.Text & " " & lvi.SubItems(1).Text & " " & lvi.SubItems(2).Text))
                                              End Function)
-            Assert.True(strResult.Contains("issue19.sh -x 60"), strResult)
+            Assert.True(strResult.Contains("admindlg.sh -x 60"), strResult)
         Finally
             VeltaLiaStudioCustomerWebSevice.Stop()
-            VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaScheduledTasks WHERE Program = ?", "issue19.sh")
+            VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaScheduledTasks WHERE Program = ?", "admindlg.sh")
         End Try
     End Sub
 
     <Fact>
     Public Sub Job7_ViewExceptions_ShowsTheCoreDump()
-        File.WriteAllText(VeltaLiaFormExceptions.CoreDumpFilePath, "Core Dumped on today" & vbCrLf & vbCrLf & "Issue19 failure" & vbCrLf)
+        File.WriteAllText(VeltaLiaFormExceptions.CoreDumpFilePath, "Core Dumped on today" & vbCrLf & vbCrLf & "AdminDlg failure" & vbCrLf)
         Assert.Contains("VeltaLiaFormExceptions", S.Click("mnuDeveloperViewExceptions"))
-        Assert.Contains("Issue19 failure", S.OnUi(Function()
+        Assert.Contains("AdminDlg failure", S.OnUi(Function()
                                                       Dim form As New VeltaLiaFormExceptions
                                                       form.Initialize()
                                                       Return Ctl(Of TextBox)(form, "txtDump").Text
@@ -239,17 +239,17 @@ Public Class StudioAdminDialogTests
 
     <Fact>
     Public Sub Job8_PrometheusSystemEditor_ListsTheCatalog_AndOpensOnlyForASystemNode()
-        Dim strSystem As String = Prometheus.VeltaLiaPrometheus.PrometheusSystemsPath(True) & "Issue19 Air\Issue19 AHU"
+        Dim strSystem As String = Prometheus.VeltaLiaPrometheus.PrometheusSystemsPath(True) & "AdminDlg Air\AdminDlg AHU"
         Directory.CreateDirectory(strSystem.Replace("\", "/"))
         File.WriteAllText(strSystem.Replace("\", "/") & "/System Data.xls", "")
-        File.WriteAllText(strSystem.Replace("\", "/") & "/System Data.ini", "[System]" & vbLf & "SystemID=ISSUE19AHU" & vbLf)
+        File.WriteAllText(strSystem.Replace("\", "/") & "/System Data.ini", "[System]" & vbLf & "SystemID=ADMINDLGAHU" & vbLf)
         Assert.Contains("VeltaLiaFormPrometheusSystemEditor", S.Click("mnuToolsPrometheusSystemEditor"))
         S.OnUi(Function()
                    Dim form As New VeltaLiaFormPrometheusSystemEditor
                    Assert.Equal(String.Empty, form.Initialize())
                    Dim tv As TreeView = Ctl(Of TreeView)(form, "tvSystems")
-                   Dim tn As TreeNode = tv.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Issue19 Air").Nodes(0)
-                   Assert.Equal("ISSUE19AHU", CType(tn.Tag, Prometheus.VeltaLiaPrometheusSystemCatalogItem).SystemID)
+                   Dim tn As TreeNode = tv.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "AdminDlg Air").Nodes(0)
+                   Assert.Equal("ADMINDLGAHU", CType(tn.Tag, Prometheus.VeltaLiaPrometheusSystemCatalogItem).SystemID)
                    tv.SelectedNode = tn
                    Assert.Equal("Select the system in the project tree that the Prometheus system is for.", form.OpenSystem())
                    Return True
@@ -260,13 +260,13 @@ Public Class StudioAdminDialogTests
     Public Sub Job9_SystemLibrary_ShowsTheLibraryProperties_AndPublishesAWorkstationFileToTheServer()
         Dim strLocal As String = VeltaLiaGlobals.Current.SystemLibraryPath(True)
         Directory.CreateDirectory(strLocal)
-        File.WriteAllText(strLocal & "Issue19 Library.vss", "library")
+        File.WriteAllText(strLocal & "AdminDlg Library.vss", "library")
         Dim strDb As String = VeltaLiaGlobals.Current.DatabaseFilesPath(True) & VeltaLiaFormSystemLibraryManager.PROPERTIES_DATABASE_NAME
         Directory.CreateDirectory(Path.GetDirectoryName(strDb.Replace("\", "/")))
         File.Delete(strDb.Replace("\", "/"))
         Dim conn As New SwDbConnection(strDb)
         Dim strError As String = conn.CreateNew()
-        For Each strSql As String In {"CREATE TABLE Categories (CategoryID INTEGER, CategoryGroup VARCHAR(50), CategoryName VARCHAR(50))", "INSERT INTO Categories VALUES (1, 'Issue19', 'Valves')",
+        For Each strSql As String In {"CREATE TABLE Categories (CategoryID INTEGER, CategoryGroup VARCHAR(50), CategoryName VARCHAR(50))", "INSERT INTO Categories VALUES (1, 'AdminDlg', 'Valves')",
                                       "CREATE TABLE Properties (CategoryID INTEGER, PropertyID INTEGER, PropertyName VARCHAR(50))", "INSERT INTO Properties VALUES (1, 1, 'Size')",
                                       "CREATE TABLE PropertyValues (CategoryID INTEGER, PropertyID INTEGER, PropertyValueCode VARCHAR(50))", "INSERT INTO PropertyValues VALUES (1, 1, 'DN50')"}
             conn.ExecuteNonQuery(strSql, strError)
@@ -276,12 +276,12 @@ Public Class StudioAdminDialogTests
         Dim strStatus As String = S.OnUi(Function()
                                              Dim form As New VeltaLiaFormSystemLibraryManager
                                              Assert.Equal(String.Empty, form.Initialize())
-                                             Assert.Equal("DN50", Ctl(Of TreeView)(form, "tvProperties").Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Issue19\Valves").Nodes(0).Nodes(0).Text)
-                                             Assert.Equal(String.Empty, form.PublishToServer(New List(Of String) From {"Issue19 Library.vss"}))
-                                             Return Ctl(Of ListView)(form, "lvFiles").Items.Cast(Of ListViewItem).Single(Function(lvi) lvi.Text = "Issue19 Library.vss").SubItems(3).Text
+                                             Assert.Equal("DN50", Ctl(Of TreeView)(form, "tvProperties").Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "AdminDlg\Valves").Nodes(0).Nodes(0).Text)
+                                             Assert.Equal(String.Empty, form.PublishToServer(New List(Of String) From {"AdminDlg Library.vss"}))
+                                             Return Ctl(Of ListView)(form, "lvFiles").Items.Cast(Of ListViewItem).Single(Function(lvi) lvi.Text = "AdminDlg Library.vss").SubItems(3).Text
                                          End Function)
         Assert.Equal("Same", strStatus)
-        Assert.True(File.Exists(VeltaLiaGlobals.Current.SystemLibraryServerPath(True) & "Issue19 Library.vss"))
+        Assert.True(File.Exists(VeltaLiaGlobals.Current.SystemLibraryServerPath(True) & "AdminDlg Library.vss"))
     End Sub
 
     <Fact>
