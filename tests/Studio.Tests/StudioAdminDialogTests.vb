@@ -36,7 +36,7 @@ Public Class StudioAdminDialogTests
     End Function
 
     <Fact>
-    Public Sub Job1_AccountManagerLocal_AddsAndEditsAUserRow_AndTheEveryoneGroupHoldsIt()
+    Public Sub AccountManagerLocal_AddsAndEditsAUserRow_AndTheEveryoneGroupHoldsIt()
         Dim intAccount As Integer = VeltaLiaGlobals.Current.CurrentCustomerAccountNumber
         VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaUsers WHERE LastName = ?", "AdminDlg")
         ' A user's name with its flags as read back: IsActive, IsAccountManager, IsITAdmin, IsPermissionsAdmin.
@@ -79,7 +79,7 @@ Public Class StudioAdminDialogTests
     End Sub
 
     <Fact>
-    Public Sub Job2_PermissionsManagement_DeniesAnActionOfAUserOnAProject()
+    Public Sub PermissionsManagement_DeniesAnActionOfAUserOnAProject()
         Assert.Contains("VeltaLiaFormPermissionsManagement", S.Click("mnuAdminPermissionsManagement"))
         VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaProjects WHERE ProjectName = ?", "AdminDlg Permissions")
         VeltaLiaStudioSql.ExecuteNonQuery(Db, "INSERT INTO VeltaLiaProjects (ProjectName) VALUES (?)", "AdminDlg Permissions")
@@ -100,7 +100,7 @@ Public Class StudioAdminDialogTests
     End Sub
 
     <Fact>
-    Public Sub Job3_Libraries_AddsAFileToADistributionFolder()
+    Public Sub Libraries_AddsAFileToADistributionFolder()
         Assert.Contains("VeltaLiaFormServerManageWorkstations", S.Click("mnuAdminLibraries"))
         Dim strFile As String = Path.Combine(Path.GetTempPath(), "AdminDlg Report.txt")
         File.WriteAllText(strFile, "report")
@@ -115,7 +115,7 @@ Public Class StudioAdminDialogTests
     End Sub
 
     <Fact>
-    Public Sub Job4_CloudAccounts_AddsResetsAndDeletesABoxAccount()
+    Public Sub CloudAccounts_AddsResetsAndDeletesABoxAccount()
         Assert.Contains("VeltaLiaFormCloudAccountList", S.Click("mnuAdminCloudAccounts"))
         S.OnUi(Function()
                    Dim form As New VeltaLiaFormCloudAccountList
@@ -133,7 +133,7 @@ Public Class StudioAdminDialogTests
     End Sub
 
     <Fact>
-    Public Sub Job5_WindowsService_WritesTheSettingsTheServiceReads()
+    Public Sub WindowsService_WritesTheSettingsTheServiceReads()
         Assert.Contains("VeltaLiaFormServiceConfigurationMultiServer", S.Click("mnuAdminWindowsService"))
         Dim strError As String = S.OnUi(Function()
                                             Dim msg As String = String.Empty
@@ -163,7 +163,7 @@ Public Class StudioAdminDialogTests
     End Sub
 
     <Fact>
-    Public Sub Job6_TaskScheduler_ReportsAServiceThatIsNotThere()
+    Public Sub TaskScheduler_ReportsAServiceThatIsNotThere()
         Dim strError As String = S.OnUi(Function()
                                             Dim msg As String = String.Empty
                                             Dim form As New VeltaLiaFormTaskSchedulerWatcher
@@ -196,7 +196,7 @@ Public Class StudioAdminDialogTests
     ''' The service's HTTPS port gets its certificate from the service start's certificate script, as on the service's host.
     ''' </summary>
     <Fact>
-    Public Sub Job6_TaskScheduler_ShowsTheTasksTheServiceReports()
+    Public Sub TaskScheduler_ShowsTheTasksTheServiceReports()
         Const PORT As Integer = 18919
         VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaScheduledTasks WHERE Program = ?", "admindlg.sh")
         VeltaLiaStudioSql.ExecuteNonQuery(Db, "INSERT INTO VeltaLiaScheduledTasks (Program, Arguments, IntervalMinutes, NextRunTime) VALUES (?, ?, 60, GetDate())", "admindlg.sh", "-x")
@@ -221,7 +221,7 @@ Public Class StudioAdminDialogTests
     End Sub
 
     <Fact>
-    Public Sub Job7_ViewExceptions_ShowsTheCoreDump()
+    Public Sub ViewExceptions_ShowsTheCoreDump()
         File.WriteAllText(VeltaLiaFormExceptions.CoreDumpFilePath, "Core Dumped on today" & vbCrLf & vbCrLf & "AdminDlg failure" & vbCrLf)
         Assert.Contains("VeltaLiaFormExceptions", S.Click("mnuDeveloperViewExceptions"))
         Assert.Contains("AdminDlg failure", S.OnUi(Function()
@@ -232,13 +232,13 @@ Public Class StudioAdminDialogTests
     End Sub
 
     <Fact>
-    Public Sub Job8_ExpressionTester_EvaluatesWithTheIdentifiersGiven()
+    Public Sub ExpressionTester_EvaluatesWithTheIdentifiersGiven()
         Assert.Contains("VeltaLiaFormPrometheusExpressionTester", S.Click("mnuDeveloperExpressionTester"))
         Assert.Equal(9.0, CDbl(VeltaLiaFormPrometheusExpressionTester.Evaluate("x * 2 + 1", "x = 4").Value))
     End Sub
 
     <Fact>
-    Public Sub Job8_PrometheusSystemEditor_ListsTheCatalog_AndOpensOnlyForASystemNode()
+    Public Sub PrometheusSystemEditor_ListsTheCatalog_AndOpensOnlyForASystemNode()
         Dim strSystem As String = Prometheus.VeltaLiaPrometheus.PrometheusSystemsPath(True) & "AdminDlg Air\AdminDlg AHU"
         Directory.CreateDirectory(strSystem.Replace("\", "/"))
         File.WriteAllText(strSystem.Replace("\", "/") & "/System Data.xls", "")
@@ -257,7 +257,7 @@ Public Class StudioAdminDialogTests
     End Sub
 
     <Fact>
-    Public Sub Job9_SystemLibrary_ShowsTheLibraryProperties_AndPublishesAWorkstationFileToTheServer()
+    Public Sub SystemLibrary_ShowsTheLibraryProperties_AndPublishesAWorkstationFileToTheServer()
         Dim strLocal As String = VeltaLiaGlobals.Current.SystemLibraryPath(True)
         Directory.CreateDirectory(strLocal)
         File.WriteAllText(strLocal & "AdminDlg Library.vss", "library")
@@ -285,7 +285,7 @@ Public Class StudioAdminDialogTests
     End Sub
 
     <Fact>
-    Public Sub Job10_FileSubscriptions_ListsAndEndsTheUsersSubscriptions()
+    Public Sub FileSubscriptions_ListsAndEndsTheUsersSubscriptions()
         Dim intUserId As Integer = VeltaLiaGlobals.Current.CurrentUser.UserId.Value
         VeltaLiaStudioSql.ExecuteNonQuery(Db, "DELETE FROM VeltaLiaFileSubscriptions WHERE UserId = ? AND NodeId = 1919", intUserId)
         VeltaLiaStudioSql.ExecuteNonQuery(Db, "INSERT INTO VeltaLiaFileSubscriptions (UserId, ProjectId, NodeId) VALUES (?, 0, 1919)", intUserId)
@@ -303,7 +303,7 @@ Public Class StudioAdminDialogTests
     End Sub
 
     <Fact>
-    Public Sub Job10_RemoteLogin_OpensWithTheAccountFamilyFromTheAccountServer()
+    Public Sub RemoteLogin_OpensWithTheAccountFamilyFromTheAccountServer()
         Assert.Contains("VeltaLiaFormRemoteLogIn", S.Click("mnuFileRemoteLogin"))
     End Sub
 End Class
