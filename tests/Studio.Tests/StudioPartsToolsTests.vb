@@ -7,8 +7,8 @@ Imports Aldenor.Applications.Studio
 Imports Xunit
 
 ''' <summary>
-''' Issue 20: the parts tools, part browsers, stencil utilities and developer tools, each reached through the
-''' Studio's own menu handler (behind the licence check), on rows and files made here (named i20).
+''' The parts tools, part browsers, stencil utilities and developer tools, each reached through the
+''' Studio's own menu handler (behind the licence check), on rows and files made here (named TOOL or partstools).
 ''' </summary>
 <Collection("Studio")>
 Public Class StudioPartsToolsTests
@@ -53,26 +53,26 @@ Public Class StudioPartsToolsTests
         VeltaLiaGlobals.Current.IniFile.WriteEntry("Parts Database Manager", "SqlServer", "127.0.0.1")
         VeltaLiaGlobals.Current.IniFile.WriteEntry("Parts Database Manager", "SqlDatabase", "aldenortest")
         VeltaLiaGlobals.Current.IniFile.WriteEntry("Parts Database Manager", "AldenorMenu", "True")
-        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(Server(), "DELETE FROM Pz_Parts WHERE MfgPartNumber = ?", "I20-PZ1"))
-        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(Server(), "INSERT INTO Pz_Parts (MfgID, MfgPartNumber, Description) VALUES ('I20', ?, 'before')", "I20-PZ1"))
+        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(Server(), "DELETE FROM Pz_Parts WHERE MfgPartNumber = ?", "TOOL-PZ1"))
+        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(Server(), "INSERT INTO Pz_Parts (MfgID, MfgPartNumber, Description) VALUES ('TOOL', ?, 'before')", "TOOL-PZ1"))
 
         Dim listRead = RunHandler("mnuAdminPartsDatabase_Click", Function(f)
                                                                         Dim fm = TryCast(f, VeltaLiaFormPzMgrMain)
                                                                         If fm Is Nothing Then Return f.GetType.Name
                                                                         fm.SelectTable("Pz_Parts")
-                                                                        fm.Rows.Select("MfgPartNumber = 'I20-PZ1'")(0)("Description") = "after"
+                                                                        fm.Rows.Select("MfgPartNumber = 'TOOL-PZ1'")(0)("Description") = "after"
                                                                         Return fm.Text & "|" & fm.SaveChanges()
                                                                     End Function)
         Assert.Contains("Parts Database (Admin) - aldenortest|", listRead)
         Dim strError As String = String.Empty
-        Assert.Equal("after", VeltaLiaStudioSql.ExecuteDataTable(Server(), "SELECT Description FROM Pz_Parts WHERE MfgPartNumber = ?", strError, "I20-PZ1").Rows(0)(0))
+        Assert.Equal("after", VeltaLiaStudioSql.ExecuteDataTable(Server(), "SELECT Description FROM Pz_Parts WHERE MfgPartNumber = ?", strError, "TOOL-PZ1").Rows(0)(0))
     End Sub
 
     <Fact>
     Public Sub ValidateSchema_NamesTheSchemaTableMissingOnTheGivenDatabase()
         VeltaLiaGlobals.Current.IniFile.WriteEntry("Parts Database Manager", "SqlServer", "127.0.0.1")
         VeltaLiaGlobals.Current.IniFile.WriteEntry("Parts Database Manager", "SqlDatabase", "aldenortest")
-        Dim strFile As String = Path.Combine(Path.GetTempPath(), "i20 validate.mdb")
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "partstools validate.mdb")
         File.Delete(strFile)
         Sqlite(strFile, "CREATE TABLE Pz_Parts (PartUID INTEGER PRIMARY KEY, MfgID TEXT); CREATE TABLE Pz_Parts_Vendors (VendorID TEXT);")
         Dim dt As DataTable = S.OnUi(Function()
@@ -91,9 +91,9 @@ Public Class StudioPartsToolsTests
     Public Sub CacheToPzDatabase_CopiesThePzTablesIntoTheGivenFile()
         VeltaLiaGlobals.Current.IniFile.WriteEntry("Parts Database Manager", "SqlServer", "127.0.0.1")
         VeltaLiaGlobals.Current.IniFile.WriteEntry("Parts Database Manager", "SqlDatabase", "aldenortest")
-        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(Server(), "DELETE FROM Pz_Parts WHERE MfgPartNumber = ?", "I20-PZ2"))
-        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(Server(), "INSERT INTO Pz_Parts (MfgID, MfgPartNumber, MfgListPrice, IsTopPart) VALUES ('I20', ?, 12.5, 1)", "I20-PZ2"))
-        Dim strFile As String = Path.Combine(Path.GetTempPath(), "i20 cache.mdb")
+        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(Server(), "DELETE FROM Pz_Parts WHERE MfgPartNumber = ?", "TOOL-PZ2"))
+        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(Server(), "INSERT INTO Pz_Parts (MfgID, MfgPartNumber, MfgListPrice, IsTopPart) VALUES ('TOOL', ?, 12.5, 1)", "TOOL-PZ2"))
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "partstools cache.mdb")
         File.WriteAllBytes(strFile, New Byte() {})
         Dim cn As New SwDbConnection(strFile)
         Assert.Equal("", S.OnUi(Function()
@@ -103,7 +103,7 @@ Public Class StudioPartsToolsTests
                                     End Using
                                 End Function))
         Dim strError As String = String.Empty
-        Dim dt As DataTable = cn.ExecuteDataTable("SELECT MfgListPrice, IsTopPart FROM Pz_Parts WHERE MfgPartNumber = 'I20-PZ2'", "Pz_Parts", strError)
+        Dim dt As DataTable = cn.ExecuteDataTable("SELECT MfgListPrice, IsTopPart FROM Pz_Parts WHERE MfgPartNumber = 'TOOL-PZ2'", "Pz_Parts", strError)
         Assert.Equal("", strError)
         Assert.Equal(12.5, CDbl(dt.Rows(0)(0)))
         Assert.True(CBool(dt.Rows(0)(1)))
@@ -116,7 +116,7 @@ Public Class StudioPartsToolsTests
         p.WaitForExit()
     End Sub
 
-    ''' <summary>A parts cache made from the Designer Suite's Parts schema, with i20 companies and parts of each kind.</summary>
+    ''' <summary>A parts cache made from the Designer Suite's Parts schema, with TOOL companies and parts of each kind.</summary>
     Private Shared Sub EnsurePartsCache()
         Dim strFile As String = Pz.VeltaLiaPz.PzCache.PzCacheLocalFullPath().Replace("\", "/")
         Directory.CreateDirectory(Path.GetDirectoryName(strFile))
@@ -126,12 +126,12 @@ Public Class StudioPartsToolsTests
         End If
         Sqlite(strFile, "CREATE TABLE IF NOT EXISTS Parts_ValveBodies (MfgID VARCHAR(10), MfgPartNumber VARCHAR(40));" &
                "CREATE VIEW IF NOT EXISTS qryParts_ValveMfgIDs AS SELECT MfgID FROM Parts_ValveBodies GROUP BY MfgID;" &
-               "DELETE FROM Companies WHERE PartDbCompanyCode LIKE 'I20%'; DELETE FROM Parts WHERE MfgID LIKE 'I20%';" &
-               "DELETE FROM Parts_Sensors WHERE MfgID LIKE 'I20%'; DELETE FROM Parts_Actuators WHERE MfgID LIKE 'I20%'; DELETE FROM Parts_ValveBodies WHERE MfgID LIKE 'I20%'; DELETE FROM Parts_ValveAssemblies WHERE MfgID LIKE 'I20%';" &
-               "INSERT INTO Companies (PartDbCompanyCode, CompanyName, IsMfg, IsVendor) VALUES ('I20S', 'I20 Sensors', 1, 0), ('I20A', 'I20 Actuators', 1, 0), ('I20V', 'I20 Valves', 1, 0);" &
-               "INSERT INTO Parts (MfgID, MfgPartNumber, Description) VALUES ('I20S', 'I20-TS1', 'i20 sensor'), ('I20A', 'I20-ACT1', 'i20 actuator'), ('I20A', 'I20-VB1', 'i20 valve body'), ('I20V', 'I20-VX1', 'i20 valve assembly');" &
-               "INSERT INTO Parts_Sensors VALUES ('I20S', 'I20-TS1', 1); INSERT INTO Parts_Actuators (MfgID, MfgPartNumber, ActuatorType) VALUES ('I20A', 'I20-ACT1', 1); INSERT INTO Parts_ValveBodies (MfgID, MfgPartNumber) VALUES ('I20A', 'I20-VB1');" &
-               "INSERT INTO Parts_ValveAssemblies (MfgID, MfgPartNumber) VALUES ('I20V', 'I20-VX1');")
+               "DELETE FROM Companies WHERE PartDbCompanyCode LIKE 'TOOL%'; DELETE FROM Parts WHERE MfgID LIKE 'TOOL%';" &
+               "DELETE FROM Parts_Sensors WHERE MfgID LIKE 'TOOL%'; DELETE FROM Parts_Actuators WHERE MfgID LIKE 'TOOL%'; DELETE FROM Parts_ValveBodies WHERE MfgID LIKE 'TOOL%'; DELETE FROM Parts_ValveAssemblies WHERE MfgID LIKE 'TOOL%';" &
+               "INSERT INTO Companies (PartDbCompanyCode, CompanyName, IsMfg, IsVendor) VALUES ('TOOLS', 'TOOL Sensors', 1, 0), ('TOOLA', 'TOOL Actuators', 1, 0), ('TOOLV', 'TOOL Valves', 1, 0);" &
+               "INSERT INTO Parts (MfgID, MfgPartNumber, Description) VALUES ('TOOLS', 'TOOL-TS1', 'tool sensor'), ('TOOLA', 'TOOL-ACT1', 'tool actuator'), ('TOOLA', 'TOOL-VB1', 'tool valve body'), ('TOOLV', 'TOOL-VX1', 'tool valve assembly');" &
+               "INSERT INTO Parts_Sensors VALUES ('TOOLS', 'TOOL-TS1', 1); INSERT INTO Parts_Actuators (MfgID, MfgPartNumber, ActuatorType) VALUES ('TOOLA', 'TOOL-ACT1', 1); INSERT INTO Parts_ValveBodies (MfgID, MfgPartNumber) VALUES ('TOOLA', 'TOOL-VB1');" &
+               "INSERT INTO Parts_ValveAssemblies (MfgID, MfgPartNumber) VALUES ('TOOLV', 'TOOL-VX1');")
     End Sub
 
     <Fact>
@@ -140,11 +140,11 @@ Public Class StudioPartsToolsTests
         Dim fnRead = Function(f As Form) As Object
                          Dim fb = TryCast(f, VeltaLiaFormDsPartBrowse)
                          If fb Is Nothing Then Return f.GetType.Name
-                         Return String.Join(",", fb.Manufacturers.Rows.Cast(Of DataRow).Select(Function(r) r("CompanyName").ToString).Where(Function(s) s.StartsWith("I20"))) & "|" &
-                                String.Join(",", fb.Parts.Rows.Cast(Of DataRow).Select(Function(r) r("MfgPartNumber").ToString).Where(Function(s) s.StartsWith("I20"))) & "|" & fb.ShowImages
+                         Return String.Join(",", fb.Manufacturers.Rows.Cast(Of DataRow).Select(Function(r) r("CompanyName").ToString).Where(Function(s) s.StartsWith("TOOL"))) & "|" &
+                                String.Join(",", fb.Parts.Rows.Cast(Of DataRow).Select(Function(r) r("MfgPartNumber").ToString).Where(Function(s) s.StartsWith("TOOL"))) & "|" & fb.ShowImages
                      End Function
-        Assert.Contains("I20 Sensors|I20-TS1|False", RunHandler("mnuToolsBrowseSensors_Click", fnRead))
-        Assert.Contains("I20 Actuators,I20 Valves|I20-VB1,I20-VX1|True", RunHandler("mnuToolsBrowseValves_Click", fnRead))
+        Assert.Contains("TOOL Sensors|TOOL-TS1|False", RunHandler("mnuToolsBrowseSensors_Click", fnRead))
+        Assert.Contains("TOOL Actuators,TOOL Valves|TOOL-VB1,TOOL-VX1|True", RunHandler("mnuToolsBrowseValves_Click", fnRead))
     End Sub
 
     <Fact>
@@ -153,52 +153,52 @@ Public Class StudioPartsToolsTests
         Dim strFolder As String = VeltaLiaGlobals.Current.PartImagesPath(False).Replace("\", "/")
         Directory.CreateDirectory(strFolder)
         Using bmp As New System.Drawing.Bitmap(2, 2)
-            bmp.Save(Path.Combine(strFolder, "I20-TS1.png"), System.Drawing.Imaging.ImageFormat.Png)
+            bmp.Save(Path.Combine(strFolder, "TOOL-TS1.png"), System.Drawing.Imaging.ImageFormat.Png)
         End Using
         Dim listRead = RunHandler("mnuToolsUserPartImages_Click", Function(f)
                                                                         Dim fi = TryCast(f, VeltaLiaFormPzPartImageList)
                                                                         If fi Is Nothing Then Return f.GetType.Name
-                                                                        Return String.Join(",", fi.Images.Select("FileName = 'I20-TS1.png'").Select(Function(r) r("MfgID").ToString & "/" & r("Description").ToString))
+                                                                        Return String.Join(",", fi.Images.Select("FileName = 'TOOL-TS1.png'").Select(Function(r) r("MfgID").ToString & "/" & r("Description").ToString))
                                                                     End Function)
-        Assert.Contains("I20S/i20 sensor", listRead)
+        Assert.Contains("TOOLS/tool sensor", listRead)
     End Sub
 
     <Fact>
     Public Sub DeveloperStencilUtilities_ListsTheStencilsOfTheStencilFolderWithTheirMasters()
         Dim strFolder As String = VeltaLiaGlobals.Current.DsStencilsPath(False).Replace("\", "/")
         Directory.CreateDirectory(strFolder)
-        File.WriteAllText(Path.Combine(strFolder, "I20 Valves.vss"), "<VisioDocument><Masters><Master Name=""I20 Valve"" Prompt=""Two-way valve"" /></Masters></VisioDocument>")
+        File.WriteAllText(Path.Combine(strFolder, "TOOL Valves.vss"), "<VisioDocument><Masters><Master Name=""TOOL Valve"" Prompt=""Two-way valve"" /></Masters></VisioDocument>")
         Dim listRead = RunHandler("mnuDeveloperDsStencilUtilities_Click", Function(f)
                                                                                 Dim fs = TryCast(f, VeltaLiaFormDsStencilUtilities)
                                                                                 If fs Is Nothing Then Return f.GetType.Name
-                                                                                Dim tn As TreeNode = fs.Stencils.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith("I20 Valves.vss"))
+                                                                                Dim tn As TreeNode = fs.Stencils.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith("TOOL Valves.vss"))
                                                                                 Return tn.Text & "|" & tn.Nodes(0).Text
                                                                             End Function)
-        Assert.Contains("I20 Valves.vss (1 masters)|I20 Valve - Two-way valve", listRead)
+        Assert.Contains("TOOL Valves.vss (1 masters)|TOOL Valve - Two-way valve", listRead)
     End Sub
 
     <Fact>
     Public Sub DeveloperTaskReports_ListsOpenTasksWithTheirProject()
-        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(Server(), "DELETE FROM VeltaLiaTasks WHERE Description LIKE ?", "i20 %"))
-        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(Server(), "INSERT INTO VeltaLiaTasks (ProjectId, Description, IsTask, IsComplete) VALUES (-20, ?, 1, 0), (-20, ?, 1, 1)", "i20 open", "i20 done"))
+        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(Server(), "DELETE FROM VeltaLiaTasks WHERE Description LIKE ?", "partstools %"))
+        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(Server(), "INSERT INTO VeltaLiaTasks (ProjectId, Description, IsTask, IsComplete) VALUES (-20, ?, 1, 0), (-20, ?, 1, 1)", "partstools open", "partstools done"))
         Dim listRead = RunHandler("mnuDevTaskReports_Click", Function(f)
                                                                    Dim fr = TryCast(f, frmDevTaskTrackingReport)
                                                                    If fr Is Nothing Then Return f.GetType.Name
-                                                                   Return String.Join(",", fr.Tasks.Rows.Cast(Of DataRow).Select(Function(r) r("Description").ToString).Where(Function(s) s.StartsWith("i20")))
+                                                                   Return String.Join(",", fr.Tasks.Rows.Cast(Of DataRow).Select(Function(r) r("Description").ToString).Where(Function(s) s.StartsWith("partstools")))
                                                                End Function)
-        Assert.Contains("i20 open", listRead)
+        Assert.Contains("partstools open", listRead)
     End Sub
 
     <Fact>
     Public Sub DeveloperBoxFiles_ListsTheFilesSharedInTheCloudAccount()
         Dim strOld As String = VeltaLiaGlobals.Current.IniFile.ReadEntry("Cloud", "Folder", VeltaLiaGlobals.Current.AppDataPath(True) & "Box", False)
-        Dim strFolder As String = Path.Combine(Path.GetTempPath(), "i20 box")
+        Dim strFolder As String = Path.Combine(Path.GetTempPath(), "partstools box")
         Directory.CreateDirectory(strFolder)
-        File.WriteAllText(Path.Combine(strFolder, "shares.xml"), "<ArrayOfBoxShare><BoxShare><ShareId>1</ShareId><FileId>2020</FileId><ProjectId>-20</ProjectId><FileName>i20 drawing.vsd</FileName></BoxShare></ArrayOfBoxShare>")
+        File.WriteAllText(Path.Combine(strFolder, "shares.xml"), "<ArrayOfBoxShare><BoxShare><ShareId>1</ShareId><FileId>2020</FileId><ProjectId>-20</ProjectId><FileName>partstools drawing.vsd</FileName></BoxShare></ArrayOfBoxShare>")
         VeltaLiaGlobals.Current.IniFile.WriteEntry("Cloud", "Folder", strFolder)
         Try
             Dim listRead = RunHandler("mnuDeveloperDonBox_Click", Function(f) If(TypeOf f Is frmDonBoxFiles, String.Join(",", CType(f, frmDonBoxFiles).Files.Select(Function(c) c.FileName & "/" & c.ProjectId)), f.GetType.Name))
-            Assert.Contains("i20 drawing.vsd/-20", listRead)
+            Assert.Contains("partstools drawing.vsd/-20", listRead)
             Assert.Contains("Files (1)", RunHandler("mnuDonTestCloudServerFunctions_Click", Function(f) If(TypeOf f Is frmDonCloudObjectsForServiceTest, CType(f, frmDonCloudObjectsForServiceTest).Objects.Nodes(0).Text, f.GetType.Name)))
         Finally
             VeltaLiaGlobals.Current.IniFile.WriteEntry("Cloud", "Folder", strOld)
@@ -210,11 +210,11 @@ Public Class StudioPartsToolsTests
         Dim strRoot As String = VeltaLiaGlobals.Current.NetworkRootPath(False)
         Dim strText As String = S.OnUi(Function()
                                            Using f As New frmAdminChangeServerConfig
-                                               f.Controls.OfType(Of TextBox).First().Text = "/nonexistent/i20"
+                                               f.Controls.OfType(Of TextBox).First().Text = "/nonexistent/partstools"
                                                Return f.TestSettings()
                                            End Using
                                        End Function)
-        Assert.Contains("/nonexistent/i20", strText)
+        Assert.Contains("/nonexistent/partstools", strText)
         Assert.Equal(strRoot, VeltaLiaGlobals.Current.NetworkRootPath(False))
     End Sub
 End Class
