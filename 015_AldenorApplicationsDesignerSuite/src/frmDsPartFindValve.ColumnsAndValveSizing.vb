@@ -333,10 +333,12 @@ Partial Public Class frmDsPartFindValve
                     strImage2 = strActuatorImage
                 End If
             End If
+            ' A box keeps the image it already has: Mono's picture box throws when a load starts
+            ' while the last one still runs, as when the grid reports the same row twice.
             pbxImage1.Visible = strImage1 <> String.Empty
-            If strImage1 <> String.Empty Then pbxImage1.ImageLocation = strImage1
+            If strImage1 <> String.Empty AndAlso pbxImage1.ImageLocation <> strImage1 Then pbxImage1.ImageLocation = strImage1
             pbxImage2.Visible = strImage2 <> String.Empty
-            If strImage2 <> String.Empty Then pbxImage2.ImageLocation = strImage2
+            If strImage2 <> String.Empty AndAlso pbxImage2.ImageLocation <> strImage2 Then pbxImage2.ImageLocation = strImage2
             ' The label follows the first box, which is filled whenever any image exists.
             lblImages.Visible = pbxImage1.Visible
         End If
