@@ -97,6 +97,7 @@ Public Class frmMain
                 ' the first entry that reports an error.
                 strError = zFile.ZipExtractFile(entry, gstrDbManagerSubDirPath & "\" & entry.FileName)
                 If strError <> String.Empty Then
+                    .Close()
                     GoTo ExitInstall
                 End If
             Next
@@ -117,6 +118,7 @@ Public Class frmMain
                 txtOutputLog.AppendText("Extracting " & entry.FileName & " to " & strReportsPath & vbCrLf)
                 strError = zFile.ZipExtractFile(entry, strReportsPath & "\" & entry.FileName)
                 If strError <> String.Empty Then
+                    .Close()
                     GoTo ExitInstall
                 End If
             Next
