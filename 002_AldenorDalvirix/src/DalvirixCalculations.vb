@@ -114,7 +114,8 @@ Public Class DalvirixCalculations
             ' Half of 1-1/4" is 0.625, which ConvertDoubleToInches cannot express, so "3/4""
             ' is used instead.
             If dblPipeSize <> 1.25 Then
-                Dim dblMinPipeSize As Double = dblPipeSize / 2
+                ' Half is rounded up to the next quarter inch, so 3/4" gives "1/2"".
+                Dim dblMinPipeSize As Double = Math.Ceiling(dblPipeSize * 2) / 4
                 Dim strMinPipeSize As String = ConvertDoubleToInches(dblMinPipeSize)
                 Return lutPipeSize.GetValue(strMinPipeSize, intRegion)
             Else

@@ -79,4 +79,12 @@ Public Class ValveSizingTests
         Assert.Equal(0.0, DalvirixCalculations.CalculateKvCv(ValveApplicationMode.Water, 10, 0, 0, ActuatorControl.Unknown))
     End Sub
 
+    <Fact>
+    Public Sub AThreeQuarterInchBodyHasTheHalfInchBodyAsItsMinimumPipeSize()
+        CreateGlobals()
+        Aldenor.Dalvirix.Data.LookUpTableDictionary.LoadLookUpTables(DalvirixGlobals.Current.DalvirixConnection)
+        ' Half of 3/4" (value 2) is 3/8", rounded up to the 1/2" body (value 1).
+        Assert.Equal(1, DalvirixCalculations.FindMinimumPipeSize(2, DalvirixRegion.AM))
+    End Sub
+
 End Class
