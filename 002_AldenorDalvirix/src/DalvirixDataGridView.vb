@@ -1,5 +1,6 @@
 Imports System.Windows.Forms
 Imports System.Drawing
+Imports System.Collections.Generic
 
 ''' <summary>
 ''' Outlines selected cells with a 2-pixel Highlight-coloured pen that is drawn inside each
@@ -9,6 +10,8 @@ Public Class DalvirixDataGridView
     Inherits DataGridView
 
     Property IgnoreSelectionChanged As Boolean
+
+    Private Shared ReadOnly underlineFonts As New Dictionary(Of Font, Font)()
 
     ''' <summary>
     ''' The whole grid is refreshed on every selection change so that outlines on cells that are
@@ -25,6 +28,7 @@ Public Class DalvirixDataGridView
     Protected Overrides Sub OnCellPainting(e As DataGridViewCellPaintingEventArgs)
         ' Header cells (RowIndex -1) are left to default painting.
         If e.RowIndex < 0 Then
+            MyBase.OnCellPainting(e)
             Return
         End If
 
@@ -78,6 +82,7 @@ Public Class DalvirixDataGridView
             If e.ColumnIndex = Me.ColumnCount - 1 OrElse Me.SelectionMode = DataGridViewSelectionMode.CellSelect Then
                 e.Graphics.DrawLine(pen, r, t, r, b)
             End If
+            pen.Dispose()
 
             ' Tell base paint border, because it seems to delete the line just painted
             e.Paint(e.ClipBounds, DataGridViewPaintParts.Border)
@@ -109,7 +114,13 @@ Public Class DalvirixDataGridView
     Public Shared Sub FormatLinkCell(cell As DataGridViewCell)
         cell.Style.ForeColor = Color.Blue
         cell.Style.SelectionForeColor = cell.Style.ForeColor
-        cell.Style.Font = New Font(cell.DataGridView.DefaultCellStyle.Font, FontStyle.Underline)
+        Dim baseFont As Font = cell.DataGridView.DefaultCellStyle.Font
+        Dim linkFont As Font = Nothing
+        If Not underlineFonts.TryGetValue(baseFont, linkFont) Then
+            linkFont = New Font(baseFont, FontStyle.Underline)
+            underlineFonts(CType(baseFont.Clone(), Font)) = linkFont
+        End If
+        cell.Style.Font = linkFont
     End Sub
 
     ''' <summary>
