@@ -521,7 +521,7 @@ Public Class DalvirixProject
             If colCount > 0 Then
                strBuilder.Append(",")
             End If
-            strBuilder.Append(col.ColumnName & ": '" & dr(col.ColumnName).ToString & "'")
+            strBuilder.Append(col.ColumnName & ": '" & dr(col.ColumnName).ToString.Replace("\", "\\").Replace("'", "\'") & "'")
             colCount += 1
          Next
          strBuilder.Append("}")
