@@ -117,6 +117,7 @@ Public Class DalvirixWebUsers
         Dim strSql As String = "SELECT " & strFieldName & " FROM Users Where UserAcctNumber = " & DalvirixGlobals.Current.UserAcctNumber
         Dim strError As String = String.Empty
         Dim strCustomColumns As String = DalvirixGlobals.Current.DalvirixUsersConnection.ExecuteScalarString(strSql, strError)
+        If strError <> String.Empty OrElse strCustomColumns Is Nothing Then Return New String() {}
         Return strCustomColumns.Split(","c)
     End Function
 
