@@ -87,4 +87,16 @@ Public Class ValveSizingTests
         Assert.Equal(1, DalvirixCalculations.FindMinimumPipeSize(2, DalvirixRegion.AM))
     End Sub
 
+    <Fact>
+    Public Sub AnEnumerationWithoutPropertyNameLeavesTheOtherLookUpTablesLoaded()
+        CreateGlobals()
+        Dim strError As String = String.Empty
+        DalvirixGlobals.Current.DalvirixConnection.ExecuteNonQuery("INSERT INTO Enumerations (PropertyName, Value, DefaultDisplayText, ExistsIn) VALUES ('', 1, 'x', 'am')", strError)
+        Assert.Equal(String.Empty, strError)
+        Aldenor.Dalvirix.Data.LookUpTableDictionary.Reset()
+        Aldenor.Dalvirix.Data.LookUpTableDictionary.LoadLookUpTables(DalvirixGlobals.Current.DalvirixConnection)
+        Assert.NotNull(Aldenor.Dalvirix.Data.LookUpTableDictionary.LookUpTables)
+        Assert.NotNull(Aldenor.Dalvirix.Data.LookUpTableDictionary.FindLookUpTable("ValveBodySize"))
+    End Sub
+
 End Class

@@ -32,7 +32,7 @@ Public Class LookUpTableDictionary
         Dim myLookUpTables As New LookUpTableDictionary
         For Each drProperty As DataRow In dtProperty.Rows
             Dim strPropertyName As String = drProperty.GetStringValue("PropertyName", "")
-            If strPropertyName = String.Empty Then Return
+            If strPropertyName = String.Empty Then Continue For
             Dim rgdr() As DataRow = dt.Select("PropertyName='" & strPropertyName & "'")
             If rgdr.Length = 0 Then Continue For
             Dim tbl As New LookUpTable()
