@@ -211,6 +211,8 @@ Public Class ScheduleDataManager
         Me.WaterSchedule.Rows.Clear()
         Me.SteamSchedule.Rows.Clear()
         Me.PressureIndependentSchedule.Rows.Clear()
+        Me.DamperActuatorSchedule.Rows.Clear()
+        Me.RetrofitSchedule.Rows.Clear()
     End Sub
 
 
@@ -706,6 +708,8 @@ Public Class ScheduleDataManager
         UpdateNetPricesOnTable(Me.WaterSchedule)
         UpdateNetPricesOnTable(Me.SteamSchedule)
         UpdateNetPricesOnTable(Me.PressureIndependentSchedule)
+        UpdateNetPricesOnTable(Me.DamperActuatorSchedule)
+        UpdateNetPricesOnTable(Me.RetrofitSchedule)
     End Sub
 
     Private Sub UpdateNetPricesOnTable(ByVal dt As DataTable)

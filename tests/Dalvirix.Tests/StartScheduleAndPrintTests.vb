@@ -248,6 +248,32 @@ Public Class StartScheduleAndPrintTests
     End Sub
 
     <Fact>
+    Public Sub ClearingTheSchedulesAlsoEmptiesTheDamperActuatorSchedule()
+        CreateGlobals("[Application]" & vbCrLf & "DeveloperMode=True" & vbCrLf)
+        Using frm As New frmValveSizer
+            frm.Initialize()
+            frm.Show()
+            FindMenuItem(FindControl(Of MenuStrip)(frm, "mnuStripParent").Items, "mnuPartsDamperActuator").Checked = True
+            Application.DoEvents()
+            Dim selector As uctDamperActuatorPartSelection = frm.DamperActuatorPartSelector
+            FindControl(Of TextBox)(selector, "txtWidth").Text = "24"
+            FindControl(Of TextBox)(selector, "txtHeight").Text = "24"
+            FindControl(Of TextBox)(selector, "txtAirFlowCFM").Text = "2000"
+            FindControl(Of TextBox)(selector, "txtMfrTorqueRating").Text = "20"
+            Dim dgv As DataGridView = FindControl(Of DataGridView)(selector, "dgvDamperActuators")
+            dgv.CurrentCell = dgv.Rows(1).Cells(0)
+            Application.DoEvents()
+            FindControl(Of Button)(selector, "btnAddToSchedule").PerformClick()
+            Assert.Single(selector.ScheduleManager.GetDataRows(ScheduleTableName.DamperActuator))
+
+            ' New and Open clear the schedules before a project is loaded, so no damper row may stay.
+            selector.ScheduleManager.ClearScheduleTables()
+            Application.DoEvents()
+            Assert.Empty(selector.ScheduleManager.GetDataRows(ScheduleTableName.DamperActuator))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TheShippedSettingsLeaveRegionAndLanguageToTheFirstRun()
         CreateGlobals("")
         Dim strIni As String = Path.Combine(mstrFolder, "Shipped PSST.ini")
