@@ -506,6 +506,9 @@ Public Class ScheduleRow
 
         'Clear the accessories
         Me.RemoveAllAccessories()
+        Me.Row("HasAccessories") = False
+        Me.Row("AccessoryMfgPartNumber") = String.Empty
+        Me.SetAccessoriesColumn()
 
         'Load the setupcode
         Me.LoadSetupCode()
@@ -526,7 +529,9 @@ Public Class ScheduleRow
 
         ' Splitting on ";" counts tags, so "A;B;C" gives 3. An empty tag still splits into one
         ' item, so it is forced to 0 below.
-        strTag = strTag.Trim()
+        If strTag IsNot Nothing Then
+            strTag = strTag.Trim()
+        End If
 
         Me.Tag = strTag
 
@@ -657,6 +662,11 @@ Public Class ScheduleRow
 
         strErrorMessage = String.Empty
         dt = DalvirixGlobals.Current.DalvirixConnection.ExecuteDataTable(sqlStatment, "ProgramCodes", strErrorMessage)
+
+        'Check for SQL error
+        If dt Is Nothing Then
+            Exit Sub
+        End If
 
         ' A single program code is applied directly. Several codes store a placeholder plus
         ' their count so the user can choose, and none clears the PCode.
@@ -876,9 +886,9 @@ Public Class ScheduleRow
 
     Public Shared Function AccessoriesExists(ByVal strValveMfgPartNumber As String, ByVal strActuatorMfgPartNumber As String, ByVal strActuatorProductLine As String, sRow As ScheduleRow) As Boolean
 
-        ' Unknown is always passed here, so the damper branch of GetAccessories is never taken
-        ' from this call.
-        Dim dt As DataTable = GetAccessories(strValveMfgPartNumber, strActuatorMfgPartNumber, strActuatorProductLine, sRow, ScheduleTableName.Unknown)
+        ' The schedule of the row is passed here, so damper actuator rows take the damper
+        ' branch of GetAccessories. Without a row, Unknown is passed.
+        Dim dt As DataTable = GetAccessories(strValveMfgPartNumber, strActuatorMfgPartNumber, strActuatorProductLine, sRow, If(sRow Is Nothing, ScheduleTableName.Unknown, sRow.ScheduleName))
 
         If dt Is Nothing Then
             Return False
