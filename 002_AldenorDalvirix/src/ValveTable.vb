@@ -292,9 +292,9 @@ Public Class ValveTable
         strFilter = String.Empty
         ' Headers without "Flow" are matched against ValveCvRating.
         If strHeaderText.Contains("Flow") = False Then
-            strFilter = "ValveCvRating = " & dblCv
+            strFilter = "ValveCvRating = " & dblCv.ToString(System.Globalization.CultureInfo.InvariantCulture)
         Else
-            strFilter = "ValveFlow = " & dblCv
+            strFilter = "ValveFlow = " & dblCv.ToString(System.Globalization.CultureInfo.InvariantCulture)
         End If
 
         ' The header must contain a line break, otherwise indexing the split result throws.
