@@ -86,6 +86,8 @@ Public Class frmAddAccessory
             lstAccessoriesSelected.Add(CType(lstItem.Tag, System.Data.DataRow))
         Next
         ' Only the ticked rows are passed, and the list is empty when nothing is ticked.
+        ' Without an accessories table no row was set, and the row's accessories stay as they are.
+        If SRow Is Nothing Then Exit Sub
         SRow.UpdateAccessoriesList(lstAccessoriesSelected)
     End Sub
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
