@@ -4,6 +4,7 @@ Public Class frmCustomScheduleAttributes
     Private mvarSchedule As ScheduleDataManager
     Private mvarPreviousSelectedIndex As Integer = -1
     Private mvarSelectedIndexChanged As Boolean = False
+    Private mvarButtonImages As New System.Collections.Generic.List(Of Image)
 #End Region
 
 #Region "Public Properties"
@@ -60,6 +61,7 @@ Public Class frmCustomScheduleAttributes
             Dim imageUp As Image = System.Drawing.Bitmap.FromFile((Aldenor.IO.SwFile.ApplicationPathWithTrailingSlash & "Resources\UpArrow.gif").Replace("\", "/"))
             btnUp.Text = String.Empty
             btnUp.Image = imageUp
+            mvarButtonImages.Add(imageUp)
         End If
         'DOWN BUTTON SETUP
         Dim btnDown As Button = GetDownButtonFromTabPage(tp)
@@ -69,6 +71,7 @@ Public Class frmCustomScheduleAttributes
             Dim imgDown As Image = System.Drawing.Bitmap.FromFile((Aldenor.IO.SwFile.ApplicationPathWithTrailingSlash & "Resources\DownArrow.gif").Replace("\", "/"))
             btnDown.Text = String.Empty
             btnDown.Image = imgDown
+            mvarButtonImages.Add(imgDown)
         End If
 
         'LISTBOX SETUP
@@ -113,6 +116,13 @@ Public Class frmCustomScheduleAttributes
 
 
 
+    Private Sub frmCustomScheduleAttributes_DisposeImages(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+        For Each img As Image In mvarButtonImages
+            img.Dispose()
+        Next
+        mvarButtonImages.Clear()
+    End Sub
+
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         DialogResult = System.Windows.Forms.DialogResult.Cancel
         Close()
@@ -147,9 +157,9 @@ Public Class frmCustomScheduleAttributes
         ' Only clicks in the first 14 pixels, where the check box is drawn, are treated as check
         ' clicks.
         If e.Location.X > 0 AndAlso e.Location.X < 14 Then
-            ' Maps the click's Y position to a row, assuming 15-pixel rows counted from the top of
-            ' the list. For example, e.Y = 47 gives 47 / 15 = 3.13, floored to 3, the fourth row.
-            Dim itemIndex As Integer = Math.Floor(e.Y / 15)
+            ' Maps the click's Y position to a row, assuming 15-pixel rows counted from the first
+            ' visible row. For example, e.Y = 47 gives 47 / 15 = 3.13, floored to 3, the fourth visible row.
+            Dim itemIndex As Integer = Math.Floor(e.Y / 15) + chkListBox.TopIndex
             If mvarSelectedIndexChanged AndAlso itemIndex < chkListBox.Items.Count Then
                 Dim blnItemIsChecked As Boolean = chkListBox.CheckedIndices.Contains(itemIndex)
                 chkListBox.SetItemChecked(itemIndex, Not chkListBox.CheckedIndices.Contains(itemIndex))
