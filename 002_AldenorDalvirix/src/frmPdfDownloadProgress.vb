@@ -68,11 +68,15 @@ Public Class frmPdfDownloadProgress
         IO.SwDirectory.DirectoryEnsureExists(DalvirixGlobals.Current.PdfFilesFolder)
 
         Windows.Forms.SwForm.DoEvents()
+        Dim dtmLocalFileWritten As Date = System.IO.File.GetLastWriteTime(strLocalFilePath)
         msg = Net.SwNet.DownloadBinaryFile(strRemoteFilePath, strLocalFilePath, AddressOf DownloadFile_Progress, DalvirixGlobals.Current.GetProxy())
-        ' The partial file is deleted only when the download returned a message and Cancel was
-        ' clicked; other failures leave the file in place.
+        ' The file is deleted when Cancel was clicked, or when a failed download had begun to
+        ' overwrite it; a failure before writing leaves an older local copy for the caller.
         If msg <> String.Empty Then
-            If Abort Then
+            If Not Abort Then
+                MessageBox.Show(msg)
+            End If
+            If Abort OrElse System.IO.File.GetLastWriteTime(strLocalFilePath) <> dtmLocalFileWritten Then
                 Call IO.SwFile.FileDelete(strLocalFilePath, False, "")
             End If
         End If
