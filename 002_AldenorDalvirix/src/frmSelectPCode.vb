@@ -84,7 +84,10 @@ Public Class frmSelectPCode
         dTable = DalvirixGlobals.Current.DalvirixConnection.ExecuteDataTable(strSql, "ProgramCodes", strError)
         ' If the query fails, nothing is listed, the grid is not formatted and no schedule rows
         ' are loaded.
-        If dTable Is Nothing Then Exit Sub
+        If dTable Is Nothing Then
+            DalvirixMessageBox.ShowMessage(strError)
+            Exit Sub
+        End If
         For Each dRow As DataRow In dTable.Rows
             Dim strCode As String = SwDataRow.GetStringValue(dRow, "ProgramCode", "", "")
             Dim liItem As New ListViewItem(strCode)
