@@ -77,8 +77,10 @@ Public Class frmValveSelection
                     strValue = Aldenor.Data.SwDataRow.GetStringValue(row, strProperty + "Text", "", "")
 
                     ' Try lut
-                ElseIf Not lut Is Nothing Then
-                    strValue = lut.FindByValue(CInt(strValue)).DefaultDisplayText
+                ElseIf Not lut Is Nothing AndAlso strValue <> "" Then
+                    If Not lut.FindByValue(CInt(strValue)) Is Nothing Then
+                        strValue = lut.FindByValue(CInt(strValue)).DefaultDisplayText
+                    End If
                 End If
 
 
