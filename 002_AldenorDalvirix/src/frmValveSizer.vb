@@ -304,6 +304,9 @@ Public Class frmValveSizer
     'Description: Clears the form and schedules and sets everything to the default state.
     Private Sub mnuFileNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileNew.Click
 
+        'Prompt to save existing changes if necessary.
+        If Not PromptAndSaveIfDirty() Then Exit Sub
+
         'Clear form and set everything to default state.
         ResetFormAndSchedules()
 
@@ -333,8 +336,8 @@ Public Class frmValveSizer
 
         LoadBelFile(strFilename)
 
-        ' LoadBelFile sets SaveAsFullPath, so a plain Save now targets the opened file.
-        mnuFileSave.Enabled = True
+        ' LoadBelFile sets SaveAsFullPath only when the file loads, so a plain Save then targets the opened file.
+        mnuFileSave.Enabled = (DalvirixGlobals.Current.SaveAsFullPath <> String.Empty)
     End Sub
 
     'Method: mnuFileSave_Click
@@ -444,6 +447,7 @@ Public Class frmValveSizer
             diaDownload.ShowDialog()
             diaDownload.Close()
         End If
+        diaDownload.Dispose()
 
    End Sub
 
@@ -630,17 +634,20 @@ Public Class frmValveSizer
                 ' PadRight(33) plus a tab lines up the two labels so the values sit in one column;
                 ' "0.000" shows 0.45 as "0.450".
                 strMessage &= "Schedule Discount Multipliers".PadRight(33) _
-                    & vbTab & "Water: " & dblScheduleWaterDiscount.ToString("0.000") & vbCrLf
+                    & vbTab & "Water: " & dblScheduleWaterDiscount.ToString("0.000") _
+                    & vbTab & "Air: " & dblScheduleAirDiscount.ToString("0.000") & vbCrLf
 
                 strMessage &= "Current Discount Multipliers".PadRight(33) _
-                    & vbTab & "Water: " & DalvirixGlobals.Current.WaterDiscountMultiplier.ToString("0.000") & vbCrLf _
+                    & vbTab & "Water: " & DalvirixGlobals.Current.WaterDiscountMultiplier.ToString("0.000") _
+                    & vbTab & "Air: " & DalvirixGlobals.Current.AirDiscountMultiplier.ToString("0.000") & vbCrLf _
                     & vbCrLf
                 strMessage &= "If you keep the current multiplier, the schedule will be updated to use the current multiplier. Do you want to keep the current multiplier?" & vbCrLf
-                ' Answering No makes the schedule's water multiplier the current one; answering
+                ' Answering No makes the schedule's multipliers the current ones; answering
                 ' Yes keeps the current one, and UpdateDiscountMultipliers below reprices the
                 ' schedule with it.
                 If SwMessageBox.ShowConfirmMessage(strMessage, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
                     DalvirixGlobals.Current.WaterDiscountMultiplier = dblScheduleWaterDiscount
+                    DalvirixGlobals.Current.AirDiscountMultiplier = dblScheduleAirDiscount
                 End If
             End If
         End If
@@ -667,7 +674,7 @@ FunctionExit:
         End If
 
         'Add file to saveas folder (enables Save instead of only Save As)
-        DalvirixGlobals.Current.SaveAsFullPath = strFileFullPath
+        If strErrorMessage = String.Empty Then DalvirixGlobals.Current.SaveAsFullPath = strFileFullPath
         DalvirixGlobals.Current.ProjectIsDirty = False
     End Sub
 
@@ -725,6 +732,7 @@ FunctionExit:
             Return False
         Else
             'it saved OK.
+            Return True
         End If
     End Function
 
