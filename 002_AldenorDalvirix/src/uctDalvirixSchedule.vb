@@ -758,11 +758,18 @@ Public Class uctDalvirixSchedule
         UpdateTotalPrices()
         UpdateApplicationPrice()
         UpdateTagQtyColors(dr, dgvRow)
+        For i As Integer = e.RowIndex + 1 To e.RowIndex + e.RowCount - 1
+            dgvRow = dgv.Rows(i)
+            dr = New ScheduleRow(CType(dgvRow.DataBoundItem, DataRowView).Row)
+            UpdateTagQtyColors(dr, dgvRow)
+        Next
     End Sub
 
     Public Sub dgv_EditControlShown(sender As Object, e As DataGridViewEditingControlShowingEventArgs)
         Dim dgv As DataGridView = CType(sender, DataGridView)
 
+        RemoveHandler dgv.EditingControl.KeyDown, AddressOf dgv_CellKeyDown
+        RemoveHandler dgv.EditingControl.KeyPress, AddressOf dgv_CellKeyPress
         AddHandler dgv.EditingControl.KeyDown, AddressOf dgv_CellKeyDown
         If (dgv.Columns(dgv.CurrentCell.ColumnIndex).DataPropertyName = "Qty") OrElse (dgv.Columns(dgv.CurrentCell.ColumnIndex).DataPropertyName = "Pos") Then
             AddHandler dgv.EditingControl.KeyPress, AddressOf dgv_CellKeyPress
@@ -929,8 +936,8 @@ Public Class uctDalvirixSchedule
 
         ' Plain Ctrl+C copies only the selected text of the editing control. With Shift or Alt
         ' held, the key is left to the control.
-        If (e.Control = True) AndAlso ((e.KeyCode And Keys.C) = Keys.C) AndAlso (e.Shift = False) AndAlso (e.Alt = False) Then
-            Clipboard.SetText(dgvtb.SelectedText)
+        If (e.Control = True) AndAlso (e.KeyCode = Keys.C) AndAlso (e.Shift = False) AndAlso (e.Alt = False) Then
+            If dgvtb.SelectedText <> String.Empty Then Clipboard.SetText(dgvtb.SelectedText)
             e.Handled = True
         End If
     End Sub
