@@ -169,6 +169,7 @@ Partial Public Class uctWaterAssemblyPartSelection
         objForm.Initialize(Me.DifferentialPressure)
 
         If objForm.ShowDialog() = System.Windows.Forms.DialogResult.OK Then Me.DifferentialPressure = objForm.ConvertedPsi
+        objForm.Dispose()
         CalculateKvCv()
     End Sub
 
@@ -553,9 +554,9 @@ Partial Public Class uctWaterAssemblyPartSelection
             'Find the lowest ball or button valve with a Cv between the row flow condition
             Dim strButterflyType As String, drValves() As DataRow
             For Each strButterflyType In New String() {"HS", "SHP"}
-                drValves = DalvirixButterflyTable.ButterflyTable.Select("ButterflyType = '" & strButterflyType & "' AND Flow >= " & Me.Flow)
-                ' If no HS row covers the flow, this also skips the SHP pass.
-                If drValves.Length = 0 Then Exit Sub
+                drValves = DalvirixButterflyTable.ButterflyTable.Select("ButterflyType = '" & strButterflyType & "' AND Flow >= " & Me.Flow.ToString(System.Globalization.CultureInfo.InvariantCulture))
+                ' If no row of this type covers the flow, the next type is checked.
+                If drValves.Length = 0 Then Continue For
 
                 ' The minimum pipe size comes from the first row that Select returns for this
                 ' type.
