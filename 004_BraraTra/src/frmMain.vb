@@ -62,8 +62,8 @@ Public Class frmMain
     End Sub
 
     Private Sub fnbDs2005_FolderNameChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles fnbDs2005.FolderNameChanged
-        ' For example, an InstallPath of C:\DS2005 gives C:\DS2005\DbManager\Jalnobex.
-        gstrDbManagerSubDirPath = gstrDsAppPath & "\DbManager\Jalnobex"
+        ' For example, a chosen folder of C:\DS2005 gives C:\DS2005\DbManager\Jalnobex.
+        gstrDbManagerSubDirPath = SwFile.FileSpecWithoutTrailingSlash(fnbDs2005.FolderName) & "\DbManager\Jalnobex"
         txtDbManagerPath.Text = gstrDbManagerSubDirPath
     End Sub
 
@@ -109,7 +109,10 @@ Public Class frmMain
             ' The entry name is appended to the target folder, so folders stored inside the
             ' archive become subfolders of the target.
             strResult = objZip.ZipExtractFile(objZipEntry, gstrDbManagerSubDirPath & "\" & objZipEntry.FileName)
-            If (strResult <> String.Empty) Then GoTo on_error
+            If (strResult <> String.Empty) Then
+                objZip.Close()
+                GoTo on_error
+            End If
         Next
         objZip.Close()
 
@@ -123,7 +126,10 @@ Public Class frmMain
         For Each objZipEntry In objZip.Entries
             Me.txtOutputLog.AppendText("Extracting " & objZipEntry.FileName & " to " & strReportsPath & vbCrLf)
             strResult = objZip.ZipExtractFile(objZipEntry, strReportsPath & "\" & objZipEntry.FileName)
-            If (strResult <> String.Empty) Then GoTo on_error
+            If (strResult <> String.Empty) Then
+                objZip.Close()
+                GoTo on_error
+            End If
         Next
         objZip.Close()
 
@@ -146,7 +152,10 @@ Public Class frmMain
             For Each objZipEntry In objZip.Entries
                 Me.txtOutputLog.AppendText("Extracting " & objZipEntry.FileName & " to " & strPdfPath & vbCrLf)
                 strResult = objZip.ZipExtractFile(objZipEntry, strPdfPath & "\" & objZipEntry.FileName)
-                If (strResult <> String.Empty) Then GoTo on_error
+                If (strResult <> String.Empty) Then
+                    objZip.Close()
+                    GoTo on_error
+                End If
             Next
             objZip.Close()
 

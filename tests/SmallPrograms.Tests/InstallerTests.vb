@@ -107,4 +107,23 @@ Public Class InstallerTests
       Assert.Equal("", ini.ReadEntry("pdf", "LocalPath2"))
     End Using
   End Sub
+
+  <Fact>
+  Public Sub JalnobexInstallPutsTheDbManagerFilesUnderTheChosenDesignerSuiteFolder()
+    Using t As New TryFolder, closer As New MessageBoxCloser
+      Dim ds As String = Nothing, pdf As String = Nothing
+      PrepareJalnobex(t, ds, pdf)
+      Dim other As String = t.Folder("other")
+      Using frm As New BraraTra.frmMain
+        frm.Show()
+        ' The user picks another Designer Suite folder in the browser.
+        Find(frm, "fnbDs2005").Controls.OfType(Of TextBox)().First().Text = other
+        Assert.Equal(other & "\DbManager\Jalnobex", Find(frm, "txtDbManagerPath").Text)
+        CType(Find(frm, "optPdfDoNotInstall"), RadioButton).Checked = True
+        CType(Find(frm, "btnInstall"), Button).PerformClick()
+        Assert.True(File.Exists(Path.Combine(other, "DbManager", "Jalnobex", "parts.txt")))
+        Assert.False(Directory.Exists(Path.Combine(ds, "DbManager")))
+      End Using
+    End Using
+  End Sub
 End Class
