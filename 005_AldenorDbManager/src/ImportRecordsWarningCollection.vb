@@ -10,7 +10,7 @@ Public Class ImportRecordsWarningCollection
   Public Sub AddBadValueWarning(ByVal strFieldName As String, ByVal strBadValue As String)
     Dim bv As ImportRecordsBadValueWarning
     Dim fw As ImportRecordsWarning
-    If strBadValue.EndsWith("Not in Catalog") Then System.Diagnostics.Debugger.Break()
+    If strBadValue.EndsWith("Not in Catalog") AndAlso System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
     fw = CType(Item(strFieldName), ImportRecordsWarning)
     If fw Is Nothing Then
       fw = New ImportRecordsWarning
