@@ -290,9 +290,12 @@ ErrorExit:
         Dim impScript As New ImportScript
 
         Dim xmlChild As XmlElement
+        Dim xmlChildNode As XmlNode
         Dim strNodeName As String
 
-        For Each xmlChild In xmlParent.ChildNodes
+        For Each xmlChildNode In xmlParent.ChildNodes
+            xmlChild = TryCast(xmlChildNode, XmlElement)
+            If (xmlChild Is Nothing) Then Continue For
             strNodeName = LCase(xmlChild.Name)
             Select Case strNodeName
 
@@ -339,8 +342,9 @@ ErrorExit:
 
         For Each isa In Actions
 
-            ' FileName is replaced by the search result, so later code sees the full path.
-            isa.FileName = SwFile.PathListFindFile(isa.FileName, strPathList, False)
+            ' FileName is replaced by the search result when the file is found, so later code sees the full path.
+            Dim strFoundFileName As String = SwFile.PathListFindFile(isa.FileName, strPathList, False)
+            If (strFoundFileName <> "") Then isa.FileName = strFoundFileName
 
             If (isa.QueryDbTag <> "") Then
                 isa.QueryDb = Databases.Item(isa.QueryDbTag)
@@ -504,7 +508,7 @@ ErrorExit:
 
                                     impAction = Actions(intCount)
 
-                                    Select Case impAction.Action
+                                    Select Case impAction.Action.ToLower
 
                                         Case "if"
                                             intCount1 += 1
@@ -553,6 +557,10 @@ ErrorExit:
                             ' Compact reports through intCount1 and intCount2, which the message
                             ' below prints as byte sizes before and after. Reusing intCount1 here
                             ' is harmless because every "if" skip resets it to 1 before using it.
+                            If (OutputDatabase Is Nothing) Then
+                                strError = "Database not specified for <compactdatabase> action"
+                                Exit For
+                            End If
                             strError = OutputDatabase.Compact(intCount1, intCount2)
                             If (strError <> "") Then
                                 strError = "Unable to compact database: " & strError
@@ -753,14 +761,16 @@ ErrorExit:
         End If
 
         ' The included script's messages are merged one indent level deeper than the caller's
-        ' current level. From here on, strError holds only the merge result, so the include's own
-        ' errors reach the caller through the merged messages rather than through this return
-        ' value.
+        ' current level. From here on, strError holds the merge result, and the include's own
+        ' errors reach the caller through the merged messages and a short return value.
         strError = isParams.MessageList.AddList( _
             isParams_Include.MessageList, _
             isParams.MessageList.IndentLevel + 1 _
         )
         If (strError <> "") Then GoTo ReturnError
+        If (isParams_Include.MessageList.ErrorCount <> 0) Then
+            strError = "The <include> script file '" & strInputFileName & "' did not complete"
+        End If
 
 ReturnError:
         Return strError
@@ -1508,10 +1518,18 @@ ErrorExit:
                         isf.DestinationFieldName, vExpr.WarningInfo.LookupValueNotFound)
                 End If
 
+                restr = String.Empty
                 vExpr = vExpr.CastTo(qp.Type, _
                         restr, _
                         qp.Size, _
                         qp.DecimalPlaces)
+
+                If (restr <> "") Then
+                    isParams.MessageList.Add(New SwMessage( _
+                        "Unable to cast value for field '" & isf.DestinationFieldName & _
+                        "': " & restr, _
+                        SwMessageType.swmsgWarning), 1)
+                End If
 
                 strSqlValue = vExpr.ToSqlString
                 isf.DestinationValue = vExpr
@@ -1735,7 +1753,9 @@ ErrorExit:
 
                 Case "", "single"
 
-                    If Not (dtPropertyValues.Columns.Contains("PropertyValue")) Then
+                    If (impAction.QLibClass Is Nothing) Then
+                        strError = "Unknown or unspecified class '" & impAction.ClassName & "' in <addpropertyvalues> action"
+                    ElseIf Not (dtPropertyValues.Columns.Contains("PropertyValue")) Then
                         strError = "Unable to load property values.  " & _
                           "The query does not contain a 'PropertyValue' column."
                     ElseIf Not (dtPropertyValues.Columns.Contains("PropertyText")) Then
