@@ -39,4 +39,15 @@ Public Class ImportScriptTests
     Assert.Null(ParseScript("<action action=""importrecords""><fields><field name=""A"" value=""1"" /><field name=""A"" value=""2"" /></fields></action>", strError))
     Assert.NotEqual("", strError)
   End Sub
+
+  <Fact>
+  Public Sub SkipsCommentsInsideAnImportRecordsActionAndItsFields()
+    Dim strError As String = ""
+    Dim isc As ImportScript = ParseScript(
+      "<action action=""importrecords"" tag=""Parts"" tabledest=""Parts""><!-- the fields -->" &
+      "<fields><!-- key first --><field name=""MfgID"" value=""'BEL'"" /><field name=""Description"" value=""Desc"" /></fields></action>", strError)
+    Assert.Equal("", strError)
+    Assert.Equal(2, isc.Actions(1).ImportFields.Count)
+    Assert.Equal("Desc", isc.Actions(1).ImportFields("Description").SourceValueString)
+  End Sub
 End Class
