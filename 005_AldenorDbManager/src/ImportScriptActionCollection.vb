@@ -11,7 +11,7 @@ Public Class ImportScriptActionCollection
 
   Public Function Add(ByVal objItem As ImportScriptAction) As String
     Dim strErrMsg As String = String.Empty
-    If objItem Is Nothing Then strErrMsg = "Item cannot be null"
+    If objItem Is Nothing Then Return "Item cannot be null"
     Try
       mcoll.Add(objItem)
     Catch e As Exception
@@ -21,7 +21,7 @@ Public Class ImportScriptActionCollection
   End Function
   Public Function Add(ByVal objItem As ImportScriptAction, ByVal strKey As String) As String
     Dim strErrMsg As String = String.Empty
-    If objItem Is Nothing Then strErrMsg = "Item cannot be null"
+    If objItem Is Nothing Then Return "Item cannot be null"
     Try
       mcoll.Add(objItem, strKey)
     Catch e As Exception
