@@ -148,14 +148,14 @@ Public Class ImportScriptFieldCollection
 
         Dim objReturn As New ImportScriptFieldCollection
         Dim objItem As ImportScriptField
-        Dim xmlCur As System.Xml.XmlElement
+        Dim xmlCur As System.Xml.XmlNode
         Dim strName As String
 
         For Each xmlCur In xmlParent.childnodes
-            strName = lcase(xmlCur.name)
+            If TypeOf xmlCur Is System.Xml.XmlElement Then strName = lcase(xmlCur.name) Else strName = ""
             if strName = "field" then
                 ' A field whose expression cannot be parsed stops the whole parse here.
-                objItem = ImportScriptField.ParseXml(xmlCur, strError)
+                objItem = ImportScriptField.ParseXml(CType(xmlCur, System.Xml.XmlElement), strError)
                 If strError <> "" Then
                     objReturn = Nothing
                     Return Nothing
