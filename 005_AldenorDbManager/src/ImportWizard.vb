@@ -283,6 +283,7 @@ Public Class ImportWizard
         frm.Initialize(Me)
 
         frm.ShowDialog()
+        frm.Dispose()
         Return strError
 
     End Function
@@ -296,10 +297,12 @@ Public Class ImportWizard
 
         strError = frm.Initialize(Me, strWizardXmlFile)
         If strError <> "" Then
+            frm.Dispose()
             Return strError
         End If
 
         frm.ShowDialog()
+        frm.Dispose()
         Return strError
     End Function
     ''' <summary>
@@ -554,7 +557,6 @@ Public Class ImportWizard
                 actionFieldCollection.AddField(New ImportWizardActionField("ShowDifferentialTerminals", True, "{UseFieldName}", ""))
                 actionFieldCollection.AddField(New ImportWizardActionField("DifferentialTerminalText1", True, "{UseFieldName}", ""))
                 actionFieldCollection.AddField(New ImportWizardActionField("DifferentialTerminalText2", True, "{UseFieldName}", ""))
-                actionFieldCollection.AddField(New ImportWizardActionField("ShapeTermText1", True, "{UseFieldName}", ""))
                 actionFieldCollection.AddField(New ImportWizardActionField("ShapeTermText1", True, "{UseFieldName}", ""))
                 actionFieldCollection.AddField(New ImportWizardActionField("ShapeTermText2", True, "{UseFieldName}", ""))
                 actionFieldCollection.AddField(New ImportWizardActionField("ShapeTermText3", True, "{UseFieldName}", ""))
