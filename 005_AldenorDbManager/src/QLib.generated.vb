@@ -220,6 +220,7 @@ Public Class ImportWizardActionCollectionGeneratedBase
 
 		If objItem Is Nothing Then
 			strError = "Item cannot be null"
+			Return strError
 		End If
 
 		Try
@@ -530,6 +531,7 @@ Public Class ImportWizardActionFieldCollectionGeneratedBase
 
 		If objItem Is Nothing Then
 			strError = "Item cannot be null"
+			Return strError
 		End If
 
 		Try
