@@ -36,4 +36,14 @@ Public Class QLibraryTests
     Assert.Null(LoadLibrary("<class name=""B"" inherits=""A"" />", strError))
     Assert.Contains("Unable to find base class 'A' for class 'B'", strError)
   End Sub
+
+  <Fact>
+  Public Sub ReadsALibraryWithCommentsBetweenItsElements()
+    Dim strError As String = ""
+    Dim qlib As QLibrary = LoadLibrary(
+      "<!-- parts --><class name=""Database.Part""><!-- own properties --><properties><!-- text -->" &
+      "<property name=""Description"" type=""string"" caption=""Description""><!-- shown in lists --></property></properties></class>", strError)
+    Assert.Equal("", strError)
+    Assert.Equal("Description", qlib.GetPropertyByFullName("Database.Part.Description").Caption)
+  End Sub
 End Class
