@@ -400,6 +400,7 @@ Public Class QLibProperty
 		Dim strCompany As String
 		Dim xmlElement As System.Xml.XmlElement
         Dim strName As String
+        Dim xmlNode As System.Xml.XmlNode
         objProperty = New QLibProperty
 
         With objProperty
@@ -467,7 +468,9 @@ Public Class QLibProperty
 
             ' Only "properties" children are read. "class" and other child elements are passed
             ' over.
-            For Each xmlElement In xmlProperty.ChildNodes
+            For Each xmlNode In xmlProperty.ChildNodes
+                xmlElement = TryCast(xmlNode, System.Xml.XmlElement)
+                If xmlElement Is Nothing Then Continue For
                 strName = LCase(xmlElement.Name)
                 If strName = "class" Then
                 ElseIf strName = "properties" Then
@@ -479,7 +482,7 @@ Public Class QLibProperty
                     End If
                 Else
                 End If
-            Next xmlElement
+            Next xmlNode
 
         End With
 
