@@ -40,6 +40,7 @@ Public Class QLibPropertyCollection
 
         If objItem Is Nothing Then
             Add = "Item cannot be null"
+            Exit Function
         End If
 
         Try
@@ -56,6 +57,7 @@ Public Class QLibPropertyCollection
 
         If objItem Is Nothing Then
             Add = "Item cannot be null"
+            Exit Function
         End If
 
         Try
@@ -157,7 +159,7 @@ Public Class QLibPropertyCollection
         Dim strName As String
 
         ' Only "property" children are read. Other elements are passed over.
-        For Each xmlElement In xmlParent.ChildNodes
+        For Each xmlElement In xmlParent.SelectNodes("*")
 
             strName = LCase(xmlElement.Name)
             If strName = "property" Then
