@@ -43,6 +43,7 @@ Public Class QLibPropertyValueCollection
         Dim strError As String = String.Empty
         If qlPropVal Is Nothing Then
             strError = "Item cannot be null"
+            Return strError
         End If
         Try
             mcoll.Add(qlPropVal, strKey.ToLower)
@@ -110,15 +111,15 @@ Public Class QLibPropertyValueCollection
     ''' </summary>
     Public Shared Function ParseXml(ByVal xmlParent As System.Xml.XmlElement, ByRef strError As String) As QLibPropertyValueCollection
         Dim qpvc As New QLibPropertyValueCollection
-        Dim xmlChild As System.Xml.XmlElement
+        Dim xmlChild As System.Xml.XmlNode
         Dim strName As String
         Dim qlPropVal As QLibPropertyValue
 
         Dim xmlChildren As XmlNodeList = xmlParent.ChildNodes
         For Each xmlChild In xmlChildren
             strName = LCase(xmlChild.Name)
-            If strName = "propertyvalue" Then
-                qlPropVal = QLibPropertyValue.ParseXml(xmlChild, strError)
+            If strName = "propertyvalue" AndAlso TypeOf xmlChild Is System.Xml.XmlElement Then
+                qlPropVal = QLibPropertyValue.ParseXml(CType(xmlChild, System.Xml.XmlElement), strError)
                 If Not strError = "" Then
                     Return Nothing
                 End If
