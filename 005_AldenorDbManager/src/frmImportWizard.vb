@@ -152,6 +152,7 @@ Public Class frmImportWizard
             ' The description is refreshed and the settings saved only when the dialog returns OK.
             ApplyParams.SaveToIni(ImportWizard.IniFile, ImportWizard.IniFileSection)
         End If
+        frmApply.Dispose()
     End Sub
     Private Sub lvImportSets_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lvImportSets.SelectedIndexChanged
         EnableDisableImportSetButtons()
@@ -183,13 +184,14 @@ Public Class frmImportWizard
                     Dim strText As String = IO.SwFile.FileReadAll(strXmlFile)
                     ' The copied template carries a {DATABASENAME} placeholder, which is filled
                     ' with the name entered in the dialog.
-                    strText = strText.Replace("{DATABASENAME}", frmImportSetAdd.DatabaseName)
+                    strText = strText.Replace("{DATABASENAME}", System.Security.SecurityElement.Escape(frmImportSetAdd.DatabaseName))
                     IO.SwFile.FileWriteAll(strXmlFile, strText)
                     PopulateImportSetsListView()
                 End If
                 Exit Do
             End If
         Loop
+        frmImportSetAdd.Dispose()
     End Sub
 
     Private Sub btnImportSetEdit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnImportSetEdit.Click
