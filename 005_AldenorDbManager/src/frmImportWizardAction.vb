@@ -309,6 +309,7 @@ UpdateButtons:
                 sql = Me.txtSqlQuery.Text
             End If
             dt = cmd.ExecuteDataTable(sql, "Test", errMsg)
+            db.Close()
             If Not dt Is Nothing Then
                 Me.lblQueryResults.Text = dt.Rows.Count.ToString + " Records"
                 'Add the column names to the source list view
