@@ -23,8 +23,8 @@ Partial Public Class frmImportWizardActionLLT
 
     Me.mvartxtLookupTableNameWrapper = New SwTextboxWrapper(Me.txtLookupTableName.TextBox, SwTextboxWrapper.SwTextboxValidationType.FreeForm, -1)
 
-    ' Action is optional in the signature but read here, so callers must pass one.
-    Me.txtLookupTableName.Text = action.LookupTableName
+    ' Action is optional in the signature; the base-initialized Me.Action is read here.
+    Me.txtLookupTableName.Text = Me.Action.LookupTableName
   End Sub
 
   Public Overloads Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
