@@ -146,7 +146,7 @@ Partial Class frmImportWizardSelectDatabases
         '
         Me.fnbApplyToCopySaveAnother.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.fnbApplyToCopySaveAnother.CheckFileExists = True
+        Me.fnbApplyToCopySaveAnother.CheckFileExists = False
         Me.fnbApplyToCopySaveAnother.FileName = ""
         Me.fnbApplyToCopySaveAnother.FolderName = ""
         Me.fnbApplyToCopySaveAnother.LabelText = ""
