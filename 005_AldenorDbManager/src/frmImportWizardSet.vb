@@ -138,7 +138,11 @@ Public Class frmImportWizardSet
         Next lvItem
 
         Actions = newActions
-        SaveWizardXmlFile(WizardXmlFile)
+        Dim strError As String = SaveWizardXmlFile(WizardXmlFile)
+        If strError <> String.Empty Then
+            MessageBox.Show(strError, ImportWizard.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Exit Sub
+        End If
         DialogResult = DialogResult.OK
         Hide()
     End Sub
@@ -195,7 +199,7 @@ Public Class frmImportWizardSet
         ' Elements and attributes here must match what LoadWizardXmlFile reads back: Properties
         ' with DatabaseName and DatabasePriority, then Actions.
         strbuild.Append("<ImportWizard xmlns=""SwImportWizard.xsd"">" & vbCrLf)
-        strbuild.Append("    <Properties DatabaseName=""" & txtDatabaseName.Text & """ DatabasePriority=""" & txtDatabasePriority.Text & """ />" & vbCrLf)
+        strbuild.Append("    <Properties DatabaseName=""" & System.Security.SecurityElement.Escape(txtDatabaseName.Text) & """ DatabasePriority=""" & txtDatabasePriority.Text & """ />" & vbCrLf)
         strbuild.Append(Actions.ToXmlString("Actions", 1))
         strbuild.Append("</ImportWizard >" & vbCrLf)
 
@@ -302,20 +306,24 @@ Public Class frmImportWizardSet
     Private Sub btnAddAction_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddAction.Click
         Dim frmVar As New frmImportWizardActionAdd
 
-        frmVar.Initialize(Me)
-        frmVar.Icon = Me.Icon
+        Try
+            frmVar.Initialize(Me)
+            frmVar.Icon = Me.Icon
 
-        If frmVar.ShowDialog() = DialogResult.Cancel Then
-            Exit Sub
-        End If
+            If frmVar.ShowDialog() = DialogResult.Cancel Then
+                Exit Sub
+            End If
 
-        If frmVar.Action Is Nothing Then
-            Exit Sub
-        End If
+            If frmVar.Action Is Nothing Then
+                Exit Sub
+            End If
 
-        Actions.Add(frmVar.Action)
-        PopulateActionsListView()
-        IsDirty = True
+            Actions.Add(frmVar.Action)
+            PopulateActionsListView()
+            IsDirty = True
+        Finally
+            frmVar.Dispose()
+        End Try
     End Sub
 
     Private Sub btnEditAction_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEditAction.Click
@@ -513,7 +521,7 @@ Public Class frmImportWizardSet
         If Actions.ContainsActionType(ImportWizardActionType.AddSensorDetail) Then
             GenerateImportScriptLoadSensorLookupTables(xmlActions)
         End If
-        If Actions.ContainsActionType(ImportWizardActionType.AddActuatorDetail) Then
+        If Actions.ContainsActionType(ImportWizardActionType.AddActuatorDetail) OrElse Actions.ContainsActionType(ImportWizardActionType.AddValveAssemblyDetail) Then
             GenerateImportScriptLoadActuatorLookupTables(xmlActions)
         End If
 
@@ -662,6 +670,8 @@ Public Class frmImportWizardSet
                         xmlAction = GenerateImportScriptActionImportRecords(xmlDoc, anAction, "Parts_ValveAssemblies", "Adding New Valve Assembly Records for the Parts to Database '" + DatabaseName + "'", xmlFields)
                         xmlActions.AppendChild(xmlAction)
 
+                        ' Remove the temp fields
+                        anAction.Fields.RemoveTemporaryFields()
                 End Select
             End If
         Next anAction
