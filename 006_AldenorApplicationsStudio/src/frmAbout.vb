@@ -35,9 +35,10 @@ Partial Public Class frmAbout
 				'Catch any exception so the user don't get surprised by the error.
 			End Try
 		ElseIf e.KeyCode = Keys.B AndAlso (e.Alt AndAlso e.Shift AndAlso e.Control) Then
-			Dim mForm As New VeltaLiaFormServerBackdoor
-			Call mForm.Initialize()
-			mForm.ShowDialog()
+			Using mForm As New VeltaLiaFormServerBackdoor
+				Call mForm.Initialize()
+				mForm.ShowDialog()
+			End Using
 		ElseIf (e.KeyCode = Keys.D Or e.KeyCode = Keys.T) AndAlso (e.Alt AndAlso e.Shift AndAlso e.Control) Then
 			' The file is written outside the Try, so a save failure propagates; only a failure to
 			' open it is ignored.
