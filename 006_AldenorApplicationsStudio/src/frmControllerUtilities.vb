@@ -43,6 +43,10 @@ Public Class frmControllerUtilities
                 visDrawing = Document
             End If
         Next
+        If visDrawing Is Nothing Then
+            [error] = "There is no Visio drawing open"
+            GoTo CleanUp
+        End If
         Dim Count As Integer = 0
         For Each visStencil In visStencils
             Count += visStencil.Masters.Count
@@ -50,14 +54,18 @@ Public Class frmControllerUtilities
         Abort = False
         ' The bar's maximum is the master count over all stencils, so one bar spans the whole run.
         SwProgressBar.Reset(pbStatus, Count)
-        For Each visStencil In visStencils
-            ' Each stencil starts on its own new page. The first non-empty result stops the
-            ' remaining stencils.
-            [error] = CreateControllerShapes(visDrawing, visStencil)
-            If [error] <> String.Empty Then
-                Exit For
-            End If
-        Next
+        Try
+            For Each visStencil In visStencils
+                ' Each stencil starts on its own new page. The first non-empty result stops the
+                ' remaining stencils.
+                [error] = CreateControllerShapes(visDrawing, visStencil)
+                If [error] <> String.Empty Then
+                    Exit For
+                End If
+            Next
+        Catch ex As Exception
+            [error] = ex.Message
+        End Try
 CleanUp:
         If visApp IsNot Nothing Then
             visApp.Visible = True
@@ -101,9 +109,12 @@ CleanUp:
             ' at (1, 10).
             If yPos - shpHeight < 0 Then
                 visPage.Application.ActiveWindow.Select(visShape, Microsoft.Office.Interop.Visio.VisSelectArgs.visSelect)
+                visShape.Cut()
                 visPage = visDrawing.Pages.Add
                 SwVisioPage.SetToLedgerLandscape(visPage)
                 visPage.Paste()
+                visShape = visPage.Shapes.Item(visPage.Shapes.Count)
+                dsShp = New DsShape(visShape)
                 xPos = 1.0
                 yPos = 10.0
                 yHighest = 10.0
@@ -129,6 +140,7 @@ CleanUp:
         Dim dsCtrlr As DsUcController = DsUcControllerDictionary.GetController(dsShp, [ERROR])
         If [ERROR] <> String.Empty Then
             Stop
+            Exit Sub
         End If
         For Each dsTable In dsCtrlr.GetAllIoPointTables
             For Each point In dsTable.TabPageRowPoints
@@ -148,10 +160,11 @@ CleanUp:
         Dim db As New SwDbConnection(VeltaLiaGlobals.Current.ControllerDataPath(True) & "Controller Point Types.xls")
         Dim sql As String = "SELECT * FROM [Controller Points by Name$]"
         Dim dt As DataTable = db.ExecuteDataTable(sql, [error])
-        While dt Is Nothing
+        If dt Is Nothing Then
             Stop
-            dt = db.ExecuteDataTable(sql, [error])
-        End While
+            ExcelPoints = Nothing
+            Exit Sub
+        End If
         ExcelPoints = New List(Of PointTypeTableEntry)
         For Each dr As DataRow In dt.Rows
             ' Rows whose Ignore column parses as true are skipped.
@@ -190,7 +203,7 @@ CleanUp:
     ''' controller. Create Data Table is enabled only when both lists are empty.
     ''' </summary>
     Private Sub ValidateData()
-
+        btnCreateDataTable.Enabled = False
 
         LoadExcel()
         If ExcelPoints Is Nothing Then

@@ -670,6 +670,12 @@ Namespace Microsoft.Office.Interop.Visio
             Dim owner As Shapes = If(TypeOf mParent Is Shape, DirectCast(mParent, Shape).Shapes, If(TypeOf mParent Is Page, DirectCast(mParent, Page).Shapes, DirectCast(mParent, Master).Shapes))
             Return owner.AddCopy(DirectCast(Me, Shape))
         End Function
+        ''' <summary>Puts this shape alone on the stand-in clipboard that Page.Paste reads, then deletes it.</summary>
+        Public Sub Cut(Optional flags As Object = Nothing)
+            Application.mClipboard.Clear()
+            Application.mClipboard.Add(DirectCast(Me, Shape))
+            Delete()
+        End Sub
         Public Sub Delete()
             Dim owner As Shapes = If(TypeOf mParent Is Shape, DirectCast(mParent, Shape).mShapes, If(TypeOf mParent Is Page, DirectCast(mParent, Page).Shapes, If(TypeOf mParent Is Master, DirectCast(mParent, Master).Shapes, Nothing)))
             If owner IsNot Nothing Then owner.Items.Remove(DirectCast(Me, Shape))
