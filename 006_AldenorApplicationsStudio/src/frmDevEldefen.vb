@@ -67,6 +67,7 @@ Public Class frmDevEldefen
         Dim FileNew As String = (RootPath & "LMES01-New.xml")
         ' Save result replaces any earlier Error_ value.
         Error_ = Save(SwxEs, FileTemp)
+        If (Not String.IsNullOrEmpty(Error_)) Then GoTo ShowResult
         File.CleanXmlFile(FileTemp, FileNew)
 
 ShowResult:
