@@ -186,7 +186,7 @@ Public Class frmEmergencyRecover
         End If
 
         ' If the project file in the folder is newer, then copy it
-        If Not SwFile.FileExists(strCacheProjectSspFile) OrElse SwFile.FileGetLastWriteTime(strSspProjectFile).CompareTo(SwFile.FileGetLastWriteTime(strCacheProjectSspFile)) > 0 Then
+        If SwFile.FileExists(strSspProjectFile) AndAlso (Not SwFile.FileExists(strCacheProjectSspFile) OrElse SwFile.FileGetLastWriteTime(strSspProjectFile).CompareTo(SwFile.FileGetLastWriteTime(strCacheProjectSspFile)) > 0) Then
           strError = SwFile.FileCopy(strSspProjectFile, strCacheProjectSspFile, True)
           If strError <> String.Empty Then
             Exit For
@@ -333,17 +333,17 @@ Public Class frmEmergencyRecover
         For Each drv As DataRowView In dvFiles
           Dim drFile = drv.Row
           sb.Append(intProjectId & ",")
-          sb.Append(SwDataRow.GetStringValue(drProject, "ProjectName", "", "") & ",")
-          sb.Append(SwDataRow.GetStringValue(drProject, "RestoredFrom", "", "") & ",")
+          sb.Append(SwString.StrCsv(SwDataRow.GetStringValue(drProject, "ProjectName", "", "")) & ",")
+          sb.Append(SwString.StrCsv(SwDataRow.GetStringValue(drProject, "RestoredFrom", "", "")) & ",")
           sb.Append(SwDataRow.GetStringValue(drProject, "RestoredFileDate", "", "") & ",")
           sb.Append(SwDataRow.GetStringValue(drNode, "QTNID", "", "") & ",")
-          sb.Append(SwDataRow.GetStringValue(drNode, "Name", "", "") & ",")
+          sb.Append(SwString.StrCsv(SwDataRow.GetStringValue(drNode, "Name", "", "")) & ",")
           sb.Append(SwDataRow.GetStringValue(drFile, "FileId", "", "") & ",")
           sb.Append(SwString.StrCsv(SwDataRow.GetStringValue(drFile, "FileName", "", "")) & ",")
           sb.Append(SwDataRow.GetBooleanValue(drFile, "RestoredCurrent") & ",")
           sb.Append(SwDataRow.GetStringValue(drFile, "LastModifiedDate", "", "") & ",")
           sb.Append(SwDataRow.GetStringValue(drFile, "RestoredFileDate", "", "") & ",")
-          sb.Append(SwDataRow.GetStringValue(drFile, "RestoredFrom", "", "") & vbCrLf)
+          sb.Append(SwString.StrCsv(SwDataRow.GetStringValue(drFile, "RestoredFrom", "", "")) & vbCrLf)
         Next
       Next
     Next

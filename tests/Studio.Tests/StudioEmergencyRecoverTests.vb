@@ -103,4 +103,55 @@ Public Class StudioEmergencyRecoverTests
             If Directory.Exists("Recover18 {18}") Then Directory.Delete("Recover18 {18}", True)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub EmergencyRecover_ABackupWithoutTheProjectFile_StillRestoresItsFiles()
+        Dim strDir As String = Path.GetDirectoryName(GetType(StudioEmergencyRecoverTests).Assembly.Location)
+        Using proc As Process = Process.Start(New ProcessStartInfo("mariadb") With {.UseShellExecute = False, .RedirectStandardInput = True})
+            proc.StandardInput.Write("DROP DATABASE IF EXISTS " & Catalog & "; CREATE DATABASE " & Catalog & "; USE " & Catalog & ";" & vbLf & "CREATE FUNCTION GetDate() RETURNS DATETIME RETURN NOW();" & vbLf &
+                                     File.ReadAllText(Path.Combine(strDir, "../../../../006_AldenorApplicationsStudio/src/Database Scripts/1.0.0/CreateTables.sql")))
+            proc.StandardInput.Close()
+            proc.WaitForExit()
+            Assert.Equal(0, proc.ExitCode)
+        End Using
+        Dim strBackups As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "recover18-" & Guid.NewGuid.ToString("N"))).FullName
+        Dim dtA As New Date(2026, 12, 1, 10, 0, 0)
+        Backup(strBackups, "Monday", "a.txt", "a of monday", dtA)
+        VeltaLiaGlobals.Current.LaunchCommands.CompanyConnectionInfo = New VeltaLiaCompanyConnectionInfo With {.ConnectionString = "Data Source=127.0.0.1;Initial Catalog=" & Catalog & ";Integrated Security=True"}
+        Try
+            Dim db As SwDbConnection = VeltaLiaDatabase.GetConnection()
+            Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(db, "INSERT INTO VeltaLiaProjects (ProjectId, ProjectName, ProjectPath, Status) VALUES (?, ?, ?, NULL)", 18, "Recover18", "Recover18 {18}\"))
+            Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(db, "INSERT INTO VeltaLiaGraphNodes (QTNID, ProjectId, Name) VALUES (?, ?, ?)", 5, 18, "Docs"))
+            Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(db, "INSERT INTO VeltaLiaFiles (FileId, ProjectId, NodeId, FileName, LastModifiedDate, Status) VALUES (?, 18, 5, ?, ?, ?)", 1, "a.txt", dtA, "Normal"))
+            Dim strProject As String = VeltaLiaServerSynch.GetProjectFolder(18, "")
+            If Directory.Exists(strProject) Then Directory.Delete(strProject, True)
+
+            Dim listBoxes As List(Of String) = S.OnUi(Function()
+                                                          Dim form As New frmEmergencyRecover
+                                                          form.Initialize()
+                                                          form.Show()
+                                                          Ctl(Of Aldenor.IO.FolderNameBrowser)(form, "fnbRecoveryFolder").FolderName = strBackups
+                                                          Ctl(Of CheckBox)(form, "chkStartFromBeginning").Checked = True
+                                                          Dim list As New List(Of String)
+                                                          Dim tmr As New Timer With {.Interval = 300}
+                                                          AddHandler tmr.Tick, Sub()
+                                                                                   For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot form AndAlso x.Visible AndAlso x.Text = "Aldenor Studio").ToList
+                                                                                       list.Add(String.Join(" ", f.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) fi.GetValue(f))))
+                                                                                       f.Close()
+                                                                                   Next
+                                                                               End Sub
+                                                          tmr.Start()
+                                                          Ctl(Of Button)(form, "btnStart").PerformClick()
+                                                          tmr.Dispose()
+                                                          form.Close()
+                                                          Return list
+                                                      End Function)
+            Assert.True(String.Join(vbLf, listBoxes).Contains("Restoration Complete"), String.Join(vbLf, listBoxes))
+            Assert.Equal("a of monday", File.ReadAllText(VeltaLiaServerSynch.GetNodeFolder(5, 18) & "a.txt"))
+        Finally
+            VeltaLiaGlobals.Current.LaunchCommands.CompanyConnectionInfo = Nothing
+            Directory.Delete(strBackups, True)
+            If Directory.Exists("Recover18 {18}") Then Directory.Delete("Recover18 {18}", True)
+        End Try
+    End Sub
 End Class
