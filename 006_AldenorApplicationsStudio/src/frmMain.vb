@@ -39,7 +39,7 @@ Public Class frmMain
             OpenProjectListForm.Enabled = True
             OpenProjectListForm.ShowDialog()
         Catch ex As Exception
-
+            VeltaLiaMessageBox.ShowError(ex.Message, "")
         End Try
 
         ' The news feed hidden at the start is restored only when the dialog left no project
@@ -205,6 +205,7 @@ Public Class frmMain
                                 Try
                                     pr = Process.Start(qtFile.FileFullPath)
                                 Catch ex1 As Exception
+                                    VeltaLiaMessageBox.ShowError("Unable to open the file." & vbCrLf & "Error: " & ex1.Message, "")
                                 End Try
                             End Try
 
