@@ -276,6 +276,7 @@ Partial Public Class frmOpenProjectList
             SetEnabledServerButtons()
         End If
 
+        mvarIgnoreFilterServerProjects = False
         SwForm.HourglassOff(Me, False)
 
     End Sub
