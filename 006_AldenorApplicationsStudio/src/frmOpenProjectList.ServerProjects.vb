@@ -745,9 +745,10 @@ Cleanup:
 
         If strError <> String.Empty Then
             VeltaLiaMessageBox.ShowError("Unable to update project status: " & strError, "", False, "")
+            Exit Sub
         End If
 
-        ' The in-memory flag is set after the update attempt, whether or not it reported an error.
+        ' The in-memory flag is set only after the update succeeded.
         qtProject.IsNewProjectTemplate = blnNewProjectTemplate
 
         Dim intFilter As VeltaLiaProjectList.FilterProjectTemplates = cbxFilterProjectTemplates.GetSelectedSwListBoxItemEnumValue(Of VeltaLiaProjectList.FilterProjectTemplates)()
