@@ -201,7 +201,10 @@ UploadExit:
       strResult = qtProject.DeleteLocalProjectFolder
       ' The first failure stops the loop. Earlier projects stay deleted and removed from
       ' ProjectsInLocalFolderList.
-      If strResult <> String.Empty Then GoTo CleanupExit
+      If strResult <> String.Empty Then
+        If boolCleanUpAll Then LoadServerProjectsListView(True)
+        GoTo CleanupExit
+      End If
       ProjectsInLocalFolderList.RemoveProjectById(qtProject.ProjectID)
     Next
     If boolCleanUpAll Then
@@ -403,6 +406,7 @@ CleanupExit:
       LoadServerProjectsListView(False)
 
     End If
+    frmProjectGroups.Dispose()
 
     DisableHover = False
     ShowError(strResult)
