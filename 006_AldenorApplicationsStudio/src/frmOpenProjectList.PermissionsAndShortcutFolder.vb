@@ -10,6 +10,7 @@ Partial Public Class frmOpenProjectList
         frm.Icon = Me.Icon
         frm.InitializeForProjectType()
         frm.ShowDialog()
+        frm.Dispose()
 
         ' Reloads after the editor closes, whatever its result, so changes made there apply
         ' here.
