@@ -115,8 +115,8 @@ Public Class frmOpenProjectOptions
             Case VeltaLiaProjectCheckoutStatus.SPR_CS_ADMIN_CHECKIN
 
                 ' A check-in is requested only when nothing will be edited and the connection is
-                ' Offline.
-                If (Not bDoWork AndAlso ConnectionType = "Offline") Then
+                ' Network.
+                If (Not bDoWork AndAlso ConnectionType = "Network") Then
                     DoCheckin = True
                 Else
                     DoCheckin = False

@@ -577,4 +577,15 @@ Public Class StudioProjectTests
         Assert.Equal(strName, VeltaLiaGlobals.Current.CurrentProject.ProjectName)
         Assert.Contains("Folder", S.OnUi(Function() ProjectTree().Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToList()))
     End Sub
+
+    <Fact>
+    Public Sub OpenProjectOptions_AProjectAwaitingAdminCheckIn_IsCheckedInWhenOpenedOnTheNetwork()
+        Dim strSeen As String = S.OnUi(Function()
+                                           Using form As New frmOpenProjectOptions
+                                               form.Initialize(New VeltaLiaProject With {.ProjectType = VeltaLiaProjectType.Job, .CheckoutStatus = VeltaLiaProjectCheckoutStatus.SPR_CS_ADMIN_CHECKIN})
+                                               Return form.ConnectionType & " " & form.DoCheckin.ToString
+                                           End Using
+                                       End Function)
+        Assert.Equal("Network True", strSeen)
+    End Sub
 End Class
