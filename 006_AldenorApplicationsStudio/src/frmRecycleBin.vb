@@ -30,6 +30,12 @@ Public Class frmRecycleBin
     Private mvarTabManager As VeltaLiaPropertyTabManager
 
     ''' <summary>
+    ''' The context menu last shown for the deleted files list
+    ''' </summary>
+    ''' <remarks></remarks>
+    Private mvarFilesContextMenu As ContextMenuStrip
+
+    ''' <summary>
     ''' Compiles the Filesystem Image List for the Form
     ''' </summary>
     ''' <remarks></remarks>
@@ -93,6 +99,12 @@ Public Class frmRecycleBin
         SwListView.SaveColumnWidthsToIniFile(Me, lvDeletedFiles, VeltaLiaGlobals.Current.IniFile)
         SwForm.SaveFormSizeToIniFile(Me, VeltaLiaGlobals.Current.IniFile, "")
         Me.TabManager.ClearCurrentNode(False, "")
+        RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosing, New IVeltaLiaStudioForm.ProjectClosingEventHandler(AddressOf StudioForm_ProjectClosing)
+        RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosed, New IVeltaLiaStudioForm.ProjectClosedEventHandler(AddressOf StudioForm_ProjectClosed)
+        If mvarFilesContextMenu IsNot Nothing Then
+            mvarFilesContextMenu.Dispose()
+            mvarFilesContextMenu = Nothing
+        End If
     End Sub
     ''' <summary>
     ''' Each item's Tag holds its graph node, which SelectedNode and the delete handlers read back.
@@ -231,6 +243,8 @@ Public Class frmRecycleBin
         If e.Button <> System.Windows.Forms.MouseButtons.Right Then Exit Sub
 
         Dim CM = New ContextMenuStrip
+        If mvarFilesContextMenu IsNot Nothing Then mvarFilesContextMenu.Dispose()
+        mvarFilesContextMenu = CM
         Dim menuItem As ToolStripItem
 
         ' Open and Open With are offered only for exactly one selected file.
