@@ -90,7 +90,7 @@ Partial Public Class frmStudio
 
             ' Each named manifest stream is read as a .resources file. Only Bitmap entries are
             ' added, keyed by their resource name.
-            Dim rr As New System.Resources.ResourceReader(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(strManifestName))
+            Using rr As New System.Resources.ResourceReader(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(strManifestName))
 
             Dim dict As IDictionaryEnumerator = rr.GetEnumerator()
             While dict.MoveNext()
@@ -101,6 +101,7 @@ Partial Public Class frmStudio
                     tnilImages.Images.Add(dict.Key.ToString, CType(imgSource, Image))
                 End If
             End While
+            End Using
         Next
     End Sub
 
@@ -128,15 +129,17 @@ Partial Public Class frmStudio
                 ' On an odd remainder, horizontal padding rounds up and vertical padding
                 ' rounds down. For example, a 9x9 image gets x = Ceiling(3.5) = 4 and y =
                 ' Floor(3.5) = 3.
-                Dim x As Integer = Math.Ceiling((16 - bmp.Width) / 2)
-                Dim y As Integer = Math.Floor((16 - bmp.Height) / 2)
+                Dim x As Integer = Math.Max(0, Math.Ceiling((16 - bmp.Width) / 2))
+                Dim y As Integer = Math.Max(0, Math.Floor((16 - bmp.Height) / 2))
 
-                For h As Integer = 0 To bmp.Width - 1
-                    For v As Integer = 0 To bmp.Height - 1
+                For h As Integer = 0 To Math.Min(bmp.Width, 16) - 1
+                    For v As Integer = 0 To Math.Min(bmp.Height, 16) - 1
                         bmp16x16.SetPixel(h + x, v + y, bmp.GetPixel(h, v))
                     Next
                 Next
 
+                bmp.Dispose()
+                img.Dispose()
                 img = bmp16x16
             End If
 
@@ -382,7 +385,7 @@ Partial Public Class frmStudio
                 Else
                     e.Cancel = True
                 End If
-            End If
+            Else
 
             frmCloseWindow = New VeltaLiaFormConfirmClose()
             frmCloseWindow.ShowDialog()
@@ -408,6 +411,7 @@ Partial Public Class frmStudio
                         e.Cancel = True
                     End If
             End Select
+            End If
         End If
 
         SetTitleBarText()

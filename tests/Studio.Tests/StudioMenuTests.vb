@@ -1,3 +1,6 @@
+Imports System.Drawing
+Imports System.IO
+Imports System.Reflection
 Imports System.Windows.Forms
 Imports Aldenor.Qt
 Imports Xunit
@@ -56,5 +59,24 @@ Public Class StudioMenuTests
     <Fact>
     Public Sub Help_AboutShowsTheAboutBox()
         Assert.Contains("frmAbout", S.Click("mnuHelpAbout"))
+    End Sub
+
+    <Fact>
+    Public Sub TreeIcons_AnIconNarrowerAndTallerThan16IsAddedToTheTreeImages()
+        Dim strDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "treeicons-" & Guid.NewGuid.ToString("N"))).FullName
+        Try
+            Using bmp As New Bitmap(8, 20)
+                bmp.Save(Path.Combine(strDir, "NarrowTallIcon.png"), Imaging.ImageFormat.Png)
+            End Using
+            Dim listKeys As List(Of String) = S.OnUi(Function()
+                                                         GetType(Aldenor.Applications.Studio.frmStudio).GetMethod("LoadImagesFromFolder", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(S.Studio, New Object() {strDir})
+                                                         Dim il As ImageList = CType(GetType(Aldenor.Applications.Studio.frmStudio).GetField("tnilImages", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(S.Studio), ImageList)
+                                                         Return il.Images.Keys.Cast(Of String).ToList()
+                                                     End Function)
+            Assert.Contains("NarrowTallIcon_Normal", listKeys)
+            Assert.Contains("NarrowTallIcon_Selected", listKeys)
+        Finally
+            Directory.Delete(strDir, True)
+        End Try
     End Sub
 End Class
