@@ -147,11 +147,12 @@ Partial Public Class frmStudio
 		' The form opens read-only when the management module is missing or the user lacks
 		' UpdateRecords. OrElse skips the permission check once the module is missing.
 		Dim readOnlyFlag As Boolean = False
-		If Not VeltaLiaGlobals.Current.HasModuleSsManagement OrElse Not tzContext.HasTzAppPermission(VeltaLiaTzAppPermissionAction.UpdateRecords, True) Then
+		If Not VeltaLiaGlobals.Current.HasModuleSsManagement OrElse (tzContext IsNot Nothing AndAlso Not tzContext.HasTzAppPermission(VeltaLiaTzAppPermissionAction.UpdateRecords, True)) Then
 			readOnlyFlag = True
 		End If
 
-		tzContext.SetRunAsReadOnly(readOnlyFlag)
+		If tzContext Is Nothing AndAlso readOnlyFlag Then tzContext = New VeltaLiaTzContext
+		If tzContext IsNot Nothing Then tzContext.SetRunAsReadOnly(readOnlyFlag)
 
 		VeltaLiaTzForm.OpenForm(New VeltaLiaTzConnections(errorDbConnection, dbConnection), strFormName, tzContext, DirectCast(Nothing, DataRow), False, DirectCast(Nothing, VeltaLiaTzForm), strMsg, 0)
 		VeltaLiaMessageBox.ShowError(strMsg)
@@ -287,7 +288,7 @@ Partial Public Class frmStudio
 		Sensor.BrowsePartsOnly = True
 
 		Me.Cursor = Cursors.Default
-		Sensor.Show()
+		If strMsg = String.Empty Then Sensor.Show()
 		SwForm.HourglassOff(Me)
 		VeltaLiaMessageBox.ShowError(strMsg)
 	End Sub
@@ -463,7 +464,7 @@ Partial Public Class frmStudio
 						' The first sheet is selected afterwards.
 						wb = SwExcel.Application.OpenWorkbookFromDataTables(New List(Of DataTable)({dtCategories, dtProperties, dtPropertyValues}), strPath, String.Empty, New List(Of String)({"Categories", "Properties", "PropertyValues"}), True, strMsg, 150)
 
-						CType(wb.Worksheets(1), Excel._Worksheet).Select()
+						If wb IsNot Nothing Then CType(wb.Worksheets(1), Excel._Worksheet).Select()
 					End If
 				End If
 			End If
