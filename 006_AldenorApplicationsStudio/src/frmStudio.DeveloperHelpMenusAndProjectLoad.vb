@@ -69,10 +69,11 @@ Partial Public Class frmStudio
     End Sub
 
     Private Sub mnuDeveloperRyanTest_Click(sender As Object, e As EventArgs) Handles mnuDeveloperRyanTest.Click
-        Dim frmRyanTest As New frmRyan
+        Using frmRyanTest As New frmRyan
 
-        frmRyanTest.Initialize()
-        frmRyanTest.ShowDialog()
+            frmRyanTest.Initialize()
+            frmRyanTest.ShowDialog()
+        End Using
     End Sub
 
     Private Sub mnuDeveloperJonTest_Click(sender As Object, e As EventArgs) Handles mnuDeveloperJonTest.Click
@@ -152,10 +153,11 @@ ExitThisMethod:
 
     Private Sub mnuDonTestCloudServerFunctions_Click(sender As Object, e As EventArgs) Handles mnuDonTestCloudServerFunctions.Click
         Dim strErrMsg As String = String.Empty
-        Dim frm As New frmDonCloudObjectsForServiceTest()
-        frm.Initialize(Server.VeltaLiaDatabase.GetConnection(), strErrMsg)
-        If strErrMsg <> String.Empty Then GoTo ExitThisMethod
-        frm.ShowDialog()
+        Using frm As New frmDonCloudObjectsForServiceTest()
+            frm.Initialize(Server.VeltaLiaDatabase.GetConnection(), strErrMsg)
+            If strErrMsg <> String.Empty Then GoTo ExitThisMethod
+            frm.ShowDialog()
+        End Using
 ExitThisMethod:
         VeltaLiaMessageBox.ShowError(strErrMsg, "", False, "")
     End Sub
