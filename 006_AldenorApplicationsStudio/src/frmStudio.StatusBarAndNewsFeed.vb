@@ -124,7 +124,9 @@ Partial Public Class frmStudio
             ' count. On failure this returns 0 and turns off the counts in the status bar.
             intFlags = SwInteger.IIf(boolPeak = True, 2, 0)
 
-            intRet = GetGuiResources(Process.GetCurrentProcess().Handle, intFlags)
+            Using proc As Process = Process.GetCurrentProcess()
+                intRet = GetGuiResources(proc.Handle, intFlags)
+            End Using
 
             Return intRet
         Catch ex As Exception
@@ -143,7 +145,9 @@ Partial Public Class frmStudio
             ' count.
             intFlags = SwInteger.IIf(boolPeak = True, 4, 1)
 
-            intRet = GetGuiResources(Process.GetCurrentProcess().Handle, intFlags)
+            Using proc As Process = Process.GetCurrentProcess()
+                intRet = GetGuiResources(proc.Handle, intFlags)
+            End Using
 
             Return intRet
         Catch ex As Exception
