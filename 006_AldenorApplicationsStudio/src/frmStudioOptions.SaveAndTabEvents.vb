@@ -378,9 +378,6 @@ Partial Public Class frmStudioOptions
             oForm.ShowDialog()
             UpdatePdfFileCount()
         End If
-        ' This is reached on both paths, and strErrorMessage is empty after a successful
-        ' initialize.
-        VeltaLiaMessageBox.ShowError(strErrorMessage)
 
     End Sub
 
