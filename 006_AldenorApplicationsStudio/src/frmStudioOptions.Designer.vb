@@ -1067,7 +1067,7 @@ Partial Class frmStudioOptions
         '
         'nudMinimumNetworkSpeedForHighInK
         '
-        Me.nudMinimumNetworkSpeedForHighInK.Increment = New Decimal(New Integer() {25, 0, 0, 131072})
+        Me.nudMinimumNetworkSpeedForHighInK.Increment = New Decimal(New Integer() {1, 0, 0, 0})
         Me.nudMinimumNetworkSpeedForHighInK.Location = New System.Drawing.Point(402, 61)
         Me.nudMinimumNetworkSpeedForHighInK.Maximum = New Decimal(New Integer() {10000000, 0, 0, 0})
         Me.nudMinimumNetworkSpeedForHighInK.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
