@@ -1,6 +1,7 @@
 Imports Aldenor.IO
 Imports Aldenor.Office
 Imports Aldenor.Qt.UI.Application
+Imports Aldenor.Types
 Imports System.IO
 Imports System.Text
 
@@ -28,6 +29,7 @@ Public Class frmWptUtilities
 
         sb.AppendLine()
 
+        Try
         ' Get a list of directories
         For Each directory In SwDirectory.DirectoryGetDirectories(fnbSolutions.FolderName)
 
@@ -38,37 +40,41 @@ Public Class frmWptUtilities
 
                 drawing = visioApplication.OpenDrawing(fileName, SwShape.IntegerStatus.Normal)
 
-                ' If drawing fails to open, exit
+                ' If drawing fails to open, skip it
                 If drawing Is Nothing Then
-                    ' Exit For leaves only the file loop, so the rest of this folder's
-                    ' templates are skipped and scanning goes on with the next folder.
-                    Exit For
+                    ' Continue For skips only this template, so scanning goes on with the
+                    ' rest of this folder's templates.
+                    Continue For
                 End If
 
                 shape = drawing.DocumentSheet
 
                 ' Access each of the custom properties and append to csv file
-                sb.Append(SwFile.FileSpecFileName(directory) & "," & SwFile.FileSpecFileName(fileName) & ",")
+                sb.Append(SwString.StrCsv(SwFile.FileSpecFileName(directory)) & "," & SwString.StrCsv(SwFile.FileSpecFileName(fileName)) & ",")
 
                 For Each propertyName In propertyNames
 
                     ' Each "+" becomes the cell prefix, so "+ModelNum" reads cell
                     ' "Prop._pHWModelNum"; values come in the same order as the header
                     ' columns.
-                    sb.Append(SwVisioShape.GetCellStringValue(shape, propertyName.Replace("+", "Prop._pHW")) & ",")
+                    sb.Append(SwString.StrCsv(SwVisioShape.GetCellStringValue(shape, propertyName.Replace("+", "Prop._pHW"))) & ",")
 
                 Next
 
                 sb.AppendLine()
 
+                drawing.Close()
+
             Next
 
         Next
 
+        Finally
         lblStatus.Text = String.Empty
 
         ' Quit Visio
         visioApplication.Quit()
+        End Try
 
         ' Write file
         path = "C:\Temp\WPT Templates.csv"
