@@ -352,7 +352,7 @@ Namespace Compiler
             End Sub
 
             Private Shared Sub Build_SGRP2(ByVal genParams As BuildGcmAsdLogicInUncStationParameters, ByVal block As VeltaLiaAsdBlockNode)
-                System.Diagnostics.Debugger.Break()
+                If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
 
                 ' Create the SGRP2 container
                 Dim xmlNetwAxG200 As XmlElement = Nothing
