@@ -396,7 +396,7 @@ Namespace Compiler
             [Error] = 8000
             ErrorUnableToFindDeviceSheet = 8001
             ErrorFoundMulitpleDeviceSheets = 8002
-            ErrorUnableToFindDeviceForGcmBlock = 8002
+            ErrorUnableToFindDeviceForGcmBlock = 8004
             ErrorNoBacnetObjectList = 8003
 
             SystemError = 9000
