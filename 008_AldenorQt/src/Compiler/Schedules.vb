@@ -134,12 +134,12 @@ Namespace Compiler
 
       Select Case pmcParams.ProjectType
         Case VeltaLiaPmcProjectType.LoadedEs
-          strError = CreateSchedulesAndCalendarsInEs(pmcParams, 1)
+          strError = CreateSchedulesAndCalendarsInEs(pmcParams, intGxPageRowsToSkip)
           If strError <> String.Empty Then Return strError
 
         Case VeltaLiaPmcProjectType.LoadedUncs
           For Each qtUnc As VeltaLiaNiagaraDeviceNode In pmcParams.Uncs
-            strError = CreateSchedulesAndCalendarsInLoadedUnc(pmcParams, qtUnc, 1)
+            strError = CreateSchedulesAndCalendarsInLoadedUnc(pmcParams, qtUnc, intGxPageRowsToSkip)
             If strError <> String.Empty Then Return strError
           Next
 
@@ -394,6 +394,7 @@ ExitSub:
         ' In a loaded UNC this node stands in for the ES master, so the schedules below link to it
         ' through the same field.
         qtCalendar.PmGenXmlCalendarEs = xmlCalendar
+        qtCalendar.PmGenXmlCalendarUnc.Item(qtUnc) = xmlCalendar
 
       Next
 
@@ -466,6 +467,7 @@ ExitSub:
         ' Link Schedule to its Gx elements
         Links.AddUiLink(xmlSchedule, "statusOutput", xmlScheduleGxBoolean, "binding")
         qtSchedule.PmGenXmlScheduleEs = xmlSchedule
+        qtSchedule.PmGenXmlScheduleUnc.Item(qtUnc) = xmlSchedule
       Next
 ExitSub:
       Return strError
@@ -498,7 +500,8 @@ ExitSub:
           Next
         End If
 
-        CreateCalendarsInUncs(pmcParams, qtGcm)
+        strError = CreateCalendarsInUncs(pmcParams, qtGcm)
+        If strError <> String.Empty Then GoTo ExitSub
 
         If Not (pmcParams.ProjectType = VeltaLiaPmcProjectType.LoadedUncs) Then
           ' Move to next row for each Gcm
@@ -508,7 +511,8 @@ ExitSub:
           Next
         End If
 
-        CreateSchedulesInUncs(pmcParams, qtGcm)
+        strError = CreateSchedulesInUncs(pmcParams, qtGcm)
+        If strError <> String.Empty Then GoTo ExitSub
       Next
 ExitSub:
       Return strError
@@ -535,10 +539,9 @@ ExitSub:
             End If
 
             For Each qtUnc As VeltaLiaNiagaraDeviceNode In qtGcm.PmGenDestinationUncs
-              ' Loaded UNCs get no new node. The node already built in this station is recorded as
-              ' the UNC copy.
+              ' Loaded UNCs get no new node. The node already built in this station was recorded
+              ' as the UNC copy when it was built.
               If pmcParams.ProjectType = VeltaLiaPmcProjectType.LoadedUncs Then
-                qtCalendar.PmGenXmlCalendarUnc.Item(qtUnc) = qtCalendar.PmGenXmlCalendarEs
                 Continue For
               End If
 
@@ -590,7 +593,6 @@ ExitSub:
               ' As with calendars, loaded UNCs reuse the node already built rather than adding
               ' one.
               If pmcParams.ProjectType = VeltaLiaPmcProjectType.LoadedUncs Then
-                qtSchedule.PmGenXmlScheduleUnc.Item(qtUnc) = qtSchedule.PmGenXmlScheduleEs
                 Continue For
               End If
 
@@ -616,6 +618,8 @@ ExitSub:
 
           Case VeltaLiaScheduleType.Custom
             ' Custom schedules stop the run here, even though the ES pass accepts them.
+            ' A loaded UNC already holds the custom schedule its own pass built.
+            If pmcParams.ProjectType = VeltaLiaPmcProjectType.LoadedUncs Then Continue For
             strError = "Custom Schedules are not yet supported"
             GoTo ExitSub
 
