@@ -599,7 +599,7 @@ exit_function:
 
                     ' Lower case, as for HoldOverrideValue.
                     SwXml.SetChildNodeText(blockBase, "defaultDINP", setpoint.CurrentValueBoolean.ToString.ToLower, True)
-                    SwXml.SetChildNodeText(blockBase, "defaultDINP", setpoint.CurrentValueBoolean.ToString.ToLower, True)
+                    SwXml.SetChildNodeText(blockBase, "defaultDFTDV", setpoint.CurrentValueBoolean.ToString.ToLower, True)
 
                     VeltaLiaNiagaraXmlFile.Node.SetActiveInactiveText(blockBase, setpoint.ActiveText.Value, setpoint.InactiveText.Value)
 
