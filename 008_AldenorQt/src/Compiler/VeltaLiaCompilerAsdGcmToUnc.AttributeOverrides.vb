@@ -120,7 +120,7 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
                 If attribute Is Nothing Then
                     setpoint.PmGenSetpointReportNote = "Unable to find attribute for setpoint " & setpoint.DisplayName
                     setpoint.PmGenSetpointReportCode = VeltaLiaCompilerReportCodes.SetpointReportCode.ErrorDataNotFound
-                    Exit Sub
+                    Continue For
                 End If
 
                 Dim subExtraVar As String = String.Empty
