@@ -116,7 +116,7 @@ Namespace Compiler
                     myProfileFile = qtLonDevice.FileManager.FindFileByNameAndEnsureLatestVersion(qtLonDevice.LonProfileFileName.Value, strError)
                     If myProfileFile Is Nothing Then strError = "Unable to find Lon Profile File '" & qtLonDevice.LonProfileFileName.Value & "': " & strError : Return Nothing
                     msgs = myProfile.LoadFromFile(myProfileFile.FileFullPath)
-                    If myProfile Is Nothing Then
+                    If msgs.GetFirstError IsNot Nothing Then
                         strError = "Unable to Load Lon Profile from file '" & qtLonDevice.LonProfileFileName.Value & "': " & msgs.GetFirstError.Message
                         Return Nothing
                     End If
