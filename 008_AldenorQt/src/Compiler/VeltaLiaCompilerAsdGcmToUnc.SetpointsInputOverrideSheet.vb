@@ -143,7 +143,7 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
                     '************************************************************************
                     ' debug
                     '************************************************************************
-                    If pInfo.PointDescriptor = "01:01:G01:TSTAT_1CWENAB_SP" Then Stop
+                    If Global.System.Diagnostics.Debugger.IsAttached AndAlso pInfo.PointDescriptor = "01:01:G01:TSTAT_1CWENAB_SP" Then Stop
 
                     '************************************************************************
                     ' Get input definition from table
