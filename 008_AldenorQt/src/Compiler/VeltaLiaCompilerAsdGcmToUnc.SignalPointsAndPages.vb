@@ -216,6 +216,8 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
 
 					listPoints.Add(lcmPoint)
 				Next
+
+				strError = String.Empty
 			Next
 
 			Return listPoints
@@ -282,6 +284,7 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
 
 						' Save the generated image to a GIF file
 						strError = SwDrawingCs.SaveBitmapToGif(bmpResult, strImageFileFullPath)
+						bmpResult.Dispose()
 						If strError <> String.Empty Then
 							strError = "Unable to save to '" + strImageFileFullPath + "': " + strError
 							Exit For
