@@ -188,8 +188,8 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
           Case VeltaLiaSignalSsfBlock.SsfBitmapScaleType.OneToOneCentered
             intWidth = bitmapOn.SourceBitmapWidth
             intHeight = bitmapOn.SourceBitmapHeight
-            intX += (block.WidthScaled - bitmapOn.SourceBitmapWidth)
-            intY += (block.HeightScaled - bitmapOn.SourceBitmapHeight)
+            intX += (block.WidthScaled - bitmapOn.SourceBitmapWidth) \ 2
+            intY += (block.HeightScaled - bitmapOn.SourceBitmapHeight) \ 2
 
           Case VeltaLiaSignalSsfBlock.SsfBitmapScaleType.OneToOneTopLeft
             intWidth = bitmapOn.SourceBitmapWidth
@@ -327,8 +327,8 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
           Case VeltaLiaSignalSsfBlock.SsfBitmapScaleType.OneToOneCentered
             gxFloatParams.Width = bitmap.SourceBitmapWidth
             gxFloatParams.Height = bitmap.SourceBitmapHeight
-            gxFloatParams.X += (intWidth - bitmap.SourceBitmapWidth)
-            gxFloatParams.Y += (intHeight - bitmap.SourceBitmapHeight)
+            gxFloatParams.X += (intWidth - bitmap.SourceBitmapWidth) \ 2
+            gxFloatParams.Y += (intHeight - bitmap.SourceBitmapHeight) \ 2
 
           Case VeltaLiaSignalSsfBlock.SsfBitmapScaleType.OneToOneTopLeft
             gxFloatParams.Width = bitmap.SourceBitmapWidth
