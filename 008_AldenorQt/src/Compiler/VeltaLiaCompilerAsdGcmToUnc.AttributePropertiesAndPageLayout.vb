@@ -31,7 +31,7 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
           Case PmToBeMoved.Supersedes.SupersedeAction.IgnoreAttribute
             blockAttribute.PmGenAttributeReportCode = VeltaLiaCompilerReportCodes.AsdAttributeReportCode.ReviewNotGeneratingAttributeByRequest
             blockAttribute.PmGenAttributeReportNote = ("Attribute ignored by request from the Supersede Tables: " & gcmAttributeSupersedesEntry.Note)
-            Return
+            Continue For
         End Select
       End If
 
@@ -40,7 +40,7 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
 
       If gcmAttributeLoader Is Nothing Then
         'Attribute not found in Block Database
-        Return
+        Continue For
       Else
         ' Every action except "assert and emit" skips an attribute that already has a report code.
         ' "assert and emit" is always evaluated again, so its assertion result replaces any
@@ -340,7 +340,6 @@ Failed:
           ' Ancillary objects stack with the node, so their total height is added to the node
           ' height.
           block.PmGenNodeHeight += block.PmGenAncillaryObjects.TotalHeight
-          boolNodeHeightWasCalculated = True
         End If
 
         ' The first block whose height cannot be found stops the whole calculation. Blocks after
