@@ -209,7 +209,7 @@ Namespace Compiler
                     j = 0
                     Do While j > tblLayout.ColumnMin
                         Dim colFirst As PmAsdBlockLayoutColumn = tblLayout.GetColumn(j)
-                        Dim colSecond As PmAsdBlockLayoutColumn = tblLayout.GetColumn(j + 1)
+                        Dim colSecond As PmAsdBlockLayoutColumn = tblLayout.GetColumn(j - 1)
                         If colFirst Is Nothing OrElse colSecond Is Nothing Then
                             Exit Do
                         End If
