@@ -468,7 +468,7 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
         '----------------------------------
         Dim cursorLcmNodes As SwCursor = genParams.Unc.StationManager.ParentContainerCursors.GetCursor(xmlLcmBusNetwork)
 
-        For lcmNumber As Integer = 1 To 31
+        For lcmNumber As Integer = 1 To 32
 
             ' Only flagged numbers get a device, one per number.
             If (boolGenerateLcmFlags(lcmNumber) = False) Then Continue For
