@@ -64,15 +64,15 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
                     End If
 
                 Case "SLECT"
-                    ' An input counts as empty if either its analog or its digital attribute is
-                    ' empty, not only when both are.
+                    ' An input counts as empty only when both its analog and its digital attribute
+                    ' are empty.
                     If VeltaLiaAsdBlockAttributeNode.ValueIsEmpty(block.Attributes.GetAttributeValue("AINP1", "")) _
-                            OrElse VeltaLiaAsdBlockAttributeNode.ValueIsEmpty(block.Attributes.GetAttributeValue("DINP1", "")) Then
+                            AndAlso VeltaLiaAsdBlockAttributeNode.ValueIsEmpty(block.Attributes.GetAttributeValue("DINP1", "")) Then
                         xmlProperties = Aldenor.Qt.Node.Devices.Niagara.VeltaLiaNiagaraXmlFile.Node.GetProperties(xmlBlock)
                         SetChildNodeText(xmlProperties, "IN1Empty", "true", True)
                     End If
                     If VeltaLiaAsdBlockAttributeNode.ValueIsEmpty(block.Attributes.GetAttributeValue("AINP2", "")) _
-                            OrElse VeltaLiaAsdBlockAttributeNode.ValueIsEmpty(block.Attributes.GetAttributeValue("DINP2", "")) Then
+                            AndAlso VeltaLiaAsdBlockAttributeNode.ValueIsEmpty(block.Attributes.GetAttributeValue("DINP2", "")) Then
                         xmlProperties = Aldenor.Qt.Node.Devices.Niagara.VeltaLiaNiagaraXmlFile.Node.GetProperties(xmlBlock)
                         SetChildNodeText(xmlProperties, "IN2Empty", "true", True)
                     End If
@@ -376,7 +376,7 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
                     ' This reserves 64 units for the status value in the block's ancillary layout.
                     block.PmGenAncillaryObjects.TopCursorYOffset -= 64
                     Dim ao As New PmCompilerAncillaryObject(PmCompilerAncillaryObject.AncillaryObjectTypes.StatusValueForEmptyDpt, xmlStatus, _
-                            0, block.PmGenAncillaryObjects.BottomCursorYOffset, 64)
+                            0, block.PmGenAncillaryObjects.TopCursorYOffset, 64)
                     block.PmGenAncillaryObjects.Add(ao)
                 End If
             End If
