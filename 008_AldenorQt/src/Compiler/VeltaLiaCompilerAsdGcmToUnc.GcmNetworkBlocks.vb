@@ -60,12 +60,13 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
             Dim pointName As String = String.Empty
             If dataType = "A" Then
                 vNum = Aldenor.Types.SwInteger.Parse(block.Attributes("AVNUM").AttributeValue.Value, 0, "")
-                ' A zero AVNUM only sets the review code and does not return. Processing goes on
-                ' with point name "AIN0", so a later step may overwrite this report.
+                ' A zero AVNUM sets the review code and returns, so the block keeps its
+                ' default values.
                 If (vNum = 0) Then
                     block.PmGenBlockReportCode = VeltaLiaCompilerReportCodes.AsdBlockReportCode.ReviewNotGeneratingBlockByRequest
                     block.PmGenBlockReportNote = "The RNET block has an AVNUM of 0, so it will return default values"
                     useDefault = True
+                    Return
                 End If
                 pointName = "AIN" & vNum.ToString
             Else
@@ -74,6 +75,7 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
                     block.PmGenBlockReportCode = VeltaLiaCompilerReportCodes.AsdBlockReportCode.ReviewNotGeneratingBlockByRequest
                     block.PmGenBlockReportNote = "The RNET block has a DVNUM of 0, so it will return default values"
                     useDefault = True
+                    Return
                 End If
                 ' The DVNUM picks the point name prefix. A value of 7 becomes "DIN7" and a value
                 ' of 120 becomes "DI120".
