@@ -170,7 +170,7 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
                     Select Case snvtElement.ElementDataType.ToLower
                         Case "float"
                             nValue = Aldenor.Types.SwDouble.Parse(attr.AttributeValue.Value, 0.0F)
-                            sFloatValue = nValue.ToString
+                            sFloatValue = nValue.ToString(System.Globalization.CultureInfo.InvariantCulture)
                             Aldenor.Xml.SwXml.SetChildNodeText(xmlPropertiesMux,
                                                                                  snvtElement.MuxNiagaraDefaultProperty,
                                                                                  sFloatValue, True)
@@ -382,7 +382,7 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
                 '-------------------------------------------------------------------------------
                 ' If Destination is anything but an output binary attribute, must generate status to Enum Conversion Object.
 
-                If attr.LonNv.NvName = "Hwr" Then System.Diagnostics.Debugger.Break()
+                If attr.LonNv.NvName = "Hwr" AndAlso System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
                 ' One BsToFs object per NV, found by name and shared by every "D" attribute on
                 ' that NV.
                 fromBoolFunctionName = "BsToFs_" & attr.LonNv.NvName
