@@ -433,7 +433,7 @@ Public Class VeltaLiaCompilerLinkablePoints
                             PmGenReportNote = attrBlockTableEntry.PmGenAttributeExceptionMessage
                             Exit Select
                         End If
-                        strCleanedNodeName = ptInfo.PointPhysicalFullNameWithDevice(pmcParams.Signal.SignalSystemManager.ProjectTree)
+                        If Not ptInfo Is Nothing Then strCleanedNodeName = ptInfo.PointPhysicalFullNameWithDevice(pmcParams.Signal.SignalSystemManager.ProjectTree) Else strCleanedNodeName = gcmBlockAttr.AttributeFullName(False)
                     ElseIf Not ptInfo Is Nothing Then
                         'Similar code to point linkage import. We will create an In object and possibly a Log object.
                         Dim gcmPanel As VeltaLiaSignalProjectTree.PanelInfo = ptInfo.GetPanelInfo(pmcParams.Signal.SignalSystemManager.ProjectTree)
@@ -1094,6 +1094,7 @@ Public Class VeltaLiaCompilerLinkablePoints
         Public Shared Function FromGcmAttribute(pmcParams As VeltaLiaCompilerParameters, attr As VeltaLiaAsdBlockAttributeNode, ByRef strUnitsWarning As String) As LinkablePointFormatInfo
             Dim item As New LinkablePointFormatInfo
             item.LoadFromGcmAttribute(pmcParams, attr)
+            strUnitsWarning = item.UnitsWarning
             Return item
         End Function
 
