@@ -100,7 +100,9 @@ Namespace Compiler
                         ' returned in that case, so no message reaches the list.
                         If LinkType = DeferredLinkType.GcmRnetToGcmAttribute Then
                             Dim strEntryError As String = String.Empty
-                            Dim entry As PmCompilerAsdBlockAttributeTableEntry = pmcParams.GcmBlockAttributeTable.GetEntry(DestAttribute, strEntryError)
+                            Dim attrTable As PmCompilerAsdBlockAttributeTable = pmcParams.GcmBlockAttributeTable
+                            Dim entry As PmCompilerAsdBlockAttributeTableEntry = Nothing
+                            If attrTable IsNot Nothing Then entry = attrTable.GetEntry(DestAttribute, strEntryError)
 
                             ' A missing entry (Nothing) does not block the link; only a non-blank
                             ' exception message stops LPID resolution.
@@ -242,6 +244,9 @@ Namespace Compiler
                 Dim strError As String = String.Empty
                 Dim strDatabasePath As String = Aldenor.IO.SwFile.ApplicationPathWithTrailingSlash + "Resources\Databases\Units Table.xls"
                 Me.mvarUnitsTable = New VeltaLiaEngineeringUnitsTable(strDatabasePath, "Units Table", strError)
+                If strError <> String.Empty Then
+                    Me.ErrorMessages.AddMessage("Unable to load Units Table from '" + strDatabasePath + "': " + strError, Aldenor.Types.SwMessageType.Error, 0, 0)
+                End If
             Else
                 Me.mvarUnitsTable = VeltaLiaEngineeringUnitsTable.GlobalTable
             End If
@@ -549,18 +554,22 @@ Namespace Compiler
 
                 Case "date"
                     Dim dateValue As Date = Aldenor.Types.SwDate.Parse(strAttributeValue)
-                    ' A parse failure returns the message as the value and leaves strError
-                    ' unchanged.
-                    If Aldenor.Types.SwDate.IsEmptyDate(dateValue) Then Return "Unable to parse date value '" + strAttributeValue + "'"
+                    ' A parse failure sets strError and returns an empty string.
+                    If Aldenor.Types.SwDate.IsEmptyDate(dateValue) Then
+                        strError = "Unable to parse date value '" + strAttributeValue + "'"
+                        Return String.Empty
+                    End If
 
                     Return Aldenor.Types.SwDate.Format(dateValue, "yyyy-mm-dd")
 
 
                 Case "time"
                     Dim timeValue As Date = Aldenor.Types.SwDate.Parse(strAttributeValue)
-                    ' As with dates, a failed parse returns the message text as the value, not
-                    ' through strError.
-                    If Aldenor.Types.SwDate.IsEmptyDate(timeValue) Then Return "Unable to parse time value '" + strAttributeValue + "'"
+                    ' As with dates, a failed parse sets strError and returns an empty string.
+                    If Aldenor.Types.SwDate.IsEmptyDate(timeValue) Then
+                        strError = "Unable to parse time value '" + strAttributeValue + "'"
+                        Return String.Empty
+                    End If
 
                     Return Aldenor.Types.SwDate.Format(timeValue, "hh:mm")
 
