@@ -424,9 +424,8 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 
         StatusMessageStart("Loading and/or creating Gcm Input Override Setpoints Input Sheet for Signal System '" & qtSignal.DeviceName & "'", mlMarkers)
         SignalInputOverrideSetpointFileName = SwFile.FileSpecCleanFileName(qtSignal.Name.Value) & " Gcm Input Override Setpoints.xls"
-        ' mlResults is shared by all three setpoint sheet generators and is not cleared between
-        ' them. When a later sheet is generated, messages from the earlier ones are added to ml
-        ' again.
+        ' mlResults is renewed before each later setpoint sheet generator, so each generated sheet
+        ' adds only its own messages to ml.
         errmsg = VeltaLiaCompilerAsdGcmToUnc.Setpoints.GenerateSignalGcmInputOverrideSetpointsInputSheet(PmcParams, qtSignal, SignalInputOverrideSetpointFileName, False, bGenerated, mlResults)
         qtSignal.FileManager.RefreshList()
         If errmsg <> String.Empty Then GoTo Done
@@ -455,6 +454,7 @@ Partial Public Class VeltaLiaFormCompilerNw8k
         ' Build the Signal Gcm Parameter Setpoint Input Overrides
         StatusMessageStart("Loading and/or creating Gcm Parameter Setpoints Input Sheet for Signal System '" & qtSignal.DeviceName & "'", mlMarkers)
         SignalParameterSetpointFileName = SwFile.FileSpecCleanFileName(qtSignal.Name.Value) & " Gcm Parameter Setpoints.xls"
+        mlResults = New SwMessageCollection
         errmsg = VeltaLiaCompilerAsdGcmToUnc.Setpoints.GenerateSignalGcmParameterSetpointsInputSheet(PmcParams, qtSignal, SignalParameterSetpointFileName, False, bGenerated, mlResults)
         qtSignal.FileManager.RefreshList()
         If errmsg <> String.Empty Then GoTo Done
@@ -478,6 +478,7 @@ Partial Public Class VeltaLiaFormCompilerNw8k
         If qtSignal.SignalSystemManager.PmGenMonitorPointsLookupTable IsNot Nothing Then
             StatusMessageStart("Loading and/or creating Gcm Output Override Setpoints Input Sheet for Signal System '" & qtSignal.DeviceName & "'", mlMarkers)
             GcmNvOutputSetpointFileName = SwFile.FileSpecCleanFileName(qtSignal.Name.Value) & " Gcm Output Override Setpoints.xls"
+            mlResults = New SwMessageCollection
             errmsg = VeltaLiaCompilerAsdGcmToUnc.Setpoints.GenerateSignalGcmOutputOverrideSetpointsInputSheet(PmcParams, qtSignal, GcmNvOutputSetpointFileName, False, bGenerated, mlResults)
             qtSignal.FileManager.RefreshList()
             If errmsg <> String.Empty Then GoTo Done
