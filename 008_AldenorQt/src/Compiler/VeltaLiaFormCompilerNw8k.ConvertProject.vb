@@ -513,12 +513,13 @@ ConvertProjectErrorExit:
 		Dim objZip As New SwZipFile()
 
 		strError = objZip.ZipCreate(strZipFileName)
+		If strError <> String.Empty Then Return strError
 		listEms = New ArrayList()
 		strError = objZip.ZipAddDirectory(strStationFilesFolderAbsolutePath, "*.*", True, listEms)
 		objZip.Close()
 
-		' This message is logged whatever the zip calls returned, and only the result of
-		' ZipAddDirectory is passed back.
+		' This message is logged whatever ZipAddDirectory returned, and its result is passed
+		' back.
 		ml.AddMessage("Compressed station files for '" & qtNiagara.DeviceName & "' into '" & SwFile.FileSpecFileName(strZipFileName) & "'", SwMessageType.SwmInformation)
 
 		Return strError
