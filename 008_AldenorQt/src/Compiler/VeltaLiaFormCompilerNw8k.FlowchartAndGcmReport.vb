@@ -508,7 +508,8 @@ Namespace Compiler
                 ' ByRef, so each device starts where the last one stopped. boolFinishReport is
                 ' True only for the last checked device, so the workbook is finished once, after
                 ' all devices.
-                Call RunGcmExceptionReport(qtDev, strFnResults, xlSheet, intRow, boolFinishReport, strSummary, intBlockErrorCount, intAttributeErrorCount)
+                Dim strDeviceReturn As String = RunGcmExceptionReport(qtDev, strFnResults, xlSheet, intRow, boolFinishReport, strSummary, intBlockErrorCount, intAttributeErrorCount)
+                If strDeviceReturn <> String.Empty AndAlso strReturn = String.Empty Then strReturn = strDeviceReturn
                 intGcmBlockErrorCount += intBlockErrorCount
                 intGcmAttributeErrorCount += intAttributeErrorCount
                 ' Leaves a gap before the next device's rows.
