@@ -96,7 +96,7 @@ Public Delegate Sub SuggestApplyChangesEventHandler(ByVal sender As Object, ByVa
   ''' </summary>
   Protected Sub InitializeLabel()
     lblStar.ForeColor = Me.DirtyColor
-    lblStar.Text = "•"
+    lblStar.Text = Me.DirtyString
     lblStar.TextAlign = ContentAlignment.MiddleLeft
     lblStar.Visible = False
     Dim boldFont As Font = New Font(lblStar.Font, FontStyle.Bold)
