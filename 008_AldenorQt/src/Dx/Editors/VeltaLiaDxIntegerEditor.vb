@@ -46,10 +46,10 @@ Namespace Dx.Editors
 
             Dim finf As Aldenor.Qt.Node.Base.VeltaLiaNodePropertyFormatInfo = Me.mvarDxInteger.OwnerNodeProperty.PropertyDefintion.FormatInfo
 
-            ' The range comes from the property format, but it is held within plus or minus
-            ' 10,000,000,000 whatever the format allows.
-            Me.nudNumeric.Minimum = Math.Max(finf.MinimumValue, -10000000000)
-            Me.nudNumeric.Maximum = Math.Min(finf.MaximumValue, 10000000000)
+            ' The range comes from the property format, but it is held within the Integer
+            ' range whatever the format allows.
+            Me.nudNumeric.Minimum = Math.Max(finf.MinimumValue, Integer.MinValue)
+            Me.nudNumeric.Maximum = Math.Min(finf.MaximumValue, Integer.MaxValue)
 
             If Me.mvarDxInteger.OwnerNodeProperty.PropertyDefintion.DontAllowUserEdit Or _
                 mvarReadOnly Then Me.nudNumeric.Enabled = False
