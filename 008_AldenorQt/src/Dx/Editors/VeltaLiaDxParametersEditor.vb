@@ -104,8 +104,8 @@ Namespace Dx.Editors
 
             Dim strSave As String = Me.mvarDxParameters.Value
 
-            ' Loads the trimmed text with its line breaks as typed.
-            Me.mvarDxParameters.LoadFromObject(Me.txtValue.Text.Trim)
+            ' Loads the trimmed text with its line breaks turned back into ';' separators.
+            Me.mvarDxParameters.LoadFromObject(Me.txtValue.Text.Trim.Replace(ControlChars.CrLf, ";"))
 
             ' With an error, the star turns red and the trial value stays in the dx; otherwise the
             ' earlier value is put back.
@@ -135,7 +135,7 @@ Namespace Dx.Editors
 
             ' The trimmed text is saved; the flag and star are cleared first, even if
             ' LoadFromObject returns an error.
-            Return Me.mvarDxParameters.LoadFromObject(Me.txtValue.Text.Trim)
+            Return Me.mvarDxParameters.LoadFromObject(Me.txtValue.Text.Trim.Replace(ControlChars.CrLf, ";"))
 
         End Function
 
@@ -187,7 +187,7 @@ Namespace Dx.Editors
             '  do not use value directly in case has invalid value
             '  since dont want to reload pristine value into grid
             '  only restoring dx and ctl str
-            Me.txtValue.Text = Me.mvarDxParameters.Value.Replace(ControlChars.CrLf, ";")
+            Me.txtValue.Text = Me.mvarDxParameters.Value.ToString.Replace(";", ControlChars.CrLf)
             ResizeTextbox()
 
         End Sub
