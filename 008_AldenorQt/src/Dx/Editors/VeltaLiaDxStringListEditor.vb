@@ -48,6 +48,7 @@ Public Class VeltaLiaDxStringListEditor
 			If oSize.Width > iWidth Then iWidth = oSize.Width
 			cbxItems.Items.Add(Item)
 		Next
+		oGraphics.Dispose()
 		cbxItems.Width = CInt(Math.Max(iWidth, 100)) + 25
 
 		If mvarDxList.Value IsNot Nothing Then
@@ -83,6 +84,11 @@ Public Class VeltaLiaDxStringListEditor
 			End If
 		Else
 			mvarDxList.Value = cbxItems.Text
+			If mvarDxList.ErrorMessage <> String.Empty Then
+				strErrorMessage = mvarDxList.ErrorMessage
+			Else
+				mvarDxList.Value = strValue
+			End If
 		End If
 		Return strErrorMessage
 	End Function
@@ -118,7 +124,7 @@ Public Class VeltaLiaDxStringListEditor
 		Handles cbxItems.SelectedIndexChanged
 		' Re-selecting the current value does not mark the editor dirty. When the value is
 		' Nothing, any selection does.
-		If mvarDxList.Value IsNot Nothing AndAlso _
+		If mvarDxList.Value IsNot Nothing AndAlso cbxItems.SelectedItem IsNot Nothing AndAlso _
 		cbxItems.SelectedItem.Equals(mvarDxList.Value.ToString)  Then Exit Sub
 		IsDirty = True
 	End Sub
