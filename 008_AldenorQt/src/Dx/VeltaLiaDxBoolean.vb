@@ -38,7 +38,7 @@ Public Class VeltaLiaDxBoolean
 	''' gives False instead of an exception.
 	''' </summary>
 	Public Overrides Function ParseObject(ByVal obj as Object) as boolean
-		If obj.GetType() Is GetType(string) Then
+		If obj IsNot Nothing AndAlso obj.GetType() Is GetType(string) Then
 			return SwBoolean.Parse(obj.ToString())
 		End If
 		Try
