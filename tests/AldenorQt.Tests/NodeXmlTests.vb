@@ -1,4 +1,8 @@
+Imports System.Data
 Imports System.Xml
+Imports Aldenor.Qt.Node.Base
+Imports Aldenor.Qt.Node.Engineering
+Imports Aldenor.Qt.Node.Parts
 Imports Aldenor.Qt.Node.Tasks
 Imports Xunit
 
@@ -25,4 +29,12 @@ Public Class NodeXmlTests
     Assert.Equal(New Date(2024, 3, 15), loaded.DueDate.Value)
     Assert.Equal("", loaded.AssignedTo.Value)
   End Sub
+
+  <Fact>
+  Public Sub TextThatIsNotANumberIsNotLoadedAsZero()
+    Dim dx As New Aldenor.Qt.Dx.VeltaLiaDxDouble(2.5)
+    Assert.NotEqual("", dx.LoadFromObject("two and a half"))
+    Assert.Equal(2.5, dx.Value)
+  End Sub
+
 End Class

@@ -90,11 +90,13 @@ Namespace Dx
         ''' Therefore what this command is really doing is setting the message for you.</remarks>
         Public Overridable Function UpdateValueWithMessage(ByVal valueNew As T) As String
             Dim result As String
-            ' This compares against the stored field, bypassing QueryValue. The message is built
-            ' before assignment so it still shows the old value.
+            ' This compares against the stored field, bypassing QueryValue. The old value is kept
+            ' before assignment so the message still shows it.
             If mvarValue.Equals(valueNew) Then Return String.Empty
-            result = "Property '" + OwnerNodeProperty.PropertyDefintion.PropertyLabel + "' updated from '" + mvarValue.ToString + "' to '" + valueNew.ToString + "'"
+            Dim valueOld As T = mvarValue
             Me.Value = valueNew
+            If mvarValue.Equals(valueOld) Then Return String.Empty
+            result = "Property '" + OwnerNodeProperty.PropertyDefintion.PropertyLabel + "' updated from '" + valueOld.ToString + "' to '" + mvarValue.ToString + "'"
             Return result
         End Function
 
@@ -107,8 +109,10 @@ Namespace Dx
             Dim result As String
             If mvarValue.Equals(valueNew) Then Return String.Empty
             If valueNew.Equals(valueIgnore) Then Return String.Empty
-            result = "Property '" + OwnerNodeProperty.PropertyDefintion.PropertyLabel + "' updated from '" + mvarValue.ToString + "' to '" + valueNew.ToString + "'"
+            Dim valueOld As T = mvarValue
             Me.Value = valueNew
+            If mvarValue.Equals(valueOld) Then Return String.Empty
+            result = "Property '" + OwnerNodeProperty.PropertyDefintion.PropertyLabel + "' updated from '" + valueOld.ToString + "' to '" + mvarValue.ToString + "'"
             Return result
         End Function
 #End Region
@@ -209,6 +213,7 @@ Namespace Dx
                 ' Any conversion failure returns T's default value, for example 0 for Integer.
                 Return CType(obj, T)
             Catch ex As System.Exception
+                Me.ErrorMessage = ex.Message
                 Return Nothing
             End Try
         End Function
@@ -224,7 +229,7 @@ Namespace Dx
             End If
             ' The value is assigned through the Value property, so overridden setters and change
             ' events apply, unlike in VeltaLiaDxEnum.
-            If objValue Is Nothing Then Return "Unable to load object '" + strValue + "' into " + GetType(T).Name
+            If objValue Is Nothing OrElse Me.ErrorMessage <> String.Empty Then Return "Unable to load object '" + strValue + "' into " + GetType(T).Name
             Value = objValue
             Return String.Empty
         End Function
