@@ -31,6 +31,17 @@ Public Class NodeXmlTests
   End Sub
 
   <Fact>
+  Public Sub StoredListItemsLoadAsSuccess()
+    Dim xmlDoc As New XmlDocument
+    xmlDoc.LoadXml("<Node><Properties><Mode><Item>Auto</Item><Item Selected=""True"">Hand</Item></Mode></Properties></Node>")
+    Dim list As New Aldenor.Qt.Dx.VeltaLiaDxStringList
+    Dim prop As New Aldenor.Qt.Node.Base.VeltaLiaNodeProperty(New Aldenor.Qt.Node.Base.VeltaLiaNodePropertyDefinition("Mode", "Mode"), list, Nothing)
+    Assert.Equal("", list.LoadFromXml(xmlDoc.DocumentElement))
+    Assert.Equal("Hand", list.Value)
+    Assert.Equal(2, list.Items.Count)
+  End Sub
+
+  <Fact>
   Public Sub TextThatIsNotANumberIsNotLoadedAsZero()
     Dim dx As New Aldenor.Qt.Dx.VeltaLiaDxDouble(2.5)
     Assert.NotEqual("", dx.LoadFromObject("two and a half"))

@@ -134,6 +134,9 @@ Namespace Dx
                             End If
                         End If
                     Next
+
+                    'Success
+                    Return String.Empty
                 Else
                     'Single Item
                     Dim strItemValue As String = xmlProperty.InnerText
