@@ -28,4 +28,11 @@ Public Class IpcTests
     Assert.NotEqual("", broken.LoadResponse("<Response><Status>"))
     Assert.False(broken.HasError)
   End Sub
+
+  <Fact>
+  Public Sub ErrorMessageWithMarkupCharactersReachesTheCaller()
+    Dim response As New VeltaLiaIpcResponseMessage(VeltaLiaIpcResponseMessage.CreateErrorResponse("Pumps & Fans <Level 2> could not be copied."))
+    Assert.True(response.HasError)
+    Assert.Equal("Pumps & Fans <Level 2> could not be copied.", response.StatusMessage)
+  End Sub
 End Class

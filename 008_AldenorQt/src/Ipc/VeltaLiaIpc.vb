@@ -117,7 +117,11 @@ Namespace Ipc
 
 
         Public Sub New(ByVal strXml As String)
-            LoadResponse(strXml)
+            Dim strLoadError As String = LoadResponse(strXml)
+            If strLoadError <> String.Empty Then
+                Status = "Error"
+                StatusMessage = strLoadError
+            End If
         End Sub
 
         ''' <summary>
@@ -128,7 +132,7 @@ Namespace Ipc
             Return "<Response>" & _
                     "<Status>" & _
                         "<Type>" & Status & "</Type>" & _
-                        "<Message>" & Me.StatusMessage & "</Message>" & _
+                        "<Message>" & System.Security.SecurityElement.Escape(Me.StatusMessage) & "</Message>" & _
                     "</Status>" & _
                     "<Data>" & Me.Data & "</Data>" & _
                 "</Response>"
@@ -153,8 +157,8 @@ Namespace Ipc
         End Function
 
         ''' <summary>
-        ''' Returns the error text instead of throwing. The constructor ignores that text, so a
-        ''' parse failure leaves the fields at their defaults.
+        ''' Returns the error text instead of throwing. The constructor turns that text into an
+        ''' error status, so a parse failure reports through HasError and StatusMessage.
         ''' </summary>
         Public Function LoadResponse(ByVal strXml As String) As String
             Dim strError As String = String.Empty
