@@ -24,6 +24,8 @@ Namespace Ipc
                     ipcResult = CopyNode(strError)
                 Case VeltaLiaIpcCommand.CheckOpenProject
                     ipcResult = CheckOpenProject()
+                Case VeltaLiaIpcCommand.ShowStatusForm
+                    strError = ShowStatusForm(strParameters)
             End Select
 
             'Return the Response
@@ -74,7 +76,6 @@ Namespace Ipc
                     'Download the files
                     strError = dataNode.DownloadAllFiles
                     If strError <> String.Empty Then
-                        strError = String.Empty
                         Exit Try
                     End If
 
