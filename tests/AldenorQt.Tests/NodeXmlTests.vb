@@ -48,4 +48,13 @@ Public Class NodeXmlTests
     Assert.Equal(2.5, dx.Value)
   End Sub
 
+  <Fact>
+  Public Sub DisplayTextChangedSeesTheNewName()
+    Dim node As New VeltaLiaNode
+    Dim seen As String = Nothing
+    AddHandler node.DisplayTextChanged, Sub(sender As Object, e As EventArgs) seen = node.DisplayText.Value
+    node.Name.Value = "Pump 2"
+    Assert.Equal("Pump 2", seen)
+  End Sub
+
 End Class

@@ -65,12 +65,11 @@ Namespace Node.Base
         Private mvarDisplayFormat As String
         Private mvarListIndex As Integer     ' stores the actual position in the data file list. 
         ''' <summary>
-        ''' Declared Shared in this base class, so one list serves every class derived from
-        ''' VeltaLiaNode. The first instance to read NodePropertyDefinitions fills it through its own
-        ''' InitializePropertyDefinitions override, unless a subclass overrides
-        ''' NodePropertyDefinitions.
+        ''' Held per instance, so each node's list is filled on the first read of
+        ''' NodePropertyDefinitions through its own InitializePropertyDefinitions override, unless
+        ''' a subclass overrides NodePropertyDefinitions.
         ''' </summary>
-        Private Shared mvarNodePropertyDefinitions As VeltaLiaNodePropertyDefinitionList
+        Private mvarNodePropertyDefinitions As VeltaLiaNodePropertyDefinitionList
         Private mvarNodeProperties As New VeltaLiaNodePropertySet
         Private mvarSubNodes As New VeltaLiaNodeSubNodeList
         Private mvarInterfaces As New VeltaLiaNodeInterfaceList
@@ -92,11 +91,11 @@ Namespace Node.Base
             SubNodes = CreateSubNodeList(False)
             ' Within this class, only a change to Name raises DisplayTextChanged. Changes to other
             ' properties used in the format only rewrite DisplayText.Value.
-            AddHandler Name.ValueChanged, AddressOf OnDisplayTextChanged
             ' Set after LoadPropertySet, so the Name property exists in NodeProperties when its
             ' handler is wired. mvarDisplayFormat is still Nothing here, so the whole new format
             ' counts as added.
             DisplayTextFormat = "{N}"
+            AddHandler Name.ValueChanged, AddressOf OnDisplayTextChanged
         End Sub
 
         Public Overridable Function Clone() As VeltaLiaNode
@@ -791,7 +790,11 @@ Namespace Node.Base
                                 prop.PropertyValue.LoadFromObject(ctrl.Text)
                             Case "dtp"
                                 Dim dtp As System.Windows.Forms.DateTimePicker = CType(ctrl, System.Windows.Forms.DateTimePicker)
-                                prop.PropertyValue.LoadFromObject(dtp.Value)
+                                If dtp.Checked Then
+                                    prop.PropertyValue.LoadFromObject(dtp.Value)
+                                Else
+                                    prop.PropertyValue.SetToEmptyValue()
+                                End If
                             Case "cbx"
                                 Dim cbx As System.Windows.Forms.ComboBox = CType(ctrl, System.Windows.Forms.ComboBox)
                             Case "chk"
