@@ -61,7 +61,7 @@ Namespace Node.Base
                 datarow.Item("VeltaLiaNode") = qtNode
                 ' RelativePath is filled only when a tree node is given. Otherwise the column
                 ' stays DBNull.
-                If boolOptRelativePath AndAlso Not tnRelativeToTreeNode Is Nothing Then datarow.Item("RelativePath") = qtNode.CastToGraphNode().TreeNode.GetPathByName(tnRelativeToTreeNode)
+                If boolOptRelativePath AndAlso Not tnRelativeToTreeNode Is Nothing AndAlso qtNode.IsGraphNode() Then datarow.Item("RelativePath") = qtNode.CastToGraphNode().TreeNode.GetPathByName(tnRelativeToTreeNode)
                 ' ItemType is filled only for graph nodes; other rows keep DBNull.
                 If boolOptItemType AndAlso qtNode.IsGraphNode() Then datarow.Item("ItemType") = qtNode.CastToGraphNode().NodeTypeFriendly
                 LoadDataTable.Rows.Add(datarow)
