@@ -57,4 +57,14 @@ Public Class NodeXmlTests
     Assert.Equal("Pump 2", seen)
   End Sub
 
+  <Fact>
+  Public Sub ClonedDefinitionKeepsFreeFormAndItsOwnPreviousNames()
+    Dim def As New VeltaLiaNodePropertyDefinition("Tag", "Tag")
+    def.AllowFreeForm = True
+    Dim copy As VeltaLiaNodePropertyDefinition = def.Clone()
+    copy.PreviousNames.Add("OldTag")
+    Assert.True(copy.AllowFreeForm)
+    Assert.Empty(def.PreviousNames)
+  End Sub
+
 End Class

@@ -209,13 +209,14 @@ Namespace Node.Base
                 Clone.LoadFromDatabase = .LoadFromDatabase
                 Clone.SaveToDatabase = .SaveToDatabase
                 Clone.DatabaseFieldName = .DatabaseFieldName
-                Clone.PreviousNames = .PreviousNames
+                Clone.PreviousNames = If(.PreviousNames Is Nothing, Nothing, New List(Of String)(.PreviousNames))
                 Clone.IsPrimaryKey = .IsPrimaryKey
                 Clone.IsQtnid = .IsQtnid
                 ' This reads the field rather than the property. An unset heading therefore stays
                 ' unset and keeps following the clone's label.
                 If .mvarColumnHeading <> String.Empty Then Clone.ColumnHeading = .mvarColumnHeading
                 Clone.DontAllowUserEdit = .DontAllowUserEdit
+                Clone.AllowFreeForm = .AllowFreeForm
                 ' The format info is cloned, so range changes on the copy do not affect the
                 ' original.
                 Clone.FormatInfo = .FormatInfo.Clone()
