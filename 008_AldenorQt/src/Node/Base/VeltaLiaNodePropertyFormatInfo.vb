@@ -35,7 +35,7 @@ Namespace Node.Base
             MaximumValue = intMaximumValue
         End Sub
 
-        Public Sub SetDoubleRange(ByVal dblMinimumValue As Integer, ByVal dblMaximumValue As Integer)
+        Public Sub SetDoubleRange(ByVal dblMinimumValue As Double, ByVal dblMaximumValue As Double)
             MinimumValue = dblMinimumValue
             MaximumValue = dblMaximumValue
         End Sub
