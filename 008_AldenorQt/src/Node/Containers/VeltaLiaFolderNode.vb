@@ -78,10 +78,10 @@ Public Class VeltaLiaFolderNode
         tab = list.FindByTabName("Properties")
         If tab IsNot Nothing Then
             list.Remove(tab)
-        End If
 
-        ' Removing and re-adding the "Properties" tab moves it to the end of the tab list.
-        list.Add(tab)
+            ' Removing and re-adding the "Properties" tab moves it to the end of the tab list.
+            list.Add(tab)
+        End If
         Return list
     End Function
 
