@@ -240,6 +240,7 @@ Namespace Node.Containers
         '  Context Menu 
         ' **********************************************************************
         Private paramsContextMenu As VeltaLiaContextMenu.CreateContextMenuItemParameters
+        Private mvarPrometheusMenuSystems As New Dictionary(Of System.Windows.Forms.ToolStripItem, VeltaLiaPrometheusSystemCatalogItem)
 
         Public Overrides Function GetContextMenuItems(ByVal params As VeltaLiaContextMenu.CreateContextMenuItemParameters) As List(Of System.Windows.Forms.ToolStripItem)
             Dim listItems As List(Of System.Windows.Forms.ToolStripItem)
@@ -250,6 +251,7 @@ Namespace Node.Containers
             ' back from the clicked item's Tag and stops if it is Nothing. The handlers declare
             ' their own local paramsContextMenu, which hides this field.
             paramsContextMenu = params
+            mvarPrometheusMenuSystems.Clear()
 
             Dim mnuTool As System.Windows.Forms.ToolStripMenuItem
             Dim mnuDs As System.Windows.Forms.ToolStripMenuItem
@@ -430,6 +432,7 @@ Namespace Node.Containers
             ' SetEstimateMultiplier.
             dblMultiplier = Convert.ToDouble(qtForm.nudMultiplier.Value)
             boolApplyToChildSystems = qtForm.chkApplyToChildSystems.Checked
+            qtForm.Dispose()
             SwForm.HourglassOn(VeltaLiaGlobals.Current.StudioForm)
             ' The checkbox decides whether child systems get the same multiplier.
             qtnSystem.PartManager.SetEstimateMultiplier(dblMultiplier, boolApplyToChildSystems)
@@ -467,6 +470,7 @@ Namespace Node.Containers
                     params.PrometheusSystem = catalogItem
                     params.PrometheusAction = "New"
                     mnuItem.Tag = params
+                    mvarPrometheusMenuSystems(mnuItem) = catalogItem
                     mnuParent.DropDownItems.Add(mnuItem)
                 Else
                     mnuParent.DropDownItems.Add(mnuItem)
@@ -476,7 +480,7 @@ Namespace Node.Containers
         End Sub
 
         Private Sub mnuPrometheusOpen_Click(ByVal sender As Object, ByVal e As System.EventArgs)
-            Dim qtForm As VeltaLiaFormPrometheus
+            Dim qtForm As VeltaLiaFormPrometheus = Nothing
             Dim strError As String = String.Empty
             Dim mnuItem As System.Windows.Forms.ToolStripMenuItem
             Dim paramsContextMenu As VeltaLiaContextMenu.CreateContextMenuItemParameters
@@ -488,6 +492,7 @@ Namespace Node.Containers
             mnuItem = DirectCast(sender, System.Windows.Forms.ToolStripMenuItem)
             paramsContextMenu = DirectCast(mnuItem.Tag, VeltaLiaContextMenu.CreateContextMenuItemParameters)
             If paramsContextMenu Is Nothing Then Exit Sub
+            If mvarPrometheusMenuSystems.ContainsKey(mnuItem) Then paramsContextMenu.PrometheusSystem = mvarPrometheusMenuSystems(mnuItem)
 
             ' Errors found while building the menu are only reported here; nothing is opened.
             If paramsContextMenu.PrometheusAction.StartsWith("Error:") Then
@@ -524,6 +529,7 @@ Namespace Node.Containers
 
 Cleanup:
             SwForm.HourglassOff(VeltaLiaGlobals.Current.StudioForm)
+            If strError <> String.Empty AndAlso qtForm IsNot Nothing Then qtForm.Dispose()
             If strError <> String.Empty Then MessageBox.Show(strError, VeltaLiaGlobals.Current.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Sub
 
