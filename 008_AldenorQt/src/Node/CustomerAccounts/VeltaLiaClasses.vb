@@ -492,7 +492,12 @@ Public Class VeltaLiaDesignerSuiteController
         ' This check looks only at the process name, so any running instance blocks the launch,
         ' whichever project it has open. This path returns an empty string after showing its own
         ' warning.
-        If System.Diagnostics.Process.GetProcessesByName("Designer Suite 2005").Length > 0 Then
+        Dim procsRunning As System.Diagnostics.Process() = System.Diagnostics.Process.GetProcessesByName("Designer Suite 2005")
+        Dim blnRunning As Boolean = procsRunning.Length > 0
+        For Each procRunning As System.Diagnostics.Process In procsRunning
+            procRunning.Dispose()
+        Next
+        If blnRunning Then
             VeltaLiaMessageBox.ShowWarning("Designer Suite 2005 is already running." & vbCrLf & vbCrLf & "At this time, Aldenor Studio does not support multiple Designer Suite 2005 projects open at the same time.  Please finish with the other Designer Suite project before trying to open another.")
             Return String.Empty
         Else
@@ -554,6 +559,9 @@ Public Class VeltaLiaDesignerSuiteController
                     ' application as one argument.
                     startInfo.Arguments = """" & strLauncherFile & """ /AldenorStudio"
                     proc = System.Diagnostics.Process.Start(startInfo)
+                    If proc IsNot Nothing Then
+                        proc.Dispose()
+                    End If
                     ' The graph node is recorded only after the process has started without an
                     ' exception.
                     mvarGraphNode = qtGraphNode
@@ -744,13 +752,12 @@ Public Class VeltaLiaAsdBlockAttributeList
 
             End Select
 
-            ' A key that is already present is skipped, so only the first attribute with a given
-            ' key is kept and later ones are left out of the result. With DisplayOrder or None in
-            ' both positions every key is empty and the result holds only the first attribute.
-            If slist.ContainsKey(strSortKey) Then
-            Else
-                slist.Add(strSortKey, nodeAttribute)
-            End If
+            ' A key that is already present gets a running count appended, so every attribute is
+            ' kept and later ones with the same key follow the earlier ones.
+            Do While slist.ContainsKey(strSortKey)
+                strSortKey &= ChrW(1) & slist.Count.ToString("D6")
+            Loop
+            slist.Add(strSortKey, nodeAttribute)
 
         Next
 
