@@ -605,6 +605,7 @@ ReprocessLine:
                             End If
 
                             intBlockID -= 1
+                            If strBlockType <> "PMSYS" Then params.BlockCount -= 1
                             blnBlockDeterminedUnused = True
 
                         Else
@@ -642,7 +643,7 @@ ReprocessLine:
 
         dbCmd.ExecuteNonQuery(strSql, strErrorMsg)
         If strErrorMsg <> "" Then
-            strErrorMsg = SwString.StrSqlErrorMsg("Unable to UPDATE Parameters", strErrorMsg, strSql)
+            params.SystemError = SwString.StrSqlErrorMsg("Unable to UPDATE Parameters", strErrorMsg, strSql)
             GoTo ErrorExit
         End If
 
@@ -668,7 +669,7 @@ ErrorExit:
             If strErrorMsg <> "" Then GoTo ErrorExit
         End If
 
-        Dim dbParam As SwDbConnection
+        Dim dbParam As SwDbConnection = Nothing
         Dim dbCmd As SwDbCommand
 
         dbParam = New SwDbConnection(params.DatabaseFileName)
@@ -721,10 +722,12 @@ ErrorExit:
         End If
 
         dbParam.Close()
+        dbParam = Nothing
 
 ' Success also falls through to this label. The result depends only on whether an error message
 ' was collected.
 ErrorExit:
+        If dbParam Is Nothing = False Then dbParam.Close()
         params.SystemError = strErrorMsg
         Return (params.SystemError = String.Empty)
 
@@ -1067,6 +1070,12 @@ ErrorExit:
         strSql = "DELETE * FROM BlockAttributes"
         dbDestCmd.ExecuteNonQuery(strSql, strErrorMsg)
 
+        strSql = "DELETE * FROM VeoGroups"
+        dbDestCmd.ExecuteNonQuery(strSql, strErrorMsg)
+
+        strSql = "DELETE * FROM VeoGroupAttributes"
+        dbDestCmd.ExecuteNonQuery(strSql, strErrorMsg)
+
         dbSrcCmd = dbSrc.Open(strErrorMsg)
         If strErrorMsg <> String.Empty Then
             strErrorMsg = SwString.StrSqlErrorMsg("Unable to open BLK File", strErrorMsg, strSql)
@@ -1345,7 +1354,8 @@ ErrorExit:
         Dim datTimedOut As DateTime
 
         strConvert = "C:\PSI\" & strDeviceType & "\CONVERT." & strDeviceType
-        SwFile.FileCopy(params.SourceFileName, strConvert, True)
+        params.SystemError = SwFile.FileCopy(params.SourceFileName, strConvert, True)
+        If params.SystemError <> "" Then Return False
         strResults = "C:\PSI\" & strDeviceType & "\RESULTS.TXT"
 
         ' Run AutoIt Script to Convert .MZ2, and .PEM Files
@@ -1401,8 +1411,13 @@ ErrorExit:
         ' If convert is successful, RESULTS.TXT will exist containing the
         ' "text equivalent" of the MZ/PEM binary file.
 
-        params.FileContents = SwFile.FileReadAll(strResults, String.Empty)
+        params.FileContents = SwFile.FileReadAll(strResults, params.SystemError)
         SwFile.FileDelete(strResults, False)
+        If params.SystemError <> "" Then Return False
+        If params.FileContents = String.Empty Then
+            params.SystemError = "Unable to Convert MZ/PEM Binary File"
+            Return False
+        End If
 
         ' Data in params.FileContents can now be parsed as if it were a .TXT file!
 
