@@ -185,10 +185,10 @@ Public Class VeltaLiaAsdBlockList
     Public Sub CreateTypeAndNameIndex()
         mvarTypeAndNameIndex = New Hashtable(Me.Count)
         For Each block As VeltaLiaAsdBlockNode In Me
-            ' Hashtable.Add throws ArgumentException if two blocks share a BlockTypeAndName. The
+            ' If two blocks share a BlockTypeAndName, the first one in list order is indexed. The
             ' index is built once and is not updated by Add or Remove on this list, so call this
             ' again after changing the list.
-            mvarTypeAndNameIndex.Add(block.BlockTypeAndName, block)
+            If Not mvarTypeAndNameIndex.ContainsKey(block.BlockTypeAndName) Then mvarTypeAndNameIndex.Add(block.BlockTypeAndName, block)
         Next
     End Sub
     Private mvarTypeAndTypeIndexIndex As Hashtable '   Is really a Hashtable of VeltaLiaAsdBlockNode instances
@@ -259,9 +259,13 @@ Public Class VeltaLiaAsdBlockList
         Dim dictBlocks As New SortedList(Of String, VeltaLiaAsdBlockNode)
         For Each block As VeltaLiaAsdBlockNode In Me
             If listBlockTypes.Contains(block.BlockType.Value) Then
-                ' Unlike GetDeviceBlocks, no suffix is added here. Two matching blocks with the
-                ' same BlockTypeAndName make SortedList.Add throw ArgumentException.
-                dictBlocks.Add(block.BlockTypeAndName, block)
+                ' As in GetDeviceBlocks, matching blocks with the same BlockTypeAndName get an
+                ' "x" appended to the key until it is unique.
+                Dim strKey As String = block.BlockTypeAndName
+                Do While dictBlocks.ContainsKey(strKey)
+                    strKey &= "x"
+                Loop
+                dictBlocks.Add(strKey, block)
             End If
         Next
         Dim listBlocks As New VeltaLiaAsdBlockList(BlockFormat)
@@ -272,9 +276,13 @@ Public Class VeltaLiaAsdBlockList
         Dim dictBlocks As New SortedList(Of String, VeltaLiaAsdBlockNode)
         For Each block As VeltaLiaAsdBlockNode In Me
             If block.BlockType.Value = "HOLI" Then
-                ' Same rule as FindByBlockTypes: a repeated BlockTypeAndName among HOLI blocks
-                ' makes Add throw ArgumentException.
-                dictBlocks.Add(block.BlockTypeAndName, block)
+                ' Same rule as FindByBlockTypes: a repeated BlockTypeAndName gets an "x" appended
+                ' to the key until it is unique.
+                Dim strKey As String = block.BlockTypeAndName
+                Do While dictBlocks.ContainsKey(strKey)
+                    strKey &= "x"
+                Loop
+                dictBlocks.Add(strKey, block)
             End If
         Next
         Dim listBlocks As New VeltaLiaAsdBlockList(BlockFormat)
@@ -616,6 +624,7 @@ Public Class VeltaLiaAsdBlockList
                 listPageRootBlocks.Add(block)
             Next
             If listRLCMPageRoots.Count > 0 Then
+                listPageRootBlocks.CreateTypeAndNameIndex()
                 collMessages.Add(New SwMessage("Added " & listRLCMPageRoots.Count.ToString & " RLCM/RNET blocks on the Queue as Page Root Blocks"))
             Else
                 ' The outer loop ends only when a pass finds no new RLCM, RNET, SGRP2 or POLL
