@@ -117,17 +117,17 @@ Namespace Node.Devices.Asd.AsdBlocks
 			Dim strError As String = String.Empty
 			Dim strSql As String = String.Empty
 
-			' This step writes version 1001 before altering Blocks. If the ALTER fails, the next
-			' call will not run this step again.
+			' This step alters Blocks before writing version 1001. If the ALTER fails, the next
+			' call runs this step again.
+			strSql = "ALTER TABLE Blocks ADD DeviceAddress int, IsDeviceBlock bit"
+			DatabaseConnection.ExecuteNonQuery(strSql, strError)
+			If strError <> String.Empty Then Return strError
+
 			strSql = "CREATE TABLE Constants (QtDbVersionNumber int)"
 			DatabaseConnection.ExecuteNonQuery(strSql, strError)
 			If strError <> String.Empty Then Return strError
 
 			strSql = "INSERT INTO Constants (QtDbVersionNumber) VALUES (1001)"
-			DatabaseConnection.ExecuteNonQuery(strSql, strError)
-			If strError <> String.Empty Then Return strError
-
-			strSql = "ALTER TABLE Blocks ADD DeviceAddress int, IsDeviceBlock bit"
 			DatabaseConnection.ExecuteNonQuery(strSql, strError)
 			If strError <> String.Empty Then Return strError
 
@@ -425,7 +425,7 @@ Done:
 			Next
 
 Done:
-			cmd.CloseConnection()
+			If Not cmd Is Nothing Then cmd.CloseConnection()
 			Return strError
 		End Function
 
@@ -598,7 +598,8 @@ Done:
 			AttributeDataRowDictionary = New Dictionary(Of DataRow, VeltaLiaAsdBlockAttributeNode)
 
 			For Each node As VeltaLiaAsdBlockNode In BlockList
-				LoadAttributeNodesForBlock(node)
+				strError = LoadAttributeNodesForBlock(node)
+				If strError <> String.Empty Then Return strError
 			Next
 
 			AttributeNodesLoaded = True
