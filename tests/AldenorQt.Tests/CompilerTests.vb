@@ -46,4 +46,10 @@ Public Class CompilerTests
     Assert.Equal("3", device.SelectSingleNode("properties/panel").InnerText)
     Assert.NotNull(device.SelectSingleNode("node[@name='PollOnDemand']"))
   End Sub
+
+  <Fact>
+  Public Sub AsdPartNumber_IntegratorIsRecognisedWithOrWithoutItsDash()
+    Assert.Equal(Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceType.Mn, Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceNode.PartNumberToAsdDeviceType("MN-ASDI"))
+    Assert.Equal(Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceType.Mn, Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceNode.PartNumberToAsdDeviceType("mnasdi"))
+  End Sub
 End Class

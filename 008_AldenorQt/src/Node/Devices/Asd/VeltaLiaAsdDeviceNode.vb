@@ -227,8 +227,8 @@ Namespace Node.Devices.Asd
                 Return VeltaLiaAsdDeviceType.Pem
             ElseIf strTest = "MNFLO3T" Then
                 Return VeltaLiaAsdDeviceType.MnFlow
-            ElseIf strTest = "MN-ASDI" Then
-                System.Diagnostics.Debugger.Break()
+            ElseIf strTest = "MNASDI" Then
+                Return VeltaLiaAsdDeviceType.Mn
             ElseIf strTest = "SIMLON" Then
                 Return VeltaLiaAsdDeviceType.SimLon
             ElseIf strTest = "LIM1" Then
