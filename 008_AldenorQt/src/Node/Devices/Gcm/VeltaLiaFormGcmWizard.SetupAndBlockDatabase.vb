@@ -49,6 +49,8 @@ Partial Public Class VeltaLiaFormGcmWizard
 	''' </summary>
 	Private Sub VeltaLiaFormGcmWizard_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 		GcmDeviceNode.FormGcmWizard = Nothing
+		RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosing, AddressOf StudioForm_ProjectClosing
+		RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosed, AddressOf StudioForm_ProjectClosed
 	End Sub
 
 	''' <summary>
@@ -342,6 +344,7 @@ EndOfFunction:
 
 	Private Sub PreFormatQtDataGridView(ByVal dgv As DataGridView)
 		dgv.AutoGenerateColumns = False
+		dgv.Columns.Clear()
 	End Sub
 
 	Private Sub PostFormatQtDataGridView(ByVal dgv As DataGridView)
