@@ -511,8 +511,10 @@ NEXT_DEVICE:
         ' committed to the database until the user chooses to save the project
         Dim strError2 As String = ""
         BlockManager(strError2).BlockDataTable.AcceptChanges()
-        childBusAsd.Refresh()
-        childBusAsd.Expand(False)
+        If Not childBusAsd Is Nothing Then
+            childBusAsd.Refresh()
+            childBusAsd.Expand(False)
+        End If
 
         If Not childBusLon Is Nothing Then
             childBusLon.Refresh()
@@ -528,7 +530,9 @@ NEXT_DEVICE:
 
         ' Only the ASD bus is reordered, by name and number; the LON and generic buses are not
         ' reordered here.
-        childBusAsd.ReorderChildNodes(comparer)
+        If Not childBusAsd Is Nothing Then
+            childBusAsd.ReorderChildNodes(comparer)
+        End If
         Call Me.SynchDeviceDataGridView()
 
 ' Reached both by fall-through after a full run and by GoTo on failure, so everything below must
