@@ -159,7 +159,9 @@ Partial Public Class VeltaLiaFormGcmWizard
     Private Sub cbxLonStationFileName_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbxLonStationFileName.SelectedIndexChanged
 
         ' The stored name is what the profile load later looks up.
-        GcmDeviceNode.LonConfigFileName.Value = cbxLonStationFileName.SelectedItem.ToString
+        If cbxLonStationFileName.SelectedItem Is Nothing = False Then
+            GcmDeviceNode.LonConfigFileName.Value = cbxLonStationFileName.SelectedItem.ToString
+        End If
         btnLoadLonProfileInformation.Enabled = cbxLonStationFileName.SelectedIndex >= 0
 
     End Sub
@@ -375,7 +377,10 @@ Error_Exit:
 
         ' The block database must be fully loaded before blocks are looked up by type and name
         ' below.
-        BlockManager.EnsureAllIsLoaded()
+        strMessage = BlockManager.EnsureAllIsLoaded()
+        If strMessage <> String.Empty Then
+            GoTo Error_Exit
+        End If
         objLonProfileDatabase = VeltaLiaLonProfileDatabase.GlobalDatabase
 
         ' Get All Lon Wiresheet Devices on the GCM's LonBus
