@@ -534,10 +534,13 @@ Public Class VeltaLiaGcmDeviceNode
 			Dim strError As String = String.Empty
 
 			If mvarVeoInfo Is Nothing Then
-				mvarVeoInfo = New VeoInfo(10)
-				' The load result is not checked, and the object is cached either way, so the load
-				' is attempted only once.
-				strError = mvarVeoInfo.LoadFromDatabaseVeoTables(BlockManager, False)
+				Dim qtVeoInfo As New VeoInfo(10)
+				' The object is cached only when the block manager is available and the load
+				' succeeds, so a failed load is attempted again on the next call.
+				Dim qtManager As VeltaLiaAsdBlockManager = BlockManager(strError)
+				If Not qtManager Is Nothing Then strError = qtVeoInfo.LoadFromDatabaseVeoTables(qtManager, False)
+				If qtManager Is Nothing OrElse strError <> String.Empty Then Return qtVeoInfo
+				mvarVeoInfo = qtVeoInfo
 			End If
 
 			Return mvarVeoInfo
