@@ -52,4 +52,14 @@ Public Class CompilerTests
     Assert.Equal(Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceType.Mn, Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceNode.PartNumberToAsdDeviceType("MN-ASDI"))
     Assert.Equal(Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceType.Mn, Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceNode.PartNumberToAsdDeviceType("mnasdi"))
   End Sub
+
+  <Fact>
+  Public Sub LonProfile_EmptyCsvFileReportsTheMissingHeader()
+    Dim strFile As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "qt-empty-profile-" & Guid.NewGuid.ToString & ".csv")
+    System.IO.File.WriteAllText(strFile, "")
+    Dim profile As New Aldenor.Qt.Node.Devices.Lon.Snvt.VeltaLiaLonProfile
+    Dim messages As Aldenor.Types.SwMessageCollection = profile.LoadFromCsvFile(strFile)
+    Assert.Equal(1, messages.ErrorCount())
+    Assert.Contains("Cannot find header row", messages.GetMessageLog(False))
+  End Sub
 End Class

@@ -102,7 +102,8 @@ Public Class VeltaLiaLonProfile
         Dim strErr As String = String.Empty
         LoadFromCsvFile = New Global.Aldenor.Types.SwMessageCollection
         Dim astrFileLines() As String = IO.SwFile.FileReadAllLines(strFileNameFullPath, strErr)
-        If Not astrFileLines Is Nothing Then
+        If Not astrFileLines Is Nothing AndAlso astrFileLines.Length = 0 AndAlso strErr = String.Empty Then strErr = "Cannot find header row"
+        If Not astrFileLines Is Nothing AndAlso astrFileLines.Length > 0 Then
             ' The first line must be the header row. Titles are trimmed and lower-cased, so "
             ' NvName" or "NVNAME" match, and the three columns may come in any order.
             Dim ColTitles() As String = astrFileLines(0).Split(","c)
