@@ -157,12 +157,12 @@ Namespace Node.Devices.Niagara
 					' The element is written only when the flag is set. Otherwise it is left out
 					' rather than written as "false".
 					If params.ForceIsOverrideToTrue Then SwXml.SetChildNodeText(xmlProperties, "ForceIsOverrideToTrue", "true", True)
-					SwXml.SetChildNodeText(xmlProperties, "defaultInput", params.DefaultInput.ToString, True)
-					SwXml.SetChildNodeText(xmlProperties, "OverrideValue", params.OverrideValue.ToString, True)
+					SwXml.SetChildNodeText(xmlProperties, "defaultInput", params.DefaultInput.ToString(System.Globalization.CultureInfo.InvariantCulture), True)
+					SwXml.SetChildNodeText(xmlProperties, "OverrideValue", params.OverrideValue.ToString(System.Globalization.CultureInfo.InvariantCulture), True)
 					SwXml.SetChildNodeText(xmlProperties, "ShowTimerCyclesTotal", params.ShowTimerCyclesTotal.ToString, True)
 					SwXml.SetChildNodeText(xmlProperties, "ShowTimerCyclesOn", params.ShowTimerCyclesOn.ToString, True)
-					SwXml.SetChildNodeText(xmlProperties, "MinOverrideValue", params.MinOverrideValue.ToString, True)
-					SwXml.SetChildNodeText(xmlProperties, "MaxOverrideValue", params.MaxOverrideValue.ToString, True)
+					SwXml.SetChildNodeText(xmlProperties, "MinOverrideValue", params.MinOverrideValue.ToString(System.Globalization.CultureInfo.InvariantCulture), True)
+					SwXml.SetChildNodeText(xmlProperties, "MaxOverrideValue", params.MaxOverrideValue.ToString(System.Globalization.CultureInfo.InvariantCulture), True)
 
 					' Return the main element node
 					Return xmlNode
