@@ -415,6 +415,10 @@ Public Class VeltaLiaFormNiagaraCompositeRemover
         For Each compositeY As Composite In crNiagara.CompositeDictionary.Values
             compositeFound = crNiagara.CompositeDictionary.FindCompositeBySwidEx(compositeY.DestSwidEx)
             Do Until compositeFound Is Nothing
+                If compositeY.NestLevels >= crNiagara.CompositeDictionary.Count Then
+                    messages.AddMessage("Composite links form a loop at composite " + compositeY.CompositeSwidEx, SwMessageType.Warnings, 0, 0)
+                    Exit Do
+                End If
                 ' pass all the way to the very bottom, continually updating destinations.
                 compositeY.DestSwid = compositeFound.DestSwid
                 compositeY.DestProperty = compositeFound.DestProperty
@@ -468,7 +472,7 @@ Public Class VeltaLiaFormNiagaraCompositeRemover
                     link.UpdateSubscriptionUrl("/db" + compositeX.DestSwid + "." + compositeX.DestProperty)
                     intMovedExternalLinkCount += 1
                 End If
-                compositeX = FindCompositeBySwidExInAnyStation(link.Node1 + "." + link.Property1)
+                compositeX = crNiagara.CompositeDictionary.FindCompositeBySwidEx(link.Node1 + "." + link.Property1)
                 If compositeX IsNot Nothing Then
                     link.UpdateNode1(compositeX.DestSwid, compositeX.DestProperty)
                     intMovedLinkCount += 1
@@ -486,7 +490,7 @@ Public Class VeltaLiaFormNiagaraCompositeRemover
             End If
 
             ' update node1/property1/slot-path1
-            compositeX = FindCompositeBySwidExInAnyStation(link.Node1 + "." + link.Property1)
+            compositeX = crNiagara.CompositeDictionary.FindCompositeBySwidEx(link.Node1 + "." + link.Property1)
             If compositeX IsNot Nothing Then
                 link.UpdateNode1(compositeX.DestSwid, compositeX.DestProperty)
                 ' The count is per endpoint, so a link with both ends moved adds 2.
@@ -498,7 +502,7 @@ Public Class VeltaLiaFormNiagaraCompositeRemover
             End If
 
             ' update node2/property2/slot-path2
-            compositeX = FindCompositeBySwidExInAnyStation(link.Node2 + "." + link.Property2)
+            compositeX = crNiagara.CompositeDictionary.FindCompositeBySwidEx(link.Node2 + "." + link.Property2)
             If compositeX IsNot Nothing Then
                 link.UpdateNode2(compositeX.DestSwid, compositeX.DestProperty)
                 intMovedLinkCount += 1
@@ -523,6 +527,7 @@ Public Class VeltaLiaFormNiagaraCompositeRemover
         Dim intMovedLinkCount, intMovedExternalLinkCount As Integer
 
         Aldenor.Windows.Forms.SwForm.HourglassOn(Me)
+        btnStart.Enabled = False
 
         SelectedCrNiagaraDevices = New CrNiagaraDeviceList
         ' Only checked devices are processed, kept in list order.
@@ -613,6 +618,7 @@ Public Class VeltaLiaFormNiagaraCompositeRemover
 err:
         SetStatusMessage(String.Empty)
         Aldenor.Windows.Forms.SwForm.HourglassOff(Me)
+        btnStart.Enabled = True
 
         If strError <> String.Empty Then
             VeltaLiaMessageBox.ShowError(strError)
