@@ -65,6 +65,11 @@ Public Class VeltaLiaFormNiagaraEsScreenCapture
 
     End Sub
 
+    Private Sub VeltaLiaFormNiagaraEsScreenCapture_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosing, AddressOf StudioForm_ProjectClosing
+        RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosed, AddressOf StudioForm_ProjectClosed
+    End Sub
+
 
     Private Sub frmEsScreenSnapper_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Top = 0
@@ -103,6 +108,7 @@ Public Class VeltaLiaFormNiagaraEsScreenCapture
         DocumentLoaded = False
         ' Pumping messages here repaints the URL and status boxes before the navigation starts.
         System.Windows.Forms.Application.DoEvents()
+        If ie Is Nothing Then Exit Sub
         ie.Navigate(strUrl)
         System.Windows.Forms.Application.DoEvents()
     End Sub
@@ -154,7 +160,7 @@ Public Class VeltaLiaFormNiagaraEsScreenCapture
                 Dim dtLastChecked As Date = Now
                 ' The timeout counts from navigation start in 1-second steps. A timeout of 15 ends
                 ' the wait after about 15 to 16 seconds.
-                Do While ie.Busy
+                Do While ie IsNot Nothing AndAlso ie.Busy
                     System.Threading.Thread.Sleep(1000)
                     System.Windows.Forms.Application.DoEvents()
                     If Now > dtLastChecked.AddSeconds(CDbl(Me.nudTimeout.Value)) Then
@@ -162,6 +168,10 @@ Public Class VeltaLiaFormNiagaraEsScreenCapture
                         Exit Do
                     End If
                 Loop
+                If ie Is Nothing Then
+                    strError = "Internet Explorer was closed"
+                    Exit For
+                End If
                 ' After a timeout the status stays "Timed Out" and the capture still goes ahead.
                 If Not ie.Busy Then Me.txtWebBrowserStatus.Text = "Loading Complete"
                 ' This pause blocks the UI thread. A value of 5 waits 5000 ms before the Cancel
@@ -182,7 +192,7 @@ Public Class VeltaLiaFormNiagaraEsScreenCapture
                 End If
             Next
         End If
-        ie.FullScreen = False
+        If ie IsNot Nothing Then ie.FullScreen = False
         btnCaptureScreens.Text = "Capture Screens"
         Me.Abort = False
         If strError <> String.Empty Then
@@ -269,6 +279,7 @@ Public Class VeltaLiaFormNiagaraEsScreenCapture
         Catch ex As Exception
             strMessage = "Unable to save image: " & ex.Message
         End Try
+        bmFinal.Dispose()
         Return strMessage
     End Function
 
