@@ -30,6 +30,7 @@ Public Class VeltaLiaNiagaraDeviceList
                 If Not listDeviceNames Is Nothing Then
                     If Not listDeviceNames.Contains(DeviceNode.Name.Value) Then Continue For
                 End If
+                strError = String.Empty
                 ' Unload runs before load, so passing both reloads a station that was already
                 ' loaded.
                 If boolUnload Then
