@@ -48,9 +48,20 @@ Public Class CompilerTests
   End Sub
 
   <Fact>
-  Public Sub AsdPartNumber_IntegratorIsRecognisedWithOrWithoutItsDash()
-    Assert.Equal(Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceType.Mn, Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceNode.PartNumberToAsdDeviceType("MN-ASDI"))
-    Assert.Equal(Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceType.Mn, Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceNode.PartNumberToAsdDeviceType("mnasdi"))
+  Public Sub StationLinksAreAllListedWhenACommentSitsBetweenThem()
+    Dim strConfig As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "qt-links-comment-config.xml")
+    System.IO.File.WriteAllText(strConfig,
+      "<niagara><station name=""S1""/>" &
+      "<link><type>normal</type><node1>/S1/A</node1><property1>out</property1><node2>/S1/B</node2><property2>in</property2></link>" &
+      "<!-- added by hand -->" &
+      "<link><type>normal</type><node1>/S1/B</node1><property1>out</property1><node2>/S1/C</node2><property2>in</property2></link>" &
+      "</niagara>")
+    Dim manager As New VeltaLiaNiagaraStationManager(Nothing)
+    Assert.Equal("", manager.LoadStation(strConfig))
+    Dim links As VeltaLiaNiagaraXmlFileLinkList = manager.GetAllLinks()
+    Assert.Equal(2, links.Count)
+    Assert.Equal("/S1/C", links(1).Node2)
+    Assert.Equal(2, VeltaLiaNiagaraXmlFileLinkList.GetAllLinks(manager.XmlDocument).Count)
   End Sub
 
   <Fact>
@@ -61,5 +72,11 @@ Public Class CompilerTests
     Dim messages As Aldenor.Types.SwMessageCollection = profile.LoadFromCsvFile(strFile)
     Assert.Equal(1, messages.ErrorCount())
     Assert.Contains("Cannot find header row", messages.GetMessageLog(False))
+  End Sub
+
+  <Fact>
+  Public Sub AsdPartNumber_IntegratorIsRecognisedWithOrWithoutItsDash()
+    Assert.Equal(Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceType.Mn, Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceNode.PartNumberToAsdDeviceType("MN-ASDI"))
+    Assert.Equal(Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceType.Mn, Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceNode.PartNumberToAsdDeviceType("mnasdi"))
   End Sub
 End Class

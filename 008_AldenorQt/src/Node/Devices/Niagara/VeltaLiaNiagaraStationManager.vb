@@ -285,8 +285,8 @@ Namespace Node.Devices.Niagara
         End Function
 
         ''' <summary>
-        ''' Every sibling after the first link is taken, whatever its name. Each following node must
-        ''' be an element, because DirectCast fails on a comment or text node.
+        ''' Every sibling after the first link is taken, whatever its name. Siblings that are not
+        ''' elements, such as comments or processing instructions, are skipped.
         ''' </summary>
         Public Function GetAllLinks() As VeltaLiaNiagaraXmlFileLinkList
             Dim qtnxlist As New VeltaLiaNiagaraXmlFileLinkList
@@ -295,7 +295,7 @@ Namespace Node.Devices.Niagara
                 While Not (xmll Is Nothing)
                     Dim qtnx As New VeltaLiaNiagaraXmlFileLink(xmll)
                     qtnxlist.Add(qtnx)
-                    xmll = DirectCast(xmll.NextSibling, XmlElement)
+                    xmll = NextElementSibling(xmll)
                 End While
             End If
 
@@ -315,11 +315,19 @@ Namespace Node.Devices.Niagara
                     If (qtnx.IsExternalSubscriptionLinkTo(strStationName)) Then
                         qtnxlist.Add(qtnx)
                     End If
-                    xmll = DirectCast(xmll.NextSibling, XmlElement)
+                    xmll = NextElementSibling(xmll)
                 End While
             End If
 
             Return qtnxlist
+        End Function
+
+        Private Shared Function NextElementSibling(ByVal xmln As XmlNode) As XmlElement
+            Dim xmlNext As XmlNode = xmln.NextSibling
+            While Not (xmlNext Is Nothing) AndAlso Not (TypeOf xmlNext Is XmlElement)
+                xmlNext = xmlNext.NextSibling
+            End While
+            Return DirectCast(xmlNext, XmlElement)
         End Function
 
         ''' <summary>
