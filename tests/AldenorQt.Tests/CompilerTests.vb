@@ -79,4 +79,25 @@ Public Class CompilerTests
     Assert.Equal(Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceType.Mn, Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceNode.PartNumberToAsdDeviceType("MN-ASDI"))
     Assert.Equal(Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceType.Mn, Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceNode.PartNumberToAsdDeviceType("mnasdi"))
   End Sub
+
+  <Fact>
+  Public Sub AnalogOutputSetpointsAreWrittenWithAPointAndEmergencyAtEmergencyLevel()
+    Dim oldCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
+    System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("de-DE")
+    Try
+      Dim xmlDoc As New XmlDocument
+      Dim xmlParent As XmlElement = xmlDoc.CreateElement("node")
+      xmlDoc.AppendChild(xmlParent)
+      Dim params As New VeltaLiaNiagaraXmlFile.Io.AnalogOutputParams("AO1", 0, 0)
+      params.SetManualSetpoint(21.5)
+      params.SetEmergencySetpoint(12.5)
+      Dim xmlProperties As XmlElement = Nothing
+      VeltaLiaNiagaraXmlFile.Io.CreateAnalogOutputNode(xmlParent, params, xmlProperties)
+      Assert.Equal("21.5", xmlProperties.SelectSingleNode("manualSetpoint/value").InnerText)
+      Assert.Equal("12.5", xmlProperties.SelectSingleNode("emergencySetpoint/value").InnerText)
+      Assert.Equal("level_1", xmlProperties.SelectSingleNode("emergencySetpoint/priority").InnerText)
+    Finally
+      System.Threading.Thread.CurrentThread.CurrentCulture = oldCulture
+    End Try
+  End Sub
 End Class

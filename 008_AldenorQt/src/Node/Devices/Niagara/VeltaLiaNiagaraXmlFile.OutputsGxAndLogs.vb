@@ -95,7 +95,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
             ''' </summary>
             Public Overloads Sub SetEmergencySetpoint(ByVal dblSetpointValue As Double, _
                                     Optional ByVal boolAuto As Boolean = False, _
-                                    Optional ByVal strPriority As String = "level_8")
+                                    Optional ByVal strPriority As String = "level_1")
                 EmergencySetpointValue = dblSetpointValue
                 EmergencySetpointAuto = boolAuto
                 EmergencySetpointPriority = strPriority
@@ -186,7 +186,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
 
             Public Overloads Sub SetEmergencySetpoint(ByVal boolSetpointValue As Boolean, _
                                     Optional ByVal boolAuto As Boolean = False, _
-                                    Optional ByVal strPriority As String = "level_8")
+                                    Optional ByVal strPriority As String = "level_1")
                 EmergencySetpointValue = boolSetpointValue
                 EmergencySetpointAuto = boolAuto
                 EmergencySetpointPriority = strPriority
@@ -225,7 +225,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
             '----------------------------------------------------------------------------
             If Not Double.IsNaN(params.ManualSetpointValue) Then
                 Dim xmlManualSetpoint As Global.System.Xml.XmlElement = CreateChildElementNode(xmlProperties, "manualSetpoint")
-                SetChildNodeText(xmlManualSetpoint, "value", params.ManualSetpointValue.ToString, True)
+                SetChildNodeText(xmlManualSetpoint, "value", params.ManualSetpointValue.ToString(Global.System.Globalization.CultureInfo.InvariantCulture), True)
                 ' Boolean.ToString gives "True" or "False"; ToLower turns these into the "true"
                 ' and "false" written to the XML.
                 SetChildNodeText(xmlManualSetpoint, "auto", params.ManualSetpointAuto.ToString.ToLower, True)
@@ -237,7 +237,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
             '----------------------------------------------------------------------------
             If Not Double.IsNaN(params.EmergencySetpointValue) Then
                 Dim xmlEmergencySetpoint As Global.System.Xml.XmlElement = CreateChildElementNode(xmlProperties, "emergencySetpoint")
-                SetChildNodeText(xmlEmergencySetpoint, "value", params.EmergencySetpointValue.ToString, True)
+                SetChildNodeText(xmlEmergencySetpoint, "value", params.EmergencySetpointValue.ToString(Global.System.Globalization.CultureInfo.InvariantCulture), True)
                 SetChildNodeText(xmlEmergencySetpoint, "auto", params.EmergencySetpointAuto.ToString.ToLower, True)
                 SetChildNodeText(xmlEmergencySetpoint, "priority", params.EmergencySetpointPriority, True)
             End If
