@@ -292,7 +292,7 @@ Namespace Node.Devices.Niagara
                             ' This is reached for any block type not listed above. Execution stops
                             ' here under an attached debugger. boolFound is cleared, so callers
                             ' must check it, because the 64 returned is only a fallback height.
-                            System.Diagnostics.Debugger.Break()
+                            If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
                             boolFound = False
                             Return 64
                     End Select
