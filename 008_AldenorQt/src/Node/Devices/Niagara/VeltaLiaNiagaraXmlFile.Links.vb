@@ -171,10 +171,6 @@ Partial Public Class VeltaLiaNiagaraXmlFile
          Dim xmlDoc As XmlDocument = xmlLinksRoot.OwnerDocument
          strNode1 = SwString.StrEnsurePrefix(strNode1, "/")
          strNode2 = SwString.StrEnsurePrefix(strNode2, "/")
-         If ((strProperty1 = "AV") AndAlso (strProperty2 = "AINP")) _
-          OrElse ((strProperty2 = "AV") AndAlso (strProperty1 = "AINP")) Then
-            Stop
-         End If
          Dim xmlNewLink As XmlElement = xmlDoc.CreateElement("link")
          xmlLinksRoot.AppendChild(xmlNewLink)
          AppendNamedNode(xmlNewLink, "type", "lonLocalBind")
