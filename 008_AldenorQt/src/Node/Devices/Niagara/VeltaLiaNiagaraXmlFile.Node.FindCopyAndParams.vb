@@ -101,7 +101,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
       ''' ImportNode makes a copy that belongs to the destination document, and the source stays
       ''' where it is. Any exception returns Nothing.
       ''' </summary>
-      Public Shared Function CopyNodeToStation(ByVal xmlParentDest As XmlElement, ByVal xmlSourceToCopy As XmlElement, ByVal boolRecurseChildNodes As Boolean, ByVal strError As String) As XmlElement
+      Public Shared Function CopyNodeToStation(ByVal xmlParentDest As XmlElement, ByVal xmlSourceToCopy As XmlElement, ByVal boolRecurseChildNodes As Boolean, ByRef strError As String) As XmlElement
          Try
             Dim xmlImportedNode As XmlElement
             Dim xmlAppendedNode As XmlElement
