@@ -100,4 +100,12 @@ Public Class CompilerTests
       System.Threading.Thread.CurrentThread.CurrentCulture = oldCulture
     End Try
   End Sub
+
+  <Fact>
+  Public Sub RenamingAStationLeavesASwidOfAnotherStationAsGiven()
+    Dim boolUpdated As Boolean = True
+    Assert.Equal("S2/A/B", VeltaLiaNiagaraXmlFile.Swid.UpdateForRenamedStation("S2/A/B", "S1", "New", boolUpdated))
+    Assert.False(boolUpdated)
+    Assert.Equal("New/A/B", VeltaLiaNiagaraXmlFile.Swid.UpdateForRenamedStation("S1/A/B", "S1", "New", boolUpdated))
+  End Sub
 End Class

@@ -24,7 +24,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
                 End If
             Else
                 boolUpdated = False
-                Return strSwid
+                Return If(boolLeadingSlash, strSwid, Mid(strSwid, 2))
             End If
         End Function
 
