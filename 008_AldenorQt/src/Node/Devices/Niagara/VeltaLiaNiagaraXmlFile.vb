@@ -30,6 +30,7 @@ Namespace Node.Devices.Niagara
                     Case "aldenor" : Return aldenor
                     Case "gcm" : Return gcm
                     Case "ibslcm" : Return ibsLcm
+                    Case "lonworks" : Return lonworks
                     Case Else : Return coreRuntime
                 End Select
             End Function
@@ -339,9 +340,11 @@ Namespace Node.Devices.Niagara
                     boolIsRenamed = True
                     strWriteToFileName = strSaveAsXmlFileName & ".temp"
                 End If
+                Dim srInput As System.IO.StreamReader = Nothing
+                Dim srOutput As System.IO.StreamWriter = Nothing
                 Try
-                    Dim srInput As New System.IO.StreamReader(strXmlFileName)
-                    Dim srOutput As New System.IO.StreamWriter(strWriteToFileName)
+                    srInput = New System.IO.StreamReader(strXmlFileName)
+                    srOutput = New System.IO.StreamWriter(strWriteToFileName)
                     ' Two-line window: strLine1 is the line being decided and strLine2 is the
                     ' lookahead. Every branch must either write strLine1 or merge it with strLine2
                     ' before advancing.
@@ -405,6 +408,11 @@ Namespace Node.Devices.Niagara
                     End If
                 Catch ex As Exception
                     strError = ex.Message
+                    If srInput IsNot Nothing Then srInput.Dispose()
+                    Try
+                        If srOutput IsNot Nothing Then srOutput.Dispose()
+                    Catch
+                    End Try
                 End Try
                 Return strError
             End Function
@@ -544,7 +552,7 @@ Namespace Node.Devices.Niagara
                     If boolStartedWithSlash Then Return StrEnsurePrefix(strNewSwidOfMovedNode, "/") Else Return Global.Aldenor.Types.SwString.StrEnsureNoPrefix(strNewSwidOfMovedNode, "/")
                 Else
                     boolUpdated = False
-                    Return strSwid
+                    Return If(boolStartedWithSlash, strSwid, Mid(strSwid, 2))
                 End If
             End Function
 
