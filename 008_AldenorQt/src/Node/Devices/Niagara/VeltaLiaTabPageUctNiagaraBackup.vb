@@ -265,6 +265,11 @@ StopRoutine:
         objStartInfo.WindowStyle = ProcessWindowStyle.Normal
 
         Try
+            If mvarConvertDoneTimer IsNot Nothing Then
+                RemoveHandler mvarConvertDoneTimer.Tick, AddressOf mvarConvertDoneTimer_Tick
+                mvarConvertDoneTimer.Dispose()
+            End If
+            If mvarConvertProcess IsNot Nothing Then mvarConvertProcess.Dispose()
             mvarConvertProcess = Process.Start(objStartInfo)
             mvarConvertDoneTimer = New Timer
             AddHandler mvarConvertDoneTimer.Tick, AddressOf mvarConvertDoneTimer_Tick
@@ -293,6 +298,7 @@ StopRoutine:
 
             mvarConvertDoneTimer.Dispose()
             mvarConvertDoneTimer = Nothing
+            mvarConvertProcess.Dispose()
             mvarConvertProcess = Nothing
 
         End If
