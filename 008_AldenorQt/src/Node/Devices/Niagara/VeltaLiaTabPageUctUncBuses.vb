@@ -244,6 +244,7 @@ Partial Public Class VeltaLiaTabPageUctUncBuses
         'Store the new description in the tag of the combo box
         cbx.Items.Clear()
         cbx.Items.Add(New SwListBoxItem("-- Not in Use --", 0))
+        cbx.SelectedIndex = 0
 
         'Reload it according to the RS-232 or RS-485 designation from the title
         If strPortDesciption = "Modem" Then
@@ -265,7 +266,6 @@ Partial Public Class VeltaLiaTabPageUctUncBuses
                 End If
             End If
         End If
-        cbx.SelectedIndex = 0
         ' Set after filling, so the early exit above compares against the description these items
         ' belong to.
         cbx.Tag = strPortDesciption
