@@ -240,21 +240,23 @@ Partial Public Class VeltaLiaFormSignalDatabase
                 Dim DatabaseTemplateFullPath As String = IO.SwFile.ApplicationPathWithTrailingSlash & "Resources\Templates\Databases\Signal Project Database Template.mdb"
                 ' Overwrite is True, so any existing project database is replaced by the template.
                 ' This is why a reimport is confirmed first.
-                IO.SwFile.FileCopy(DatabaseTemplateFullPath, SignalSystemNode.SignalDatabaseFullPath(), True)
-                IO.SwFile.FileSetReadOnly(DatabaseTemplateFullPath, False)
+                ErrorMessage = IO.SwFile.FileCopy(DatabaseTemplateFullPath, SignalSystemNode.SignalDatabaseFullPath(), True)
+                If ErrorMessage = String.Empty Then
+                    IO.SwFile.FileSetReadOnly(SignalSystemNode.SignalDatabaseFullPath(), False)
 
-                '' Then, validate the Signal Project database because it may be older version than Aldenor Studio is expecting
-                SignalSystemManager.ValidateDatabaseVersion()
+                    '' Then, validate the Signal Project database because it may be older version than Aldenor Studio is expecting
+                    SignalSystemManager.ValidateDatabaseVersion()
 
-                '' Then, import the Block Scan Database tables into the Signal Project database
-                ImportDsList()
+                    '' Then, import the Block Scan Database tables into the Signal Project database
+                    ImportDsList()
 
-                ' The monitor file list is rebuilt from the newly imported data.
-                UpdateImportMonitorFileList()
+                    ' The monitor file list is rebuilt from the newly imported data.
+                    UpdateImportMonitorFileList()
 
-                MessageBox.Show("Signal Backup Imported Successfully")
+                    MessageBox.Show("Signal Backup Imported Successfully")
 
-                UpdateSignalBackupTab()
+                    UpdateSignalBackupTab()
+                End If
 
             End If
         End If
