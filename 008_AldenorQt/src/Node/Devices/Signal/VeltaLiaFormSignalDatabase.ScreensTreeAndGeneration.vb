@@ -373,6 +373,7 @@ Partial Public Class VeltaLiaFormSignalDatabase
 
             Dim fileNameAndPath As String = screenNode.GetManagedFileFullPath("_~Proof Sheet.gif", True)
             errorMessage = SwDrawingCs.SaveBitmapToGif(proofImage, fileNameAndPath)
+            proofImage.Dispose()
             If errorMessage <> String.Empty Then
                 errorMessage = "Unable to save to '" & fileNameAndPath & "': " & errorMessage
                 Exit For
@@ -422,6 +423,7 @@ Partial Public Class VeltaLiaFormSignalDatabase
         ' shadow screens lose their blocks too.
         Dim sqlStatement As String = "DELETE * FROM MonitorFileBlocks"
         signalCommand.ExecuteNonQuery(sqlStatement, errorMessage)
+        If errorMessage <> String.Empty Then GoTo lblDone
 
         For Each screenNode As VeltaLiaScreenNode In signalScreenList
             Me.txtGenerateScreenStatus.Text = "Updating Monitor File Block table in database for " & screenNode.SignalMonitorFileName.Value & "..."
@@ -521,6 +523,8 @@ lblDone:
 lblDone:
         SwForm.HourglassOff(Me)
 
+        If Not (signalConnection Is Nothing) Then signalConnection.Close()
+
         ' The file list is refreshed on every path so that a newly written report appears. Success
         ' shows no message.
         Me.SignalSystemNode.FileManager.RefreshList()
@@ -553,6 +557,8 @@ lblDone:
 
 lblDone:
         SwForm.HourglassOff(Me)
+
+        If Not (signalConnection Is Nothing) Then signalConnection.Close()
 
         Me.SignalSystemNode.FileManager.RefreshList()
 
