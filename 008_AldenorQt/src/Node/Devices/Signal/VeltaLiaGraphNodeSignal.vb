@@ -155,11 +155,14 @@ Namespace Node.Devices.Signal
                     Dim strSourceImageFileName As String = screen.GetManagedFileFullPath("_~Background Image.gif", True)
                     Dim strDestImageFileName As String = compParams.ScreenGenerator.Station.NiagaraDeviceNode.StationImagesLocalAbsolutePath(True) & screen.PmGenGxPageBackgroundImageFileName
                     strError = SwFile.FileCopy(strSourceImageFileName, strDestImageFileName, True)
+                    If strError <> String.Empty Then Exit For
                 Next
 
                 ' Runs once after all pages have been generated, so deferred links gathered from
                 ' every page are generated together.
                 compParams.DeferredLinks.GenerateLinks(compParams)
+
+                If strError <> String.Empty Then GoTo finished
 
                 If chkGenerateGxPagesUpdateBlockDatabase.Checked Then
                     txtGenerateScreenStatus.Text = "Updating Signal Block Database..."
@@ -317,6 +320,7 @@ Public Class VeltaLiaSignalDigitalBitmapImage
         Dim strDestFullFileName As String = SwFile.FileSpecWithTrailingSlash(strDestinationPath) & DestinationFileName()
 
         strMessage = SwDrawingCs.SaveBitmapToGif(bmResized, strDestFullFileName)
+        If bmResized IsNot Nothing Then bmResized.Dispose()
         If strMessage <> String.Empty Then Return "Unable to save Digital Bitmap image '" & strDestFullFileName & "': " & strMessage
 
         Return strMessage
@@ -507,10 +511,12 @@ Namespace Node.Devices.Signal
                         End If
                     End If
             End Select
-            ' The message reads QtScreen.ScreenName, so QtScreen must be set whenever no station
-            ' is found.
-            If doStation Is Nothing Then
-                strError = "Unable to find determine destination station for screen '" & QtScreen.ScreenName & "' (" & SignalMonitorFileName & ")"
+            ' The message reads QtScreen.ScreenName when QtScreen is set, and keeps any message
+            ' already set above.
+            If doStation Is Nothing AndAlso strError = String.Empty Then
+                Dim strScreenName As String = String.Empty
+                If QtScreen IsNot Nothing Then strScreenName = QtScreen.ScreenName
+                strError = "Unable to find determine destination station for screen '" & strScreenName & "' (" & SignalMonitorFileName & ")"
             End If
             Return doStation
         End Function
