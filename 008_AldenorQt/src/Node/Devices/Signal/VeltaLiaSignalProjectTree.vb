@@ -82,7 +82,7 @@ Namespace Node.Devices.Signal
             If Not strSiteID = String.Empty Then
                 strSql = "SELECT * FROM Gateway WHERE SiteID = " & SwString.StrSql(strSiteID) & " ORDER BY GatewayName"
             Else
-                strSql = "SELECT * FROM Gateway ORDER BY SiteName"
+                strSql = "SELECT * FROM Gateway ORDER BY GatewayName"
             End If
             Dim dt As System.Data.DataTable
             dt = DatabaseConnection.ExecuteDataTable(strSql, "Site", strError)
@@ -204,6 +204,7 @@ Namespace Node.Devices.Signal
                 dr = lut.FindRow("PointDescriptor", strPointDescriptor, strError)
                 If Not dr Is Nothing Then
                     drFirst = dr
+                    Exit For
                 End If
             Next
             Return drFirst
