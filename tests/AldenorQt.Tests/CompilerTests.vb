@@ -108,4 +108,21 @@ Public Class CompilerTests
     Assert.False(boolUpdated)
     Assert.Equal("New/A/B", VeltaLiaNiagaraXmlFile.Swid.UpdateForRenamedStation("S1/A/B", "S1", "New", boolUpdated))
   End Sub
+
+  <Fact>
+  Public Sub SignalBlocks_CircleAwayFromTheOriginIsValid_AndNegativeSetPointsAreRead()
+    Dim bytes(335) As Byte
+    ' A circle at (100, 50): words are low byte first.
+    bytes(0) = 100 : bytes(2) = 50 : bytes(4) = 25
+    Dim circle As New Aldenor.Qt.Node.Devices.Signal.VeltaLiaSignalSsfBlock(bytes, 0, Nothing)
+    Assert.False(circle.BlockHasBadSize())
+    Assert.True(circle.BlockIsValid())
+
+    ' A standard text point whose low set point is -5.
+    Dim point(335) As Byte
+    point(4) = 115
+    Array.Copy(BitConverter.GetBytes(-5.0R), 0, point, 283, 8)
+    Dim block As New Aldenor.Qt.Node.Devices.Signal.VeltaLiaSignalSsfBlock(point, 0, Nothing)
+    Assert.Equal(-5.0R, block.LowSPValue)
+  End Sub
 End Class

@@ -356,13 +356,13 @@ Namespace Node.Devices.Signal
         End Function
 
         ''' <summary>
-        ''' Bitmaps, lines and polylines are never reported as bad. For the other types, a second
+        ''' Bitmaps, lines, polylines, circles and simple text are never reported as bad. For the other types, a second
         ''' corner left or above the first counts as bad.
         ''' </summary>
         Public Function BlockHasBadSize() As Boolean
             ' Sub - Added 2005-05-03
             ' ----------------------------------------------------------------------------
-            If Me.BlockType = SsfBlockType.Bitmap OrElse Me.BlockType = SsfBlockType.Line OrElse Me.BlockType = SsfBlockType.Pline Then
+            If Me.BlockType = SsfBlockType.Bitmap OrElse Me.BlockType = SsfBlockType.Line OrElse Me.BlockType = SsfBlockType.Pline OrElse Me.BlockType = SsfBlockType.Circle OrElse Me.BlockType = SsfBlockType.SimpleText Then
                 ' ----- Just return FALSE
                 Return False
             Else
@@ -667,7 +667,7 @@ Namespace Node.Devices.Signal
         Private Function GetDouble(ByVal intByteNumber As Integer) As Double
             ' ----------------------------------------------------------------------------
             Dim dbl As Double = SwDouble.FromBinary(Me.Bytes, intByteNumber)
-            If dbl < 1.0E-100 Then
+            If dbl > 0 AndAlso dbl < 1.0E-100 Then
                 dbl = 0
             End If
 
@@ -759,6 +759,7 @@ Namespace Node.Devices.Signal
                     Me.PlineFillPattern = Me.Bytes(118)
                     ' X values sit in one table from offset 6 and Y values in another from offset
                     ' 56, each 2 bytes per point, up to 26 points.
+                    Me.PlinePointCount = 0
                     For i As Integer = 0 To 25
                         ' ----- Read in the point values (which are stored in two tables)
                         Me.PlinePoints(i, 0) = Me.GetWord(6 + (i * 2))
