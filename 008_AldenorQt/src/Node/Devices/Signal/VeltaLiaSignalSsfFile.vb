@@ -79,7 +79,10 @@ Namespace Node.Devices.Signal
             Dim strError As String = String.Empty
             bytIn = SwFile.BinaryFileLoad(FileNameFullPath, strError)
             ' On a load failure, IsValid stays False and Blocks stays empty.
-            If strError <> String.Empty Then Exit Sub
+            If strError <> String.Empty Then
+                ErrorMessage = strError
+                Exit Sub
+            End If
 
             ' Number of 336-byte blocks. Integer division drops a trailing partial block, so a
             ' 1000-byte file gives 2 blocks and its last 328 bytes are never read.
