@@ -223,6 +223,9 @@ Public Class VeltaLiaSignalSystemManager
 
         strSql = "SELECT QtDbVersionNumber FROM Constants"
         intQtDbVersionNumberCurrent = Me.DatabaseConnection.ExecuteScalarInteger(strSql, strError)
+        If strError <> String.Empty Then
+            Return strError
+        End If
 
         ' Incrementally migrate from Nth version to current version by calling
         ' Function UpgradeFromVersionNNNNToMMMM for each consecutive set of versions
@@ -353,6 +356,9 @@ Public Class VeltaLiaSignalSystemManager
                         End If
                     End If
                 Next
+                If strError <> String.Empty Then
+                    Exit For
+                End If
             Next
         End If
         If Not dbcon Is Nothing Then
@@ -398,6 +404,9 @@ Public Class VeltaLiaSignalSystemManager
                         End If
                     End If
                 Next
+                If strError <> String.Empty Then
+                    Exit For
+                End If
             Next
         End If
         If Not dbcon Is Nothing Then
@@ -674,6 +683,7 @@ Public Class VeltaLiaSignalSystemManager
                         "", _
                         strSsfFileName, _
                         "0", _
+                        "", _
                         "", _
                         "", _
                         "", _
