@@ -771,10 +771,11 @@ Namespace Node.Devices
         End Sub
 
         Public Sub mnuScanFiles_Click(ByVal sender As Object, ByVal e As EventArgs)
-            Dim form As New VeltaLiaFormFileScanner
-            form.Initialize(paramsContextMenu.TreeNode)
-            ' Modal, so this handler returns only after the scanner closes.
-            Call form.ShowDialog()
+            Using form As New VeltaLiaFormFileScanner
+                form.Initialize(paramsContextMenu.TreeNode)
+                ' Modal, so this handler returns only after the scanner closes.
+                Call form.ShowDialog()
+            End Using
         End Sub
 
 #End Region
