@@ -67,4 +67,20 @@ Public Class NodeXmlTests
     Assert.Empty(def.PreviousNames)
   End Sub
 
+  <Fact>
+  Public Sub PointLaborFactorsReloadFromTheirOwnTable()
+    Dim codes As New VeltaLiaLaborCodeList
+    Dim code As New VeltaLiaLaborCode
+    code.LaborCode = "ENG"
+    codes.Add(code)
+    Dim factors As New Aldenor.Qt.VeltaLiaEngineeringPointLaborFactors
+    Dim list As New VeltaLiaLaborCodeFactorList
+    list.Add(New VeltaLiaLaborCodeFactorNode("ENG", 1.5))
+    factors.PointLaborFactors.Add(VeltaLiaEngineeringPointType.AI, list)
+
+    Dim loaded As New Aldenor.Qt.VeltaLiaEngineeringPointLaborFactors
+    loaded.LoadFromDataTable(factors.ToDataTable(codes), codes)
+    Dim dt As DataTable = loaded.ToDataTable(codes)
+    Assert.Equal(1.5, CDbl(dt.Rows(0)("ENG")))
+  End Sub
 End Class

@@ -439,10 +439,10 @@ Public Class VeltaLiaEngineeringPointLaborFactors
 			End If
 
 			Dim list As New Node.Parts.VeltaLiaLaborCodeFactorList
-			' Every column other than PointType becomes a labour factor named after the
-			' column; a blank cell gives 0.
+			' Every column other than PointType and LaborFactors becomes a labour factor named
+			' after the column; a blank cell gives 0.
 			For Each column As DataColumn In dt.Columns
-				If (column.ColumnName = "PointType") Then
+				If (column.ColumnName = "PointType" OrElse column.ColumnName = "LaborFactors") Then
 					Continue For
 				End If
 				Dim factorNode As New Node.Parts.VeltaLiaLaborCodeFactorNode(column.ColumnName, Data.SwDataRow.GetDoubleValue(dtrow, column.ColumnName, 0, 0))
