@@ -275,6 +275,7 @@ Public Class VeltaLiaEstimateNode
         ' The numeric up-down value is a Decimal and is converted for the part manager.
         Dim dblMultiplier As Double = Convert.ToDouble(form.nudMultiplier.Value)
         Dim boolApplyToChild As Boolean = form.chkApplyToChildSystems.Checked
+        form.Dispose()
 
         ' The hourglass covers the multiplier update, which may walk child systems when requested.
         SwForm.HourglassOn(VeltaLiaGlobals.Current.StudioForm)
@@ -528,7 +529,7 @@ Cleanup:
 
         ' Update Parts and Points
         partManager.UpdateList(False)
-        PointManager.UpdateList(False)
+        qtSystem.PointManager.UpdateList(False)
 
         Return strError
     End Function
