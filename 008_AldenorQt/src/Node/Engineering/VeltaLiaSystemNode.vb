@@ -168,9 +168,8 @@ Namespace Node.Engineering
         ''' <summary>
         ''' Walks the catalog tree recursively. System items become leaves tagged with the "New"
         ''' action, and other items become submenus holding their children. Every item gets the
-        ''' click handler and takes Enabled from its catalog item. The same params instance is
-        ''' tagged on every leaf, and each leaf writes its PrometheusSystem and PrometheusAction
-        ''' into it.
+        ''' click handler and takes Enabled from its catalog item. Each leaf is tagged with its own
+        ''' catalog item, which is written into the params with the "New" action when clicked.
         ''' </summary>
         Private Sub CreatePrometheusCreateMenu(ByVal mnuParent As ToolStripMenuItem, _
                                                ByVal listCatalogItems As Aldenor.Qt.Prometheus.VeltaLiaPrometheusSystemCatalogItemList, _
@@ -182,7 +181,7 @@ Namespace Node.Engineering
                 If catalogItem.IsSystem Then
                     params.PrometheusSystem = catalogItem
                     params.PrometheusAction = "New"
-                    mnuItem.Tag = params
+                    mnuItem.Tag = catalogItem
                     mnuParent.DropDownItems.Add(mnuItem)
                 Else
                     mnuParent.DropDownItems.Add(mnuItem)
@@ -198,7 +197,13 @@ Namespace Node.Engineering
         ''' </summary>
         Private Sub mnuPrometheusOpen_Click(ByVal sender As Object, ByVal e As EventArgs)
             Dim mnuSender As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
-            Dim params As CreateContextMenuItemParameters = CType(mnuSender.Tag, CreateContextMenuItemParameters)
+            Dim params As CreateContextMenuItemParameters = TryCast(mnuSender.Tag, CreateContextMenuItemParameters)
+            Dim clickedCatalogItem As Aldenor.Qt.Prometheus.VeltaLiaPrometheusSystemCatalogItem = TryCast(mnuSender.Tag, Aldenor.Qt.Prometheus.VeltaLiaPrometheusSystemCatalogItem)
+            If Not clickedCatalogItem Is Nothing AndAlso Not Me.paramsContextMenu Is Nothing Then
+                params = Me.paramsContextMenu
+                params.PrometheusSystem = clickedCatalogItem
+                params.PrometheusAction = "New"
+            End If
             Dim system_path As String
             Dim system_id As String
             Dim system_node As VeltaLiaSystemNode
