@@ -60,6 +60,10 @@ Partial Public Class VeltaLiaTabPageUctEstimateReports
 
         SwForm.HourglassOff(ParentForm)
 
+        If strError <> String.Empty Then
+            Return strError
+        End If
+
 
         Dim strReportFiles() As String
         strReportFiles = SwDirectory.DirectoryGetFiles(ReportPath(False), "*.xls")
@@ -120,6 +124,8 @@ Partial Public Class VeltaLiaTabPageUctEstimateReports
 
         SwForm.HourglassOn(ParentForm)
 
+        Try
+
         Dim strReportPath As String = ReportPath(True) & strReportName
         Dim strFromTables As String = String.Empty
         Dim strJoins As String = String.Empty
@@ -128,6 +134,9 @@ Partial Public Class VeltaLiaTabPageUctEstimateReports
         Dim workbook As Microsoft.Office.Interop.Excel.Workbook
         Dim xnodeReportTemplateTree As DseXNode = _
             DseXNode.LoadTemplateXNodeTree(strReportPath, strError)
+        If xnodeReportTemplateTree Is Nothing Then
+            GoTo DoExit
+        End If
 
         ' Fills the FROM, JOIN, ORDER BY and WHERE parts through its ByRef arguments.
         xnodeReportTemplateTree.LoadRecordsource _
@@ -164,7 +173,9 @@ Partial Public Class VeltaLiaTabPageUctEstimateReports
 
 DoExit:
 
-        SwForm.HourglassOff(ParentForm)
+        Finally
+            SwForm.HourglassOff(ParentForm)
+        End Try
 
         Return strError
 
