@@ -49,6 +49,8 @@ Public Class VeltaLiaTabPageUctLaborItems
 
 		' This throws if the node's value lies outside 0 to 1,000,000.
 		Me.nudTypicalOf.Value = Me.QtNode.TypicalOf.Value
+		RemoveHandler Me.QtNode.TypicalOf.ValueChanged, AddressOf Me.QtNode_TypicalOf_ValueChanged
+		AddHandler Me.QtNode.TypicalOf.ValueChanged, AddressOf Me.QtNode_TypicalOf_ValueChanged
 		' The labor grid and typical-of box only show for system nodes.
 		Me.scLabor.Panel1Collapsed = Not TypeOf Me.QtNode Is VeltaLiaSystemNode
 
