@@ -444,7 +444,7 @@ Public Class VeltaLiaUctPointsDataGridView
                 dr("FieldDevicePointName") = qtPoint.FieldDevicePointName
             Case "ControllerDataValue"
                 dr("ControllerPartId") = qtPoint.ControllerPartId.Value
-                dr("ControllerPointName") = qtPoint.ControllerPartNumber.Value
+                dr("ControllerPointName") = qtPoint.ControllerPointName.Value
 
         End Select
 
