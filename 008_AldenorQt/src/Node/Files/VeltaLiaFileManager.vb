@@ -215,8 +215,9 @@ Namespace Node.Files
         Public Sub SaveHash()
             If Not SwDirectory.DirectoryExists(GetNodeFolderPath()) Then Exit Sub
             Dim strHash As String = ComputeHash()
+            SwFile.FileSetHidden(HashFileFP, False)
             SwFile.FileWriteAll(HashFileFP, strHash)
-            SwFile.FileSetHidden(strHash, True)
+            SwFile.FileSetHidden(HashFileFP, True)
         End Sub
 
         Public Function CheckDirectoryChanged() As Boolean
@@ -254,7 +255,8 @@ Namespace Node.Files
                 If qtFile.Name.Value <> String.Empty Then
                     'only add the item if it exists locally, or if it is shadowed or deleted
                     If SwFile.FileExists(qtFile.FileFullPath) OrElse qtFile.FileStatus.Value = VeltaLiaFileStatus.Shadowed _
-                            OrElse qtFile.FileStatus.Value = VeltaLiaFileStatus.DeletedFile Then
+                            OrElse qtFile.FileStatus.Value = VeltaLiaFileStatus.DeletedFile _
+                            OrElse qtFile.FileStatus.Value = VeltaLiaFileStatus.Unknown Then
                         mvarFileList.AddIfNotExists(qtFile)
                     End If
                 End If
@@ -645,8 +647,12 @@ Namespace Node.Files
             If strError <> String.Empty Then Return False
 
             Dim svrFile As VeltaLiaServerFileNode = qtServerFile.FindByFileId(qtFile.FileId.Value)
-            EnsureFileLatestVersion(qtDataTransfer, qtFile, svrFile, strError, callback, boolLogTransaction)
-            ' Failure is decided by strError, not by the return value of the private overload.
+            If Not EnsureFileLatestVersion(qtDataTransfer, qtFile, svrFile, strError, callback, boolLogTransaction) AndAlso strError = String.Empty _
+                    AndAlso qtFile.FileStatus.Value = VeltaLiaFileStatus.Shadowed Then
+                strError = "The file '" & qtFile.Name.Value & "' could not be found on the server."
+            End If
+            ' Failure is decided by strError; a shadowed file missing from the server is given one
+            ' above. A local copy with no server entry is kept as the latest version.
             If strError <> String.Empty Then Return False
             SaveFiles()
             Return True
@@ -972,7 +978,7 @@ Namespace Node.Files
 
         End Sub
 
-        Private Sub UpdateIndexesForUnmodifiedFiles(ByVal listLocalFiles As VeltaLiaFileList, ByVal listUnmodifiedFiles As ServerFiles.VeltaLiaServerFileList, ByVal boolChanged As Boolean)
+        Private Sub UpdateIndexesForUnmodifiedFiles(ByVal listLocalFiles As VeltaLiaFileList, ByVal listUnmodifiedFiles As ServerFiles.VeltaLiaServerFileList, ByRef boolChanged As Boolean)
             For Each qtServerFile In listUnmodifiedFiles
                 Dim qtFile = listLocalFiles.FindByFileId(qtServerFile.FileId.Value, False)
                 ' Times are compared rounded to the nearest second, so sub-second differences do
@@ -1119,7 +1125,7 @@ Namespace Node.Files
             Dim intNameNumber As Integer = 1
             Dim files = GetFileList()
 
-            While SwFile.FileExists(strFullPath) OrElse files.FindByFileName(strFullPath, False) IsNot Nothing
+            While SwFile.FileExists(strFullPath) OrElse files.FindByFileName(SwFile.FileSpecFileName(strFullPath), False) IsNot Nothing
                 ' To create new file naming, add a number until it is unique
                 strNewFileName = strPrefix & " (Duplicate Name"
                 If intNameNumber > 0 Then strNewFileName &= " " & intNameNumber
