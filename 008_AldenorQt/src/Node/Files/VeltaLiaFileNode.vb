@@ -522,6 +522,8 @@ Partial Public Class VeltaLiaFileNode
                             ' A file open in another program is not moved and the rename is
                             ' cancelled with a message.
                             If Not SwFile.FileIsInUse(FileFullPath) Then
+                                Dim dtmOriginalWrite As Date = SwFile.FileGetLastWriteTime(FileFullPath)
+                                Dim blnWasReadOnly As Boolean = SwFile.FileIsReadOnly(FileFullPath)
                                 SwFile.FileSetReadOnly(FileFullPath, False)
                                 ' Stamping the moved file with the current time makes a Downloaded
                                 ' file differ from OriginalModifiedLT afterwards, so
@@ -533,6 +535,8 @@ Partial Public Class VeltaLiaFileNode
 
                                 If errmsg <> String.Empty Then
                                     errmsg = "Error trying to rename the file: " & errmsg
+                                    SwFile.FileSetLastWriteTime(FileFullPath, dtmOriginalWrite)
+                                    SwFile.FileSetReadOnly(FileFullPath, blnWasReadOnly)
                                 Else
 
                                 End If
