@@ -134,7 +134,11 @@ Namespace Node.Files
                 If SwFile.FileExists(strPhysicalFileName) Then
                     'file already exists
                     If qtFileNode.GetFileLastModifiedDate > SwFile.FileGetLastWriteTime(strPhysicalFileName) Then
-                        SwFile.FileCopy(qtFileNode.FileFullPath, strPhysicalFileName, True)
+                        strCopyError = SwFile.FileCopy(qtFileNode.FileFullPath, strPhysicalFileName, True)
+                        If strCopyError <> String.Empty Then
+                            ' couldn't copy the file, error is in strCopyError
+                            Debug.WriteLine("Error Copying file: " & strCopyError)
+                        End If
                     End If
 
                 Else
