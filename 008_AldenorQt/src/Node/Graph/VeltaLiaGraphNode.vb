@@ -539,7 +539,7 @@ Namespace Node.Graph
                     Return (Me.NodeType.Value = VeltaLiaGraphNodeType.Bus)
 
                 Case VeltaLiaGraphNodeSetName.DeviceOrScreens
-                    Return (Me.NodeType.Value = VeltaLiaGraphNodeType.Device)
+                    Return (Me.NodeType.Value = VeltaLiaGraphNodeType.Device OrElse Me.NodeType.Value = VeltaLiaGraphNodeType.Screen)
 
                 Case VeltaLiaGraphNodeSetName.PublicEthernet
 
@@ -1558,8 +1558,8 @@ Namespace Node.Graph
                             If TypeOf ol.Selection(k) Is Microsoft.Office.Interop.Outlook.MailItem Then
                                 Dim MlItm As Microsoft.Office.Interop.Outlook.MailItem = CType(ol.Selection(k), Microsoft.Office.Interop.Outlook.MailItem)
                                 Me.AddEmail(MlItm)
-                                k = k + 1
                             End If
+                            k = k + 1
                         Next
 
                         Me.ActiveTab = "Emails"
@@ -1611,6 +1611,7 @@ Namespace Node.Graph
             AddItemsFromFileDropWithFolders = String.Empty
 
             Dim frmProgress As VeltaLiaProgressForm = New VeltaLiaProgressForm()
+            Try
             Dim blnIsValidChild As Boolean = True
 
             If Me.IsFolderValidChild() Then
@@ -1855,9 +1856,11 @@ BredthfirstExit:
 
             If AddItemsFromFileDropWithFolders.Contains("abort") Then AddItemsFromFileDropWithFolders = String.Empty
 
+            Finally
             If Not frmProgress Is Nothing Then
                 frmProgress.Close()
             End If
+            End Try
 
         End Function
 
@@ -1952,7 +1955,7 @@ BredthfirstExit:
 
             Catch ex As Exception
 
-                AddItemsFromFileDrop = String.Empty
+                AddItemsFromFileDrop = ex.Message
             Finally
                 frmProgress.Close()
             End Try
@@ -2506,7 +2509,7 @@ CopyExit:
         '====================================================================================================
 
         Sub ReorderChildNodes(ByVal comparer As IComparer(Of VeltaLiaGraphNode))
-            Dim list As VeltaLiaGraphNodeList = GetChildNodes()
+            Dim list As VeltaLiaGraphNodeList = ChildNodes
             list.SetListIndex()
             list.Sort(comparer)
             Refresh()
