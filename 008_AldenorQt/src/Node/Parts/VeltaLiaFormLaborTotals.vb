@@ -6,6 +6,7 @@ Public Class VeltaLiaFormLaborTotals
     Private mvarPartManager As VeltaLiaPartManager
     Private mvarLaborCodes As VeltaLiaLaborCodeList
     Private mvarIncludeChildParts As Boolean
+    Private mvarBoldFont As Font
 
     Public Property PartManager() As VeltaLiaPartManager
         Get
@@ -122,10 +123,14 @@ Public Class VeltaLiaFormLaborTotals
         ' row, not a new-row placeholder.
         Dim lastRow As DataGridViewRow = dgvLaborTotals.Rows(dgvLaborTotals.RowCount - 1)
 
+        Dim previousFont As Font = mvarBoldFont
+        mvarBoldFont = New Font(dgvLaborTotals.Font, FontStyle.Bold)
+
         Dim style As DataGridViewCellStyle = New DataGridViewCellStyle
-        style.Font = New Font(dgvLaborTotals.Font, FontStyle.Bold)
+        style.Font = mvarBoldFont
 
         lastRow.DefaultCellStyle = style
+        If previousFont IsNot Nothing Then previousFont.Dispose()
 
         Dim usedSize As Size = GetUsedSize(dgvLaborTotals)
 
@@ -140,6 +145,13 @@ Public Class VeltaLiaFormLaborTotals
         ' shown.
         ReformatDataGridView()
 
+    End Sub
+
+    Private Sub VeltaLiaFormLaborTotals_Disposed(sender As Object, e As EventArgs) Handles MyBase.Disposed
+        If mvarBoldFont IsNot Nothing Then
+            mvarBoldFont.Dispose()
+            mvarBoldFont = Nothing
+        End If
     End Sub
 End Class
 End Namespace
