@@ -588,4 +588,14 @@ Public Class StudioProjectTests
                                        End Function)
         Assert.Equal("Network True", strSeen)
     End Sub
+
+    <Fact>
+    Public Sub LoadSspFile_AVersionThatCannotBeConvertedIsReportedAsAnError()
+        NewProject("Try49 Version " & Now.Ticks, VeltaLiaProjectType.Job)
+        Dim strSsp As String = Path.GetTempFileName()
+        File.WriteAllText(strSsp, File.ReadAllText(VeltaLiaGlobals.Current.CurrentProject.GetSspFileFullPath()).Replace("Version=""2""", "Version=""0"""))
+        Dim strError As String = S.OnUi(Function() New VeltaLiaProject().LoadSspFile(strSsp))
+        Assert.Contains("Unknown Version Number", strError)
+    End Sub
+
 End Class

@@ -56,6 +56,8 @@ Public Class VeltaLiaProject
   Private mvarNeedsDownloading As Boolean
 
   Private mvarTimerAutoSave As Timer
+  Private mvarBackupError As String = String.Empty
+  Private mvarSkipGraphSave As Boolean = False
   '-- File System --'
   Private mvarFileSystem As VeltaLiaProjectFileManager
 
@@ -710,18 +712,26 @@ Public Class VeltaLiaProject
     ' Downloads unless the project is checked out to this user and the file already exists
     ' locally, so local edits under the user's own checkout are not replaced. When it does
     ' download, the current file is zipped first.
+    Dim boolDownloaded As Boolean = False
     If CheckoutStatus <> VeltaLiaProjectCheckoutStatus.CheckedOutMe Or Not SwFile.FileExists(GetSspFileFullPath()) Then
       BackupSsp() 'Backup the project
+      If mvarBackupError <> String.Empty Then Return "Unable to back up the project:  " & mvarBackupError
       strError = dataTransfer.DownloadSspFile(Me)
       If strError <> String.Empty Then
         Return strError
       End If
+      boolDownloaded = True
     End If
     ProjectLocale = VeltaLiaProjectLocale.LocalAndServer
     SaveProjectIniData()
     ' An open graph is reloaded in place; otherwise the file is just loaded.
     If ProjectGraph.IsGraphLoaded Then
-      strError = ReloadProject()
+      mvarSkipGraphSave = boolDownloaded
+      Try
+        strError = ReloadProject()
+      Finally
+        mvarSkipGraphSave = False
+      End Try
     Else
       strError = LoadSspFile()
     End If
@@ -738,6 +748,7 @@ Public Class VeltaLiaProject
   Public Sub BackupSsp(ByVal strSspFileFP As String, ByVal strProjectFolderFP As String)
     Dim strError As String = String.Empty
     Dim strBackupFile As String
+    mvarBackupError = String.Empty
     ' A project that has never had its project file downloaded has nothing to back up.
     If Not SwFile.FileExists(strSspFileFP) Then 'THIS OCCURES FOR OLD SERVER ONLY PROJECTS
       Exit Sub
@@ -764,9 +775,10 @@ Public Class VeltaLiaProject
     Dim zip As New SwZipFile
 
     strError = zip.ZipCreate(strBackupFile)
-    strError = zip.ZipAddFile(strSspFileFP)
+    If strError = String.Empty Then strError = zip.ZipAddFile(strSspFileFP)
 
     zip.Close()
+    mvarBackupError = strError
   End Sub
 
   Public Function UploadSspToServer() As String
@@ -793,7 +805,7 @@ Public Class VeltaLiaProject
   End Function
   Public Function SaveProjectToLocalFolder(Optional ByVal listQtnidExpanded As List(Of Integer) = Nothing) As String
     Dim strError As String = String.Empty
-    If ProjectGraph.IsGraphLoaded Then
+    If ProjectGraph.IsGraphLoaded AndAlso Not mvarSkipGraphSave Then
       strError = SaveSspFile(GetSspFileFullPath())
       If strError <> String.Empty Then
         Return strError
@@ -1144,7 +1156,11 @@ Public Class VeltaLiaProject
     Dim intVersion As Integer = SwXml.GetAttributeInteger(xmlAldenorStudioData, "Version")
     '-- Convert the file if necessary --'
     If intVersion < 2 Then
-      ConvertSspFile(xmlDoc, intVersion)
+      strError = ConvertSspFile(xmlDoc, intVersion)
+      If strError <> String.Empty Then
+        IsInitializing = False
+        Return "Unable to load project: " & strError
+      End If
 
     End If
 
@@ -1271,6 +1287,7 @@ Public Class VeltaLiaProject
     End If
     mvarTimerAutoSave.Stop()
     mvarTimerAutoSave.Dispose()
+    mvarTimerAutoSave = Nothing
     'Don't need to remove handler if you're disposing, since that's going to go away anyway
   End Sub
   Private Sub TimerAutoSave_Tick(ByVal sender As Object, ByVal e As System.EventArgs)
