@@ -193,6 +193,7 @@ Public Class VeltaLiaProjectContainerNode
             menu.DropDownItems.Add(mi)
         End If
         If menu.DropDownItems.Count > 0 Then
+            list.Add(menu)
         End If
         Return list
     End Function
