@@ -34,7 +34,8 @@ Namespace Node.Projects
             'Get Latest Node files
             Dim connServerDb As SwDbConnection = Aldenor.Qt.Server.VeltaLiaDatabase.GetConnection
             Dim strsql As String = "SELECT * FROM VeltaLiaFiles WHERE FileSize IS NOT NULL AND ProjectId = " & ProjectId
-            Dim dtFiles As DataTable = connServerDb.ExecuteDataTable(strsql, "Files", "")
+            Dim dtFiles As DataTable = connServerDb.ExecuteDataTable(strsql, "Files", strError)
+            If strError <> String.Empty Then Return strError
             For Each dr As DataRow In dtFiles.Rows
                 ' Every stored version of a file is counted at the row's current FileSize.
                 Dim NodeVersions As Integer = SwDataRow.GetIntegerValue(dr, "VersionNumber", 0, 0)
