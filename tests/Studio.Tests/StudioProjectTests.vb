@@ -598,4 +598,15 @@ Public Class StudioProjectTests
         Assert.Contains("Unknown Version Number", strError)
     End Sub
 
+    <Fact>
+    Public Sub NewProject_ASecondLocalProjectOfTheSameNameKeepsItsConflictFolderWhenClosed()
+        Dim strName As String = "Try49 Twin " & Now.Ticks
+        NewProject(strName, VeltaLiaProjectType.Job)
+        Try_(Sub() S.Studio.CloseProject(True))
+        NewProject(strName, VeltaLiaProjectType.Job)
+        Dim strRoot As String = VeltaLiaGlobals.Current.CurrentProject.FileManager.ProjectRoot
+        Assert.Contains("Name Conflict 1", strRoot)
+        Try_(Sub() S.Studio.CloseProject(True))
+        Assert.True(Directory.Exists(strRoot), strRoot)
+    End Sub
 End Class

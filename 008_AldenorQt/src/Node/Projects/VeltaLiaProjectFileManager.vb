@@ -75,7 +75,13 @@ Namespace Node.Projects
                     ElseIf Me.ParentProject.ProjectLocale = VeltaLiaProjectLocale.LocalOnly Then
                         ' A local-only project whose folder already starts with the conflict name
                         ' for this folder is left where it is.
-                        If Not Me.ProjectRoot.StartsWith(strProjectRoot & " Name Conflict") Then
+                        ' Only the folder's own name is compared, since Mono's folder lists give /
+                        ' where the path was built with \.
+                        Dim strConflictPrefix As String = "Name Conflict "
+                        Dim strFolderName As String = SwFile.FileSpecFileName(SwFile.FileSpecWithoutTrailingSlash(Me.ProjectRoot))
+                        Dim strName As String = SwFile.FileSpecWithoutTrailingSlash(strProjectFolderName)
+                        Dim intConflictCtr As Integer
+                        If Not (strFolderName.StartsWith(strConflictPrefix) AndAlso strFolderName.EndsWith(strName) AndAlso strFolderName.Length > strConflictPrefix.Length + strName.Length AndAlso Integer.TryParse(strFolderName.Substring(strConflictPrefix.Length, strFolderName.Length - strConflictPrefix.Length - strName.Length), intConflictCtr)) Then
                             boolMoveProject = True
                         End If
                     End If
