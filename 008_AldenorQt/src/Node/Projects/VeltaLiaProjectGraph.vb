@@ -599,7 +599,7 @@ Namespace Node.Projects
 
                                 ' The range is twice the file size because the same callback
                                 ' reports both the fetch and the later AddFileToNode.
-                                qtFormProgress.ResetSubProgress(2 * CInt(qtFile.GetFileSize))
+                                qtFormProgress.ResetSubProgress(CInt(Math.Min(2 * qtFile.GetFileSize, Integer.MaxValue)))
                                 qtFile.EnsureLatestVersion(strError, False, fileSaveCallback, True)
                             Case Else
                                 qtFormProgress.ResetSubProgress(qtFile.GetFileSize)
@@ -720,13 +720,16 @@ DONE_FAILURE:
 
             ' Only the first top-level GraphNode is imported. If there is none, Nothing is
             ' returned.
-            For Each xmlGraphNode In docXml.SelectNodes("GraphNodes/GraphNode")
-                ' Duplicate names are checked only at this top level. Overwrite starts as False so
-                ' the user is asked.
-                qtGraphNode = LoadGraphNodeFromIpcXml(xmlGraphNode, qtParent, False, qtProgressForm, True, strError)
+            Try
+                For Each xmlGraphNode In docXml.SelectNodes("GraphNodes/GraphNode")
+                    ' Duplicate names are checked only at this top level. Overwrite starts as False so
+                    ' the user is asked.
+                    qtGraphNode = LoadGraphNodeFromIpcXml(xmlGraphNode, qtParent, False, qtProgressForm, True, strError)
+                    Return qtGraphNode
+                Next xmlGraphNode
+            Finally
                 qtProgressForm.Close()
-                Return qtGraphNode
-            Next xmlGraphNode
+            End Try
             Return Nothing
         End Function
         '**********************************************************************************************************************
@@ -797,15 +800,19 @@ DONE_FAILURE:
                     SwForm.SetAlwaysOnTop(qtProgress, False)
 
                     qtForm = New VeltaLiaFormConfirmFolderOverwrite
-                    qtForm.Initialize(qtDuplicateNode.Name.Value)
-                    qtForm.ShowDialog()
+                    Try
+                        qtForm.Initialize(qtDuplicateNode.Name.Value)
+                        qtForm.ShowDialog()
 
-                    Select Case qtForm.Result
-                        Case VeltaLiaFormConfirmFolderOverwrite.OverwriteResult.CancelCopy, VeltaLiaFormConfirmFolderOverwrite.OverwriteResult.SkipFolder
-                            Return Nothing
-                        Case VeltaLiaFormConfirmFolderOverwrite.OverwriteResult.Overwrite, VeltaLiaFormConfirmFolderOverwrite.OverwriteResult.OverwriteAll
-                            boolOverwrite = True
-                    End Select
+                        Select Case qtForm.Result
+                            Case VeltaLiaFormConfirmFolderOverwrite.OverwriteResult.CancelCopy, VeltaLiaFormConfirmFolderOverwrite.OverwriteResult.SkipFolder
+                                Return Nothing
+                            Case VeltaLiaFormConfirmFolderOverwrite.OverwriteResult.Overwrite, VeltaLiaFormConfirmFolderOverwrite.OverwriteResult.OverwriteAll
+                                boolOverwrite = True
+                        End Select
+                    Finally
+                        qtForm.Dispose()
+                    End Try
                 End If
                 ' When merging, the properties just loaded are discarded. Files and child nodes go
                 ' into the existing node, which keeps its ID.
@@ -841,7 +848,10 @@ DONE_FAILURE:
                     qtProgress.SubMessage = qtFile.Name.Value
                     qtProgress.ResetSubProgress(CInt(SwFile.FileSize(strFilePath)))
 
-                    qtGraphNode.FileManager.AddFileToNode(strFilePath, callbackFileSave, True, True)
+                    strError = qtGraphNode.FileManager.AddFileToNode(strFilePath, callbackFileSave, True, True)
+                    If strError <> String.Empty Then
+                        Return Nothing
+                    End If
                 Next xmlFile
                 qtGraphNode.FileManager.RefreshList()
             End If
