@@ -168,6 +168,10 @@ Namespace Node.Projects
                 strSql = "SELECT * FROM VeltaLiaSubProjectAssociations"
                 dtSubProjects = db.ExecuteDataTable(strSql, "SubProject", strError)
 
+                If dtSubProjects Is Nothing Then
+                    Return Nothing
+                End If
+
                 If dtProjects.Rows.Count > 0 Then
                     For Each projectRow In dtProjects.Rows
                         project = New VeltaLiaProject
@@ -213,8 +217,8 @@ Namespace Node.Projects
             Dim searchText As String
 
             'Trim each param
-            For Each strSearch In strArray
-                strSearch = strSearch.Trim
+            For i As Integer = 0 To strArray.Length - 1
+                strArray(i) = strArray(i).Trim
             Next
 
             'Loop through filter list
