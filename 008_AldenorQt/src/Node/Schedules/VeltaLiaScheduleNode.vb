@@ -270,7 +270,7 @@ Namespace Node.Schedules
                         mvarAsdBlock.OssParameters = OssParameters
                         ScheduleType.Value = VeltaLiaScheduleType.Gcm
                     Case Else
-                        Stop
+                        If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
                 End Select
             End Set
         End Property
@@ -381,12 +381,12 @@ Namespace Node.Schedules
                 timeHoOn = Aldenor.Types.SwDate.Parse(blockWeek.Attributes.GetAttributeValue("HONTI", ""))
                 timeHoOff = Aldenor.Types.SwDate.Parse(blockWeek.Attributes.GetAttributeValue("HOFTI", ""))
                 ' The holiday slot is only filled when HONTI and HOFTI give different times of
-                ' day. Its OnAllDay comes from the ONTIM/OFTIM check above.
+                ' day. Its OnAllDay stays off, since its own on and off times then apply.
                 If timeHoOn.TimeOfDay <> timeHoOff.TimeOfDay Then
                     ossParams.DaySpecified(7) = True
                     ossParams.OccTime(7) = timeHoOn
                     ossParams.VacTime(7) = timeHoOff
-                    ossParams.OnAllDay(7) = blnAllOn
+                    ossParams.OnAllDay(7) = False
                 End If
             End If
 
