@@ -68,7 +68,7 @@ Namespace Node.Schedules
             ElseIf strBlockType = "DAILY" Then
                 LoadScheduleFromDailyBlock(block)
             Else
-                Debugger.Break()
+                If Debugger.IsAttached Then Debugger.Break()
             End If
 
         End Sub
@@ -280,7 +280,7 @@ Namespace Node.Schedules
                         DaySpecified(7) = True
                         OccTime(7) = datHonti
                         VacTime(7) = datHofti
-                        OnAllDay(7) = bWeekOnAllday
+                        OnAllDay(7) = (datHonti.TimeOfDay.Ticks = 0 AndAlso datHofti.TimeOfDay.Ticks = 0)
                     End If
 
                 End If
