@@ -561,6 +561,8 @@ Partial Public Class VeltaLiaScreenElementSsfBlock
 
     Private Function GenerateBitmapFromSsf_DrawGraduatedFillScale(ByVal g As Graphics, ByVal block As VeltaLiaSignalSsfBlock) As String
 
+        If block.GraduatedFillDivisions = 0 Then Return String.Empty
+
         Dim fmt As New StringFormat
         fmt.Alignment = StringAlignment.Far
         fmt.LineAlignment = StringAlignment.Center
@@ -587,8 +589,8 @@ Partial Public Class VeltaLiaScreenElementSsfBlock
 
         ' The loop runs from 0 to Divisions inclusive, so there is one more tick than divisions.
         ' With min 0, max 100, 4 divisions, YScaled 50 and HeightScaled 200, ticks are drawn at y
-        ' 250, 200, 150, 100 and 50, labelled 0, 25, 50, 75 and 100. With zero divisions the
-        ' division gives NaN or infinity and CInt throws OverflowException.
+        ' 250, 200, 150, 100 and 50, labelled 0, 25, 50, 75 and 100. With zero divisions no
+        ' scale is drawn.
         For i As Integer = 0 To block.GraduatedFillDivisions
             Dim yCrnt As Integer = yBase - CInt(i * block.HeightScaled / block.GraduatedFillDivisions)
 
