@@ -590,6 +590,7 @@ EH: ' ==========================================================================
                 ' monitor inf file, not from the signal system node.
                 strError = LoadSignalSsfFile(SignalMonitorScreen.SignalSystemManager.SignalSystem.SourceScreenWidth.Value, _
                     pmcParams.ScreenGenerator.GeneratedScreenWidth)
+                If strError <> String.Empty Then GoTo EH
                 pmcParams.ScreenGenerator.BackgroundColor = _
                     SignalSystemManager.MonitorInfFile.BackgroundColor
         End Select
