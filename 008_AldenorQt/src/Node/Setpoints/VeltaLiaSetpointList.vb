@@ -257,6 +257,9 @@ Public Class VeltaLiaSetpointList : Inherits List(Of VeltaLiaSetpointNode)
                 pbStatus.Value += 1
                 Application.DoEvents()
             End If
+            If CInt(qtSP.PmGenSetpointReportCode) < intMinimumSetpointReportCode Then
+                Continue For
+            End If
             Aldenor.Office.SwExcel.Cell.SetCellValue(wksht, intRow, 1, qtSP.SetpointName)
             Aldenor.Office.SwExcel.Cell.SetCellValue(wksht, intRow, 2, qtSP.SetpointType.ToString)
             Aldenor.Office.SwExcel.Cell.SetCellValue(wksht, intRow, 3, Aldenor.Types.SwString.IIf(qtSP.CurrentValueIsEmpty.Value, "<EMPTY>", qtSP.CurrentValueString))
@@ -293,8 +296,14 @@ Public Class VeltaLiaSetpointList : Inherits List(Of VeltaLiaSetpointNode)
                 wkbk.Application.DisplayAlerts = False
                 wkbk.SaveAs(strSaveAsExcelFileName)
             Catch excp As Exception
-                ' A failed save returns at once and leaves the workbook and Excel open.
+                ' A failed save returns at once. A hidden report is closed and Excel shut down
+                ' first; a visible one is left open.
                 strError = excp.Message
+                If Not boolMakeVisible Then
+                    Dim xlsFailApp As Microsoft.Office.Interop.Excel.Application = wkbk.Application
+                    wkbk.Close(False)
+                    Aldenor.Office.SwExcel.Application.ShutdownApplication(xlsFailApp)
+                End If
                 Return strError
             End Try
             ' A hidden, saved report is closed and Excel shut down. A visible one is left for the
