@@ -96,15 +96,19 @@ Public Class VeltaLiaShortcutNode
         Dim formSelectShortCut As VeltaLiaFormSelectShortcut
 
         formSelectShortCut = New VeltaLiaFormSelectShortcut
-        formSelectShortCut.Initialize(Me.ProjectType.Value, Me.Project)
+        Try
+            formSelectShortCut.Initialize(Me.ProjectType.Value, Me.Project)
 
-        If formSelectShortCut.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+            If formSelectShortCut.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
 
-            Me.ShortcutToProjectId.Value = formSelectShortCut.SelectedProject.ProjectID
-            Me.Name.Value = "Shortcut to " + formSelectShortCut.SelectedProject.ProjectName
+                Me.ShortcutToProjectId.Value = formSelectShortCut.SelectedProject.ProjectID
+                Me.Name.Value = "Shortcut to " + formSelectShortCut.SelectedProject.ProjectName
 
-            Return True
-        End If
+                Return True
+            End If
+        Finally
+            formSelectShortCut.Dispose()
+        End Try
 
         Return False
 
