@@ -74,7 +74,7 @@ Public Class VeltaLiaTabPageUctTasks
         lvTasks.SetColumnTypes(New ListViewItemDataTypes() {ListViewItemDataTypes.LargeInt, _
                         ListViewItemDataTypes.AlphaNumeric, ListViewItemDataTypes.AlphaNumeric, _
                         ListViewItemDataTypes.AlphaNumeric, ListViewItemDataTypes.AlphaNumeric, _
-                        ListViewItemDataTypes.DateTimeColumn})
+                        ListViewItemDataTypes.AlphaNumeric, ListViewItemDataTypes.DateTimeColumn})
         ' Column 0 holds DisplayOrder as text but is typed LargeInt, so rows sort numerically,
         ' with 10 after 9.
         lvTasks.SortByColumn(0)
