@@ -590,6 +590,19 @@ Public Class StudioProjectTests
     End Sub
 
     <Fact>
+    Public Sub Tasks_AnUnreadableTaskFileIsNotOverwrittenByTheNextSave()
+        NewProject("Try49 Tasks " & Now.Ticks, VeltaLiaProjectType.Job)
+        Dim root As Aldenor.Qt.Node.Graph.VeltaLiaGraphNode = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject
+        Dim strTaskFile As String = root.FileManager.GetNodeManagedFile("_~Tasks.xml", True)
+        File.WriteAllText(strTaskFile, "<Tasks TaskId=""-2""><Task TaskId=""-1"">")
+        Dim manager As New Aldenor.Qt.Node.Tasks.VeltaLiaTaskManager(root)
+        ' The Tasks tab lists the tasks before one is created.
+        S.OnUi(Function() manager.GetTaskList())
+        S.OnUi(Function() manager.CreateTask("Check the damper"))
+        Assert.Equal("<Tasks TaskId=""-2""><Task TaskId=""-1"">", File.ReadAllText(strTaskFile))
+    End Sub
+
+    <Fact>
     Public Sub LoadSspFile_AVersionThatCannotBeConvertedIsReportedAsAnError()
         NewProject("Try49 Version " & Now.Ticks, VeltaLiaProjectType.Job)
         Dim strSsp As String = Path.GetTempFileName()

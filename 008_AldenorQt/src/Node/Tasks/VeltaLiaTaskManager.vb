@@ -26,6 +26,7 @@ Namespace Node.Tasks
         ''' </summary>
         Private mvarCurrentTaskId As Integer = -1
         Private mvarIsLoaded As Boolean = False
+        Private mvarLoadFailed As Boolean = False
 
         Public Sub New(ByVal qtn As VeltaLiaGraphNode)
             mvarTaskList = New VeltaLiaTaskList
@@ -48,7 +49,7 @@ Namespace Node.Tasks
             Dim result As VeltaLiaTaskNode = CreateTask()
             result.Description.Value = strDescription
             result.OriginalModifiedDate.Value = Date.Now
-            result.CreatedBy.Value = VeltaLiaGlobals.Current.CurrentUser.UserId.Value
+            If Not VeltaLiaGlobals.Current.CurrentUser Is Nothing Then result.CreatedBy.Value = VeltaLiaGlobals.Current.CurrentUser.UserId.Value
             result.Priority.Value = 1
             ' Same text as VeltaLiaTaskStatus.NotStarted.
             result.Status.Value = "Not Started"
@@ -111,7 +112,9 @@ Namespace Node.Tasks
         Public Function GetTaskList() As VeltaLiaTaskList
             If mvarIsLoaded = False Then
                 Dim strXmlFile As String = GetXmlTaskFile()
-                LoadFromXmlFile(strXmlFile)
+                Dim strLoadError As String = LoadFromXmlFile(strXmlFile)
+                mvarLoadFailed = strLoadError <> String.Empty AndAlso SwFile.FileExists(strXmlFile)
+                If mvarLoadFailed Then Return mvarTaskList
                 mvarIsLoaded = True
                 Dim boolFillDisplayOrder = mvarTaskList.FillInDisplayOrder()
                 If boolFillDisplayOrder Then SaveTaskList()
@@ -163,6 +166,7 @@ Namespace Node.Tasks
         Public Function SaveTaskList() As String
             Dim strError As String = String.Empty
             Dim strFile As String = GetXmlTaskFile(True)
+            If mvarLoadFailed Then Return "The task file could not be read"
             strError = SaveToXmlFile(strFile)
             Return strError
         End Function
