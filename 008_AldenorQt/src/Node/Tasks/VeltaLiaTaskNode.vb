@@ -161,7 +161,7 @@ Namespace Node.Tasks
       listDefinitions.AddPropertyDefinition("DueDate", "Due Date", VeltaLiaNodePropertyFlags.InXml Or VeltaLiaNodePropertyFlags.InDatabase Or VeltaLiaNodePropertyFlags.InNodeLocalObject Or VeltaLiaNodePropertyFlags.Visible, "", "", "")
       listDefinitions.AddPropertyDefinition("CompletionDate", "Completion Date", VeltaLiaNodePropertyFlags.InXml Or VeltaLiaNodePropertyFlags.InDatabase Or VeltaLiaNodePropertyFlags.InNodeLocalObject Or VeltaLiaNodePropertyFlags.Visible, "", "", "")
       listDefinitions.AddPropertyDefinition("AssignedTo", "Assigned To", VeltaLiaNodePropertyFlags.InXml Or VeltaLiaNodePropertyFlags.InDatabase Or VeltaLiaNodePropertyFlags.InNodeLocalObject Or VeltaLiaNodePropertyFlags.Visible, "", "", "")
-      listDefinitions.AddPropertyDefinition("ChecklistItemId", "Completion Date", VeltaLiaNodePropertyFlags.InXml Or VeltaLiaNodePropertyFlags.InDatabase Or VeltaLiaNodePropertyFlags.InNodeLocalObject Or VeltaLiaNodePropertyFlags.Visible, "", "", "")
+      listDefinitions.AddPropertyDefinition("ChecklistItemId", "Checklist Item ID", VeltaLiaNodePropertyFlags.InXml Or VeltaLiaNodePropertyFlags.InDatabase Or VeltaLiaNodePropertyFlags.InNodeLocalObject Or VeltaLiaNodePropertyFlags.Visible, "", "", "")
       ' IsVirtualTask has no storage flags, so its value is not persisted with the task.
       listDefinitions.AddPropertyDefinition("IsVirtualTask", "Completion Date", VeltaLiaNodePropertyFlags.None, "", "", "")
       listDefinitions.AddPropertyDefinition("IsChecklistTask", "", VeltaLiaNodePropertyFlags.InXml Or VeltaLiaNodePropertyFlags.InDatabase Or VeltaLiaNodePropertyFlags.InNodeLocalObject Or VeltaLiaNodePropertyFlags.Visible, "", "", "")
