@@ -557,13 +557,14 @@ Public Class VeltaLiaUctTaskEditor
             ' skips tasks flagged Deleted.
             If Me.Mode = TaskEditorMode.CreateNew OrElse lblDescriptionChanged.Visible = True Then
 
-                Dim strDescription As String = txtDescription.Text
+                Dim strDescription As String = txtDescription.Text.Trim()
                 Dim qtTask As VeltaLiaTaskNode
 
                 ' make sure the task isn't deleted and the string matches
                 For Each qtTask In Me.CurrentQtNode.GetTaskList()
                     If qtTask.Description.Value.ToLower() = strDescription.ToLower() _
-                    AndAlso Not (qtTask.TaskStatus.Value = VeltaLiaTaskSynchStatus.Deleted) Then
+                    AndAlso Not (qtTask.TaskStatus.Value = VeltaLiaTaskSynchStatus.Deleted) _
+                    AndAlso Not (qtTask Is Me.CurrentTask) Then
                         If boolAllowCancel Then
                             SwForm.DoEvents()
                             VeltaLiaMessageBox.ShowMessage("This Task Description is already in use.  Please enter a different description.")
