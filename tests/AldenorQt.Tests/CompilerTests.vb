@@ -65,22 +65,6 @@ Public Class CompilerTests
   End Sub
 
   <Fact>
-  Public Sub LonProfile_EmptyCsvFileReportsTheMissingHeader()
-    Dim strFile As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "qt-empty-profile-" & Guid.NewGuid.ToString & ".csv")
-    System.IO.File.WriteAllText(strFile, "")
-    Dim profile As New Aldenor.Qt.Node.Devices.Lon.Snvt.VeltaLiaLonProfile
-    Dim messages As Aldenor.Types.SwMessageCollection = profile.LoadFromCsvFile(strFile)
-    Assert.Equal(1, messages.ErrorCount())
-    Assert.Contains("Cannot find header row", messages.GetMessageLog(False))
-  End Sub
-
-  <Fact>
-  Public Sub AsdPartNumber_IntegratorIsRecognisedWithOrWithoutItsDash()
-    Assert.Equal(Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceType.Mn, Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceNode.PartNumberToAsdDeviceType("MN-ASDI"))
-    Assert.Equal(Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceType.Mn, Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceNode.PartNumberToAsdDeviceType("mnasdi"))
-  End Sub
-
-  <Fact>
   Public Sub AnalogOutputSetpointsAreWrittenWithAPointAndEmergencyAtEmergencyLevel()
     Dim oldCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
     System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("de-DE")
@@ -124,5 +108,21 @@ Public Class CompilerTests
     Array.Copy(BitConverter.GetBytes(-5.0R), 0, point, 283, 8)
     Dim block As New Aldenor.Qt.Node.Devices.Signal.VeltaLiaSignalSsfBlock(point, 0, Nothing)
     Assert.Equal(-5.0R, block.LowSPValue)
+  End Sub
+
+  <Fact>
+  Public Sub LonProfile_EmptyCsvFileReportsTheMissingHeader()
+    Dim strFile As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "qt-empty-profile-" & Guid.NewGuid.ToString & ".csv")
+    System.IO.File.WriteAllText(strFile, "")
+    Dim profile As New Aldenor.Qt.Node.Devices.Lon.Snvt.VeltaLiaLonProfile
+    Dim messages As Aldenor.Types.SwMessageCollection = profile.LoadFromCsvFile(strFile)
+    Assert.Equal(1, messages.ErrorCount())
+    Assert.Contains("Cannot find header row", messages.GetMessageLog(False))
+  End Sub
+
+  <Fact>
+  Public Sub AsdPartNumber_IntegratorIsRecognisedWithOrWithoutItsDash()
+    Assert.Equal(Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceType.Mn, Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceNode.PartNumberToAsdDeviceType("MN-ASDI"))
+    Assert.Equal(Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceType.Mn, Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceNode.PartNumberToAsdDeviceType("mnasdi"))
   End Sub
 End Class

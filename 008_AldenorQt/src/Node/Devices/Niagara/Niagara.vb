@@ -504,7 +504,11 @@ Namespace Node.Devices.Niagara
 				objFinalList.Add(objLink)
 				' Every following sibling of the first link is taken as a link. The walk ends when
 				' there is no next sibling.
-				xmlLink = CType(xmlLink.NextSibling, XmlElement)
+				Dim xmlNext As XmlNode = xmlLink.NextSibling
+				Do While xmlNext IsNot Nothing AndAlso Not TypeOf xmlNext Is XmlElement
+					xmlNext = xmlNext.NextSibling
+				Loop
+				xmlLink = CType(xmlNext, XmlElement)
 			Loop
 			Return objFinalList
 		End Function
