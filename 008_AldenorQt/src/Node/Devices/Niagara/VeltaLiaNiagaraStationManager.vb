@@ -341,7 +341,7 @@ Namespace Node.Devices.Niagara
             Me.AsdNetworkCursor(0).Reset()
             Me.AsdNetworkCursor(1).Reset()
 
-            For intLcm As Integer = 0 To 31
+            For intLcm As Integer = 0 To 32
                 Me.LcmDeviceNodes(intLcm) = New VeltaLiaNiagaraStationLcmInfo
             Next
 
