@@ -571,8 +571,8 @@ exit_function:
                     ' moves it by 112.
                     cursorLogic.MoveNext(VeltaLiaNiagaraXmlFile.Node.NodeHeight(gcmBaseSetpointAPT, False) + 32)
 
-                    SwXml.SetChildNodeText(blockBase, "defaultAINP", setpoint.CurrentValueDouble.ToString, True)
-                    SwXml.SetChildNodeText(blockBase, "defaultDFTAV", setpoint.CurrentValueDouble.ToString, True)
+                    SwXml.SetChildNodeText(blockBase, "defaultAINP", setpoint.CurrentValueDouble.ToString(Global.System.Globalization.CultureInfo.InvariantCulture), True)
+                    SwXml.SetChildNodeText(blockBase, "defaultDFTAV", setpoint.CurrentValueDouble.ToString(Global.System.Globalization.CultureInfo.InvariantCulture), True)
 
                     gcmEngUnitsEntry = setpoint.GetUnits(pmcParams.UnitsTable)
                     If Not gcmEngUnitsEntry Is Nothing Then
@@ -585,7 +585,7 @@ exit_function:
                     SwXml.SetChildNodeText(blockBase, "HoldOverrideValue", pmcParams.AptDptHoldOverride.ToString.ToLower, True)
                     ' The block is recorded as overridden with the current value.
                     SwXml.SetChildNodeText(blockBase, "LastIsOverridden", "true", True)
-                    SwXml.SetChildNodeText(blockBase, "LastOverrideValue", setpoint.CurrentValueDouble.ToString, True)
+                    SwXml.SetChildNodeText(blockBase, "LastOverrideValue", setpoint.CurrentValueDouble.ToString(Global.System.Globalization.CultureInfo.InvariantCulture), True)
 
                     ' Read by GenerateSetpointsInGxStation to link the ES setpoint.
                     setpoint.PmGenXmlAptUnc = gcmBaseSetpointAPT

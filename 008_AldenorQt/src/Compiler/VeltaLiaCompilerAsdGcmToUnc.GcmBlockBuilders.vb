@@ -287,13 +287,13 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
                 If AINP.ValueIsPointer Then
                     Dim orifValue As String = DFTAV.AttributeValue.Value
                     If sp.DefaultValueString <> String.Empty Then ' There is an AI pointed to
-                        SetChildNodeText(xmlProperties, "defaultAINP", sp.DefaultValueDouble.ToString, True)
+                        SetChildNodeText(xmlProperties, "defaultAINP", sp.DefaultValueDouble.ToString(Global.System.Globalization.CultureInfo.InvariantCulture), True)
                     End If
                 Else
                     If Not sp.CurrentValueIsEmpty.Value Then
                         SetChildNodeText(xmlProperties, "HoldOverrideValue", genParams.PmcParams.AptDptHoldOverride.ToString.ToLower, True)
                         SetChildNodeText(xmlProperties, "LastIsOverridden", "true", True)
-                        SetChildNodeText(xmlProperties, "LastOverrideValue", sp.CurrentValueDouble.ToString, True)
+                        SetChildNodeText(xmlProperties, "LastOverrideValue", sp.CurrentValueDouble.ToString(Global.System.Globalization.CultureInfo.InvariantCulture), True)
                     Else
                     End If
                 End If
