@@ -245,7 +245,9 @@ Partial Public Class VeltaLiaFormSignalDatabase
                     IO.SwFile.FileSetReadOnly(SignalSystemNode.SignalDatabaseFullPath(), False)
 
                     '' Then, validate the Signal Project database because it may be older version than Aldenor Studio is expecting
-                    SignalSystemManager.ValidateDatabaseVersion()
+                    ErrorMessage = SignalSystemManager.ValidateDatabaseVersion()
+                End If
+                If ErrorMessage = String.Empty Then
 
                     '' Then, import the Block Scan Database tables into the Signal Project database
                     ImportDsList()
