@@ -338,7 +338,7 @@ Public Class QLibClass
 		Dim objProperty As QLibProperty
 		Dim objContained As QLibProperty
 
-		For Each xmlChild In xmlClass.ChildNodes
+		For Each xmlChild In xmlClass.SelectNodes("*")
 			Select Case LCase(xmlChild.Name)
 				Case "properties"
 					colProperties = QLibPropertyCollection.ParseXml(xmlChild, strError)
