@@ -290,12 +290,9 @@ ErrorExit:
         Dim impScript As New ImportScript
 
         Dim xmlChild As XmlElement
-        Dim xmlChildNode As XmlNode
         Dim strNodeName As String
 
-        For Each xmlChildNode In xmlParent.ChildNodes
-            xmlChild = TryCast(xmlChildNode, XmlElement)
-            If (xmlChild Is Nothing) Then Continue For
+        For Each xmlChild In GetChildElements(xmlParent)
             strNodeName = LCase(xmlChild.Name)
             Select Case strNodeName
 

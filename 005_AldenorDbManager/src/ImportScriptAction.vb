@@ -275,7 +275,6 @@ Public Class ImportScriptAction
     Public Shared Function ParseXml(ByVal xmlParent As System.Xml.XmlElement, ByRef strError As String) As ImportScriptAction
         Dim isa As New ImportScriptAction
         Dim e As System.Xml.XmlElement
-        Dim n As System.Xml.XmlNode
         Dim strFieldNames() As String
         Dim fld As ImportScriptField
 
@@ -303,9 +302,8 @@ Public Class ImportScriptAction
         If isa.Action = "" Then isa.Action = xmlParent.Name
 
         If isa.Action = "importrecords" Then
-            For Each n In xmlParent.ChildNodes
-                e = TryCast(n, System.Xml.XmlElement)
-                If e IsNot Nothing AndAlso e.Name = "fields" Then
+            For Each e In GetChildElements(xmlParent)
+                If e.Name = "fields" Then
                     isa.ImportFields = ImportScriptFieldCollection.ParseXml(e, strError)
                     ' On a fields parse error, the partly filled action is returned with strError
                     ' set. Callers must check strError, not the return value.

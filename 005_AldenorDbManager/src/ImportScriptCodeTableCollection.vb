@@ -149,13 +149,13 @@ Public Class ImportScriptCodeTableCollection
 
         Dim objReturn As New ImportScriptCodeTableCollection
         Dim objItem As ImportScriptCodeTable
-        Dim xmlCur As System.Xml.XmlNode
+        Dim xmlCur As System.Xml.XmlElement
         Dim strName As String
 
-        For Each xmlCur In xmlParent.childnodes
+        For Each xmlCur In GetChildElements(xmlParent)
             strName = lcase(xmlCur.name)
-            if strName = "codetable" AndAlso TypeOf xmlCur Is System.Xml.XmlElement then
-                objItem = ImportScriptCodeTable.ParseXml(CType(xmlCur, System.Xml.XmlElement), strError)
+            if strName = "codetable" then
+                objItem = ImportScriptCodeTable.ParseXml(xmlCur, strError)
                 If strError <> "" Then
                     objReturn = Nothing
                     Return Nothing

@@ -148,14 +148,14 @@ Public Class ImportScriptFieldCollection
 
         Dim objReturn As New ImportScriptFieldCollection
         Dim objItem As ImportScriptField
-        Dim xmlCur As System.Xml.XmlNode
+        Dim xmlCur As System.Xml.XmlElement
         Dim strName As String
 
-        For Each xmlCur In xmlParent.childnodes
-            If TypeOf xmlCur Is System.Xml.XmlElement Then strName = lcase(xmlCur.name) Else strName = ""
+        For Each xmlCur In GetChildElements(xmlParent)
+            strName = lcase(xmlCur.name)
             if strName = "field" then
                 ' A field whose expression cannot be parsed stops the whole parse here.
-                objItem = ImportScriptField.ParseXml(CType(xmlCur, System.Xml.XmlElement), strError)
+                objItem = ImportScriptField.ParseXml(xmlCur, strError)
                 If strError <> "" Then
                     objReturn = Nothing
                     Return Nothing

@@ -338,7 +338,7 @@ Public Class QLibClass
 		Dim objProperty As QLibProperty
 		Dim objContained As QLibProperty
 
-		For Each xmlChild In xmlClass.SelectNodes("*")
+		For Each xmlChild In GetChildElements(xmlClass)
 			Select Case LCase(xmlChild.Name)
 				Case "properties"
 					colProperties = QLibPropertyCollection.ParseXml(xmlChild, strError)

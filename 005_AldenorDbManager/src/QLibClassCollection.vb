@@ -136,7 +136,7 @@ Public Class QLibClassCollection
         Dim xmlElement As System.Xml.XmlElement
         Dim strName As String
 
-        For Each xmlElement In xmlParent.SelectNodes("*")
+        For Each xmlElement In GetChildElements(xmlParent)
             strName = LCase(xmlElement.Name)
             If strName = "class" Then
                 ' The first failing class stops the whole parse and the result is Nothing. Classes

@@ -400,7 +400,6 @@ Public Class QLibProperty
 		Dim strCompany As String
 		Dim xmlElement As System.Xml.XmlElement
         Dim strName As String
-        Dim xmlNode As System.Xml.XmlNode
         objProperty = New QLibProperty
 
         With objProperty
@@ -468,9 +467,7 @@ Public Class QLibProperty
 
             ' Only "properties" children are read. "class" and other child elements are passed
             ' over.
-            For Each xmlNode In xmlProperty.ChildNodes
-                xmlElement = TryCast(xmlNode, System.Xml.XmlElement)
-                If xmlElement Is Nothing Then Continue For
+            For Each xmlElement In GetChildElements(xmlProperty)
                 strName = LCase(xmlElement.Name)
                 If strName = "class" Then
                 ElseIf strName = "properties" Then
@@ -482,7 +479,7 @@ Public Class QLibProperty
                     End If
                 Else
                 End If
-            Next xmlNode
+            Next xmlElement
 
         End With
 

@@ -159,7 +159,7 @@ Public Class QLibPropertyCollection
         Dim strName As String
 
         ' Only "property" children are read. Other elements are passed over.
-        For Each xmlElement In xmlParent.SelectNodes("*")
+        For Each xmlElement In GetChildElements(xmlParent)
 
             strName = LCase(xmlElement.Name)
             If strName = "property" Then

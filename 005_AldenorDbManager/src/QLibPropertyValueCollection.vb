@@ -111,15 +111,15 @@ Public Class QLibPropertyValueCollection
     ''' </summary>
     Public Shared Function ParseXml(ByVal xmlParent As System.Xml.XmlElement, ByRef strError As String) As QLibPropertyValueCollection
         Dim qpvc As New QLibPropertyValueCollection
-        Dim xmlChild As System.Xml.XmlNode
+        Dim xmlChild As System.Xml.XmlElement
         Dim strName As String
         Dim qlPropVal As QLibPropertyValue
 
-        Dim xmlChildren As XmlNodeList = xmlParent.ChildNodes
+        Dim xmlChildren As List(Of XmlElement) = GetChildElements(xmlParent)
         For Each xmlChild In xmlChildren
             strName = LCase(xmlChild.Name)
-            If strName = "propertyvalue" AndAlso TypeOf xmlChild Is System.Xml.XmlElement Then
-                qlPropVal = QLibPropertyValue.ParseXml(CType(xmlChild, System.Xml.XmlElement), strError)
+            If strName = "propertyvalue" Then
+                qlPropVal = QLibPropertyValue.ParseXml(xmlChild, strError)
                 If Not strError = "" Then
                     Return Nothing
                 End If
