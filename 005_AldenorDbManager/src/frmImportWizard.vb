@@ -184,7 +184,7 @@ Public Class frmImportWizard
                     Dim strText As String = IO.SwFile.FileReadAll(strXmlFile)
                     ' The copied template carries a {DATABASENAME} placeholder, which is filled
                     ' with the name entered in the dialog.
-                    strText = strText.Replace("{DATABASENAME}", System.Security.SecurityElement.Escape(frmImportSetAdd.DatabaseName))
+                    strText = strText.Replace("{DATABASENAME}", Aldenor.Types.SwString.StrXml(frmImportSetAdd.DatabaseName))
                     IO.SwFile.FileWriteAll(strXmlFile, strText)
                     PopulateImportSetsListView()
                 End If

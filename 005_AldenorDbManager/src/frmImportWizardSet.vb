@@ -199,7 +199,7 @@ Public Class frmImportWizardSet
         ' Elements and attributes here must match what LoadWizardXmlFile reads back: Properties
         ' with DatabaseName and DatabasePriority, then Actions.
         strbuild.Append("<ImportWizard xmlns=""SwImportWizard.xsd"">" & vbCrLf)
-        strbuild.Append("    <Properties DatabaseName=""" & System.Security.SecurityElement.Escape(txtDatabaseName.Text) & """ DatabasePriority=""" & txtDatabasePriority.Text & """ />" & vbCrLf)
+        strbuild.Append("    <Properties DatabaseName=""" & SwString.StrXml(txtDatabaseName.Text) & """ DatabasePriority=""" & txtDatabasePriority.Text & """ />" & vbCrLf)
         strbuild.Append(Actions.ToXmlString("Actions", 1))
         strbuild.Append("</ImportWizard >" & vbCrLf)
 

@@ -132,7 +132,7 @@ Namespace Ipc
             Return "<Response>" & _
                     "<Status>" & _
                         "<Type>" & Status & "</Type>" & _
-                        "<Message>" & System.Security.SecurityElement.Escape(Me.StatusMessage) & "</Message>" & _
+                        "<Message>" & SwString.StrXml(Me.StatusMessage) & "</Message>" & _
                     "</Status>" & _
                     "<Data>" & Me.Data & "</Data>" & _
                 "</Response>"
