@@ -502,13 +502,9 @@ Namespace Node.Devices.Niagara
 			Do Until xmlLink Is Nothing
 				Dim objLink As New VeltaLiaNiagaraXmlFileLink(xmlLink, True)
 				objFinalList.Add(objLink)
-				' Every following sibling of the first link is taken as a link. The walk ends when
-				' there is no next sibling.
-				Dim xmlNext As XmlNode = xmlLink.NextSibling
-				Do While xmlNext IsNot Nothing AndAlso Not TypeOf xmlNext Is XmlElement
-					xmlNext = xmlNext.NextSibling
-				Loop
-				xmlLink = CType(xmlNext, XmlElement)
+				' Every following element sibling of the first link is taken as a link. The walk ends
+				' when there is no next element.
+				xmlLink = VeltaLiaNiagaraStationManager.NextElementSibling(xmlLink)
 			Loop
 			Return objFinalList
 		End Function

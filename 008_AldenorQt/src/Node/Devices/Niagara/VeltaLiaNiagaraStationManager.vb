@@ -322,7 +322,7 @@ Namespace Node.Devices.Niagara
             Return qtnxlist
         End Function
 
-        Private Shared Function NextElementSibling(ByVal xmln As XmlNode) As XmlElement
+        Friend Shared Function NextElementSibling(ByVal xmln As XmlNode) As XmlElement
             Dim xmlNext As XmlNode = xmln.NextSibling
             While Not (xmlNext Is Nothing) AndAlso Not (TypeOf xmlNext Is XmlElement)
                 xmlNext = xmlNext.NextSibling
