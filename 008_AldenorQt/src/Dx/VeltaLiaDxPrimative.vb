@@ -106,14 +106,8 @@ Namespace Dx
         ''' <remarks>In reality, if the values are the same, then nothing changes, and then the result is empty. 
         ''' Therefore what this command is really doing is setting the message for you.</remarks>
         Public Overridable Function UpdateValueWithMessage(ByVal valueNew As T, ByVal valueIgnore As T) As String
-            Dim result As String
-            If mvarValue.Equals(valueNew) Then Return String.Empty
             If valueNew.Equals(valueIgnore) Then Return String.Empty
-            Dim valueOld As T = mvarValue
-            Me.Value = valueNew
-            If mvarValue.Equals(valueOld) Then Return String.Empty
-            result = "Property '" + OwnerNodeProperty.PropertyDefintion.PropertyLabel + "' updated from '" + valueOld.ToString + "' to '" + mvarValue.ToString + "'"
-            Return result
+            Return UpdateValueWithMessage(valueNew)
         End Function
 #End Region
 

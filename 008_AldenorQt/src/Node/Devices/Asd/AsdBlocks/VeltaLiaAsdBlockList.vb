@@ -273,21 +273,7 @@ Public Class VeltaLiaAsdBlockList
         Return listBlocks
     End Function
     Public Function FindHoliBlocks() As VeltaLiaAsdBlockList
-        Dim dictBlocks As New SortedList(Of String, VeltaLiaAsdBlockNode)
-        For Each block As VeltaLiaAsdBlockNode In Me
-            If block.BlockType.Value = "HOLI" Then
-                ' Same rule as FindByBlockTypes: a repeated BlockTypeAndName gets an "x" appended
-                ' to the key until it is unique.
-                Dim strKey As String = block.BlockTypeAndName
-                Do While dictBlocks.ContainsKey(strKey)
-                    strKey &= "x"
-                Loop
-                dictBlocks.Add(strKey, block)
-            End If
-        Next
-        Dim listBlocks As New VeltaLiaAsdBlockList(BlockFormat)
-        listBlocks.AddRange(dictBlocks.Values)
-        Return listBlocks
+        Return FindByBlockType("HOLI")
     End Function
 
 
