@@ -59,13 +59,7 @@ Public Class frmCustomerInformation
             ByVal e As System.EventArgs) Handles btnCancel.Click
         ' Hide keeps this instance alive and Load fires only on first show, so the stored
         ' values are put back into the fields here before hiding.
-        For Each ctlControl As Control In SwForm.GetAllControls(Me)
-            If ctlControl.GetType() Is GetType(TextBox) Then
-                ctlControl.Text = DalvirixGlobals.Current.CustomerInformationField(Mid(ctlControl.Name, 4))
-            End If
-        Next ctlControl
-        SwNumericUpDown.SetValue(Me.nudDiscountAir, DalvirixGlobals.Current.AirDiscountMultiplier)
-        SwNumericUpDown.SetValue(Me.nudDiscountWater, DalvirixGlobals.Current.WaterDiscountMultiplier)
+        frmCustomerData_Load(Nothing, Nothing)
         Hide()
     End Sub
 
