@@ -36,8 +36,7 @@ Public Class StudioEmergencyRecoverTests
         File.SetLastWriteTime(strPath, dtWritten)
     End Sub
 
-    <Fact>
-    Public Sub EmergencyRecover_RestoresTheNewestBackupOfEachFile_AndRecordsWhereFrom()
+    Private Shared Sub CreateServerDatabase()
         Dim strDir As String = Path.GetDirectoryName(GetType(StudioEmergencyRecoverTests).Assembly.Location)
         Using proc As Process = Process.Start(New ProcessStartInfo("mariadb") With {.UseShellExecute = False, .RedirectStandardInput = True})
             proc.StandardInput.Write("DROP DATABASE IF EXISTS " & Catalog & "; CREATE DATABASE " & Catalog & "; USE " & Catalog & ";" & vbLf & "CREATE FUNCTION GetDate() RETURNS DATETIME RETURN NOW();" & vbLf &
@@ -46,6 +45,35 @@ Public Class StudioEmergencyRecoverTests
             proc.WaitForExit()
             Assert.Equal(0, proc.ExitCode)
         End Using
+    End Sub
+
+    ''' <summary>Runs the recover from the backups folder and returns the text of the message boxes it showed.</summary>
+    Private Function RunRecover(strBackups As String) As List(Of String)
+        Return S.OnUi(Function()
+                          Dim form As New frmEmergencyRecover
+                          form.Initialize()
+                          form.Show()
+                          Ctl(Of Aldenor.IO.FolderNameBrowser)(form, "fnbRecoveryFolder").FolderName = strBackups
+                          Ctl(Of CheckBox)(form, "chkStartFromBeginning").Checked = True
+                          Dim list As New List(Of String)
+                          Dim tmr As New Timer With {.Interval = 300}
+                          AddHandler tmr.Tick, Sub()
+                                                   For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot form AndAlso x.Visible AndAlso x.Text = "Aldenor Studio").ToList
+                                                       list.Add(String.Join(" ", f.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) fi.GetValue(f))))
+                                                       f.Close()
+                                                   Next
+                                               End Sub
+                          tmr.Start()
+                          Ctl(Of Button)(form, "btnStart").PerformClick()
+                          tmr.Dispose()
+                          form.Close()
+                          Return list
+                      End Function)
+    End Function
+
+    <Fact>
+    Public Sub EmergencyRecover_RestoresTheNewestBackupOfEachFile_AndRecordsWhereFrom()
+        CreateServerDatabase()
         Dim strBackups As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "recover18-" & Guid.NewGuid.ToString("N"))).FullName
         Dim dtA As New Date(2026, 12, 1, 10, 0, 0), dtB As New Date(2026, 12, 2, 11, 0, 0)
         Backup(strBackups, "Monday", "_~Project.ssp", "project of monday", dtA.AddDays(-1))
@@ -65,26 +93,7 @@ Public Class StudioEmergencyRecoverTests
                 Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(db, "INSERT INTO VeltaLiaFiles (FileId, ProjectId, NodeId, FileName, LastModifiedDate, Status) VALUES (?, 18, 5, ?, ?, ?)", file))
             Next
 
-            Dim listBoxes As List(Of String) = S.OnUi(Function()
-                                                          Dim form As New frmEmergencyRecover
-                                                          form.Initialize()
-                                                          form.Show()
-                                                          Ctl(Of Aldenor.IO.FolderNameBrowser)(form, "fnbRecoveryFolder").FolderName = strBackups
-                                                          Ctl(Of CheckBox)(form, "chkStartFromBeginning").Checked = True
-                                                          Dim list As New List(Of String)
-                                                          Dim tmr As New Timer With {.Interval = 300}
-                                                          AddHandler tmr.Tick, Sub()
-                                                                                   For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot form AndAlso x.Visible AndAlso x.Text = "Aldenor Studio").ToList
-                                                                                       list.Add(String.Join(" ", f.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) fi.GetValue(f))))
-                                                                                       f.Close()
-                                                                                   Next
-                                                                               End Sub
-                                                          tmr.Start()
-                                                          Ctl(Of Button)(form, "btnStart").PerformClick()
-                                                          tmr.Dispose()
-                                                          form.Close()
-                                                          Return list
-                                                      End Function)
+            Dim listBoxes As List(Of String) = RunRecover(strBackups)
             Assert.True(String.Join(vbLf, listBoxes).Contains("Restoration Complete"), String.Join(vbLf, listBoxes))
 
             Dim strNode As String = VeltaLiaServerSynch.GetNodeFolder(5, 18)
@@ -106,14 +115,7 @@ Public Class StudioEmergencyRecoverTests
 
     <Fact>
     Public Sub EmergencyRecover_ABackupWithoutTheProjectFile_StillRestoresItsFiles()
-        Dim strDir As String = Path.GetDirectoryName(GetType(StudioEmergencyRecoverTests).Assembly.Location)
-        Using proc As Process = Process.Start(New ProcessStartInfo("mariadb") With {.UseShellExecute = False, .RedirectStandardInput = True})
-            proc.StandardInput.Write("DROP DATABASE IF EXISTS " & Catalog & "; CREATE DATABASE " & Catalog & "; USE " & Catalog & ";" & vbLf & "CREATE FUNCTION GetDate() RETURNS DATETIME RETURN NOW();" & vbLf &
-                                     File.ReadAllText(Path.Combine(strDir, "../../../../006_AldenorApplicationsStudio/src/Database Scripts/1.0.0/CreateTables.sql")))
-            proc.StandardInput.Close()
-            proc.WaitForExit()
-            Assert.Equal(0, proc.ExitCode)
-        End Using
+        CreateServerDatabase()
         Dim strBackups As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "recover18-" & Guid.NewGuid.ToString("N"))).FullName
         Dim dtA As New Date(2026, 12, 1, 10, 0, 0)
         Backup(strBackups, "Monday", "a.txt", "a of monday", dtA)
@@ -126,26 +128,7 @@ Public Class StudioEmergencyRecoverTests
             Dim strProject As String = VeltaLiaServerSynch.GetProjectFolder(18, "")
             If Directory.Exists(strProject) Then Directory.Delete(strProject, True)
 
-            Dim listBoxes As List(Of String) = S.OnUi(Function()
-                                                          Dim form As New frmEmergencyRecover
-                                                          form.Initialize()
-                                                          form.Show()
-                                                          Ctl(Of Aldenor.IO.FolderNameBrowser)(form, "fnbRecoveryFolder").FolderName = strBackups
-                                                          Ctl(Of CheckBox)(form, "chkStartFromBeginning").Checked = True
-                                                          Dim list As New List(Of String)
-                                                          Dim tmr As New Timer With {.Interval = 300}
-                                                          AddHandler tmr.Tick, Sub()
-                                                                                   For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot form AndAlso x.Visible AndAlso x.Text = "Aldenor Studio").ToList
-                                                                                       list.Add(String.Join(" ", f.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) fi.GetValue(f))))
-                                                                                       f.Close()
-                                                                                   Next
-                                                                               End Sub
-                                                          tmr.Start()
-                                                          Ctl(Of Button)(form, "btnStart").PerformClick()
-                                                          tmr.Dispose()
-                                                          form.Close()
-                                                          Return list
-                                                      End Function)
+            Dim listBoxes As List(Of String) = RunRecover(strBackups)
             Assert.True(String.Join(vbLf, listBoxes).Contains("Restoration Complete"), String.Join(vbLf, listBoxes))
             Assert.Equal("a of monday", File.ReadAllText(VeltaLiaServerSynch.GetNodeFolder(5, 18) & "a.txt"))
         Finally
