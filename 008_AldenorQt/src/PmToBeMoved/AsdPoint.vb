@@ -52,7 +52,7 @@ Public Class AsdPoint
     Public Overrides Property DataType() As VeltaLiaEngineeringPointDataType
         Get
             ' The type is resolved on first read and stored in the base property. "Float" becomes
-            ' Analog and "Boolean" becomes Digital. Any other text breaks into the debugger and
+            ' Analog and "Boolean" becomes Digital. Any other text breaks into an attached debugger and
             ' leaves the type Unknown, so the lookup runs again on every read.
             If MyBase.DataType = Types.VeltaLiaEngineeringPointDataType.Unknown Then
                 ' Nothing is stored here, so a mapping row assigned later is still picked up on
@@ -68,7 +68,9 @@ Public Class AsdPoint
                     Case "Boolean"
                         MyBase.DataType = Types.VeltaLiaEngineeringPointDataType.Digital
                     Case Else
-                        Debugger.Break()
+                        If Debugger.IsAttached Then
+                            Debugger.Break()
+                        End If
                 End Select
             End If
 
