@@ -493,10 +493,9 @@ Public MustInherit Class SwPhysicalNetworkDevicePoint
 
     ptDest.InputLpid = InputLpid
 
-    ' Assigning DataRow runs LoadFromDataRow on the destination, so every field copied above is
-    ' read again from the row. A value edited since loading comes back as the row's value in the
-    ' copy.
-    ptDest.DataRow = DataRow
+    ' The row reference is copied directly, so the fields copied above are kept as they are and
+    ' are not read again from the row.
+    ptDest.mvarDataRow = mvarDataRow
   End Sub
 
 	Public Function NiagaraCleanNodeName() As String
