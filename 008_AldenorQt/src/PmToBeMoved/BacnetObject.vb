@@ -347,8 +347,8 @@ Public Class BacnetObject
     End Function
 
     Shared Function NiagaraObjectTypeStringToBacnetObjectType(ByVal strNiagaraObjectType As String, ByVal boolPriority As Boolean) As BacnetObjectType
-        ' Unrecognised text breaks into the debugger and falls through, returning the default
-        ' value of BacnetObjectType.
+        ' Unrecognised text breaks into the debugger when one is attached and returns
+        ' BacnetObjectType.Unknown.
         Select Case strNiagaraObjectType
             Case "analog_input"
                 Return BacnetObjectType.AnalogInput
@@ -369,7 +369,8 @@ Public Class BacnetObject
             Case "multi_state_value"
                 If boolPriority Then Return BacnetObjectType.MultistateValuePriority Else Return BacnetObjectType.MultistateValue
             Case Else
-                Debugger.Break()
+                If Debugger.IsAttached Then Debugger.Break()
+                Return BacnetObjectType.Unknown
         End Select
     End Function
 
