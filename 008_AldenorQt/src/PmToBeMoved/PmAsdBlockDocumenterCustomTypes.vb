@@ -504,7 +504,8 @@ Public Class PmAsdBlockLayoutEntryMoveRightComparer
     ' move all user notes to the right already... so this is the same as for the the ones that do not connect
     ' place all user notes at the very bottom
     If x.EntryType = PmAsdBlockLayoutEntryType.PmBlock AndAlso _
-       Object.ReferenceEquals(x.Block.GraphPageRootBlock, x.Block) Then Return 1
+       Object.ReferenceEquals(x.Block.GraphPageRootBlock, x.Block) Then _
+      Return If(y.EntryType = PmAsdBlockLayoutEntryType.PmBlock AndAlso Object.ReferenceEquals(y.Block.GraphPageRootBlock, y.Block), 0, 1)
     ' A block is the page root when its GraphPageRootBlock is itself.
     If y.EntryType = PmAsdBlockLayoutEntryType.PmBlock AndAlso _
        Object.ReferenceEquals(y.Block.GraphPageRootBlock, y.Block) Then Return -1
@@ -514,7 +515,7 @@ Public Class PmAsdBlockLayoutEntryMoveRightComparer
        y.EntryType <> PmAsdBlockLayoutEntryType.ExternalPointerBlock Then Return -1
 
     ' place all external pointer lists to the very top... other than user notes and left external pointer lists
-    If y.EntryType = PmAsdBlockLayoutEntryType.ExternalPointerBlock Then Return 1
+    If y.EntryType = PmAsdBlockLayoutEntryType.ExternalPointerBlock Then Return If(x.EntryType = PmAsdBlockLayoutEntryType.ExternalPointerBlock, 0, 1)
 
     ' finally the regular user blocks
     If x.Block.LayoutConnectsToRight <> y.Block.LayoutConnectsToRight Then Return Aldenor.Types.SwInteger.CompareGood(x.Block.LayoutConnectsToRight, y.Block.LayoutConnectsToRight)
@@ -535,12 +536,13 @@ Public Class PmAsdBlockLayoutEntryMoveLeftComparer
     ' move all user notes to the right already... so this is the same as for the the ones that do not connect
     ' place all user notes at the very bottom
     If x.EntryType = PmAsdBlockLayoutEntryType.PmBlock AndAlso _
-       Object.ReferenceEquals(x.Block.GraphPageRootBlock, x.Block) Then Return 1
+       Object.ReferenceEquals(x.Block.GraphPageRootBlock, x.Block) Then _
+      Return If(y.EntryType = PmAsdBlockLayoutEntryType.PmBlock AndAlso Object.ReferenceEquals(y.Block.GraphPageRootBlock, y.Block), 0, 1)
     If y.EntryType = PmAsdBlockLayoutEntryType.PmBlock AndAlso _
        Object.ReferenceEquals(y.Block.GraphPageRootBlock, y.Block) Then Return -1
 
     ' place all external pointer lists to the very top... other than user notes and left external pointer lists
-    If x.EntryType = PmAsdBlockLayoutEntryType.ExternalPointerBlock Then Return 1
+    If x.EntryType = PmAsdBlockLayoutEntryType.ExternalPointerBlock Then Return If(y.EntryType = PmAsdBlockLayoutEntryType.ExternalPointerBlock, 0, 1)
     If y.EntryType = PmAsdBlockLayoutEntryType.ExternalPointerBlock Then Return -1
 
     ' finally the regular user blocks
