@@ -17,4 +17,15 @@ Public Class PmAsdBlockLayoutTests
       Assert.Equal(0, cmp.Compare(entryB, entryA))
     Next
   End Sub
+
+  <Fact>
+  Public Sub ColumnRespacesItsEntriesTopDownInRowOrder()
+    Dim col As New PmAsdBlockLayoutColumn(0)
+    Dim entryRow1 As PmAsdBlockLayoutEntry = NewEntry(),
+      entryRow0 As PmAsdBlockLayoutEntry = NewEntry()
+    col.Add(entryRow1, 1)
+    col.Add(entryRow0, 0)
+    col.RespaceVertically()
+    Assert.True(entryRow0.VirtualPinY > entryRow1.VirtualPinY, entryRow0.VirtualPinY & " / " & entryRow1.VirtualPinY)
+  End Sub
 End Class

@@ -1,3 +1,4 @@
+Imports System.Linq
 Imports Microsoft.Office.Interop
 Imports Microsoft.Office.Interop.Visio
 
@@ -182,7 +183,7 @@ Namespace PmToBeMoved
             Dim dblNumberOfBlocksAndSpacers As Double = Entries.Count + 1.0#
             Dim dblSpaceBetweenBlocks As Double = dblTotalSpaceAvailAble / dblNumberOfBlocksAndSpacers  'divide up spaces for all rows
             Dim dblTopY As Double = PmVisioPageParameters.PinYTop - dblSpaceBetweenBlocks
-            For Each Entry As PmAsdBlockLayoutEntry In Entries
+            For Each Entry As PmAsdBlockLayoutEntry In Entries.Cast(Of PmAsdBlockLayoutEntry)().OrderBy(Function(x) x.RowNumber)
                 ' This snaps down to a multiple of 0.05, for example 7.43 becomes 7.4.
                 dblTopY = Math.Floor(dblTopY * 20) / 20
                 Entry.SetPinY(dblTopY)
