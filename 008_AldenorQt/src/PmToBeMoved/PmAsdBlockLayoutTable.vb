@@ -61,12 +61,13 @@ Public Class PmAsdBlockLayoutTable
             col = New PmAsdBlockLayoutColumn(intColumn)
             Columns.Add(col)
             If intColumn < Me.ColumnMin Then
-                If intColumn <= ColumnMax - 2 Then
+                If intColumn <= ColumnMax - 2 AndAlso Not GetColumn(intColumn + 1) Is Nothing AndAlso Not GetColumn(intColumn + 2) Is Nothing Then
                     col.XPos = GetColumn(intColumn + 1).XPos - (GetColumn(intColumn + 2).XPos - GetColumn(intColumn + 1).XPos)
                 End If
                 ColumnMin = intColumn
-            ElseIf intColumn > ColumnMax Then
-                If intColumn >= ColumnMin + 2 Then
+            End If
+            If intColumn > ColumnMax Then
+                If intColumn >= ColumnMin + 2 AndAlso Not GetColumn(intColumn - 1) Is Nothing AndAlso Not GetColumn(intColumn - 2) Is Nothing Then
                     col.XPos = GetColumn(intColumn - 1).XPos + (GetColumn(intColumn - 1).XPos - GetColumn(intColumn - 2).XPos)
                 End If
                 ColumnMax = intColumn
@@ -475,22 +476,24 @@ Public Class PmAsdBlockLayoutTable
     Public Function ToStringList(ByVal intColumnWidth As Integer) As List(Of String)
         Dim retVal As List(Of String),
             strHeaderRow As String = String.Empty,
-            strDataRow As String() = New String(RowMax()) {},
+            strDataRow As String() = New String(Math.Max(RowMax(), -1)) {},
             strWhiteColumn As String = Aldenor.Types.SwString.StrRepeat(" ", intColumnWidth)
 
         For intColumn As Integer = ColumnMin To ColumnMax
             Dim col As PmAsdBlockLayoutColumn = GetColumn(intColumn),
                 bIsCellEmpty(RowMax()) As Boolean
 
-            strHeaderRow &= Aldenor.Types.SwString.StrPadCenter(col.ColumnNumber.ToString, intColumnWidth, " ")
-            For Each entry As PmAsdBlockLayoutEntry In col.Entries
-                If Not entry.Block Is Nothing Then
-                    strDataRow(entry.RowNumber) &= Aldenor.Types.SwString.StrPadLeft(entry.Block.BlockTypeAndName, intColumnWidth, " ")
-                Else
-                    strDataRow(entry.RowNumber) &= Aldenor.Types.SwString.StrPadLeft("{no block}", intColumnWidth, " ")
-                End If
-                bIsCellEmpty(entry.RowNumber) = True
-            Next
+            strHeaderRow &= Aldenor.Types.SwString.StrPadCenter(intColumn.ToString, intColumnWidth, " ")
+            If Not col Is Nothing Then
+                For Each entry As PmAsdBlockLayoutEntry In col.Entries
+                    If Not entry.Block Is Nothing Then
+                        strDataRow(entry.RowNumber) &= Aldenor.Types.SwString.StrPadLeft(entry.Block.BlockTypeAndName, intColumnWidth, " ")
+                    Else
+                        strDataRow(entry.RowNumber) &= Aldenor.Types.SwString.StrPadLeft("{no block}", intColumnWidth, " ")
+                    End If
+                    bIsCellEmpty(entry.RowNumber) = True
+                Next
+            End If
 
             ' Rows with no entry in this column get a blank cell so later columns stay aligned.
             For intRow = 0 To RowMax()
