@@ -65,7 +65,7 @@ Public Class PmRouter
             column = map.AddColumn(xLeft, xRight, layoutColumn)
             yTop = map.PmPageClientTop()
             For Each entry As PmAsdBlockLayoutEntry In layoutColumn.Entries
-                blockTop = entry.RouterYTop + paramsRouter.PmBlockShapeRightMargin
+                blockTop = entry.RouterYTop + paramsRouter.PmBlockShapeTopMargin
                 blockBottom = entry.RouterYBottom - paramsRouter.PmBlockShapeBottomMargin
                 ' Rounds down to a multiple of 0.05. For example, 3.37 becomes 3.35.
                 blockBottom = Floor(blockBottom * 20) / 20
@@ -160,10 +160,10 @@ Public Class PmRouter
                                     linerouter.AddVertexAttributeOnRight(attributeNode)
                                     linerouter.AddVertexAttributeOnLeft(sourceAttr)
                                     map.Lines.Add(linerouter)
-                                    If linerouter.Verticies(0).Y > 16 Then
+                                    If linerouter.Verticies(0).Y > 16 AndAlso System.Diagnostics.Debugger.IsAttached Then
                                         Stop
                                     End If
-                                    If linerouter.Verticies(1).Y > 16 Then
+                                    If linerouter.Verticies(1).Y > 16 AndAlso System.Diagnostics.Debugger.IsAttached Then
                                         Stop
                                     End If
                                 End If
