@@ -458,7 +458,7 @@ Public Class PmRoutingMap
             Dim ave As PmRoutingAvenue = Avenues(intAveCursor)
             ' For example, with no sub-page, widths totalling 3.0 and lane counts 1, 2 and 3
             ' become 2/9, 3/9 and 4/9 of 3.0, that is 0.667, 1.0 and 1.333.
-            Dim dblPercentOfPageNewWidth As Double = CDbl(1 + ave.VLaneSet.VLanes.Count) / CDbl(intTotalVLanes + Avenues.Count)
+            Dim dblPercentOfPageNewWidth As Double = CDbl(1 + ave.VLaneSet.VLanes.Count) / CDbl(intTotalVLanes + listAvenues.Count)
             listWidths(intAveCursor) = dblPercentOfPageNewWidth * dblCurrentAvenuesPageWidth
             listSumXOld(intAveCursor) = dblTotalTransition
             dblTotalTransition += listWidths(intAveCursor) - ave.Width
