@@ -779,7 +779,7 @@ Namespace PmToBeMoved
       If params.TitleBlockSystemName = String.Empty Then params.TitleBlockSystemName = params.PageSystemName
       ' The title block is dropped before any other shape, so Shapes.Item(1) below is the title
       ' block and its ID is kept as TBShapeID.
-      titleBlockShape = Me.DropTitleBlock(visPage, params.PageSystemName, True)
+      titleBlockShape = Me.DropTitleBlock(visPage, params.TitleBlockSystemName, True)
       titleBlockShape.SetCellStringValue("Prop.B9", params.TitleBlockJobNumber)
       titleBlockShape.SetCellStringValue("Prop.B3", params.TitleBlockFileName)
       titleBlockShape.SetCellStringValue("Prop.B1", params.PageNumber.ToString)
@@ -1152,7 +1152,7 @@ Namespace PmToBeMoved
               Dim columnRight As PmAsdBlockLayoutColumn
               columnRight = tblLayout.GetColumn(intColNumRight)
               Dim columnLeft As PmAsdBlockLayoutColumn
-              columnLeft = tblLayout.GetColumn(intColNumRight + 1)
+              columnLeft = tblLayout.GetColumn(intColNumRight - 1)
               If columnLeft Is Nothing OrElse columnRight Is Nothing Then Exit Do
 
               ' Space left at bottom of both pages
@@ -1632,7 +1632,7 @@ UpdateBlockPageLocationToDatabaseExit:
         End If
       Next intColNum
 
-      If boolVisioPageSpecified = True Then
+      If boolVisioPageSpecified = False Then
         If params.WarningLevel >= 2 Then collMessages.Add(New SwMessage("Page " & params.PageNumber.ToString & " created in " & SwDouble.Format(Now.Subtract(dtStart).TotalSeconds, "#.0", False) & " seconds", SwMessageType.Info, 0), 1)
       End If
       System.GC.Collect()
@@ -1763,7 +1763,7 @@ LayoutVisioMergedIndexPage_Exit:
           strSql = "SELECT Count(qryBlockAttributes.BlockType) AS CountOfBlockType FROM qryBlockAttributes AS qryBlockAttributes_PointToOutputs INNER JOIN qryBlockAttributes ON qryBlockAttributes_PointToOutputs.AttributeValue = qryBlockAttributes.BlockTNA GROUP BY qryBlockAttributes.AttributeType HAVING qryBlockAttributes.AttributeType = 'O'"
 
         Case VeltaLiaAsdBlockFormat.None, VeltaLiaAsdBlockFormat.Database
-          strSql = "SELECT Count(qryBlockAttributes.BlockTINA) AS CountOfBlockTINA FROM qryBlockAttributes AS qryBlockAttributes_PointToOutputs INNER JOIN qryBlockAttributes ON qryBlockAttributes_PointToOutputs.AttributeValue = qryBlockAttributes.BlockTIA GROUP BY qryBlockAttributes.AttributeType HAVING qryBlockAttributes.AttributeType = 'O'"
+          strSql = "SELECT Count(qryBlockAttributes.BlockTINA) AS CountOfBlockTINA FROM qryBlockAttributes AS qryBlockAttributes_PointToOutputs INNER JOIN qryBlockAttributes ON (qryBlockAttributes_PointToOutputs.AttributeValue = qryBlockAttributes.BlockTIA OR qryBlockAttributes_PointToOutputs.AttributeValue = '-' & qryBlockAttributes.BlockTIA) GROUP BY qryBlockAttributes.AttributeType HAVING qryBlockAttributes.AttributeType = 'O'"
 
       End Select
 
