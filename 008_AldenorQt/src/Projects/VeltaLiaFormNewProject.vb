@@ -209,7 +209,9 @@ Public Class VeltaLiaFormNewProject
         e.DrawFocusRectangle()
 
         e.Graphics.DrawImage(Images.Images.Item(ImageNameFromProjectType.Item(intProjectType) & "_T"), e.Bounds.Left + 1, e.Bounds.Top + 1)
-        e.Graphics.DrawString(objListItem.DisplayText, cbxProjectType.Font, New SolidBrush(e.ForeColor), e.Bounds.Left + 18, e.Bounds.Top + 2)
+        Using objBrush As New SolidBrush(e.ForeColor)
+            e.Graphics.DrawString(objListItem.DisplayText, cbxProjectType.Font, objBrush, e.Bounds.Left + 18, e.Bounds.Top + 2)
+        End Using
 
         If (e.State And DrawItemState.Selected) = DrawItemState.HotLight Then
             Dim objBackColor As Object = e.BackColor
