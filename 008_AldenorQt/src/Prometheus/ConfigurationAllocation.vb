@@ -170,14 +170,14 @@ Public Class ConfigurationAllocation
             logicalLogicalPoint.PointName = namePhysical.ToString
             logicalLogicalPoint.IsInternal = True
             logicalLogicalPoint.IsRequired = True
-            ptPhysicalLogical.LogicalPointAssigned = logicalLogicalPoint
+            If ptPhysicalLogical Is Nothing = False Then ptPhysicalLogical.LogicalPointAssigned = logicalLogicalPoint
 
             Dim logicalPhysicalPoint As New LogicalPointInfo
             logicalPhysicalPoint.PointType = "Internal"
             logicalPhysicalPoint.PointName = nameLogical.ToString
             logicalPhysicalPoint.IsInternal = True
             logicalPhysicalPoint.IsRequired = True
-            ptPhysicalPhysical.LogicalPointAssigned = logicalPhysicalPoint
+            If ptPhysicalPhysical Is Nothing = False Then ptPhysicalPhysical.LogicalPointAssigned = logicalPhysicalPoint
 
         Next
 
