@@ -421,9 +421,9 @@ Public Class VeltaLiaPrometheusPartList : Inherits List(Of VeltaLiaPrometheusPar
                 item.PartClass = CType(SwEnum.Parse(GetType(VeltaLiaPrometheusPartListItem.PartClassTypes), spreadsheetParams.ReadCellValue(xlSheet, i, "PartClass"), 0), VeltaLiaPrometheusPartListItem.PartClassTypes)
 
                 ' The lookup runs after the sheet values are read, so sheet values win and the
-                ' database only fills blanks. strError holds the result of the last row's lookup
-                ' only.
-                strError = item.UpdatePartInfoFromDatabase(cmdParts)
+                ' database only fills blanks. strError keeps the first lookup error from any row.
+                Dim strLookupError As String = item.UpdatePartInfoFromDatabase(cmdParts)
+                If strError = String.Empty Then strError = strLookupError
 
                 strAlternativePartNumbers = spreadsheetParams.ReadCellValue(xlSheet, i, "AlternativePartNumbers").Trim
                 If strAlternativePartNumbers <> String.Empty Then
