@@ -79,7 +79,7 @@ Namespace Prometheus
     ''' </summary>
     Public Function IsIxvotoPdfFileName(ByVal strPdfFileName As String) As Boolean
       Return strPdfFileName.ToUpper.StartsWith("F") _
-        AndAlso (Char.IsDigit(strPdfFileName, 2) Or (Mid(strPdfFileName, 2, 1) = "-") And Char.IsDigit(strPdfFileName, 3))
+        AndAlso ((strPdfFileName.Length > 2 AndAlso Char.IsDigit(strPdfFileName, 2)) OrElse ((Mid(strPdfFileName, 2, 1) = "-") AndAlso strPdfFileName.Length > 3 AndAlso Char.IsDigit(strPdfFileName, 3)))
     End Function
     ''' <summary>
     ''' The table needs Pdf, IsFound and PdfFound columns. Rows not found are left as they were, not
