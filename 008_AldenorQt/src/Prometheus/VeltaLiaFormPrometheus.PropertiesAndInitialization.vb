@@ -481,6 +481,7 @@ Cleanup:
 
         ' Wait until the browser has finished loading before the loading label is hidden.
         While brwSequence.IsBusy
+            System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(250)
         End While
 ' The label and hourglass are reset on every path. Any error is shown here once, as a warning.
