@@ -46,7 +46,7 @@ Partial Public Class VeltaLiaFormPrometheus
       Try
         docSeq.SaveAs(strFileName, , , , False)
       Catch excepError
-
+        strDocError = excepError.Message
       End Try
     End If
 
