@@ -574,6 +574,10 @@ Partial Public Class VeltaLiaFormPrometheus
 			End If
 		Next
 
+		If Not graphicsImage Is Nothing Then
+			graphicsImage.Dispose()
+		End If
+
 		' When no CreateBitmap ran, the picture boxes keep their previous image.
 		If Not BackgroundBitmap Is Nothing Then
 			' Assign the bitmap to the picturebox.
