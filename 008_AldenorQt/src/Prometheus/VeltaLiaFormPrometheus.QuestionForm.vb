@@ -61,7 +61,7 @@ Namespace Prometheus
                 GoTo End_Of_Function
             End If
 
-            Me.QuestionGroupSet = ReadSystemQuestions(SystemID, m_strError)
+            Me.QuestionGroupSet = ReadSystemQuestions(strSystemID, m_strError)
             If m_strError <> String.Empty Then
                 GoTo End_Of_Function
             End If
@@ -537,6 +537,10 @@ End_Of_Function:
                             ' For a Label question, the first enable condition is treated as an
                             ' expression and its result becomes the label text.
                             quest.Label.Text = EvaluateExpression(quest.EnableConditions(0), expression_params, m_strError)
+                            If m_strError <> String.Empty Then
+                                m_strError = "Unable to evaluate expression in question for property '" & quest.PropertyName & "': " & m_strError
+                                GoTo Recalc_End_Of_Function
+                            End If
                         End If
                     End If
 
