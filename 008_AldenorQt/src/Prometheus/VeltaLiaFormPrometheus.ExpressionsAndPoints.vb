@@ -65,11 +65,13 @@ Partial Public Class VeltaLiaFormPrometheus
         Dim var As SwVariant
 
         var = SwExpression.Evaluate(strExpression, params)
-        ' On an error the message comes back as the result string; strError is not assigned here.
+        ' On an error the message is returned through strError and the result string is empty.
         If var.VariantType <> SwVariantType.swVariantError Then
+            strError = String.Empty
             Return var.ToString
         Else
-            Return var.CastTo(SwVariantType.swVariantString, "", -1, -1).ValString
+            strError = var.CastTo(SwVariantType.swVariantString, "", -1, -1).ValString
+            Return String.Empty
         End If
 
     End Function
@@ -464,6 +466,7 @@ Partial Public Class VeltaLiaFormPrometheus
         For intIndex = 0 To Me.mintSatellitePointMaxInConfigurations
             boolMakeVisible = intIndex < intCountNeeded
             Me.SatellitePointControls(intIndex).MakeVisible(boolMakeVisible)
+            If Not boolMakeVisible Then Me.SatellitePointControls(intIndex).EnabledTypeComboBox.Items.Clear()
         Next
         ' Make column headers visible if needed
         boolMakeVisible = intCountNeeded > 0
@@ -502,7 +505,11 @@ Partial Public Class VeltaLiaFormPrometheus
                     cbxSatTypes.Enabled = False
                     cpi.SatelliteTypeCurrent = String.Empty
                 Else
-                    ppt = cc.Allocations(intAllocationIndex).GetPhysicalPoint(1, cpi.PhysicalPointName.PointType, cpi.PhysicalPointName.PointNumber, strLastSLink)
+                    If cc.SLinkCount = 0 Then
+                        ppt = cc.Allocation.GetPhysicalPoint(1, cpi.PhysicalPointName.PointType, cpi.PhysicalPointName.PointNumber, strLastSLink)
+                    Else
+                        ppt = cc.Allocations(intAllocationIndex).GetPhysicalPoint(1, cpi.PhysicalPointName.PointType, cpi.PhysicalPointName.PointNumber, strLastSLink)
+                    End If
                     If Not ppt Is Nothing AndAlso ppt.LogicalPointAssigned IsNot Nothing Then
                         cbxSatTypes.Items.Add(New SwListBoxItem("Point In Use", ""))
                         cbxSatTypes.SelectedIndex = 0

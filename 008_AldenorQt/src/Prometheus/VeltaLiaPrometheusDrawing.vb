@@ -298,10 +298,11 @@ Public Class VeltaLiaPrometheusDrawing
                             strDoubleClickFormula = frm.EvaluateExpression(strLine, evalParams, strError)
 
                             ' Every script line must evaluate to the exact string "True". Any
-                            ' other result stops the whole drawing, and the returned text becomes
-                            ' the error message.
+                            ' other result stops the whole drawing; the evaluation error, or else
+                            ' the returned text, becomes the error message.
                             If strDoubleClickFormula <> "True" Then
-                                strError = "Unable to evaluate expression '" & strLine & "' in Shape '" & schemShape.SwShapeName & "': " & strDoubleClickFormula
+                                If strError = String.Empty Then strError = strDoubleClickFormula
+                                strError = "Unable to evaluate expression '" & strLine & "' in Shape '" & schemShape.SwShapeName & "': " & strError
                                 Return strError
                             End If
                         End If
