@@ -400,7 +400,7 @@ ShowApplication:
 				End If
 
 				For i As Integer = 0 To dt.Rows.Count - 1
-					Dim cmd As GraphicImageCommand = New GraphicImageCommand(dt.Rows(i), i - 1)
+					Dim cmd As GraphicImageCommand = New GraphicImageCommand(dt.Rows(i), i + 2)
 					' Rows without both CommandName and Condition are skipped silently.
 					If Not cmd.IsValid Then Continue For
 					strError = cmd.LoadBitmap(strGraphicsPath)
