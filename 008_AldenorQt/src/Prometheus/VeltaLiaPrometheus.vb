@@ -138,14 +138,14 @@ Namespace Prometheus
                 Optional ByRef strError As String = "" _
             ) As VeltaLiaPrometheusSystemCatalog
 
-            ' The catalog is loaded on the first call and cached. Later calls return the cached
+            ' The catalog is loaded on each call until a load succeeds, then cached. Later calls return the cached
             ' instance and leave strError unchanged.
             If mvarSystemCatalog Is Nothing Then
                 mvarSystemCatalog = New VeltaLiaPrometheusSystemCatalog()
                 strError = mvarSystemCatalog.LoadCatalog(PrometheusSystemsPath(False))
                 ' On a load error the caller gets Nothing, and the message comes back through
                 ' strError.
-                If strError <> String.Empty Then Return Nothing
+                If strError <> String.Empty Then mvarSystemCatalog = Nothing : Return Nothing
             End If
 
             Return mvarSystemCatalog
