@@ -4,6 +4,21 @@ Imports Aldenor.Qt.Prometheus
 Imports Xunit
 
 Public Class PrometheusTests
+  <Fact>
+  Public Sub ControllerInfoReadsTheAoNameColumns()
+    Dim tbl As New DataTable
+    For Each strColumn As String In New String() {"ControllerID", "ControllerName", "AOCount", "AOTrueName", "AOCellPointName", "AOCellSoftwareName", "AOCellDisable"}
+      tbl.Columns.Add(strColumn, GetType(String))
+    Next
+    Dim dr As DataRow = tbl.Rows.Add("1", "Ctl", "2", "Analog Out", "AO Point", "AO Soft", "AO Off")
+
+    Dim info As VeltaLiaPrometheusControllerInfo = VeltaLiaPrometheusControllerInfo.LoadFromDataRow(dr)
+    Assert.Equal(2, info.PointCounts.AO)
+    Assert.Equal("Analog Out", info.PointTypeTrueNames.AOName)
+    Assert.Equal("AO Point", info.CellPointNames.AOName)
+    Assert.Equal("AO Soft", info.CellSoftwareNames.AOName)
+    Assert.Equal("AO Off", info.CellDisable.AOName)
+  End Sub
 
   <Fact>
   Public Sub ExpressionErrorComesBackThroughTheErrorText()

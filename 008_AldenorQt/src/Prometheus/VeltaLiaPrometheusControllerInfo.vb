@@ -145,9 +145,8 @@ Namespace Prometheus
             info.PointCounts.SLink = SwDataRow.GetIntegerValue(dr, "SLinkCount", 0, 0)
 
             ' Name columns are built as type plus suffix, so "DI" + "CellDisable" reads column
-            ' "DICellDisable". This list has no "AO" entry, so no AO name columns are read even
-            ' though AOCount is.
-            Dim strTypes() As String = {"UI", "AI", "DI", "UO", "DO", "SLink"}
+            ' "DICellDisable". AO name columns are read here along with the others.
+            Dim strTypes() As String = {"UI", "AI", "DI", "UO", "AO", "DO", "SLink"}
 
             For Each strType As String In strTypes
                 info.PointTypeTrueNames.SetPointTypeName(strType, SwDataRow.GetStringValue(dr, strType + "TrueName", "", ""))
