@@ -356,6 +356,9 @@ Namespace Microsoft.Office.Interop.Word
             r.Text = text
             mEnd = r.mEnd
         End Sub
+        Public Sub InsertParagraphAfter()
+            InsertAfter(vbCr)
+        End Sub
         Public Sub InsertBreak(Optional [type] As Object = Nothing)
             InsertAfter(ChrW(12))
         End Sub

@@ -86,6 +86,7 @@ Public Class VeltaLiaPrometheusDocument
 
         Catch ex As Exception
             strError = "Unable to open user template '" & strUserTemplateFileName & "': " & ex.Message
+            wordApp.Quit()
             GoTo LEAVE_GenerateSchematicDrawing
         End Try 'Try wordDoc...Catch ex As Exception
 
@@ -160,8 +161,6 @@ LEAVE_GenerateEmbeddedSequenceDocument:
             strError = "Unable to find '" & strTemplatePageName & "' page in template drawing file: " & ex.Message
             GoTo LEAVE_GenerateEmbeddedSequenceDocument
         End Try 'Try visPage = Catch ex As Exception
-
-        Stop
 
         If wordDoc Is Nothing Then
             strError = "Unable to generate Sequence of Operations document: " & strError
@@ -250,7 +249,7 @@ LEAVE_GenerateEmbeddedSequenceDocument:
             strError = "Unable to find placeholder tag '" & strPlaceHolderTag & "' in destination document"
         Else
             'Insert New Paragraph Mark After Placeholder Paragraph
-            docDestination.Paragraphs.Add(placeHolderParagaph.Next().Range)
+            placeHolderParagaph.Range.InsertParagraphAfter()
 
             'Paste image at placeholder
             placeHolderParagaph.Range.Select()
