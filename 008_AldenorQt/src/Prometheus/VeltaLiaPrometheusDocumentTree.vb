@@ -127,6 +127,7 @@ Namespace Prometheus
                         strTag = Mid(strTag, 3)
                         Dim ifnode As New VeltaLiaPrometheusDocumentTreeNode(VeltaLiaPrometheusDocumentTreeNodeType.Condition)
                         ifnode.ConditionExpression = strTag
+                        ifnode.ParagraphNumber = iparagraph
                         node.AddNode(ifnode)
                         node = ifnode
                     Else
@@ -135,6 +136,7 @@ Namespace Prometheus
                         Dim exprNode As New VeltaLiaPrometheusDocumentTreeNode(VeltaLiaPrometheusDocumentTreeNodeType.Expression)
                         exprNode.WordParagraph = p
                         exprNode.ConditionExpression = p.Range.Text
+                        exprNode.Text = p.Range.Text
                         exprNode.ParagraphNumber = iparagraph
                         ' Only bulleted paragraphs become list items; numbered lists are treated
                         ' as plain paragraphs.
@@ -180,6 +182,9 @@ Namespace Prometheus
                     Exit For
                 End If
             Next
+            If boolInList Then
+                strHtml.Append("</ul>" & vbCrLf)
+            End If
 
             Return "<html><body>" & vbCrLf & strHtml.ToString & "</body></html>" & vbCrLf
         End Function
