@@ -191,7 +191,7 @@ Namespace Prometheus
                 Case Else
                     ' Any other node type breaks into an attached debugger and is otherwise
                     ' skipped with an empty result.
-                    System.Diagnostics.Debugger.Break()
+                    If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
             End Select
 
             Return strResult
