@@ -213,7 +213,7 @@ Public Class VeltaLiaPrometheusDrawing
                     If schemShapeMaster Is Nothing Then
                         strError = "Unable to find ChoiceMaster shape '" & schemShape.SwChoiceMaster & "' for shape '" & schemShape.SwShapeName & "'"
 
-                        Exit For
+                        Return strError
                     End If
 
                     ' Substitutes take the master's PinX and PinY as read during the scan, so
@@ -227,6 +227,10 @@ Public Class VeltaLiaPrometheusDrawing
 
                     If strSwTextExpression <> String.Empty Then
                         Dim strSwText As String = frm.EvaluateExpression(strSwTextExpression, evalParams, strError)
+                        If strError <> String.Empty Then
+                            strError = "Error in text expression '" & strSwTextExpression & "' in shape '" & schemShape.SwShapeName & "': " & strError
+                            Return strError
+                        End If
                         ' The evaluated text overwrites the expression cell itself, so the
                         ' expression is gone once this has run.
                         SwVisioShape.SetCellStringValue(schemShape.Shape, "Prop.SwTextExpression", strSwText)
@@ -322,7 +326,7 @@ Public Class VeltaLiaPrometheusDrawing
                     Try
                         schemShape.Shape.Ungroup()
                     Catch ex As Exception
-                        strError = "Unable to ungroup shape '" & schemShape.Shape.Name & ": " & strError
+                        strError = "Unable to ungroup shape '" & schemShape.Shape.Name & ": " & ex.Message
                         Exit For
                     End Try
 
@@ -337,6 +341,9 @@ Public Class VeltaLiaPrometheusDrawing
                     ' get their own conditions, scripts and nested ungrouping. A ChoiceMaster
                     ' lookup inside this call only sees the shapes of that group.
                     strError = ProcessShapeList(frm, listGroupSchematicShapes, evalParams)
+                    If strError <> String.Empty Then
+                        Return strError
+                    End If
 
                 End If
 
@@ -349,7 +356,7 @@ Public Class VeltaLiaPrometheusDrawing
     Public Shared Function GenerateSchematicDrawing(ByVal frm As VeltaLiaFormPrometheus, ByVal boolEmbedPointListAndSoe As Boolean, ByVal boolMakeVisible As Boolean, ByRef strError As String) As Visio.Document
         frm.StatusText = "Generating Schematic Drawing..."
 
-        Dim evalParams As New SwExpressionEvaluateParameters
+        Dim evalParams As New GenerateDrawingExpressionEvaluateParameters
         evalParams.SymbolTableVariantCollection = frm.GetSymbolValues
 
         Dim strTemplateDrawingPath As String = frm.ResourcesPath & "Schematic.vsd"
@@ -364,9 +371,19 @@ Public Class VeltaLiaPrometheusDrawing
 
         ' visOpenCopy opens a copy of the template, so processing never writes to the template
         ' file.
-        Dim visioDoc As Visio.Document = visioApplication.Documents.OpenEx(strTemplateDrawingPath, VisOpenSaveArgs.visOpenCopy)
+        Dim visioDoc As Visio.Document = Nothing
+        Try
+            visioDoc = visioApplication.Documents.OpenEx(strTemplateDrawingPath, VisOpenSaveArgs.visOpenCopy)
 
-        strError = ProcessDrawing(frm, visioDoc, evalParams)
+            strError = ProcessDrawing(frm, visioDoc, evalParams)
+        Catch
+            Try
+                visioApplication.AlertResponse = 1
+                visioApplication.Quit()
+            Catch
+            End Try
+            Throw
+        End Try
         If strError <> String.Empty Then
         Else
             If boolMakeVisible = True Then
@@ -441,7 +458,11 @@ Public Class VeltaLiaPrometheusDrawing
                 strError = "Unable to find placeholder tag '" & strPlaceHolderTag & "' in destination document"
             Else
                 ' Insert a Paragraph after the one found here
-                wordDoc.Paragraphs.Add(wordParagraph.Next.Range)
+                If wordParagraph.Next Is Nothing Then
+                    wordParagraph.Range.InsertParagraphAfter()
+                Else
+                    wordDoc.Paragraphs.Add(wordParagraph.Next.Range)
+                End If
 
                 ' Paste Special into the paragraph
                 wordParagraph.Range.Select()
@@ -562,7 +583,10 @@ ExitFunction:
         ' visioApplication Nothing, so no Visio instance needs quitting.
         If strError <> String.Empty AndAlso Not visioApplication Is Nothing Then
             Try
-                visioApplication.AlertResponse = 0
+                visioApplication.AlertResponse = 1
+                If Not visDoc Is Nothing Then
+                    visDoc.Close()
+                End If
                 visioApplication.Quit()
 
             Catch ex As Exception
