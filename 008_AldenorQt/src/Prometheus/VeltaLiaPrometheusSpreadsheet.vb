@@ -267,11 +267,11 @@ Namespace Prometheus
 				SwExcel.Range.GetColumn(xlsSheet, intColumn).Delete()
 			Next
 
-			' With no configuration properties, only row 1 (the "<name>" header row) is removed.
+			' With no configuration properties, only row RowTop (the "<name>" header row) is removed.
 			' Otherwise RowTop through HeaderRowBottom go, deleted bottom up for the same reason
 			' as the row loop.
 			If parms.HeaderRowBottom = 0 Then
-				SwExcel.Range.GetRangeOfRows(xlsSheet, 1, 1).Delete()
+				SwExcel.Range.GetRangeOfRows(xlsSheet, parms.RowTop, parms.RowTop).Delete()
 			Else
 				'*** Delete the header section
 				For row As Integer = parms.HeaderRowBottom To parms.RowTop Step -1
@@ -299,7 +299,12 @@ exitpoint:
 			Dim xlsWorkbookMaster As Excel.Workbook = SwExcel.Application.OpenWorkbook(frm.SystemDataXlsFile, True, strError)
 			If xlsWorkbookMaster Is Nothing Then GoTo exitpoint
 			Dim xlsWorksheetBillOfMaterials As Excel.Worksheet = SwExcel.Workbook.GetWorksheetByName(xlsWorkbookMaster, "Point List")
-			If xlsWorksheetBillOfMaterials Is Nothing Then GoTo exitpoint
+			If xlsWorksheetBillOfMaterials Is Nothing Then
+				xlsWorkbookMaster.Application.DisplayAlerts = False
+				xlsWorkbookMaster.Application.Quit()
+				xlsWorkbookMaster = Nothing
+				GoTo exitpoint
+			End If
 			xlsWorksheetPointList = SwExcel.Worksheet.DuplicateWorksheetToNewWorkbook(xlsWorksheetBillOfMaterials, "Point List")
 			If xlsWorksheetPointList Is Nothing Then GoTo exitpoint
 			SwExcel.Workbook.DeleteDefaultWorksheets(SwExcel.Worksheet.GetWorksheetParent(xlsWorksheetPointList))
@@ -370,6 +375,9 @@ exitpoint:
 				xlsWorkbook.Application.Quit()
 			Catch ex As Exception
 				strError = "Unable to Save Point List spreadsheet: " & ex.Message()
+				' The workbook is unsaved here, so alerts are off or Quit would wait on a save prompt.
+				xlsBomSheet.Application.DisplayAlerts = False
+				xlsBomSheet.Application.Quit()
 				GoTo exitpoint
 			End Try
 
@@ -377,7 +385,7 @@ exitpoint:
 			'*** in order to get an object reference to it
 			Dim shapeSpreadsheet As Visio.Shape
 			Try
-				shapeSpreadsheet = pagePointList.InsertFromFile(strSpreadsheetFile, CShort(Visio.VisInsertObjArgs.visInsertIcon))
+				shapeSpreadsheet = pagePointList.InsertFromFile(strSpreadsheetFile, CShort(0))
 			Catch ex As Exception
 				strError = "Unable to drop Point List spreadsheet on page: " & ex.Message()
 				GoTo exitpoint
@@ -482,7 +490,7 @@ exitpoint:
 					xlsWorksheetPartList = Nothing
 				End If
 			Else
-				xlsWorksheetPartList.Application.Visible = True
+				If xlsWorksheetPartList IsNot Nothing Then xlsWorksheetPartList.Application.Visible = True
 			End If
 
 			SwExcel.Application.KillAllDeadInstances()
