@@ -86,6 +86,7 @@ Public Class VeltaLiaDatabase
         If Not VeltaLiaGlobals.Current.NetworkAvailable() Then Return 0
         If s_lngTimeOffset = Long.MinValue Then
             Dim dtServer As Date = GetServerDate()
+            If dtServer = Date.MinValue Then Return 0
             ' Now is read after the server replies, so the query's round-trip time is included in
             ' the offset.
             Dim dtLocal As Date = Now
