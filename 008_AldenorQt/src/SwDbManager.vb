@@ -31,11 +31,14 @@ Public Class SwDbManager
         Dim strFile As String
         For Each strFile In filesToRead
           result = ExecuteSqlFromFile(strFile, swCommand)
-          If Not result Then Return False
+          If Not result Then Exit For
         Next
         swCommand.CloseConnection()
+      Else
+        MessageBox.Show(errorMessage)
+        result = False
       End If
-      Return True
+      Return result
     End With
   End Function
   ''' <summary>
@@ -50,9 +53,10 @@ Public Class SwDbManager
       varSr = Global.System.IO.File.OpenRead(".\\DatabaseScripts\\" & strFileName)
       Dim varStReader As New Global.System.IO.StreamReader(varSr)
       strSql = varStReader.ReadToEnd
+      varStReader.Close()
 
       ' aplica el comando Go del Sql Server
-      Dim arrCommands() As String = strSql.Split(New String() {"GO", "Go", "go"}, StringSplitOptions.None)
+      Dim arrCommands() As String = System.Text.RegularExpressions.Regex.Split(strSql, "^\s*GO\s*$", System.Text.RegularExpressions.RegexOptions.Multiline Or System.Text.RegularExpressions.RegexOptions.IgnoreCase)
       Dim strErr As String = ""
 
       ' Every batch runs even after one fails. Each error is shown in a message box and only makes
