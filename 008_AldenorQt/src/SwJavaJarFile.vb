@@ -192,7 +192,7 @@ Public Class SwJavaJarFileManifest
             ElseIf strName = "Niagara-Module-Class" Then
                 NiagaraModuleClass = linePieces(1).Trim
             Else
-                System.Diagnostics.Debugger.Break()
+                If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
             End If
         Loop
 
@@ -217,7 +217,7 @@ Public Class SwJavaJarFileManifest
 
                 'Process Entries
                 If (bIndex < lines.Length) Then
-                    Dim linePieces() As String = strLine.Split(":")
+                    Dim linePieces() As String = strLine.Split(New Char() {":"c}, 2)
                     If linePieces.Length <> 2 Then System.Diagnostics.Debugger.Break()
                     Dim strName As String = linePieces(0).Trim
                     If strName = "Name" Then
