@@ -33,9 +33,9 @@ Public Class SwToolboxManager
 
        Protected Overridable Sub tvToolbox_DrawNode(ByVal sender As Object, ByVal e As System.Windows.Forms.DrawTreeNodeEventArgs) Handles tvToolbox.DrawNode
            If TypeOf e.Node Is SwToolboxCategory Then
+               Dim imgIcon As Image = Nothing
+               Dim grImage As Graphics = Nothing
                Try
-                   Dim imgIcon As Image
-                   Dim grImage As Graphics
                    Dim rectBar As Rectangle
                    Dim rectText As Rectangle
                    Dim fBrush As LinearGradientBrush
@@ -54,6 +54,7 @@ Public Class SwToolboxManager
                    rectBar.Height -= 2
                    fBrush = New Drawing2D.LinearGradientBrush(rectBar, Color.FromArgb(136, 170, 235), Color.Blue, LinearGradientMode.Vertical)
                    grImage.FillRectangle(fBrush, rectBar)
+                   fBrush.Dispose()
 
                    fStringFormat = New StringFormat
                    fStringFormat.Alignment = StringAlignment.Near
@@ -65,6 +66,7 @@ Public Class SwToolboxManager
                    rectText.X += 20
                    rectText.Width -= 30
                    grImage.DrawString(e.Node.Text, Me.tvToolbox.Font, Brushes.White, rectText, fStringFormat)
+                   fStringFormat.Dispose()
 
                    If e.Node.IsExpanded Then
                        grImage.DrawImageUnscaled(imgCatMinus, 8, 3)
@@ -73,12 +75,13 @@ Public Class SwToolboxManager
                    End If
 
                    e.Graphics.DrawImageUnscaled(imgIcon, e.Bounds)
-                   grImage.Dispose()
-                   imgIcon.Dispose()
                Catch ex As Exception
                    Dim strMsg As String
 
                    strMsg = ex.Message
+               Finally
+                   If grImage IsNot Nothing Then grImage.Dispose()
+                   If imgIcon IsNot Nothing Then imgIcon.Dispose()
                End Try
            Else
                e.DrawDefault = True
@@ -139,7 +142,7 @@ Public Class SwToolboxManager
        End Sub
 
        Protected Overridable Sub tvToolBox_GiveFeedback(ByVal sender As Object, ByVal e As System.Windows.Forms.GiveFeedbackEventArgs) Handles tvToolbox.GiveFeedback
-           e.UseDefaultCursors = True
+           e.UseDefaultCursors = False
            ' The No cursor shows where the current target refuses the drop, and UpArrow shows
            ' where it accepts.
            If e.Effect = DragDropEffects.None Then
@@ -315,6 +318,9 @@ Public Class SwToolboxManager
            grCursor.DrawString(Me.Text, fntFont, Brushes.White, 20, 2, fmtStringFormat)
 
            grCursor.Dispose()
+           fmtStringFormat.Dispose()
+           brshBack.Dispose()
+           fntFont.Dispose()
 
            Return bmpCursor
        End Function
