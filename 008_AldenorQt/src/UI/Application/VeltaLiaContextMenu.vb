@@ -106,7 +106,7 @@ Public Class VeltaLiaContextMenu
             If param.ReorderMenuItems.Count > 0 Then
                 ' The Reorder parent has no click handler; only its sub-items do. Each sub-item
                 ' carries its ReorderMenuItem so the handler gets the comparer.
-                Dim menuReorder As New ToolStripMenuItem("Reorder", Nothing)
+                Dim menuReorder As New ToolStripMenuItem(param.ReorderChildItemsMenuText, Nothing)
                 menuReorder.Tag = param.ReorderChildItemsMenuText
                 listMenuItems.Add(menuReorder)
                 For Each item As ReorderMenuItem In param.ReorderMenuItems
