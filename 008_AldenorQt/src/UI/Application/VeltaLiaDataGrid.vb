@@ -109,6 +109,8 @@ Public Class VeltaLiaDataGrid
                 e.Graphics.DrawString(v_DisplayName, e.CellStyle.Font, Brushes.Black, v_CellBounds, StringFormat.GenericTypographic)
                 ' Reset the transformation
                 e.Graphics.ResetTransform()
+                v_HorizontalAlignedMatrix.Dispose()
+                v_StringFormat.Dispose()
 
                 ' Suppresses the grid's default header drawing so the horizontal caption is not
                 ' painted over the rotated one.
