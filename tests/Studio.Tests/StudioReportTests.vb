@@ -69,6 +69,36 @@ Public Class StudioReportTests
     End Sub
 
     <Fact>
+    Public Sub PublishLatestVersion_KeepsTheNetworkSetupsUntilANewOneIsCopied()
+        Dim strFolder As String = VeltaLiaGlobals.Current.NetworkSystemConfigPath(True)
+        Directory.CreateDirectory(strFolder)
+        Dim strSource As String = Path.Combine(Path.GetTempPath(), "Publish51 " & Now.Ticks)
+        Directory.CreateDirectory(strSource)
+        Dim strPublished As String = strFolder & "Aldenor Studio Setup_v1.0.171.msi"
+        Try
+            File.WriteAllText(strPublished, "setup 171")
+            ' An older setup is not published, and the one on the network stays.
+            File.WriteAllText(Path.Combine(strSource, "Aldenor Studio Setup_v1.0.100.msi"), "setup 100")
+            Assert.Equal("No new setup programs exist", Aldenor.Qt.UI.Application.VeltaLiaFormApplicationUpdater.PublishLatestVersionToNetwork(Path.Combine(strSource, "Aldenor Studio Setup_v1.0.100.msi")))
+            Assert.False(File.Exists(strFolder & "Aldenor Studio Setup_v1.0.100.msi"))
+            Assert.Equal("setup 171", File.ReadAllText(strPublished))
+            ' A copy that fails leaves the network setup in place.
+            Assert.NotEqual("", Aldenor.Qt.UI.Application.VeltaLiaFormApplicationUpdater.PublishLatestVersionToNetwork(Path.Combine(strSource, "Aldenor Studio Setup_v1.0.172.msi")))
+            Assert.Equal("setup 171", File.ReadAllText(strPublished))
+            ' A newer setup replaces it.
+            File.WriteAllText(Path.Combine(strSource, "Aldenor Studio Setup_v1.0.172.msi"), "setup 172")
+            Assert.Equal("", Aldenor.Qt.UI.Application.VeltaLiaFormApplicationUpdater.PublishLatestVersionToNetwork(Path.Combine(strSource, "Aldenor Studio Setup_v1.0.172.msi")))
+            Assert.Equal("setup 172", File.ReadAllText(strFolder & "Aldenor Studio Setup_v1.0.172.msi"))
+            Assert.False(File.Exists(strPublished))
+        Finally
+            For Each strFile As String In {strPublished, strFolder & "Aldenor Studio Setup_v1.0.100.msi", strFolder & "Aldenor Studio Setup_v1.0.172.msi"}
+                File.Delete(strFile)
+            Next
+            Directory.Delete(strSource, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ServerConfiguration_CalculateFileSizeShowsTheProjectsSizes()
         Assert.Equal({"VeltaLiaFormServerFileSize"}, OnServerConfiguration("btnCalculateFileSize"))
     End Sub

@@ -162,20 +162,22 @@ Public Class VeltaLiaFormApplicationUpdater
     Public Shared Function PublishLatestVersionToNetwork(ByVal strLatestMsiFileFullPath As String) As String
         Dim strErrorMessage As String = String.Empty
         Dim objVersion As New System.Version(Aldenor.IO.SwFile.FileSpecVersionNumber(strLatestMsiFileFullPath, "_v"))
-        If strLatestMsiFileFullPath = String.Empty AndAlso objVersion.CompareTo(New Version("1.0.171")) <> 0 Then
+        If strLatestMsiFileFullPath = String.Empty OrElse objVersion.CompareTo(New Version("1.0.171")) < 0 Then
             strErrorMessage = "No new setup programs exist"
         Else
             Dim strNetworkFolder As String = VeltaLiaGlobals.Current.NetworkSystemConfigPath
             Dim strExistingMsiFiles As String() = Aldenor.IO.SwDirectory.DirectoryGetFiles(strNetworkFolder, "Aldenor Studio Setup*.msi")
-            If strExistingMsiFiles IsNot Nothing Then
-                For Each strFilename As String In strExistingMsiFiles
-                    Aldenor.IO.SwFile.FileDelete(strFilename, False)
-                Next
-            End If
             Dim strMsiFP As String = Aldenor.IO.SwFile.FileSpecWithTrailingSlash(strNetworkFolder) & Aldenor.IO.SwFile.FileSpecFileName(strLatestMsiFileFullPath)
             strErrorMessage = Aldenor.IO.SwFile.FileCopy(strLatestMsiFileFullPath, strMsiFP, True)
             If strErrorMessage <> String.Empty Then
                 Return strErrorMessage
+            End If
+            If strExistingMsiFiles IsNot Nothing Then
+                For Each strFilename As String In strExistingMsiFiles
+                    If Not String.Equals(System.IO.Path.GetFileName(strFilename), System.IO.Path.GetFileName(strMsiFP), StringComparison.OrdinalIgnoreCase) Then
+                        Aldenor.IO.SwFile.FileDelete(strFilename, False)
+                    End If
+                Next
             End If
         End If
         Return strErrorMessage
