@@ -103,7 +103,7 @@ Public Class VeltaLiaListView
         ' key.
         img = SmallImageList.Images(lvItem.ImageKey)
 
-        If img Is Nothing Then
+        If img Is Nothing AndAlso lvItem.ImageIndex >= 0 Then
             img = SmallImageList.Images(lvItem.ImageIndex)
         End If
 
