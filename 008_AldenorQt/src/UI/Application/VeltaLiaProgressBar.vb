@@ -82,6 +82,7 @@ Namespace UI.Application
                     sf.LineAlignment = StringAlignment.Center
 
                     e.Graphics.DrawString(Me.Text, Me.Font, Brushes.Black, rBase, sf)
+                    sf.Dispose()
                 End If
 
                 b.Dispose()
