@@ -130,10 +130,12 @@ Public Class VeltaLiaFormCustomerAccounts
             result = frmCustomerAccount.Initialize(intNumber, strCompanyName, mnuToolsAllowDeletes.Checked)
             If result <> String.Empty Then
                 frmCustomerAccount.Dispose()
+                Me.Cursor = Cursors.Default
 
             Else
                 Me.Cursor = Cursors.Default
                 frmCustomerAccount.ShowDialog()
+                frmCustomerAccount.Dispose()
                 ' Reloads after the dialog closes so its changes show, then reselects the account
                 ' that was opened.
                 result = Me.UpdateDataGridView(intNumber)
