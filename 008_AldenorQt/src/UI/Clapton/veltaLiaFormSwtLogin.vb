@@ -8,7 +8,7 @@ Partial Public Class VeltaLiaFormSwtLogin
 
     ''' <summary>
     ''' Shared, so these values outlive each dialog and prefill the next one opened in the same
-    ''' process.
+    ''' process. The password is not kept and stays empty.
     ''' </summary>
     Private Shared StoredEmail As String = String.Empty
     Private Shared StoredPassword As String = String.Empty
@@ -118,8 +118,8 @@ Partial Public Class VeltaLiaFormSwtLogin
 
         ' The passcode has no parameter and always comes back from the last entry.
         Me.txtPasscode.Text = StoredPasscode
-        ' ConfigureApp replaces LogIntoText, SupportEmailAddress and ForgotPasswordLink, so values
-        ' set on the properties before Initialize are lost.
+        ' ConfigureApp fills in LogIntoText, SupportEmailAddress and ForgotPasswordLink only where
+        ' no value was set on the properties before Initialize.
         ConfigureApp()
         Me.EnableDisableControls()
     End Sub
@@ -127,13 +127,13 @@ Partial Public Class VeltaLiaFormSwtLogin
     Private Sub ConfigureApp()
 
         If Not VeltaLiaGlobals.Current.IsUserManagementApp Then
-            ForgotPasswordLink = "http://services.vendor.example/HomePageForgotPassword.aspx"
-            SupportEmailAddress = "services@vendor.example"
-            LogIntoText = "Aldenor Technologies"
+            If String.IsNullOrEmpty(ForgotPasswordLink) Then ForgotPasswordLink = "http://services.vendor.example/HomePageForgotPassword.aspx"
+            If String.IsNullOrEmpty(SupportEmailAddress) Then SupportEmailAddress = "services@vendor.example"
+            If String.IsNullOrEmpty(LogIntoText) Then LogIntoText = "Aldenor Technologies"
         Else
-            ForgotPasswordLink = "http://www.attendance.example/ForgotPassword.aspx"
-            SupportEmailAddress = "techsupport@attendance.example"
-            LogIntoText = "Sign Me In/Out"
+            If String.IsNullOrEmpty(ForgotPasswordLink) Then ForgotPasswordLink = "http://www.attendance.example/ForgotPassword.aspx"
+            If String.IsNullOrEmpty(SupportEmailAddress) Then SupportEmailAddress = "techsupport@attendance.example"
+            If String.IsNullOrEmpty(LogIntoText) Then LogIntoText = "Sign Me In/Out"
         End If
 
         Me.Text = "Login to " & LogIntoText
@@ -166,9 +166,10 @@ Partial Public Class VeltaLiaFormSwtLogin
 
         btnOk.Enabled = boolEnableOk
 
-        ' Every keystroke updates the shared copies, including on Cancel.
+        ' Every keystroke updates the shared email and passcode copies, including on Cancel; the
+        ' password is not kept.
         StoredEmail = Me.txtEmail.Text.Trim
-        StoredPassword = txtPassword.Text
+        StoredPassword = String.Empty
         StoredPasscode = txtPasscode.Text.Trim
     End Sub
 
@@ -215,7 +216,7 @@ Partial Public Class VeltaLiaFormSwtLogin
     Private Sub lnkAldenor_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkAldenor.LinkClicked
         Try
             Process.Start("mailto:" & SupportEmailAddress)
-        Finally
+        Catch
             'Do nothing...
         End Try
 
@@ -224,7 +225,7 @@ Partial Public Class VeltaLiaFormSwtLogin
     Private Sub lnkForgotPassword_LinkClicked_1(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkForgotPassword.LinkClicked
         Try
             Process.Start(ForgotPasswordLink)
-        Finally
+        Catch
             'Do nothing...
         End Try
     End Sub
