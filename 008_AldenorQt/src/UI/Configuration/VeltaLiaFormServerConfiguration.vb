@@ -288,11 +288,12 @@ Public Class VeltaLiaFormServerConfiguration
         Dim verUpdateVersion As Version
 
         ' Only files named "Aldenor Studio Setup..." with an msi extension are accepted. Anything
-        ' else returns before the publish button state changes.
+        ' else disables the publish button and returns.
         If SwFile.FileSpecFileName(Me.fnbPublishUpdate.FileName).StartsWith("Aldenor Studio Setup") AndAlso SwFile.FileSpecFileExt(Me.fnbPublishUpdate.FileName) = "msi" Then
             ' This is a valid Aldenor Studio Setup File.
         Else
             VeltaLiaMessageBox.ShowError("This is not a valid Aldenor Studio Setup File.")
+            Me.btnPublishLatest.Enabled = False
             Return
         End If
         ' The version is read from the part of the name marked by "_v". New Version throws if that
