@@ -85,6 +85,7 @@ Public Class VeltaLiaFormServiceConfiguration
     Public Sub Initialize(ByVal images As ImageList)
 
         Me.StudioService = New VeltaLiaStudioService()
+        VeltaLiaMessageBox.ShowError(Me.StudioService.FolderListError)
         Me.lvFolders.SmallImageList = images
         Me.LoadFolderList()
         Me.LoadAccountInformation()
@@ -413,7 +414,11 @@ Public Class VeltaLiaFormServiceConfiguration
         ' The folder list is saved before the log-on update. A log-on failure does not undo that
         ' save.
         If Me.FolderListHasChanged Then
-            Me.StudioService.SaveFolderList()
+            errorMessage = Me.StudioService.SaveFolderList()
+            If errorMessage <> String.Empty Then
+                errorMessage = "Unable to save the folder list: " & errorMessage
+                GoTo CleanExit
+            End If
             Me.FolderListHasChanged = False
         End If
         If Me.UserAccountHasChanged Then

@@ -84,6 +84,8 @@ Public Class VeltaLiaStudioService
         End Set
     End Property
 
+    Public Property FolderListError() As String = String.Empty
+
     Public Sub New()
         InstallUtilPath = SwFile.WindowsDirectory & "\Microsoft.NET\Framework\v2.0.50727\InstallUtil"
         ServicePath = SwFile.ApplicationPathWithTrailingSlash & "Resources\Services\Folder Monitor\"
@@ -102,8 +104,9 @@ Public Class VeltaLiaStudioService
         End Try
 
         FolderList = New VeltaLiaStudioServiceFolderList
-        ' A missing folder list file leaves the list empty.
-        FolderList.LoadFromXmlFile()
+        ' A missing folder list file leaves the list empty. A file that does not load leaves its
+        ' error in FolderListError, and the list is then not saved over it.
+        FolderListError = FolderList.LoadFromXmlFile()
     End Sub
 
     Public Function StartService() As String
@@ -353,9 +356,10 @@ Public Class VeltaLiaStudioService
         Return strError
     End Function
 
-    Public Sub SaveFolderList()
-        FolderList.SaveToXmlFile()
-    End Sub
+    Public Function SaveFolderList() As String
+        If FolderListError <> String.Empty Then Return FolderListError
+        Return FolderList.SaveToXmlFile()
+    End Function
 
 End Class
 
