@@ -63,7 +63,7 @@ Partial Public Class VeltaLiaTabPageUtcImportNetwork
             strMessage = LoadNetworkFromTables()
 
             If strMessage <> String.Empty Then
-                MessageBox.Show(strMessage)
+                GoTo TheEnd
             End If
         Else
             strMessage = "That is not a valid file to import from"
@@ -88,6 +88,7 @@ TheEnd:
         Dim oStencilMasterList As VeltaLiaStencilMasterList = VeltaLiaStencilMasterList.GetStencilMasterList()
         Dim sMasterBus As VeltaLiaStencilMaster = oStencilMasterList.StencilMasterDictionary.Item("Bus")
         Dim dvBuses As New DataView(Me.dtBuses)
+        Dim dictBuses As New Dictionary(Of KeyValuePair(Of VeltaLiaDeviceNode, Integer), VeltaLiaBusNode)()
 
         Dim oDeviceList As New VeltaLiaDeviceList()
         Dim strNodeMessage As String
@@ -174,9 +175,13 @@ TheEnd:
                     qtBusNode.Name.Value = strBusName
                     qtBusNode.BusType.Value = eBusType
                     qtBusNode.NiagaraUncSwid.Value = strNiagaraUncSwid
+                    If qtBusNode.IsBacnetBus Then
+                        qtBusNode.CastToBacnetBus().BacnetNetworkNumber.Value = iBacnetNetworkNumber
+                    End If
 
                     ' Add it to its logical parent
                     qtDeviceNode.AddChildNode(qtBusNode, VeltaLiaNodeMovePosition.None, Nothing)
+                    dictBuses(New KeyValuePair(Of VeltaLiaDeviceNode, Integer)(qtDeviceNode, iLocalBusNumber)) = qtBusNode
                 End If
             Next
 
@@ -209,6 +214,7 @@ TheEnd:
             ' Find the parent bus
             Dim iBusLocalDeviceNumber As Integer = SwDataRow.GetIntegerValue(qtDeviceNode.DataRow, "ParentBusNumber", 0, 0)
             Dim qtBusNode As VeltaLiaBusNode = Nothing
+            dictBuses.TryGetValue(New KeyValuePair(Of VeltaLiaDeviceNode, Integer)(qtParentDeviceNode, iBusLocalDeviceNumber), qtBusNode)
 
             If qtBusNode Is Nothing Then
                 strMessage = "Cannot find referenced bus # " + CStr(iBusLocalDeviceNumber) + " for device '" + qtDeviceNode.Name.Value + "'"
@@ -241,7 +247,7 @@ TheEnd:
         End If
 
         ' The page's node must be a device container node, or CType throws.
-        Me.GenerateAutoOverviewForTree(CType(QtNode, VeltaLiaDeviceContainerNode), strVisioTemplateFileName, Nothing, VeltaLiaGlobals.Current.CurrentProject.ProjectName)
+        strMessage = Me.GenerateAutoOverviewForTree(CType(QtNode, VeltaLiaDeviceContainerNode), strVisioTemplateFileName, Nothing, VeltaLiaGlobals.Current.CurrentProject.ProjectName)
 
 TheEnd:
         If strMessage <> String.Empty Then
@@ -299,7 +305,7 @@ TheEnd:
             If qtDeviceNode.HasChildDevices Then
                 Me.pbStatus.Value += 1
                 Global.System.Windows.Forms.Application.DoEvents()
-                Me.GenerateAutoOverviewForMasterDevice(qtDeviceNode, visDoc, oAOP)
+                strMessage += Me.GenerateAutoOverviewForMasterDevice(qtDeviceNode, visDoc, oAOP)
             End If
         Next
 
@@ -357,7 +363,7 @@ TheEnd:
         For Each qtBusNode As VeltaLiaBusNode In master.GetChildBuses()
             For Each qtDeviceNode As VeltaLiaDeviceNode In qtBusNode.GetChildDevices()
                 If qtDeviceNode.HasChildDevices Then
-                    Me.GenerateAutoOverviewForMasterDevice(qtDeviceNode, visDoc, params)
+                    strMessage += Me.GenerateAutoOverviewForMasterDevice(qtDeviceNode, visDoc, params)
                 End If
             Next
         Next
