@@ -32,7 +32,7 @@ Public Class VeltaLiaFormFileScanner
             AutoScanVisioFileMode = mvarAutoScanVisioFileMode
         End Get
         Set(ByVal Value As Boolean)
-            mvarAutoScanVisioFileMode = False
+            mvarAutoScanVisioFileMode = Value
         End Set
     End Property
     Public Property IsRunning() As Boolean
@@ -95,6 +95,7 @@ Public Class VeltaLiaFormFileScanner
         Me.IsRunning = True
         Dim success As Boolean
         Dim mlOutput As SwMessageCollection = Me.ScanFiles()
+        success = Not (Me.Abort)
         Me.IsRunning = False
         SwForm.SetAlwaysOnTop(Me, False)
         Me.Close()
@@ -174,106 +175,112 @@ Public Class VeltaLiaFormFileScanner
 
         ' Count the total number of files for the progress bar
         Dim ScannedFileNumberTotal As Integer = 0
-        Dim FileCount As Integer = 0
-        For Each tn As VeltaLiaTreeNode In tnList
-            FileCount += tn.DataNode.GetFileList(True, "", "").Count
-        Next
+        Try
+            Dim FileCount As Integer = 0
+            For Each tn As VeltaLiaTreeNode In tnList
+                FileCount += tn.DataNode.GetFileList(True, "", "").Count
+            Next
 
-        Me.pbStatus.Value = 0
-        Me.pbStatus.Maximum = FileCount
-        Dim tStart As Date = Date.Now
-        Dim fileCountDownloaded As Integer = 0
-        Dim totalFileSizeDownloaded As Long = 0
-        For Each tn As VeltaLiaTreeNode In tnList
-            tn.DataNode.FileManager.SuspendRefresh()
+            Me.pbStatus.Value = 0
+            Me.pbStatus.Maximum = FileCount
+            Dim tStart As Date = Date.Now
+            Dim fileCountDownloaded As Integer = 0
+            Dim totalFileSizeDownloaded As Long = 0
+            For Each tn As VeltaLiaTreeNode In tnList
+                tn.DataNode.FileManager.SuspendRefresh()
+                Try
 
-            For Each qtFile As VeltaLiaFileNode In tn.DataNode.GetFileList(True, "", "")
-                Me.lblStatus.Text = "Scanning " & tn.GetPathByName(Me.TreeNode) & qtFile.Name.Value & "..."
-                ' The bar advances for every listed file before any skip or abort, so it stays in
-                ' step with FileCount. For example, nodes with 4, 0 and 2 files give a Maximum of
-                ' 6 whatever their types.
-                SwProgressBar.IncrementValue(Me.pbStatus)
+                    For Each qtFile As VeltaLiaFileNode In tn.DataNode.GetFileList(True, "", "")
+                        Me.lblStatus.Text = "Scanning " & tn.GetPathByName(Me.TreeNode) & qtFile.Name.Value & "..."
+                        ' The bar advances for every listed file before any skip or abort, so it stays in
+                        ' step with FileCount. For example, nodes with 4, 0 and 2 files give a Maximum of
+                        ' 6 whatever their types.
+                        SwProgressBar.IncrementValue(Me.pbStatus)
 
-                If Me.Abort Then
-                    mlOutput.AddMessage("Operation stopped by user", SwMessageType.Warning, 0, 0)
-                    ' This leaves only the file loop, so the current node's files are still saved
-                    ' and its refresh resumed. The outer loop stops at the check after that.
-                    Exit For
-                End If
+                        If Me.Abort Then
+                            mlOutput.AddMessage("Operation stopped by user", SwMessageType.Warning, 0, 0)
+                            ' This leaves only the file loop, so the current node's files are still saved
+                            ' and its refresh resumed. The outer loop stops at the check after that.
+                            Exit For
+                        End If
 
-                Dim strExt As String = SwFile.FileSpecFileExt(qtFile.Name.Value).ToLower
-                Select Case strExt
-                    Case "vsd"
-                        If Not (Me.chkVisioFiles.Checked) Then Continue For
-                        If Not (Me.chkForceRescan.Checked) Then
-                            ' If the drawing's type is already known, then skip it
-                            If Not (Me.chkVisioUpdateWptDeviceProperties.Checked) AndAlso _
-                               qtFile.GetFileType(Nothing) <> "Visio Drawing" Then
+                        Dim strExt As String = SwFile.FileSpecFileExt(qtFile.Name.Value).ToLower
+                        Select Case strExt
+                            Case "vsd"
+                                If Not (Me.chkVisioFiles.Checked) Then Continue For
+                                If Not (Me.chkForceRescan.Checked) Then
+                                    ' If the drawing's type is already known, then skip it
+                                    If Not (Me.chkVisioUpdateWptDeviceProperties.Checked) AndAlso _
+                                       qtFile.GetFileType(Nothing) <> "Visio Drawing" Then
+                                        Continue For
+                                    End If
+                                End If
+
+                            ' Other extensions are skipped here but were already counted in the progress
+                            ' bar.
+                            Case Else
                                 Continue For
+                        End Select
+
+                        ' Check if the File is already scanned (based on the timestamp):
+                        Dim boolScanFile As Boolean = False
+                        Dim dtLastScan As Date = qtFile.ExtendedProperties.GetParameterDate("TimeStampOfFileFromLastScan")
+                        If SwDate.IsEmptyDate(dtLastScan) Then
+                            boolScanFile = True
+                        Else
+                            Dim dtLastModified As Date = qtFile.GetFileLastModifiedDate()
+                            ' The stored stamp went through Date.ToString, which drops fractions of a
+                            ' second, so an exact equality test would never match.
+                            If Not (SwDate.IsEffectivelyEqual(dtLastModified, dtLastScan)) Then
+                                boolScanFile = True
                             End If
                         End If
 
-                    ' Other extensions are skipped here but were already counted in the progress
-                    ' bar.
-                    Case Else
-                        Continue For
-                End Select
+                        If Me.chkForceRescan.Checked Then
+                            boolScanFile = True
+                        End If
 
-                ' Check if the File is already scanned (based on the timestamp):
-                Dim boolScanFile As Boolean = False
-                Dim dtLastScan As Date = qtFile.ExtendedProperties.GetParameterDate("TimeStampOfFileFromLastScan")
-                If SwDate.IsEmptyDate(dtLastScan) Then
-                    boolScanFile = True
-                Else
-                    Dim dtLastModified As Date = qtFile.GetFileLastModifiedDate()
-                    ' The stored stamp went through Date.ToString, which drops fractions of a
-                    ' second, so an exact equality test would never match.
-                    If Not (SwDate.IsEffectivelyEqual(dtLastModified, dtLastScan)) Then
-                        boolScanFile = True
-                    End If
-                End If
+                        If boolScanFile Then
+                            Select Case strExt
+                                Case "vsd"
+                                    ' The download count is taken before ScanVisioFile, because
+                                    ' EnsureLatestVersion in there changes the sync status. The size is
+                                    ' counted even if that download then fails.
+                                    If qtFile.GetFileSynchStatus.Value = VeltaLiaFileSyncStatus.NeedsDownload OrElse _
+                                       qtFile.GetFileSynchStatus.Value = VeltaLiaFileSyncStatus.Shadowed Then
+                                        fileCountDownloaded += 1
+                                        totalFileSizeDownloaded += qtFile.GetFileSize
+                                    End If
+                                    '
+                                    Me.ScanVisioFile(swVisApp, tn, qtFile, mlOutput)
+                                    ScannedFileNumberTotal += 1
+                            End Select
+                        End If
+                    Next
 
-                If Me.chkForceRescan.Checked Then
-                    boolScanFile = True
-                End If
+                    ' This runs for every node, even after an abort, so the Suspend/Resume pair always
+                    ' stays balanced.
+                    tn.DataNode.FileManager.SaveFiles()
+                Finally
+                    tn.DataNode.FileManager.ResumeRefresh()
+                End Try
+                tn.DataNode.FileManager.RefreshList()
 
-                If boolScanFile Then
-                    Select Case strExt
-                        Case "vsd"
-                            ' The download count is taken before ScanVisioFile, because
-                            ' EnsureLatestVersion in there changes the sync status. The size is
-                            ' counted even if that download then fails.
-                            If qtFile.GetFileSynchStatus.Value = VeltaLiaFileSyncStatus.NeedsDownload OrElse _
-                               qtFile.GetFileSynchStatus.Value = VeltaLiaFileSyncStatus.Shadowed Then
-                                fileCountDownloaded += 1
-                                totalFileSizeDownloaded += qtFile.GetFileSize
-                            End If
-                            '
-                            Me.ScanVisioFile(swVisApp, tn, qtFile, mlOutput)
-                            ScannedFileNumberTotal += 1
-                    End Select
-                End If
+                If Me.Abort Then Exit For
             Next
 
-            ' This runs for every node, even after an abort, so the Suspend/Resume pair always
-            ' stays balanced.
-            tn.DataNode.FileManager.SaveFiles()
-            tn.DataNode.FileManager.ResumeRefresh()
-            tn.DataNode.FileManager.RefreshList()
+            Dim tEnd As Date = Date.Now
 
-            If Me.Abort Then Exit For
-        Next
+            ' Report data transfer stats
+            If VeltaLiaGlobals.Current.LogFileTransfers Then
+                Dim dt As VeltaLiaNetworkDataTransfer = VeltaLiaGlobals.Current.GetDataTransfer
+                ' The logged span covers the whole scan, not just the downloads.
+                dt.LogFileTransfer(VeltaLiaGlobals.Current.CurrentUser.UserId.Value, "FileDownload", tStart, tEnd, fileCountDownloaded, totalFileSizeDownloaded)
+            End If
 
-        Dim tEnd As Date = Date.Now
-
-        ' Report data transfer stats
-        If VeltaLiaGlobals.Current.LogFileTransfers Then
-            Dim dt As VeltaLiaNetworkDataTransfer = VeltaLiaGlobals.Current.GetDataTransfer
-            ' The logged span covers the whole scan, not just the downloads.
-            dt.LogFileTransfer(VeltaLiaGlobals.Current.CurrentUser.UserId.Value, "FileDownload", tStart, tEnd, fileCountDownloaded, totalFileSizeDownloaded)
-        End If
-
-        swVisApp.Quit()
+        Finally
+            swVisApp.Quit()
+        End Try
 
         Me.lblStatus.Text = String.Empty
 
@@ -383,6 +390,7 @@ Public Class VeltaLiaFormFileScanner
             ' comparison then matches until the file changes. The value is only written after the
             ' file was downloaded and opened, so failed files are retried next run.
             qtFile.ExtendedProperties.SetParameterValue("TimeStampOfFileFromLastScan", qtFile.GetFileLastModifiedDate.ToString)
+            visDoc.Close()
         End If
     End Sub
 End Class
