@@ -20,34 +20,37 @@ Partial Public Class VeltaLiaFormGetFileOpen
         Dim intAnswer As DialogResult
 
         formGetFile = New VeltaLiaFormGetFileOpen
-        formGetFile.Text = strDialogTitle
-        qtLastVersion = Nothing
+        Try
+            formGetFile.Text = strDialogTitle
+            qtLastVersion = Nothing
 
-        qtFileList = qtNode.FileManager.FindFilesByName(strFileNamePattern, False)
-        For Each qtFileNode In qtFileList
-            formGetFile.lbxFileName.Items.Add(qtFileNode)
+            qtFileList = qtNode.FileManager.FindFilesByName(strFileNamePattern, False)
+            For Each qtFileNode In qtFileList
+                formGetFile.lbxFileName.Items.Add(qtFileNode)
 
-            ' The match ignores case; if several files share the name, the last one listed wins.
-            If qtFileNode.Name.Value.ToLower() = strFileName.ToLower() Then qtLastVersion = qtFileNode
-        Next
+                ' The match ignores case; if several files share the name, the last one listed wins.
+                If qtFileNode.Name.Value.ToLower() = strFileName.ToLower() Then qtLastVersion = qtFileNode
+            Next
 
-        If Not (qtLastVersion Is Nothing) Then
-            formGetFile.lbxFileName.SelectedItem = qtLastVersion
-        Else
-            ' With no match, the first item in sorted order is preselected; an empty list leaves
-            ' Open disabled.
-            If formGetFile.lbxFileName.Items.Count > 0 Then formGetFile.lbxFileName.SelectedIndex = 0
-        End If
+            If Not (qtLastVersion Is Nothing) Then
+                formGetFile.lbxFileName.SelectedItem = qtLastVersion
+            Else
+                ' With no match, the first item in sorted order is preselected; an empty list leaves
+                ' Open disabled.
+                If formGetFile.lbxFileName.Items.Count > 0 Then formGetFile.lbxFileName.SelectedIndex = 0
+            End If
 
 
-        intAnswer = formGetFile.ShowDialog
-        If intAnswer = Global.System.Windows.Forms.DialogResult.Cancel Then
-        Else
-            result = CType(formGetFile.lbxFileName.SelectedItem, Aldenor.Qt.Node.Files.VeltaLiaFileNode)
-            If boolEnsureLatest Then result.EnsureLatestVersion("", False, Nothing, True)
-        End If
+            intAnswer = formGetFile.ShowDialog
+            If intAnswer = Global.System.Windows.Forms.DialogResult.Cancel Then
+            Else
+                result = CType(formGetFile.lbxFileName.SelectedItem, Aldenor.Qt.Node.Files.VeltaLiaFileNode)
+                If boolEnsureLatest Then result.EnsureLatestVersion("", False, Nothing, True)
+            End If
 
-        formGetFile.Dispose()
+        Finally
+            formGetFile.Dispose()
+        End Try
 
         Return result
 
