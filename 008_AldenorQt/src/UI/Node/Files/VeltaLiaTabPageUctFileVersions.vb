@@ -47,6 +47,7 @@ Namespace UI.Node.Files
 
             strError = ""
             qtVersions = Me.QtNode.GetVersionHistory(strError)
+            If strError <> String.Empty Then Return strError
             ' Clear before refilling so that reloading the page does not duplicate rows.
             Me.lvVersions.Items.Clear()
             For Each qtVersion In qtVersions
