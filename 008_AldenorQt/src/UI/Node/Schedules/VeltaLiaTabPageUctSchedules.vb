@@ -58,6 +58,15 @@ Public Class VeltaLiaTabPageUctSchedules
         End Set
     End Property
 
+    Private Sub Page_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed
+        If PropertySheet IsNot Nothing Then
+            RemoveHandler Me.PropertySheet.DeleteRows, AddressOf PropertySheet_DeleteRows
+            RemoveHandler Me.PropertySheet.InsertRow, AddressOf PropertySheet_InsertRow
+            PropertySheet.Dispose()
+            PropertySheet = Nothing
+        End If
+    End Sub
+
     Private Sub btnEditSchedules_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEditSchedules.Click
         ShowPropertySheet()
     End Sub
@@ -161,7 +170,7 @@ Public Class VeltaLiaTabPageUctSchedules
 
     Private Sub cbxImportFromDevice_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbxImportFromDevice.SelectedIndexChanged
         ' The import button starts disabled and becomes available once a device is picked.
-        btnImportSchedules.Enabled = True
+        btnImportSchedules.Enabled = (cbxImportFromDevice.SelectedIndex <> -1)
     End Sub
 
     Private Sub btnImportSchedules_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnImportSchedules.Click
@@ -170,7 +179,10 @@ Public Class VeltaLiaTabPageUctSchedules
 
         ' SelectedItem is Nothing when no device is chosen.
         Dim gcmDevice As VeltaLiaGcmDeviceNode = CType(cbxImportFromDevice.SelectedItem, VeltaLiaGcmDeviceNode)
-        If gcmDevice Is Nothing Then Exit Sub
+        If gcmDevice Is Nothing Then
+            SwForm.HourglassOff(VeltaLiaGlobals.Current.StudioForm)
+            Exit Sub
+        End If
         ' The first call collects the error text; later calls pass String.Empty because the
         ' manager is already known to exist.
         If gcmDevice.BlockManager(errorMsg) Is Nothing Then GoTo ImportError
@@ -223,15 +235,16 @@ ImportError:
         ' Each sample device is loaded in turn, and the first one that fails stops the test with
         ' its message in errorMsg.
         Dim unc As VeltaLiaNiagaraDeviceNode = LoadUnc("UNC06", "config-Template.xml", errorMsg)
-        If unc Is Nothing Then GoTo ConvertError
+        If unc Is Nothing OrElse errorMsg <> String.Empty Then GoTo ConvertError
 
         Dim gcm As VeltaLiaGcmDeviceNode = LoadGcm("LNC06", errorMsg)
-        If gcm Is Nothing Then GoTo ConvertError
+        If gcm Is Nothing OrElse errorMsg <> String.Empty Then GoTo ConvertError
 
         Dim cxGcm As VeltaLiaCxGcmDeviceContainerNode = LoadCxGcmDeviceContainer("Devices Cx LNC06", errorMsg)
         If cxGcm Is Nothing Then GoTo ConvertError
 
         VeltaLiaMessageBox.ShowMessage("Done")
+        Exit Sub
 
 ConvertError:
         VeltaLiaMessageBox.ShowError(errorMsg)
