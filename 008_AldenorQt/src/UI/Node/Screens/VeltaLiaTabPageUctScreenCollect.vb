@@ -133,6 +133,7 @@ Public Class VeltaLiaTabPageUctScreenCollect
         ' A missing or unreadable image still gives a page with the name and Swid.
         If Not Image Is Nothing Then
             e.Graphics.DrawImage(Image, 10, 70)
+            Image.Dispose()
         End If
 
         f.Dispose()
