@@ -136,7 +136,7 @@ Partial Class VeltaLiaFormPropertySheet
         'mnuEditPaste
         '
         Me.mnuEditPaste.Name = "mnuEditPaste"
-        Me.mnuEditPaste.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.P), System.Windows.Forms.Keys)
+        Me.mnuEditPaste.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.V), System.Windows.Forms.Keys)
         Me.mnuEditPaste.Size = New System.Drawing.Size(150, 22)
         Me.mnuEditPaste.Text = "&Paste"
         '
