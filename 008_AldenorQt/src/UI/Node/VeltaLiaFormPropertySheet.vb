@@ -82,7 +82,9 @@ Partial Public Class VeltaLiaFormPropertySheet
         ' SelectedReport is set directly, without going through the combo's selection.
         Me.cbxReport.Enabled = False
         Me.PopulateReportList()
-        Me.SelectedReport = Me.ReportList.FindByName(strReportName)
+        If Not Me.ReportList Is Nothing Then
+            Me.SelectedReport = Me.ReportList.FindByName(strReportName)
+        End If
 
         If boolFreezeShowChildren Then
             Me.chkShowChildDevices.Checked = True
