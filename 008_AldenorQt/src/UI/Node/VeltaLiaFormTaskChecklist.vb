@@ -33,6 +33,7 @@ Public Class VeltaLiaFormTaskChecklist
     Private mvarTaskSet As VeltaLiaTaskSet
     Private mvarStaticColumnCount As Integer = 3
     Private mbrushHighlight As Brush
+    Private mvarTaskContextMenu As ContextMenuStrip
 
 #End Region
 
@@ -96,8 +97,10 @@ Public Class VeltaLiaFormTaskChecklist
         ' Taking events for when the project is closing so that this form can be closed.
         ' This is important because if we allow the form to be open while the project
         ' is closing, we risk editing nodes after disposal.
+        RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosing, AddressOf StudioForm_ProjectClosing
         AddHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosing, AddressOf StudioForm_ProjectClosing
 
+        RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosed, AddressOf StudioForm_ProjectClosed
         AddHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosed, AddressOf StudioForm_ProjectClosed
 
 
@@ -271,10 +274,10 @@ Public Class VeltaLiaFormTaskChecklist
             ItemTable.Columns.Add(strColumnName, GetType(Boolean))
         Next
 
-        ' CellTasks holds the task shown in each grid cell. The first index is the grid row; the
-        ' second is the task's position in Checklist, which is the grid column index minus
-        ' StaticColumnCount. It has a slot for every listed item, so when items are excluded the
-        ' trailing rows stay empty.
+        ' CellTasks holds the task shown in each grid cell. The first index is the row's position
+        ' in ItemTable, which stays the same when the grid is sorted; the second is the task's
+        ' position in Checklist, which is the grid column index minus StaticColumnCount. It has
+        ' a slot for every listed item, so when items are excluded the trailing rows stay empty.
         ReDim CellTasks(0 To listTreeNodes.Count - 1, 0 To Checklist.Count - 1)
 
         ItemTable.Rows.Clear()
@@ -487,6 +490,9 @@ Public Class VeltaLiaFormTaskChecklist
 
     Private Sub VeltaLiaFormTaskChecklist_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         mbrushHighlight.Dispose()
+        If Not mvarTaskContextMenu Is Nothing Then mvarTaskContextMenu.Dispose()
+        RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosing, AddressOf StudioForm_ProjectClosing
+        RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosed, AddressOf StudioForm_ProjectClosed
     End Sub
 
     Private Sub chkShowChildren_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkShowChildren.CheckedChanged
@@ -557,7 +563,9 @@ Public Class VeltaLiaFormTaskChecklist
                     Dim tlResults As VeltaLiaTreeNodeList = GetTreeNodeList()
                     For Each tnNext As VeltaLiaTreeNode In tlResults
                         Dim qnNext As VeltaLiaGraphNode = tnNext.DataNode
-                        Dim tsk As VeltaLiaTaskNode = qnNext.TaskManager.CreateTask(txtNewTask.Text, True)
+                        If qnNext.TaskManager.FindTaskByName(txtNewTask.Text, False) Is Nothing Then
+                            Dim tsk As VeltaLiaTaskNode = qnNext.TaskManager.CreateTask(txtNewTask.Text, True)
+                        End If
                     Next
                     txtNewTask.Clear()
                     LoadChecklist()
@@ -611,10 +619,11 @@ Public Class VeltaLiaFormTaskChecklist
 
                 ' Draw the forground of the cell, then override it with additional text
                 e.Paint(e.ClipBounds, DataGridViewPaintParts.Border)
-                Dim sfString As New StringFormat(StringFormatFlags.NoWrap)
-                sfString.Alignment = StringAlignment.Near
-                sfString.LineAlignment = StringAlignment.Center
-                e.Graphics.DrawString(e.FormattedValue.ToString, e.CellStyle.Font, Brushes.Black, rectCell, sfString)
+                Using sfString As New StringFormat(StringFormatFlags.NoWrap)
+                    sfString.Alignment = StringAlignment.Near
+                    sfString.LineAlignment = StringAlignment.Center
+                    e.Graphics.DrawString(e.FormattedValue.ToString, e.CellStyle.Font, Brushes.Black, rectCell, sfString)
+                End Using
 
                 e.Handled = True
                 cdgv.ReadOnly = True
@@ -860,7 +869,9 @@ Public Class VeltaLiaFormTaskChecklist
                 cell.Selected = True
             End If
 
+            If Not mvarTaskContextMenu Is Nothing Then mvarTaskContextMenu.Dispose()
             Dim cmsMenu As New ContextMenuStrip
+            mvarTaskContextMenu = cmsMenu
             Dim evt As New EventHandler(AddressOf TaskContextMenu_OnClick)
 
             ' Create menu items for actions that are possible to execute on the cells.
@@ -1149,13 +1160,20 @@ Public Class VeltaLiaFormTaskChecklist
 
     ''' <summary>
     ''' intColumnIndex must be a task column, at or beyond StaticColumnCount, or the array index
-    ''' goes negative. intRowIndex must be a grid row in the order rows were added to ItemTable.
+    ''' goes negative. intRowIndex is a grid row, in the grid's current sort order.
     ''' Returns Nothing for a cell whose item has no such task.
     ''' </summary>
     Public Function GetTaskForDataGridViewCell(ByVal intRowIndex As Int32, ByVal intColumnIndex As Int32) As VeltaLiaTaskNode
         Dim tsk As VeltaLiaTaskNode = Nothing
-        tsk = CellTasks(intRowIndex, intColumnIndex - StaticColumnCount)
+        tsk = CellTasks(GetItemTableRowIndex(intRowIndex), intColumnIndex - StaticColumnCount)
         Return tsk
+    End Function
+
+    ''' <summary>
+    ''' The position in ItemTable, and so in CellTasks, of the row bound to this grid row.
+    ''' </summary>
+    Private Function GetItemTableRowIndex(ByVal intRowIndex As Int32) As Int32
+        Return ItemTable.Rows.IndexOf(CType(dgvChecklist.Rows(intRowIndex).DataBoundItem, DataRowView).Row)
     End Function
 
     Private CellTasks(,) As VeltaLiaTaskNode
@@ -1168,7 +1186,7 @@ Public Class VeltaLiaFormTaskChecklist
             ' different item and task pair, so no task is added twice.
             If cell.ColumnIndex >= StaticColumnCount Then
                 iColumn = cell.ColumnIndex - StaticColumnCount
-                Dim tsk As VeltaLiaTaskNode = CellTasks(cell.RowIndex, iColumn)
+                Dim tsk As VeltaLiaTaskNode = CellTasks(GetItemTableRowIndex(cell.RowIndex), iColumn)
                 If Not tsk Is Nothing Then
                     listOut.Add(tsk)
                 End If
