@@ -40,6 +40,11 @@ Public Class VeltaLiaFormTaskChecklistReports
 
    End Sub
 
+   Private Sub VeltaLiaFormTaskChecklistReports_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+      RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosing, AddressOf StudioForm_ProjectClosing
+      RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosed, AddressOf StudioForm_ProjectClosed
+   End Sub
+
 #End Region
 
 #Region "Control Events"
@@ -86,15 +91,19 @@ Public Class VeltaLiaFormTaskChecklistReports
 
       ' The three options share grpReportType, so exactly one is checked; the list report is the
       ' default.
-      If Me.optReportTypeList.Checked Then
-         strError = RunTasksReport()
-      ElseIf Me.optReportTypeStatistics.Checked Then
-         strError = RunStatisticsReport()
-      ElseIf Me.optReportTypeChecklist.Checked Then
-         strError = RunChecklistReport()
-      End If
-
-      Aldenor.Windows.Forms.SwForm.HourglassOff(Me)
+      Try
+         If Me.optReportTypeList.Checked Then
+            strError = RunTasksReport()
+         ElseIf Me.optReportTypeStatistics.Checked Then
+            strError = RunStatisticsReport()
+         ElseIf Me.optReportTypeChecklist.Checked Then
+            strError = RunChecklistReport()
+         End If
+      Catch ex As Exception
+         strError = ex.Message
+      Finally
+         Aldenor.Windows.Forms.SwForm.HourglassOff(Me)
+      End Try
 
       ' Displays an error message (if there was one).
       If strError <> String.Empty Then
@@ -148,14 +157,14 @@ Public Class VeltaLiaFormTaskChecklistReports
 
       ' Sets the Progress bar values.
       Me.pbStatus.Value = 0
-      Me.pbStatus.Maximum = Me.ChecklistForm.GetCellTasksNodeCount()
+      Me.pbStatus.Maximum = dgv.Rows.Count
 
       ' Sets the starting row.
       intRowCount = 1
 
       ' Runs over every grid row and every task column, writing one output row per cell that holds
       ' a task; cells without a task add no row.
-      For intRowGrid As Integer = 0 To Me.ChecklistForm.GetCellTasksNodeCount
+      For intRowGrid As Integer = 0 To dgv.Rows.Count - 1
          ' Increments the Progress Bar value.
          Aldenor.Windows.Forms.SwProgressBar.IncrementValue(Me.pbStatus)
 
@@ -375,7 +384,7 @@ Public Class VeltaLiaFormTaskChecklistReports
       ' Takes the Data given in the Grid and put it into the Excel File.
 
       ' First set the Headings
-      For intI As Integer = 0 To dgv.Columns.Count - 1
+      For intI As Integer = 0 To lstVisibleColumns.Count - 1
          Aldenor.Office.SwExcel.Cell.SetCellValue(xlSheet, 1, intI + 1, lstVisibleColumns(intI).HeaderText)
       Next intI
 
@@ -464,7 +473,7 @@ Public Class VeltaLiaFormTaskChecklistReports
 
                      ' An empty date falls back to the empty box, the same as the plain checkbox
                      ' option.
-                     If Aldenor.Types.SwDate.IsEmptyDate(tsk.CompletionDate.Value) Then
+                     If Aldenor.Types.SwDate.IsEmptyDate(tsk.DueDate.Value) Then
                         ' There is no defined Due Date, so we put an open checkmark.
                         Aldenor.Office.SwExcel.Cell.SetCellValue(xlSheet, intR + 2, intC, Chr(168)) ' Empty CheckBox
                         SetFontWingdings(xlSheet, intR + 2, intC, 12)
@@ -474,7 +483,7 @@ Public Class VeltaLiaFormTaskChecklistReports
 
                         rngDueDate = Aldenor.Office.SwExcel.Cell.GetCellAsRange(xlSheet, intR + 2, intC)
 
-                        Aldenor.Office.SwExcel.Cell.SetCellValue(xlSheet, intR + 2, intC, Aldenor.Types.SwDate.Format(tsk.CompletionDate.Value, "mm/dd/yyyy"))
+                        Aldenor.Office.SwExcel.Cell.SetCellValue(xlSheet, intR + 2, intC, Aldenor.Types.SwDate.Format(tsk.DueDate.Value, "mm/dd/yyyy"))
 
                         ' Applied after the value is written, and shows a date such as 3/7/24.
                         rngDueDate.NumberFormat = "m/d/yy;@"
