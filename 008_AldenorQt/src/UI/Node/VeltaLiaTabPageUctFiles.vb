@@ -520,6 +520,7 @@ LoadFilesExit:
         Me.CloseFileWatcher()
         ' Without this handler a file list refresh while the tab is hidden would reload the list.
         RemoveHandler Me.QtNode.FileManager.FileListRefreshed, AddressOf Me.FileListRefreshed
+        RemoveHandler Me.QtNode.Name.ValueChanged, AddressOf Me.QtNode_NameChanged
     End Sub
 
 #End Region
@@ -628,11 +629,15 @@ LoadFilesExit:
             RemoveHandler Me.FileWatcher.Deleted, AddressOf Me.FileWatcher_EventHandler
             RemoveHandler Me.FileWatcher.Renamed, AddressOf Me.FileWatcher_EventHandlerRenamed
             Me.FileWatcher.EnableRaisingEvents = False
+            Me.FileWatcher.Dispose()
             Me.FileWatcher = Nothing
         End If
         If Me.mvarFswTimer IsNot Nothing Then
             Me.mvarFswTimer.Enabled = False
             Me.mvarFswTimer.Stop()
+            RemoveHandler Me.mvarFswTimer.Tick, AddressOf Me.FswTimer_Tick
+            Me.mvarFswTimer.Dispose()
+            Me.mvarFswTimer = Nothing
         End If
     End Sub
 
@@ -998,6 +1003,10 @@ LoadFilesExit:
                     GoTo OpenFileExit
                 End If
                 Dim qtPrometheusSystem As Prometheus.VeltaLiaPrometheusSystemCatalogItem = qtPsc.FindPrometheusSystem(qtFile, strError)
+                If qtPrometheusSystem Is Nothing Then
+                    If strError = String.Empty Then strError = "Unable to start Prometheus: No matching Prometheus System found"
+                    GoTo OpenFileExit
+                End If
 
                 ' Prepare and Open Prometheus Scenario Form
                 SwForm.HourglassOn(VeltaLiaGlobals.Current.StudioForm)
@@ -1017,6 +1026,7 @@ LoadFilesExit:
 
         Exit Sub
 OpenFileExit:
+        SwForm.HourglassOff(VeltaLiaGlobals.Current.StudioForm)
         If strError <> String.Empty Then Application.VeltaLiaMessageBox.ShowError(strError)
 
     End Sub
@@ -1239,6 +1249,7 @@ OpenFileExit:
             ' and returns.
             If frmProgress.Abort Then Exit For
             If strError <> String.Empty Then
+                frmProgress.Close()
                 SwForm.HourglassOff(Me.ParentForm)
                 Application.VeltaLiaMessageBox.ShowError(strError)
                 Exit Sub
@@ -1446,7 +1457,8 @@ OpenFileExit:
     Public Function PerformCut() As String Implements Aldenor.Qt.UI.Application.IVeltaLiaMenuContext.PerformCut
         ' must return empty string on success or error string on failure
         ' to place the commanded data object on the clipboard, or error
-        PerformCopy()
+        Dim strError As String = PerformCopy()
+        If strError <> String.Empty Then Return strError
         ' PerformCopy leaves the action at Copy, so Cut is set after it.
         Application.VeltaLiaClipboard.Action = Application.VeltaLiaClipboardAction.Cut
         Return String.Empty
