@@ -168,9 +168,14 @@ Public Class VeltaLiaTabPageUctPasswordManager
 
     Private Function ValidateNew() As Boolean
         If (txtUsername.Text <> String.Empty AndAlso txtPassword.Text <> String.Empty) Then
-            ' The duplicate check uses the list fetched with False, the same flag used when
-            ' deleted entries are hidden.
-            Dim pList As VeltaLiaPasswordList = QtNode.PasswordManager.GetPasswordList(False, String.Empty)
+            ' The duplicate check uses the list fetched with True, so deleted entries are
+            ' included as well.
+            Dim err As String = String.Empty
+            Dim pList As VeltaLiaPasswordList = QtNode.PasswordManager.GetPasswordList(True, err)
+            If err <> String.Empty Then
+                VeltaLiaMessageBox.ShowMessage("Unable to load password list: " & err)
+                Return False
+            End If
             If pList.FindByUserName(txtUsername.Text) IsNot Nothing Then
                 'Found duplicate user name
                 VeltaLiaMessageBox.ShowMessage("Unable to create User Name. The User Name is already in use.")
