@@ -242,6 +242,7 @@ Namespace UI.PropertyTabs
                         RemoveHandler .ValueChanged, AddressOf Name_ValuedChanged
                     End With
                 End If
+                RemoveHandler Me.mvarCurrentNode.NodeDeleted, AddressOf Node_Deleted
 
                 If Not Me.CurrentTreeNode Is Nothing AndAlso Me.CurrentTreeNode.TreeView Is Nothing = False Then
                     ' The old tree node's highlight is hidden once the tree loses focus; the new
@@ -400,7 +401,8 @@ Namespace UI.PropertyTabs
 
         ''' <summary>
         ''' Asks about saving only when the page is dirty and ConfirmSave is True. Cancel is offered
-        ''' only when boolAllowCancel is set. Without it, only a non-empty save error returns False.
+        ''' only when boolAllowCancel is set. Without it, only a failed validation or a non-empty save
+        ''' error returns False.
         ''' </summary>
         Protected Function ValidateAndSaveActivePage(ByVal propertyTab As VeltaLiaPropertyTabPage, ByVal boolAllowCancel As Boolean, ByRef strError As String) As Boolean
             Dim dlgr As DialogResult
@@ -415,13 +417,15 @@ Namespace UI.PropertyTabs
                     If dlgr = System.Windows.Forms.DialogResult.Cancel Then
                         Return False
                     End If
-                    If dlgr = System.Windows.Forms.DialogResult.Yes Then
-                        If propertyTab.ValidatePage() Then
-                            strError = propertyTab.SavePageToNode()
-                            If strError <> String.Empty Then
-                                Return False
-                            End If
+                End If
+                If dlgr = System.Windows.Forms.DialogResult.Yes Then
+                    If propertyTab.ValidatePage() Then
+                        strError = propertyTab.SavePageToNode()
+                        If strError <> String.Empty Then
+                            Return False
                         End If
+                    Else
+                        Return False
                     End If
                 End If
             End If
@@ -499,6 +503,7 @@ Namespace UI.PropertyTabs
 
         Public Function SetActiveTabPage(ByVal tp As TabPage) As Boolean
             mvarCurrentTabControl.SelectedTab = tp
+            Return mvarCurrentTabControl.SelectedTab Is tp
         End Function
 
         Public Function SetActiveTabPage(ByVal strTabPageName As String) As Boolean
