@@ -21,6 +21,8 @@ Namespace UI.PropertyTabs
         ''' </summary>
         Private mvarEditors As New List(Of VeltaLiaDxEditor)
 
+        Private mvarFonts As New List(Of Font)
+
         Private mvarSubTabControl As VeltaLiaTabControl
 
         Private mvarErrorMessage As Label
@@ -132,7 +134,8 @@ Namespace UI.PropertyTabs
 
             ' Nothing is saved unless every dirty editor validates.
             If ValidatePage() Then
-                SavePageToNode()
+                Dim strSaveResult As String = SavePageToNode()
+                If strSaveResult <> String.Empty Then Application.VeltaLiaMessageBox.ShowError(strSaveResult)
             End If
 
         End Sub
@@ -191,6 +194,10 @@ Namespace UI.PropertyTabs
                     tpPage.Dispose()
                 Next
                 mvarSubTabControl.TabPages.Clear()
+                For Each fntOld As Font In mvarFonts
+                    fntOld.Dispose()
+                Next
+                mvarFonts.Clear()
 
                 ' Editors are read-only only for a graph node whose project is read-only.
                 bolReadOnly = False
@@ -240,7 +247,10 @@ Namespace UI.PropertyTabs
                         If plProperty.PropertyDefintion.GroupHeading <> String.Empty Then
                             ' One bold font is shared by all headings on this tab, and it is
                             ' created only when a heading exists.
-                            If fntFont Is Nothing Then fntFont = New Font(tlPanel.Font, FontStyle.Bold)
+                            If fntFont Is Nothing Then
+                                fntFont = New Font(tlPanel.Font, FontStyle.Bold)
+                                mvarFonts.Add(fntFont)
+                            End If
                             lblLabel = New Label
                             lblLabel.Text = plProperty.PropertyDefintion.GroupHeading
                             lblLabel.Font = fntFont
