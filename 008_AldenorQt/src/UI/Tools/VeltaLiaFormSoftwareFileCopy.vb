@@ -178,6 +178,10 @@ Public Class VeltaLiaFormSoftwareFileCopy
   Private Sub frmSoftwareFileImport_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
     SwForm.SaveFormSizeToIniFile(Me, VeltaLiaGlobals.Current.IniFile)
   End Sub
+  Private Sub frmSoftwareFileImport_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+    RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosing, AddressOf StudioForm_ProjectClosing
+    RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosed, AddressOf StudioForm_ProjectClosed
+  End Sub
 
 #Region "Software Files Listview Drag n Drop"
   Private Sub spcTop_SplitterMoved(ByVal sender As Object, ByVal e As System.Windows.Forms.SplitterEventArgs) Handles spcTop.SplitterMoved
@@ -225,7 +229,10 @@ Public Class VeltaLiaFormSoftwareFileCopy
     lvc = lvSourceFiles.Columns.Add("File Name", 110, System.Windows.Forms.HorizontalAlignment.Left)
     lvc = lvSourceFiles.Columns.Add("Path", 200)
 
-    If SourceRootTreeNode Is Nothing Then Return
+    If SourceRootTreeNode Is Nothing Then
+      lvSourceFiles.EndUpdate()
+      Return
+    End If
 
     PopulateSourceFilesListView(SourceRootTreeNode)
 
@@ -288,6 +295,7 @@ Public Class VeltaLiaFormSoftwareFileCopy
 
     lvDestinationDevices.BeginUpdate()
     lvDestinationDevices.Clear()
+    HiddenDestinationDevices.Clear()
     lvDestinationDevices.Columns.Clear()
     lvc = lvDestinationDevices.Columns.Add("Device Name", 110, HorizontalAlignment.Left)
     lvc = lvDestinationDevices.Columns.Add("Device Type", 130)
@@ -585,7 +593,7 @@ Public Class VeltaLiaFormSoftwareFileCopy
   End Sub
   ''' <summary>
   ''' Returns an empty string on success or the error text. When overwrite is off and the device
-  ''' already has a file of that name, the copy is skipped with a message and the method goes on.
+  ''' already has a file of that name, the copy is skipped with a message and nothing is removed.
   ''' </summary>
   Private Function MoveSoftwareFileToDevice(ByVal dev As VeltaLiaDeviceNode, ByVal file As VeltaLiaFileNode, ByVal strSoftwareFileType As String, ByVal ml As SwMessageCollection) As String
     Dim strError As String = String.Empty
@@ -593,6 +601,7 @@ Public Class VeltaLiaFormSoftwareFileCopy
     If chkActionCopyFileToDevice.Checked Then
       If chkActionOverwriteExistingFiles.Checked = False AndAlso dev.FileManager.FindFileByName(file.GetFileName(), False) IsNot Nothing Then
         ml.AddMessage("File '" + file.GetFileName + "' was not copied: it already exists and Overwrite Existing Files was not checked", 2, 1, 0)
+        Return String.Empty
       Else
         'update file's version before adding to device
         If file.EnsureLatestVersion(strError, False, Nothing, True) = False Then Return strError
@@ -602,8 +611,8 @@ Public Class VeltaLiaFormSoftwareFileCopy
       End If
     End If
 
-    ' This removal depends only on its own check box, so it also runs when the copy above was
-    ' skipped because the file already existed.
+    ' This removal depends on its own check box. A copy skipped above because the file already
+    ' existed returns before it, so the file is kept.
     If chkActionRemoveFileFromFolder.Checked Then
       strError = file.Delete()
       If strError <> String.Empty Then Return strError
