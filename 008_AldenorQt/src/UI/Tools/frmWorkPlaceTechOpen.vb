@@ -154,6 +154,8 @@ Public Class frmWorkPlaceTechOpen
         dlgForm.Initialize(Me.SourceRootTreeNode)
         dlgForm.AutoScanVisioFiles()
 
+        Me.chkRecursive.Checked = boolRecursive
+
         Me.PopulateApplicationFilesListView(Me.TreeType)
 
         ' This replaces the default all-checked state. Matching is by name, ignoring case, so
@@ -243,7 +245,7 @@ Public Class frmWorkPlaceTechOpen
                 System.Diagnostics.Debugger.Break()
         End Select
 
-        Me.lvApplicationFiles.AutoResizeColumn(2, ColumnHeaderAutoResizeStyle.HeaderSize Or ColumnHeaderAutoResizeStyle.ColumnContent)
+        Me.lvApplicationFiles.AutoResizeColumn(2, ColumnHeaderAutoResizeStyle.ColumnContent)
         Me.lvApplicationFiles.SortByColumn(0)
         Me.lvApplicationFiles.EndUpdate()
         ' Every repopulation checks all items, so toggling chkRecursive discards the user's checks
@@ -482,7 +484,7 @@ Public Class frmWorkPlaceTechOpen
         ' The process started for the .wtp file is expected to exit within 30 seconds. After that,
         ' the first process named VISIO is the one tracked. If the launcher is still running after
         ' 30 seconds, or no VISIO process exists, the launch is treated as failed.
-        If pThisProcess.WaitForExit(30000) Then
+        If pThisProcess Is Nothing OrElse pThisProcess.WaitForExit(30000) Then
             pThisProcess = Nothing
             pProcesses = Process.GetProcessesByName("VISIO")
             If pProcesses.Length > 0 Then
@@ -540,6 +542,7 @@ CleanUpAndExit:
         If strError <> String.Empty Then GoTo ShowResult
 
 ShowResult:
+        SwForm.HourglassOff(Me)
         If strError = String.Empty Then
             Aldenor.Qt.UI.Application.VeltaLiaMessageBox.ShowMessage("The WorkPlace Tech Project was created in '" & strWtpFolder & "'")
         Else
