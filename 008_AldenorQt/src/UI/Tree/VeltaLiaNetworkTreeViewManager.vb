@@ -23,8 +23,11 @@ Public Class VeltaLiaNetworkTreeViewManager
         Dim strMessage As String = MyBase.RemoveNodeFromTree(tnRemoved)
 
         For Each tnNode As VeltaLiaTreeNode In tnRemoved.Nodes
-            strMessage = Me.RemoveNodeFromTree(tnNode)
-            If strMessage <> String.Empty Then Exit For
+            Dim strChildMessage As String = Me.RemoveNodeFromTree(tnNode)
+            If strChildMessage <> String.Empty Then
+                strMessage = strChildMessage
+                Exit For
+            End If
         Next
         Return strMessage
     End Function
