@@ -394,10 +394,22 @@ Namespace UI.Tree
                 ElseIf VeltaLiaClipboard.Action = VeltaLiaClipboardAction.Cut Then
                     'move them, remove the source
                     Dim dnParent As VeltaLiaTreeNode = tnSource.Parent
-                    dnParent.DataNode.RemoveChildNode(tnSource.DataNode)
+                    If dnParent Is Nothing Then
+                        Return "Cannot perform action.  The item cannot be moved."
+                    End If
+                    Dim dnNewNode As VeltaLiaGraphNode = Nothing
                     If boolNeedsConverting Then
                         ' New stencil.  We have to convert this.
-                        Dim dnNewNode As VeltaLiaGraphNode = TreeManager.CurrentGraph.ConvertNode(DataNode, tnSource.DataNode, strError)
+                        dnNewNode = TreeManager.CurrentGraph.ConvertNode(DataNode, tnSource.DataNode, strError)
+                        If dnNewNode Is Nothing AndAlso strError = String.Empty Then
+                            strError = "Cannot perform action.  The item could not be converted."
+                        End If
+                        If strError <> String.Empty Then
+                            Return strError
+                        End If
+                    End If
+                    dnParent.DataNode.RemoveChildNode(tnSource.DataNode)
+                    If boolNeedsConverting Then
                         DataNode.AddChildNode(dnNewNode, intMovePosition, qtnMoveRelativeTo)
                     Else
                         DataNode.AddChildNode(tnSource.DataNode, intMovePosition, qtnMoveRelativeTo)
