@@ -24,6 +24,7 @@ Public Class VeltaLiaBorderPanel
         End Get
         Set(ByVal value As Color)
             mvarBorderColor = value
+            Me.Invalidate()
         End Set
     End Property
 
