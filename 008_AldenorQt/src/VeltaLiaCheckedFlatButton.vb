@@ -81,12 +81,14 @@ Public Class VeltaLiaCheckedFlatButton
     Protected Overrides Sub OnMouseDown(ByVal e As System.Windows.Forms.MouseEventArgs)
         ' Repaints so CurrentBackColor picks up the held left button. Click comes after release,
         ' and the Checked setter's Refresh then clears the press colour.
+        MyBase.OnMouseDown(e)
         Refresh()
     End Sub
 
     Protected Overrides Sub OnClick(ByVal e As EventArgs)
         If ActAsRadioButton AndAlso Checked Then Exit Sub
         Checked = Not Checked
+        MyBase.OnClick(e)
     End Sub
 
     Protected Overrides Sub OnPaint(ByVal pevent As PaintEventArgs)
@@ -109,10 +111,10 @@ Public Class VeltaLiaCheckedFlatButton
                     pevent.Graphics.DrawString(Text, Parent.Font, Brushes.Black, textX, textY)
                 End If
             Else
-                ' Centres the image in the clip rectangle. For example, a 24x24 clip with a 16x16
+                ' Centres the image in the client area. For example, a 24x24 control with a 16x16
                 ' image gives 4,4.
-                imageX = CInt(pevent.ClipRectangle.Width / 2 - Image.Width / 2)
-                imageY = CInt(pevent.ClipRectangle.Height / 2 - Image.Height / 2)
+                imageX = CInt(ClientRectangle.Width / 2 - Image.Width / 2)
+                imageY = CInt(ClientRectangle.Height / 2 - Image.Height / 2)
                 If Checked Then
                     imageX += 1
                     imageY += 1
@@ -134,18 +136,18 @@ Public Class VeltaLiaCheckedFlatButton
             ' The 2-pixel hover pen is centred on the path, so insetting by 1 keeps both pixels
             ' inside the control.
             rect = New Rectangle( _
-                pevent.ClipRectangle.X + 1, _
-                pevent.ClipRectangle.Y + 1, _
-                pevent.ClipRectangle.Width - 2, _
-                pevent.ClipRectangle.Height - 2)
+                ClientRectangle.X + 1, _
+                ClientRectangle.Y + 1, _
+                ClientRectangle.Width - 2, _
+                ClientRectangle.Height - 2)
         Else
             ' DrawRectangle covers Width+1 by Height+1 pixels, so subtracting 1 keeps the right
             ' and bottom edges visible.
             rect = New Rectangle( _
-                pevent.ClipRectangle.X, _
-                pevent.ClipRectangle.Y, _
-                pevent.ClipRectangle.Width - 1, _
-                pevent.ClipRectangle.Height - 1)
+                ClientRectangle.X, _
+                ClientRectangle.Y, _
+                ClientRectangle.Width - 1, _
+                ClientRectangle.Height - 1)
         End If
         Dim pen As New Pen(Color.Black, CSng(IIf(IsMouseIn, 2, 1)))
         pevent.Graphics.DrawRectangle(pen, rect)
@@ -154,10 +156,10 @@ Public Class VeltaLiaCheckedFlatButton
 
         If Checked Then
             rect = New Rectangle( _
-                pevent.ClipRectangle.X + 1, _
-                pevent.ClipRectangle.Y + 1, _
-                pevent.ClipRectangle.Width - 2, _
-                pevent.ClipRectangle.Height - 2)
+                ClientRectangle.X + 1, _
+                ClientRectangle.Y + 1, _
+                ClientRectangle.Width - 2, _
+                ClientRectangle.Height - 2)
             ' A stock pen is shared, so unlike the pens and brushes created here, it is not
             ' disposed.
             pevent.Graphics.DrawRectangle(Pens.Gray, rect)
