@@ -248,6 +248,7 @@ Public Class VeltaLiaDataGridViewManager
     ''' </summary>
     Public Sub ClearDataGrid()
         QtNodeToDataRowDictionary.Clear()
+        SortedColumnIndex = -1
         If DataGridView IsNot Nothing Then
 
             DataGridView.Columns.Clear()
@@ -394,7 +395,7 @@ Public Class VeltaLiaDataGridViewManager
                     End If
 
                     ' if user is not allowed to edit then make it read only
-                    If qtp.PropertyDefintion.DontAllowUserEdit OrElse boolReadOnly Then
+                    If dgvc IsNot Nothing AndAlso (qtp.PropertyDefintion.DontAllowUserEdit OrElse boolReadOnly) Then
                         dgvc.ReadOnly = True
                         dgvc.CellTemplate.Style.BackColor = Color.LightGray
                     End If
@@ -438,9 +439,13 @@ Public Class VeltaLiaDataGridViewManager
         dgv.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
 
         dgv.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
-        dgv.RowHeadersWidth = 20
         dgv.RowHeadersVisible = True
-        dgv.RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing
+        If ShowNameInRowHeader Then
+            dgv.RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.AutoSizeToDisplayedHeaders
+        Else
+            dgv.RowHeadersWidth = 20
+            dgv.RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing
+        End If
 
         SwDataGridView.MakeLastColumnFill(dgv)
 
@@ -617,8 +622,8 @@ Public Class VeltaLiaDataGridViewManager
     End Sub
 
     ''' <summary>
-    ''' Ctrl+D fills down, Ctrl+C copies, Ctrl+V pastes. Delete empties every selected cell and
-    ''' writes each one back.
+    ''' Ctrl+D fills down, Ctrl+C copies, Ctrl+V pastes. Delete empties every selected editable
+    ''' cell and writes each one back.
     ''' </summary>
     Private Sub dgv_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
 
@@ -641,8 +646,10 @@ Public Class VeltaLiaDataGridViewManager
             cellranges = SwDataGridView.GetSelectedCellsAsColumnRanges(DataGridView)
             For Each cellrange In cellranges
                 For Each dgvc In cellrange
-                    dgvc.Value = String.Empty
-                    StoreNewCellValue(dgvc.RowIndex, dgvc.ColumnIndex)
+                    If Not dgvc.ReadOnly Then
+                        dgvc.Value = String.Empty
+                        StoreNewCellValue(dgvc.RowIndex, dgvc.ColumnIndex)
+                    End If
                 Next
             Next
         End If
@@ -773,8 +780,10 @@ DisallowCopy:
                 For Each xmlRow In SwXml.FindChildElementsByName(xmlTable, "Row")
                     strCellValue = SwXml.XmlProperties.GetPropertyString(xmlRow, "Cell.Data", "")
                     listValues.Add(strCellValue)
-                    dgvcFirst.Value = strCellValue
-                    StoreNewCellValue(intRowIndexFirst, dgvcFirst.ColumnIndex)
+                    If Not dgvcFirst.ReadOnly Then
+                        dgvcFirst.Value = strCellValue
+                        StoreNewCellValue(intRowIndexFirst, dgvcFirst.ColumnIndex)
+                    End If
                     intRowIndexFirst = intRowIndexFirst + 1
                     If intRowIndexFirst >= DataGridView.Rows.Count Then
                         Exit For
@@ -792,7 +801,7 @@ DisallowCopy:
         End If
 
 
-' The whole clipboard text, tabs and line breaks included, goes unsplit into every selected cell.
+' The whole clipboard text, tabs and line breaks included, goes unsplit into every selected editable cell.
 ' Empty text changes nothing; a failed read beeps.
 Paste_Only_Cell_One:
 
@@ -810,8 +819,10 @@ Paste_Only_Cell_One:
             cellranges = SwDataGridView.GetSelectedCellsAsColumnRanges(DataGridView)
             For Each cellrange In cellranges
                 For Each dgvc In cellrange
-                    dgvc.Value = strClipboard
-                    StoreNewCellValue(dgvc.RowIndex, dgvc.ColumnIndex)
+                    If Not dgvc.ReadOnly Then
+                        dgvc.Value = strClipboard
+                        StoreNewCellValue(dgvc.RowIndex, dgvc.ColumnIndex)
+                    End If
                 Next
             Next
         End If
@@ -822,7 +833,7 @@ PasteBadData:
     End Sub
 
     ''' <summary>
-    ''' In each column range, cellrange(0)'s value is copied to the other cells and each is written
+    ''' In each column range, cellrange(0)'s value is copied to the other editable cells and each is written
     ''' back. Ranges of one cell are left as they are.
     ''' </summary>
     Public Sub EditFillDown()
@@ -840,8 +851,10 @@ PasteBadData:
                 dgvcFirst = cellrange(0)
                 For intRowIndex = 1 To cellrange.Count - 1
                     dgvcNext = cellrange(intRowIndex)
-                    dgvcNext.Value = dgvcFirst.Value
-                    StoreNewCellValue(dgvcNext.RowIndex, dgvcNext.ColumnIndex)
+                    If Not dgvcNext.ReadOnly Then
+                        dgvcNext.Value = dgvcFirst.Value
+                        StoreNewCellValue(dgvcNext.RowIndex, dgvcNext.ColumnIndex)
+                    End If
                 Next
             End If
         Next

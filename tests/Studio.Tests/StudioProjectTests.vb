@@ -603,6 +603,62 @@ Public Class StudioProjectTests
     End Sub
 
     <Fact>
+    Public Sub PropertySheetGrid_FillDownPasteAndDelete_LeaveTheReadOnlyCellsAndTheirNodesAlone()
+        NewProject("Try51 Sheet " & Now.Ticks, VeltaLiaProjectType.Job)
+        AddFolderToRoot()
+        AddFolderToRoot()
+        Dim root As Aldenor.Qt.Node.Graph.VeltaLiaGraphNode = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject
+        Dim listFolders As List(Of Aldenor.Qt.Node.Graph.VeltaLiaGraphNode) = root.GetChildNodes().Cast(Of Aldenor.Qt.Node.Graph.VeltaLiaGraphNode).ToList()
+        Assert.Equal(2, listFolders.Count)
+        Dim frm As Form = Nothing
+        Dim dgv As DataGridView = Nothing
+        Dim mgr As VeltaLiaDataGridViewManager = Nothing
+        S.OnUi(Function()
+                   listFolders(0).Name.Value = "Alpha"
+                   listFolders(1).Name.Value = "Beta"
+                   Dim listTreeNodes As New Aldenor.Qt.UI.Tree.VeltaLiaTreeNodeList
+                   listTreeNodes.AddRange(ProjectTree().Nodes(0).Nodes.Cast(Of Aldenor.Qt.UI.Tree.VeltaLiaTreeNode))
+                   frm = New Form
+                   dgv = New DataGridView With {.Dock = DockStyle.Fill}
+                   frm.Controls.Add(dgv)
+                   frm.Show()
+                   ' The sheet of a read-only project: every property column is read-only.
+                   mgr = New VeltaLiaDataGridViewManager(VeltaLiaGlobals.Current.CurrentProject)
+                   mgr.Initialize(Of Aldenor.Qt.Node.Containers.VeltaLiaFolderNode)(dgv, listTreeNodes, New List(Of String) From {"Name"}, True)
+                   Application.DoEvents()
+                   Return True
+               End Function)
+        Dim listSeen As New List(Of String)
+        Try
+            Dim fnSelectAll = Sub()
+                                  dgv.ClearSelection()
+                                  For Each row As DataGridViewRow In dgv.Rows
+                                      row.Cells(dgv.Columns("Name").Index).Selected = True
+                                  Next
+                              End Sub
+            Dim fnNames = Function(strStep As String) strStep & " " & String.Join(",", listFolders.Select(Function(f) f.Name.Value))
+            listSeen.AddRange(Try_(Sub()
+                                       fnSelectAll()
+                                       mgr.EditFillDown()
+                                       listSeen.Add(fnNames("FillDown"))
+                                       Clipboard.SetText("Gamma")
+                                       fnSelectAll()
+                                       mgr.EditPaste()
+                                       listSeen.Add(fnNames("Paste"))
+                                       fnSelectAll()
+                                       dgv.GetType().GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(dgv, {New KeyEventArgs(Keys.Delete)})
+                                       listSeen.Add(fnNames("Delete"))
+                                   End Sub))
+        Finally
+            S.OnUi(Function()
+                       frm.Close()
+                       Return True
+                   End Function)
+        End Try
+        Assert.True(listSeen.SequenceEqual({"FillDown Alpha,Beta", "Paste Alpha,Beta", "Delete Alpha,Beta"}), String.Join(" | ", listSeen))
+    End Sub
+
+    <Fact>
     Public Sub LoadSspFile_AVersionThatCannotBeConvertedIsReportedAsAnError()
         NewProject("Try49 Version " & Now.Ticks, VeltaLiaProjectType.Job)
         Dim strSsp As String = Path.GetTempFileName()
