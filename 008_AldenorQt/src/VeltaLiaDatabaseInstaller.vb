@@ -4,6 +4,7 @@ Imports System.Xml
 Imports Aldenor.Types
 Imports Aldenor.IO
 Imports System.Data.SqlClient
+Imports System.Text.RegularExpressions
 
 Public Class VeltaLiaDatabaseInstaller
 
@@ -49,8 +50,12 @@ Public Class VeltaLiaDatabaseInstaller
         RemoveHandler conn.InfoMessage, AddressOf Conn_InfoMessage
 
         'As we have just created the user, we now need to reconnect so that the user is logged on to the database
-        Dim strNewConn As String = "Data Source=" & conn.ConnectionStringDataSource & ";Initial Catalog=" & _
-                            strDatabaseName & ";User ID=" & strUsername & ";Password=" & strPassword
+        Dim connBuilder As New SqlConnectionStringBuilder
+        connBuilder.DataSource = conn.ConnectionStringDataSource
+        connBuilder.InitialCatalog = strDatabaseName
+        connBuilder.UserID = strUsername
+        connBuilder.Password = strPassword
+        Dim strNewConn As String = connBuilder.ConnectionString
 
         conn = Server.VeltaLiaDatabase.GetConnection(strNewConn)
         AddHandler conn.InfoMessage, AddressOf Conn_InfoMessage
@@ -176,7 +181,8 @@ Public Class VeltaLiaDatabaseInstaller
             If xPreviousVersion IsNot Nothing Then
                 prevVersion = New System.Version(xPreviousVersion.InnerText)
                 If prevVersion.CompareTo(verDatabase) > 0 Then
-                    ExecuteUpgrade(conn, prevVersion.ToString(3), verDatabase)
+                    strError = ExecuteUpgrade(conn, prevVersion.ToString(3), verDatabase)
+                    If strError <> String.Empty Then Return strError
                 End If
             End If
 
@@ -187,6 +193,10 @@ Public Class VeltaLiaDatabaseInstaller
                 Dim strScript As String = strScriptPath & xScript.InnerText
                 If SwFile.FileExists(strScript) Then
                     Dim strSql As String = GetDatabaseScriptText(strScript, strError)
+                    If strError <> String.Empty Then
+                        mvarMessages.AddMessage("Unable to read the file " & strScript & ": " & strError, SwMessageType.Info, SwAccessLevel.Restricted, 0)
+                        Exit For
+                    End If
 
                     strError = ExecuteSql(conn, strSql)
                     If strError <> String.Empty Then
@@ -217,8 +227,8 @@ Public Class VeltaLiaDatabaseInstaller
     Private Function ExecuteSql(ByVal conn As SwDbConnection, ByVal strSql As String) As String
         Dim strError As String = String.Empty
 
-        Dim strSqlStatements() As String = strSql.Split(New String() {"GO"}, _
-                                  StringSplitOptions.None)
+        Dim strSqlStatements() As String = Regex.Split(strSql, "^\s*GO\s*$", _
+                                  RegexOptions.Multiline Or RegexOptions.IgnoreCase)
 
         For Each strStatement As String In strSqlStatements
             If strStatement <> String.Empty Then
@@ -241,7 +251,7 @@ Public Class VeltaLiaDatabaseInstaller
         Return verDb
     End Function
 
-    Public Function GetDatabaseScriptText(ByVal strScriptPath As String, Optional ByVal strError As String = "") As String
+    Public Function GetDatabaseScriptText(ByVal strScriptPath As String, Optional ByRef strError As String = "") As String
 
         Return SwFile.FileReadAll(strScriptPath, strError)
 

@@ -74,6 +74,26 @@ Public Class StudioServerTests
     End Sub
 
     <Fact>
+    Public Sub DatabaseUpgrade_RunsAScriptWhoseWordsHoldGO()
+        Dim strConn As String = "Data Source=127.0.0.1;Initial Catalog=aldenortest;Integrated Security=True"
+        Dim strTable As String = "Try51Category" & Now.Ticks
+        Dim strDir As String = Path.Combine(Aldenor.IO.SwFile.ApplicationPathWithTrailingSlash, "Database Scripts", "99.0.51")
+        Directory.CreateDirectory(strDir)
+        Try
+            File.WriteAllText(Path.Combine(strDir, "Scripts.xml"), "<Scripts><ScriptName>Categories.sql</ScriptName></Scripts>")
+            File.WriteAllText(Path.Combine(strDir, "Categories.sql"), "CREATE TABLE " & strTable & " (CATEGORY varchar(20))" & vbCrLf & "GO" & vbCrLf)
+            Dim strError As String = New VeltaLiaDatabaseInstaller().UpgradeDatabase(strConn, "99.0.51", New Aldenor.Types.SwMessageCollection)
+            Assert.Equal("", strError)
+            Dim conn As SwDbConnection = Aldenor.Qt.Server.VeltaLiaDatabase.GetConnection(strConn)
+            Assert.Equal(0, conn.ExecuteScalarInteger("SELECT COUNT(*) FROM " & strTable, strError))
+            Assert.Equal("", strError)
+            conn.ExecuteNonQuery("DROP TABLE " & strTable, strError)
+        Finally
+            Directory.Delete(strDir, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Developer_StencilMasterReportWritesTheReport()
         Dim strFile As String = VeltaLiaGlobals.Current.TempFilePath(True) & "Stencil Device Report.txt"
         Directory.CreateDirectory(VeltaLiaGlobals.Current.TempFilePath(False))
