@@ -51,6 +51,7 @@ Public Class VeltaLiaDsPartsDbInterface
         ' opens when Initialize fails.
         strError = FormFind.UctDsPartFindAny.Initialize(gblDs)
         FormFind.ShowDialog()
+        FormFind.Dispose()
         If strError <> String.Empty Then MessageBox.Show(strError)
     End Sub
     Public Shared Function GetDsGlobals() As DsGlobals
