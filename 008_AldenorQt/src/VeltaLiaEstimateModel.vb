@@ -48,9 +48,10 @@ Public Class VeltaLiaEstimateModel
 
 #Region " Methods "
 	''' <summary>
-	''' This method reads the base labor codes available for technicians
+	''' This method reads the base labor codes available for technicians. Returns the error
+	''' message when a worksheet cannot be read, otherwise an empty string.
 	''' </summary>
-	Public Sub Initialize()
+	Public Function Initialize() As String
 
 		Dim dbFileName As String
 		dbFileName = SwFile.ApplicationPathWithTrailingSlash() & "Resources\Databases\Category Labor Codes.xls"
@@ -62,20 +63,21 @@ Public Class VeltaLiaEstimateModel
 		Dim errorMessage As String = String.Empty
 		Dim dt As System.Data.DataTable = db.ExecuteDataTable(sql, "LaborCodes", errorMessage)
 		' If the labor codes cannot be read, the factors are not read either and errorMessage is
-		' ignored.
-		If dt Is Nothing Then Exit Sub
+		' returned to the caller.
+		If dt Is Nothing Then Return errorMessage
 
 		Me.LaborCodes.LoadFromDataTable(dt)
 
 		' Read the Point Labor Factors
 		sql = "SELECT * FROM [PointLaborFactors$]"
 		Dim dtPointLabor As System.Data.DataTable = db.ExecuteDataTable(sql, "PointLaborFactors", errorMessage)
-		If dtPointLabor Is Nothing Then Exit Sub
+		If dtPointLabor Is Nothing Then Return errorMessage
 
 		' Factors are read after the labor codes because they are resolved against that list.
 		Me.PointLaborFactors.LoadFromDataTable(dtPointLabor, Me.LaborCodes)
 
-	End Sub
+		Return String.Empty
+	End Function
 
 	Public Sub SaveToXml(ByVal xmlProperties As System.Xml.XmlElement)
 		Dim xmlNode As System.Xml.XmlElement
