@@ -171,7 +171,12 @@ Public Class VeltaLiaFormAutomationOverview
             strErr = "Unable to create Automation Overview: Cannot find template '" & strVisioTemplateFileName & "'"
         Else
             visDoc = Nothing
-            GenerateAutoOverviewForTree(qtDevContainer, strVisioTemplateFileName, visDoc, VeltaLiaGlobals.Current.CurrentProject.ProjectName)
+            strErr = GenerateAutoOverviewForTree(qtDevContainer, strVisioTemplateFileName, visDoc, VeltaLiaGlobals.Current.CurrentProject.ProjectName)
+            If strErr <> String.Empty Then
+                CloseUnsavedDocument(visDoc)
+                SwForm.HourglassOff(Me)
+                Return "Unable to create Automation Overview: " & strErr
+            End If
 
             i = 1
             strDocVersionPath = qtDevContainer.FileManager.GetNodeManagedFile("Automation Overview.vsd", True)
@@ -189,6 +194,7 @@ Public Class VeltaLiaFormAutomationOverview
             strErr = SwVisioDocument.SaveAs(visDoc, strDocVersionPath, 0)
             If strErr <> String.Empty Then
                 strErr = "Unable to save Automation Overview: " & strErr
+                CloseUnsavedDocument(visDoc)
             Else
                 SwForm.HourglassOff(Me)
 
@@ -210,6 +216,16 @@ Public Class VeltaLiaFormAutomationOverview
 
         Return strErr
     End Function
+
+    Private Sub CloseUnsavedDocument(ByVal visDoc As Visio.Document)
+        If visDoc Is Nothing Then Return
+        Try
+            Dim visApplication As Visio.Application = visDoc.Application
+            visDoc.Saved = True
+            visApplication.Quit()
+        Catch ex As Exception
+        End Try
+    End Sub
 
     Private Function GenerateAutoOverviewForTree(ByVal qtNode As VeltaLiaDeviceContainerNode, ByVal strVisioTemplateFileName As String, ByRef visDoc As Visio.Document, ByVal strProjectName As String) As String
         Dim strErr As String = String.Empty
@@ -260,7 +276,10 @@ Public Class VeltaLiaFormAutomationOverview
             SwProgressBar.IncrementValue(pbStatus)
 
             If masterDevice.HasChildDevices Then
-                GenerateAutoOverviewForMasterDevice(masterDevice, visDoc, params)
+                strErr = GenerateAutoOverviewForMasterDevice(masterDevice, visDoc, params)
+                If strErr <> String.Empty Then
+                    GoTo Exit_Function
+                End If
             End If
         Next
 
@@ -283,9 +302,9 @@ Exit_Function:
 
         'Draw the Section Title
         strSectionTitle = master.Name.Value
-        ' A master with an empty name gets no new page and keeps the previous section's title,
-        ' page numbering and cursor.
-        If strSectionTitle <> String.Empty Then
+        ' A master with an empty name gets no new page (unless no page exists yet) and keeps the
+        ' previous section's title, page numbering and cursor.
+        If strSectionTitle <> String.Empty OrElse params.TotalPageCount = 0 Then
             params.SectionTitle = strSectionTitle
             params.SectionPageCount = 0
             params.TitleBlockPageSystem = params.SectionTitle
@@ -331,7 +350,10 @@ Exit_Function:
 
             For Each deviceMaster In bus.GetChildDevices
                 If deviceMaster.HasChildDevices Then
-                    GenerateAutoOverviewForMasterDevice(deviceMaster, visDoc, params)
+                    strErr = GenerateAutoOverviewForMasterDevice(deviceMaster, visDoc, params)
+                    If strErr <> String.Empty Then
+                        GoTo Cleanup
+                    End If
                 End If
             Next
         Next
