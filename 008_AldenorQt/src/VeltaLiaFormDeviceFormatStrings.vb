@@ -275,7 +275,7 @@ Public Class VeltaLiaFormDeviceFormatStrings
             Else
                 iniFile.WriteEntry("DeviceFormatStrings", pair.ClassName, String.Empty)
                 boolCustomFormatsDefined = boolCustomFormatsDefined _
-                                           Or Not pair.ComboBox.Text = String.Empty
+                                           Or Not pair.DefaultFormatString = String.Empty
 
             End If
 
@@ -348,7 +348,8 @@ Public Class VeltaLiaFormDeviceFormatStrings
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         ' Hiding rather than closing keeps this instance and its built controls for the next time
-        ' it is shown.
+        ' it is shown. The rows are first reloaded from the saved settings.
+        Me.LoadControlPairsFromIniFile(Me.Project.IniFile)
         Me.Hide()
 
     End Sub

@@ -496,6 +496,33 @@ Public Class StudioProjectTests
     End Sub
 
     <Fact>
+    Public Sub DeviceDisplayFormats_AnUntickedDefaultRowStaysUntickedOnReload_AndCancelDropsTheEdits()
+        NewProject("Try51 Formats " & Now.Ticks, VeltaLiaProjectType.Job)
+        Dim project As VeltaLiaProject = VeltaLiaGlobals.Current.CurrentProject
+        Dim fnDevices = Function(frm As Form) frm.Controls.OfType(Of CheckBox).First(Function(c) c.Text = "Devices:")
+        Dim fnHandler = Sub(frm As Form, strHandler As String) GetType(VeltaLiaFormDeviceFormatStrings).GetMethod(strHandler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, {Nothing, EventArgs.Empty})
+        Dim listTicked As List(Of Boolean) = S.OnUi(Function()
+                                                        Dim list As New List(Of Boolean)
+                                                        ' The Devices row defaults to {PN}; unticked and saved with OK.
+                                                        Using frm As New VeltaLiaFormDeviceFormatStrings()
+                                                            frm.Initialize(project)
+                                                            fnDevices(frm).Checked = False
+                                                            fnHandler(frm, "btnOK_Click")
+                                                        End Using
+                                                        Using frm As New VeltaLiaFormDeviceFormatStrings()
+                                                            frm.Initialize(project)
+                                                            list.Add(fnDevices(frm).Checked)
+                                                            ' Ticked again, then Cancel.
+                                                            fnDevices(frm).Checked = True
+                                                            fnHandler(frm, "btnCancel_Click")
+                                                            list.Add(fnDevices(frm).Checked)
+                                                        End Using
+                                                        Return list
+                                                    End Function)
+        Assert.Equal({False, False}, listTicked)
+    End Sub
+
+    <Fact>
     Public Sub SignalDatabase_ImportsABackupsMonitorListIntoTheShippedTemplate()
         NewProject("Try33 Signal " & Now.Ticks, VeltaLiaProjectType.Job)
         ' A Signal backup zip among the node's files: its monitor screen list as the Btrieve stand-in's CSV.
