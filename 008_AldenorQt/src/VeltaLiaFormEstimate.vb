@@ -29,6 +29,8 @@ Public Class VeltaLiaFormEstimate
     Private Sub VeltaLiaFormEstimate_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' Clears the node's reference so it no longer points at this closed form.
         EstimateNode.FormEstimate = Nothing
+        RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosing, AddressOf StudioForm_ProjectClosing
+        RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosed, AddressOf StudioForm_ProjectClosed
     End Sub
 
     Private Sub VeltaLiaFormEstimate_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
