@@ -64,6 +64,11 @@ Public Class VeltaLiaFormImportUsers
 
         Me.Offices = client.GetOffices(intCustomerAccountNumber, strError)
 
+        If strError <> String.Empty Then
+            VeltaLiaMessageBox.ShowError("Unable to retrieve offices:" & strError)
+            fnbImportFile.Enabled = False
+        End If
+
     End Sub
 
     Private Sub fnbImportFile_FileNameChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles fnbImportFile.FileNameChanged
@@ -162,7 +167,7 @@ Public Class VeltaLiaFormImportUsers
             End If
 
             'Only verify the office exists if there are records
-            If Me.Offices IsNot Nothing Then
+            If Me.Offices IsNot Nothing AndAlso Me.Offices.Count > 0 Then
                 If Me.Offices.HasOffice(strOffice) = False Then
                     blnInvalid = True
                     SetRowError("OfficeName", row)
@@ -188,7 +193,9 @@ Public Class VeltaLiaFormImportUsers
     End Sub
 
     Private Sub SetRowError(ByVal strColumnName As String, ByVal row As DataGridViewRow)
-        row.Cells(strColumnName).Style.BackColor = Color.Tomato
+        If dgvUsers.Columns.Contains(strColumnName) Then
+            row.Cells(strColumnName).Style.BackColor = Color.Tomato
+        End If
     End Sub
 
     Private Sub btnImportUsers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnImportUsers.Click
