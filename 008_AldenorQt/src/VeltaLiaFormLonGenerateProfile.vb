@@ -73,6 +73,11 @@ Public Class VeltaLiaFormLonGenerateProfile
 
   End Sub
 
+  Private Sub VeltaLiaFormLonGenerateProfile_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosing, AddressOf StudioForm_ProjectClosing
+    RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosed, AddressOf StudioForm_ProjectClosed
+  End Sub
+
 #End Region
 
 #Region "Generate from Niagara Station"
