@@ -124,6 +124,8 @@ Public Class VeltaLiaFormManageTaskSets
 
         End If
 
+        dlg.Dispose()
+
         ' LoadTaskSets clears the items and their selection, so the buttons are re-evaluated
         ' afterwards.
         EnableDisableControls()
@@ -148,6 +150,8 @@ Public Class VeltaLiaFormManageTaskSets
 
         End If
 
+        dlg.Dispose()
+
         EnableDisableControls()
 
     End Sub
@@ -163,6 +167,7 @@ Public Class VeltaLiaFormManageTaskSets
             ' SelectedTaskSet reads.
             Me.CurrentTaskSetManager.TaskSets.Remove(Me.SelectedTaskSet)
             LoadTaskSets()
+            EnableDisableControls()
         End If
 
     End Sub
