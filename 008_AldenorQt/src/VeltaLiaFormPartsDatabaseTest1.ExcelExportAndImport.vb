@@ -315,7 +315,7 @@ DoneWithError:
             strPropertyName = dc.ColumnName
             If listPropertyNames IsNot Nothing Then strPropertyName = listPropertyNames(intIndex)
 
-            intPropertyID = VeltaLiaPzDataTables.Pz_Schema_PropertyIndex.FindPropertyID(dc.ColumnName)
+            intPropertyID = VeltaLiaPzDataTables.Pz_Schema_PropertyIndex.FindPropertyID(strPropertyName)
             ' Only columns that map to a known integer enum property are converted.
             If intPropertyID <= 0 Then Continue For
             If Not VeltaLiaPzDataTables.Pz_Schema_PropertyIndex.PropertyIsIntegerEnum(intPropertyID) Then Continue For
@@ -465,13 +465,18 @@ DoneWithError:
     End Sub
 
     Private Sub ImportFromExcel_EnableDisableControls()
-        Me.btnImportFromExcel_GetColumnList.Enabled = (Me.cbxImportFromExcel_WorksheetName.SelectedIndex >= 0 AndAlso Me.cbxImportFromExcel_ToTableName.SelectedIndex >= 0)
+        Me.btnImportFromExcel_GetColumnList.Enabled = (Me.cbxImportFromExcel_WorksheetName.SelectedIndex > 0 AndAlso Me.cbxImportFromExcel_ToTableName.SelectedIndex >= 0)
     End Sub
 
 #End Region
 
     Private Sub fnbImportFromExcel_FileNameChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles fnbImportFromExcel.FileNameChanged
-        ImportFromExcel_PopulateWorksheetName()
+        Dim strError As String = ImportFromExcel_PopulateWorksheetName()
+        If strError <> String.Empty Then
+            Me.cbxImportFromExcel_WorksheetName.Items.Clear()
+            ImportFromExcel_EnableDisableControls()
+            VeltaLiaMessageBox.ShowError(strError)
+        End If
 
         Dim iniFile As SwIniFile = VeltaLiaGlobals.Current.IniFile
 
@@ -517,9 +522,10 @@ DoneWithError:
 
     Private Sub btnImportFromExcel_GetColumnList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnImportFromExcel_GetColumnList.Click
         SwForm.HourglassOn(Me)
-        ImportFromExcel_GetColumnList()
+        Dim strError As String = ImportFromExcel_GetColumnList()
 
         SwForm.HourglassOff(Me)
+        VeltaLiaMessageBox.ShowError(strError)
     End Sub
 
     Private Function ImportFromExcel_LoadImportDataTable() As String
