@@ -57,6 +57,10 @@ Partial Public Class VeltaLiaFormPartsDatabaseTest1
         Dim ltTargetLookupTable As New SwLookupTable(dtSchema, True)
 
         ' The primary key name must be a column of the target table.
+        If dtSchema.Columns.Contains(strPrimaryKeyColumnName) = False Then
+            strError = "The Primary Key (" & strPrimaryKeyColumnName & ") is not a column of table " & strToTableName
+            Return strError
+        End If
         Dim typePrimaryKeyType As Type = dtSchema.Columns(strPrimaryKeyColumnName).DataType
         Dim boolPrimaryKeyIsString As Boolean = (typePrimaryKeyType Is GetType(String))
         Dim boolPrimaryKeyIsInteger As Boolean = (typePrimaryKeyType Is GetType(Integer))
@@ -255,10 +259,10 @@ NEXT_ROW:
             Dim boolPropertyIsIntegerEnum As Boolean = VeltaLiaPzDataTables.Pz_Schema_PropertyIndex.PropertyIsIntegerEnum(strPropertyName)
 
             For Each dcColumn As DataColumn In dtPreview.Columns
-                ' Columns are matched by prefix only. Any preview column whose name starts with
-                ' this property name plus an underscore joins its range, so a previewed column
-                ' such as Size_Max would widen the range of an imported Size.
-                If dcColumn.ColumnName.StartsWith(strPropertyName & "_") Then
+                ' Columns are matched by this property name plus an underscore and one of the
+                ' Old/New group suffixes, so a previewed column such as Size_Max stays out of
+                ' the range of an imported Size.
+                If dcColumn.ColumnName.StartsWith(strPropertyName & "_") AndAlso Array.IndexOf(New String() {"Old", "New", "Changed", "OldInt", "OldText", "NewText", "NewInt"}, dcColumn.ColumnName.Substring(strPropertyName.Length + 1)) >= 0 Then
 
                     If dictImportColumns.ContainsKey(strPropertyName) = False Then
                         dictImportColumns.Add(strPropertyName, New ImportFromExcel_ColumnRange)
@@ -393,7 +397,8 @@ NEXT_ROW:
 
                         strCommand = strCommand & strColumnName & " = "
 
-                        ' Only String, Integer, Double and Date new values are rendered.
+                        ' String, Integer, Double and Date new values are rendered through their
+                        ' typed readers; a value of any other type is rendered as it is.
                         If typeNew Is GetType(String) Then
                             strCommand = strCommand & SwString.StrSqlParam(SwDataRow.GetStringValue(drRow, strColumnNameNew, "", ""), True)
                         ElseIf typeNew Is GetType(Integer) Then
@@ -403,7 +408,7 @@ NEXT_ROW:
                         ElseIf typeNew Is GetType(Date) Then
                             strCommand = strCommand & SwString.StrSqlParam(SwDataRow.GetDateValue(drRow, strColumnNameNew), False, True)
                         Else
-                            System.Diagnostics.Debugger.Break()
+                            strCommand = strCommand & SwString.StrSqlParam(drRow.Item(strColumnNameNew), True)
                         End If
 
                     End If
