@@ -106,9 +106,9 @@ Partial Public Class VeltaLiaFormPartsDatabaseTest1
             Dim PartUID As Integer   'The PartUID returned from the db action.
 
             PartUID = SwDataRow.GetIntegerValue(dr, "PartUID")
-            ' A PartUID of 0 means no generated ID was joined to this row; Stop breaks into the
-            ' debugger before sub-records are built for it.
-            If PartUID = 0 Then Stop
+            ' A PartUID of 0 means no generated ID was joined to this row; the import returns an
+            ' error before sub-records are built for it.
+            If PartUID = 0 Then Return "No PartUID was found for part number '" & SwDataRow.GetStringValue(dr, "MfgPartNumber") & "'."
 
             Dim sPdfSubmittal As String = SwDataRow.GetStringValue(dr, "PdfSubmittal").Trim()
             If sPdfSubmittal <> String.Empty Then
@@ -146,7 +146,7 @@ Partial Public Class VeltaLiaFormPartsDatabaseTest1
             Dim PartUID As Integer   'The PartUID returned from the db action.
 
             PartUID = SwDataRow.GetIntegerValue(dr, "PartUID")
-            If PartUID = 0 Then Stop
+            If PartUID = 0 Then Return "No PartUID was found for part number '" & sMfgPartNumber & "'."
 
             VeltaLiaPzDataTables.Pz_Parts_Vendors.AddRow(ptVendors, _
                                                      PartUID, _
