@@ -160,8 +160,8 @@ Partial Public Class VeltaLiaFormPartsDatabaseTest1
                     strAssemblyMfgPartNumber & ",""" & _
                     strCurrentDescriptionShort.Replace("""", """""") & """,""" & _
                     strNewDescriptionShort.Replace("""", """""") & """," & _
-                    SwString.IIf(strCurrentDescriptionShort = strNewDescriptionShort, "same", "DIFFERENT") & "," & _
-                    strNewDescriptionShort.Length.ToString() & ",""" & _
+                    strNewDescriptionShort.Length.ToString() & "," & _
+                    SwString.IIf(strCurrentDescriptionShort = strNewDescriptionShort, "same", "DIFFERENT") & ",""" & _
                     strCurrentDescription.Replace("""", """""") & """,""" & _
                     strNewDescription.Replace("""", """""") & """," & _
                     strNewDescription.Length.ToString() & "," & _
