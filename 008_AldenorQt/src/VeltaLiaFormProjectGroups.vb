@@ -5,6 +5,8 @@ Imports Aldenor.Qt.UI.Application
 Public Class VeltaLiaFormProjectGroups
 
     Private mvarTreeViewManager As VeltaLiaProjectGroupTreeViewManager
+    Private mvarContextMenu As ContextMenu
+    Private mvarDraggingGroupProjects As Boolean
     Public Property ServerProjects() As VeltaLiaProjectList
         Get
             Return mvarServerProjects
@@ -249,6 +251,8 @@ Public Class VeltaLiaFormProjectGroups
         tvGroups.SelectedNode = oNode
 
         Dim oMenu As New ContextMenu
+        If mvarContextMenu IsNot Nothing Then mvarContextMenu.Dispose()
+        mvarContextMenu = oMenu
         oMenu.MenuItems.Add("Add Group", New System.EventHandler(AddressOf tvGroups_ContextMenu_AddGroup))
         ' Delete is offered only for non-root groups.
         If oNode IsNot Nothing AndAlso oNode.Parent Is Nothing = False Then
@@ -262,7 +266,7 @@ Public Class VeltaLiaFormProjectGroups
     End Sub
 
     Protected Sub tvGroups_ContextMenu_DeleteGroup(ByVal sender As Object, ByVal e As System.EventArgs)
-        TreeViewManager.DeleteSelectedGroup()
+        If TreeViewManager.DeleteSelectedGroup() Then LoadUnassociatedServerProjects()
     End Sub
 
     Private Sub tvGroups_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles tvGroups.KeyDown
@@ -272,8 +276,8 @@ Public Class VeltaLiaFormProjectGroups
                 TreeViewManager.SelectedGroupNode.BeginEdit()
             End If
         ElseIf e.KeyCode = System.Windows.Forms.Keys.Delete Then
-            If Not TreeViewManager.SelectedGroupNode.Parent Is Nothing Then
-                If Not TreeViewManager.SelectedGroupNode Is Nothing Then
+            If Not TreeViewManager.SelectedGroupNode Is Nothing Then
+                If Not TreeViewManager.SelectedGroupNode.Parent Is Nothing Then
                     If TreeViewManager.DeleteSelectedGroup() Then LoadUnassociatedServerProjects()
                 End If
             End If
@@ -317,7 +321,7 @@ Public Class VeltaLiaFormProjectGroups
 
     Private Sub lvGroupProjects_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lvGroupProjects.DragOver
         ' Drops are accepted only while a non-root group is selected, and only as a move.
-        If e.Data.GetDataPresent(GetType(VeltaLiaProjectList).FullName, True) AndAlso TreeViewManager.SelectedGroupNode.Parent Is Nothing = False Then
+        If Not mvarDraggingGroupProjects AndAlso e.Data.GetDataPresent(GetType(VeltaLiaProjectList).FullName, True) AndAlso TreeViewManager.SelectedGroupNode IsNot Nothing AndAlso TreeViewManager.SelectedGroupNode.Parent Is Nothing = False Then
             e.Effect = DragDropEffects.Move
         Else
             e.Effect = DragDropEffects.None
@@ -338,7 +342,9 @@ Public Class VeltaLiaFormProjectGroups
         ' A node without a group cannot take part in a drag.
         If oGroup Is Nothing Then Return
 
+        mvarDraggingGroupProjects = True
         Dim iEffect As DragDropEffects = lvGroupProjects.DoDragDrop(oProjects, DragDropEffects.All)
+        mvarDraggingGroupProjects = False
         ' Once the drop is accepted, the dragged projects are removed from both this list and the
         ' group.
         If iEffect <> System.Windows.Forms.DragDropEffects.None Then
@@ -363,6 +369,8 @@ Public Class VeltaLiaFormProjectGroups
         If lvGroupProjects.SelectedItems.Count = 0 Then Return
 
         Dim oMenu As New ContextMenu
+        If mvarContextMenu IsNot Nothing Then mvarContextMenu.Dispose()
+        mvarContextMenu = oMenu
         oMenu.MenuItems.Add("Remove Project" & Aldenor.Types.SwString.StrPlural(lvGroupProjects.SelectedItems.Count) & " from Group", New System.EventHandler(AddressOf lvGroupProjects_ContextMenu_RemoveProject))
         oMenu.Show(lvGroupProjects, e.Location)
 
