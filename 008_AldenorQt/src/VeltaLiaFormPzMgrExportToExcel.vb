@@ -81,7 +81,7 @@ done:
                 If Me.chkExportReverseTableOrder.Checked Then listTables.Reverse()
             Else
                 '-- can only export one View's data
-                If Me.lbxExportViews.CheckedItems.Count > 1 Then
+                If SwCheckedListBox.GetCheckedItemCount(Me.lbxExportViews, e) > 1 Then
                     strError = "Only one View can be selected"
                     Return String.Empty
                 End If
