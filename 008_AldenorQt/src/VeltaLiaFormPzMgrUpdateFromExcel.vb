@@ -52,11 +52,11 @@ Public Class VeltaLiaFormPzMgrUpdateFromExcel
         Dim strWorksheetNames As List(Of String) = _
                 SwExcel.Application.GetWorksheetList( _
                 fnbUpdateFromWorkbook.FileName, Result)
-        ' On failure the list is Nothing, Result carries the message, and the previous worksheet
-        ' list stays.
+        ' On failure the list is Nothing, Result carries the message, and the worksheet list is
+        ' left empty.
+        cbxUpdateFromWorksheetName.Items.Clear()
         If strWorksheetNames Is Nothing Then GoTo ExitProc
 
-        cbxUpdateFromWorksheetName.Items.Clear()
         ' A blank first entry is selected, so no worksheet is chosen right after a workbook is
         ' picked.
         cbxUpdateFromWorksheetName.Items.Add(String.Empty)
@@ -72,13 +72,15 @@ ExitProc:
     Private Sub EnableDisableControls()
         ' Column lookup needs both a worksheet entry and a table to be selected.
         btnGetColumnList.Enabled = _
-            cbxUpdateFromWorksheetName.SelectedIndex >= 0 AndAlso _
+            cbxUpdateFromWorksheetName.SelectedIndex > 0 AndAlso _
             cbxImportToTableName.SelectedIndex >= 0
     End Sub
 
     Private Sub fnbUpdateFromWorkbook_FileNameChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles fnbUpdateFromWorkbook.FileNameChanged
-        PopulateWorksheetName()
+        Dim strResult As String = PopulateWorksheetName()
         ClearPreview()
+        EnableDisableControls()
+        SwMessageBox.ShowError(strResult)
         Dim Ini As SwIniFile = VeltaLiaGlobals.Current.IniFile
         ' The workbook's folder is stored so the next Initialize opens the browser there.
         Ini.WriteEntry("Parts Database Manager", "ImportFromExcelFolderPath", _
@@ -100,8 +102,10 @@ ExitProc:
 
     Private Sub btnGetColumnList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetColumnList.Click
         SwForm.HourglassOn(Me)
-        GetColumnList()
+        Dim Result As String = GetColumnList()
+        If Result <> String.Empty Then ClearColumnLists()
         SwForm.HourglassOff(Me)
+        SwMessageBox.ShowError(Result)
     End Sub
 
     Private Function LoadImportDataTable() As String
@@ -204,7 +208,6 @@ ExitProc:
         Dim previewParams As GeneratePreviewParams
 
         previewParams = New GeneratePreviewParams
-        Params = previewParams
         With previewParams
             .PrimaryKeyColumnName = txtPrimaryKey.Text
             .PreviewColumnsList = _
@@ -301,6 +304,7 @@ ExitProc:
         If Result <> String.Empty Then GoTo ExitProc
 
         ' Update becomes available only after a preview finished without error.
+        Params = previewParams
         btnUpdateTable.Enabled = True
 
 ExitProc:
