@@ -299,7 +299,7 @@ Partial Public Class VeltaLiaFormServerWizard
         DatabaseTested = False
     End Sub
 
-    Private Sub cmbServer_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbServer.SelectedIndexChanged
+    Private Sub cmbServer_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbServer.SelectedIndexChanged, cmbServer.TextChanged
         DatabaseTested = False
     End Sub
 
