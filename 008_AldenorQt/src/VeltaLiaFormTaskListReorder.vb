@@ -374,7 +374,7 @@ Public Class VeltaLiaFormTaskListReorder
     Private Function ValidateSubForm() As Boolean
         Dim ptsi As VeltaLiaTaskSetItem
 
-        If Not Me.txtDescription.Text = String.Empty Then
+        If Not Me.txtDescription.Text.Trim = String.Empty Then
             If Me.ItemBeingEdited Is Nothing Then
                 If Not Me.TaskSet.FindByDescription(Me.txtDescription.Text) Is Nothing Then
                     UI.Application.VeltaLiaMessageBox.ShowMessage("An Item with that Description already exists")
