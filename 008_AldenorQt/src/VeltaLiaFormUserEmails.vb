@@ -134,6 +134,9 @@ Public Class VeltaLiaFormUserEmails
         ' Configure variables.
         Dim intSentEmails As Integer = 0
         Dim strError As String = String.Empty
+        If Me.cbxFormLetter.SelectedItem Is Nothing Then
+            Exit Sub
+        End If
         Aldenor.Windows.Forms.SwForm.HourglassOn(Me)
 
         ' Read the E-Mail template file.
