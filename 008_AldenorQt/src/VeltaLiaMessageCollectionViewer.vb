@@ -144,6 +144,13 @@ Public Class VeltaLiaMessageCollectionViewer
 
     End Sub
 
+    Private Sub VeltaLiaMessageCollectionViewer_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        If VeltaLiaGlobals.Current.IStudioForm IsNot Nothing Then
+            RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosing, AddressOf StudioForm_ProjectClosing
+            RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosed, AddressOf StudioForm_ProjectClosed
+        End If
+    End Sub
+
     Public Sub SetAlwaysOnTopUntilUserInteracts()
         AlwaysOnTopUntilUserInteracts = True
     End Sub
@@ -193,7 +200,8 @@ Public Class VeltaLiaMessageCollectionViewer
         ' 130 matches the form's minimum height.
         Me.Height = 130
 
-        Me.ShowDisplayButtons = False
+        ShowDisplayInNotepadButton = False
+        ShowDisplayInExcelButton = False
         btnShowDetails.Visible = True
         rtfResults.Visible = False
     End Sub
