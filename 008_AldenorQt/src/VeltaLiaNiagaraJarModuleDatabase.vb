@@ -22,6 +22,7 @@ Public Class VeltaLiaNiagaraJarModuleDatabase
 
     Private mvarClassesLookupTable As SwLookupTable
     Private mvarDevicesLookupTable As SwLookupTable
+    Private mvarDevicesLoadError As String = String.Empty
 
     ''' <summary>
     ''' An empty file name falls back to the default database under the application folder.
@@ -42,10 +43,12 @@ Public Class VeltaLiaNiagaraJarModuleDatabase
             Return Me.mvarDatabaseFileName
         End Get
         Set(ByVal value As String)
-            ' Setting the file name always opens a new connection, but lookup tables already
-            ' cached stay as they were built from the previous file.
+            ' Setting the file name always opens a new connection and clears the cached lookup
+            ' tables so they are rebuilt from the new file.
             Me.mvarDatabaseFileName = value
             Me.DatabaseConnection = New SwDbConnection(value)
+            Me.mvarClassesLookupTable = Nothing
+            Me.mvarDevicesLookupTable = Nothing
         End Set
     End Property
 
@@ -105,6 +108,7 @@ Public Class VeltaLiaNiagaraJarModuleDatabase
             If (Me.mvarDevicesLookupTable Is Nothing) Then
                 Dim strError As String = String.Empty
                 Dim dt As DataTable = Me.GetDevicesDataTable(strError)
+                Me.mvarDevicesLoadError = strError
                 If Not (dt Is Nothing) Then
                     Me.mvarDevicesLookupTable = New SwLookupTable(dt)
                 End If
@@ -134,6 +138,7 @@ Public Class VeltaLiaNiagaraJarModuleDatabase
                 Return New DeviceTableEntry(dr)
             End If
         Else
+            strError = Me.mvarDevicesLoadError
             Return Nothing
         End If
     End Function
