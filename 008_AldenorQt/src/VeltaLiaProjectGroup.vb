@@ -215,7 +215,7 @@ Public Class VeltaLiaProjectGroup
     Public Shared Function LoadGroupsFromXml(ByVal listServerProjects As VeltaLiaProjectList) As VeltaLiaProjectGroupList
         Dim listRetVal As New VeltaLiaProjectGroupList
         'try loading XML from server
-        If Not SwFile.FileExists(GetServerXmlPath()) Then
+        If VeltaLiaGlobals.Current.NetworkAvailable AndAlso Not SwFile.FileExists(GetServerXmlPath()) Then
             Return listRetVal
         End If
 
@@ -359,7 +359,7 @@ Public Class VeltaLiaProjectGroup
     ''' </summary>
     Public Sub DeleteGroup()
         'delete the children folders
-        For Each grp As VeltaLiaProjectGroup In ChildGroups
+        For Each grp As VeltaLiaProjectGroup In ChildGroups.ToArray()
             grp.DeleteGroup()
         Next
 
