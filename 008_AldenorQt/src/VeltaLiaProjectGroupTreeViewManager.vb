@@ -330,6 +330,7 @@ Public Class VeltaLiaProjectGroupTreeViewManager
 ResetSelection:
         ' The drop-target highlight is cleared both after a drop and after a rejected move.
         ResetPreviousSelectedNode()
+        mvarHighlightedNode = Nothing
     End Sub
 
     Private Sub mvarTreeView_DragLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles mvarTreeView.DragLeave
