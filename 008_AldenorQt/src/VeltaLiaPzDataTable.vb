@@ -142,7 +142,7 @@ Partial Public Class VeltaLiaPzDataTable
                     strValue &= Global.Aldenor.Types.SwString.IIf( bValue = True, "1", "0" )
                 Case Else
                     strValue &= "#"
-                    Stop
+                    If System.Diagnostics.Debugger.IsAttached Then Stop
             End Select
         Next
         Return strValue
