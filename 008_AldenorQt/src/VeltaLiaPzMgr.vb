@@ -84,9 +84,9 @@ Public Class VeltaLiaPzMgr
                 strPropertyName = listPropertyNames(h)
             End If
 
-            ' The property is looked up by column name. A column is left as it is when it has no
+            ' The property is looked up by property name. A column is left as it is when it has no
             ' positive ID, is not an integer enum, or is not Int32.
-            Dim intPropertyID As Integer = Pz_Schema_PropertyIndex.FindPropertyID(dcEnumProperty.ColumnName)
+            Dim intPropertyID As Integer = Pz_Schema_PropertyIndex.FindPropertyID(strPropertyName)
             If intPropertyID <= 0 Then Continue For
             If Not Pz_Schema_PropertyIndex.PropertyIsIntegerEnum(intPropertyID) Then Continue For
             If dcEnumProperty.DataType IsNot GetType(Integer) Then Continue For
