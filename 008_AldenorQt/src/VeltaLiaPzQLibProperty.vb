@@ -426,7 +426,7 @@ Public Class VeltaLiaPzQLibProperty
 
         ' Child names are compared in lower case. Children other than class and properties are
         ' passed over without error.
-        For Each xmlChild In xmlProperty.ChildNodes
+        For Each xmlChild In xmlProperty.SelectNodes("*")
             strNodename = LCase(xmlChild.Name)
             If strNodename = "class" Then
                 ' Ignore this table
@@ -524,7 +524,7 @@ Public Class VeltaLiaPzQLibPropertyList
 
     Public Shared Function ParseXml(ByVal xmlParent As System.Xml.XmlElement, ByRef strError As String) As VeltaLiaPzQLibPropertyList
         Dim objNewProperty As VeltaLiaPzQLibProperty, retval As New VeltaLiaPzQLibPropertyList, xmlChild As System.Xml.XmlElement, strName As String
-        For Each xmlChild In xmlParent.ChildNodes
+        For Each xmlChild In xmlParent.SelectNodes("*")
             strName = LCase(xmlChild.Name)
             If strName = "property" Then
                 objNewProperty = VeltaLiaPzQLibProperty.ParseXml(xmlChild, strError)
@@ -712,7 +712,7 @@ Public Class VeltaLiaPzQLibPropertyValueList
 
     Public Shared Function ParseXml(ByVal xmlParent As System.Xml.XmlElement, ByRef strError As String) As VeltaLiaPzQLibPropertyValueList
         Dim retval As New VeltaLiaPzQLibPropertyValueList, objNewPropertyValue As VeltaLiaPzQLibPropertyValue, xmlChild As System.Xml.XmlElement, strName As String
-        For Each xmlChild In xmlParent.ChildNodes
+        For Each xmlChild In xmlParent.SelectNodes("*")
             strName = LCase(xmlChild.Name)
             ' Only propertyvalue elements, matched without regard to case, are read.
             ' VeltaLiaPzQLibPropertyValue.ParseXml always clears strError, so this loop never takes
