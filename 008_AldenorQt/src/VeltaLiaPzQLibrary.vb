@@ -126,8 +126,8 @@ Public Class VeltaLiaPzQLibrary
         qlLibrary.LibraryName = SwXml.GetAttributeValue(xmlLibrary, "name", "qlibrary")
         qlLibrary.Version = SwXml.GetAttributeInteger(xmlLibrary, "version", 2)
 
-        ' Each child node is cast to XmlElement, so the root must hold only element children.
-        For Each xmlNode As XmlElement In xmlLibrary.ChildNodes
+        ' Only element children are visited; comments and other node types are skipped.
+        For Each xmlNode As XmlElement In xmlLibrary.SelectNodes("*")
             ' Names are matched case-insensitively and only "classes" is read. Other elements
             ' are skipped, and a second "classes" element replaces the first list.
             Select Case LCase(xmlNode.Name)
@@ -183,6 +183,7 @@ Public Class VeltaLiaPzQLibrary
         oleCmd = swConn.OleDbOpen(strError, boolOpenWasNeeded)
         If strError <> "" Then Return strError
 
+        Try
         'create index files
         strCmd = "CREATE TABLE [_ClassIndex] (ClassID INTEGER, ClassName VARCHAR(100))"
         Aldenor.Data.SwOleDb.ExecuteNonQuery(oleCmd, strCmd, strError)
@@ -244,9 +245,12 @@ Public Class VeltaLiaPzQLibrary
                     ", " + intClassID.ToString + ", " + Aldenor.Types.SwString.StrSql(qlProperty.PropertyName) + _
                     ", " + qlProperty.Position.ToString + ")"
                 Aldenor.Data.SwOleDb.ExecuteNonQuery(oleCmd, strCmd, strError)
+                If strError <> "" Then Return strError
             Next
         Next
-        swConn.OleDbClose()
+        Finally
+            swConn.OleDbClose()
+        End Try
 
         Return strError
     End Function
@@ -289,6 +293,7 @@ Public Class VeltaLiaPzQLibrary
         End Select
         oleCmd = swConn.OleDbOpen(strError, boolOpenWasNeeded)
         If oleCmd IsNot Nothing Then
+            Try
             Aldenor.Data.SwOleDb.ExecuteNonQuery(oleCmd, strCmd, strError)
             If strError <> "" Then Return Nothing
 
@@ -301,6 +306,9 @@ Public Class VeltaLiaPzQLibrary
             ' read. On any database error Nothing is returned and the list is unchanged.
             qlPropertyValue.ParentProperty = qlProperty
             qlProperty.PropertyValues.Add(qlPropertyValue)
+            Finally
+                If boolOpenWasNeeded Then swConn.OleDbClose()
+            End Try
         End If
 
         If strError <> "" Then Return Nothing

@@ -10,6 +10,17 @@ Public Class PartsLibraryXmlTests
   End Function
 
   <Fact>
+  Public Sub LibraryWithCommentsLoads()
+    Dim strError As String = ""
+    Dim qlLibrary As VeltaLiaPzQLibrary = VeltaLiaPzQLibrary.ParseXml(
+      Element("<qlibrary name=""parts"" version=""3""><!-- parts library --><classes><!-- none yet --></classes></qlibrary>"), strError)
+    Assert.Equal("", strError)
+    Assert.NotNull(qlLibrary)
+    Assert.Equal("parts", qlLibrary.LibraryName)
+    Assert.Equal(3, qlLibrary.Version)
+  End Sub
+
+  <Fact>
   Public Sub PropertyListWithCommentsLoads()
     Dim strError As String = ""
     Dim listProperties As VeltaLiaPzQLibPropertyList = VeltaLiaPzQLibPropertyList.ParseXml(
