@@ -22,8 +22,9 @@ Public Class VeltaLiaUctDsPartsCategoryTree
         ' Initializes all base category nodes for the tree.  If cats have been added to the catlist later, then the manipulating code must 
         ' reinitalize the tree to get the nodes added.
         Dim strCatToSelect As String = String.Empty
-        ' Nodes are not cleared first, so each call adds another "Categories" root. The root
+        ' Nodes are cleared first, so each call builds a single "Categories" root. The root
         ' carries no category.
+        Me.tvCategories.Nodes.Clear( )
         Dim oRootNode As New Aldenor.Qt.VeltaLiaUctDsPartsCategoryTree.VeltaLiaUctDsPartsCategoryTreeNode( Nothing )
         oRootNode.Text = "Categories"
         Me.tvCategories.Nodes.Add( oRootNode )
