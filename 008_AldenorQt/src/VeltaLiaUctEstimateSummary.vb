@@ -88,11 +88,14 @@ Public Class VeltaLiaUctEstimateSummary
             Me.grpMultipliedByTypical.Visible = True
             Me.grpMultipliedByTypical.Text = "Total of " & typicalOf.ToString() & " Typical Systems"
 
-            ' The typical group is filled from these totals. The labor figures are reused from the
-            ' first call.
+            ' The typical group is filled from these totals. The labor figures are recomputed from
+            ' these totals.
             systemTotals = Me.PartManager.QtNode.GetSystemTotals(Me.IncludeChildParts, True)
-            totalCost = systemTotals.MaterialNetCost + labor
-            totalSellPrice = systemTotals.MaterialSellPrice + laborSellPrice
+            labor = 0 : laborSellPrice = 0
+            contractorCost = 0 : contractorSellPrice = 0
+            systemTotals.LaborFactorTotals.GetTotalDollars(Me.LaborCodes, labor, laborSellPrice, contractorCost, contractorSellPrice)
+            totalCost = systemTotals.MaterialNetCost + labor + contractorCost
+            totalSellPrice = systemTotals.MaterialSellPrice + laborSellPrice + contractorSellPrice
 
             Me.grpThisSystemAndSubsystems.Text = SwString.IIf(Me.IncludeChildParts, "This System and Sub Systems", "This System")
 
