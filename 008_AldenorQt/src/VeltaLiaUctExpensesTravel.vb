@@ -254,9 +254,8 @@ Public Class VeltaLiaUctExpensesTravel
                 totalOnSiteHoursRow(lc.LaborCode) = onSiteHours
                 hoursPerVisitRow(lc.LaborCode) = lc.HoursPerVisit
                 ' Example: 30 on-site hours at 8 hours per visit is 3.75, rounded up to 4 trips. A
-                ' HoursPerVisit of zero gives Infinity, or NaN when on-site hours are also zero,
-                ' not an exception.
-                Dim numberOfTrips As Double = Math.Ceiling(onSiteHours / lc.HoursPerVisit)
+                ' HoursPerVisit of zero gives no trips.
+                Dim numberOfTrips As Double = If(lc.HoursPerVisit <> 0, Math.Ceiling(onSiteHours / lc.HoursPerVisit), 0.0)
                 numberOfTripsRow(lc.LaborCode) = numberOfTrips
                 lineTotal = roundTripCost * numberOfTrips
                 totalCostRow(lc.LaborCode) = lineTotal
