@@ -43,6 +43,7 @@ Public Class VeltaLiaUctLaborDataGridView
         End Set
     End Property
     Private mvarLaborCodes As Node.Parts.VeltaLiaLaborCodeList
+    Private mvarBoldFont As Font
 
 
 #End Region
@@ -186,7 +187,7 @@ Public Class VeltaLiaUctLaborDataGridView
             For Each labor As Node.Parts.VeltaLiaLaborCode In laborCodes
 
                 ' Retrieve value
-                value = listFactors.GetLaborFactorValue(labor.LaborCode, 0)
+                value = If(listFactors Is Nothing, 0, listFactors.GetLaborFactorValue(labor.LaborCode, 0))
                 ' Cost and sell price are hours times the hourly rate; for example 2.5 hours at a
                 ' cost rate of 40 gives a cost of 100.
                 cost = value * labor.HourlyCostRate
@@ -288,7 +289,8 @@ Public Class VeltaLiaUctLaborDataGridView
         Dim style As New DataGridViewCellStyle()
         ' RowCount - 1 is the TOTAL row only because AllowUserToAddRows is False, so there is no
         ' new-row placeholder after it.
-        style.Font = New Font(Me.dgvLaborFactors.Font, FontStyle.Bold)
+        If Me.mvarBoldFont Is Nothing Then Me.mvarBoldFont = New Font(Me.dgvLaborFactors.Font, FontStyle.Bold)
+        style.Font = Me.mvarBoldFont
         rowLastLine.DefaultCellStyle = style
 
         ' Disallow editing totals
