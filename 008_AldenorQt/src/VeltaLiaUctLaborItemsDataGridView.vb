@@ -177,7 +177,12 @@ Public Class VeltaLiaUctLaborItemsDataGridView
           cell.Style.BackColor = Color.White
         Else
           ' Such rows with no factors are hidden; editable rows stay visible even when empty.
-          If qtLaborItem.LaborFactors.Count = 0 Then dgr.Visible = False
+          If qtLaborItem.LaborFactors.Count = 0 Then
+            Dim cm As CurrencyManager = CType(dgvLabor.BindingContext(dgvLabor.DataSource, dgvLabor.DataMember), CurrencyManager)
+            cm.SuspendBinding()
+            dgr.Visible = False
+            cm.ResumeBinding()
+          End If
           cell.ReadOnly = True
           cell.Style.BackColor = Color.LightGray
         End If
