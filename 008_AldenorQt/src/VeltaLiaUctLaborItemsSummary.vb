@@ -127,4 +127,11 @@ Public Class VeltaLiaUctLaborItemsSummary
     ' Reapplies the bold on the last row whenever visibility changes, not only after a refresh.
     SwDataGridView.BoldLastRow(Me.dgvLaborItemsSummary)
   End Sub
+
+  Private Sub VeltaLiaUctLaborItemsSummary_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+    If Not EngineeringNode Is Nothing Then
+      RemoveHandler EngineeringNode.LaborItemManager.ListChanged, AddressOf LaborItems_ListChanged
+      RemoveHandler EngineeringNode.LaborItemManager.LaborItemChanged, AddressOf LaborItems_ListChanged
+    End If
+  End Sub
 End Class
