@@ -147,6 +147,16 @@ Public Class VeltaLiaUctPointsSummary
 
     End Sub
 
+    Private Sub VeltaLiaUctPointsSummary_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+
+        ' Unhooks the node so it neither keeps this control alive nor refreshes its grid.
+        If EngineeringNode IsNot Nothing Then
+            RemoveHandler EngineeringNode.PointManager.ListChanged, AddressOf Points_ListChanged
+            RemoveHandler EngineeringNode.PointManager.PointChanged, AddressOf Points_ListChanged
+        End If
+
+    End Sub
+
 #End Region
 
 End Class
