@@ -57,7 +57,7 @@ Public Class VeltaLiaUserManager
         ' is no local entry, the lookup returns Nothing and Remove does nothing.
         VeltaLiaGlobals.Current.UserList.Remove(VeltaLiaGlobals.Current.UserList.FindByCustomerUserNumber(qtUser.CustomerUserNumber.Value))
         VeltaLiaGlobals.Current.UserList.Add(qtUser)
-        VeltaLiaGlobals.Current.UserList.SaveList()
+        strError = VeltaLiaGlobals.Current.UserList.SaveList()
         VeltaLiaGlobals.Current.CurrentUser = qtUser
         Return strError
     End Function
@@ -109,8 +109,12 @@ Public Class VeltaLiaUserManager
         End If
         ' The table is read again after the sync so the global list and Users.dat match the
         ' database. Any read error is passed back to the caller.
-        VeltaLiaGlobals.Current.UserList = GetUserList(strError)
-        VeltaLiaGlobals.Current.UserList.SaveList()
+        Dim qtDbUserList As VeltaLiaUserList = GetUserList(strError)
+        If (strError <> String.Empty) Then
+            Return strError
+        End If
+        VeltaLiaGlobals.Current.UserList = qtDbUserList
+        strError = VeltaLiaGlobals.Current.UserList.SaveList()
         Return strError
     End Function
 
@@ -191,7 +195,7 @@ Public Class VeltaLiaUserManager
         If (strError <> String.Empty) Then
             Return strError
         End If
-        Return strError
+        Return VeltaLiaStudioSql.ExecuteNonQuery(db, "UPDATE VeltaLiaUsers SET EmailAddress = ? WHERE CustomerUserNumber = ?", qtUpdatedUser.EmailAddress.Value, qtUpdatedUser.CustomerUserNumber.Value)
 
     End Function
 

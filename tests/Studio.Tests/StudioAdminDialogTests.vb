@@ -59,6 +59,7 @@ Public Class StudioAdminDialogTests
                                                       edit = New VeltaLiaFormUserEdit
                                                       edit.Initialize(intAccount, user, Nothing, Nothing)
                                                       Ctl(Of TextBox)(edit, "txtFirstName").Text = "Grace"
+                                                      Ctl(Of TextBox)(edit, "txtEmail").Text = "grace.admindlg@example.com"
                                                       Ctl(Of CheckBox)(edit, "chkITAdmin").Checked = False
                                                       Ctl(Of CheckBox)(edit, "chkAccountManager").Checked = True
                                                       edit.Show()
@@ -69,6 +70,8 @@ Public Class StudioAdminDialogTests
         Assert.Contains("Ada AdminDlg TrueFalseTrueFalse", listNames)
         Assert.Contains("Grace AdminDlg TrueTrueFalseFalse", listNames)
         Assert.Equal("Secret19x", Scalar("SELECT Password FROM VeltaLiaUsers WHERE LastName = ?", "AdminDlg"))
+        ' An edit of the address reaches the row, as the other fields of the edit do.
+        Assert.Equal("grace.admindlg@example.com", Scalar("SELECT EmailAddress FROM VeltaLiaUsers WHERE LastName = ?", "AdminDlg"))
 
         VeltaLiaUserManager.ResynchEveryoneGroup()
         Assert.Contains("Everyone", VeltaLiaUserManager.GetGroupsFromDatabase(""))
