@@ -58,7 +58,7 @@ Public Class VeltaLiaUserNode
         listDefinitions.AddPropertyDefinition("EmailAddress", "Email Address", AllProperties, "", "", "")
         listDefinitions.AddPropertyDefinition("CustomerUserNumber", "", AllProperties, "", "", "")
         listDefinitions.AddPropertyDefinition("CustomerAccountNumber", "Customer Account Number", AllProperties, "", "", "")
-        listDefinitions.AddPropertyDefinition("CustomerOfficeId", "User ID", AllProperties, "", "", "")
+        listDefinitions.AddPropertyDefinition("CustomerOfficeId", "Customer Office ID", AllProperties, "", "", "")
         listDefinitions.AddPropertyDefinition("WindowsUserName", "", AllProperties, "", "", "")
         listDefinitions.AddPropertyDefinition("IsActive", "", AllProperties, "", "", "")
         ' This is the only field registered with InDatabase; the others here use AllProperties
