@@ -59,10 +59,11 @@ Public Class VeltaLiaWorkPlaceTechController
     Public Sub StartPollingForWptExit()
 
         If Not WtpProcess Is Nothing Then
+            WtpExited = False
+            AddHandler WtpProcess.Exited, AddressOf WtpProcess_Exited
             ' Exited never fires unless EnableRaisingEvents is True.
             WtpProcess.EnableRaisingEvents = True
-            AddHandler WtpProcess.Exited, AddressOf WtpProcess_Exited
-            WtpExited = False
+            If WtpProcess.HasExited Then WtpExited = True
             ' Checked once a second, so the close dialog appears up to about a second after the
             ' editor exits.
             timerWptExited.Interval = 1000
