@@ -33,10 +33,14 @@ Module modMain
         '----------------------------------------------------------------
         If Not DalvirixGlobals.Current.IniFile.ReadBoolean("Application", "FileTypeRegistered", False) Then
             Try
-                My.Computer.Registry.ClassesRoot.CreateSubKey(".bel").SetValue(String.Empty, "bel", Microsoft.Win32.RegistryValueKind.String)
+                Using key As Microsoft.Win32.RegistryKey = My.Computer.Registry.ClassesRoot.CreateSubKey(".bel")
+                    key.SetValue(String.Empty, "bel", Microsoft.Win32.RegistryValueKind.String)
+                End Using
                 ' The executable path and %1 are quoted so paths with spaces arrive as one
                 ' argument, which Main reads as args(0).
-                My.Computer.Registry.ClassesRoot.CreateSubKey("bel\shell\open\command").SetValue(String.Empty, """" & Application.ExecutablePath & """ ""%1"" ", Microsoft.Win32.RegistryValueKind.String)
+                Using key As Microsoft.Win32.RegistryKey = My.Computer.Registry.ClassesRoot.CreateSubKey("bel\shell\open\command")
+                    key.SetValue(String.Empty, """" & Application.ExecutablePath & """ ""%1"" ", Microsoft.Win32.RegistryValueKind.String)
+                End Using
                 DalvirixGlobals.Current.IniFile.WriteEntry("Application", "FileTypeRegistered", "true")
             Catch ex As Exception
 
@@ -240,7 +244,7 @@ EULA_ACCEPTED:
             Dim Message As New MailMessage
             ' The setting holds a semicolon-separated list of recipients.
             For Each strEmailAddress As String In email.Split(";"c)
-                Message.To.Add(strEmailAddress)
+                If strEmailAddress.Trim() <> String.Empty Then Message.To.Add(strEmailAddress.Trim())
             Next
             Message.From = New MailAddress("support@vendor.example")
             Message.Subject = "Dalvirix SelectPro Unhandled exception"
@@ -262,8 +266,12 @@ EULA_ACCEPTED:
             Message.IsBodyHtml = False
 
             Dim client As New SmtpClient
-            ' If Send throws, ErrDetails.txt is not written and the exception leaves this handler.
-            client.Send(Message)
+            ' If Send throws, no email is sent, but ErrDetails.txt is still written.
+            Try
+                client.Send(Message)
+            Catch ex_send As Exception
+
+            End Try
             ' The relative name writes to the current working directory.
             SwFile.FileWriteAll("ErrDetails.txt", String.Format("An unhandled exception occurred:{0}Message: {1}{0}{0} Stack Trace:{0}{2}", _
                                 Environment.NewLine, ex.Message, ex.StackTrace))
