@@ -131,6 +131,7 @@ Public Class SwEmailMonitor
                             eml = SwEmailMessage.LoadEmail(strFile, "")
                         Catch ex As Exception
                             MoveFileToRejected(strFile, "Loading email failed for the following reason: " & ex.Message, eml, strError)
+                            If strError <> String.Empty Then ProcessError(strError)
                             Continue For
                         End Try
 
@@ -245,6 +246,7 @@ Public Class SwEmailMonitor
             Dim recipients As IEnumerable(Of String) = emailMessage.GetAllRecipents(True)
             Dim foundValidDomain As Boolean = False
             Dim strError2 As String = String.Empty
+            Dim recipientError As Exception = Nothing
             For Each rec As String In recipients
                 Dim strShouldntBeEmpty As String = String.Empty
                 Try
@@ -274,15 +276,21 @@ Public Class SwEmailMonitor
                     CopyEmailToStudio(strEmailFullPath, accountNum, alias1, emailObject, strShouldntBeEmpty)
                     If strShouldntBeEmpty <> String.Empty Then
                         ' Turning the error string into an exception routes it through the
-                        ' per-recipient catch. One failing recipient is rejected and reported
-                        ' while the remaining recipients are still tried.
+                        ' per-recipient catch. One failing recipient is recorded while the
+                        ' remaining recipients are still tried, and the email is rejected once
+                        ' after the loop.
                         Throw New Exception(strShouldntBeEmpty)
                     End If
                 Catch ex As Exception
                     Dim convertedException As New Exception("An error occurred while processing email address " & rec & ": " & ex.Message)
-                    moveToRejected(emailMessage, convertedException)
+                    If recipientError Is Nothing Then recipientError = convertedException
                 End Try
             Next
+
+            If recipientError IsNot Nothing Then
+                moveToRejected(emailMessage, recipientError)
+                Exit Sub
+            End If
 
             If Not foundValidDomain Then
                 Dim strError As String = String.Empty
@@ -292,10 +300,11 @@ Public Class SwEmailMonitor
                     MoveFileToRejected(strEmailFullPath, "No valid alias was found", emailObject, strError)
                 End If
                 ProcessError(strError)
+                Exit Sub
             End If
 
-            ' This is reached even when a recipient failed, because per-recipient exceptions
-            ' are caught inside the loop.
+            ' This is reached only when every recipient was processed without a failure and a
+            ' valid domain was found.
             SwFile.FileDelete(strEmailFullPath, False, "")
         Catch ex As Exception
             Dim convertedException As New Exception("An error occurred while processing email located at """ & strEmailFullPath & """: " & ex.Message)
@@ -346,6 +355,7 @@ Public Class SwEmailMonitor
 
         strError = SwFile.FileCopy(strEmailFilePathOrig, strInProcessEmailFilePath, True)
         If strError <> String.Empty Then Exit Sub
+        Dim inProcessCopyHandled As Boolean = False
 
         Try
             Dim ntc As New VeltaLiaLaunchCommands()
@@ -365,22 +375,23 @@ Public Class SwEmailMonitor
             ' A non-zero exit code that came with no error text still counts as a failure.
             If strProgramError = String.Empty AndAlso intErrNum <> 0 Then strProgramError = DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).ApplicationTitle & " returned with an error code: " & intErrNum.ToString()
             If strProgramError <> String.Empty Then
-                ' An error string that parses as a service error is treated as an alias error,
-                ' and the original file is rejected. Any other error moves the InProcess copy
-                ' via HandleEmailError.
+                ' An error string that parses as a service error is treated as an alias error
+                ' and returned, so ProcessEmail rejects the original once after its loop. Any
+                ' other error moves the InProcess copy via HandleEmailError.
                 Dim serviceError As VeltaLiaServiceError = VeltaLiaServiceError.BuildFromServiceErrorString(strProgramError)
                 If serviceError IsNot Nothing Then
                     'Alias Error
                     Dim erroredAlias As String = serviceError.EmailAlias
-                    MoveFileToRejected(strEmailFilePathOrig, "Invalid Email Alias: " & serviceError.EmailAlias, emailObject, strError)
+                    strError = "Invalid Email Alias: " & serviceError.EmailAlias
                 Else
                     HandleEmailError(strInProcessEmailFilePath, rejectedDirectory, strProgramError)
+                    inProcessCopyHandled = True
                 End If
             End If
         Finally
             ' Also runs on the Exit Sub after a failed SaveToFile, because Exit Sub inside Try
             ' still executes Finally.
-            SwFile.FileDelete(strInProcessEmailFilePath, False, "")
+            If Not inProcessCopyHandled Then SwFile.FileDelete(strInProcessEmailFilePath, False, "")
         End Try
     End Sub
 
@@ -428,7 +439,7 @@ Public Class SwEmailMonitor
 
         Dim fileAlias As String = String.Empty
         Dim actualFileName = String.Empty
-        If ParseFileName(strFile, actualFileName, fileAlias) Then
+        If ParseFileName(strFileNameOnly, actualFileName, fileAlias) Then
             strError = SwFile.FileMove(strFile, strModifiedFilePath & actualFileName, False)
             If strError <> String.Empty Then
                 ProcessError("Unable to move file '" & strFile & "': " & strError)
