@@ -266,7 +266,7 @@ Implements IWpuInterfaceNotify
          Try
             SendEmail = objWs.SendMailForward(strMfr, objMfa)
             If SendEmail <> "" Then
-               Exit Function
+               GoTo DisposeService
             End If
          Catch ex
             SendEmail = ex.Message
