@@ -517,50 +517,53 @@ Public Class frmDataCollectionUtility
             Return "Unable to save to '" & strWpcFileName & ": " & e.Message
         End Try
 
-        writer.WriteLine("<?xml version=""1.0""?>")
-        writer.WriteLine("<wputilities version=""2.0"" xmlns=""WpcFile.xsd"" >")
-        writer.WriteLine("    <moduledata module=""datacollection"" version=""2.0"">")
+        Try
+            writer.WriteLine("<?xml version=""1.0""?>")
+            writer.WriteLine("<wputilities version=""2.0"" xmlns=""WpcFile.xsd"" >")
+            writer.WriteLine("    <moduledata module=""datacollection"" version=""2.0"">")
 
-        If Not DbConnection Is Nothing Then
-            writer.WriteLine("        " & DbConnection.SaveToXmlString("localdatabase"))
-        End If
+            If Not DbConnection Is Nothing Then
+                writer.WriteLine("        " & DbConnection.SaveToXmlString("localdatabase"))
+            End If
 
-        writer.Write("        <station ")
-        SwXml.EmitAttribute(writer, "collectfrom", CollectFrom, False)
-        If Not (lbxStation.SelectedItem Is Nothing) Then
-            ' The URL is passed through StrXml before it is written. LoadWpcFile matches it
-            ' against the address list without regard to case.
-            SwXml.EmitAttribute(writer, "url", SwString.StrXml(CType(lbxStation.SelectedItem, StationAddressInfo).Url), False)
-        End If
-        SwXml.EmitAttribute(writer, "filename", txtNiagaraXmlFileName.Text, False)
-        writer.WriteLine(" />")
+            writer.Write("        <station ")
+            SwXml.EmitAttribute(writer, "collectfrom", CollectFrom, False)
+            If Not (lbxStation.SelectedItem Is Nothing) Then
+                ' The URL is passed through StrXml before it is written. LoadWpcFile matches it
+                ' against the address list without regard to case.
+                SwXml.EmitAttribute(writer, "url", SwString.StrXml(CType(lbxStation.SelectedItem, StationAddressInfo).Url), False)
+            End If
+            SwXml.EmitAttribute(writer, "filename", txtNiagaraXmlFileName.Text, False)
+            writer.WriteLine(" />")
 
-        writer.Write("        <options ")
-        SwXml.EmitAttribute(writer, "retainfor", RetainFor, False)
-        SwXml.EmitAttributeDouble(writer, "retainndays", RetainNDays)
-        SwXml.EmitAttributeInteger(writer, "retainnrecords", RetainNRecords)
-        SwXml.EmitAttributeBoolean(writer, "commandlogs", CommandLogsToArchive)
-        SwXml.EmitAttribute(writer, "archivedatabasename", ArchiveDatabaseName, False)
-        SwXml.EmitAttributeBoolean(writer, "lowercasexmltags", LowercaseXmlTags)
-        writer.WriteLine(" />")
+            writer.Write("        <options ")
+            SwXml.EmitAttribute(writer, "retainfor", RetainFor, False)
+            SwXml.EmitAttributeDouble(writer, "retainndays", RetainNDays)
+            SwXml.EmitAttributeInteger(writer, "retainnrecords", RetainNRecords)
+            SwXml.EmitAttributeBoolean(writer, "commandlogs", CommandLogsToArchive)
+            SwXml.EmitAttribute(writer, "archivedatabasename", ArchiveDatabaseName, False)
+            SwXml.EmitAttributeBoolean(writer, "lowercasexmltags", LowercaseXmlTags)
+            writer.WriteLine(" />")
 
-        writer.Write("        <emailreport ")
-        SwXml.EmitAttribute(writer, "to", txtEmailTo.Text, False)
-        SwXml.EmitAttribute(writer, "from", txtEmailFrom.Text, False)
-        SwXml.EmitAttribute(writer, "subject", SwString.StrXml(txtEmailSubject.Text), False)
-        writer.WriteLine(" />")
+            writer.Write("        <emailreport ")
+            SwXml.EmitAttribute(writer, "to", txtEmailTo.Text, False)
+            SwXml.EmitAttribute(writer, "from", txtEmailFrom.Text, False)
+            SwXml.EmitAttribute(writer, "subject", SwString.StrXml(txtEmailSubject.Text), False)
+            writer.WriteLine(" />")
 
-        If tv.Nodes.Count > 0 Then
-            writer.WriteLine("        <nodes>")
-            ' Only tv.Nodes(0) and its subtree are written, so a tree with several roots saves
-            ' only the first.
-            Dim snode As StationNode = CType(mvarStationTree.TreeView.Nodes(0), StationNode)
-            snode.SaveToWpuXml(writer, 3)
-            writer.WriteLine("        </nodes>")
-        End If
-        writer.WriteLine("    </moduledata>")
-        writer.WriteLine("</wputilities>")
-        writer.Close()
+            If tv.Nodes.Count > 0 Then
+                writer.WriteLine("        <nodes>")
+                ' Only tv.Nodes(0) and its subtree are written, so a tree with several roots saves
+                ' only the first.
+                Dim snode As StationNode = CType(mvarStationTree.TreeView.Nodes(0), StationNode)
+                snode.SaveToWpuXml(writer, 3)
+                writer.WriteLine("        </nodes>")
+            End If
+            writer.WriteLine("    </moduledata>")
+            writer.WriteLine("</wputilities>")
+        Finally
+            writer.Close()
+        End Try
 
         IsDirty = False
 
@@ -648,9 +651,10 @@ Public Class frmDataCollectionUtility
             ' them.
             tv.CheckBoxes = True
             Cursor = Cursors.WaitCursor
-            strError = mvarStationTree.LoadTreeFromWpuXml(xmlElementNodes)
+            Dim strTreeError As String = mvarStationTree.LoadTreeFromWpuXml(xmlElementNodes)
             Cursor = Cursors.Default
-            If strError = "" Then
+            If strTreeError <> "" Then strError = strTreeError
+            If strTreeError = "" Then
                 WriteLine(Now() & vbTab & "LoadWpcFile: starting UpdateTreeAfterLoad()")
                 mvarStationTree.UpdateTreeAfterLoad()
                 ' IsDirty is cleared again after the tree is built, so a freshly loaded file
@@ -767,6 +771,7 @@ Public Class frmDataCollectionUtility
                     Case DialogResult.No
                         mnuSynchAddedRemoveAll_Click(Nothing, Nothing)
                     Case DialogResult.Cancel
+                        If e.GetType Is GetType(FileSaveWpcEventArgs) Then CType(e, FileSaveWpcEventArgs).WasCancelled = True
                         Return
                 End Select
             End If
@@ -785,6 +790,7 @@ Public Class frmDataCollectionUtility
                     Case DialogResult.No
                         mnuSynchMissingRemoveAll_Click(Nothing, Nothing)
                     Case DialogResult.Cancel
+                        If e.GetType Is GetType(FileSaveWpcEventArgs) Then CType(e, FileSaveWpcEventArgs).WasCancelled = True
                         Return
                 End Select
             End If
@@ -884,6 +890,7 @@ NotSaved:
                     strMessage &= intCountMissing.ToString & " existing node" & SwString.StrPlural(intCountMissing) & _
                         " " & SwString.StrWasWere(intCountMissing) & " not found in the new version of the station." & vbNewLine
                 End If
+                If intCountMissing = 0 Then strMessage &= vbNewLine
                 strMessage &= "To resolve the differences, use the SYNCH menu or right-click on each node."
             Else
                 strMessage = "There were no differences between the two files"
@@ -895,6 +902,7 @@ NotSaved:
 
     Private Sub mnuFileExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileExit.Click
         If PromptToSaveWpcIfDirty() Then Return
+        IsDirty = False
         Me.Close()
     End Sub
 
@@ -973,7 +981,7 @@ NotSaved:
             IsDirty = True
         End If
 
-        dialogOptions.Close()
+        dialogOptions.Dispose()
     End Sub
 
     Private Sub mnuDataCollectData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDataCollectData.Click
