@@ -517,6 +517,7 @@ Public Class frmReportGeneratorUtility
     Private Sub mnuFileNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileNew.Click
         If PromptToSaveWpxIfDirty() Then Exit Sub
         ResetUtility()
+        IsDirty = False
     End Sub
 
     Private Function OpenWpxFile(ByVal strWpxFileName As String) As String
@@ -561,6 +562,7 @@ Public Class frmReportGeneratorUtility
                 MessageBox.Show(strError, "Unable to Load File", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End If
         End If
+        IsDirty = False
 
     End Sub
 
@@ -626,6 +628,7 @@ CleanUp:
 
     Private Sub mnuFileExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileExit.Click
         If PromptToSaveWpxIfDirty() Then Exit Sub
+        IsDirty = False
         Close()
     End Sub
 
@@ -732,7 +735,7 @@ CleanUp:
                 If strRc <> "" Then
                     ml.Add(New SwMessage("Unable to E-Mail Report; couldn't save to temporary file '" & strTempFilename & "': " & strRc, SwMessageType.Error, 0))
                     strRc = ""
-                    Return ml
+                    GoTo EmailDone
                 End If
 
                 ' Compress the temp file into a temporary .ZIP file...
@@ -745,7 +748,7 @@ CleanUp:
                 If strRc <> "" Then
                     ml.Add(New SwMessage("Unable to E-Mail Report; couldn't compress report file: " & strRc, SwMessageType.Error, 0))
                     strRc = ""
-                    Return ml
+                    GoTo EmailDone
                 End If
 
                 Dim strEmailFrom As String
@@ -778,7 +781,11 @@ CleanUp:
                 Else
                     ml.Add(New SwMessage("Report E-Mailed to " & strEmailTo, SwMessageType.SuccessMessage, 0))
                 End If
+
+                SwFile.FileDelete(strTempFilename)
+                SwFile.FileDelete(strTempFilenameZip)
             End If
+EmailDone:
 
 
             ' Make Excel visible... that's our job here
