@@ -277,7 +277,7 @@ EarlyExit:
         lngCount2 += 1
         If (lngCount2 And &HFFFF&) = 0 Then
             lngCount1 = (lngCount1 + 1) Mod 4
-            mvarStatusForm.lblStatus.Text = "Requesting Records.." & SwString.StrRepeat(".", lngCount1)
+            If mvarStatusForm IsNot Nothing Then mvarStatusForm.lblStatus.Text = "Requesting Records.." & SwString.StrRepeat(".", lngCount1)
         End If
 
         ' Pumping messages here keeps the window responsive and lets the Abort flag change while
@@ -381,7 +381,7 @@ EarlyExit:
                 colMessages.Add(
                     new SwMessage(
                         "Unable to make local table '" & snode.TableNameLocal & "': " & strError,
-                        SwMessageType.Informational, 0))
+                        SwMessageType.Error, 0))
                 GoTo EarlyExit
             Else
                 colMessages.Add(
@@ -426,10 +426,10 @@ EarlyExit:
         Select Case frm.CollectFrom
         Case "STATION"
             strSql = "SELECT * FROM " & snode.TableNameArchive(frm.ArchiveDatabaseName)
-            ' Only rows more than one second newer than the lower bound are requested, so the
+            ' Only rows newer than the lower bound are requested, so the
             ' newest row already held locally is not fetched a second time.
             If dtmNewestArchiveRecord <> SwDate.EmptyDate Then _
-                strSql &= " WHERE TStamp > " & CloudscapeFormatDate(dtmNewestArchiveRecord.AddSeconds(1))
+                strSql &= " WHERE TStamp > " & CloudscapeFormatDate(dtmNewestArchiveRecord)
             ' Descending order together with the limit below means a "RECORDS" run fetches the
             ' newest N rows, not the oldest.
             strSql &= " ORDER BY TStamp DESC"

@@ -24,6 +24,16 @@ Public Class CollectDataTests
     End Sub
 
     <Fact>
+    Public Sub ARecordOneSecondNewerThanTheNewestLocalOneIsCollected()
+        ' The newest local record is one second older than the station's newest, as in a log that records every second.
+        RunHost(WriteWpc("OATemp"), "CollectData")
+        Dim strDb As String = Path.Combine(Folder, "Local.mdb")
+        Query(strDb, "UPDATE [Station_Logs_OATemp] SET TStamp = '2026-12-14 22:59:59' WHERE Value = 23")
+        RunHost(WriteWpc("OATemp"), "CollectData")
+        Assert.Equal(25L, CLng(Query(strDb, "SELECT Count(*) FROM [Station_Logs_OATemp]")))
+    End Sub
+
+    <Fact>
     Public Sub RefusedCredentialsLeaveTheNewTableEmpty()
         Dim strDb As String = Path.Combine(Folder, "Local.mdb")
         HostPassword = "wrong"
