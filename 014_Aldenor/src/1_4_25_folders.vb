@@ -265,8 +265,8 @@ End Class
 
 ''' <summary>
 ''' Each flag is stored and exposed as text, not as a Boolean. DataContractSerializer does not run
-''' initializers when reading, so a flag absent from the JSON stays Nothing even though most start
-''' as an empty string in code. The getters treat Nothing and empty alike.
+''' initializers when reading, so a flag absent from the JSON stays Nothing, the same as an unset
+''' flag in code. The getters treat Nothing and empty alike.
 ''' </summary>
 <DataContract()>
 Public Class SwBoxPermissions
@@ -285,7 +285,7 @@ Public Class SwBoxPermissions
         Set(ByVal value As String)
             ' Any letter case is accepted and lowered, so "TRUE" stores "true". Any other text,
             ' including an empty string, replaces the earlier value with an empty string.
-            Select Case value.ToLower
+            Select Case If(value, String.Empty).ToLower
                 ' The empty case body lets true and false fall through to the assignment after End
                 ' Select.
                 Case "true", "false"
@@ -300,7 +300,7 @@ Public Class SwBoxPermissions
     ''' Set to true, to allow the current user to preview the file. Otherwise, set to false to not allow the current user to preview the file.
     ''' </summary>
     ''' <returns></returns>
-    <DataMember(Name:="can_preview", IsRequired:=False, EmitDefaultValue:=False)> Private Property mvarCanPreview As String = String.Empty
+    <DataMember(Name:="can_preview", IsRequired:=False, EmitDefaultValue:=False)> Private Property mvarCanPreview As String = Nothing
     ''' <summary>
     ''' Every flag below follows the same pattern as CanDownload. Keep them in step so that all keys
     ''' accept and return the same forms.
@@ -310,7 +310,7 @@ Public Class SwBoxPermissions
             If mvarCanPreview Is Nothing Then Return String.Empty Else Return GetBooleanString(mvarCanPreview)
         End Get
         Set(ByVal value As String)
-            Select Case value.ToLower
+            Select Case If(value, String.Empty).ToLower
                 Case "true", "false"
                 Case Else
                     mvarCanPreview = String.Empty : Exit Property
@@ -323,13 +323,13 @@ Public Class SwBoxPermissions
     ''' Set to true, to allow the current user to upload files to the folder. If the current user is outside the enterprise, the folder owner may need to be enabled to invite external collaboration. 
     ''' </summary>
     ''' <returns></returns>
-    <DataMember(Name:="can_upload", IsRequired:=False, EmitDefaultValue:=False)> Private Property mvarCanUpload As String = String.Empty
+    <DataMember(Name:="can_upload", IsRequired:=False, EmitDefaultValue:=False)> Private Property mvarCanUpload As String = Nothing
     Public Overloads Property CanUpload As String
         Get
             If mvarCanUpload Is Nothing Then Return String.Empty Else Return GetBooleanString(mvarCanUpload)
         End Get
         Set(ByVal value As String)
-            Select Case value.ToLower
+            Select Case If(value, String.Empty).ToLower
                 Case "true", "false"
                 Case Else
                     mvarCanUpload = String.Empty : Exit Property
@@ -342,13 +342,13 @@ Public Class SwBoxPermissions
     ''' Set to true, to allow the current user to add comments to the file. Otherwise, set to false to not allow the current user to add comments.
     ''' </summary>
     ''' <returns></returns>
-    <DataMember(Name:="can_comment", IsRequired:=False, EmitDefaultValue:=False)> Private Property mvarCanComment As String = String.Empty
+    <DataMember(Name:="can_comment", IsRequired:=False, EmitDefaultValue:=False)> Private Property mvarCanComment As String = Nothing
     Public Overloads Property CanComment As String
         Get
             If mvarCanComment Is Nothing Then Return String.Empty Else Return GetBooleanString(mvarCanComment)
         End Get
         Set(ByVal value As String)
-            Select Case value.ToLower
+            Select Case If(value, String.Empty).ToLower
                 Case "true", "false"
                 Case Else
                     mvarCanComment = String.Empty : Exit Property
@@ -361,13 +361,13 @@ Public Class SwBoxPermissions
     ''' Set to true, to allow the current user to rename the file. Otherwise, set to false to not allow the current user to rename the file.
     ''' </summary>
     ''' <returns></returns>
-    <DataMember(Name:="can_rename", IsRequired:=False, EmitDefaultValue:=False)> Private Property mvarCanRename As String = String.Empty
+    <DataMember(Name:="can_rename", IsRequired:=False, EmitDefaultValue:=False)> Private Property mvarCanRename As String = Nothing
     Public Overloads Property CanRename As String
         Get
             If mvarCanRename Is Nothing Then Return String.Empty Else Return GetBooleanString(mvarCanRename)
         End Get
         Set(ByVal value As String)
-            Select Case value.ToLower
+            Select Case If(value, String.Empty).ToLower
                 Case "true", "false"
                 Case Else
                     mvarCanRename = String.Empty : Exit Property
@@ -380,13 +380,13 @@ Public Class SwBoxPermissions
     ''' Set to true, to allow the current user to delete the file. Otherwise, set to false to not allow the current user to delete the file.
     ''' </summary>
     ''' <returns></returns>
-    <DataMember(Name:="can_delete", IsRequired:=False, EmitDefaultValue:=False)> Private Property mvarCanDelete As String = String.Empty
+    <DataMember(Name:="can_delete", IsRequired:=False, EmitDefaultValue:=False)> Private Property mvarCanDelete As String = Nothing
     Public Overloads Property CanDelete As String
         Get
             If mvarCanDelete Is Nothing Then Return String.Empty Else Return GetBooleanString(mvarCanDelete)
         End Get
         Set(ByVal value As String)
-            Select Case value.ToLower
+            Select Case If(value, String.Empty).ToLower
                 Case "true", "false"
                 Case Else
                     mvarCanDelete = String.Empty : Exit Property
@@ -399,13 +399,13 @@ Public Class SwBoxPermissions
     ''' Set to true, to allow the current user to create a shared link for the file. Otherwise, set to false to not allow the current user to create a shared link. If the can_share parameter to false at the enterprise level, the can_share will always be false, even if you explicitly set the parameter to true.
     ''' </summary>
     ''' <returns></returns>
-    <DataMember(Name:="can_share", IsRequired:=False, EmitDefaultValue:=False)> Private Property mvarCanShare As String = String.Empty
+    <DataMember(Name:="can_share", IsRequired:=False, EmitDefaultValue:=False)> Private Property mvarCanShare As String = Nothing
     Public Overloads Property CanShare As String
         Get
             If mvarCanShare Is Nothing Then Return String.Empty Else Return GetBooleanString(mvarCanShare)
         End Get
         Set(ByVal value As String)
-            Select Case value.ToLower
+            Select Case If(value, String.Empty).ToLower
                 Case "true", "false"
                 Case Else
                     mvarCanShare = String.Empty : Exit Property
@@ -418,13 +418,13 @@ Public Class SwBoxPermissions
     ''' Set to true, to allow the current user to change the access level to the shared link of the file. Otherwise, set to false to not allow the current user to change the access level.
     ''' </summary>
     ''' <returns></returns>
-    <DataMember(Name:="can_set_share_access", IsRequired:=False, EmitDefaultValue:=False)> Private Property mvarCanSetShareAccess As String = String.Empty
+    <DataMember(Name:="can_set_share_access", IsRequired:=False, EmitDefaultValue:=False)> Private Property mvarCanSetShareAccess As String = Nothing
     Public Overloads Property CanSetShareAccess As String
         Get
             If mvarCanSetShareAccess Is Nothing Then Return String.Empty Else Return GetBooleanString(mvarCanSetShareAccess)
         End Get
         Set(ByVal value As String)
-            Select Case value.ToLower
+            Select Case If(value, String.Empty).ToLower
                 Case "true", "false"
                 Case Else
                     mvarCanSetShareAccess = String.Empty : Exit Property
@@ -437,13 +437,13 @@ Public Class SwBoxPermissions
     ''' Set to true, to allow the current user to invite people to collaborate on the file. Otherwise, set to false to not allow the current user to invite collaborators. Paid enterprise accounts will not be able to invite external collaborators if the can_set_share_access is set to false at the enterprise level.
     ''' </summary>
     ''' <returns></returns>
-    <DataMember(Name:="can_invite_collaborator", IsRequired:=False, EmitDefaultValue:=False)> Private Property mvarCanInviteCollaborator As String = String.Empty
+    <DataMember(Name:="can_invite_collaborator", IsRequired:=False, EmitDefaultValue:=False)> Private Property mvarCanInviteCollaborator As String = Nothing
     Public Overloads Property CanInviteCollaborator As String
         Get
             If mvarCanInviteCollaborator Is Nothing Then Return String.Empty Else Return GetBooleanString(mvarCanInviteCollaborator)
         End Get
         Set(ByVal value As String)
-            Select Case value.ToLower
+            Select Case If(value, String.Empty).ToLower
                 Case "true", "false"
                 Case Else
                     mvarCanInviteCollaborator = String.Empty : Exit Property
