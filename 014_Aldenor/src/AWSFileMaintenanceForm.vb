@@ -9,6 +9,7 @@ Public Class AWSFileMaintenanceForm
     Private awsInstance As SwAwsInstanceInfo = Nothing
 
     Private newHost As SwAwsClientHost = Nothing
+    Private newHostAdded As Boolean = False
     Private PasswordChanged As Boolean = False
     Private NewPassword As String = String.Empty
 
@@ -41,7 +42,7 @@ Public Class AWSFileMaintenanceForm
 
         Me.DoSaveAction = SaveAction
 
-        Me.Text = $"Edit {Aldenor.Types.SwString.IIf((awsInstance?.GetInstanceName() <> String.Empty), awsInstance.GetInstanceName(), "AWS Instance")}"
+        Me.Text = $"Edit {Aldenor.Types.SwString.IIf((awsInstance?.GetInstanceName() <> String.Empty), awsInstance?.GetInstanceName(), "AWS Instance")}"
 
         Dim tempHost As SwAwsClientHost = awsClient.FindHostByInstance(Me.awsInstance)
         If tempHost Is Nothing Then
@@ -51,6 +52,7 @@ Public Class AWSFileMaintenanceForm
             ' HostID stays Nothing when there is no instance or no instance data.
             newHost.HostID = awsInstance?.Instance?.InstanceId
             newHost.Passwords = New AWSHostPasswords
+            newHostAdded = False
         Else
             newHost = Nothing
         End If
@@ -115,7 +117,10 @@ Public Class AWSFileMaintenanceForm
                 Host = newHost
                 ' The new host joins awsClient.Hosts before the save action runs and stays there
                 ' whatever the action returns.
-                awsClient.Hosts.Add(newHost)
+                If Not newHostAdded Then
+                    awsClient.Hosts.Add(newHost)
+                    newHostAdded = True
+                End If
             Else
                 Host = awsClient.FindHostByInstance(Me.awsInstance)
             End If
