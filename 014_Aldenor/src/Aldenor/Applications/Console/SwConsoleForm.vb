@@ -75,7 +75,9 @@ Public Class SwConsoleForm
                 xmlRoot = xmlDoc.DocumentElement
                 xmlScheduleElement = SwXml.FindChildElementByName(xmlRoot, "schedule", False)
                 If Not xmlScheduleElement Is Nothing Then
-                    For Each xmlEvent In xmlScheduleElement.ChildNodes
+                    For Each xmlNode As System.Xml.XmlNode In xmlScheduleElement.ChildNodes
+                        If Not TypeOf xmlNode Is System.Xml.XmlElement Then Continue For
+                        xmlEvent = CType(xmlNode, System.Xml.XmlElement)
                         Select Case xmlEvent.Name.ToLower
                             Case "runconsolescript"
                                 scheduleEvent = New SwConsoleScheduleEvent
@@ -210,8 +212,8 @@ Public Class SwConsoleForm
 
         Dim objScheduleEvent As SwConsoleScheduleEvent
 
-        ' RunAtNext moves forward by only one Frequency per run, so an event several periods
-        ' overdue runs again on the following ticks until its time is back in the future.
+        ' After a run, RunAtNext moves forward by whole Frequency steps until it is back in the
+        ' future, so an event several periods overdue runs only once.
         For Each objScheduleEvent In mcollScheduledEvents
             'Is it time for Event to run?
             If objScheduleEvent.RunAtNext < Now Then
@@ -226,7 +228,9 @@ Public Class SwConsoleForm
                 RunScheduledEvent(objScheduleEvent)
 
                 'Increment the Run at Next time by the frequency
-                objScheduleEvent.RunAtNext = objScheduleEvent.RunAtNext.Add(objScheduleEvent.Frequency)
+                Do
+                    objScheduleEvent.RunAtNext = objScheduleEvent.RunAtNext.Add(objScheduleEvent.Frequency)
+                Loop While objScheduleEvent.RunAtNext < Now AndAlso objScheduleEvent.Frequency > TimeSpan.Zero
 
                 'Update Display
                 EventDisplayUpdate()
@@ -377,7 +381,7 @@ Public Class SwConsoleForm
     Private Function OutputLogSave() As String
 
         Dim strOutputFile As String
-        Dim objStreamWriter As System.IO.StreamWriter
+        Dim objStreamWriter As System.IO.StreamWriter = Nothing
 
         'Log Output
         strOutputFile = SwFile.ApplicationPath(2) & "\Log Files\" & "ConsoleLog-" & Format(Now, "-MMddyy-HHmmss") & ".txt"
@@ -386,6 +390,14 @@ Public Class SwConsoleForm
             objStreamWriter.Write(txtOutputLog.Text)
             objStreamWriter.Close()
         Catch e As Exception
+
+            ' release the file even when the write failed part way
+            If objStreamWriter IsNot Nothing Then
+                Try
+                    objStreamWriter.Dispose()
+                Catch
+                End Try
+            End If
 
             ' error
             OutputLogWrite("ERROR: Unable to create log file " & strOutputFile & ": " & e.Message)
