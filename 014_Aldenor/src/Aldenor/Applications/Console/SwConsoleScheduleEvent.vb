@@ -57,7 +57,11 @@ Public Class SwConsoleScheduleEvent
       Try
          ' Enum.Parse is case-sensitive here and also accepts numeric text. On failure, DayOfWeek
          ' and its set flag keep their earlier values.
-         Me.DayOfWeek = CType([Enum].Parse(GetType(System.DayOfWeek), strDayOfWeek), System.DayOfWeek)
+         Dim dowParsed As System.DayOfWeek = CType([Enum].Parse(GetType(System.DayOfWeek), strDayOfWeek), System.DayOfWeek)
+         If Not [Enum].IsDefined(GetType(System.DayOfWeek), dowParsed) Then
+            Return False
+         End If
+         Me.DayOfWeek = dowParsed
          Return True
       Catch ex As Exception
          Return False
@@ -86,7 +90,7 @@ Public Class SwConsoleScheduleEvent
                mdtRunAtNext = mdtRunAtNext.AddDays(1)
             Loop
          End If
-         Do While mdtRunAtNext < Now
+         Do While mdtRunAtNext < Now AndAlso Me.Frequency > TimeSpan.Zero
             mdtRunAtNext = mdtRunAtNext.Add(Me.Frequency)
          Loop
          Return True
