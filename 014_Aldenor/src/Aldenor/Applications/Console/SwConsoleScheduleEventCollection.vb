@@ -25,6 +25,7 @@ Public Class SwConsoleScheduleEventCollection
       Dim strError As String = String.Empty
       If objItem Is Nothing Then
          strError = "Item cannot be null"
+         Return strError
       End If
       Try
          mcoll.Add(objItem)
@@ -42,6 +43,7 @@ Public Class SwConsoleScheduleEventCollection
       Dim strError As String = String.Empty
       If objItem Is Nothing Then
          strError = "Item cannot be null"
+         Return strError
       End If
       Try
          mcoll.Add(objItem, strKey)
