@@ -57,6 +57,12 @@ Public Class SwExpressionTests
   End Sub
 
   <Fact>
+  Public Sub ConcatenationBindsLooserThanAddition()
+    Assert.Equal("Total 6", Eval("'Total ' & Qty + 1").ValString)
+    Assert.Equal("6 items", Eval("Qty + 1 & ' items'").ValString)
+  End Sub
+
+  <Fact>
   Public Sub VariantCastsAndCollections()
     Dim strError As String = String.Empty
     Assert.Equal(SwVariantType.Error, New SwVariant("abc").CastTo(SwVariantType.Double, strError).VariantType)

@@ -95,6 +95,7 @@ Public Class LexicalToken
         ' Must run before IsAddOperator, which also accepts "-". Otherwise a negation would get
         ' the binary PlusMinus priority.
         If TokenValue.ValString = "-" AndAlso boolMinusIsUnary Then Return SwExpressionPriority.UnaryMinus
+        If TokenValue.ValString = "&" Then Return SwExpressionPriority.Concat
         If IsAddOperator() Then Return SwExpressionPriority.PlusMinus
         If IsMultOperator() Then Return SwExpressionPriority.MultDiv
         If IsComparisonOperator() Then Return SwExpressionPriority.Compare
