@@ -57,6 +57,15 @@ Public Class SwExpressionTests
   End Sub
 
   <Fact>
+  Public Sub IdentifiersAreReplacedInPlaceAfterAnEqualsSignOrLeadingSpace()
+    Dim strError As String = String.Empty
+    Assert.Equal("=bb + a", SwExpression.SwapIdentifiers("=a + bb", "a", "bb", strError))
+    Assert.Equal("  Price * Qty", SwExpression.SwapIdentifiers("  Qty * Price", "Qty", "Price", strError))
+    Assert.Equal("= NewName + 1", SwExpression.MapIdentifiers("= OldName + 1", New List(Of String) From {"OldName"}, New List(Of String) From {"NewName"}, strError))
+    Assert.Equal(String.Empty, strError)
+  End Sub
+
+  <Fact>
   Public Sub ConcatenationBindsLooserThanAddition()
     Assert.Equal("Total 6", Eval("'Total ' & Qty + 1").ValString)
     Assert.Equal("6 items", Eval("Qty + 1 & ' items'").ValString)

@@ -722,12 +722,13 @@ LabelSyntaxError:
             collNodes.SortByReverseTokenPosition()
 
             strRet = strExpression
+            Dim intOffset As Integer = GetParseOffset(strExpression)
             For Each nodeItem In collNodes
                 If nodeItem.LexToken IsNot Nothing AndAlso nodeItem.LexToken.CharPosition > 0 Then
                     If nodeItem.NodeValue.ValString.ToLower() = strIdentifier1.ToLower() Then
-                        strRet = SwString.StrReplaceSubstr(strRet, nodeItem.LexToken.CharPosition, nodeItem.NodeValue.ValString.Length, strIdentifier2)
+                        strRet = SwString.StrReplaceSubstr(strRet, nodeItem.LexToken.CharPosition + intOffset, nodeItem.NodeValue.ValString.Length, strIdentifier2)
                     ElseIf nodeItem.NodeValue.ValString.ToLower() = strIdentifier2.ToLower() Then
-                        strRet = SwString.StrReplaceSubstr(strRet, nodeItem.LexToken.CharPosition, nodeItem.NodeValue.ValString.Length, strIdentifier1)
+                        strRet = SwString.StrReplaceSubstr(strRet, nodeItem.LexToken.CharPosition + intOffset, nodeItem.NodeValue.ValString.Length, strIdentifier1)
                     End If
                 End If
             Next
@@ -795,6 +796,7 @@ LabelSyntaxError:
             ' Replace nodes by position, starting at the greatest character position
             collNodes.SortByReverseTokenPosition()
             strWorking = strExpression
+            Dim intOffset As Integer = GetParseOffset(strExpression)
             For Each nodeId In collNodes
                 If nodeId.LexToken IsNot Nothing AndAlso nodeId.LexToken.CharPosition > 0 Then
                     ' Is this a variable name that needs to be mapped?
@@ -802,7 +804,7 @@ LabelSyntaxError:
                     If intPos >= 0 Then
                         ' Replace with placeholder with tildes, which may or may not match something in the replacement list
                         strPlaceholder = "~" & listReplaceIdentifiers(intPos) & "~"
-                        strWorking = SwString.StrReplaceSubstr(strWorking, nodeId.LexToken.CharPosition, nodeId.NodeValue.ValString.Length, strPlaceholder)
+                        strWorking = SwString.StrReplaceSubstr(strWorking, nodeId.LexToken.CharPosition + intOffset, nodeId.NodeValue.ValString.Length, strPlaceholder)
                     End If
                 End If
             Next
@@ -826,6 +828,13 @@ LabelSyntaxError:
             Next
 
             Return -1
+        End Function
+
+        ' Returns how many leading characters Parse removes (whitespace and the "=" prefix) before lexing
+        Private Shared Function GetParseOffset(strExpression As String) As Integer
+            Dim strRaw = SwString.StrNotNull(strExpression)
+            Dim strTrimmed = strRaw.Trim()
+            Return (strRaw.Length - strRaw.TrimStart().Length) + (strTrimmed.Length - SwString.StrEnsureNoPrefix(strTrimmed, "=").Length)
         End Function
 
     End Class
