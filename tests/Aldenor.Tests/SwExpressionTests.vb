@@ -40,6 +40,27 @@ Public Class SwExpressionTests
   End Sub
 
   <Fact>
+  Public Sub OutOfRangeDatePartsGiveAnErrorValue()
+    Assert.Equal(SwVariantType.Error, Eval("DATE(2020, 13, 1)").VariantType)
+  End Sub
+
+  <Fact>
+  Public Sub ListFunctionsJoinEveryEntry()
+    Assert.Equal("a,b, and c", Eval("SPLITLIST('a;b;c', ';', ',', 'and ')").ValString)
+    Assert.Equal("a,b, and a", Eval("SPLITLIST('a;b;a', ';', ',', 'and ')").ValString)
+
+    Dim dt As New System.Data.DataTable
+    dt.Columns.Add("Part", GetType(String))
+    dt.Columns.Add("Price", GetType(Integer))
+    dt.Rows.Add("Valve", 1)
+    dt.Rows.Add("Damper", 2)
+    Dim evalParams As New SwExpressionEvaluateParameters
+    evalParams.LookupTables.Add(New Aldenor.Data.SwLookupTable(dt), "Parts")
+    Assert.Equal("Valve;Damper", SwExpression.Evaluate("COLUMNASSTRING(Parts, 'Part', ';')", evalParams).ValString)
+    Assert.Equal("2;4", SwExpression.Evaluate("COLUMNASSTRING(Parts, 'Price * 2', ';')", evalParams).ValString)
+  End Sub
+
+  <Fact>
   Public Sub ErrorsComeBackAsErrorValues()
     Assert.Equal(SwVariantType.Error, Eval("1 / 0").VariantType)
     Assert.Contains("Can't find value for 'Missing'", Eval("Missing + 1").ValString)

@@ -885,7 +885,12 @@ Public Class SwExpressionNode
                 If Not EvaluateBifCheckParameters(evalParams, New SwVariantType() {SwVariantType.Integer, SwVariantType.Integer, SwVariantType.Integer}, swvParams, strError) Then
                     GoTo ExitError
                 End If
-                swvResult = New SwVariant(New Date(swvParams(1).ValInteger, swvParams(2).ValInteger, swvParams(3).ValInteger))
+                Try
+                    swvResult = New SwVariant(New Date(swvParams(1).ValInteger, swvParams(2).ValInteger, swvParams(3).ValInteger))
+                Catch ex As Exception
+                    strError = ex.Message
+                    GoTo ExitError
+                End Try
             Case "TODAY"
                 If Not EvaluateBifCheckParameters(evalParams, New SwVariantType() {}, swvParams, strError) Then
                     GoTo ExitError
@@ -1444,9 +1449,8 @@ ExitError:
                 If sb.Length > 0 Then
                     sb.Append(strSeparator)
                 End If
-                ' The expression's result is used as a column name, and that column is then read
-                ' from the row. The expression's value itself is not appended.
-                sb.Append(aDataRow.GetStringValue(swvResult.ValString, String.Empty, String.Empty))
+                ' The expression's value for this row is appended as text.
+                sb.Append(swvResult.ValString)
             Next
         End If
 
@@ -1634,11 +1638,12 @@ ExitError:
         Dim sbResult As New System.Text.StringBuilder
         Try
             Dim aList As List(Of String) = SwString.StrSplitToList(strList.ValString, swvParamValues(2).ValString)
+            Dim intEntryIndex As Integer = 0
             For Each strEntry In aList
                 ' The final-item word is used only when exactly four arguments are given and the
                 ' list has more than one entry. Without it, SPLITLIST("a;b", ";", ", ") gives "a,
                 ' b".
-                If swvParamValues.Count = 4 AndAlso swvParamValues(4).ValString <> String.Empty AndAlso aList.IndexOf(strEntry) = aList.Count - 1 AndAlso aList.Count > 1 Then
+                If swvParamValues.Count = 4 AndAlso swvParamValues(4).ValString <> String.Empty AndAlso intEntryIndex = aList.Count - 1 AndAlso aList.Count > 1 Then
                     'This is the last item in the list
                     'However it is not the only one
                     sbResult.Append($"{swvParamValues(3).ValString} {swvParamValues(4).ValString}")
@@ -1646,6 +1651,7 @@ ExitError:
                     sbResult.Append(swvParamValues(3).ValString)
                 End If
                 sbResult.Append(strEntry)
+                intEntryIndex += 1
             Next
         Catch ex As Exception
             strError = ex.Message
