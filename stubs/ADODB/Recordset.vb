@@ -31,6 +31,12 @@ Public Class Recordset
         mvarPosition += 1
     End Sub
 
+    ' Closing releases the cursor's rows.
+    Public Sub Close()
+        mvarTable.Clear()
+        mvarPosition = 0
+    End Sub
+
     Friend ReadOnly Property CurrentRow As DataRow
         Get
             If BOF OrElse EOF Then Throw New InvalidOperationException("Either BOF or EOF is True, or the current record has been deleted.")

@@ -154,12 +154,16 @@ Namespace Aldenor.Data
 
             End Try
 
-            Return RecordsetCopyToTable( _
-                rs, _
-                connDest, _
-                strTableDest, _
-                boolCreateTable, _
-                callback)
+            Try
+                Return RecordsetCopyToTable( _
+                    rs, _
+                    connDest, _
+                    strTableDest, _
+                    boolCreateTable, _
+                    callback)
+            Finally
+                rs.Close()
+            End Try
 
         End Function
         ''' <summary>
@@ -185,7 +189,7 @@ Namespace Aldenor.Data
             If boolCreateTable Then
 
                 '* Remove and re-create the destination table
-                strSql = "DROP TABLE " & strTableDest
+                strSql = "DROP TABLE [" & strTableDest & "]"
                 ' The drop fails when the table does not exist yet, so its error is ignored.
                 On Error Resume Next
                 connDest.Execute(strSql)
@@ -203,7 +207,7 @@ Namespace Aldenor.Data
             End If
 
             '* Start the INSERT statement with the table name and column names
-            strSqlInsert = "INSERT INTO " & strTableDest & " ("
+            strSqlInsert = "INSERT INTO [" & strTableDest & "] ("
 
             Dim boolCommaNeeded As Boolean
             Dim intCtr As Integer
@@ -245,13 +249,13 @@ Namespace Aldenor.Data
                         ' naming the field.
                         Select Case vbTypeTable.MemType(colSrc.Type)
                             Case VariantType.Integer, VariantType.Double, VariantType.Boolean
-                                strSql = strSql & CStr(colSrc.Value)
+                                strSql = strSql & Convert.ToString(colSrc.Value, System.Globalization.CultureInfo.InvariantCulture)
 
                             Case VariantType.String
                                 strSql = strSql & Types.SwString.StrSql(colSrc.Value)
 
                             Case VariantType.Date
-                                strSql = strSql & "#" & CStr(colSrc.Value) & "#"
+                                strSql = strSql & "#" & CDate(colSrc.Value).ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#"
 
                             Case Else
                                 strError = "Unable to copy into table '" & strTableDest & "'.  Unexpected source type " & vbTypeTable.ADOStringName(colSrc.Type) & " in field '" & colSrc.Name & "'."
