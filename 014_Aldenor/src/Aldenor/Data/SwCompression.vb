@@ -32,10 +32,16 @@ Public Class SwCompression
     Dim ms As New Global.System.IO.MemoryStream(compressedData)
     Dim compresszipStream As New System.IO.Compression.GZipStream(ms,
                              System.IO.Compression.CompressionMode.Decompress)
-    Dim byteDecompressedData() As Byte = New Byte(intUncompressedLength) {}
-    ' The caller must supply the uncompressed byte length. A single Read is issued for at most
-    ' that many bytes.
-    compresszipStream.Read(byteDecompressedData, 0, intUncompressedLength)
+    Dim byteDecompressedData() As Byte = New Byte(intUncompressedLength - 1) {}
+    ' The caller must supply the uncompressed byte length. Reads are repeated until that many
+    ' bytes have been read or the stream ends.
+    Dim intTotalRead As Integer = 0
+    Do While intTotalRead < intUncompressedLength
+      Dim intRead As Integer = compresszipStream.Read(byteDecompressedData, intTotalRead,
+                                                      intUncompressedLength - intTotalRead)
+      If intRead = 0 Then Exit Do
+      intTotalRead += intRead
+    Loop
     compresszipStream.Close()
     Return Types.SwByteArray.ToString(byteDecompressedData)
   End Function
