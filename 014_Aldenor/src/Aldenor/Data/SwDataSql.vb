@@ -51,10 +51,10 @@ Namespace Aldenor.Data
 
             ' The rows match when the two date fields differ by strictly less than the limit in
             ' either direction. A limit of 0 therefore never matches.
-            sb.Append(strTableNames(0) & " " & strJoinType & " JOIN " & strTableNames(1) & " ON ABS(" & strTableNames(1) & "." & strJoinFields(1) & " - " & strTableNames(0) & "." & strJoinFields(0) & ") < " & dblMaxDateDifferentInDays.ToString)
+            sb.Append(strTableNames(0) & " " & strJoinType & " JOIN " & strTableNames(1) & " ON ABS(" & strTableNames(1) & "." & strJoinFields(1) & " - " & strTableNames(0) & "." & strJoinFields(0) & ") < " & dblMaxDateDifferentInDays.ToString(System.Globalization.CultureInfo.InvariantCulture))
 
             For i As Integer = 2 To strTableNames.GetUpperBound(0)
-                sb.Append(") " & strJoinType & " JOIN " & strTableNames(i) & " ON ABS(" & strTableNames(i) & "." & strJoinFields(i) & " - " & strTableNames(0) & "." & strJoinFields(0) & ") < " & dblMaxDateDifferentInDays.ToString)
+                sb.Append(") " & strJoinType & " JOIN " & strTableNames(i) & " ON ABS(" & strTableNames(i) & "." & strJoinFields(i) & " - " & strTableNames(0) & "." & strJoinFields(0) & ") < " & dblMaxDateDifferentInDays.ToString(System.Globalization.CultureInfo.InvariantCulture))
             Next
 
             Return sb.ToString
@@ -207,9 +207,9 @@ Namespace Aldenor.Data
             End Function
 
             Public Shared Function SqlQuery_GetColumnList(Optional ByVal strTableName As String = "") As String
-                ' The left join keeps columns that have no description. The WHERE clause then
-                ' drops rows whose extended property is anything other than MS_Description.
-                Dim strSql As String = "SELECT sys.tables.name AS TableName, sys.columns.name AS ColumnName, sys.columns.column_id AS ColumnId, sys.extended_properties.value AS ColumnDescription, sys.columns.system_type_id AS SystemTypeId, sys.types.name AS SystemTypeName, sys.columns.max_length AS MaxLength, sys.columns.is_nullable AS IsNullable FROM sys.tables INNER JOIN sys.columns ON sys.tables.object_id = sys.columns.object_id LEFT OUTER JOIN sys.extended_properties ON sys.extended_properties.major_id = sys.tables.object_id AND sys.extended_properties.minor_id = sys.columns.column_id LEFT OUTER JOIN sys.types ON sys.columns.system_type_id = sys.types.user_type_id WHERE ((sys.extended_properties.name = 'MS_Description') OR (sys.extended_properties.name IS NULL))"
+                ' The left join keeps columns that have no description. Only MS_Description
+                ' properties are joined, so columns with other properties are kept as well.
+                Dim strSql As String = "SELECT sys.tables.name AS TableName, sys.columns.name AS ColumnName, sys.columns.column_id AS ColumnId, sys.extended_properties.value AS ColumnDescription, sys.columns.system_type_id AS SystemTypeId, sys.types.name AS SystemTypeName, sys.columns.max_length AS MaxLength, sys.columns.is_nullable AS IsNullable FROM sys.tables INNER JOIN sys.columns ON sys.tables.object_id = sys.columns.object_id LEFT OUTER JOIN sys.extended_properties ON sys.extended_properties.major_id = sys.tables.object_id AND sys.extended_properties.minor_id = sys.columns.column_id AND sys.extended_properties.name = 'MS_Description' LEFT OUTER JOIN sys.types ON sys.columns.system_type_id = sys.types.user_type_id WHERE ((sys.extended_properties.name = 'MS_Description') OR (sys.extended_properties.name IS NULL))"
 
                 If strTableName <> String.Empty Then
                     ' Single quotes are doubled so that the name stays inside the string literal.
@@ -286,6 +286,8 @@ Namespace Aldenor.Data
 
                 If IsNullable() Then
                     strSql &= "NULL"
+                Else
+                    strSql &= "NOT NULL"
                 End If
 
                 Return strSql
@@ -512,7 +514,7 @@ Namespace Aldenor.Data
             End Function
 
             Public Function GetColumnDotNetType(ByVal strColumnName As String) As Type
-                Dim strDataTypeName As String = GetColumnDotNetDataTypeName(strColumnName)
+                Dim strDataTypeName As String = QueriedDataTable.Columns(strColumnName).DataType.Name
                 Try
                     ' Any failure to resolve the name returns Nothing instead of throwing. A
                     ' reflection-only type is for inspection only.
