@@ -102,7 +102,7 @@ Namespace Aldenor.Data
                 objNewMapping = FindMappingByDestColumnName(dcDest.ColumnName)
 
                 If objNewMapping IsNot Nothing Then
-                    objNewMapping.SourceOrdinal = dcDest.Ordinal
+                    objNewMapping.DestinationOrdinal = dcDest.Ordinal
                 End If
             Next
         End Sub
