@@ -101,6 +101,9 @@ Public Class SwDbCommandTests
     Dim conn As New SwDbConnection("/nonexistent/folder/none.mdb")
     Assert.Null(conn.Open(strError))
     Assert.StartsWith("Unable to open database connection", strError)
+    strError = ""
+    Assert.Null(conn.ExecuteLookupTable("Parts", strError))
+    Assert.NotEqual("", strError)
   End Sub
 
   <Fact>

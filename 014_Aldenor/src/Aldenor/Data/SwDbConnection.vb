@@ -93,10 +93,12 @@ Public Class SwDbConnection
     Dim SwDbNetProviderInfoArray() As SwDbNetProviderInfo = SwDbNetProviderInfo.GetProviderInfoArray(strError)
 
     ' The Jet/ACE choice for file-based providers is made before the provider table, so
-    ' UseAceDriverOverJet always wins for these four. CsvOleDb is not in this list and goes
-    ' through the table.
+    ' UseAceDriverOverJet always wins for these three, and xlsx always uses ACE. CsvOleDb is not
+    ' in this list and goes through the table.
     Select Case netProvider
-      Case SwDbNetProvider.AccessOleDb, SwDbNetProvider.ExcelOleDb, SwDbNetProvider.TextOleDb, SwDbNetProvider.ExcelXlsxOleDb
+      Case SwDbNetProvider.ExcelXlsxOleDb
+        Return "Microsoft.ACE.OLEDB.12.0"
+      Case SwDbNetProvider.AccessOleDb, SwDbNetProvider.ExcelOleDb, SwDbNetProvider.TextOleDb
         If UseAceDriverOverJet Then
           Return "Microsoft.ACE.OLEDB.12.0"
         Else
@@ -905,6 +907,7 @@ Public Class SwDbConnection
             Exit Select
           End If
           strError = SwFile.BinaryFileSave(mvarFileName, stream)
+          stream.Dispose()
           If strError <> "" Then Exit Select
         Else
           Try
@@ -1361,7 +1364,7 @@ Public Class SwDbConnection
 
   End Function
 
-  Public Function ExecuteLookupTable(strTableOrQueryName As String, strError As String) As SwLookupTable
+  Public Function ExecuteLookupTable(strTableOrQueryName As String, ByRef strError As String) As SwLookupTable
     Dim strSql As String = strTableOrQueryName
     ' Anything not starting with SELECT is treated as a table or query name and used without
     ' brackets.
