@@ -95,6 +95,16 @@ Public Class SwDbCommandTests
   End Sub
 
   <Fact>
+  Public Sub DatabaseListReadsPastAnXmlComment()
+    Dim xmlDoc As New System.Xml.XmlDocument
+    xmlDoc.LoadXml("<databases><!-- parts --><database tag=""Parts"" filename=""/tmp/parts.mdb"" /></databases>")
+    Dim strError As String = ""
+    Dim coll As SwDbConnectionCollection = SwDbConnectionCollection.LoadXml(xmlDoc.DocumentElement, strError)
+    Assert.Equal("", strError)
+    Assert.Equal(1, coll.Count)
+  End Sub
+
+  <Fact>
   Public Sub MissingAccessFileIsAnError()
     SwDbConnection.UseOdbcStandIns = True
     Dim strError As String = ""

@@ -16,7 +16,7 @@ Public Class SwDbConnectionCollection : Implements IEnumerable
 	Public Function Add(ByVal objItem As SwDbConnection) As String
 		Dim strError As String = String.Empty
 
-		If objItem Is Nothing Then strError = "Item cannot be null"
+		If objItem Is Nothing Then Return "Item cannot be null"
 
 		Try 'to add the item
 			mcoll.Add(objItem)
@@ -30,7 +30,7 @@ Public Class SwDbConnectionCollection : Implements IEnumerable
 	Public Function Add(ByVal objItem As SwDbConnection, ByVal strKey As String) As String
 		Dim strError As String = String.Empty
 
-		If objItem Is Nothing Then strError = "Item cannot be null"
+		If objItem Is Nothing Then Return "Item cannot be null"
 
 		Try 'to add the item
 			' A key already present (compared without regard to case) makes Add throw; its message
@@ -106,7 +106,7 @@ Public Class SwDbConnectionCollection : Implements IEnumerable
 		Dim dbConn As SwDbConnection
 		Dim swDbConnList As New SwDbConnectionCollection
 
-		For Each xmlElem In xmlParent.ChildNodes
+		For Each xmlElem In xmlParent.SelectNodes("*")
 			Select Case LCase(xmlElem.Name)
 				Case "database"
 					dbConn = SwDbConnection.LoadXml(xmlElem, strError)
