@@ -35,7 +35,7 @@ Public Class SwDbSharedConnection
 	''' Pass the flag from DbOpen; on True an outer caller opened the connection and closes it.
 	''' </summary>
 	Public Overridable Sub DbClose(ByVal boolWasAlreadyOpen As Boolean)
-		If boolWasAlreadyOpen Then Exit Sub
+		If boolWasAlreadyOpen OrElse mvarDbConnection Is Nothing Then Exit Sub
 		mvarDbCommand = Nothing
 		mvarDbConnection.Close()
 	End Sub
