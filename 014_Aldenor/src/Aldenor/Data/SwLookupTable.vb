@@ -115,7 +115,7 @@ Namespace Aldenor.Data
               If Not IgnoreErrors Then
                 ' Returning here drops the partly built index without adding it, so the next call
                 ' starts again from the first row.
-                Return "Unable to create Lookup Table index for column '" & strColumnName & "' with key '" & CStr(drDataRow.Item(strColumnName)) & "': " & ex.Message
+                Return "Unable to create Lookup Table index for column '" & strColumnName & "' with key '" & Convert.ToString(drDataRow.Item(strColumnName)) & "': " & ex.Message
               Else
                 ' Ignore this error
               End If
@@ -148,7 +148,7 @@ Namespace Aldenor.Data
               ndxNew.Add(drDataRow, New SwVariant(drDataRow.Item(strColumnName)).CastTo(vtDataType).Value)
             Catch ex As Exception
               If Not IgnoreErrors Then
-                Return "Unable to create Lookup Table index for column '" & strColumnName & "' with key '" & CStr(drDataRow.Item(strColumnName)) & "': " & ex.Message
+                Return "Unable to create Lookup Table index for column '" & strColumnName & "' with key '" & Convert.ToString(drDataRow.Item(strColumnName)) & "': " & ex.Message
               Else
                 ' Ignore this error
               End If
