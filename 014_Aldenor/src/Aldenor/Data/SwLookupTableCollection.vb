@@ -33,7 +33,7 @@ Namespace Aldenor.Data
     Public Function Add(ByVal objItem As SwLookupTable) As String
       Dim strError As String = String.Empty
 
-      If (objItem Is Nothing) Then strError = "Item cannot be null"
+      If (objItem Is Nothing) Then Return "Item cannot be null"
 
       Try
         mcoll.Add(objItem)
@@ -48,7 +48,7 @@ Namespace Aldenor.Data
     Public Function Add(ByVal objItem As SwLookupTable, ByVal strKey As String) As String
       Dim strError As String = String.Empty
 
-      If (objItem Is Nothing) Then strError = "Item cannot be null"
+      If (objItem Is Nothing) Then Return "Item cannot be null"
 
       Try
         ' A duplicate name makes Collection.Add throw, and its message is returned instead.
