@@ -18,7 +18,7 @@ Namespace Aldenor.Data
     Public Overloads Function Add(ByVal objItem As SwLookupTableIndex) As String
       Dim strError As String = String.Empty
 
-      If (objItem Is Nothing) Then strError = "Item cannot be null"
+      If (objItem Is Nothing) Then Return "Item cannot be null"
 
       Try
         mcoll.Add(objItem)
@@ -34,7 +34,7 @@ Namespace Aldenor.Data
     Public Overloads Function Add(ByVal objItem As SwLookupTableIndex, ByVal strKey As String) As String
       Dim strError As String = String.Empty
 
-      If (objItem Is Nothing) Then strError = "Item cannot be null"
+      If (objItem Is Nothing) Then Return "Item cannot be null"
 
       Try
         ' A second index under the same column name makes Collection.Add throw, and its message is
