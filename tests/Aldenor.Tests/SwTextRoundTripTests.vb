@@ -11,4 +11,11 @@ Public Class SwTextRoundTripTests
     Assert.Equal("abc", SwCompression.DecompressBase64ToString(SwCompression.CompressStringToBase64("abc", Base64FormattingOptions.None), 3))
   End Sub
 
+  <Fact>
+  Public Sub XmlEncodedTextDecodesToTheSameText()
+    For Each strText In {"a & b", "&lt;tag&gt;", "x &amp; y", "'q' ""r"" <s>"}
+      Assert.Equal(strText, strText.XmlEncode().XmlDecode())
+    Next
+  End Sub
+
 End Class

@@ -303,11 +303,11 @@ Public Module SwObjectExtensions
   ''' </summary>
   <Extension>
   Public Function XmlDecode(this As String) As String
-    Return this.Replace("&amp;", "&").
-      Replace("&lt;", "<").
+    Return this.Replace("&lt;", "<").
       Replace("&gt;", ">").
       Replace("&apos;", "'").
-      Replace("&quot;", """")
+      Replace("&quot;", """").
+      Replace("&amp;", "&")
   End Function
 
   ''' <summary>
@@ -481,6 +481,7 @@ Public Module SwObjectExtensions
                                                    frmWaitDialog.Invoke(Sub()
                                                                           frmWaitDialog.Close()
                                                                           frmWaitDialog.Dispose()
+                                                                          mreFormIsInitialized.Dispose()
                                                                         End Sub)
                                                  End Try
                                                End Sub)
@@ -582,16 +583,13 @@ Public Module SwObjectExtensions
       Yield typedControl
     End If
 
-    ' Only ScrollableControl containers are descended into. Children of other kinds of controls
-    ' are not visited.
-    Dim scrollableCtrl As ScrollableControl = TryCast(ctrl, ScrollableControl)
-    If scrollableCtrl IsNot Nothing Then
-      For Each childCtrl As Control In scrollableCtrl.Controls
-        For Each item In GetControlsOfType(childCtrl, isException)
-          Yield item
-        Next
+    ' Every control's children are descended into, including those of group boxes and tab
+    ' controls.
+    For Each childCtrl As Control In ctrl.Controls
+      For Each item In GetControlsOfType(childCtrl, isException)
+        Yield item
       Next
-    End If
+    Next
 
   End Function
 #End Region
