@@ -210,13 +210,12 @@ Public Class PdfView
     End Function
 
     ''' <summary>
-    ''' Index 2 in Char.IsDigit is zero-based, the third character, while Mid is one-based. And and
-    ''' Or evaluate every operand, so a name starting with F needs at least four characters or
-    ''' Char.IsDigit throws.
+    ''' Index 2 in Char.IsDigit is zero-based, the third character, while Mid is one-based. A name
+    ''' too short for the character tested does not qualify.
     ''' </summary>
     Public Function IsIxvotoPdfFileName(ByVal strPdfFileName As String) As Boolean
         Return strPdfFileName.ToUpper.StartsWith("F") AndAlso _
-            ( Char.IsDigit(strPdfFileName,2) Or (Mid(strPdfFileName, 2, 1) = "-" And Char.IsDigit(strPdfFileName,3)) )
+            ( (strPdfFileName.Length > 2 AndAlso Char.IsDigit(strPdfFileName,2)) OrElse (Mid(strPdfFileName, 2, 1) = "-" AndAlso strPdfFileName.Length > 3 AndAlso Char.IsDigit(strPdfFileName,3)) )
     End Function
 
     ''' <summary>
