@@ -330,7 +330,7 @@ exitpoint:
 					xlsWorksheetPointList = Nothing
 				End If
 			Else
-				If boolMakeVisible Then xlsWorksheetPointList.Application.Visible = True
+				If boolMakeVisible AndAlso xlsWorksheetPointList IsNot Nothing Then xlsWorksheetPointList.Application.Visible = True
 			End If
 
 			Return xlsWorksheetPointList
