@@ -441,7 +441,7 @@ exitpoint:
 
 			'****************************************************
 			'*** Insert Point List paragraph
-			wordDoc.Paragraphs.Add(paraPointList.Next().Range)
+			paraPointList.Range.InsertParagraphAfter()
 			paraPointList.Range.Select()
 			wordDoc.Application.Selection.PasteSpecial(Placement:=Word.WdOLEPlacement.wdInLine, _
 					DataType:=Word.WdPasteDataType.wdPasteMetafilePicture)
