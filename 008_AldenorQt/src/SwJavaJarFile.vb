@@ -175,7 +175,7 @@ Public Class SwJavaJarFileManifest
             Loop
 
             'Process the line
-            Dim linePieces() As String = strLine.Split(":")
+            Dim linePieces() As String = strLine.Split(New Char() {":"c}, 2)
             If linePieces.Length <> 2 Then System.Diagnostics.Debugger.Break()
             Dim strName As String = linePieces(0).Trim
             If strName = "Niagara-Module-Release" Then
@@ -229,7 +229,7 @@ Public Class SwJavaJarFileManifest
                     ElseIf strName = "Niagara-Display-Name" Then
                         manifestFileEntry.NiagaraDisplayName = linePieces(1).Trim
                     Else
-                        System.Diagnostics.Debugger.Break()
+                        If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
                     End If
                 End If
             Loop
