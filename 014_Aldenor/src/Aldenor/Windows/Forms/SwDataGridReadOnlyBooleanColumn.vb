@@ -41,6 +41,7 @@ Public Class SwDataGridReadOnlyBooleanColumn
                     Dim drawStringFormat As StringFormat = New StringFormat()
                     drawStringFormat.Alignment = StringAlignment.Center
                     graph.DrawString("X", DataGridTableStyle.HeaderFont, BackColorBrush, rectFloat, drawStringFormat)
+                    drawStringFormat.Dispose()
                 End If
             End If
         Catch ex As Exception
