@@ -609,9 +609,9 @@ Public Class VeltaLiaTabPageUctEmails
         Dim strError As String
 
         strError = Me.PerformCopy()
+        If strError <> String.Empty Then Return strError
 
         ' Cut is a copy with the shared action switched afterwards. The paste reads that action.
-        ' The copy's error text is not passed on.
         VeltaLiaClipboard.Action = VeltaLiaClipboardAction.Cut
 
         Return String.Empty
