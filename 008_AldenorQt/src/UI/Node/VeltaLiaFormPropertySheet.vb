@@ -160,6 +160,11 @@ Partial Public Class VeltaLiaFormPropertySheet
     Private Sub StudioForm_ProjectClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
     End Sub
 
+    Private Sub VeltaLiaFormPropertySheet_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosing, AddressOf Me.StudioForm_ProjectClosing
+        RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosed, AddressOf Me.StudioForm_ProjectClosed
+    End Sub
+
     Public Property PropertySheetMode() As VeltaLiaPropertySheetMode
         Get
             Return mvarPropertySheetMode
