@@ -43,6 +43,8 @@ Partial Public Class VeltaLiaFormCompilerNw8k
     Private Sub VeltaLiaFormNw8kCompiler_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         'Let the childnode know that the form is closed.
         PmcContainer.FormNw8kCompiler = Nothing
+        RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosing, AddressOf StudioForm_ProjectClosing
+        RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosed, AddressOf StudioForm_ProjectClosed
     End Sub
 
     Private Sub frmVeltaLiaFormNw8kCompiler_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -62,8 +64,7 @@ Partial Public Class VeltaLiaFormCompilerNw8k
         'Set the icon
         Icon = VeltaLiaGlobals.Current.StudioForm.Icon
 
-        ' Each call to Initialize adds these project handlers again. FormClosed does not remove
-        ' them.
+        ' These project handlers are removed again when the form closes.
         AddHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosing, AddressOf StudioForm_ProjectClosing
         AddHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosed, AddressOf StudioForm_ProjectClosed
 
