@@ -65,6 +65,8 @@ Partial Public Class VeltaLiaFormSignalDatabase
         End If
         ' The node drops its reference to this form once the form closes.
         SignalSystemNode.FormSignalDatabase = Nothing
+        RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosing, AddressOf StudioForm_ProjectClosing
+        RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosed, AddressOf StudioForm_ProjectClosed
     End Sub
 
     Private Sub VeltaLiaFormSignalDatabase_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
