@@ -189,6 +189,11 @@ Public Class VeltaLiaFormNiagaraCompositeRemover
     Private Sub StudioForm_ProjectClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
     End Sub
 
+    Private Sub VeltaLiaFormNiagaraCompositeRemover_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosing, AddressOf Me.StudioForm_ProjectClosing
+        RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosed, AddressOf Me.StudioForm_ProjectClosed
+    End Sub
+
     Private Sub btnToNotepad_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnToNotepad.Click
         Dim strTempFileName As String
 
