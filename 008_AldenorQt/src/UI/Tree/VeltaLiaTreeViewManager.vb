@@ -728,6 +728,7 @@ Namespace UI.Tree
         Public Overridable Sub tvManagedTree_DragLeave(sender As Object, e As System.EventArgs) Handles mvarManagedTree.DragLeave
             ManagedTree.TurnIBarOff()
             ResetPreviousSelectedNode()
+            mvarHighlightedNode = Nothing
         End Sub
 
         Public Overridable Sub tvManagedTree_DragEnter(sender As Object, e As System.Windows.Forms.DragEventArgs) Handles mvarManagedTree.DragEnter
@@ -749,6 +750,7 @@ Namespace UI.Tree
                         Dim strError As String = tnTargetTreeNode.DataNode.AddItemsFromClipboardDataObject(e.Data, VeltaLiaClipboard.Action)
                         Cursor.Current = Cursors.Arrow
                         ResetPreviousSelectedNode()
+                        mvarHighlightedNode = Nothing
                         If Not strError = String.Empty Then
                             VeltaLiaMessageBox.ShowError("Error adding file: " & strError)
                             Exit Sub
