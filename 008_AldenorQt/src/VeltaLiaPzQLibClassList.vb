@@ -20,9 +20,9 @@ Public Class VeltaLiaPzQLibClassList
 
     Shared Function ParseXml(ByVal xmlParent As System.Xml.XmlElement, ByRef strError As String) As VeltaLiaPzQLibClassList
         Dim listClasses As New VeltaLiaPzQLibClassList
-        ' Child nodes are cast to XmlElement, so the parent may hold no text or comment nodes.
-        ' Only class elements are read.
-        For Each xmlChildNode As System.Xml.XmlElement In xmlParent.ChildNodes
+        ' Only element children are visited; comments and other node types are skipped. Only
+        ' class elements are read.
+        For Each xmlChildNode As System.Xml.XmlElement In xmlParent.SelectNodes("*")
             Select Case LCase(xmlChildNode.Name)
                 Case "class"
                     Dim theClass As VeltaLiaPzQLibClass
