@@ -201,10 +201,10 @@ Public Class VeltaLiaPzQLibClass
         theClass.ClassName = SwXml.GetAttributeValue(xmlClass, "name", "unnamed_class")
         theClass.Version = SwXml.GetAttributeValue(xmlClass, "version", "1.0")
         theClass.InheritsClassName = SwXml.GetAttributeValue(xmlClass, "inherits", "")
-        ' Each child node is cast to XmlElement, so the class element may hold no text or comment
-        ' nodes. Names match case-insensitively and unknown elements are ignored. A later
-        ' properties element replaces an earlier one.
-        For Each xmlChildNode As System.Xml.XmlElement In xmlClass.ChildNodes
+        ' Only element children are visited; comments and other node types are skipped. Names
+        ' match case-insensitively and unknown elements are ignored. A later properties element
+        ' replaces an earlier one.
+        For Each xmlChildNode As System.Xml.XmlElement In xmlClass.SelectNodes("*")
             Select Case LCase(xmlChildNode.Name)
                 Case "properties" ' a list of properties
                     Dim propertiesClass As VeltaLiaPzQLibPropertyList
