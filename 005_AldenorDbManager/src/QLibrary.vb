@@ -158,7 +158,7 @@ Public Class QLibrary
         Dim xmlChild As System.Xml.XmlElement
         Dim strName As String
 
-        Dim xmlChildren As XmlNodeList = xmlLibrary.ChildNodes
+        Dim xmlChildren As XmlNodeList = xmlLibrary.SelectNodes("*")
         For Each xmlChild In xmlChildren
             strName = LCase(xmlChild.Name)
             If strName = "classes" Then
@@ -217,6 +217,7 @@ Public Class QLibrary
             Return strError
         End If
 
+        Try
         strSql = "CREATE TABLE [_ClassIndex] (ClassID INTEGER, ClassName VARCHAR(100))"
         Call swoconn.ExecuteNonQuery(strSql, strError)
         If Not strError = "" Then
@@ -294,10 +295,14 @@ Public Class QLibrary
                         "VALUES (" & intNextPropertyID.ToString & ", " & intNextClassID.ToString & ", " & qlProp.PropertyName.StrSql & _
                         ", " & qlProp.Position.ToString & ")"
                 Call swoconn.ExecuteNonQuery(strSql, strError)
+                If Not strError = "" Then
+                    Return strError
+                End If
             Next qlProp
         Next qlClass
-
-        swConn.Close()
+        Finally
+            swConn.Close()
+        End Try
 
         Return strError
 
@@ -361,6 +366,7 @@ Public Class QLibrary
             qlPropertyValue.ParentProperty = qlProperty
             qlProperty.PropertyValues.Add(qlPropertyValue)
         Loop While False
+        If swoconn IsNot Nothing Then swConn.Close()
 
         If Not strError = "" Then
             Return Nothing
