@@ -190,4 +190,8 @@ Public Class VeltaLiaUctLaborItemsDataGridView
     Next
 
   End Sub
+
+  Private Sub VeltaLiaUctLaborItemsDataGridView_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+    If Not EngineeringNode Is Nothing Then RemoveHandler EngineeringNode.LaborItemManager.ListChanged, AddressOf LaborItems_ListChanged
+  End Sub
 End Class
