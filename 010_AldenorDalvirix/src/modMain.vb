@@ -229,7 +229,7 @@ EULA_ACCEPTED:
     Public Sub HandleException(ByVal ex As Exception)
         Dim dlg As New frmApplicationException
         dlg.ShowDialog()
-        dlg.Close()
+        dlg.Dispose()
 
         '----------------------------------------------------------------
         ' Send an email to support to give them a heads up
