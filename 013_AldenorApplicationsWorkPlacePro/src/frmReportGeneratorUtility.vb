@@ -217,9 +217,9 @@ Public Class frmReportGeneratorUtility
         If PromptToSaveWpxIfDirty() Then
             e.Cancel = True
         Else
-            ' The report-set dialog is kept between uses, so it is closed here together with the
+            ' The report-set dialog is kept between uses, so it is disposed here together with the
             ' main form.
-            If Not mfrmReportSets Is Nothing Then mfrmReportSets.Close()
+            If Not mfrmReportSets Is Nothing Then mfrmReportSets.Dispose()
         End If
     End Sub
 
