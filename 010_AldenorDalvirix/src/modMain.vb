@@ -127,7 +127,7 @@ EULA_ACCEPTED:
             ' afterwards.
             splash.Hide()
             frmUpdate.ShowDialog()
-            frmUpdate.Close()
+            frmUpdate.Dispose()
             splash.Show()
             splash.Refresh()
         End If
