@@ -28,7 +28,7 @@ Partial Public Class frmStudio
     Private Sub mnuDeveloperQtUtilities_Click(sender As Object, e As EventArgs) Handles mnuDeveloperQtUtilities.Click
         Dim frmQTU As New frmDxPropertyUtilities()
         frmQTU.ShowDialog()
-        frmQTU.Close()
+        frmQTU.Dispose()
     End Sub
 
     Private Sub mnuDevGcCollect_Click(sender As Object, e As EventArgs) Handles mnuDevGcCollect.Click
@@ -38,7 +38,7 @@ Partial Public Class frmStudio
     Private Sub mnuDeveloperControllerUtilities_Click(sender As Object, e As EventArgs) Handles mnuDeveloperControllerUtilities.Click
         Dim frmCPU As New frmControllerUtilities()
         frmCPU.ShowDialog()
-        frmCPU.Close()
+        frmCPU.Dispose()
     End Sub
 
     Private Sub mnuDeveloperClearTreeHistory_Click(sender As Object, e As EventArgs) Handles mnuDeveloperClearTreeHistory.Click
