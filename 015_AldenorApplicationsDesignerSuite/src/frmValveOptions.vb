@@ -263,7 +263,7 @@ Public Class frmValveOptions
         '= Display the form
         Aldenor.Windows.Forms.SwForm.HourglassOn(Me)
         form.ShowDialog()
-        form.Close()
+        form.Dispose()
         '
         '= exit gracefully
         Aldenor.Windows.Forms.SwForm.HourglassOff(Me)
@@ -281,7 +281,7 @@ Public Class frmValveOptions
         '= Display the form
         Aldenor.Windows.Forms.SwForm.HourglassOn(Me)
         form.ShowDialog()
-        form.Close()
+        form.Dispose()
         '
         '= exit gracefully
         Aldenor.Windows.Forms.SwForm.HourglassOff(Me)
