@@ -297,13 +297,18 @@ Public Class VeltaLiaFormUserManagement
         Dim strError As String = VeltaLiaUserManager.SynchUserLists(PmUserList)
         ' The hourglass is turned off before any message box appears.
         SwForm.HourglassOff(Me)
+        If strError = String.Empty Then
+            ' Only after a successful synchronisation is the global user list refetched and saved.
+            Dim qtDbUserList As VeltaLiaUserList = VeltaLiaUserManager.GetUserList(strError)
+            If strError = String.Empty Then
+                VeltaLiaGlobals.Current.UserList = qtDbUserList
+                strError = VeltaLiaGlobals.Current.UserList.SaveList()
+            End If
+        End If
         If strError <> String.Empty Then
             VeltaLiaMessageBox.ShowError("Unable to perform User List synchronization: " & strError)
-        Else
-            ' Only after a successful synchronisation is the global user list refetched and saved.
-            VeltaLiaGlobals.Current.UserList = VeltaLiaUserManager.GetUserList("")
-            VeltaLiaGlobals.Current.UserList.SaveList()
-            If boolShowSuccessMessage Then VeltaLiaMessageBox.ShowMessage("Users Lists synchronized successfully.")
+        ElseIf boolShowSuccessMessage Then
+            VeltaLiaMessageBox.ShowMessage("Users Lists synchronized successfully.")
         End If
 
 
