@@ -81,9 +81,13 @@ Namespace Aldenor.Windows.Forms
             Next
         End Sub
 
+        ' One bold font per grid font, reused by every call, as the rows it is set on come and go.
+        Private Shared ReadOnly mdictBoldFonts As New System.Collections.Generic.Dictionary(Of Font, Font)
+
         Public Shared Sub BoldLastRow(dgv As DataGridView)
             If dgv.Rows.Count = 0 Then Exit Sub
-            dgv.Rows(dgv.Rows.Count - 1).DefaultCellStyle.Font = New Font(dgv.Font, FontStyle.Bold)
+            If Not mdictBoldFonts.ContainsKey(dgv.Font) Then mdictBoldFonts(dgv.Font) = New Font(dgv.Font, FontStyle.Bold)
+            dgv.Rows(dgv.Rows.Count - 1).DefaultCellStyle.Font = mdictBoldFonts(dgv.Font)
         End Sub
 
         ''' <summary>
