@@ -34,7 +34,7 @@ Namespace Aldenor.Applications.Console
 		Public Overloads Function Add(ByVal objItem As SwConsoleScriptAction) As String
 			Dim strError As String = String.Empty
 			If objItem Is Nothing Then
-				strError = "Item cannot be null"
+				Return "Item cannot be null"
 			End If
 			Try
 				mcoll.Add(objItem)
@@ -50,7 +50,7 @@ Namespace Aldenor.Applications.Console
 		Public Overloads Function Add(ByVal objItem As SwConsoleScriptAction, ByVal strKey As String) As String
 			Dim strError As String = String.Empty
 			If objItem Is Nothing Then
-				strError = "Item cannot be null"
+				Return "Item cannot be null"
 			End If
 			Try
 				mcoll.Add(objItem, strKey)
