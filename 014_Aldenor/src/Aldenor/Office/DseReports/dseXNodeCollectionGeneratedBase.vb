@@ -25,7 +25,7 @@ Namespace Aldenor.Office.DseReports
 		Public Function Add(ByVal objItem As DseXNode) As String
 			' set references to object
 			Dim strErr As String = String.Empty
-			If objItem Is Nothing Then strErr = "Item cannot be null"
+			If objItem Is Nothing Then Return "Item cannot be null"
 			Try
 				mcoll.Add(objItem)
 			Catch ex As Exception
@@ -40,7 +40,7 @@ Namespace Aldenor.Office.DseReports
 		Public Function Add(ByVal objItem As DseXNode, ByVal strKey As String) As String
 			' set references to object
 			Dim strErr As String = String.Empty
-			If objItem Is Nothing Then strErr = "Item cannot be null"
+			If objItem Is Nothing Then Return "Item cannot be null"
 			Try
 				mcoll.Add(objItem, strKey)
 			Catch ex As Exception
