@@ -240,7 +240,7 @@ Public Class ImportWizardActionCollectionGeneratedBase
 		Dim strError As String = String.Empty
 
 		If objItem Is Nothing Then
-			strError = "Item cannot be null"
+			Return "Item cannot be null"
 		End If
 
 		Try
@@ -547,7 +547,7 @@ Public Class ImportWizardActionFieldCollectionGeneratedBase
 		Dim strError As String = String.Empty
 
 		If objItem Is Nothing Then
-			strError = "Item cannot be null"
+			Return "Item cannot be null"
 		End If
 
 		Try
