@@ -38,7 +38,7 @@ Public Class QLibClassCollection
         Add = String.Empty
 
         If objItem Is Nothing Then
-            Add = "Item cannot be null"
+            Return "Item cannot be null"
         End If
 
         Try
@@ -56,7 +56,7 @@ Public Class QLibClassCollection
         Add = String.Empty
 
         If objItem Is Nothing Then
-            Add = "Item cannot be null"
+            Return "Item cannot be null"
         End If
 
         Try
