@@ -25,7 +25,7 @@ Public Class SwFileInfoCollection : Implements IEnumerable
   Public Function Add(objItem As SwFileInfo) As String
     Dim strMsg As String = String.Empty
     If objItem Is Nothing Then
-      strMsg = "Item cannot be null"
+      Return "Item cannot be null"
     End If
     Try
       mcoll.Add(objItem)
@@ -38,7 +38,7 @@ Public Class SwFileInfoCollection : Implements IEnumerable
   Public Function Add(objItem As SwFileInfo, strKey As String) As String
     Dim strMsg As String = String.Empty
     If objItem Is Nothing Then
-      strMsg = "Item cannot be null"
+      Return "Item cannot be null"
     End If
     Try
       ' A duplicate key throws inside Collection.Add; the exception message is returned and
