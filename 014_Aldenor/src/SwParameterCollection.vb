@@ -58,7 +58,7 @@ Public Class SwParameterCollection
     Public Function Add(ByVal objItem As SwParameter, ByVal strKey As String) As String
         Dim strError As String = String.Empty
         If objItem Is Nothing Then
-            strError = "Item cannot be null"
+            Return "Item cannot be null"
         End If
 
         Try
