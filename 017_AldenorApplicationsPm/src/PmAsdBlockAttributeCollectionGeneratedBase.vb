@@ -32,7 +32,7 @@ Public Class PmAsdBlockAttributeCollectionGeneratedBase
         Dim strRtn As String = String.Empty
         'validate against nothing
         If objItem Is Nothing Then
-            strRtn = "Item cannot be null"
+            Return "Item cannot be null"
         End If
 
         Try
@@ -53,7 +53,7 @@ Public Class PmAsdBlockAttributeCollectionGeneratedBase
         Dim strRtn As String = String.Empty
         'validate against nothing
         If objItem Is Nothing Then
-            strRtn = "Item cannot be null"
+            Return "Item cannot be null"
         End If
 
         Try
