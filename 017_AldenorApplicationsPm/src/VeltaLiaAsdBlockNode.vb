@@ -30,7 +30,7 @@ Public Class XPmAsdBlockCollectionGeneratedBase
     Public Overridable Function Add(ByVal objItem As Node.Devices.Asd.AsdBlocks.VeltaLiaAsdBlockNode) As String
         Dim strError As String = String.Empty
 
-        If objItem Is Nothing Then strError = "Item cannot be null"
+        If objItem Is Nothing Then Return "Item cannot be null"
 
         Try
             mcoll.Add(objItem)
@@ -45,7 +45,7 @@ Public Class XPmAsdBlockCollectionGeneratedBase
             As String
         Dim strError As String = String.Empty
 
-        If objItem Is Nothing Then strError = "Item cannot be null"
+        If objItem Is Nothing Then Return "Item cannot be null"
 
         Try
             ' A duplicate key makes Collection.Add throw; that message is returned and the item is
