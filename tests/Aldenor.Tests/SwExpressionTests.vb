@@ -42,6 +42,8 @@ Public Class SwExpressionTests
   <Fact>
   Public Sub OutOfRangeDatePartsGiveAnErrorValue()
     Assert.Equal(SwVariantType.Error, Eval("DATE(2020, 13, 1)").VariantType)
+    Assert.Equal(SwVariantType.Error, Eval("MONTHSTART(2020, 13)").VariantType)
+    Assert.Equal(SwVariantType.Error, Eval("MONTHEND(2020, 13)").VariantType)
   End Sub
 
   <Fact>

@@ -905,7 +905,12 @@ Public Class SwExpressionNode
                 ' The two-integer form (year, month) is tried first. If it fails, a single date is
                 ' tried next. Both forms give the first day of that month.
                 If EvaluateBifCheckParameters(evalParams, New SwVariantType() {SwVariantType.Integer, SwVariantType.Integer}, swvParams, strError) Then
-                    swvResult = New SwVariant(New Date(swvParams(1).ValInteger, swvParams(2).ValInteger, 1))
+                    Try
+                        swvResult = New SwVariant(New Date(swvParams(1).ValInteger, swvParams(2).ValInteger, 1))
+                    Catch ex As Exception
+                        strError = ex.Message
+                        GoTo ExitError
+                    End Try
                     GoTo ExitProcedure
                 End If
                 'MONTHSTART(Date)
@@ -935,7 +940,12 @@ Public Class SwExpressionNode
                     intMonth = 0
                     intYear += 1
                 End If
-                swvResult = New SwVariant(New Date(intYear, intMonth + 1, 1).AddDays(-1))
+                Try
+                    swvResult = New SwVariant(New Date(intYear, intMonth + 1, 1).AddDays(-1))
+                Catch ex As Exception
+                    strError = ex.Message
+                    GoTo ExitError
+                End Try
             Case "ADDMONTHS"
                 If Not EvaluateBifCheckParameters(evalParams, New SwVariantType() {SwVariantType.DateTime, SwVariantType.Integer}, swvParams, strError) Then
                     GoTo ExitError
