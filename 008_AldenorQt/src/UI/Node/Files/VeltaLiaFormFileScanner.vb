@@ -107,6 +107,10 @@ Public Class VeltaLiaFormFileScanner
     Private Sub StudioForm_ProjectClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
         ' Do nothing
     End Sub
+    Private Sub VeltaLiaFormWptFileScanner_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosing, AddressOf Me.StudioForm_ProjectClosing
+        RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosed, AddressOf Me.StudioForm_ProjectClosed
+    End Sub
     Private Sub VeltaLiaFormWptFileScanner_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Closing during a scan becomes an abort request, and the loop stops at the next file.
         If e.CloseReason = CloseReason.UserClosing AndAlso (Me.IsRunning) Then
