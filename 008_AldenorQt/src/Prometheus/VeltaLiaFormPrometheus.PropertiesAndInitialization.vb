@@ -215,6 +215,8 @@ Partial Public Class VeltaLiaFormPrometheus
         SaveFile(True)
         SystemNode.FileManager.RefreshList()
         SwExcel.Application.KillAllDeadInstances()
+        RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosing, AddressOf StudioForm_ProjectClosing
+        RemoveHandler VeltaLiaGlobals.Current.IStudioForm.ProjectClosed, AddressOf StudioForm_ProjectClosed
     End Sub
 
     Public Function Initialize(strSystemID As String, qtSystemContainer As VeltaLiaSystemNode, strSaveFileFullPath As String) As String
