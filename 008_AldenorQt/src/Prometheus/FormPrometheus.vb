@@ -522,10 +522,9 @@ Public Class VeltaLiaPrometheusPartList : Inherits List(Of VeltaLiaPrometheusPar
             strError = "Unable to find placeholder tag '" & strPlaceHolderTag & "' in destination document"
             GoTo Quits
         End If
-        ' Inserts an empty paragraph ahead of the one after the tag, so the picture pasted over
-        ' the tag stays apart from the text that follows. The tag must not be the last paragraph,
-        ' since Next would then be Nothing.
-        wordDoc.Paragraphs.Add(placeHolderTag.Next.Range)
+        ' Inserts an empty paragraph after the tag, so the picture pasted over the tag stays apart
+        ' from the text that follows.
+        placeHolderTag.Range.InsertParagraphAfter()
 
         placeHolderTag.Range.Select()
         ' Pasting as a metafile picture puts a static image of the table in the document, with no
