@@ -458,11 +458,7 @@ Public Class VeltaLiaPrometheusDrawing
                 strError = "Unable to find placeholder tag '" & strPlaceHolderTag & "' in destination document"
             Else
                 ' Insert a Paragraph after the one found here
-                If wordParagraph.Next Is Nothing Then
-                    wordParagraph.Range.InsertParagraphAfter()
-                Else
-                    wordDoc.Paragraphs.Add(wordParagraph.Next.Range)
-                End If
+                wordParagraph.Range.InsertParagraphAfter()
 
                 ' Paste Special into the paragraph
                 wordParagraph.Range.Select()
