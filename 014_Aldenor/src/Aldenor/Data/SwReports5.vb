@@ -794,18 +794,18 @@ Partial Public Class SwReports5
             End If
         End If
 
+        'Need to Print If required
+        If params.PrintImmediately Then
+            PrintDocuments(params, params.ExcelSaveAsPath, params.WordSaveAsPath, params.ProgressForm5, strError)
+            If strError <> String.Empty Then GoTo ExitSub
+        End If
+
         ' Runs after merging, so ExcelSaveAsPath and WordSaveAsPath already point at the merged
         ' files.
         SaveReportsInProperLocation(params, strError)
         If strError <> String.Empty Then GoTo ExitSub
 
         AfterRunReport(params)
-
-        'Need to Print If required
-        If params.PrintImmediately Then
-            PrintDocuments(params, params.ExcelSaveAsPath, params.WordSaveAsPath, params.ProgressForm5, strError)
-            If strError <> String.Empty Then GoTo ExitSub
-        End If
 
         If params.ShowDocument Then
             ShowDocuments(params, strError)
@@ -2214,8 +2214,8 @@ ExitSub:
                 SwFile.FileDelete(params.WordSaveAsPath, False, strError)
                 If strError <> String.Empty Then Exit Sub
 
-                ' WordSaveAsPath now points at the copy in the output folder, which printing and
-                ' showing then use.
+                ' WordSaveAsPath now points at the copy in the output folder, which showing then
+                ' uses.
                 params.WordSaveAsPath = params.OutputWordFilePaths.Item(0)
             End If
 
@@ -3703,7 +3703,7 @@ ExitFunction:
 
                 'Store the stylename to be applied to the numbers and text
                 Dim strStyleName As String = paramTagContents.GetParameterString("StyleName", "").Trim
-                If strDataSource = String.Empty Then
+                If strStyleName = String.Empty Then
                     strError = $"Unable to generate embedded List.  StyleName parameter not specified in tag {strTag}"
                     Exit Do
                 End If
@@ -3776,6 +3776,9 @@ ExitFunction:
             wrdRange.Select()
 
             Dim selWorking As Microsoft.Office.Interop.Word.Selection = doc.ActiveWindow.Selection
+
+            ' An empty table types nothing, so the tag is removed here instead.
+            If dt.Rows.Count = 0 Then wrdRange.Delete()
 
             Dim intListItemCount As Integer = 0
 
