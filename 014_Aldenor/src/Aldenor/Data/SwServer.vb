@@ -296,6 +296,7 @@ Public Class SwServer
         strDefUserID = frm.txtUserID.Text
         strDefPassword = frm.txtPassword.Text
         frm.Close()
+        frm.Dispose()
         StatusMsg = ""
     End Function
 
@@ -532,7 +533,7 @@ Public Class SwServer
         mboolFTPActiveSession = False
         mhFtpOpen = 0
         mhFtpConnection = 0
-        mdwFtpType = 1
+        mdwFtpType = 2
 
         mhFtpOpen = modWinInet.InternetOpen("vb wininet", 1, Nothing, Nothing, 0)
         If mhFtpOpen = 0 Then
@@ -541,6 +542,7 @@ Public Class SwServer
             mhFtpConnection = modWinInet.InternetConnect(mhFtpOpen, strUrlFtp, 0, strUserID, strPassword, 1, 0, 0)
             If mhFtpConnection = 0 Then
                 strResult = "Unable to Connect to Internet for FTP.  Error #" & Err.LastDllError & ": " & modWinInet.WinInetGetErr(Err.LastDllError)
+                FtpClose()
             Else
 
             End If
@@ -616,6 +618,7 @@ Public Class SwServer
         If ImTheServer Then
             Dim cMessages As Collection
 
+            System.Web.HttpContext.Current.Application.Lock()
             cMessages = CType(System.Web.HttpContext.Current.Application("SwWebServiceApplicationMessageQueue"), Collection)
             If cMessages Is Nothing Then
                 cMessages = New Collection
@@ -629,11 +632,13 @@ Public Class SwServer
             msg.TimeStamp = Now
             msg.ID = lngMsgID
             cMessages.Add(msg)
+            System.Web.HttpContext.Current.Application.UnLock()
         Else
             Dim obj As New SwWebServerRef.SwWebServer
             obj.Url = Url & "/SwWebService.asmx"
             strResult = obj.PostMessage(msg)
             obj.Dispose()
+            Return strResult
         End If
         Return String.Empty
     End Function
