@@ -56,8 +56,10 @@ Namespace Aldenor.Drawing
       g.Clear(System.Windows.Forms.Control.DefaultBackColor)
       Dim nextStartAngle As Integer
       For i As Integer = 0 To percents.Length - 1
-        g.FillPie(New SolidBrush(colors(i)), New Rectangle(location, pieSize), _
-                  CSng((nextStartAngle - 25) * 360 / 100), CSng(percents(i) * 360 / 100))
+        Using brush As New SolidBrush(colors(i))
+          g.FillPie(brush, New Rectangle(location, pieSize), _
+                    CSng((nextStartAngle - 25) * 360 / 100), CSng(percents(i) * 360 / 100))
+        End Using
         nextStartAngle += percents(i)
       Next
     End Sub
@@ -228,6 +230,7 @@ Namespace Aldenor.Drawing
       ' Draw the left light gray edge.
       g.DrawLine(pen2, intX1 + 1, intY1 + 1, intX1 + 1, intY2 - 1)
       ' Draw the top white gray edge.
+      pen2.Dispose()
       pen2 = System.Drawing.Pens.White
       g.DrawLine(pen2, intX1 + 2, intY1 + 2, intX2 - 1, intY1 + 2)
       g.DrawLine(pen2, intX1 + 3, intY1 + 3, intX2 - 2, intY1 + 3)
@@ -262,6 +265,7 @@ Namespace Aldenor.Drawing
             Dim ptImage As System.Drawing.Point = New System.Drawing.Point(intXCenter - img.Width \ 2, intYCenter - img.Height \ 2)
             g.DrawImageUnscaled(img, ptImage)
           End If
+          img.Dispose()
         End If
       End If
       Return strError
