@@ -18,9 +18,9 @@ Namespace Aldenor.Drawing
     Public Shared Function LoadFromFile(ByVal strFileName As String, ByRef strError As String) As Image
       Try
         strError = String.Empty
-        Dim stream As Stream = New FileStream(strFileName, FileMode.Open, FileAccess.Read)
+        ' The image reads from its stream for as long as it lives, so the stream is kept open.
+        Dim stream As Stream = New MemoryStream(File.ReadAllBytes(strFileName))
         Dim img As Image = Image.FromStream(stream)
-        stream.Close()
         Return img
       Catch ex As Exception
         strError = ex.Message
