@@ -15,6 +15,7 @@ Namespace Aldenor.Drawing
         ' ColorDepth is copied before any image is added, so the images are stored at the source
         ' depth.
         newList.ColorDepth = listImages.ColorDepth
+        newList.ImageSize = listImages.ImageSize
         For Each strKey As String In listImages.Images.Keys
           newList.Images.Add(strKey, TryCast(listImages.Images.Item(strKey).Clone, Image))
         Next
