@@ -31,7 +31,7 @@ Namespace Aldenor.Email.MsgLib.ComDefs
                 Case VarEnum.VT_FILETIME
                     ToObject = DateTime.FromFileTime([Long])
                 Case VarEnum.VT_I4
-                    ToObject = Ptr.ToInt32()
+                    ToObject = BitConverter.ToInt32(BitConverter.GetBytes([Long]), 0)
                 Case VarEnum.VT_BOOL
                     ToObject = ([Byte] <> 0)
                 Case VarEnum.VT_EMPTY, VarEnum.VT_NULL
