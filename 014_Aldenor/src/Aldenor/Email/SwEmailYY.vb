@@ -178,8 +178,12 @@ Public Class SwEmailMessage
                         objStorage.Dispose()
                     ElseIf strCode = RecipientNode Then
                         Dim objStorage As Storage = stgStorage.OpenStorage(objStat.Name)
-                        ' Only the first matching recipient storage is read.
-                        Return FindValue(objStorage, objStorage.Elements, ToAddressCode)
+                        Try
+                            ' Only the first matching recipient storage is read.
+                            Return FindValue(objStorage, objStorage.Elements, ToAddressCode)
+                        Finally
+                            objStorage.Dispose()
+                        End Try
                     End If
 
                 End If
@@ -191,9 +195,9 @@ Public Class SwEmailMessage
                             ioStream.CopyTo(msData)
                             bytBuffer = msData.ToArray()
                         End Using
+                        If byteData IsNot Nothing Then byteData = bytBuffer
                         ' Grows the buffer by one zero byte; FormatData skips zero bytes.
                         ReDim Preserve bytBuffer(bytBuffer.Length)
-                        If byteData IsNot Nothing Then byteData = bytBuffer
                         strReturn = FormatData(bytBuffer)
                     Finally
                         ioStream.Close()
@@ -233,8 +237,12 @@ Public Class SwEmailMessage
             ' The stream is only needed while the reader parses it and is closed right after.
             Dim emlStream As Stream = New FileStream(strEmailFile, FileMode.Open, FileAccess.Read)
             Dim objMailReader As EmlLib.RFC2045.MailReader = New EmlLib.RFC2045.MailReader
-            Dim MimeMessage As EmlLib.RFC2045.IMimeMailMessage = objMailReader.ReadMimeMessage(emlStream, New SwEmailEmlEndOfLineStrategy)
-            emlStream.Close()
+            Dim MimeMessage As EmlLib.RFC2045.IMimeMailMessage = Nothing
+            Try
+                MimeMessage = objMailReader.ReadMimeMessage(emlStream, New SwEmailEmlEndOfLineStrategy)
+            Finally
+                emlStream.Close()
+            End Try
             ToAddress = AddressCollectionToString(MimeMessage.To)
             CC = AddressCollectionToString(MimeMessage.CarbonCopy)
             BCC = AddressCollectionToString(MimeMessage.BlindCarbonCopy)
