@@ -253,7 +253,7 @@ Public Class FileSystemImageList
 
         theExtensionIconIndex = New Hashtable
 
-        AddFolderIcon(Shell32.SHGFI_SMALLICON)
+        AddFolderIcon(Shell32.SHGFI_LARGEICON)
         AddFolderIcon(Shell32.SHGFI_OPENICON)
 
         AddFileIcon(Nothing)
