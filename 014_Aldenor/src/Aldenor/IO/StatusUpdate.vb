@@ -17,7 +17,7 @@ Class StatusUpdate
     Public Sub New(ByVal container As System.ComponentModel.IContainer, ByVal status As System.Windows.Forms.StatusBar)
         '----------------------------------------------
         'REQUIRED for Windows.Forms class composition designer support
-        container.Add(Me, CLASS_STATUSUPDATE)
+        container.Add(Me)
         '-----------------------------------------------
 
         theStatusBar = status
@@ -30,7 +30,7 @@ Class StatusUpdate
     Public Sub New(ByVal container As System.ComponentModel.IContainer)
         '----------------------------------------------
         'REQUIRED for Windows.Forms class composition designer support
-        container.Add(Me, CLASS_STATUSUPDATE)
+        container.Add(Me)
         '-----------------------------------------------
 
         theStatusBar = Nothing
