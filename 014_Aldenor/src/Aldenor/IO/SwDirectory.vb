@@ -642,7 +642,7 @@ Public Class SwDirectory
         For Each strFolderToCopy As String In astrDirectories
           ' A subfolder error is returned as it is, without the "Unable to copy file" wrapper
           ' added at this level.
-          strError = DirectoryCopy(strFolderToCopy, strPathDest & "\" & SwFile.FileSpecFileName(strFolderToCopy), boolRecurse, strFilePattern)
+          strError = DirectoryCopy(strFolderToCopy, strPathDest & "\" & SwFile.FileSpecFileName(strFolderToCopy), boolRecurse, strFilePattern, listExcludeFileNames)
           If strError <> "" Then
             Return strError
           End If
@@ -724,7 +724,7 @@ Public Class SwDirectory
   ''' <param name="strPath"></param>
   ''' <returns></returns>
   ''' <remarks></remarks>
-  Public Shared Function DirectoryGetTotalFileSize(strPath As String, Optional boolRecurse As Boolean = True, Optional strError As String = "") As Long
+  Public Shared Function DirectoryGetTotalFileSize(strPath As String, Optional boolRecurse As Boolean = True, Optional ByRef strError As String = "") As Long
     ' Paths of 248 characters or more return 0 without being read, to stay within the .NET
     ' Framework directory path limit.
     If strPath.Length >= 248 Then
@@ -841,20 +841,20 @@ Public Class SwDirectory
     ' checked below.
     For Each strSubdir As String In listSubdirs
       CleanUpEmptyFolders(strSubdir)
+
+      '' Delete if there are no files or directories
+      If DirectoryGetFilesAsList(strSubdir).Count > 0 Then
+        '' This dir has a file; don't delete it.
+        Continue For
+      End If
+
+      ' Deletion is non-recursive, so a folder that gained content meanwhile fails to delete instead
+      ' of being wiped.
+      If DirectoryGetDirectoriesAsList(strSubdir).Count = 0 Then
+        '' IF we get here, there are no files or subdirs in this folder.  Delete it.
+        DirectoryDelete(strSubdir, False)
+      End If
     Next strSubdir
-
-    '' Delete if there are no files or directories
-    If DirectoryGetFilesAsList(strFolderPath).Count > 0 Then
-      '' This dir has a file; don't delete it.
-      Return
-    End If
-
-    ' Deletion is non-recursive, so a folder that gained content meanwhile fails to delete instead
-    ' of being wiped.
-    If DirectoryGetDirectoriesAsList(strFolderPath).Count = 0 Then
-      '' IF we get here, there are no files or subdirs in this folder.  Delete it.
-      DirectoryDelete(strFolderPath, False)
-    End If
 
   End Sub
 
