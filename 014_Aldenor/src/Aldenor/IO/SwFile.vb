@@ -364,9 +364,10 @@ Public Class SwFile
                     If Not strError = String.Empty Then Exit Function
 
                     ris = New MemoryStream
-                    ' After Write the memory stream's position is at its end, so a caller must
-                    ' seek to 0 before reading it.
+                    ' After Write the memory stream's position is set back to 0, so a caller can
+                    ' read it from the start.
                     ris.Write(bytBinaryFile, 0, bytBinaryFile.Length)
+                    ris.Position = 0
                 Else
                     ' The file is opened read-write with FileShare.None. The caller owns the
                     ' stream, and the lock lasts until the stream is disposed.
@@ -389,9 +390,10 @@ Public Class SwFile
         Try
             ' Append False truncates any existing file. StreamWriter's default encoding is UTF-8
             ' without a byte-order mark.
-            Dim strfile As New StreamWriter(strFileName, False)     ' overwrite any file that is there
-            strfile.Write(strFileContents)
-            strfile.Close()
+            Using strfile As New StreamWriter(strFileName, False)     ' overwrite any file that is there
+                strfile.Write(strFileContents)
+                strfile.Close()
+            End Using
             Return String.Empty
         Catch ex As Exception
             Return ex.Message
@@ -555,9 +557,9 @@ Public Class SwFile
         Try
             Dim intPosTemp As Long = intPos
 
-            ' FileMode.Open without a FileAccess argument asks for read and write access, so the
-            ' caller needs write permission on the source.
-            fromStream = New System.IO.FileStream(strSourceFileName, FileMode.Open)
+            ' The source is opened for read access only, so the caller needs only read permission
+            ' on the source.
+            fromStream = New System.IO.FileStream(strSourceFileName, FileMode.Open, FileAccess.Read)
             fromStream.Seek(intPos, System.IO.SeekOrigin.Begin)
             reader = New BinaryReader(fromStream)
 
@@ -1161,7 +1163,8 @@ Public Class SwFile
         strFileSpec = FileSpecNoTrailingSlash(strFileSpec)
         strFileSpecAncestor = FileSpecNoTrailingSlash(strFileSpecAncestor)
 
-        If Left(strFileSpec.ToLower, strFileSpecAncestor.Length) <> strFileSpecAncestor.ToLower Then
+        If Left(strFileSpec.ToLower, strFileSpecAncestor.Length) <> strFileSpecAncestor.ToLower OrElse
+            (strFileSpec.Length > strFileSpecAncestor.Length AndAlso Not "\/".Contains(Mid(strFileSpec, strFileSpecAncestor.Length + 1, 1))) Then
             boolIsValidAncestor = False
             Return String.Empty
         ElseIf strFileSpec.Length = strFileSpecAncestor.Length Then
@@ -1241,10 +1244,10 @@ Public Class SwFile
 
         strFileSpec = FileSpecFileName(strFileSpec)
 
-        ' Dots are escaped first, so the "." made from "?" and the ".*" made from "*" keep their
-        ' regex meaning. For example, "rep?rt*.txt" becomes "rep.rt.*\.txt". Other regex
-        ' characters such as "+", "(" or "[" pass through unescaped and act as regex syntax.
-        strPattern = strPattern.Replace(".", "\.").Replace("?", ".").Replace("*", ".*")
+        ' Regex characters are escaped first, so the "." made from "?" and the ".*" made from "*"
+        ' keep their regex meaning. For example, "rep?rt*.txt" becomes "rep.rt.*\.txt". Other regex
+        ' characters such as "+", "(" or "[" are escaped and match literally.
+        strPattern = Regex.Escape(strPattern).Replace("\?", ".").Replace("\*", ".*")
         Dim regexPattern As Regex = New Regex(strPattern)
 
         Dim m As Match = Regex.Match(strFileSpec, strPattern, RegexOptions.IgnoreCase Or RegexOptions.ExplicitCapture)
@@ -1327,7 +1330,7 @@ Public Class SwFile
             Return strPath
         Else
             ' add extension if does not exist
-            Dim strReturn As String = SwString.StrLeftBeforeLastString(strPath, ".", strPath)
+            Dim strReturn As String = FileSpecWithoutExt(strPath)
             strReturn = strReturn & "." & SwString.StrRightAfterLastString(strExt, ".", strExt)
             Return strReturn
         End If
@@ -1619,13 +1622,14 @@ Public Class SwFile
         ' Code found online at http://www.visual-basic-tutorial.com/visual-basic-binary-file-buffer.htm
         '
         Dim buf() As Byte
+        Dim fromStream As System.IO.FileStream = Nothing
 
         Try
             ' strError is cleared first so callers such as BinaryFilesAreTheSame and
             ' OpenFileAsStream can test it right after the call.
             strError = String.Empty
 
-            Dim fromStream As System.IO.FileStream = New System.IO.FileStream(strFileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+            fromStream = New System.IO.FileStream(strFileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
             Dim reader As System.IO.BinaryReader = New System.IO.BinaryReader(fromStream)
 
             ' FileSize returns Long. Narrowing it to Integer throws OverflowException above
@@ -1642,6 +1646,8 @@ Public Class SwFile
         Catch ex As Exception
             strError = ex.Message
             Return Nothing
+        Finally
+            If fromStream IsNot Nothing Then fromStream.Close()
         End Try
     End Function
 
@@ -1660,7 +1666,8 @@ Public Class SwFile
 
             Dim intLen As Integer = FileSize(strFileName)
             ReDim buf(intLen - 1)
-            reader.Read(buf, 0, intLen)
+            Dim intCharsRead As Integer = reader.Read(buf, 0, intLen)
+            ReDim Preserve buf(intCharsRead - 1)
 
             reader.Close()
 
@@ -1726,12 +1733,13 @@ Public Class SwFile
         ' Save a file as binary
         ' Code found online at http://www.visual-basic-tutorial.com/visual-basic-binary-file-buffer.htm
         '
+        Dim writer As BinaryWriter = Nothing
         Try
             Dim toStream As FileStream = New System.IO.FileStream(strFileName, System.IO.FileMode.Create)
-            Dim writer As BinaryWriter = New System.IO.BinaryWriter(toStream)
+            writer = New System.IO.BinaryWriter(toStream)
 
             ' Reading starts at the stream's current position, so the caller should position it at
-            ' 0; OpenFileAsStream's memory stream is left at its end. A length over the Integer
+            ' 0; OpenFileAsStream's memory stream is returned at 0. A length over the Integer
             ' range throws.
             Dim intLen As Integer = stream.Length
             Dim bufContents(intLen - 1) As Byte
@@ -1743,6 +1751,8 @@ Public Class SwFile
             Return String.Empty
         Catch ex As Exception
             Return ex.Message
+        Finally
+            If writer IsNot Nothing Then writer.Close()
         End Try
     End Function
 
@@ -1840,17 +1850,18 @@ Public Class SwFile
         '
         GetFileOpen = String.Empty
 
-        Dim fileDlg As New OpenFileDialog
-        fileDlg.CheckFileExists = boolCheckFileExists
-        fileDlg.CheckPathExists = True
-        fileDlg.FileName = strFileName
-        fileDlg.Filter = strFilter
-        ' The default "." resolves against the process's current directory.
-        fileDlg.InitialDirectory = strInitDir
-        fileDlg.Title = strDialogTitle
+        Using fileDlg As New OpenFileDialog
+            fileDlg.CheckFileExists = boolCheckFileExists
+            fileDlg.CheckPathExists = True
+            fileDlg.FileName = strFileName
+            fileDlg.Filter = strFilter
+            ' The default "." resolves against the process's current directory.
+            fileDlg.InitialDirectory = strInitDir
+            fileDlg.Title = strDialogTitle
 
-        If Not fileDlg.ShowDialog = DialogResult.OK OrElse fileDlg.FileName = "" Then Return ""
-        Return fileDlg.FileName
+            If Not fileDlg.ShowDialog = DialogResult.OK OrElse fileDlg.FileName = "" Then Return ""
+            Return fileDlg.FileName
+        End Using
     End Function
 
     Public Shared Function GetFileSave(Optional ByVal strInitDir As String = ".", Optional ByVal strFileName As String = "", Optional ByVal strDialogTitle As String = "", Optional ByVal strFilter As String = "All Files (*.*)|*.*", Optional ByVal strDefaultExt As String = ".*") As String
@@ -1860,23 +1871,24 @@ Public Class SwFile
         '
         GetFileSave = String.Empty
 
-        Dim fileDlg As New SaveFileDialog
-        fileDlg.CheckFileExists = False
-        fileDlg.CheckPathExists = True
-        fileDlg.AddExtension = True
-        fileDlg.CreatePrompt = False
-        ' The dialog itself asks before an existing file is chosen, so callers can overwrite
-        ' without asking again.
-        fileDlg.OverwritePrompt = True
-        fileDlg.ValidateNames = True
-        fileDlg.DefaultExt = strDefaultExt
-        fileDlg.FileName = strFileName
-        fileDlg.Filter = strFilter
-        fileDlg.InitialDirectory = strInitDir
-        fileDlg.Title = strDialogTitle
+        Using fileDlg As New SaveFileDialog
+            fileDlg.CheckFileExists = False
+            fileDlg.CheckPathExists = True
+            fileDlg.AddExtension = True
+            fileDlg.CreatePrompt = False
+            ' The dialog itself asks before an existing file is chosen, so callers can overwrite
+            ' without asking again.
+            fileDlg.OverwritePrompt = True
+            fileDlg.ValidateNames = True
+            fileDlg.DefaultExt = strDefaultExt
+            fileDlg.FileName = strFileName
+            fileDlg.Filter = strFilter
+            fileDlg.InitialDirectory = strInitDir
+            fileDlg.Title = strDialogTitle
 
-        If Not fileDlg.ShowDialog = DialogResult.OK OrElse fileDlg.FileName = "" Then Return ""
-        Return fileDlg.FileName
+            If Not fileDlg.ShowDialog = DialogResult.OK OrElse fileDlg.FileName = "" Then Return ""
+            Return fileDlg.FileName
+        End Using
     End Function
 
 #End Region
@@ -2130,7 +2142,7 @@ Public Class SwFile
         For inxUniqueSuffix As Integer = 1 To 10000
             ' " (0)" is a custom numeric format whose space and parentheses are literal, so 3
             ' becomes " (3)", giving "file (3).txt".
-            Dim strTestFileName As String = strFileNamePrefix & inxUniqueSuffix.ToString(strNumericSuffixFormat) & "." & strFileNameExt
+            Dim strTestFileName As String = strFileNamePrefix & inxUniqueSuffix.ToString(strNumericSuffixFormat) & If(strFileNameExt = "", "", "." & strFileNameExt)
             If FileExists(strFolderPath & strTestFileName) Then
             Else
                 Return strTestFileName
