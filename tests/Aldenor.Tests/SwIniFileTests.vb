@@ -77,6 +77,16 @@ Public Class SwIniFileTests
   End Sub
 
   <Fact>
+  Public Sub LongValuesWithEqualsSignsAndShorterRewritesReadBackWhole()
+    Dim ini As New SwIniFile(Path.Combine(strDir, "Filter.ini"))
+    Dim strValue As String = String.Concat(Enumerable.Repeat("Type=Valve;", 40))
+    Assert.True(ini.WriteDetailedEntry("Filters", "Filter", strValue))
+    Assert.Equal(strValue, ini.ReadDetailedEntry("Filters", "Filter"))
+    Assert.True(ini.WriteDetailedEntry("Filters", "Filter", "Type=Pump"))
+    Assert.Equal("Type=Pump", ini.ReadDetailedEntry("Filters", "Filter"))
+  End Sub
+
+  <Fact>
   Public Sub CascadedFilesAnswerWhatTheFirstLacks()
     Dim iniSite As New SwIniFile(Path.Combine(strDir, "Site.ini"))
     iniSite.WriteEntry("Mail", "Server", "site-mail")

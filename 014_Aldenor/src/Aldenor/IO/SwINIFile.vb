@@ -17,6 +17,8 @@ Namespace Aldenor.IO
         ''' </summary>
         Public Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpdefault As String, ByVal lpReturnedString As String, ByVal nSize As Int32, ByVal lpFileName As String) As Int32
         Public Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Int32
+        ' A null lpString removes the entry.
+        Private Declare Function DeletePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As IntPtr, ByVal lpFileName As String) As Int32
 
         Private mvarFileName As String = String.Empty
         Private mvarSection As String = String.Empty
@@ -156,23 +158,34 @@ Namespace Aldenor.IO
         ''' <param name="strValue">Value to write</param>
         ''' <returns>Success</returns>
         Public Function WriteDetailedEntry(ByRef strSection As String, ByRef strEntry As String, ByRef strValue As String) As Boolean
-            ' This keeps each part short enough for the 255-character read buffer in IniReadEntry.
+            ' This keeps each part short enough for the 255-character read buffer in IniReadEntry,
+            ' counted as stored, where each "=" takes three characters.
             ' For the entry "Path", the limit is 255 - (4 + 5) = 246 characters.
             Dim maxValueLength As Integer = 255 - (strEntry.Length + 5)
-            ' There are floor(length / limit) + 1 parts. A 500-character value with limit 246
-            ' gives parts of 246, 246 and 8 characters. A value of exactly 492 characters writes
-            ' an empty third part. An empty value writes one empty base entry.
-            Dim maxCount As Int32 = CInt(Int(strValue.Length * 1.0 / maxValueLength))
+            ' A 500-character value with limit 246 gives parts of 246, 246 and 8 characters. A
+            ' value of exactly 492 characters writes an empty third part. An empty value writes
+            ' one empty base entry.
             Dim valuePos As Int32 = 0
-            For count As Int32 = 0 To maxCount
+            Dim count As Int32 = 0
+            Dim partLen As Int32
+            Dim success As Boolean = True
+            Do
                 Dim name As String = strEntry
                 If count > 0 Then name = name & "." & CStr(count)
-                Dim partLen As Int32 = maxValueLength
-                ' Only the last part can be shorter than maxValueLength.
-                If strValue.Length - valuePos < maxValueLength Then partLen = strValue.Length - valuePos
-                WriteEntry(strSection, name, strValue.Substring(valuePos, partLen))
-                valuePos += maxValueLength
-            Next
+                partLen = Math.Min(maxValueLength, strValue.Length - valuePos)
+                ' A part holding "=" is shortened until its stored form fits.
+                While strValue.Substring(valuePos, partLen).Replace("=", ":::").Length > maxValueLength
+                    partLen -= 1
+                End While
+                If Not WriteEntry(strSection, name, strValue.Substring(valuePos, partLen)) Then success = False
+                valuePos += partLen
+                count += 1
+            Loop While valuePos < strValue.Length OrElse partLen = maxValueLength
+            While success AndAlso IniKeyExists(strSection, strEntry & "." & CStr(count))
+                If DeletePrivateProfileString(strSection, strEntry & "." & CStr(count), IntPtr.Zero, mvarFileName) = 0 Then success = False
+                count += 1
+            End While
+            Return success
         End Function
 
         Public Function WriteEntry(ByRef strSection As String, ByRef strEntry As String, ByRef strValue As String) As Boolean
@@ -185,13 +198,14 @@ Namespace Aldenor.IO
             Else
                 mvarErrorMsg = "Unable to write value"
             End If
+            Return success
         End Function
 
         Public Function WriteEntryIfNotFound(ByRef strSection As String, ByRef strEntry As String, ByRef strValue As String) As Boolean
             ' Because EntryExists also searches the cascaded files, a value present only in a
             ' fallback file stops this write.
             If Not EntryExists(strSection, strEntry) Then
-                WriteEntry(strSection, strEntry, strValue)
+                Return WriteEntry(strSection, strEntry, strValue)
             End If
         End Function
 
@@ -334,6 +348,12 @@ Namespace Aldenor.IO
                 v = False
             End If
             Return v
+        End Function
+
+        Private Function IniKeyExists(ByVal strSection As String, ByVal strEntry As String) As Boolean
+            Dim c As String = Space(255)
+            Dim d As Int32 = GetPrivateProfileString(strSection, strEntry, "{&^$#@!}", c, 255, mvarFileName)
+            Return Left(c, d) <> "{&^$#@!}"
         End Function
 
         Private Sub IniDisplayError(ByRef strFileName As String, ByRef strSection As String, ByRef strEntry As String, ByRef strError As String)
