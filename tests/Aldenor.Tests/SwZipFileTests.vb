@@ -71,4 +71,9 @@ Public Class SwZipFileTests
     Assert.EndsWith("entry path is outside the destination folder", New SwZipFile().ZipExtractToFolder(strDir & "bad.zip", strDir & "out"))
     Assert.False(File.Exists(strDir & "escaped.txt"))
   End Sub
+
+  <Fact>
+  Public Sub ProgressOfAnEmptyFileIsReported()
+    Assert.Equal("empty.txt (100%)", New SwZipFile().ProgressMessage(New C1.C1Zip.ZipProgressEventArgs("empty.txt", 0, 0)))
+  End Sub
 End Class

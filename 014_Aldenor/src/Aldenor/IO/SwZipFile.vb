@@ -30,6 +30,9 @@ Public Class SwZipFile
     ''' ties to even: 512 of 2048 bytes gives "name (25%)", and 12.5 rounds to 12.
     ''' </summary>
     Public Function ProgressMessage(ByVal e As ZipProgressEventArgs) As String
+        If e.FileLength = 0 Then
+            Return e.FileName & " (100%)"
+        End If
         Return e.FileName & " (" & CInt(e.Position / e.FileLength * 100) & "%)"
     End Function
 
@@ -77,6 +80,7 @@ Public Class SwZipFile
             End If
         Catch ex As Exception
             ret = "Unable to create zip file: " & strZipFileAbsolutePath & ": " & ex.Message
+            Me.Close()
         End Try
         Return ret
     End Function
@@ -229,7 +233,7 @@ Public Class SwZipFile
 
     Public Function ZipExtractFile(ByVal entry As C1ZipEntry, ByVal strSaveAsFileName As String) As String
         Dim stream As Stream = Nothing
-        Dim streamOut As FileStream
+        Dim streamOut As FileStream = Nothing
         Try
             stream = entry.OpenReader()
             streamOut = New FileStream(strSaveAsFileName, FileMode.Create)
@@ -243,6 +247,9 @@ Public Class SwZipFile
         Catch ex As Exception
             If Not stream Is Nothing Then
                 stream.Close()
+            End If
+            If Not streamOut Is Nothing Then
+                streamOut.Close()
             End If
             ZipExtractFile = ex.Message
         End Try
