@@ -1,6 +1,7 @@
 Imports System
 Imports System.IO
 Imports System.Net
+Imports System.Globalization
 
 Imports Aldenor.IO
 Imports Aldenor.Types
@@ -91,6 +92,8 @@ Public Class SwFtp
         Catch ex As Exception
             strError = ex.Message
             Return Nothing
+        Finally
+            response.Close()
         End Try
 
         If strError = "" AndAlso response.StatusCode >= 400 Then
@@ -139,6 +142,8 @@ Public Class SwFtp
         Catch ex As Exception
             strError = ex.Message
             Return strError
+        Finally
+            response.Close()
         End Try
 
         If strError = "" AndAlso response.StatusCode >= 400 Then
@@ -215,12 +220,13 @@ Public Class SwFtp
     ''' </summary>
     Private Function ReadFileIntoMemory(strFileFP As String, ByRef contents As Byte(), ByRef strError As String) As Integer
         Try
-            Dim stream As New FileStream(strFileFP, FileMode.Open, FileAccess.Read)
-            Dim intLen As Integer = CInt(stream.Length)
-            ReDim contents(intLen)
-            stream.Read(contents, 0, intLen)
-            stream.Close()
-            Return intLen
+            Using stream As New FileStream(strFileFP, FileMode.Open, FileAccess.Read)
+                Dim intLen As Integer = CInt(stream.Length)
+                ReDim contents(intLen)
+                stream.Read(contents, 0, intLen)
+                stream.Close()
+                Return intLen
+            End Using
 
         Catch ex As Exception
             strError = "Error loading file to upload to FTP: " & ex.Message
@@ -306,6 +312,7 @@ Public Class SwFtp
             strError = response.StatusDescription
         End If
         If strError <> "" Then Return strError
+        response.Close()
 
         If strError = "" AndAlso response.StatusCode >= 400 Then
             strError = response.StatusDescription
@@ -354,8 +361,9 @@ Public Class SwFtp
 
     Private Function ParseFileListDetermineFormat(strSampleLine As String) As String
         ' A DOS-style line starts with an 8-character date. Anything else is treated as UNIX ls
-        ' output. IsDate follows the current culture.
-        If Not IsDate(Mid(strSampleLine, 1, 8)) Then Return "UNIX"
+        ' output. The date is checked with the invariant culture.
+        Dim dtSample As DateTime
+        If Not DateTime.TryParse(Mid(strSampleLine, 1, 8), CultureInfo.InvariantCulture, DateTimeStyles.None, dtSample) Then Return "UNIX"
 
         Return "DOS"
     End Function
