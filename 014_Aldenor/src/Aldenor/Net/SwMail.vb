@@ -13,8 +13,9 @@ Public Class SwMail
     ''' attachment. The caller owns the message and must dispose it to release the attachment files.
     ''' </summary>
     Public Shared Function CreateMailMessage(strFrom As String, strTo As String, strCc As String, strSubject As String, strBody As String, boolIsBodyHtml As Boolean, strAttachmentFiles As String(), Optional ByRef strError As String = "") As MailMessage
+        Dim objMailMessage As MailMessage = Nothing
         Try
-            Dim objMailMessage As New MailMessage
+            objMailMessage = New MailMessage
             objMailMessage.From = New MailAddress(strFrom)
 
             ' Empty entries from ";;" or a trailing ";" are skipped.
@@ -51,6 +52,7 @@ Public Class SwMail
 
         Catch ex As Exception
             strError = ex.Message
+            If objMailMessage IsNot Nothing Then objMailMessage.Dispose()
             Return Nothing
         End Try
     End Function
@@ -124,11 +126,12 @@ Public Class SwMail
             If msg.[To].Count = 0 Then Return String.Empty
 
             ' With no host given, SmtpClient takes its host from the mailSettings configuration.
-            Dim objSmtpClient As New SmtpClient
-            If strSmtpHostUrl <> String.Empty Then
-                objSmtpClient.Host = strSmtpHostUrl
-            End If
-            objSmtpClient.Send(msg)
+            Using objSmtpClient As New SmtpClient
+                If strSmtpHostUrl <> String.Empty Then
+                    objSmtpClient.Host = strSmtpHostUrl
+                End If
+                objSmtpClient.Send(msg)
+            End Using
 
         Catch ex As Exception
             strError = ex.Message
