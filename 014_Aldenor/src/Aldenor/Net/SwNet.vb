@@ -20,13 +20,15 @@ Public Class SwNet
             Dim URLResponse As WebResponse = Request.GetResponse()
             Dim ResponseBinaryReader As BinaryReader = New BinaryReader(URLResponse.GetResponseStream())
 
-            strError = BinaryFileSave(strSaveAsFileName, ResponseBinaryReader.BaseStream, 65536, callback)
+            Try
+                strError = BinaryFileSave(strSaveAsFileName, ResponseBinaryReader.BaseStream, 65536, callback)
+            Finally
+                ResponseBinaryReader.Close()
+            End Try
 
             If strError <> "" Then
                 Return strError
             End If
-
-            ResponseBinaryReader.Close()
         Catch exError As Exception
             strError = exError.Message
         End Try
@@ -42,6 +44,7 @@ Public Class SwNet
         Dim strContent As String = String.Empty
         Dim intAccumulatedSize As Integer
         Dim boolDone As Boolean
+        Dim ResponseBinaryReader As BinaryReader = Nothing
 
         Try
             Dim Request As HttpWebRequest = CType(WebRequest.Create(strUrlFileName), HttpWebRequest)
@@ -54,12 +57,12 @@ Public Class SwNet
                 URLResponse = Request.GetResponse()
             Else
                 Dim objGetResponseWithTimeout As New GetResponseWithTimeout
-                URLResponse = objGetResponseWithTimeout.GetResponseWithTimeout(Request, 5000)
+                URLResponse = objGetResponseWithTimeout.GetResponseWithTimeout(Request, intTimeout)
                 If URLResponse Is Nothing Then
-                    Throw New Exception("The request timed out")
+                    Throw New Exception(If(objGetResponseWithTimeout.ErrorMessage <> "", objGetResponseWithTimeout.ErrorMessage, "The request timed out"))
                 End If
             End If
-            Dim ResponseBinaryReader As BinaryReader = New BinaryReader(URLResponse.GetResponseStream())
+            ResponseBinaryReader = New BinaryReader(URLResponse.GetResponseStream())
 
             Dim strm As New MemoryStream
             Dim buffer(65536) As Byte
@@ -86,6 +89,8 @@ Public Class SwNet
             strm.Close()
         Catch exError As Exception
             strError = exError.Message
+        Finally
+            If ResponseBinaryReader IsNot Nothing Then ResponseBinaryReader.Close()
         End Try
 
         Return strContent
@@ -134,6 +139,7 @@ Public Class SwNet
 
             If Not boolTimeout Then
                 If objThread.IsAlive Then
+                    mvarRequest.Abort()
                 End If
             End If
 
@@ -250,6 +256,7 @@ Public Class SwHttpDownloadServer
         Dim strError As String
         If boolCheckForZippedVersion Then
             Dim strUrlFileName As String = (strServerFileName & ".zip").ToLower
+            If Me.ServerFileList Is Nothing Then Call GetServerFileList(strError)
             For Each objFileInfo As SwFileInfo In Me.ServerFileList
                 If objFileInfo.FileName.ToLower = strUrlFileName Then
                     RaiseEvent DownloadingZipFile(New DownloadingZipFileEventArgs(objFileInfo.FileSize))
@@ -274,7 +281,7 @@ Public Class SwHttpDownloadServer
         End If
 DownloadNotAZippedFile:
         Dim strUrlFileName1 As String = Me.Url & "/" & Me.FolderName & "/" & strServerFileName
-        strError = SwNet.DownloadBinaryFile(strUrlFileName1, strSaveAsFileName, callback, Nothing)
+        strError = SwNet.DownloadBinaryFile(strUrlFileName1, strSaveAsFileName, callback, Me.Proxy)
         Return strError
     End Function
 
