@@ -154,6 +154,7 @@ Public Class SwPushClient
                 Me.Close()
 
             Catch ex As SocketException
+                ResetConnection()
 
             Catch ex As System.Exception
                 Me.Close()
@@ -203,6 +204,10 @@ Public Class SwPushClient
         Dim Connected As Boolean = False
 
         TokenSource = New CancellationTokenSource
+
+        SyncLock objLock
+            CurrentRetryCount = 0
+        End SyncLock
 
         ' With the defaults (30 retries, 60 seconds) there can be up to 31 attempts, each failure
         ' followed by a 60-second wait. Cancelling TokenSource ends the wait early.
