@@ -18,6 +18,8 @@ Namespace Aldenor.Net
         Shared ReadOnly _instance As New Lazy(Of SwPushServiceListener)(Function() New SwPushServiceListener, Threading.LazyThreadSafetyMode.ExecutionAndPublication)
         Private PushListener As TcpListener = Nothing
         Private ClientTasks As New List(Of Task)
+        Private ReadOnly ClientListLock As New Object
+        Private ReadOnly ClientWriteLocks As New System.Runtime.CompilerServices.ConditionalWeakTable(Of SwPushServerClient, SemaphoreSlim)
 
         Public Property ServerEventLog As Diagnostics.EventLog
 
@@ -122,10 +124,11 @@ Namespace Aldenor.Net
                 PushListener.Start()
                 If ServerEventLog IsNot Nothing Then ServerEventLog.WriteEntry(String.Format("Server started on Address {0} on Port {1}", listenAddress.ToString, ServerPort))
 
-                TokenSource = New CancellationTokenSource()
+                Dim tokenSrc As New CancellationTokenSource()
+                TokenSource = tokenSrc
                 ' The keep-alive loop runs on the thread pool and shares the token with the client
                 ' tasks.
-                Task.Run(Function() WaitKeepAlive(TokenSource.Token))
+                Task.Run(Function() WaitKeepAlive(tokenSrc.Token))
 
                 ' Only an ObjectDisposedException from the accept, raised once the listener is
                 ' stopped, leaves this loop normally. Any other exception jumps to the outer
@@ -134,9 +137,11 @@ Namespace Aldenor.Net
                     Try
                         Dim tcpClient As TcpClient = Await PushListener.AcceptTcpClientAsync()
                         Dim pushClient As SwPushServerClient = New SwPushServerClient(tcpClient)
-                        Me.ClientConnections.Add(pushClient)
-                        pushClient.Task = Me.ProcessClientAsync(pushClient, TokenSource.Token)
-                        ClientTasks.Add(pushClient.Task)
+                        SyncLock ClientListLock
+                            Me.ClientConnections.Add(pushClient)
+                            pushClient.Task = Me.ProcessClientAsync(pushClient, tokenSrc.Token)
+                            ClientTasks.Add(pushClient.Task)
+                        End SyncLock
                     Catch ex As ObjectDisposedException
                         Exit Do
                     End Try
@@ -144,12 +149,18 @@ Namespace Aldenor.Net
 
                 ' Closing each client ends its pending read, which lets its ProcessClientAsync
                 ' task finish so that WhenAll can complete.
-                For index As Integer = 0 To Me.ClientConnections.Count - 1
-                    Me.ClientConnections(index).Close()
+                tokenSrc.Cancel()
+                Dim clientsToClose As List(Of SwPushServerClient) = SnapshotClients()
+                For index As Integer = 0 To clientsToClose.Count - 1
+                    clientsToClose(index).Close()
                 Next
 
-                Await Task.WhenAll(ClientTasks)
-                TokenSource.Dispose()
+                Dim pendingTasks As Task()
+                SyncLock ClientListLock
+                    pendingTasks = ClientTasks.ToArray()
+                End SyncLock
+                Await Task.WhenAll(pendingTasks)
+                tokenSrc.Dispose()
 
             Catch ex As Exception
                 If ServerEventLog IsNot Nothing Then
@@ -180,13 +191,24 @@ Namespace Aldenor.Net
             End While
         End Function
 
+        Private Function SnapshotClients() As List(Of SwPushServerClient)
+            Dim clients As New List(Of SwPushServerClient)
+            SyncLock ClientListLock
+                For index As Integer = 0 To Me.ClientConnections.Count - 1
+                    clients.Add(Me.ClientConnections(index))
+                Next
+            End SyncLock
+            Return clients
+        End Function
+
         Private Async Sub BroadcastKeepAlive()
 
             Dim msg As SwPushMessage = SwPushMessageData.CreatePushMessage(SwPushType.KeepAlive, String.Empty)
 
-            For index As Integer = 0 To Me.ClientConnections.Count - 1
+            Dim clients As List(Of SwPushServerClient) = SnapshotClients()
+            For index As Integer = 0 To clients.Count - 1
                 Try
-                    Await Me.SendPushMessage(Me.ClientConnections(index).RegistrationInfo, msg)
+                    Await Me.SendPushMessage(clients(index).RegistrationInfo, msg)
                 Catch ex As IndexOutOfRangeException
 
                 End Try
@@ -224,8 +246,10 @@ Namespace Aldenor.Net
                 ' lists whether the peer disconnected, the read was cancelled or an error
                 ' occurred.
                 client.TcpClient.Close()
-                ClientConnections.Remove(client)
-                ClientTasks.Remove(client.Task)
+                SyncLock ClientListLock
+                    ClientConnections.Remove(client)
+                    ClientTasks.Remove(client.Task)
+                End SyncLock
             End Try
 
         End Function
@@ -234,7 +258,10 @@ Namespace Aldenor.Net
 
             Dim result As Dictionary(Of SwPushRegistrationResponse, Boolean) = New Dictionary(Of SwPushRegistrationResponse, Boolean)
 
-            Dim searchResult As SwPushServerClientCollection = Me.ClientConnections.FindByIdentifier(regInfo, False)
+            Dim searchResult As SwPushServerClientCollection = Nothing
+            SyncLock ClientListLock
+                searchResult = Me.ClientConnections.FindByIdentifier(regInfo, False)
+            End SyncLock
 
             ' When no client matches, nothing is sent and an empty dictionary is returned.
             If searchResult IsNot Nothing AndAlso searchResult.Count > 0 Then
@@ -257,7 +284,10 @@ Namespace Aldenor.Net
 
             Dim result As Dictionary(Of SwPushRegistrationResponse, Boolean) = New Dictionary(Of SwPushRegistrationResponse, Boolean)
 
-            Dim searchResult As SwPushServerClientCollection = Me.ClientConnections.FindByIdentifier(regInfo, False)
+            Dim searchResult As SwPushServerClientCollection = Nothing
+            SyncLock ClientListLock
+                searchResult = Me.ClientConnections.FindByIdentifier(regInfo, False)
+            End SyncLock
 
             ' Convert the object to a serialized string first
             Dim strSerializedString As String = SwPushMessageData.SerializeObject(Of T)(obj)
@@ -286,8 +316,14 @@ Namespace Aldenor.Net
             Try
                 Dim SslStream As NetworkStream = client.TcpClient.GetStream()
                 Dim byteMessage As Byte() = msg.ToByteArray(strErr, True)
-                Await SslStream.WriteAsync(byteMessage, 0, byteMessage.Length)
-                Await SslStream.FlushAsync()
+                Dim writeLock As SemaphoreSlim = ClientWriteLocks.GetValue(client, Function(c) New SemaphoreSlim(1, 1))
+                Await writeLock.WaitAsync()
+                Try
+                    Await SslStream.WriteAsync(byteMessage, 0, byteMessage.Length)
+                    Await SslStream.FlushAsync()
+                Finally
+                    writeLock.Release()
+                End Try
                 Return True
 
             Catch ex As Exception
