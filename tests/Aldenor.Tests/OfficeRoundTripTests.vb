@@ -60,4 +60,19 @@ Public Class OfficeRoundTripTests
     SwExcel.Application.ShutdownApplication(xlBook.Application)
     File.Delete(strBase & ".xlsx")
   End Sub
+
+  <Fact>
+  Public Sub ReportFromTemplateWithFieldsOnFirstRowFillsOneRowPerRecord()
+    File.WriteAllText(strBase & ".csv", "<Tag>,<Qty>" & vbCrLf)
+    Dim dt As New DataTable
+    dt.Columns.Add("Tag") : dt.Columns.Add("Qty", GetType(Integer))
+    dt.Rows.Add("V-101", 2) : dt.Rows.Add("V-102", 3)
+    Dim xlBook As Excel.Workbook = New DseReports.DseReport(strBase & ".csv", dt).RunReport(DseReports.DseReportFlags.None)
+    Dim xlSheet As Excel.Worksheet = SwExcel.Workbook.GetActiveWorksheet(xlBook)
+    Assert.Equal("V-101", SwExcel.Cell.GetCellStringValue(xlSheet, 1, 1))
+    Assert.Equal("V-102", SwExcel.Cell.GetCellStringValue(xlSheet, 2, 1))
+    Assert.Equal(3, SwExcel.Cell.GetCellIntegerValue(xlSheet, 2, 2))
+    SwExcel.Application.ShutdownApplication(xlBook.Application)
+    File.Delete(strBase & ".csv")
+  End Sub
 End Class

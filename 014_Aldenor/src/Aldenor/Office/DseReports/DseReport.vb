@@ -69,7 +69,7 @@ Public Class DseReport
             If NewTemplate IsNot Nothing Then
                 mxlTemplate = NewTemplate
                 ScanTemplate()
-            Else
+            ElseIf mxlTemplate IsNot Nothing Then
                 System.Runtime.InteropServices.Marshal.ReleaseComObject(mxlTemplate)
                 mxlTemplate = Nothing
             End If
@@ -288,6 +288,7 @@ Public Class DseReport
 
         mfldFields = New DseFieldCollection
         msecSections = New DseSectionCollection
+        mintColControl = 0
 
         'Scan the template...
         Call GetUsedArea(mxlTemplate, intColLeft, intColRight, intRowTop, intRowBottom, 500)
@@ -382,6 +383,7 @@ Public Class DseReport
                 ' The row of the last field is the detail, 
                 '   and everything below is the footer...
                 intRow = mfldFields.GetFieldByOldIndex(mfldFields.Count).Row
+                intFieldID = 1
                 If intRow > intRowTop Then
                     'Everything above the detail row is the header...
                     secCurrent = New DseSection
@@ -537,6 +539,7 @@ Public Class DseReport
         Dim secDetail As DseSection
         Dim xlCalcMode As excel.XlCalculation
         Dim strUseFormulaHint As String
+        Dim exRun As Exception = Nothing
 
         Cursor.Current = Cursors.WaitCursor
 
@@ -590,6 +593,7 @@ Public Class DseReport
         ' Calculation stays manual while the report is written and is restored at FinishReport, on
         ' the abort path as well.
         xlApp.Calculation = excel.XlCalculation.xlCalculationManual
+        Try
 
         'Raise the AfterTemplateLoaded event to allow manipulation or copying of the template...
         RaiseEvent AfterTemplateLoaded(Me, New EventArgs)
@@ -641,7 +645,7 @@ Public Class DseReport
         End Try
 
         'Copy and paste across all code objects...
-        CopyAllCodeModules(xlBookTemplate, xlBookReport)
+        CopyAllCodeModules(CType(mxlTemplate.Parent, excel.Workbook), xlBookReport)
 
         ' mintRowDest is the next free 1-based report row; every pasted section advances it by its
         ' row count.
@@ -681,12 +685,13 @@ Public Class DseReport
                             End If
                             If Left(secDetail.Position, 1) = "F" Then
                                 ' Records each footer's output start row for the grand total.
-                                ' Index 0 is unused and only entries 1 to 300 are stored, while
-                                ' intNumGroupBreaks keeps counting.
+                                ' Index 0 is unused and the array grows as more footers are
+                                ' recorded.
                                 intNumGroupBreaks = intNumGroupBreaks + 1
-                                If intNumGroupBreaks <= UBound(intGroupBreakRow) Then
-                                    intGroupBreakRow(intNumGroupBreaks) = mintRowDest
+                                If intNumGroupBreaks > UBound(intGroupBreakRow) Then
+                                    ReDim Preserve intGroupBreakRow(intNumGroupBreaks)
                                 End If
+                                intGroupBreakRow(intNumGroupBreaks) = mintRowDest
                             End If
                             mintRowDest = mintRowDest + secDetail.RowCount
                         End If
@@ -834,6 +839,11 @@ Public Class DseReport
             GetColumn(mxlReport, mintColControl).Delete()
         End If
         GetCellAsRange(mxlReport, 1, 1).Select()
+        Catch exRunErr As Exception
+            ' An error quits Excel only when this run started it; a caller's instance stays open.
+            exRun = exRunErr
+            boolAbort = boolNewData
+        End Try
 
 FinishReport:
         'Dispose of the template...
@@ -841,6 +851,7 @@ FinishReport:
         If boolNewData Then
             SetDisplayAlerts(xlApp, False)
             xlBookTemplate.Close()
+            mxlTemplate = Nothing
             SetDisplayAlerts(xlApp, True)
         End If
 
@@ -854,7 +865,7 @@ FinishReport:
             SetDisplayAlerts(xlApp, False)
             xlApp.Quit()
             KillAllDeadInstances()
-        Else
+        ElseIf exRun Is Nothing Then
             ' Only stand-alone runs make Excel visible; otherwise visibility is left as it was.
             If (intModeFlags And DseReportFlags.StandAloneReport) = DseReportFlags.StandAloneReport Then
                 xlApp.Visible = True
@@ -873,6 +884,7 @@ FinishReport:
 
         Cursor.Current = Cursors.Default
 
+        If exRun IsNot Nothing Then Throw exRun
         Return xlBookOutput
     End Function
 
@@ -1023,6 +1035,7 @@ L0:
         intOffset = intRow - secDetail.RowStart + 1
         intNumRowsPerDetailLine = secDetail.RowEnd - secDetail.RowStart + 1
         If intNumRowsPerDetailLine = 1 Then
+            If secDetail.OutputRecordCount = 0 Then Return ""
             ' A one-row detail aggregates a single contiguous column range. For example, output
             ' from row 12 with 3 records and AGG(D5) becomes D12:D14.
             strTemp = xlReport.Range(xlReport.Cells(secDetail.OutputRowStart, intCol), xlReport.Cells(secDetail.OutputRowStart + secDetail.OutputRecordCount - 1, intCol)).Address(False, False)
