@@ -52,7 +52,9 @@ Public Class SwDseDataSource
     Select Case Me.DataSourceType
       Case SwDseDataSourceType.DataTable
         ' Going through GetDataTable lets a load-on-demand source load before it is counted.
-        Return MyClass.GetDataTable.Rows.Count
+        Dim dt As DataTable = MyClass.GetDataTable
+        If dt Is Nothing Then Return 0
+        Return dt.Rows.Count
       Case SwDseDataSourceType.DataView
         Return Me.DataView.Count
     End Select
