@@ -83,6 +83,8 @@ Public Class SwDseDataSourceList
         ' Reached only when no exact match exists, so "Header" is preferred over "_Header".
         If src.DataSourceName.ToLower = "_" & strName.ToLower Then
           If boolEnsureLoaded Then
+            src.TempDseReport = dseReport
+            src.TempDseSection = dseSection
             strError = src.LoadDataTableOnDemandIfNeeeded()
             If strError <> String.Empty Then
               strError = "Unable to load DataSource '" & src.DataSourceName & "': " & strError
@@ -187,7 +189,7 @@ Public Class SwDseDataSourceList
         Return String.Empty
       Else
         Dim dblResult As Double = 0
-        For Each row As DataRow In dse.DataTable.Rows
+        For Each row As DataRow In GetSourceRows(dse)
           Dim strValue As String = SwDataRow.GetStringValue(row, dse.IndexField, "", "").ToLower.Trim
           ' The indexer is a Like pattern. Index values "m1" and "m2" with field values 3 and 4,
           ' and indexer "m*", give "7".
@@ -204,14 +206,14 @@ Public Class SwDseDataSourceList
       If dse.IndexField <> String.Empty Then
         ' IndexField is searched before IndexField2. Values are compared trimmed and lowercased,
         ' and the first matching row wins.
-        For Each row As DataRow In dse.DataTable.Rows
+        For Each row As DataRow In GetSourceRows(dse)
           If SwDataRow.GetStringValue(row, dse.IndexField, "", "").ToLower.Trim = strIndexer Then
             Return SwDataRow.GetStringValue(row, strFieldName, "", "")
           End If
         Next
       End If
       If dse.IndexField2 <> String.Empty Then
-        For Each row As DataRow In dse.DataTable.Rows
+        For Each row As DataRow In GetSourceRows(dse)
           If SwDataRow.GetStringValue(row, dse.IndexField2, "", "").ToLower.Trim = strIndexer Then
             Return SwDataRow.GetStringValue(row, strFieldName, "", "")
           End If
@@ -220,6 +222,20 @@ Public Class SwDseDataSourceList
       ' Empty when no index field is set or no row matches.
       Return String.Empty
     End If
+  End Function
+
+  Private Function GetSourceRows(dse As SwDseDataSource) As List(Of DataRow)
+    Dim rows As New List(Of DataRow)
+    If dse.DataTable IsNot Nothing Then
+      For Each row As DataRow In dse.DataTable.Rows
+        rows.Add(row)
+      Next
+    ElseIf dse.DataView IsNot Nothing Then
+      For Each drv As DataRowView In dse.DataView
+        rows.Add(drv.Row)
+      Next
+    End If
+    Return rows
   End Function
 
   Public Function SwExpressionFetchLookupTableCallback(strTableName As String) As SwLookupTable
