@@ -176,11 +176,11 @@ again:
 					  "If you choose Ignore, you'll want to check Excel to see if the output is incorrect." & _
 					  "  If so, retry the initial action.  You may also get repeated instances of this" & _
 					  " dialog if the program was filling in multiple values.", "Excel Is Busy", MessageBoxButtons.AbortRetryIgnore, MessageBoxIcon.Exclamation)
-			' Abort does not throw. After the notice it returns just like Ignore, leaving the cell
-			' unset and the caller running.
+			' Abort throws after the notice, leaving the cell unset and ending the caller's
+			' action.
 			Case DialogResult.Abort
 				MessageBox.Show("Excel is busy and the User has selected Abort")
-				Exit Sub
+				Throw New OperationCanceledException("Excel is busy and the User has selected Abort")
 
 			Case DialogResult.Retry
 				GoTo again
