@@ -519,7 +519,7 @@ ErrorExit:
                 End If
 
             Catch ex As Exception
-
+                strError = "Unable to replace values: " & ex.Message
             End Try
 
 ErrorExit:
