@@ -9,8 +9,8 @@ Namespace Aldenor.Office.SwFlexCel
                 ' The row format is cloned and added under a new id, so other rows that share the
                 ' old format are unchanged.
                 Dim objFormatNew As FlexCel.Core.TFlxFormat = DirectCast(objFormat.Clone(), FlexCel.Core.TFlxFormat)
-                ' This assigns Bold outright, replacing any other font styles.
-                objFormatNew.Font.Style = FlexCel.Core.TFlxFontStyles.Bold
+                ' When bolding, this assigns Bold outright, replacing any other font styles; otherwise only Bold is cleared.
+                If boolBold Then objFormatNew.Font.Style = FlexCel.Core.TFlxFontStyles.Bold Else objFormatNew.Font.Style = objFormatNew.Font.Style And Not FlexCel.Core.TFlxFontStyles.Bold
                 Dim intNewFormat As Integer = fxlsBook.AddFormat(objFormatNew)
                 fxlsBook.SetRowFormat(intRow, intNewFormat, True)
             Catch ex As Exception
