@@ -27,7 +27,7 @@ Public Class Row
     Public Shared Function GetRowHeightInPoints(fxlSheet As XlsFile, intRow As Integer) As Integer
         ' A missing sheet or a row below 1 gives 0.
         If fxlSheet Is Nothing OrElse intRow <= 0 Then Return 0
-        Return fxlSheet.GetRowHeight(intRow) * 20
+        Return fxlSheet.GetRowHeight(intRow) \ 20
     End Function
 
 End Class
