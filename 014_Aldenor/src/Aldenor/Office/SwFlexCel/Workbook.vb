@@ -213,7 +213,7 @@ Namespace Aldenor.Office.SwFlexCel
             If strSaveAsFileName.ToLower.EndsWith(".xls") = False Then Return strSaveAsFileName
 
             ' Save as xlsx if possible
-            Return strSaveAsFileName.Replace(".xls", ".xlsx")
+            Return strSaveAsFileName.Substring(0, strSaveAsFileName.Length - 4) & ".xlsx"
         End Function
 
         ''' <summary>
@@ -229,7 +229,7 @@ Namespace Aldenor.Office.SwFlexCel
             If strSaveAsFileName.ToLower.EndsWith(".xls") = False Then Return strSaveAsFileName
 
             ' Save as XLSM if possible
-            Return strSaveAsFileName.Replace(".xls", ".xlsm")
+            Return strSaveAsFileName.Substring(0, strSaveAsFileName.Length - 4) & ".xlsm"
 
         End Function
 
