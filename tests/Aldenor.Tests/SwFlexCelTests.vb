@@ -34,4 +34,26 @@ Public Class SwFlexCelTests
     Assert.Equal("12.5", dt.Rows(0)("Qty"))
     File.Delete(strFile)
   End Sub
+
+  <Fact>
+  Public Sub WorksheetSavedToCsvHoldsItsCells()
+    Dim strError As String = ""
+    Dim fx As FlexCel.XlsAdapter.XlsFile = SwFlexCel.Application.NewWorkbook(strError)
+    SwFlexCel.Cell.SetCellValue(fx, 1, 1, "Tag")
+    SwFlexCel.Cell.SetCellValue(fx, 2, 1, "V-101")
+    Dim strCsv As String = Path.ChangeExtension(strFile, ".csv")
+    SwFlexCel.Worksheet.SaveWorksheetToCSV(fx, strCsv)
+    Assert.Equal({"Tag", "V-101"}, File.ReadAllLines(strCsv))
+    File.Delete(strCsv)
+  End Sub
+
+  <Fact>
+  Public Sub DuplicatedWorksheetKeepsTheActiveSheetsCells()
+    Dim strError As String = ""
+    Dim fx As FlexCel.XlsAdapter.XlsFile = SwFlexCel.Application.NewWorkbook(strError)
+    SwFlexCel.Cell.SetCellValue(fx, 1, 1, "V-101")
+    SwFlexCel.Worksheet.DuplicateWorksheet(fx, "Copy")
+    Assert.Equal("Copy", fx.SheetName)
+    Assert.Equal("V-101", SwFlexCel.Cell.GetCellStringValue(fx, 1, 1))
+  End Sub
 End Class

@@ -29,9 +29,6 @@ Namespace Aldenor.Office.SwFlexCel
 
             End If
 
-            ' safety
-            strFilePath = ""
-
             ' save with active sheet
             If intSheetToSave = 0 Then intSheetToSave = fxls.ActiveSheet
 
@@ -49,6 +46,9 @@ Namespace Aldenor.Office.SwFlexCel
             For intCount As Integer = fxlOut.SheetCount To 2 Step -1
                 Aldenor.Office.SwFlexCel.Workbook.DeleteWorksheet(fxlOut, intCount)
             Next
+
+            fxlOut.AllowOverwritingFiles = True
+            fxlOut.Save(strFilePath, TFileFormats.Text, ","c)
 
         End Sub
 
@@ -94,7 +94,7 @@ Namespace Aldenor.Office.SwFlexCel
                         ' does not rename it.
                         If i = fxls.ActiveSheet Then Continue For
                         Dim strExistingSheetName As String = fxls.GetSheetName(i)
-                        If strExistingSheetName = strName Then
+                        If String.Equals(strExistingSheetName, strName, StringComparison.OrdinalIgnoreCase) Then
                             ' Only the first clash is renamed. SetWorksheetNameToDefault calls
                             ' back without the force flag, so this does not recurse.
                             SetWorksheetNameToDefault(fxls, i)
@@ -311,12 +311,12 @@ Namespace Aldenor.Office.SwFlexCel
 
         Public Shared Sub DuplicateWorksheet(ByVal xlsSource As XlsFile, ByVal strNewWorksheetName As String, Optional ByVal boolAddToEnd As Boolean = True)
             If Not boolAddToEnd Then
-                xlsSource.InsertAndCopySheets(0, 1, 1)
+                xlsSource.InsertAndCopySheets(xlsSource.ActiveSheet, 1, 1)
                 ' The new sheet sits at position 1, so it is made active before it is renamed.
                 xlsSource.ActiveSheet = 1
                 SetWorksheetName(xlsSource, strNewWorksheetName, 1)
             Else
-                xlsSource.InsertAndCopySheets(0, xlsSource.SheetCount + 1, 1)
+                xlsSource.InsertAndCopySheets(xlsSource.ActiveSheet, xlsSource.SheetCount + 1, 1)
                 ' The new sheet is last, so SheetCount is its index.
                 xlsSource.ActiveSheet = xlsSource.SheetCount
                 SetWorksheetName(xlsSource, strNewWorksheetName, xlsSource.SheetCount)
