@@ -47,13 +47,14 @@ Public Class SwOleFileProperties
         ' argument.
         psi.Arguments = "/s """ & Aldenor.IO.SwFile.ApplicationPath(2) & "\System\DSOFile.dll"""
         psi.Verb = "runas"
-        psi.UseShellExecute = False
+        psi.UseShellExecute = True
         ' Set before starting the process, so it records the attempt even if Start throws.
         TriedToRegisterDll = True
-        Dim proc As Process = Process.Start(psi)
-        ' Waits at most 5 seconds, then retries creation either way; a second failure sets the
-        ' shared flag so no other instance retries.
-        proc.WaitForExit(5000)
+        Using proc As Process = Process.Start(psi)
+          ' Waits at most 5 seconds, then retries creation either way; a second failure sets the
+          ' shared flag so no other instance retries.
+          proc.WaitForExit(5000)
+        End Using
         OleDocument = New DSOFile.OleDocumentPropertiesClass
       Catch ex As Exception
         UnableToRegisterDll = True
@@ -209,6 +210,7 @@ Public Class SwOleFileProperties
     result = ole.SaveFile()
 
     If result <> "" Then
+      ole.CloseFile()
       Return False
     End If
 
@@ -236,8 +238,8 @@ Public Class SwOleFileProperties
         sp.Comments = dso.Comments
         sp.Author = dso.Author
         sp.RevisionNumber = dso.RevisionNumber
-        ole.CloseFile()
       End If
+      ole.CloseFile()
     End If
     ole = Nothing
     Return sp
