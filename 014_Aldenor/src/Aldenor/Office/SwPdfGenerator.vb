@@ -302,10 +302,10 @@ Finished:
 						Exit For
 					End Try
 					'Convert file from PS to PDF
-					SwGhostscript.PostscriptToPDF(strOutputFullPath, strGeneratedPdfFileName, strError) : If strError <> String.Empty Then Exit Sub
+					SwGhostscript.PostscriptToPDF(strOutputFullPath, strGeneratedPdfFileName, strError) : If strError <> String.Empty Then Exit For
 				End If
 				'Get input document
-				Dim pdfInputDocument As PdfSharp.Pdf.PdfDocument = SwPdfSharp.OpenDocument(strGeneratedPdfFileName, strError) : If strError <> String.Empty Then Exit Sub
+				Dim pdfInputDocument As PdfSharp.Pdf.PdfDocument = SwPdfSharp.OpenDocument(strGeneratedPdfFileName, strError) : If strError <> String.Empty Then Exit For
 				'Print from input document to output document
 				For Each pdfPage As PdfSharp.Pdf.PdfPage In pdfInputDocument.Pages
 					pdfOutputDocument.AddPage(pdfPage)
@@ -314,6 +314,9 @@ Finished:
 				SwFile.FileDelete(strOutputFullPath, False, "")
 				SwFile.FileDelete(strGeneratedPdfFileName, False, "")
 			Next
+			'Cleanup
+			SwFile.FileDelete(strOutputFullPath, False, "")
+			SwFile.FileDelete(strGeneratedPdfFileName, False, "")
 		End Sub
 
 		Public Shared Sub WordPrintToPdf(ByVal wdDoc As Microsoft.Office.Interop.Word.Document, ByVal intFromPage As Integer, ByVal intToPage As Integer, ByVal pdfOutputDocument As PdfSharp.Pdf.PdfDocument, ByRef strError As String)
