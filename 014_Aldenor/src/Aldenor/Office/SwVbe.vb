@@ -80,7 +80,8 @@ Namespace Aldenor.Office
             ' Broken references are cleared first, and any still reported broken are skipped
             ' below.
             RemoveBrokenReferences(vbProj)
-            For Each ref As Microsoft.Vbe.Interop.Reference In vbProj.References
+            For i As Integer = vbProj.References.Count To 1 Step -1
+                Dim ref As Microsoft.Vbe.Interop.Reference = vbProj.References.Item(i)
                 Dim strBaseRefFileName As String
                 Dim strBaseDllFileName, strRefName, strFileNameNoExt As String
 
@@ -164,7 +165,11 @@ Namespace Aldenor.Office
         Public Shared Function RemoveModule(ByVal visDoc As Visio.Document, ByVal strModuleName As String) As String
             Try
                 Dim vbProj As Vbe.Interop.VBProject = visDoc.VBProject
-                RemoveModule(vbProj, strModuleName)
+                Dim strError As String = String.Empty
+                RemoveModule(vbProj, strModuleName, strError)
+                If strError <> String.Empty Then
+                    Return "Unable to Remove Module '" & SwFile.FileSpecFileName(strModuleName) & "': " & strError
+                End If
             Catch ex As Exception
                 Return "Unable to Remove Module '" & SwFile.FileSpecFileName(strModuleName) & "': " & ex.Message
             End Try
@@ -182,7 +187,11 @@ Namespace Aldenor.Office
         Public Shared Function RemoveModule(ByVal wordDoc As Word.Document, ByVal strModuleName As String) As String
             Try
                 Dim vbProj As Vbe.Interop.VBProject = wordDoc.VBProject
-                RemoveModule(vbProj, strModuleName)
+                Dim strError As String = String.Empty
+                RemoveModule(vbProj, strModuleName, strError)
+                If strError <> String.Empty Then
+                    Return "Unable to Remove Module '" & SwFile.FileSpecFileName(strModuleName) & "': " & strError
+                End If
             Catch ex As Exception
                 Return "Unable to Remove Module '" & SwFile.FileSpecFileName(strModuleName) & "': " & ex.Message
             End Try
@@ -300,7 +309,7 @@ Namespace Aldenor.Office
         Public Shared Function LoadUserForm(ByVal visDoc As Visio.Document, ByVal strUserFormName As String, ByVal strTemplatePath As String) As Boolean
             Try
                 Dim vbProj As Vbe.Interop.VBProject = visDoc.VBProject
-                LoadUserForm(vbProj, strUserFormName, strTemplatePath)
+                Return LoadUserForm(vbProj, strUserFormName, strTemplatePath)
             Catch ex As Exception
                 Return False
             End Try
