@@ -310,8 +310,9 @@ Namespace Aldenor.Office
       Try
         ' A missing CurVer key means Visio is treated as not installed. An exception while reading
         ' the registry counts as installed.
-        Dim VisioRegKey As RegistryKey = Registry.ClassesRoot.OpenSubKey("Visio.Application\\CurVer")
-        If VisioRegKey Is Nothing Then Return True
+        Using VisioRegKey As RegistryKey = Registry.ClassesRoot.OpenSubKey("Visio.Application\\CurVer")
+          If VisioRegKey Is Nothing Then Return True
+        End Using
       Catch ex As Exception
       End Try
 
@@ -796,15 +797,16 @@ Namespace Aldenor.Office
       Try
         ' The key is opened writable even though it is only read here. A missing key returns an
         ' empty list with no error, so versions that are not installed are skipped.
-        Dim imkVisioRegKey As RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\" & strVisioVersion & "\Visio\Application", True)
-        If imkVisioRegKey Is Nothing Then Return listReturn
+        Using imkVisioRegKey As RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\" & strVisioVersion & "\Visio\Application", True)
+          If imkVisioRegKey Is Nothing Then Return listReturn
 
-        Dim strCurrentStencilPath As String = imkVisioRegKey.GetValue("StencilPath", String.Empty).ToString()
-        ' Empty entries between separators are dropped when splitting.
-        Dim listStencilPaths As List(Of String) = SwString.StrSplitToList(strCurrentStencilPath, New String() {";"}, Nothing, StringSplitOptions.RemoveEmptyEntries, True)
-        For Each strOneStencilPath As String In listStencilPaths
-          listReturn.Add(SwFile.FileSpecWithoutTrailingSlash(strOneStencilPath))
-        Next
+          Dim strCurrentStencilPath As String = imkVisioRegKey.GetValue("StencilPath", String.Empty).ToString()
+          ' Empty entries between separators are dropped when splitting.
+          Dim listStencilPaths As List(Of String) = SwString.StrSplitToList(strCurrentStencilPath, New String() {";"}, Nothing, StringSplitOptions.RemoveEmptyEntries, True)
+          For Each strOneStencilPath As String In listStencilPaths
+            listReturn.Add(SwFile.FileSpecWithoutTrailingSlash(strOneStencilPath))
+          Next
+        End Using
       Catch ex As Exception
         ' strError is only written on an exception. Callers must pass it in empty to detect
         ' failure.
@@ -824,12 +826,13 @@ Namespace Aldenor.Office
 
     Public Shared Function SetStencilPathList(ByVal strVisioVersion As String, ByVal strNewPathList As String) As String
       Try
-        Dim imkVisioRegKey As RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\" & strVisioVersion & "\Visio\Application", True)
-        ' A missing key writes nothing and reports no error.
-        If imkVisioRegKey Is Nothing Then Return String.Empty
+        Using imkVisioRegKey As RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\" & strVisioVersion & "\Visio\Application", True)
+          ' A missing key writes nothing and reports no error.
+          If imkVisioRegKey Is Nothing Then Return String.Empty
 
-        ' Replaces the whole list with a single string value.
-        imkVisioRegKey.SetValue("StencilPath", strNewPathList, RegistryValueKind.String)
+          ' Replaces the whole list with a single string value.
+          imkVisioRegKey.SetValue("StencilPath", strNewPathList, RegistryValueKind.String)
+        End Using
       Catch ex As Exception
         Return ex.Message
       End Try
