@@ -51,16 +51,24 @@ Public Class SwVisioDocument
     ''' </summary>
     Public Shared Sub Close(ByRef visDoc As Visio.Document)
         If DocumentIsOpen(visDoc) Then
+            Dim appTemp As Visio.Application = Nothing
             Try
-                Dim appTemp As Visio.Application = visDoc.Application
+                appTemp = visDoc.Application
                 ' Dialogs raised during Close are answered with this value and not shown. The
-                ' value goes back to 0 only after a successful Close.
+                ' value goes back to 0 after Close, whether or not Close succeeded.
                 appTemp.AlertResponse = 7
                 visDoc.Close()
-                appTemp.AlertResponse = 0
                 
             Catch ex As Exception
                 
+            Finally
+                If appTemp IsNot Nothing Then
+                    Try
+                        appTemp.AlertResponse = 0
+                    Catch exRestore As Exception
+                        
+                    End Try
+                End If
             End Try
             
         End If
