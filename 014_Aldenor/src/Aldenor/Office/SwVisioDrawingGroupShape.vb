@@ -75,9 +75,8 @@ Public Class SwVisioDrawingGroupShape
 
         ' Visio needs to retry after an error when creating a drawing group shape
         Dim boolTriedOnErrorResumeNext As Boolean
-        ' Each pass draws a fresh rectangle, and Group is tried at most twice. After a second
-        ' failure the loop exits with shp still the last ungrouped rectangle, and construction
-        ' continues with it.
+        ' Each pass draws a fresh rectangle, and Group is tried at most twice. A rectangle that
+        ' fails to group is deleted, and a second failure passes the error on to the caller.
         Do
             ' LocPin is 0, so PinX/PinY place the lower-left corner. With no fill and no line, the
             ' frame itself stays invisible.
@@ -96,10 +95,11 @@ Public Class SwVisioDrawingGroupShape
                 shp = shp.Group()
                 Exit Do
             Catch ex As Exception
+                shp.Delete()
                 If Not boolTriedOnErrorResumeNext Then
                     boolTriedOnErrorResumeNext = True
                 Else
-                    Exit Do
+                    Throw
                 End If
             End Try
         Loop
