@@ -96,7 +96,9 @@ Public Class SwVisioPage
         visPageSource.Application.ActiveWindow.Selection.Copy()
         Dim dblPinX As Double = SwVisioShape.GetCellDoubleValue(visPageSource.Application.ActiveWindow.Selection.Item(1), "PinX")
         Dim dblPinY As Double = SwVisioShape.GetCellDoubleValue(visPageSource.Application.ActiveWindow.Selection.Item(1), "PinY")
-        visPageSource.Application.Undo()
+        If boolMultiple Then
+            visPageSource.Application.Undo()
+        End If
         visPageSource.Application.ActiveWindow.DeselectAll()
     
         ' Paste
