@@ -39,6 +39,17 @@ Public Class OfficeRoundTripTests
   End Sub
 
   <Fact>
+  Public Sub TextMarginsAreSetAsLengths()
+    Dim visApp As New Visio.Application
+    Dim visDoc As Visio.Document = visApp.Documents.Add("")
+    Dim shp As Visio.Shape = SwVisioDocument.GetActivePage(visDoc).DrawRectangle(1, 1, 3, 2)
+    SwVisioShape.SetTextMargins(shp, 2)
+    Assert.Equal("=2 pt", SwVisioShape.GetCellFormula(shp, "LeftMargin"))
+    Assert.Equal("=2 pt", SwVisioShape.GetCellFormula(shp, "BottomMargin"))
+    SwVisioApplication.Shutdown(visDoc)
+  End Sub
+
+  <Fact>
   Public Sub WorksheetCellsReadBackAfterReopen()
     Dim dt As New DataTable
     dt.Columns.Add("Tag") : dt.Columns.Add("Qty", GetType(Integer))

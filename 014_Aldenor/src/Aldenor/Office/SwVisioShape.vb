@@ -1036,23 +1036,23 @@ Public Class SwVisioShape
 
             Case Types.SwVariantType.String
 
-                SetCellStringValue(visShape, strCellID, varResult.ValString)
+                Return SetCellStringValue(visShape, strCellID, varResult.ValString)
 
             Case Types.SwVariantType.Boolean
 
-                SetCellBooleanValue(visShape, strCellID, varResult.ValBoolean)
+                Return SetCellBooleanValue(visShape, strCellID, varResult.ValBoolean)
 
             Case Types.SwVariantType.Integer
 
-                SetCellIntegerValue(visShape, strCellID, varResult.ValInteger)
+                Return SetCellIntegerValue(visShape, strCellID, varResult.ValInteger)
 
             Case Types.SwVariantType.Double
 
-                SetCellDoubleValue(visShape, strCellID, varResult.ValDouble)
+                Return SetCellDoubleValue(visShape, strCellID, varResult.ValDouble)
 
             Case Types.SwVariantType.DateTime
 
-                SetCellStringValue(visShape, strCellID, varResult.ValDateTime.ToString())
+                Return SetCellStringValue(visShape, strCellID, varResult.ValDateTime.ToString())
 
         End Select
 
@@ -1689,7 +1689,7 @@ Public Class SwVisioShape
 
         For i As Integer = 0 To dblTabStopsInInches.Length - 1
 
-            visShape.CellsSRC(Microsoft.Office.Interop.Visio.VisSectionIndices.visSectionTab, 0, i * 3 + 1).FormulaU = dblTabStopsInInches(i).ToString() & " in"
+            visShape.CellsSRC(Microsoft.Office.Interop.Visio.VisSectionIndices.visSectionTab, 0, i * 3 + 1).FormulaU = dblTabStopsInInches(i).ToString(System.Globalization.CultureInfo.InvariantCulture) & " in"
 
             Dim intAlign As Integer = 0
 
@@ -1791,10 +1791,10 @@ Public Class SwVisioShape
 
     Public Shared Sub SetTextMargins(visShape As Microsoft.Office.Interop.Visio.Shape, dblMarginPoints As Double)
 
-        SetCellStringValue(visShape, "LeftMargin", dblMarginPoints.ToString() & " pt")
-        SetCellStringValue(visShape, "RightMargin", dblMarginPoints.ToString() & " pt")
-        SetCellStringValue(visShape, "TopMargin", dblMarginPoints.ToString() & " pt")
-        SetCellStringValue(visShape, "BottomMargin", dblMarginPoints.ToString() & " pt")
+        SetCellFormula(visShape, "LeftMargin", dblMarginPoints.ToString() & " pt")
+        SetCellFormula(visShape, "RightMargin", dblMarginPoints.ToString() & " pt")
+        SetCellFormula(visShape, "TopMargin", dblMarginPoints.ToString() & " pt")
+        SetCellFormula(visShape, "BottomMargin", dblMarginPoints.ToString() & " pt")
 
     End Sub
 
