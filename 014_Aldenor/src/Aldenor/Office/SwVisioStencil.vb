@@ -36,13 +36,16 @@ Public Class SwVisioStencil
   Public Shared Function FindMasterByCellValue(ByVal visStencil As Visio.Document, ByVal strCellID As String, ByVal strCellValue As String) As Visio.Master
     '-----------------------------------------------------------------------------------------------------------------
     Try
-      ' Any exception stops the whole search and returns Nothing, even if a later master would
-      ' match.
+      ' A master whose first shape or cell cannot be read is skipped; any other exception
+      ' stops the whole search and returns Nothing.
       For Each visMaster As Visio.Master In visStencil.Masters
-        ' Only the first shape of each master is checked. Shapes is indexed from 1.
-        Dim visShape As Visio.Shape = visMaster.Shapes(1)
-        ' Unlike FindMasterByName, this comparison is case sensitive.
-        If SwVisioShape.GetCellStringValue(visShape, strCellID) = strCellValue Then Return visMaster
+        Try
+          ' Only the first shape of each master is checked. Shapes is indexed from 1.
+          Dim visShape As Visio.Shape = visMaster.Shapes(1)
+          ' Unlike FindMasterByName, this comparison is case sensitive.
+          If SwVisioShape.GetCellStringValue(visShape, strCellID) = strCellValue Then Return visMaster
+        Catch
+        End Try
       Next
     Catch ex As Exception
 
