@@ -94,6 +94,7 @@ Namespace Microsoft.Office.Interop.Word
     Public Enum WdUnits
         wdCharacter = 1
         wdLine = 5
+        wdStory = 6
     End Enum
     Public Enum WdViewType
         wdNormalView = 1
@@ -931,8 +932,8 @@ Namespace Microsoft.Office.Interop.Word
         End Function
         Public Function EndKey(Optional unit As Object = Nothing, Optional extend As Object = Nothing) As Integer
             Dim r = Current()
-            r.mStart = Math.Max(0, r.mStory.Text.Length - 1)
-            r.mEnd = r.mStart
+            r.mEnd = Math.Max(0, r.mStory.Text.Length - 1)
+            If extend Is Nothing OrElse CInt(extend) = WdMovementType.wdMove Then r.mStart = r.mEnd
             Return 0
         End Function
         Public Function MoveLeft(Optional unit As Object = Nothing, Optional count As Object = Nothing, Optional extend As Object = Nothing) As Integer

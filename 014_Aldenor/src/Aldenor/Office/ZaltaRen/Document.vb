@@ -66,7 +66,7 @@ Partial Public Class Document
         End If
 
         ' Pages before the last extend the selection to the start of the following page. The last
-        ' page has no following page, so it extends to the last line instead.
+        ' page has no following page, so it extends to the end of the document instead.
         If intPageNumber < intPageCount Then
             ' This uses the application's Selection, so the user's cursor moves and the clipboard
             ' contents are replaced.
@@ -88,7 +88,7 @@ Partial Public Class Document
             objSelection.GoTo(WdGoToItem.wdGoToPage, WdGoToDirection.wdGoToNext, , CStr(intPageNumber))
             ' Select to the end of the document.
             objSelection.ExtendMode = True
-            objSelection.GoTo(WdGoToItem.wdGoToLine, WdGoToDirection.wdGoToLast, 1, "")
+            objSelection.EndKey(WdUnits.wdStory, WdMovementType.wdExtend)
             objSelection.CopyAsPicture()
         End If
     End Sub
@@ -121,7 +121,8 @@ Partial Public Class Document
             If strError <> String.Empty Then Return newDoc
 
             'Update Document Variables
-            UpdateFields(newDoc, "")
+            UpdateFields(newDoc, strError)
+            If strError <> String.Empty Then Return newDoc
 
             'Save New Document 
             'gets saved as the same filename if no SaveAs Path is Specified
@@ -225,9 +226,9 @@ Partial Public Class Document
 
             'Update Document Variables
             listMessages.AddMessage("Updating Document Variables", 0, 0)
-            ' The empty literal goes to a ByRef parameter through a temporary, so errors from
-            ' UpdateFields never reach strError. The check below sees only earlier values.
-            UpdateFields(docWord, "")
+            ' Errors from UpdateFields are written to strError, so the check below stops before
+            ' saving.
+            UpdateFields(docWord, strError)
             If strError <> String.Empty Then Exit Try
 
             listMessages.AddMessage("Saving Changes", 0, 0)
@@ -269,7 +270,7 @@ Partial Public Class Document
     'NOTE: Iterates through each section of the document and deletes text in each text frame matching passed-in
     '**********************************************************************************************************
     Public Shared Sub DeleteTextInAllSections(ByVal wdDoc As Word.Document, ByVal strFindText As String)
-        For Each shp As Shape In wdDoc.Shapes
+        For Each shp As Shape In wdDoc.Shapes.Cast(Of Shape)().ToList()
             Try
                 Dim XVal As Single = shp.Top
                 Dim strText As String
@@ -411,12 +412,13 @@ Partial Public Class Document
         Try
             ' The current DisplayAlerts level is kept so it can be restored after the close, which
             ' runs with alerts off.
-            Dim am As WdAlertLevel = wdDoc.Application.DisplayAlerts
+            Dim app As Word.Application = wdDoc.Application
+            Dim am As WdAlertLevel = app.DisplayAlerts
 
-            wdDoc.Application.DisplayAlerts = WdAlertLevel.wdAlertsNone
+            app.DisplayAlerts = WdAlertLevel.wdAlertsNone
             wdDoc.Close(WdSaveOptions.wdDoNotSaveChanges)
 
-            wdDoc.Application.DisplayAlerts = am
+            app.DisplayAlerts = am
         Catch ex As Exception
 
         End Try
@@ -433,12 +435,13 @@ Partial Public Class Document
         If wdDoc Is Nothing Then Exit Sub
 
         Try
-            Dim am As WdAlertLevel = wdDoc.Application.DisplayAlerts
+            Dim app As Word.Application = wdDoc.Application
+            Dim am As WdAlertLevel = app.DisplayAlerts
 
-            wdDoc.Application.DisplayAlerts = WdAlertLevel.wdAlertsNone
+            app.DisplayAlerts = WdAlertLevel.wdAlertsNone
             wdDoc.Close(WdSaveOptions.wdDoNotSaveChanges)
 
-            wdDoc.Application.DisplayAlerts = am
+            app.DisplayAlerts = am
         Catch ex As Exception
 
         End Try
@@ -463,7 +466,8 @@ Partial Public Class Document
                 For Each document_range As Word.Range In listRanges
                     Dim intLoops As Integer = 1
                     ' Each pass duplicates the range, finds one occurrence and overwrites it. The
-                    ' loop ends when the tag is gone from the range or the pass cap is hit.
+                    ' loop ends when the tag is gone from the range, Find misses it, or the pass
+                    ' cap is hit.
                     Do While document_range.Text.Contains(strFind)
                         Dim work_range As Word.Range = document_range.Duplicate
 
@@ -473,7 +477,7 @@ Partial Public Class Document
                             .Forward = True
                             .Wrap = WdFindWrap.wdFindContinue
                         End With
-                        work_range.Find.Execute()
+                        If Not work_range.Find.Execute() Then Exit Do
 
                         work_range.Text = mapping.ParameterValue
 
@@ -511,7 +515,7 @@ Partial Public Class Document
 
                 ' The search restarts from a fresh duplicate of the whole range on every pass,
                 ' because inserting a field changes the range's contents.
-                Do While work_range.Text IsNot Nothing AndAlso work_range.Text.Contains(strFind)
+                Do While work_range.Find.Found AndAlso work_range.Text IsNot Nothing AndAlso work_range.Text.Contains(strFind)
                     ' The tag is first replaced by a single space, and the DOCVARIABLE field is
                     ' then added over that range.
                     work_range.Text = " "
@@ -624,7 +628,7 @@ Partial Public Class Document
                         doc.Activate()
                     End If
                     For Each shape As Shape In doc.Shapes
-                        If shape.TextFrame IsNot Nothing AndAlso shape.TextFrame.HasText <> 0 Then
+                        If ShapeHasText(shape) Then
                             'change made to try and fix slow headers and footers
                             If shape.Type = Microsoft.Office.Core.MsoShapeType.msoPicture Then
                                 Continue For
@@ -661,6 +665,14 @@ Partial Public Class Document
             strError = "An error has occured while updating document variables: " & ex.Message
         End Try
     End Sub
+
+    Private Shared Function ShapeHasText(ByVal shape As Shape) As Boolean
+        Try
+            Return shape.TextFrame IsNot Nothing AndAlso shape.TextFrame.HasText <> 0
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
 
 
 End Class
