@@ -25,7 +25,7 @@ Namespace Aldenor
 					b.AppendLine(String.Format("{0}Stack Trace: {1}", strPrefix, ex.StackTrace))
 				End If
 				If ex.InnerException IsNot Nothing Then
-					b.AppendLine(SwException.GetExceptionAsStringFull(ex.InnerException, "Inner ", "", ""))
+					b.AppendLine(SwException.GetExceptionAsStringFull(ex.InnerException, "", strPrefix & "Inner ", ""))
 				End If
 				If strData <> String.Empty Then
 					b.AppendLine(String.Format("{0}Data: {1}", strPrefix, strData))
