@@ -40,10 +40,11 @@ Public Class SwGhostscript
             objProcessStartInfo.Verb = "runas"
             objProcessStartInfo.UseShellExecute = False
             objProcessStartInfo.CreateNoWindow = True
-            Dim objProcess As System.Diagnostics.Process = System.Diagnostics.Process.Start(objProcessStartInfo)
-            ' Waits at most 30 seconds. The exit code and a timeout are not reported, so strError
-            ' only carries exceptions such as a failure to start.
-            objProcess.WaitForExit(30000)
+            Using objProcess As System.Diagnostics.Process = System.Diagnostics.Process.Start(objProcessStartInfo)
+                ' Waits at most 30 seconds. The exit code and a timeout are not reported, so strError
+                ' only carries exceptions such as a failure to start.
+                objProcess.WaitForExit(30000)
+            End Using
         Catch ex As Exception
             strError = ex.Message
         End Try
