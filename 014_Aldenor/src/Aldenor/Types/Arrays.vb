@@ -102,8 +102,8 @@ Public Class SwArray
     Public Shared Function SubArray(Of T)(ByVal arr() As T, ByVal intStart As Integer, ByVal intCount As Integer) As T()
         Dim i As Integer
         Dim oNuevo() As T
-        ReDim oNuevo(intCount)
-        For i = Math.Min(intStart, arr.Length - 1) To Math.Min(intStart + intCount - 1, arr.Length - 1)
+        ReDim oNuevo(intCount - 1)
+        For i = intStart To Math.Min(intStart + intCount - 1, arr.Length - 1)
             oNuevo(i - intStart) = arr(i)
         Next i
         Return oNuevo
