@@ -34,4 +34,23 @@ Public Class SwDoubleTests
     Assert.Equal(2.0, SwDouble.StandardDeviation(New List(Of Double) From {2, 4, 4, 4, 5, 5, 7, 9}, 5))
     Assert.Equal(1.5, SwDouble.FromBinary(BitConverter.GetBytes(1.5)))
   End Sub
+
+  <Fact>
+  Public Sub SingleFromBinaryDecodesZero()
+    Assert.Equal(0.0F, SwSingle.FromBinary(New Byte() {0, 0, 0, 0}))
+  End Sub
+
+  <Fact>
+  Public Sub IntegerListRefusesTooWideAllRange()
+    Dim strError As String = ""
+    Assert.Empty(SwInteger.ParseIntegerList("all", 0, 100000, {"All"}, strError))
+    Assert.NotEqual("", strError)
+  End Sub
+
+  <Fact>
+  Public Sub XmlChildNodeTextAsIntegerReadsValue()
+    Dim doc As New System.Xml.XmlDocument
+    doc.LoadXml("<r><Qty>7</Qty></r>")
+    Assert.Equal(7, Aldenor.Xml.SwXml.GetChildNodeTextAsInteger(doc.DocumentElement, "Qty", 1))
+  End Sub
 End Class

@@ -23,7 +23,7 @@ Namespace Aldenor.Types
 
 #Region " Parse "
 
-        Public Shared Function Parse(ByVal strValue As String, Optional ByVal intDefault As Integer = 0, Optional ByVal strWarning As String = "") As Integer
+        Public Shared Function Parse(ByVal strValue As String, Optional ByVal intDefault As Integer = 0, Optional ByRef strWarning As String = "") As Integer
 
             '---------------------------------------------------------------------------------------------------------
             ' Converts the string value to an integer using the invariant culture.
@@ -71,7 +71,7 @@ Namespace Aldenor.Types
         'use Option Culture "en-US" in external client code to force parsing values in US format, for instance to process csv files coming from Excel from a customer
         'use System.Globalization.CultureInfo.InvariantCulture in shared libraries to parse values expressed in US format and bypass the current thread's culture (should Option Culture "xx-XX" be used in shared libraries?)
 
-        Public Shared Function ParseEnUs(ByVal strValue As String, Optional ByVal intDefault As Integer = 0, Optional ByVal strWarning As String = "") As Integer
+        Public Shared Function ParseEnUs(ByVal strValue As String, Optional ByVal intDefault As Integer = 0, Optional ByRef strWarning As String = "") As Integer
 
             '---------------------------------------------------------------------------------------------------------
             ' Converts the string value to an integer using the US culture regardless of current culture.
@@ -295,6 +295,7 @@ Namespace Aldenor.Types
                     If strText.ToLower = strIntegerList Then
                         If intMaxValue - intMinValue > Short.MaxValue Then
                             strError = "Unable to generate for '" & strIntegerList & "': The range is too large"
+                            Return list
                         End If
                         For i As Integer = intMinValue To intMaxValue
                             list.Add(i)
@@ -336,12 +337,12 @@ Namespace Aldenor.Types
                     'Range
                     Dim strLeftPart As String = SwString.StrLeft(strItem, intDash - 1).Trim
                     Dim intStart As Integer = Parse(strLeftPart.Trim, Integer.MinValue, strError)
-                    Dim strRight As String = Mid$(strItem, intDash + 1).Trim
-                    Dim intEnd As Integer = Parse(strRight.Trim, Integer.MinValue, strError)
                     If intStart = Integer.MinValue Then
                         strError = "Bad range: '" & strItem & "': " & strError
                         Exit For
                     End If
+                    Dim strRight As String = Mid$(strItem, intDash + 1).Trim
+                    Dim intEnd As Integer = Parse(strRight.Trim, Integer.MinValue, strError)
                     If intEnd = Integer.MinValue Then
                         strError = "Bad range: '" & strItem & "': " & strError
                         Exit For

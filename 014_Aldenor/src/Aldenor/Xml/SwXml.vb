@@ -765,7 +765,7 @@ Public Class SwXml
     End Function
 
     Public Shared Function GetChildNodeTextAsInteger(xml As System.Xml.XmlElement, strTag As String, Optional intDefault As Integer = 0, Optional ByVal boolParseUsingEnUs As Boolean = False) As Integer
-        Return SwInteger.Parse(GetChildNodeText(xml, strTag, ""), intDefault, boolParseUsingEnUs)
+        Return SwInteger.Parse(GetChildNodeText(xml, strTag, ""), intDefault, "")
     End Function
 
     Public Shared Function GetChildNodeTextAsLong(xml As System.Xml.XmlElement, strTag As String, Optional lngDefault As Long = 0, Optional ByVal boolParseUsingEnUs As Boolean = False) As Double
