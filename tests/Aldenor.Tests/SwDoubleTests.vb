@@ -53,4 +53,15 @@ Public Class SwDoubleTests
     doc.LoadXml("<r><Qty>7</Qty></r>")
     Assert.Equal(7, Aldenor.Xml.SwXml.GetChildNodeTextAsInteger(doc.DocumentElement, "Qty", 1))
   End Sub
+
+  <Fact>
+  Public Sub LongParseUsesUsRulesWhenAsked()
+    Dim saved As CultureInfo = CultureInfo.CurrentCulture
+    Try
+      CultureInfo.CurrentCulture = New CultureInfo("de-DE")
+      Assert.Equal(1234L, SwLong.Parse("1,234", 0, "", True))
+    Finally
+      CultureInfo.CurrentCulture = saved
+    End Try
+  End Sub
 End Class

@@ -16,6 +16,7 @@ Namespace Aldenor.Types
 
       strWarning = String.Empty
       Try
+        If boolParseUsingEnUs Then Return ParseEnUs(strValue, lngDefault, strWarning)
         ' CLng rounds halves to even, so "2.5" gives 2 and "3.5" gives 4.
         If IsNumeric(strValue) Then Return CLng(strValue)
         ' Commas are stripped whatever the current culture. A null strValue fails IsNumeric,
