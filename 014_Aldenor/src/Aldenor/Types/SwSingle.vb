@@ -56,10 +56,11 @@ Namespace Aldenor.Types
       Next
       Dim floatMaxMantissa As Double = 2 ^ 23
       Dim calcFromBinary As Double
-      ' The implicit leading 1 is always added. For example, 00 00 80 3F has exponent 127 and
+      ' The implicit leading 1 is added unless the exponent field is 0 (zero or denormal), which
+      ' scales by 2^-126. For example, 00 00 80 3F has exponent 127 and
       ' mantissa 0, giving 1.0 * 2^0 = 1.0.
-      calcFromBinary = 1.0 + CDbl(byteMantissa) / floatMaxMantissa
-      calcFromBinary *= 2 ^ (exponent - 127)
+      calcFromBinary = If(exponent = 0, 0.0, 1.0) + CDbl(byteMantissa) / floatMaxMantissa
+      calcFromBinary *= 2 ^ (Math.Max(exponent, 1) - 127)
       calcFromBinary *= SwInteger.IIf(negSign, -1, 1)
       Return calcFromBinary
     End Function
