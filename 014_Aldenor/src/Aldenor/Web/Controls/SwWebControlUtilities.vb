@@ -77,7 +77,7 @@ Public Class SwWebControlUtilities
     End Sub
 
     Public Shared Sub PopulateListBoxWithArray(lbx As DropDownList, strText() As String, Optional boolIncludeEmptyString As Boolean = True, Optional strEmptyStringValue As String = "")
-        Dim i As Integer = 1
+        Dim i As Integer = 0
 
         If boolIncludeEmptyString Then
             lbx.Items.Add(New ListItem("", strEmptyStringValue))
@@ -96,7 +96,7 @@ Public Class SwWebControlUtilities
     ''' </summary>
     Public Shared Sub PopulateListBoxWithArrayAndIndex(lbx As DropDownList, strText() As String, Optional boolIncludeEmptyStringForZero As Boolean = True)
 
-        Dim i As Integer = 1
+        Dim i As Integer = 0
         If boolIncludeEmptyStringForZero Then
             lbx.Items.Add(New ListItem("", "0"))
             i = 1
