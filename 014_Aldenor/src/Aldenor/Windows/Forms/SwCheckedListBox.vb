@@ -42,7 +42,7 @@ Public Class SwCheckedListBox
             listItems.Add(item)
         Next
 
-        If e.NewValue = CheckState.Checked Then
+        If e.NewValue = CheckState.Checked AndAlso e.CurrentValue = CheckState.Unchecked Then
             listItems.Add(Items(e.Index))
         ElseIf e.NewValue = CheckState.Unchecked Then
             ' Remove takes out only the first equal item.
@@ -52,6 +52,7 @@ Public Class SwCheckedListBox
         End If
 
         GetSelectedItems = listItems
+        MyBase.OnItemCheck(e)
 
     End Sub
     Private Sub HandleItemChecked(sender As Object, e As ItemCheckEventArgs)
