@@ -4,7 +4,7 @@ Imports Aldenor.Data
 Namespace Aldenor.Windows.Forms
 Public Class SwDataGrid
    Public Shared Sub UnselectAllRows(ByVal dg As DataGrid, ByVal intRowCount As Integer)
-      For intCtr% = 1 To intRowCount
+      For intCtr% = 0 To intRowCount - 1
          If dg.IsSelected(intCtr) Then dg.UnSelect(intCtr)
       Next
    End Sub
