@@ -38,10 +38,10 @@ Public Class SwDataGridReadOnlyBooleanColumn
             If Not IsNothing(valueCheck) And Not IsDBNull(valueCheck) Then
                 Dim boolCheck As Boolean = CBool(valueCheck)
                 If boolCheck Then
-                    Dim drawStringFormat As StringFormat = New StringFormat()
-                    drawStringFormat.Alignment = StringAlignment.Center
-                    graph.DrawString("X", DataGridTableStyle.HeaderFont, BackColorBrush, rectFloat, drawStringFormat)
-                    drawStringFormat.Dispose()
+                    Using drawStringFormat As StringFormat = New StringFormat()
+                        drawStringFormat.Alignment = StringAlignment.Center
+                        graph.DrawString("X", DataGridTableStyle.HeaderFont, BackColorBrush, rectFloat, drawStringFormat)
+                    End Using
                 End If
             End If
         Catch ex As Exception
