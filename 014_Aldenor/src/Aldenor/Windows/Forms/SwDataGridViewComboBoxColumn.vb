@@ -273,6 +273,12 @@ Namespace Aldenor.Windows.Forms
         Public Overrides Function Clone() As Object
             Dim DataGridViewColumn As SwDataGridViewComboBoxColumn = CType(MyBase.Clone, SwDataGridViewComboBoxColumn)
             DataGridViewColumn.AllowCustomValues = AllowCustomValues
+            DataGridViewColumn.DisplayValues.AddRange(DisplayValues)
+            DataGridViewColumn.DataValues.AddRange(DataValues)
+            DataGridViewColumn.EmptyDataValue = EmptyDataValue
+            DataGridViewColumn.ShowEmptyValue = ShowEmptyValue
+            DataGridViewColumn.NullDataValue = NullDataValue
+            DataGridViewColumn.NullDataValueIsSet = NullDataValueIsSet
 
             Return (DataGridViewColumn)
         End Function
