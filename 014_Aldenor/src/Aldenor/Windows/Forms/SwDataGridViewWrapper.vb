@@ -169,9 +169,8 @@ Namespace Aldenor.Windows.Forms
             dgv.AutoGenerateColumns = False
             DefineColumns()
 
-            ' This uses the dt parameter, so when no table was passed the grid is left without a
-            ' data source.
-            dgv.DataSource = dt 'Set underlying data source of DataGridView (DataTable)
+            ' This uses the DataTable property, so an auto-created table is bound as well.
+            dgv.DataSource = DataTable 'Set underlying data source of DataGridView (DataTable)
         End Sub
 
         Public Function AddColumn(strFieldName As String, strHeaderText As String, type As Type, Optional intAlignment As DataGridViewContentAlignment = DataGridViewContentAlignment.MiddleLeft, Optional strFormat As String = "") As DataGridViewColumn
@@ -216,7 +215,12 @@ Namespace Aldenor.Windows.Forms
         End Function
 
         Public Function AddColumnCurrency(strFieldName As String, strHeaderText As String, Optional intWidth As Integer = -1) As DataGridViewColumn
-            Return AddColumnDouble(strFieldName, strHeaderText, "C")
+            Dim dgvColumn As DataGridViewColumn = AddColumnDouble(strFieldName, strHeaderText, "C")
+            If intWidth <> -1 Then
+                'Dont set width unless a non-default value is passed in.
+                dgvColumn.Width = intWidth
+            End If
+            Return dgvColumn
         End Function
 
         Public Function AddColumnButton(strButtonText As String, strHeaderText As String) As DataGridViewColumn
