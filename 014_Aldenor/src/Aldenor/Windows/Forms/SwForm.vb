@@ -413,9 +413,9 @@ Public Class SwForm
     Dim wstate As FormWindowState = frm.WindowState
     ' The state is stored as its enum integer: Normal is 0, Minimized 1 and Maximized 2.
     iniFile.WriteEntry("Dialogs", strClassName & ".WindowState", CInt(wstate).ToString())
-    ' Width and Height are written only when the form is not maximized, so the last normal size is
+    ' Width and Height are written only when the form is in its normal state, so the last normal size is
     ' kept for the next restore.
-    If wstate <> FormWindowState.Maximized Then
+    If wstate = FormWindowState.Normal Then
       iniFile.WriteEntry("Dialogs", strClassName & ".Width", frm.Width.ToString())
       iniFile.WriteEntry("Dialogs", strClassName & ".Height", frm.Height.ToString())
     End If
@@ -623,9 +623,9 @@ Public Class SwForm
 
         'Set bounding rectangle for printing.'
         If printAspect < bitmapAspect Then
-          pageImageArea.Height = CInt(mPrintBitmap.Height / printAspect)
+          pageImageArea.Height = CInt(pageImageArea.Width / bitmapAspect)
         Else
-          pageImageArea.Width = CInt(mPrintBitmap.Width / printAspect)
+          pageImageArea.Width = CInt(pageImageArea.Height * bitmapAspect)
         End If
 
         'Draw bitmap onto graphics area of print document.'
@@ -645,6 +645,7 @@ Public Class SwForm
     ' Pixels are copied from the screen at the form's location, so the form must be visible and
     ' uncovered, or the preview shows whatever lies on top of it.
     memoryGraphics.CopyFromScreen(frm.Location.X, frm.Location.Y, 0, 0, w)
+    memoryGraphics.Dispose()
     g.Dispose()
 
     'Show the dialog now.'
@@ -653,6 +654,10 @@ Public Class SwForm
     ' filled before ShowDialog.
     ppd.Document = pd
     ppd.ShowDialog()
+    ppd.Dispose()
+    pd.Dispose()
+    pdialog.Dispose()
+    mPrintBitmap.Dispose()
   End Sub
 
 #End Region  ' ShowPrintPreview
