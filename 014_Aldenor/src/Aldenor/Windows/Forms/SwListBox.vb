@@ -275,10 +275,11 @@ Namespace Aldenor.Windows.Forms
 					' the moved item.
 					info.ItemSwapCallback(lbx, lbx.Items(i), lbx.Items(i - 1))
 				End If
-				lbx.EndUpdate()
 				Return True
 			Catch ex As Exception
 				Return False
+			Finally
+				If lbx IsNot Nothing Then lbx.EndUpdate()
 			End Try
 		End Function
 
@@ -308,10 +309,11 @@ Namespace Aldenor.Windows.Forms
 					' above, then the former neighbour.
 					info.ItemSwapCallback(lbx, lbx.Items(i + 1), lbx.Items(i))
 				End If
-				lbx.EndUpdate()
 				Return True
 			Catch ex As Exception
 				Return False
+			Finally
+				If lbx IsNot Nothing Then lbx.EndUpdate()
 			End Try
 		End Function
 
