@@ -446,8 +446,6 @@ Public Class SwListView
                 End If
             End If
 
-            lv.EndUpdate()
-
             Return True
         Catch ex As Exception
             Return False
