@@ -34,7 +34,7 @@ Public Class SwMessageBox
                 System.Windows.Forms.MessageBox.Show(strMessage, Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
             Case SwMessageType.Error
-                System.Windows.Forms.MessageBox.Show(strMessage, Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                System.Windows.Forms.MessageBox.Show(strMessage, Title, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Select
     End Sub
