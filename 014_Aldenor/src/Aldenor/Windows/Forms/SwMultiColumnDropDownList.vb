@@ -18,7 +18,7 @@ Namespace Aldenor.Windows.Forms
         Private mvarValueFieldName As String
         Private mvarValue As String
         Private mvarSecondarySearchFieldName As String
-        Private mvarSelectedRowIndex As Integer
+        Private mvarSelectedRowIndex As Integer = -1
         Private mvarIncrementalSearchString As String = String.Empty
         Private mvarSecondarySearchString As String = String.Empty
         Private mvarIgnoreTextChangedMessage As Boolean
@@ -237,6 +237,7 @@ Namespace Aldenor.Windows.Forms
             Dim frmParent As Form = SwForm.FindParentForm(Me)
             AddHandler frmParent.Move, AddressOf frmParent_Move
             AddHandler frmParent.Resize, AddressOf frmParent_Resize
+            AddHandler frmParent.Deactivate, AddressOf frmParent_Decativate
         End Sub
 
         Private Sub MoveDropDownList()
@@ -426,13 +427,15 @@ Namespace Aldenor.Windows.Forms
         End Sub
 
         Private Sub frmParent_Move(ByVal sender As Object, ByVal e As EventArgs)
-            RevertSelection()
+            If frmDropDown.Visible Then RevertSelection()
         End Sub
 
         Private Sub frmParent_Decativate(ByVal sender As Object, ByVal e As EventArgs)
             ' Ignored while the drop-down is being shown, and while the grid has focus, such as
             ' during scroll bar use.
             If DroppingDownList Then Return
+            ' A click into the drop-down deactivates the parent before the grid takes focus.
+            If frmDropDown.Bounds.Contains(MousePosition) Then Return
             If DataGridView.Focused Then
                 '
                 ' Within dropdown list. but the user has clicked on a vertical
@@ -440,12 +443,12 @@ Namespace Aldenor.Windows.Forms
                 '
                 Return
             Else
-                RevertSelection()
+                If frmDropDown.Visible Then RevertSelection()
             End If
         End Sub
 
         Private Sub frmParent_Resize(ByVal sender As Object, ByVal e As EventArgs)
-            RevertSelection()
+            If frmDropDown.Visible Then RevertSelection()
         End Sub
 
         Sub IncrementalSearchFind(ByVal strNewSearchString As String)
@@ -490,6 +493,7 @@ Namespace Aldenor.Windows.Forms
 
             ' -1 means no row was selected.
             If intRowStart = -1 Then intRowStart = 0 ' Begin at the beginning
+            intRow = intRowStart
 
             ' The scan relies on the view being sorted ascending by the search field. It stops at
             ' the first exact or prefix match, or at the first row past the search string, leaving
@@ -582,6 +586,7 @@ Namespace Aldenor.Windows.Forms
             End If
 
             If intRowStart = -1 Then intRowStart = 0 ' Begin at the beginning
+            intRow = intRowStart
 
             ' The same ordered scan as IncrementalSearchFind, on the secondary field.
             For i As Integer = intRowStart To dvData.Count - 1
