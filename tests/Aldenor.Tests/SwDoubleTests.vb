@@ -64,4 +64,13 @@ Public Class SwDoubleTests
       CultureInfo.CurrentCulture = saved
     End Try
   End Sub
+
+  <Fact>
+  Public Sub NumericUpDownTakesAFractionWrittenWithAnExponent()
+    Using nud As New System.Windows.Forms.NumericUpDown With {.DecimalPlaces = 5, .Minimum = 0, .Maximum = 1}
+      Aldenor.Windows.Forms.SwNumericUpDown.SetValue(nud, 0.00001)
+      Assert.Equal(0.00001D, nud.Value)
+    End Using
+  End Sub
+
 End Class

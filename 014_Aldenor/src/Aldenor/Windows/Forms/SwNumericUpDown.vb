@@ -9,7 +9,7 @@ Public Class SwNumericUpDown
     ElseIf dblValue > Convert.ToDouble(nud.Maximum) Then
       nud.Value = nud.Maximum
     Else
-      Decimal.TryParse(dblValue.ToString, nud.Value)
+      Decimal.TryParse(dblValue.ToString, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.CurrentCulture, nud.Value)
     End If
   End Sub
 
