@@ -223,9 +223,9 @@ Public Class SwTextboxWrapper
                 ValidateReal = True
                 ValidatePositive = True
                 ValidateRange = True
-                ' The minimum is 1 here too, so a real value such as 0.5 fails the range check at
-                ' Validating.
-                MinimumValue = 1
+                ' The minimum is the smallest positive double, so zero fails the range check at
+                ' Validating while a real value such as 0.5 passes.
+                MinimumValue = Double.Epsilon
                 RangeErrorMessage = "Please enter a positive value"
             Case 5 ' integer within a range
                 ValidateNumeric = True
@@ -296,9 +296,14 @@ Public Class SwTextboxWrapper
                 If FormatArray.Length > 1 Then lower = Types.SwDouble.Parse(FormatArray(1), 0, False)
                 If FormatArray.Length > 2 Then upper = Types.SwDouble.Parse(FormatArray(2), 0, False)
                 Initialize(txtBox, intType, lower, upper)
+                If intMaxLength <> -1 Then
+                    MaxLength = intMaxLength
+                    ValidateMaxLength = True
+                    TextBox.MaxLength = intMaxLength
+                End If
             Else
-                ' intMaxLength is passed on only in the empty-string branch above.
-                Initialize(txtBox, intType)
+                ' intMaxLength is passed on here as in the empty-string branch above.
+                Initialize(txtBox, intType, intMaxLength)
             End If
         End If
     End Sub
@@ -337,7 +342,7 @@ Public Class SwTextboxWrapper
             If txt = "" AndAlso Not AllowBlanks Then
                 TextBox.Text = "0"
             End If
-            If ValidateRange Then
+            If ValidateRange AndAlso Not (txt = "" AndAlso AllowBlanks) Then
                 ' if blank or non-numeric, cause validation error
                 Dim Value As Double
                 Value = Types.SwDouble.Parse(TextBox.Text, Double.MinValue, False)
@@ -355,14 +360,14 @@ Public Class SwTextboxWrapper
     End Sub
 
     ''' <summary>
-    ''' Nothing selected means the character is taken as appended at the end, whatever the caret
+    ''' Nothing selected means the character is taken as inserted at the caret
     ''' position. Empty text takes the first branch, because both lengths are 0.
     ''' </summary>
     Private Function GetProposedText(ByVal chKeyChar As Char) As String
         If TextBox.SelectionLength = TextBox.Text.Length Then
             Return chKeyChar.ToString
         ElseIf TextBox.SelectionLength = 0 Then
-            Return TextBox.Text & chKeyChar.ToString
+            Return TextBox.Text.Insert(TextBox.SelectionStart, chKeyChar.ToString)
         Else
             Dim strProposed As String = TextBox.Text
             ' SelectionStart is 0-based and the position passed is 1-based. For example, "12345"
