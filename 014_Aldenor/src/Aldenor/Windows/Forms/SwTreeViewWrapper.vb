@@ -261,6 +261,7 @@ Public Class SwTreeViewWrapper
             ImageList.Images.Add(bitmap)
             Dim intImageIndex As Integer = ImageList.Images.Count - 1
 
+            intResult = intImageIndex
             Dim li As ImageListItemInfo = New ImageListItemInfo
             li.ImageTag = strImageTag
             li.ImageIndex = intImageIndex
@@ -296,6 +297,7 @@ Public Class SwTreeViewWrapper
             ImageList.Images.Add(image)
             Dim intImageIndex As Integer = ImageList.Images.Count - 1
 
+            intResult = intImageIndex
             Dim li As ImageListItemInfo = New ImageListItemInfo
             li.ResourceName = strResourceName
             li.ImageTag = strImageTag
@@ -438,7 +440,7 @@ Public Class SwTreeViewWrapper
     End Sub
 
     ''' <summary>
-    ''' Requires MenuItemPaste, which is created only when AllowCutAndPaste is in Flags.
+    ''' MenuItemPaste is created only when AllowCutAndPaste is in Flags; otherwise it is skipped.
     ''' </summary>
     Private Sub OnPreContextMenuPopup(ByVal tnSelected As TreeNode)
 
@@ -449,7 +451,8 @@ Public Class SwTreeViewWrapper
             mnuItem.Enabled = True
         Next
 
-        If ClipboardStatus <> SwTreeViewWrapperClipboardStatus.Empty Then
+        If MenuItemPaste Is Nothing Then
+        ElseIf ClipboardStatus <> SwTreeViewWrapperClipboardStatus.Empty Then
             ' Clipboard contains data from our tree
             MenuItemPaste.Visible = True
 
@@ -460,22 +463,28 @@ Public Class SwTreeViewWrapper
     End Sub
 
     ''' <summary>
-    ''' Reads every menu item, so it expects all of them to have been created.
+    ''' Reads every menu item; an item that was not created counts as hidden.
     ''' </summary>
     Private Sub OnPostContextMenuPopup(ByVal tnSelected As TreeNode)
 
-        If Not MenuItemAddNode.Visible Then
+        If MenuItemAddNodeSeparator Is Nothing Then
+        ElseIf Not ItemVisible(MenuItemAddNode) Then
             MenuItemAddNodeSeparator.Visible = False
 
-        ElseIf Not (MenuItemCut.Visible OrElse MenuItemCopy.Visible OrElse MenuItemPaste.Visible) Then
+        ElseIf Not (ItemVisible(MenuItemCut) OrElse ItemVisible(MenuItemCopy) OrElse ItemVisible(MenuItemPaste)) Then
             MenuItemAddNodeSeparator.Visible = False
         End If
 
-        If Not (MenuItemDelete.Visible OrElse MenuItemRename.Visible) Then
+        If MenuItemDeleteSeparator IsNot Nothing AndAlso _
+            Not (ItemVisible(MenuItemDelete) OrElse ItemVisible(MenuItemRename)) Then
             MenuItemDeleteSeparator.Visible = False
         End If
 
     End Sub
+
+    Private Function ItemVisible(ByVal mnuItem As System.Windows.Forms.MenuItem) As Boolean
+        Return mnuItem IsNot Nothing AndAlso mnuItem.Visible
+    End Function
 
     Private Sub mnuContextAddNode_Click(ByVal sender As Object, ByVal e As System.EventArgs)
 
@@ -619,7 +628,7 @@ Public Class SwTreeViewWrapper
             If intDestinationIndex <> -1 AndAlso _
                 tnFrom.Parent Is tnDestination Then
 
-                If Not (tnFrom.Index > intDestinationIndex) Then
+                If tnFrom.Index < intDestinationIndex Then
                     intDestinationIndex = intDestinationIndex - 1
                 End If
             End If
@@ -903,12 +912,14 @@ Public Class SwTreeViewWrapper
         'InDragDrop     = Flag to make sure ignore MenuItemCut_Click, mnuContextCopy_Click
         '                 and mnuContextCopy_Click while dragging a node.
         InDragDrop = True
-        ' The flag is cleared on mouse-up even when the drop is cancelled or leaves the tree; the
-        ' handler then removes itself.
+        ' The flag is cleared on mouse-up or when DoDragDrop returns, even when the drop is
+        ' cancelled or leaves the tree; the handler is then removed.
         AddHandler mvarTreeView.MouseUp, AddressOf TreeView_MouseUp
 
         ' Set the drag node and initiate the DragDrop
         mvarTreeView.DoDragDrop(e.Item, DragDropEffects.Move)
+        InDragDrop = False
+        RemoveHandler mvarTreeView.MouseUp, AddressOf TreeView_MouseUp
 
     End Sub
 
