@@ -31,7 +31,7 @@ Namespace Aldenor.Windows.Forms
                     Case Types.SwUserTable.SwUserTableSortOrder.LastNameFirstNameCasual
                         Return Types.SwUser.NameFormatTypes.LastCommaFirstCasual
                     Case Types.SwUserTable.SwUserTableSortOrder.LastNameFirstNameFormal
-                        Return Types.SwUser.NameFormatTypes.LastCommaFirstCasual
+                        Return Types.SwUser.NameFormatTypes.LastCommaFirstFormal
                     Case Else
                         Return mvarNameFormat
                 End Select
