@@ -97,7 +97,7 @@ Public Class frmSwProgressForm
     Me.Icon = icon
     ' With an icon, the control box is turned back on so the icon appears, and DisableCloseButton
     ' is called on the form.
-    If Me.Icon IsNot Nothing Then
+    If icon IsNot Nothing Then
       ControlBox = True
       SwForm.DisableCloseButton(Me)
     End If
