@@ -19,7 +19,8 @@ Public Class frmSwTextboxWrapperTester
         End If
         Me.txtTest1.Text = ""
         Dim eValidationType As SwTextboxWrapper.SwTextboxValidationType
-        ' List item text must match an enum member name, and something must be selected.
+        ' List item text must match an enum member name. With nothing selected no new rule is set.
+        If String.IsNullOrEmpty(CStr(Me.lbxValidationType.SelectedItem)) Then Exit Sub
         eValidationType = CType([Enum].Parse(GetType(SwTextboxWrapper.SwTextboxValidationType), CStr(Me.lbxValidationType.SelectedItem)), SwTextboxWrapper.SwTextboxValidationType)
         Select Case eValidationType
             ' Only the range rule reads the min and max boxes; every other rule takes the
