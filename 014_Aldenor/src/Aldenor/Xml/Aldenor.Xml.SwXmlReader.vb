@@ -61,7 +61,10 @@ Public Class SwXmlReader
         ''Assume xmlfile is an embedded resource
         ''Read the requested xml from the given assembly
         Dim fsXml As Stream = SwStream.LoadFromAssembly(assem, strXmlFileName, strError)
-        If fsXml Is Nothing Then Return Nothing
+        If fsXml Is Nothing Then
+            mstrErrorMsg = ""
+            Return Nothing
+        End If
 
         Return Me.LoadAndValidate(fsXml, xscSchemas, strError)
 
@@ -115,6 +118,7 @@ Public Class SwXmlReader
         ' On success strError is left as the caller passed it.
         If mstrErrorMsg <> "" Then
             strError = mstrErrorMsg
+            mstrErrorMsg = ""
             Return Nothing
         End If
 
@@ -154,6 +158,7 @@ Public Class SwXmlReader
 
         If mstrErrorMsg <> "" Then
             strError = mstrErrorMsg
+            mstrErrorMsg = ""
             Return Nothing
         End If
 
@@ -197,6 +202,7 @@ Public Class SwXmlReader
 
         If mstrErrorMsg <> "" Then
             strError = mstrErrorMsg
+            mstrErrorMsg = ""
             Return Nothing
         End If
 
