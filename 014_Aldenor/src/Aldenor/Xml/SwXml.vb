@@ -522,7 +522,7 @@ Public Class SwXml
     Public Shared Function ParentElement(xmlElement As System.Xml.XmlElement) As System.Xml.XmlElement
         If xmlElement Is Nothing Then Return Nothing
         If xmlElement.ParentNode Is Nothing Then Return Nothing
-        Return xmlElement.ParentNode
+        Return TryCast(xmlElement.ParentNode, System.Xml.XmlElement)
     End Function
 
     ''' <summary>
@@ -890,6 +890,8 @@ Public Class SwXml
                 ' System.Collections.Generic. Count and the indexer are bound late. Example: a
                 ' list of 3 gives "3", so indices 0 to 2 are written. An empty collection writes
                 ' no element at all.
+                ' A collection without an indexer, such as a dictionary, is copied to a list first.
+                If Not TypeOf obj_value Is IList Then obj_value = DirectCast(obj_value, IEnumerable).Cast(Of Object)().ToList()
                 Dim strCount As String = obj_value.count
 
                 If CDbl(strCount) > 0 Then
@@ -907,7 +909,9 @@ Public Class SwXml
                             ' written as <Int32>5</Int32>.
                             AppendNamedNode(xml_child_parent, obj_value(ctr).GetType.Name, obj_value(ctr).ToString)
                         Else
-                            Dim xml_child_node As System.Xml.XmlElement = CreateChildElementNode(xml_child_parent, obj_value(ctr).GetType.Name)
+                            ' A generic item type is named without its arity: a dictionary's
+                            ' KeyValuePair`2 items are written as <KeyValuePair> with Key and Value.
+                            Dim xml_child_node As System.Xml.XmlElement = CreateChildElementNode(xml_child_parent, obj_value(ctr).GetType.Name.Split("`"c)(0))
                             ' Nested objects are saved with no delegate, so the caller's property
                             ' filter applies only to the top-level object.
                             SaveObjectToXml(xml_child_node, obj_value(ctr), Nothing)
@@ -1225,7 +1229,7 @@ Public Class SwXml
                         ' Return the color
                         Return SwColor.FromHexPairTriplet(xmlRGB.InnerText)
                     Case Else
-                        Stop
+                        Exit Select
                 End Select
             End If
 
@@ -1248,11 +1252,11 @@ Public Class SwXml
 
             ' Each missing sub-value keeps the font's current value, so unspecified parts stay as
             ' they were in fontDefault.
-            fontFound.FontName = Aldenor.Xml.SwXml.XmlProperties.GetPropertyString(xmlProperties, "Font.name", fontFound.FontName)
-            fontFound.FontSize = Aldenor.Xml.SwXml.XmlProperties.GetPropertyInteger(xmlProperties, "Font.size", fontFound.FontSize)
-            fontFound.FontBold = Aldenor.Xml.SwXml.XmlProperties.GetPropertyBoolean(xmlProperties, "Font.bold", fontFound.FontBold)
-            fontFound.FontItalics = Aldenor.Xml.SwXml.XmlProperties.GetPropertyBoolean(xmlProperties, "Font.italics", fontFound.FontItalics)
-            fontFound.FontUnderline = Aldenor.Xml.SwXml.XmlProperties.GetPropertyBoolean(xmlProperties, "Font.underline", fontFound.FontUnderline)
+            fontFound.FontName = Aldenor.Xml.SwXml.XmlProperties.GetPropertyString(xmlFound, "name", fontFound.FontName)
+            fontFound.FontSize = Aldenor.Xml.SwXml.XmlProperties.GetPropertyInteger(xmlFound, "size", fontFound.FontSize)
+            fontFound.FontBold = Aldenor.Xml.SwXml.XmlProperties.GetPropertyBoolean(xmlFound, "bold", fontFound.FontBold)
+            fontFound.FontItalics = Aldenor.Xml.SwXml.XmlProperties.GetPropertyBoolean(xmlFound, "italics", fontFound.FontItalics)
+            fontFound.FontUnderline = Aldenor.Xml.SwXml.XmlProperties.GetPropertyBoolean(xmlFound, "underline", fontFound.FontUnderline)
             Return fontFound
         End Function
 
