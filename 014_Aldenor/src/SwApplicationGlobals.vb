@@ -231,6 +231,8 @@ Public Class SwApplicationGlobals
                                                    Nothing)
 
             form.Dispose()
+
+            Return strReturn
          End If
       End If
 
@@ -283,6 +285,8 @@ Public Class SwApplicationGlobals
                                                    strMsiFileName)
 
             form.Dispose()
+
+            Return strReturn
          End If
       End If
 
