@@ -42,9 +42,11 @@ Public Class SwAwsClient
   Public AccountID As String = String.Empty
   <JsonProperty(PropertyName:="aky", Required:=Required.Always)>
   Private mvarAWSKey As String = String.Empty
+  <JsonIgnore()>
   Public AWSKey As String = String.Empty
   <JsonProperty(PropertyName:="apk", Required:=Required.Always)>
   Private mvarAWSPrivateKey As String = String.Empty
+  <JsonIgnore()>
   Public AWSPrivateKey As String = String.Empty
   <JsonProperty(PropertyName:="rgn", Required:=Required.Always)>
   Public Region As String = "us-east-2"
@@ -52,12 +54,15 @@ Public Class SwAwsClient
   Public Hosts As New List(Of SwAwsClientHost)
   <JsonProperty(PropertyName:="iusrac", Required:=Required.Always)>
   Private mvarIUsrAccount As String = String.Empty
+  <JsonIgnore()>
   Public IUsrAccount As String = String.Empty
   <JsonProperty(PropertyName:="iusrusr", Required:=Required.Always)>
   Private mvarIUsrUsername As String = String.Empty
+  <JsonIgnore()>
   Public IUsrUsername As String = String.Empty
   <JsonProperty(PropertyName:="iusrpw", Required:=Required.Always)>
   Private mvarIUsrPassword As String = String.Empty
+  <JsonIgnore()>
   Public IUsrPassword As String = String.Empty
   <JsonProperty(PropertyName:="pkv", Required:=Required.Always)>
   Public KVP As String = String.Empty
@@ -66,7 +71,13 @@ Public Class SwAwsClient
   Public Databases As New SwAwsDatabases
 
   Public Function Clone() As SwAwsClient
-    Return JsonConvert.DeserializeObject(Of SwAwsClient)(JsonConvert.SerializeObject(Me))
+    Dim objClone As SwAwsClient = JsonConvert.DeserializeObject(Of SwAwsClient)(JsonConvert.SerializeObject(Me))
+    objClone.AWSKey = AWSKey
+    objClone.AWSPrivateKey = AWSPrivateKey
+    objClone.IUsrAccount = IUsrAccount
+    objClone.IUsrUsername = IUsrUsername
+    objClone.IUsrPassword = IUsrPassword
+    Return objClone
   End Function
 
   Public Sub LoadClientData(strKey As String, ByRef strError As String)
@@ -74,6 +85,7 @@ Public Class SwAwsClient
     AWSKey = SwString.DecryptTripleDes(mvarAWSKey, strKey, "")
     AWSPrivateKey = SwString.DecryptTripleDes(mvarAWSPrivateKey, strKey, "")
     IUsrAccount = SwString.DecryptTripleDes(mvarIUsrAccount, strKey, "")
+    IUsrUsername = SwString.DecryptTripleDes(mvarIUsrUsername, strKey, "")
     IUsrPassword = SwString.DecryptTripleDes(mvarIUsrPassword, strKey, "")
 
     For Each item As SwAwsClientHost In Me.Hosts
@@ -87,6 +99,7 @@ Public Class SwAwsClient
     mvarAWSKey = SwString.EncryptTripleDes(AWSKey, strKey)
     mvarAWSPrivateKey = SwString.EncryptTripleDes(AWSPrivateKey, strKey)
     mvarIUsrAccount = SwString.EncryptTripleDes(IUsrAccount, strKey)
+    mvarIUsrUsername = SwString.EncryptTripleDes(IUsrUsername, strKey)
     mvarIUsrPassword = SwString.EncryptTripleDes(IUsrPassword, strKey)
 
     For Each item As SwAwsClientHost In Me.Hosts
@@ -111,7 +124,7 @@ Public Class SwAwsClient
   Public Function ReturnActualRegionFromString() As Amazon.RegionEndpoint
 
     Try
-      Return Amazon.RegionEndpoint.EnumerableAllRegions.FirstOrDefault(Function(o) o.SystemName = Region)
+      Return If(Amazon.RegionEndpoint.EnumerableAllRegions.FirstOrDefault(Function(o) o.SystemName = Region), Amazon.RegionEndpoint.USEast2)
     Catch ex As Exception
     End Try
 
@@ -202,7 +215,7 @@ Public Class AWSHostPasswords
 
     If CurrentPassword IsNot Nothing Then
 
-      Dim current As AWSHostPassword = (From o As AWSHostPassword In PasswordHistory Where o.Equals(CurrentPassword)).FirstOrDefault
+      Dim current As AWSHostPassword = (From o As AWSHostPassword In PasswordHistory Where o Is CurrentPassword OrElse (o.Password = CurrentPassword.Password AndAlso o.LastChangedOn = CurrentPassword.LastChangedOn)).FirstOrDefault
       If current Is Nothing Then
         current = CurrentPassword.Clone
         PasswordHistory.Add(current)
