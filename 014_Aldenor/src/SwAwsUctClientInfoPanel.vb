@@ -148,7 +148,7 @@ Public Partial Class SwAwsUctClientInfoPanel
             End If
 
             p.StartInfo.FileName = Environment.ExpandEnvironmentVariables("%SystemRoot%\system32\mstsc.exe")
-            p.StartInfo.Arguments = $"/v {Instance.Instance.PublicDnsName}"
+            p.StartInfo.Arguments = $"/v {lblInstanceHostname.Text}"
             p.Start()
 
             ' The credential stays stored for 2.5 seconds after mstsc starts before it is deleted.
@@ -163,6 +163,7 @@ Public Partial Class SwAwsUctClientInfoPanel
                 p.StartInfo.Arguments = $"/delete:TERMSRV/{lblInstanceHostname.Text}"
                 p.Start()
             End If
+            p.Dispose()
 
         End If
     End Sub
@@ -184,6 +185,7 @@ Public Partial Class SwAwsUctClientInfoPanel
 
             Dim host As SwAwsClientHost = AwsClient.FindHostByInstance(Me.Instance)
             If host IsNot Nothing Then
+                chkAllowStop.Enabled = True
                 chkAllowStop.Checked = host.AllowStop
                 chkIsOnDomain.Checked = host.IsOnDomain
                 lblIsOnDomain.Text = SwString.IIf(host.IsOnDomain, "Yes", "No")
@@ -238,7 +240,7 @@ Public Partial Class SwAwsUctClientInfoPanel
 
     Private Sub EditInfoToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EditInfoToolStripMenuItem.Click
         If EditMode = False Then
-            ShowEditForm.Invoke()
+            ShowEditForm?.Invoke()
         End If
     End Sub
 
