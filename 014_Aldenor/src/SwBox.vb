@@ -369,10 +369,10 @@ Public Class SwBox
 
         ' The query becomes ?query=Studio&updated_at_range=<start>,<end>, so only items matching
         ' the term Studio are searched.
-        strdata += ConvertDateForBox(dateStart, strError)
+        strdata += HttpUtility.UrlEncode(ConvertDateForBox(dateStart, strError))
         If strError <> String.Empty Then Exit Function
         strdata += ","
-        strdata += ConvertDateForBox(dateEnd, strError)
+        strdata += HttpUtility.UrlEncode(ConvertDateForBox(dateEnd, strError))
         If strError <> String.Empty Then Exit Function
 
         theFilesCollection = SendToBoxWebService(Of SwBoxSearchResults)(TransactionType.Search, String.Empty, strdata, String.Empty, String.Empty, strError)
@@ -388,14 +388,15 @@ Public Class SwBox
         'Handle offsets.
         If theFilesCollection.Entries IsNot Nothing AndAlso theFilesCollection.TotalCount > theFilesCollection.Entries.Count Then
             Dim theTempFilesCollection As SwBoxSearchResults = Nothing
-            Dim intOffset As Integer = theTempFilesCollection.Offset
+            Dim intOffset As Integer = theFilesCollection.Offset + theFilesCollection.Entries.Count
             Do
-                theTempFilesCollection = SendToBoxWebService(Of SwBoxSearchResults)(TransactionType.Search, String.Empty, strdata & intOffset.ToString(), String.Empty, String.Empty, strError)
-                For Each aF As SwBoxAttributes In theFilesCollection.Entries
+                theTempFilesCollection = SendToBoxWebService(Of SwBoxSearchResults)(TransactionType.Search, String.Empty, strdata & "&offset=" & intOffset.ToString(), String.Empty, String.Empty, strError)
+                If strError <> String.Empty OrElse theTempFilesCollection Is Nothing OrElse theTempFilesCollection.Entries Is Nothing OrElse theTempFilesCollection.Entries.Count = 0 Then Exit Do
+                For Each aF As SwBoxAttributes In theTempFilesCollection.Entries
                     theSelectedFiles.Add(aF)
                 Next
-                intOffset += theTempFilesCollection.Offset
-            Loop Until theTempFilesCollection.TotalCount < intOffset
+                intOffset += theTempFilesCollection.Entries.Count
+            Loop Until theTempFilesCollection.TotalCount <= intOffset
         End If
 
         Return theSelectedFiles
@@ -833,7 +834,7 @@ Public Class SwBox
             Dim strhdrfile As String = vbCrLf & "--" & boundary.ToString & vbCrLf
             strhdrfile += "Content-Disposition: form-data; name=""filename""; filename=""" & strFileName & """" & vbCrLf
             strhdrfile += "Content-Type: application/octet-stream" & vbCrLf & vbCrLf
-            Dim byteHeaderFile() As Byte = System.Text.Encoding.ASCII.GetBytes(strhdrfile)
+            Dim byteHeaderFile() As Byte = System.Text.Encoding.UTF8.GetBytes(strhdrfile)
 
             'Define the message body "footer" details.
             Dim strfooter As String = vbCrLf & "--" & boundary.ToString & "--" & vbCrLf
@@ -847,19 +848,17 @@ Public Class SwBox
             WebRequestObject.ContentLength += byteFile.Length
             WebRequestObject.ContentLength += byteFooter.Length
 
-            'Send the request by getting the request stream.
-            Dim requestStream As Stream = WebRequestObject.GetRequestStream()
-
-            'Load the dataafile.
-            requestStream.Write(byteHeaderFile, 0, byteHeaderFile.Length)
-            ' The write order must match the ContentLength sum: header, file, footer.
-            requestStream.Write(byteFile, 0, byteFile.Length)
-            requestStream.Write(byteFooter, 0, byteFooter.Length)
-
-            'We don't want any fouled lines so close the streams.
-            requestStream.Close()
-
             Try
+
+                'Send the request by getting the request stream.
+                Using requestStream As Stream = WebRequestObject.GetRequestStream()
+
+                    'Load the dataafile.
+                    requestStream.Write(byteHeaderFile, 0, byteHeaderFile.Length)
+                    ' The write order must match the ContentLength sum: header, file, footer.
+                    requestStream.Write(byteFile, 0, byteFile.Length)
+                    requestStream.Write(byteFooter, 0, byteFooter.Length)
+                End Using
 
                 'Get the response by asking for it, forcing it in uhh I mean converting the response to an HttpWebResponse, making the next step a cinchio.
                 Using theResponse As HttpWebResponse = TryCast(WebRequestObject.GetResponse(), HttpWebResponse)
@@ -951,7 +950,7 @@ Public Class SwBox
             Dim strhdrfile As String = vbCrLf & "--" & boundary.ToString & vbCrLf
             strhdrfile += "Content-Disposition: form-data; name=""filename""; filename=""" & strFileName & """" & vbCrLf
             strhdrfile += "Content-Type: application/octet-stream" & vbCrLf & vbCrLf
-            Dim byteHeaderFile() As Byte = System.Text.Encoding.ASCII.GetBytes(strhdrfile)
+            Dim byteHeaderFile() As Byte = System.Text.Encoding.UTF8.GetBytes(strhdrfile)
 
             'Define the message body first "header" details. 
             Dim strHdrParentFolderId As String = vbCrLf & "--" & boundary.ToString & vbCrLf
@@ -973,17 +972,18 @@ Public Class SwBox
             WebRequestObject.ContentLength += byteHeaderParentFolderId.Length
             WebRequestObject.ContentLength += byteFooter.Length
 
-            'Send the request by getting the request stream.
-            Dim requestStream As Stream = WebRequestObject.GetRequestStream()
-
-            'Load the data
-            requestStream.Write(byteHeaderFile, 0, byteHeaderFile.Length)
-            requestStream.Write(byteFile, 0, byteFile.Length)
-            requestStream.Write(byteHeaderParentFolderId, 0, byteHeaderParentFolderId.Length)
-            requestStream.Write(byteFooter, 0, byteFooter.Length)
-            requestStream.Close()
-
             Try
+
+                'Send the request by getting the request stream.
+                Using requestStream As Stream = WebRequestObject.GetRequestStream()
+
+                    'Load the data
+                    requestStream.Write(byteHeaderFile, 0, byteHeaderFile.Length)
+                    requestStream.Write(byteFile, 0, byteFile.Length)
+                    requestStream.Write(byteHeaderParentFolderId, 0, byteHeaderParentFolderId.Length)
+                    requestStream.Write(byteFooter, 0, byteFooter.Length)
+                    requestStream.Close()
+                End Using
 
                 'Get the response by asking for it, forcing it in uhh I mean converting the response to an HttpWebResponse, making the next step a cinchio.
                 Using theResponse As HttpWebResponse = TryCast(WebRequestObject.GetResponse(), HttpWebResponse)
@@ -1051,14 +1051,19 @@ Public Class SwBox
 
         Dim strResult As String = String.Empty
         Dim intErrorCode As Net.HttpStatusCode
-        Dim theRequest As HttpWebRequest = CType(WebRequest.Create(strUrl), HttpWebRequest)
-        theRequest.Proxy = ProxySettings
-        theRequest.Method = "GET"
-        theRequest.Headers.Add("Authorization", "Bearer " & Tokens.TokenAccess)
+        Dim theRequest As HttpWebRequest = Nothing
 
         Dim theResponse As HttpWebResponse = Nothing
         Dim intError As Int32 = 0
         Do
+            ' A new request is built on every attempt, so a retry after a 401 carries the
+            ' current access token.
+            strError = String.Empty
+            intErrorCode = HttpStatusCode.Unused
+            theRequest = CType(WebRequest.Create(strUrl), HttpWebRequest)
+            theRequest.Proxy = ProxySettings
+            theRequest.Method = "GET"
+            theRequest.Headers.Add("Authorization", "Bearer " & Tokens.TokenAccess)
             Try
                 theResponse = TryCast(theRequest.GetResponse(), HttpWebResponse)
             Catch ex As WebException
@@ -1132,9 +1137,10 @@ Public Class SwBox
                     End While
 
                     ' FileMode.Create replaces any file already at strSavePath.
-                    Dim theOutputFile As New IO.FileStream(strSavePath, IO.FileMode.Create, IO.FileAccess.Write)
-                    theOutputFile.Write(abyBuffer, 0, iTotalBytesRead)
-                    theOutputFile.Close()
+                    Using theOutputFile As New IO.FileStream(strSavePath, IO.FileMode.Create, IO.FileAccess.Write)
+                        theOutputFile.Write(abyBuffer, 0, iTotalBytesRead)
+                        theOutputFile.Close()
+                    End Using
                     responseStream.Close()
                     responseStream.Dispose()
                     theResponse.Close()
@@ -1148,6 +1154,8 @@ Public Class SwBox
             strError &= GetWebExceptionMessage(ex, intErrorCode)
             Exit Function
 
+        Finally
+            theResponse.Close()
         End Try
 
         boolSuccess = True
@@ -1859,7 +1867,7 @@ Public Class SwBox
                     Tokens.TokenRenewal = String.Empty
                     Return Tokens
                 End If
-                GetAccessToken(strToken, boolIsRefresh, strError)
+                Return GetAccessToken(Tokens.TokenRenewal, boolIsRefresh, strError)
             Else
                 Tokens.TokenRenewal = String.Empty
                 Return Tokens
@@ -2303,7 +2311,7 @@ Public Class SwBox
 
                             'Pass the JSON
                             Dim theWriteStream As IO.Stream = theRequest.GetRequestStream()
-                            Dim byteString() As Byte = System.Text.Encoding.ASCII.GetBytes(strJson)
+                            Dim byteString() As Byte = System.Text.Encoding.UTF8.GetBytes(strJson)
                             theWriteStream.Write(byteString, 0, byteString.Length)
                             theWriteStream.Close()
                         End If
@@ -2319,7 +2327,7 @@ Public Class SwBox
 
                             'Pass the JSON
                             Dim theWriteStream As IO.Stream = theRequest.GetRequestStream()
-                            Dim byteString() As Byte = System.Text.Encoding.ASCII.GetBytes(strJson)
+                            Dim byteString() As Byte = System.Text.Encoding.UTF8.GetBytes(strJson)
                             theWriteStream.Write(byteString, 0, byteString.Length)
                             theWriteStream.Close()
                         End If
@@ -2349,7 +2357,7 @@ Public Class SwBox
 
                             'Pass the JSON
                             Dim theWriteStream As IO.Stream = theRequest.GetRequestStream()
-                            Dim byteString() As Byte = System.Text.Encoding.ASCII.GetBytes(strJson)
+                            Dim byteString() As Byte = System.Text.Encoding.UTF8.GetBytes(strJson)
                             theWriteStream.Write(byteString, 0, byteString.Length)
                             theWriteStream.Close()
                         End If
@@ -2612,6 +2620,7 @@ Public Class SwBox
         ' -05:00:00 is cut at its last colon to -05:00.
         Dim strTimeZone As String = theTimeZoneInfo.GetUtcOffset(dateToBeConverted).ToString
         strTimeZone = strTimeZone.Substring(0, strTimeZone.LastIndexOf(":"))
+        If Not strTimeZone.StartsWith("-") Then strTimeZone = "+" & strTimeZone
 
         ' The result is yyyy-MM-ddTHH:mm:ss followed by the offset. For 14:30:00 local time at
         ' offset -05:00, the time part reads T14:30:00-05:00.
