@@ -20,7 +20,7 @@ Public Class SwBoxAuthenticationAttributes
         End Get
         Set(value As Integer)
             mvarExpiresIn = value
-            mvarCreateTime = String.Format("{0:MM/dd/yyyy H:mm}", Now)
+            mvarCreateTime = Now.ToString("MM/dd/yyyy H:mm", System.Globalization.CultureInfo.InvariantCulture)
         End Set
     End Property
 
@@ -53,8 +53,9 @@ Public Class SwBoxAuthenticationAttributes
     Public Property AccessExpireDate As String
         Get
             If mvarCreateTime <> String.Empty AndAlso mvarExpiresIn > 0 Then
-                Dim dtmExpire = DateAdd(DateInterval.Second, mvarExpiresIn, CDate(mvarCreateTime))
-                mvarAccessExpireDate = String.Format("{0:MM/dd/yyyy H:mm}", dtmExpire)
+                Dim dtmExpire = DateAdd(DateInterval.Second, mvarExpiresIn, Date.ParseExact(mvarCreateTime, "MM/dd/yyyy H:mm", System.Globalization.CultureInfo.InvariantCulture))
+                ' Written in the current culture, which CDate reads back in TokenAccessExpires and SwBox.
+                mvarAccessExpireDate = String.Format("{0:g}", dtmExpire)
             End If
 
             Return mvarAccessExpireDate

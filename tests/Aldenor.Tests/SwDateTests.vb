@@ -54,4 +54,11 @@ Public Class SwDateTests
   Public Sub FormatHmsCountsHoursPastADay()
     Assert.Equal("25:02:03", SwTimeSpan.FormatHms(New TimeSpan(1, 1, 2, 3)))
   End Sub
+
+  <Fact>
+  Public Sub BoxTokenExpiryReadsBackInADayFirstCulture()
+    Dim dtExpire As Date = InCulture("en-GB", Function() New SwBoxAuthenticationAttributes With {.ExpiresIn = 3600}.TokenAccessExpires)
+    Assert.InRange(dtExpire, Now.AddMinutes(58), Now.AddMinutes(61))
+  End Sub
+
 End Class
