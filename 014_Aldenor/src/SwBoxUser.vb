@@ -76,16 +76,18 @@ Public Class SwBoxSharedLink
             If mvarUnSharedAt Is Nothing Then Return dtResult.Date
             If mvarUnSharedAt = String.Empty Then Return dtResult.Date
             Try
-                dtResult = CDate(mvarUnSharedAt)
+                If Not Date.TryParseExact(mvarUnSharedAt, "MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, dtResult) Then
+                    dtResult = CDate(mvarUnSharedAt)
+                End If
             Catch
                 dtResult = SwDate.EmptyDate
             End Try
             Return dtResult.Date
         End Get
         Set(value As Date)
-            ' Only the date part is written. In a custom format the slashes become the current
-            ' culture's date separator.
-            mvarUnSharedAt = value.Date.ToString("MM/dd/yyyy")
+            ' Only the date part is written, formatted with the invariant culture so the
+            ' slashes stay slashes.
+            mvarUnSharedAt = value.Date.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
         End Set
     End Property
     <DataMember(Name:="download_count", IsRequired:=False, EmitDefaultValue:=False)>
@@ -156,14 +158,16 @@ Public Class SwBoxCreateSharedLink
             If mvarUnSharedAt Is Nothing Then Return dtResult.Date
             If mvarUnSharedAt = String.Empty Then Return dtResult.Date
             Try
-                dtResult = CDate(mvarUnSharedAt)
+                If Not Date.TryParseExact(mvarUnSharedAt, "MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, dtResult) Then
+                    dtResult = CDate(mvarUnSharedAt)
+                End If
             Catch
                 dtResult = SwDate.EmptyDate
             End Try
             Return dtResult.Date
         End Get
         Set(value As Date)
-            mvarUnSharedAt = value.Date.ToString("MM/dd/yyyy")
+            mvarUnSharedAt = value.Date.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
         End Set
     End Property
     <DataMember(Name:="permissions", IsRequired:=False, EmitDefaultValue:=False)>

@@ -61,4 +61,12 @@ Public Class SwDateTests
     Assert.InRange(dtExpire, Now.AddMinutes(58), Now.AddMinutes(61))
   End Sub
 
+  <Fact>
+  Public Sub BoxUnshareDateReadsBackUnderDayFirstCulture()
+    Dim link As New SwBoxCreateSharedLink
+    Assert.Equal(New Date(2026, 3, 4), InCulture("en-GB", Function()
+                                                             link.UnshareAt = New Date(2026, 3, 4)
+                                                             Return link.UnshareAt
+                                                           End Function))
+  End Sub
 End Class
