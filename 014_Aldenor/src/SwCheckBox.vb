@@ -17,13 +17,15 @@ Public Class SwCheckBox
 
     ''' <summary>
     ''' Locks the box at boolState by setting it back on every change. Each call adds one more
-    ''' handler, and none is ever removed here.
+    ''' handler and removes the handler for the opposite state.
     ''' </summary>
     Public Shared Sub LockCheckBoxState(cbx As CheckBox, boolState As Boolean)
 
         If boolState Then
+            RemoveHandler cbx.CheckedChanged, AddressOf LockCheckBoxStateUnchecked_CheckedChanged
             AddHandler cbx.CheckedChanged, AddressOf LockCheckBoxStateChecked_CheckedChanged
         Else
+            RemoveHandler cbx.CheckedChanged, AddressOf LockCheckBoxStateChecked_CheckedChanged
             AddHandler cbx.CheckedChanged, AddressOf LockCheckBoxStateUnchecked_CheckedChanged
         End If
 
