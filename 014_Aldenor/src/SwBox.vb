@@ -136,6 +136,7 @@ Public Class SwBox
         ' Authorize runs. An unexpired access token is then reused, and an expired one is
         ' refreshed with the stored refresh token instead of prompting the user.
         Dim attributes As SwBoxAuthenticationAttributes = GetAuthenticationAttributes(strError)
+        If strError <> String.Empty Then Exit Sub
         Tokens = attributes
         NextStreamPosition = attributes.NextStreamPosition
 

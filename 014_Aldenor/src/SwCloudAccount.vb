@@ -38,7 +38,7 @@ Public Class SwCloudAccount
 	End Sub
 
 	'------------------------------------------------------------------------------------------------------------
-	Public Sub LoadFromDatabase(ByVal intCloudAccountId As Integer, ByVal strError As String)
+	Public Sub LoadFromDatabase(ByVal intCloudAccountId As Integer, ByRef strError As String)
 
 		Dim dt As DataTable = Me.LoadDatatableFromDatabase(strError, intCloudAccountId)
 		If strError <> String.Empty Then Exit Sub
@@ -216,6 +216,10 @@ Public Class SwCloudAccount
 		Dim strSQL As String = String.Format("SELECT * FROM VeltaLiaCloudAccounts WHERE CloudAccountID = {0}", intCloudAccountId)
 		Dim dr As DataRow = Me.DbConnection.ExecuteDataRow(strSQL, strError)
 		If strError <> String.Empty Then Exit Sub
+		If dr Is Nothing Then
+			strError = "Cloud Account not found."
+			Exit Sub
+		End If
 
 		Me.LoadFromDataRow(dr)
 		Me.TokenAccess = attributes.TokenAccess

@@ -136,6 +136,16 @@ Public Class StudioAdminDialogTests
     End Sub
 
     <Fact>
+    Public Sub CloudAccounts_SavingTokensForAMissingIdAddsNoAccount()
+        Dim strError As String = String.Empty
+        Dim objBefore As Object = Scalar("SELECT COUNT(*) FROM VeltaLiaCloudAccounts")
+        Dim acct As New SwCloudAccount(Db)
+        acct.SaveCloudCredentials("987654", New SwBoxAuthenticationAttributes With {.TokenAccess = "AdminDlg", .ExpiresIn = 3600}, strError)
+        Assert.NotEqual(String.Empty, strError)
+        Assert.Equal(CInt(objBefore), CInt(Scalar("SELECT COUNT(*) FROM VeltaLiaCloudAccounts")))
+    End Sub
+
+    <Fact>
     Public Sub WindowsService_WritesTheSettingsTheServiceReads()
         Assert.Contains("VeltaLiaFormServiceConfigurationMultiServer", S.Click("mnuAdminWindowsService"))
         Dim strError As String = S.OnUi(Function()
