@@ -56,8 +56,8 @@ Public Class SwDataGridViewBooleanXCell
         advancedBorderStyle As DataGridViewAdvancedBorderStyle,
         paintParts As DataGridViewPaintParts
         )
-        ' CBool gives False for Nothing but throws for DBNull.
-        Dim boolValue As Boolean = CBool(value)
+        ' Nothing and DBNull, such as a database null in a bound column, paint as False.
+        Dim boolValue As Boolean = value IsNot Nothing AndAlso Not IsDBNull(value) AndAlso CBool(value)
         MyBase.Paint(
             graphics,
             clipBounds,
@@ -88,6 +88,8 @@ Public Class SwDataGridViewBooleanXCell
         End If
         ' The Graphics is shared with later drawing, so the previous smoothing mode is restored.
         graphics.SmoothingMode = prevSmoothingMode
+        pen1.Dispose()
+        foreBrush.Dispose()
     End Sub
 
 End Class
