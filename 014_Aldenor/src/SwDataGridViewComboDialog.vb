@@ -182,9 +182,12 @@ Public Class SwDataGridViewComboDialog
             Return Me.DataGridView
         End Get
         Set(ByVal value As System.Windows.Forms.DataGridView)
+            If Me.DataGridView Is Nothing = False Then
+                RemoveHandler Me.DataGridView.CellEndEdit, AddressOf DataGridView_CellEndEdit
+            End If
             Me.DataGridView = value
             If Me.DataGridView Is Nothing = False Then
-                ' A handler is added on every assignment and fires for every cell of the grid. The
+                ' The handler moves to the assigned grid and fires for every cell of the grid. The
                 ' TextBoxValueChanged flag still limits TextChanged to one raise per edit.
                 AddHandler Me.DataGridView.CellEndEdit, AddressOf DataGridView_CellEndEdit
             End If
