@@ -142,11 +142,13 @@ Public Class SwDataGridViewDateTimeCell
 #Region " DataGridViewTextBoxCell Overrides "
     ''' <summary>
     ''' Once an editing control has been attached, the value passed in is ignored and the picker's
-    ''' Value is stored instead.
+    ''' Value is stored instead, or an empty date when the picker's box is unchecked.
     ''' </summary>
     Protected Overrides Function SetValue(ByVal rowIndex As Integer, ByVal value As Object) As Boolean
         If EditingControl Is Nothing Then
             Return MyBase.SetValue(rowIndex, value)
+        ElseIf Not EditingControl.Checked Then
+            Return MyBase.SetValue(rowIndex, SwDate.EmptyDate())
         Else
             Return MyBase.SetValue(rowIndex, EditingControl.Value)
         End If
@@ -196,7 +198,8 @@ Public Class SwDataGridViewDateTimeCell
         MyBase.DetachEditingControl()
         If EditingControl Is Nothing Then Exit Sub
 
-        ' Do nothing in this class.
+        ' Release the editor so later values are stored as given.
+        EditingControl = Nothing
     End Sub
 
     Public Overrides ReadOnly Property EditType() As System.Type
