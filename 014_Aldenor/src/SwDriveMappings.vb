@@ -153,7 +153,7 @@ Public Class SwDriveMappings
         ' If the new drive cannot be reached, the mapping is undone. Any error from that removal
         ' is overwritten by the message below.
         If Not Aldenor.IO.SwDirectory.DirectoryExists(strDriveLetter) Then
-            RemoveSubstDrive(strDriveLetter, strError)
+            RemoveSubstDrive(SwString.StrLeft(strDriveLetter, 1), strError)
             strError = "Unable to access mapped drive"
             Return String.Empty
         End If
