@@ -31,11 +31,11 @@ Public Class SwEmail
 				Dim strParams As String = String.Empty
 				If strSubject <> String.Empty Then
 					If strParams <> String.Empty Then strParams &= "&"
-					strParams &= "subject=" & strSubject
+					strParams &= "subject=" & Uri.EscapeDataString(strSubject)
 				End If
 				If strBody <> String.Empty Then
 					If strParams <> String.Empty Then strParams &= "&"
-					strParams &= "body=" & strBody
+					strParams &= "body=" & Uri.EscapeDataString(strBody)
 				End If
 				Dim strAttachments As String = String.Empty
 				For Each strAttachment In listFiles
@@ -129,6 +129,7 @@ Public Class SwEmail
 		Optional boolHtml As Boolean = False,
 		Optional dictTemplate As Dictionary(Of String, Object) = Nothing
 	)
+		strError = String.Empty
 		Try
 			Dim objApplication As New Outlook.Application
 			Dim objMailItem As Outlook.MailItem = objApplication.CreateItem(Outlook.OlItemType.olMailItem)
@@ -152,7 +153,7 @@ Public Class SwEmail
 					' string, so "Hi {{Name}}" with Name = "Ann" gives "Hi Ann". Keys run in
 					' dictionary order, so a placeholder inside an inserted value can be replaced
 					' by a later key.
-					strBody = regexTemplate.Replace(strBody, If(dictTemplate(strTemplate)?.ToString(), String.Empty))
+					strBody = regexTemplate.Replace(strBody, Function(m As Match) If(dictTemplate(strTemplate)?.ToString(), String.Empty))
 				Next
 			End If
 

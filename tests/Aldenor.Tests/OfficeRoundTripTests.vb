@@ -86,4 +86,30 @@ Public Class OfficeRoundTripTests
     SwExcel.Application.ShutdownApplication(xlBook.Application)
     File.Delete(strBase & ".csv")
   End Sub
+
+  <Fact>
+  Public Sub DrawingXmlCellKeepsNumbersAndNewTextUnderCommaCulture()
+    Dim cell As New SwFlexVisioCell(New XElement("Cell"))
+    Dim saved As System.Globalization.CultureInfo = System.Globalization.CultureInfo.CurrentCulture
+    Try
+      System.Globalization.CultureInfo.CurrentCulture = New System.Globalization.CultureInfo("de-DE")
+      cell.SetDouble(2.5)
+      Assert.Equal("2.5", cell.Value)
+      Assert.Equal(2.5, cell.GetDouble())
+    Finally
+      System.Globalization.CultureInfo.CurrentCulture = saved
+    End Try
+    cell.SetString("old")
+    cell.SetString("V-101" & vbLf & "main")
+    Assert.Equal("V-101" & vbLf & "main", cell.GetString())
+  End Sub
+
+  <Fact>
+  Public Sub MailDraftTakesTemplateValuesLiterally()
+    Dim strError As String = "earlier error"
+    SwEmail.CreateEmail({"a@example.com"}, "Quote", "Total: {{Price}}", New String() {}, strError, dictTemplate:=New Dictionary(Of String, Object) From {{"Price", "$0.99"}})
+    Assert.Equal("", strError)
+    Dim strEml As String = File.ReadAllText(Directory.GetFiles(Path.Combine(Path.GetTempPath(), "Outlook"), "*.eml").Max())
+    Assert.EndsWith("Total: $0.99", strEml)
+  End Sub
 End Class
