@@ -63,11 +63,12 @@ Public Class SwFlexVisio
               SwFlexVisioFileVersion.Version2003, SwFlexVisioFileVersion.Version2002, _
               SwFlexVisioFileVersion.Version2000}
 
-            Dim regKeyVisioExe As RegistryKey = Registry.CurrentUser.OpenSubKey _
+            Using regKeyVisioExe As RegistryKey = Registry.CurrentUser.OpenSubKey _
              ($"Software\Microsoft\Office\{intKnownVisioVersion}.0\Visio")
 
-            ' Only the key's existence is checked, under the current user's hive.
-            If regKeyVisioExe IsNot Nothing Then Return CType(intKnownVisioVersion, SwFlexVisioFileVersion)
+               ' Only the key's existence is checked, under the current user's hive.
+               If regKeyVisioExe IsNot Nothing Then Return CType(intKnownVisioVersion, SwFlexVisioFileVersion)
+            End Using
          Next
       Catch ex As Exception
       End Try
@@ -83,24 +84,26 @@ Public Class SwFlexVisio
          Dim strClsIdVisio As String = String.Empty
 
          ' find the CLSID
-         Dim regKeyClsIdVisio As RegistryKey = Registry.ClassesRoot.OpenSubKey("Visio.Drawing\\CLSID")
-         If regKeyClsIdVisio IsNot Nothing Then
-            ' The default value of the CLSID key holds the class ID. If the key is absent,
-            ' strClsIdVisio stays empty and the LocalServer32 lookup below uses an empty segment.
-            strClsIdVisio = regKeyClsIdVisio.GetValue(Nothing)?.ToString
-            If strClsIdVisio Is Nothing Then Return String.Empty
-         End If
+         Using regKeyClsIdVisio As RegistryKey = Registry.ClassesRoot.OpenSubKey("Visio.Drawing\\CLSID")
+            If regKeyClsIdVisio IsNot Nothing Then
+               ' The default value of the CLSID key holds the class ID. If the key is absent,
+               ' strClsIdVisio stays empty and the LocalServer32 lookup below uses an empty segment.
+               strClsIdVisio = regKeyClsIdVisio.GetValue(Nothing)?.ToString
+               If strClsIdVisio Is Nothing Then Return String.Empty
+            End If
+         End Using
 
          ' use the CLSID to get the full path of the Visio Application
-         Dim regKeyVisioExe As RegistryKey =
+         Using regKeyVisioExe As RegistryKey =
              Registry.ClassesRoot.OpenSubKey($"WOW6432Node\CLSID\{strClsIdVisio}\LocalServer32")
 
-         If regKeyVisioExe IsNot Nothing Then
-            ' The default value of a COM LocalServer32 key is the server executable's path.
-            Dim strVisioExeFullPath As String = regKeyVisioExe.GetValue(Nothing)?.ToString
-            If strVisioExeFullPath Is Nothing Then Return String.Empty
-            Return strVisioExeFullPath
-         End If
+            If regKeyVisioExe IsNot Nothing Then
+               ' The default value of a COM LocalServer32 key is the server executable's path.
+               Dim strVisioExeFullPath As String = regKeyVisioExe.GetValue(Nothing)?.ToString
+               If strVisioExeFullPath Is Nothing Then Return String.Empty
+               Return strVisioExeFullPath
+            End If
+         End Using
 
          Return String.Empty
       Catch ex As Exception
@@ -177,8 +180,9 @@ Public Class SwFlexVisio
     Public Shared Function GetXMLFromPart(packagePart As PackagePart) As XDocument
         Dim partDocument As XDocument = Nothing
 
-        Dim stream As Stream = packagePart.GetStream()
-        partDocument = XDocument.Load(stream)
+        Using stream As Stream = packagePart.GetStream()
+            partDocument = XDocument.Load(stream)
+        End Using
 
         Return partDocument
     End Function
@@ -190,11 +194,14 @@ Public Class SwFlexVisio
 
         ' FileMode.Create truncates the part, so XML shorter than the old content leaves no
         ' trailing bytes.
-        Dim xmlWriter As XmlWriter = XmlWriter.Create(packagePart.GetStream(System.IO.FileMode.Create))
-        partXML.WriteTo(xmlWriter)
+        Using partStream As Stream = packagePart.GetStream(System.IO.FileMode.Create)
+            Using xmlWriter As XmlWriter = XmlWriter.Create(partStream)
+                partXML.WriteTo(xmlWriter)
 
-        xmlWriter.Flush()
-        xmlWriter.Close()
+                xmlWriter.Flush()
+                xmlWriter.Close()
+            End Using
+        End Using
     End Sub
 #End Region
 
