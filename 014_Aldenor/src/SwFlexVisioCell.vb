@@ -94,6 +94,7 @@ Public Class SwFlexVisioCell
       ' multi-line text is stored as element content. SetValue replaces all child nodes, including
       ' recalculation markers. strValue must not be Nothing.
       If strValue.Contains(vbCr) OrElse strValue.Contains(vbLf) Then
+         Value = Nothing
          XmlView.SetValue(strValue)
       Else
          Value = strValue
@@ -133,23 +134,23 @@ Public Class SwFlexVisioCell
    End Function
 
    Public Overloads Sub SetDouble(ByVal dblValue As Double)
-      Value = dblValue.ToString
+      Value = dblValue.ToString(System.Globalization.CultureInfo.InvariantCulture)
       Formula = Nothing
       Unit = Nothing
    End Sub
 
    Public Overloads Function GetDouble() As Double
-      Return SwDouble.Parse(Value, 0D, False)
+      Return SwDouble.Parse(Value, 0D, True)
    End Function
 
    Public Sub SetPt(ByVal dblPt As Double)
-      Value = dblPt.ToString
+      Value = dblPt.ToString(System.Globalization.CultureInfo.InvariantCulture)
       Formula = Nothing
       Unit = UnitPt
    End Sub
 
    Public Function GetPt() As Double
-      Return SwDouble.Parse(Value, 0D, False)
+      Return SwDouble.Parse(Value, 0D, True)
    End Function
 #End Region
 
