@@ -243,13 +243,13 @@ Public Class SwFlexVisioDocument
                 xeMaster.XPathSelectElement("p:Rel", Me.ParentFile.Schema.NamespaceManager).SetAttributeValue(Me.ParentFile.Schema.VisioSchemaRelationships + "id", relNewMaster.Id)
                 Dim intNewMasterId As Integer = NextMasterId()
                 xeMaster.SetAttributeValue("ID", intNewMasterId)
-                ' xeMaster still belongs to the stencil document. LINQ to XML adds a copy of an
-                ' element that already has a parent, so XmlMasters gets a clone taken after the ID
-                ' and r:id edits.
-                Me.XmlMasters.XPathSelectElement("/p:Masters", Me.ParentFile.Schema.NamespaceManager).Add(xeMaster)
+                ' xeMaster still belongs to the stencil document, so a clone taken after the ID
+                ' and r:id edits is added to XmlMasters and wrapped.
+                Dim xeMasterEntry As New XElement(xeMaster)
+                Me.XmlMasters.XPathSelectElement("/p:Masters", Me.ParentFile.Schema.NamespaceManager).Add(xeMasterEntry)
 
                 ' Create and add master
-                Me.Masters.Add(New SwFlexVisioMaster(Me, partNewMaster, xeMaster))
+                Me.Masters.Add(New SwFlexVisioMaster(Me, partNewMaster, xeMasterEntry))
             Next
         End Using
     End Sub
@@ -658,10 +658,15 @@ Public Class SwFlexVisioDocument
             Dim uriSourceImage As Uri = Packaging.PackUriHelper.ResolvePartUri(partPageFrom.Uri, relImageSource.TargetUri)
             Dim pkgSourceImage As Packaging.PackagePart = partPageFrom.Package.GetPart(uriSourceImage)
 
-            ' An existing part with the same name is kept and not overwritten. When both pages are
-            ' in this package the image is already there and is not copied.
-            If Not ParentFile.FilePackage.PartExists(uriSourceImage) Then
-                Dim pkgDestImage As Packaging.PackagePart = ParentFile.FilePackage.CreatePart(uriSourceImage, pkgSourceImage.ContentType)
+            ' An image from another package gets a free name, so an existing part is never
+            ' overwritten. When both pages are in this package the image is already there and is
+            ' not copied.
+            Dim uriDestImage As Uri = uriSourceImage
+            If partPageFrom.Package IsNot ParentFile.FilePackage Then
+                uriDestImage = FreeImagePartUri(uriSourceImage)
+            End If
+            If Not ParentFile.FilePackage.PartExists(uriDestImage) Then
+                Dim pkgDestImage As Packaging.PackagePart = ParentFile.FilePackage.CreatePart(uriDestImage, pkgSourceImage.ContentType)
 
                 Dim stSource As Global.System.IO.Stream = pkgSourceImage.GetStream()
                 Dim stDest As Global.System.IO.Stream = pkgDestImage.GetStream()
@@ -673,13 +678,26 @@ Public Class SwFlexVisioDocument
             End If
 
             ' Update relationship Ids
-            Dim relNewImage As Packaging.PackageRelationship = partPageTo.CreateRelationship(uriSourceImage, relImageSource.TargetMode, relImageSource.RelationshipType)
+            Dim relNewImage As Packaging.PackageRelationship = partPageTo.CreateRelationship(uriDestImage, relImageSource.TargetMode, relImageSource.RelationshipType)
             ' Every Rel element in pageTo.Xml must have an r:id attribute, or reading Value fails.
             pageTo.Xml.XPathSelectElements(".//p:Rel", ParentFile.Schema.NamespaceManager).Where(Function(x) x.Attribute(ParentFile.Schema.VisioSchemaRelationships + "id").Value.Equals(relImageSource.Id)).ForEach(Sub(x)
                                                                                                                                                                                                                    x.SetAttributeValue(ParentFile.Schema.VisioSchemaRelationships + "id", relNewImage.Id)
                                                                                                                                                                                                                End Sub)
         Next
     End Sub
+
+    Private Function FreeImagePartUri(uriImage As Uri) As Uri
+        Dim strPath As String = uriImage.OriginalString
+        Dim strExt As String = Global.System.IO.Path.GetExtension(strPath)
+        Dim strStem As String = strPath.Substring(0, strPath.Length - strExt.Length)
+        Dim intCounter As Integer = 1
+        Dim uriFree As Uri = uriImage
+        While ParentFile.FilePackage.PartExists(uriFree)
+            uriFree = New Uri(String.Format("{0}_{1}{2}", strStem, intCounter, strExt), UriKind.Relative)
+            intCounter += 1
+        End While
+        Return uriFree
+    End Function
 
 #Region "ID Handling"
 
@@ -807,18 +825,18 @@ Public Class SwFlexVisioDocument
                 Continue For
             End If
 
-            ' Replacements are applied one old ID at a time to the string already changed by
-            ' earlier ones, so the order of the keys matters. With 1→5 and 5→9, doing 1 first
-            ' turns "Sheet.1!" into "Sheet.5!" and then into "Sheet.9!"; doing 5 first leaves it
-            ' at "Sheet.5!".
+            ' Replacements are applied one old ID at a time. Each rewritten reference carries a
+            ' marker until all keys are done, so it is never matched again by a later old ID and
+            ' the order of the keys does not change the result.
             For Each intOldId As Integer In dictIdTranslation.Keys.Reverse()
                 ' The trailing "!" stops "Sheet.1!" from matching inside "Sheet.12!", so each ID
                 ' only replaces its exact sheet reference.
                 Dim strSectionReference As String = String.Format("Sheet.{0}!", intOldId)
                 If strFormula.Contains(strSectionReference) Then
-                    strFormula = strFormula.Replace(strSectionReference, String.Format("Sheet.{0}!", dictIdTranslation(intOldId)))
+                    strFormula = strFormula.Replace(strSectionReference, String.Format("Sheet.{0}{1}!", ChrW(0), dictIdTranslation(intOldId)))
                 End If
             Next
+            strFormula = strFormula.Replace(ChrW(0).ToString(), String.Empty)
 
             cellShape.SetFormula(strFormula, Nothing, False, False)
         Next
