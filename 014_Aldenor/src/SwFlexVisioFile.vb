@@ -125,6 +125,7 @@ Public Class SwFlexVisioFile
                 ' Schema and Document stay Nothing here; the caller sees only strError.
                 Version = SwFlexVisioFileVersion.Unknown
                 strError = "Unknown Visio file version"
+                ReleasePackage()
                 Return
             End If
 
@@ -134,10 +135,16 @@ Public Class SwFlexVisioFile
             ' Any failure while opening or detecting becomes the error message, and the method
             ' returns early.
             strError = ex.Message()
+            ReleasePackage()
             Return
         End Try
         ' Logged only when initialization completes.
         Debug.WriteLine(String.Format("END INITIALIZE: {0}", strFileFullPath))
+    End Sub
+
+    Private Sub ReleasePackage()
+        ' Only the stream is closed: closing a writable package would write it back to the file.
+        If (PackageStream IsNot Nothing) Then PackageStream.Close()
     End Sub
 
     Public Sub Save()
