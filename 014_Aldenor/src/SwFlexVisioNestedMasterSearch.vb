@@ -13,7 +13,7 @@ Public Class SwFlexVisioNestedMasterSearch
       Dim objMaster = objMostParent.GetMasterShape(Nothing)
       If objMaster IsNot Nothing Then
         Dim objMasterShape = objMaster.GetShapeById(shp.MasterShape)
-        objCell = objMasterShape.GetDirectCell(strPath, False)
+        objCell = objMasterShape?.GetDirectCell(strPath, False)
       End If
     End If
     If objCell Is Nothing AndAlso shp.MasterID <> -1 Then
