@@ -407,7 +407,7 @@ Public Class SwFlexVisioShape
     ''' Any processing instruction in the subtree counts, including one inside a subshape.
     ''' </summary>
     Public Function IsMarkedForRecalculation() As Boolean Implements ISwFlexVisioRecalculate.IsMarkedForRecalculation
-        Return XmlView.Descendants().Where(Function(x) x.GetType().Equals(GetType(XProcessingInstruction))).Count() <> 0
+        Return XmlView.DescendantNodes().Where(Function(x) x.GetType().Equals(GetType(XProcessingInstruction))).Count() <> 0
     End Function
 
 #End Region
