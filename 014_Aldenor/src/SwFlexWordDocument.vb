@@ -142,9 +142,9 @@ Public Class SwFlexWordDocument
         Else
             If Me.DocumentLocation = String.Empty Then
                 strError = "Unable to save Document: Document does not have path."
+            Else
+                SaveAs(DocumentLocation, strError)
             End If
-
-            SaveAs(DocumentLocation, strError)
         End If
     End Sub
     Public Sub SaveAs(strPathToSave As String, ByRef strError As String,
@@ -170,10 +170,8 @@ Public Class SwFlexWordDocument
                     End If
                 End If
 
-                If Not boolAllowOverwrite Then
-                    If boolEnsurePathExists Then
-                        SwDirectory.DirectoryEnsureExists(strBasePath)
-                    End If
+                If boolEnsurePathExists Then
+                    SwDirectory.DirectoryEnsureExists(strBasePath)
                 End If
 
                 If boolEnsureUniqueFileName Then
@@ -239,28 +237,30 @@ Public Class SwFlexWordDocument
         If strError <> String.Empty Then
             strError = $"Unable to merge Files: {strError}"
         Else
+            Try
+                ' Variables from the merged file are added first without overwriting, so a name
+                ' already present keeps this document's value.
+                For Each dv In oDoc.GetAllIndividualDocumentVariables
+                    AddDocumentVariable(dv, False)
+                Next
 
-            ' Variables from the merged file are added first without overwriting, so a name
-            ' already present keeps this document's value.
-            For Each dv In oDoc.GetAllIndividualDocumentVariables
-                AddDocumentVariable(dv, False)
-            Next
+                Dim elementList As OpenXmlElementList = oDoc.Document.MainDocumentPart.Document.Body.ChildElements
+                For Each child In elementList
 
-            Dim elementList As OpenXmlElementList = oDoc.Document.MainDocumentPart.Document.Body.ChildElements
-            For Each child In elementList
+                    ' The source's section properties are left out so its page setup is not copied.
+                    ' All other body children are cloned in order.
+                    If child.GetType.Equals(GetType(SectionProperties)) Then
 
-                ' The source's section properties are left out so its page setup is not copied.
-                ' All other body children are cloned in order.
-                If child.GetType.Equals(GetType(SectionProperties)) Then
+                    Else
+                        InsertElementAtEnd(child)
+                    End If
 
-                Else
-                    InsertElementAtEnd(child)
-                End If
-
-            Next
-            ' The source document is closed after copying. A close failure is reported through
-            ' strError.
-            oDoc.CloseDocument(strError)
+                Next
+            Finally
+                ' The source document is closed after copying. A close failure is reported through
+                ' strError.
+                oDoc.CloseDocument(strError)
+            End Try
 
         End If
     End Sub
@@ -280,7 +280,7 @@ Public Class SwFlexWordDocument
 
             ' Inserting the paragraphs of the other document
             For Each p In fDoc.Paragraphs
-                mainDocBody.InsertAfter(p.Paragraph, mainDocBody.Elements(Of Paragraph).Last)
+                mainDocBody.InsertAfter(p.Paragraph.CloneNode(True), mainDocBody.Elements(Of Paragraph).Last)
             Next
 
             Dim docAsStream As New MemoryStream()
@@ -478,10 +478,10 @@ Public Class SwFlexWordDocument
                 Dim fcText As Wordprocessing.Text = fcTextRun.GetFirstChild(Of Wordprocessing.Text)
                 If fcText Is Nothing Then Continue For
 
-                ' The variable name is everything after "DOCVARIABLE ", so " DOCVARIABLE Client "
-                ' yields "Client " with its trailing space, and any switches stay attached. The
-                ' dictionary lookup below needs an exact match, so such names are skipped.
-                Dim docVarName As String = SwString.StrRightAfterString(fcCode.Text, "DOCVARIABLE ", "")
+                ' The variable name is everything after "DOCVARIABLE " up to any switch, trimmed,
+                ' so " DOCVARIABLE Client \* MERGEFORMAT " yields "Client". The dictionary lookup
+                ' below needs an exact match.
+                Dim docVarName As String = SwString.StrRightAfterString(fcCode.Text, "DOCVARIABLE ", "").Split("\"c)(0).Trim()
                 If docVarName = String.Empty Then Continue For
                 If varDictionary.ContainsKey(docVarName) = False Then Continue For
                 fcText.Text = varDictionary(docVarName)
@@ -689,7 +689,7 @@ Done:
             Dim imagePart As ImagePart = Document.MainDocumentPart.AddImagePart(imageBPI)
 
             Dim imgObject As System.Drawing.Image = Nothing
-            Using imageStream As New FileStream(strImagePath, FileMode.Open)
+            Using imageStream As New FileStream(strImagePath, FileMode.Open, FileAccess.Read)
                 imagePart.FeedData(imageStream)
                 ' FeedData reads the stream to its end, so the stream is rewound before
                 ' System.Drawing reads the same bytes for pixel size and resolution.
@@ -746,10 +746,10 @@ Done:
             newSize.Height = newSize.Height * (s - 0.005)
         End If
 
-        ' Converts back to inches, multiplies by 72 for points, then passes the result through
-        ' ConvertPixelToEmu for the extents.
-        newSize.Width = ConvertPixelToEmu(SwFlexWord.ConvertDXAToInches(newSize.Width) * 72)
-        newSize.Height = ConvertPixelToEmu(SwFlexWord.ConvertDXAToInches(newSize.Height) * 72)
+        ' Converts back to inches, multiplies by 96 for pixels at 96 dpi, then passes the result
+        ' through ConvertPixelToEmu for the extents.
+        newSize.Width = ConvertPixelToEmu(SwFlexWord.ConvertDXAToInches(newSize.Width) * 96)
+        newSize.Height = ConvertPixelToEmu(SwFlexWord.ConvertDXAToInches(newSize.Height) * 96)
 
         Return newSize
     End Function
@@ -772,10 +772,10 @@ Done:
         Dim imageNumber As UInt32Value = 0UI
         Dim pictureNumber As UInt32Value = 0UI
 
-        ' Only runs directly inside top-level body paragraphs are scanned, and the last inline
-        ' picture found sets the base. Pictures in tables, headers or anchored drawings do not
+        ' Only runs directly inside body paragraphs, tables included, are scanned, and the highest
+        ' inline picture id found sets the base. Pictures in headers or anchored drawings do not
         ' count.
-        For Each p As Wordprocessing.Paragraph In documentObject.MainDocumentPart.Document.Body.Elements(Of Wordprocessing.Paragraph)()
+        For Each p As Wordprocessing.Paragraph In documentObject.MainDocumentPart.Document.Body.Descendants(Of Wordprocessing.Paragraph)()
             For Each r As Wordprocessing.Run In p.ChildElements.OfType(Of Wordprocessing.Run)().Where(Function(o) o.ChildElements.OfType(Of Wordprocessing.Drawing)().Count > 0)
                 Dim inline As DocumentFormat.OpenXml.Drawing.Wordprocessing.Inline = r.GetFirstChild(Of Wordprocessing.Drawing)()?.GetFirstChild(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.Inline)()
 
@@ -787,7 +787,7 @@ Done:
                     ' Missing ids are swallowed so that one malformed drawing does not stop the
                     ' scan.
                     Dim docProperty As DocumentFormat.OpenXml.Drawing.Wordprocessing.DocProperties = inline.GetFirstChild(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.DocProperties)()
-                    If docProperty IsNot Nothing Then
+                    If docProperty IsNot Nothing AndAlso docProperty.Id.Value > imageNumber.Value Then
                         imageNumber = docProperty.Id.Value
                     End If
                 Catch ex As Exception
@@ -795,7 +795,7 @@ Done:
 
                 Try
                     Dim pic As DocumentFormat.OpenXml.Drawing.Pictures.NonVisualDrawingProperties = inline.Graphic?.GraphicData?.GetFirstChild(Of DocumentFormat.OpenXml.Drawing.Pictures.Picture)()?.GetFirstChild(Of DocumentFormat.OpenXml.Drawing.Pictures.NonVisualPictureProperties)()?.NonVisualDrawingProperties
-                    If pic IsNot Nothing Then
+                    If pic IsNot Nothing AndAlso pic.Id.Value > pictureNumber.Value Then
                         pictureNumber = pic.Id.Value
                     End If
 
@@ -1114,10 +1114,10 @@ Done:
                 retLevel.NumberingFormat.Val = NumberFormatValues.Decimal
             Else
                 retLevel.NumberingFormat.Val = NumberFormatValues.Decimal
-                ' Every level after the first gets a restart value of its index minus one, so
-                ' level 2 gets 1.
+                ' Every level after the first gets a restart value of its index, the one-based
+                ' number of the level above it, so level 2 gets 2.
                 retLevel.LevelRestart = New LevelRestart()
-                retLevel.LevelRestart.Val = intIndex - 1
+                retLevel.LevelRestart.Val = intIndex
             End If
         End If
 

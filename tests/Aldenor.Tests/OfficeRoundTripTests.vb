@@ -112,4 +112,20 @@ Public Class OfficeRoundTripTests
     Dim strEml As String = File.ReadAllText(Directory.GetFiles(Path.Combine(Path.GetTempPath(), "Outlook"), "*.eml").Max())
     Assert.EndsWith("Total: $0.99", strEml)
   End Sub
+
+  <Fact>
+  Public Sub WordDocumentAppendsTheParagraphsOfAnotherOpenDocument()
+    Dim newDoc = Function(strText As String)
+                   Dim wd = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Create(New MemoryStream, DocumentFormat.OpenXml.WordprocessingDocumentType.Document)
+                   wd.AddMainDocumentPart().Document = New DocumentFormat.OpenXml.Wordprocessing.Document(New DocumentFormat.OpenXml.Wordprocessing.Body(New SwFlexWordParagraph(strText).Paragraph))
+                   Return New SwFlexWordDocument(wd)
+                 End Function
+    Dim docMain As SwFlexWordDocument = newDoc("Valves"), docOther As SwFlexWordDocument = newDoc("Pumps")
+    Dim strError As String = ""
+    docMain.AppendFile(docOther, strError)
+    Assert.Equal("", strError)
+    Assert.Equal({"Valves", "Pumps"}, docMain.Paragraphs.Select(Function(p) p.Paragraph.InnerText).ToArray())
+    Assert.Equal("Pumps", docOther.Paragraphs.Single.Paragraph.InnerText)
+  End Sub
+
 End Class
