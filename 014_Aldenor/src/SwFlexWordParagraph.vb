@@ -158,10 +158,13 @@ Public Class SwFlexWordParagraph
                 t.Space = SpaceProcessingModeValues.Preserve
 
                 Dim strTextValue = t.Text
+                Dim strTextDone As String = String.Empty
 
                 Dim strDocVar = StrFindInsideDelimiters(strTextValue, strStartTag, strEndTag)
 
                 Do While strDocVar <> String.Empty
+
+                    Dim strPlaceholder As String = strStartTag & strDocVar & strEndTag
 
                     ' A leading "*" marks an action parameter: the star is dropped before
                     ' evaluation and, if the value is blank, the placeholder is written back with
@@ -184,7 +187,9 @@ Public Class SwFlexWordParagraph
 
                     Else
 
-                        strTextValue = strTextValue.Replace(strStartTag & strDocVar & strEndTag, strDocVarValue)
+                        Dim intPos As Integer = strTextValue.IndexOf(strPlaceholder, StringComparison.Ordinal)
+                        strTextDone += strTextValue.Substring(0, intPos) & strDocVarValue
+                        strTextValue = strTextValue.Substring(intPos + strPlaceholder.Length)
                         strDocVar = StrFindInsideDelimiters(strTextValue, strStartTag, strEndTag)
 
                     End If
@@ -193,7 +198,7 @@ Public Class SwFlexWordParagraph
 
                 ' In field-code mode t was already edited in place and strTextValue is stale, so
                 ' it is written back only in text mode.
-                If Not boolReplaceWithFieldCode Then t.Text = strTextValue
+                If Not boolReplaceWithFieldCode Then t.Text = strTextDone & strTextValue
 
             Next
 
@@ -207,6 +212,7 @@ Public Class SwFlexWordParagraph
         ' strTextBuffer collects the placeholder name across texts meanwhile.
         Dim boolKeepPreviousText As Boolean = False
         Dim strTextBuffer As String = String.Empty
+        Dim lstOpenTexts As New List(Of KeyValuePair(Of Text, String))
         ' cntRun and cntText count from 1 so they equal the list counts at the paragraph's last
         ' text.
         Dim cntRun As Integer = 1
@@ -231,7 +237,12 @@ Public Class SwFlexWordParagraph
 
                                 strTextBuffer += StrLeftBeforeString(t.Text, strEndTag, t.Text)
 
+                                Dim boolActionParam As Boolean = strTextBuffer.Length > 0 AndAlso CStr(strTextBuffer(0)) = "*"
+                                If boolActionParam Then strTextBuffer = SwString.StrRightAfterString(strTextBuffer, "*", "").Trim
+
                                 Dim strDocVar As String = fxwParams.EvaluateFieldCode(strTextBuffer, False)
+
+                                If boolActionParam AndAlso strDocVar.Trim = String.Empty Then strDocVar = strStartTag & strTextBuffer & strEndTag
 
                                 If boolReplaceWIthFieldCode Then
 
@@ -240,7 +251,8 @@ Public Class SwFlexWordParagraph
                                     strTextBuffer = String.Empty
                                 Else
 
-                                    t.Text = strDocVar & StrRightAfterString(t.Text, strEndTag, "")
+                                    t.InsertBeforeSelf(New Text(strDocVar) With {.Space = SpaceProcessingModeValues.Preserve})
+                                    t.Text = StrRightAfterString(t.Text, strEndTag, "")
                                     boolKeepPreviousText = False
                                     strTextBuffer = String.Empty
 
@@ -248,6 +260,7 @@ Public Class SwFlexWordParagraph
 
                             Else
 
+                                lstOpenTexts.Add(New KeyValuePair(Of Text, String)(t, t.Text))
                                 strTextBuffer += t.Text
                                 t.Text = String.Empty
 
@@ -255,6 +268,8 @@ Public Class SwFlexWordParagraph
 
                         Else
 
+                            lstOpenTexts.Clear()
+                            lstOpenTexts.Add(New KeyValuePair(Of Text, String)(t, t.Text))
                             strTextBuffer = StrRightAfterString(t.Text, strStartTag, "")
                             t.Text = StrLeftBeforeLastString(t.Text, strStartTag, "")
                             boolKeepPreviousText = True
@@ -286,7 +301,8 @@ Public Class SwFlexWordParagraph
                                     strTextBuffer = String.Empty
                                 Else
 
-                                    t.Text = strDocVarValue & StrRightAfterString(t.Text, strEndTag, "")
+                                    t.InsertBeforeSelf(New Text(strDocVarValue) With {.Space = SpaceProcessingModeValues.Preserve})
+                                    t.Text = StrRightAfterString(t.Text, strEndTag, "")
                                     boolKeepPreviousText = False
                                     strTextBuffer = String.Empty
 
@@ -294,12 +310,13 @@ Public Class SwFlexWordParagraph
 
                             Else
 
+                                lstOpenTexts.Add(New KeyValuePair(Of Text, String)(t, t.Text))
                                 strTextBuffer += t.Text
 
                                 ' An unclosed placeholder reaching the last text of the paragraph
-                                ' is put back with its start tag so its text isn't lost, e.g.
-                                ' "Total <Na" + "me" ends as "Total " and "<Name". Other texts of
-                                ' an open placeholder are emptied.
+                                ' is put back with its start tag; when the paragraph ends still
+                                ' open, every text it touched gets its original content back.
+                                ' Other texts of an open placeholder are emptied meanwhile.
                                 If cntRun = lstRuns.Count AndAlso cntText = lstTexts.Count Then
 
                                     t.Text = strStartTag & strTextBuffer
@@ -327,6 +344,14 @@ Public Class SwFlexWordParagraph
             cntRun += 1
 
         Next
+
+        If boolKeepPreviousText Then
+
+            For cntOpen = lstOpenTexts.Count - 1 To 0 Step -1
+                lstOpenTexts(cntOpen).Key.Text = lstOpenTexts(cntOpen).Value
+            Next
+
+        End If
 
     End Sub
 
@@ -485,6 +510,7 @@ Public Class SwFlexWordParagraph
         If part Is Nothing Then
 
             part = AddStylesPartToPackage(doc)
+            If styleid = String.Empty Then styleid = stylename
             AddNewStyle(part, styleid, stylename)
 
         Else
@@ -493,6 +519,7 @@ Public Class SwFlexWordParagraph
             ' added only when neither matches.
             If Not IsStyleIdInDocument(doc, styleid) Then
                 Dim styleidFromName As String = GetStyleIdFromStyleName(doc, stylename)
+                If styleidFromName Is Nothing AndAlso styleid = String.Empty Then styleid = stylename
                 If styleidFromName Is Nothing Then AddNewStyle(part, styleid, stylename) Else styleid = styleidFromName
             End If
         End If

@@ -128,4 +128,12 @@ Public Class OfficeRoundTripTests
     Assert.Equal("Pumps", docOther.Paragraphs.Single.Paragraph.InnerText)
   End Sub
 
+  <Theory>
+  <InlineData("Total < 5 units", "Total < 5 units")>
+  <InlineData("Dear <*Name>,", "Dear <Name>,")>
+  Public Sub WordParagraphKeepsTextThatNoValueReplaces(strText As String, strExpected As String)
+    Dim p As New SwFlexWordParagraph(strText)
+    p.ReplaceParametersInParagraph(New SwFlexWordParameters, Nothing)
+    Assert.Equal(strExpected, p.Paragraph.InnerText)
+  End Sub
 End Class
