@@ -32,12 +32,14 @@ Public Class SwLateBinding
         ' Word prints through the application-wide active printer, so the current one is saved and
         ' restored afterwards.
         Dim sPrinterSaveas As String = wdDoc.Application.ActivePrinter
-        wdDoc.Application.ActivePrinter = strPsPrinterName
-        ' The eleventh argument turns on print to file. Page bounds are passed as strings.
-        wdDoc.PrintOut(, , Microsoft.Office.Interop.Word.WdPrintOutRange.wdPrintFromTo, strOutputPsFileName, intFromPage.ToString, intToPage.ToString, , , , , True)
-        ' If PrintOut throws, this restore is skipped and strPsPrinterName stays the active
-        ' printer.
-        wdDoc.Application.ActivePrinter = sPrinterSaveas
+        Try
+            wdDoc.Application.ActivePrinter = strPsPrinterName
+            ' The eleventh argument turns on print to file. Page bounds are passed as strings.
+            wdDoc.PrintOut(, , Microsoft.Office.Interop.Word.WdPrintOutRange.wdPrintFromTo, strOutputPsFileName, intFromPage.ToString, intToPage.ToString, , , , , True)
+        Finally
+            ' The saved printer is restored even when PrintOut throws.
+            wdDoc.Application.ActivePrinter = sPrinterSaveas
+        End Try
     End Sub
 
 #End Region
