@@ -112,9 +112,9 @@ Partial Public Class SwLateBinding
 #End Region
 
     Public Shared Sub SaveDocumentAsOpenXmlDocument(ByVal doc As Microsoft.Office.Interop.Word.Document, ByVal strFilename As String)
-        ' This needs a version strictly later than 12.0, unlike the same-or-later checks above.
+        ' This needs version 12.0 or later, like the same-or-later checks above.
         ' Otherwise nothing is saved, silently.
-        If Aldenor.Types.SwString.StrVersionNumberBIsLaterThanA("12.0", doc.Application.Version) Then
+        If Aldenor.Types.SwString.StrVersionNumberBIsSameOrLaterThanA("12.0", doc.Application.Version) Then
             doc.SaveAs(strFilename, 12)
         End If
     End Sub
