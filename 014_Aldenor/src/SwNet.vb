@@ -122,14 +122,17 @@ Public Class SwDbNetProviderInfo
 		providerInfo.MaxTableNameSize = Aldenor.Xml.SwXml.GetAttributeInteger(xmlProvider, "maxtablenamesize", 0, False)
 
 		Dim strBaseNetProvider As String = Aldenor.Xml.SwXml.GetAttributeValue(xmlProvider, "basenetprovider", "")
-		' Both values are parsed in one Try, so an unknown or missing basenetprovider also resets
-		' a valid name to None, and all such entries share the None slot.
+		' Each value is parsed in its own Try, so an unknown or missing basenetprovider gives None
+		' for the base only, and only an unknown name puts the entry in the None slot.
 		Try
 			providerInfo.NetProvider = CType([Enum].Parse(GetType(SwDbNetProvider), providerInfo.Name), SwDbNetProvider)
+		Catch ex As Exception
+			providerInfo.NetProvider = SwDbNetProvider.None
+		End Try
+		Try
 			providerInfo.BaseNetProvider = CType([Enum].Parse(GetType(SwDbBaseNetProvider), strBaseNetProvider), SwDbBaseNetProvider)
 
 		Catch ex As Exception
-			providerInfo.NetProvider = SwDbNetProvider.None
 			providerInfo.BaseNetProvider = SwDbBaseNetProvider.None
 		End Try
 
@@ -186,8 +189,8 @@ Public Class SwDbNetProviderInfo
 	Public Shared Function GetBaseNetProvider(ByVal netProvider As SwDbNetProvider) As SwDbBaseNetProvider
 		Dim strError As String = ""
 		Dim arySwDbNetProviderInfo As SwDbNetProviderInfo() = GetProviderInfoArray(strError)
-		' A provider with no entry in the list maps to None.
-		If arySwDbNetProviderInfo(netProvider) Is Nothing Then Return SwDbBaseNetProvider.None
+		' A provider with no entry in the list, or a failed load, maps to None.
+		If arySwDbNetProviderInfo Is Nothing OrElse arySwDbNetProviderInfo(netProvider) Is Nothing Then Return SwDbBaseNetProvider.None
 		Return arySwDbNetProviderInfo(netProvider).BaseNetProvider
 	End Function
 	Private mvarName As String
