@@ -60,7 +60,7 @@ Public Class SwParameter
         ' Only the value is encoded, and FromString with boolDecodeValue reverses it. "a=b;c"
         ' becomes "a{eq}b{sc}c". A value already holding "{eq}" decodes to "=".
         Return ParameterName & "=" & _
-               ParameterValue.Replace("=", "{eq}"). _
+               If(ParameterValue, "").Replace("=", "{eq}"). _
                                 Replace(";", "{sc}")
 
     End Function
