@@ -159,7 +159,9 @@ Public Class SwParameterCollection
     ''' </summary>
     Public Shared Function ParseXml(ByVal xmlParent As XmlElement, ByRef strError As String, Optional ByVal strParameterNodeName As String = "parameter") As SwParameterCollection
         Dim objCollection As New SwParameterCollection()
-        For Each xmlChild As XmlElement In xmlParent.ChildNodes
+        For Each xmlNode As XmlNode In xmlParent.ChildNodes
+            Dim xmlChild As XmlElement = TryCast(xmlNode, XmlElement)
+            If xmlChild Is Nothing Then Continue For
             Select Case LCase(xmlChild.Name)
                 Case strParameterNodeName.ToLower
                     Dim objParameter As SwParameter = SwParameter.ParseXml(xmlChild, strError)
@@ -422,7 +424,7 @@ Public Class SwParameterCollection
     Public Shared Function SetParameterValue(ByVal strParameterList As String, _
                                              ByVal strParameterName As String, _
                                              ByVal strValue As String, _
-                                             Optional ByVal strSeparator As String = "=") As String
+                                             Optional ByVal strSeparator As String = ";") As String
         Dim list As SwParameterCollection = SwParameterCollection.FromString(strParameterList, strSeparator, "=", False)
         list.SetParameterValue(strParameterName, strValue)
         Return list.ToString(";")
