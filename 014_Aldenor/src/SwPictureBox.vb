@@ -71,25 +71,29 @@ Public Class SwPictureBox
 
         ' Replaces any previous image. colors needs at least as many entries as percents.
         pb.Image = New Bitmap(pb.Width, pb.Height)
-        ' An omitted clearColor is the empty Color, so the control's default back colour is used.
-        If clearColor = Nothing Then
-            Graphics.FromImage(pb.Image).Clear(Control.DefaultBackColor)
-        Else
-            Graphics.FromImage(pb.Image).Clear(clearColor)
-        End If
+        Using g As Graphics = Graphics.FromImage(pb.Image)
+            ' An omitted clearColor is the empty Color, so the control's default back colour is used.
+            If clearColor = Nothing Then
+                g.Clear(Control.DefaultBackColor)
+            Else
+                g.Clear(clearColor)
+            End If
 
-        For intIndex As Integer = 0 To percents.Length - 1
-            ' Percents become degrees (x * 360 / 100), and the -25 offset starts the first slice
-            ' at -90°, the top, since GDI+ angles run clockwise from 3 o'clock. For percents 30,
-            ' 70: -90° sweeping 108°, then 18° sweeping 252°.
-            Graphics.FromImage(pb.Image).FillPie(
-                brush:=New SolidBrush(colors(intIndex)),
-                rect:=New Rectangle(location, pieSize),
-                startAngle:=CSng((((startAngle - 25) * 360) / 100)),
-                sweepAngle:=CSng(((percents(intIndex) * 360) / 100)))
+            For intIndex As Integer = 0 To percents.Length - 1
+                ' Percents become degrees (x * 360 / 100), and the -25 offset starts the first slice
+                ' at -90°, the top, since GDI+ angles run clockwise from 3 o'clock. For percents 30,
+                ' 70: -90° sweeping 108°, then 18° sweeping 252°.
+                Using br As New SolidBrush(colors(intIndex))
+                    g.FillPie(
+                        brush:=br,
+                        rect:=New Rectangle(location, pieSize),
+                        startAngle:=CSng((((startAngle - 25) * 360) / 100)),
+                        sweepAngle:=CSng(((percents(intIndex) * 360) / 100)))
+                End Using
 
-            startAngle = startAngle + percents(intIndex)
-        Next
+                startAngle = startAngle + percents(intIndex)
+            Next
+        End Using
 
     End Sub
 
