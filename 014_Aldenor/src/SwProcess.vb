@@ -107,6 +107,8 @@ Public Class SwProcess
             proc.WaitForExit()
         Catch ex As Exception
             strError = ex.Message
+        Finally
+            If proc IsNot Nothing Then proc.Dispose()
         End Try
 
     End Sub
@@ -137,6 +139,7 @@ Public Class SwProcess
         Try
             Call GetWindowThreadProcessId(intWindowHandle32,
                                             intProcessId)
+            If intProcessId = 0 Then Return Nothing
             Return Process.GetProcessById(intProcessId)
 
         Catch ex As Exception
