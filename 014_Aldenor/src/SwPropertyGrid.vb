@@ -814,7 +814,7 @@ Public Class SwPropertyGrid
 
         ''' <summary> Determines if a property has a "default value" (i.e. does not need to be serialized) for a specific <paramref name="component"/>. </summary>
         Protected Overridable Function PropertyHasDefaultValue(component As Object, propDescriptor As PropertyDescriptor) As Boolean
-            Return propDescriptor.ShouldSerializeValue(component)
+            Return Not propDescriptor.ShouldSerializeValue(component)
         End Function
 
         ''' <summary> Returns the truth value if the object has to be treated as ReadOnly. </summary>
