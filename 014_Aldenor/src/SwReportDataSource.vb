@@ -71,7 +71,9 @@ Public Class SwReportDataSource
 	Public Function RowCount() As Integer
 		Select Case DataSourceType
 			Case SwReportDataSourceType.DataTable
-				Return GetDataTable.Rows.Count
+				Dim dt As DataTable = GetDataTable()
+				If dt Is Nothing Then Return 0
+				Return dt.Rows.Count
 			Case SwReportDataSourceType.DataView
 				Return DataView.Count
 		End Select
@@ -178,7 +180,7 @@ Public Class SwReportDataSource
 					dv.RowFilter = strFilter
 					DataTable = dv.ToTable
 				Catch ex As Exception
-					' Error
+					Throw
 				End Try
 			Case SwReportDataSourceType.DataView
 				Try
@@ -186,7 +188,7 @@ Public Class SwReportDataSource
 					dv.RowFilter = strFilter
 					DataView = dv
 				Catch ex As Exception
-					' Error
+					Throw
 				End Try
 		End Select
 	End Sub
