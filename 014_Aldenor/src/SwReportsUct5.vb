@@ -180,7 +180,6 @@ Public Class SwReportsUct5
         End If
 
         reportParameters.AllowDetailGenerationV2 = chkAllowDetailGenerationV2.Checked
-        reportParameters.ReplaceTagsWithDocVariables = True
         reportParameters.SaveMultipleReportsIndividually = chkRunReportsIndividually.Checked
         reportParameters.ReportsToRun = New List(Of String)
         reportParameters.UseFlexcel = Me.UseFlexcel
@@ -297,12 +296,14 @@ Public Class SwReportsUct5
         Dim dataSourceForm As New SwReportsDataSourcesForm
         dataSourceForm.Initialize(dataSourceList, FormIcon, TempSaveAsPath, strError)
         If strError <> String.Empty Then
+            dataSourceForm.Dispose()
             GoTo Cleanup
         End If
 
         ' Turned off before the modal dialog. Cleanup turns it off again after the dialog closes.
         SwForm.HourglassOff(Me.ParentForm, False)
         dataSourceForm.ShowDialog()
+        dataSourceForm.Dispose()
 
         Cleanup:
         SwForm.HourglassOff(Me.ParentForm, False)
@@ -314,7 +315,7 @@ Public Class SwReportsUct5
         'need to re-calculate namespace when form is made visible
         If ReportHelper IsNot Nothing Then ReportHelper.RecalcIsCurrent = False
 
-        If ReportIndexesToSelect IsNot Nothing Then
+        If ReportNamesToSelect IsNot Nothing Then
             ' True only while the checks below are applied.
             IgnoreItemCheckEvents = True
             lbxReports.ClearSelected()
