@@ -4,11 +4,12 @@ Public Class SwRtf
 
     Public Shared Function FromTaggedText(ByVal strText As String) As String
 
-        ' The "<\" closing tags are parked as "{" while backslashes are doubled. Otherwise "<\b>"
-        ' would become "<\\b>" and no longer match below.
-        strText = strText.Replace("<\", "{")
+        ' Backslashes are doubled, and the "<\" closing tags are then restored. Otherwise "<\b>"
+        ' would become "<\\b>" and no longer match below. Braces are escaped as RTF literals.
         strText = strText.Replace("\", "\\")
-        strText = strText.Replace("{", "<\")
+        strText = strText.Replace("<\\", "<\")
+        strText = strText.Replace("{", "\{")
+        strText = strText.Replace("}", "\}")
 
         ' Each control word ends with a space, so the text that follows is not read as part of it.
         strText = strText.Replace("<b>", "\b ")
@@ -17,9 +18,9 @@ Public Class SwRtf
         strText = strText.Replace("<i>", "\i ")
         strText = strText.Replace("<\i>", "\i0 ")
         strText = strText.Replace("</i>", "\i0 ")
-        strText = strText.Replace("<u>", "\u ")
-        strText = strText.Replace("<\u>", "\u0 ")
-        strText = strText.Replace("</u>", "\u0 ")
+        strText = strText.Replace("<u>", "\ul ")
+        strText = strText.Replace("<\u>", "\ulnone ")
+        strText = strText.Replace("</u>", "\ulnone ")
 
         strText = strText.Replace(ControlChars.NewLine, " \par ")
         strText = strText.Replace("<p>", " \par ")

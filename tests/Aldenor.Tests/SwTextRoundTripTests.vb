@@ -57,4 +57,9 @@ Public Class SwTextRoundTripTests
     Assert.Equal("", strError)
   End Sub
 
+  <Fact>
+  Public Sub TaggedTextKeepsBracesAndUnderlineInRtf()
+    Assert.EndsWith("Set \{A\} to \ul B\ulnone }", SwRtf.FromTaggedText("Set {A} to <u>B<\u>"))
+  End Sub
+
 End Class
