@@ -126,7 +126,7 @@ Public Class SwTabControl
       If tp Is Nothing Then Return Nothing
       If tp.Parent Is Nothing Then Return Nothing
 
-      If tp.Parent.GetType Is GetType(TabControl) Then
+      If TypeOf tp.Parent Is TabControl Then
          Return TryCast(tp.Parent, TabControl)
       End If
 
