@@ -53,13 +53,14 @@ Public Class SwVisualStudioInstance
             Dim ipHostInfo As IPHostEntry = Dns.GetHostEntry(Dns.GetHostName())
             Dim address As IPAddress = ipHostInfo.AddressList(0)
             Dim endPoint As IPEndPoint = New IPEndPoint(address, Port)
-            Dim clientSocket As Socket = New Socket(address.AddressFamily, SocketType.Stream, ProtocolType.Tcp)
+            Using clientSocket As Socket = New Socket(address.AddressFamily, SocketType.Stream, ProtocolType.Tcp)
 
-            clientSocket.Connect(endPoint)
-            ' ASCII encoding turns every non-ASCII character into '?'.
-            clientSocket.Send(System.Text.Encoding.ASCII.GetBytes(strCommand + "`" + String.Join("`", arrArgs)))
-            clientSocket.Shutdown(SocketShutdown.Both)
-            clientSocket.Close()
+                clientSocket.Connect(endPoint)
+                ' ASCII encoding turns every non-ASCII character into '?'.
+                clientSocket.Send(System.Text.Encoding.ASCII.GetBytes(strCommand + "`" + String.Join("`", arrArgs)))
+                clientSocket.Shutdown(SocketShutdown.Both)
+                clientSocket.Close()
+            End Using
         Catch ex As Exception
             ' Failures are reported through strError instead of being thrown.
             strError = ex.Message
