@@ -22,16 +22,17 @@ Public Class SwZipFile2
          Dim zipEntry As SharpZipLib.Zip.ZipEntry = zipFile.GetEntry(strEntryFileName)
 
          Dim s As Stream = zipFile.GetInputStream(zipEntry)
-         Dim fs As New FileStream(strFileSaveAs, FileMode.Create)
-         Dim writer As New BinaryWriter(fs)
+         Using fs As New FileStream(strFileSaveAs, FileMode.Create)
+            Dim writer As New BinaryWriter(fs)
 
-         Dim size As Int32 = CType(zipEntry.Size, Int32)
-         Dim data(size - 1) As Byte
+            Dim size As Int32 = CType(zipEntry.Size, Int32)
+            Dim data(size - 1) As Byte
 
-         s.Read(data, 0, size)
+            s.Read(data, 0, size)
 
-         writer.Write(data)
-         writer.Close()
+            writer.Write(data)
+            writer.Close()
+         End Using
       Catch ex As Exception
          strError = ex.Message
       End Try
@@ -50,37 +51,45 @@ Public Class SwZipFile2
       If SwFile.FileExists(strFileName) = False Then Exit Sub
 
       Try
-         Dim strm As SharpZipLib.Zip.ZipOutputStream
-
-         strm = New SharpZipLib.Zip.ZipOutputStream( _
-                       New FileStream(strZipFilePath, FileMode.OpenOrCreate))
-
-         Dim filinfo As New IO.FileInfo(strFileName)
-
-         ' Check to see if the caller is trying to store the file in the Zip 
-         ' file under a filename which is different from the actual filename of
-         ' the file being stored.  If so, use that filename.  Otherwise, use the
-         ' actual filename of the file being stored.
-         If strEntryName = String.Empty Then
-            strEntryName = filinfo.Name
+         If SwFile.FileExists(strZipFilePath) AndAlso (New IO.FileInfo(strZipFilePath)).Length > 0 Then
+            Using zipFile As New SharpZipLib.Zip.ZipFile(strZipFilePath)
+               zipFile.BeginUpdate()
+               zipFile.Add(strFileName, If(strEntryName = String.Empty, (New IO.FileInfo(strFileName)).Name, strEntryName))
+               zipFile.CommitUpdate()
+            End Using
+            Exit Sub
          End If
 
-         Dim entry As New SharpZipLib.Zip.ZipEntry(strEntryName)
-         entry.DateTime = filinfo.LastWriteTime
-         entry.Size = filinfo.Length
+         Using strm As New SharpZipLib.Zip.ZipOutputStream( _
+                       New FileStream(strZipFilePath, FileMode.OpenOrCreate))
 
-         strm.PutNextEntry(entry)
+            Dim filinfo As New IO.FileInfo(strFileName)
 
-         ' This code block is taken from the Sample folder of the SharpZipLib
-         ' library.
-         Dim aryBuffer(4095) As Byte
-         Using strm1 As FileStream = System.IO.File.OpenRead(strFileName)
-            SharpZipLib.Core.StreamUtils.Copy(strm1, strm, aryBuffer)
+            ' Check to see if the caller is trying to store the file in the Zip 
+            ' file under a filename which is different from the actual filename of
+            ' the file being stored.  If so, use that filename.  Otherwise, use the
+            ' actual filename of the file being stored.
+            If strEntryName = String.Empty Then
+               strEntryName = filinfo.Name
+            End If
+
+            Dim entry As New SharpZipLib.Zip.ZipEntry(strEntryName)
+            entry.DateTime = filinfo.LastWriteTime
+            entry.Size = filinfo.Length
+
+            strm.PutNextEntry(entry)
+
+            ' This code block is taken from the Sample folder of the SharpZipLib
+            ' library.
+            Dim aryBuffer(4095) As Byte
+            Using strm1 As FileStream = System.IO.File.OpenRead(strFileName)
+               SharpZipLib.Core.StreamUtils.Copy(strm1, strm, aryBuffer)
+            End Using
+
+            strm.CloseEntry()
+            strm.IsStreamOwner = True
+            strm.Close()
          End Using
-
-         strm.CloseEntry()
-         strm.IsStreamOwner = True
-         strm.Close()
       Catch ex As Exception
          strError = ex.Message
       End Try
@@ -97,18 +106,19 @@ Public Class SwZipFile2
 
       Try
          If SwFile.FileExists(strZipFilePath) = False Then
-            SharpZipLib.Zip.ZipFile.Create(strZipFilePath)
+            CreateEmptyArchive(strZipFilePath)
          End If
 
-         Dim zipFile As New SharpZipLib.Zip.ZipFile(strZipFilePath)
+         Using zipFile As New SharpZipLib.Zip.ZipFile(strZipFilePath)
 
-         zipFile.BeginUpdate()
+            zipFile.BeginUpdate()
 
-         zipFile.Add(strFileName)
+            zipFile.Add(strFileName)
 
-         zipFile.CommitUpdate()
+            zipFile.CommitUpdate()
 
-         zipFile.Close()
+            zipFile.Close()
+         End Using
       Catch ex As Exception
          strError = ex.Message
       End Try
@@ -123,29 +133,21 @@ Public Class SwZipFile2
 
       Try
          If SwFile.FileExists(strZipFilePath) = False Then
-            SharpZipLib.Zip.ZipFile.Create(strZipFilePath)
+            CreateEmptyArchive(strZipFilePath)
          End If
 
-         Dim zipFile As New SharpZipLib.Zip.ZipFile(strZipFilePath)
+         Using zipFile As New SharpZipLib.Zip.ZipFile(strZipFilePath)
 
-         Dim filinfo As New IO.FileInfo(strFileName)
+            Dim filinfo As New IO.FileInfo(strFileName)
 
-         Dim entry As New SharpZipLib.Zip.ZipEntry(filinfo.Name)
-         entry.DateTime = filinfo.LastWriteTime
-         entry.Size = filinfo.Length
+            Dim entry As New SharpZipLib.Zip.ZipEntry(filinfo.Name)
+            entry.DateTime = filinfo.LastWriteTime
+            entry.Size = filinfo.Length
 
-         Dim s As Stream = zipFile.GetInputStream(entry)
-         Dim OutStream As New FileStream(strFileName, FileMode.Create)
-
-         Dim writer As New BinaryWriter(OutStream)
-
-         Dim size As Int32 = CType(entry.Size, Int32)
-         Dim data(size - 1) As Byte
-
-         OutStream.Read(data, 0, size)
-
-         writer.Write(data)
-         writer.Close()
+            zipFile.BeginUpdate()
+            zipFile.Add(strFileName, entry.Name)
+            zipFile.CommitUpdate()
+         End Using
       Catch ex As Exception
          strError = ex.Message
       End Try
@@ -156,10 +158,17 @@ Public Class SwZipFile2
                       ByRef strError As String)
       strError = String.Empty
       Try
-         SharpZipLib.Zip.ZipFile.Create(strZipFileName)
+         CreateEmptyArchive(strZipFileName)
       Catch ex As Exception
          strError = ex.Message
       End Try
+   End Sub
+
+   Private Shared Sub CreateEmptyArchive(ByVal strZipFileName As String)
+      Using zipNew As SharpZipLib.Zip.ZipFile = SharpZipLib.Zip.ZipFile.Create(strZipFileName)
+         zipNew.BeginUpdate()
+         zipNew.CommitUpdate()
+      End Using
    End Sub
 
    Public Shared Sub ZipFileList( _
@@ -189,33 +198,34 @@ Public Class SwZipFile2
       Next
 
       Try
-         Dim strm As SharpZipLib.Zip.ZipOutputStream =
+         Using strm As SharpZipLib.Zip.ZipOutputStream =
                          New SharpZipLib.Zip.ZipOutputStream(
                                New FileStream(strZipFileName, FileMode.Create))
 
-         For intFileIdx As Int32 = 0 To listFileNames.Count - 1
-            Dim strFileName As String = listFileNames(intFileIdx)
+            For intFileIdx As Int32 = 0 To listFileNames.Count - 1
+               Dim strFileName As String = listFileNames(intFileIdx)
 
-            If SwFile.FileExists(strFileName) = False Then
-               Continue For
-            End If
+               If SwFile.FileExists(strFileName) = False Then
+                  Continue For
+               End If
 
-            Dim filinfo As New IO.FileInfo(strFileName)
+               Dim filinfo As New IO.FileInfo(strFileName)
 
-            Dim entry As New SharpZipLib.Zip.ZipEntry(listFileZipNames(intFileIdx))
-            entry.DateTime = filinfo.LastWriteTime
-            entry.Size = filinfo.Length
+               Dim entry As New SharpZipLib.Zip.ZipEntry(listFileZipNames(intFileIdx))
+               entry.DateTime = filinfo.LastWriteTime
+               entry.Size = filinfo.Length
 
-            strm.PutNextEntry(entry)
+               strm.PutNextEntry(entry)
 
-            Dim aryBuffer(4095) As Byte
-            Using strm1 As FileStream = IO.File.OpenRead(strFileName)
-               SharpZipLib.Core.StreamUtils.Copy(strm1, strm, aryBuffer)
-            End Using
-            strm.CloseEntry()
-         Next
-         strm.IsStreamOwner = True
-         strm.Close()
+               Dim aryBuffer(4095) As Byte
+               Using strm1 As FileStream = IO.File.OpenRead(strFileName)
+                  SharpZipLib.Core.StreamUtils.Copy(strm1, strm, aryBuffer)
+               End Using
+               strm.CloseEntry()
+            Next
+            strm.IsStreamOwner = True
+            strm.Close()
+         End Using
       Catch ex As Exception
          strError = ex.Message
       End Try

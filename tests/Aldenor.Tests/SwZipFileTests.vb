@@ -76,4 +76,18 @@ Public Class SwZipFileTests
   Public Sub ProgressOfAnEmptyFileIsReported()
     Assert.Equal("empty.txt (100%)", New SwZipFile().ProgressMessage(New C1.C1Zip.ZipProgressEventArgs("empty.txt", 0, 0)))
   End Sub
+
+  <Fact>
+  Public Sub InsertingIntoAnExistingZipKeepsItsEntriesAndTheSourceFile()
+    Dim strError As String = String.Empty
+    SwZipFile2.InsertSingleFile(strDir & "kit.zip", strDir & "src/report.tmp", "", strError)
+    SwZipFile2.InsertSingleFile(strDir & "kit.zip", strDir & "src/project.ssp", "", strError)
+    SwZipFile2.InsertSingleFileB(strDir & "kit.zip", strDir & "src/project.ssp", strError)
+    Assert.Equal("", strError)
+    Assert.Equal("project", File.ReadAllText(strDir & "src/project.ssp"))
+    Using zip As ZipArchive = ZipFile.OpenRead(strDir & "kit.zip")
+      Assert.Equal("Tag,Qty" & vbCrLf & "V-101,2", EntryText(zip, "report.tmp"))
+      Assert.Equal("project", EntryText(zip, "project.ssp"))
+    End Using
+  End Sub
 End Class
