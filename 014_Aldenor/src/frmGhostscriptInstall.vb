@@ -88,7 +88,14 @@ Public Class frmGhostscriptInstall
 			' Run setup
 			Me.btnCancel.Enabled = False
 			Try
-				Process.Start(strFilename)
+				Using p As Process = Process.Start(strFilename)
+					If p IsNot Nothing Then
+						p.WaitForExit()
+						If p.ExitCode <> 0 Then
+							strError = "Ghostscript installer exited with code " & p.ExitCode.ToString()
+						End If
+					End If
+				End Using
 			Catch ex As Exception
 				strError = "Unable to run Ghostscript installer: " & ex.Message
 				Exit Try
