@@ -24,6 +24,8 @@ Public Class frmSqlServerUtilities
 
 		mdbCon.ConnectionString = cbxConnectionString.Text
 		strError = String.Empty
+		lbxTables.Items.Clear()
+		lbxViews.Items.Clear()
 		sqlCmd = mdbCon.Open(strError)
 		If sqlCmd IsNot Nothing Then
 			strQuery = SwDataSql.SystemQueries.SqlQuery_GetTableList
@@ -92,7 +94,7 @@ ShowError:
 		For Each dc As DataColumn In tblInfo.QueriedDataTable.Columns
 			intIndex += 1
 
-			dv.RowFilter = "ColumnName = '" + dc.ColumnName + "'"
+			dv.RowFilter = "ColumnName = '" + dc.ColumnName.Replace("'", "''") + "'"
 			Dim strTypeName As String = String.Empty
 			Dim strDescription As String = String.Empty
 			Dim intMaxLength As Integer = 0
@@ -104,14 +106,18 @@ ShowError:
 				strDescription = SwDataRow.GetStringValue(dr, "ColumnDescription", "", "")
 			End If
 
-			strRow = dc.ColumnName + ", "
+			strRow = CsvQuote(dc.ColumnName) + ", "
 			strRow += strTypeName + ", "
 			strRow += dc.DataType.Name + ", "
-			strRow += intMaxLength.ToString + ", " + strDescription
+			strRow += intMaxLength.ToString + "," + CsvQuote(strDescription)
 			strDetail += strRow + vbCrLf
 		Next
 
 		Return strDetail
+	End Function
+
+	Private Shared Function CsvQuote(strValue As String) As String
+		Return """" + strValue.Replace("""", """""") + """"
 	End Function
 
 	Private Sub btnCreateFunctions_Click(sender As Object, e As EventArgs) Handles btnCreateFunctions.Click
@@ -341,8 +347,10 @@ ShowError:
 				Dim refNode As DepGraphNode = nodeList.FindByObjectName(strReferencedObjectName)
 				' Every view and referenced name was added to nodeList above, so both lookups find
 				' a node here. Nodes are keyed by bare object name, without schema.
-				node.NodesItReferences.Add(refNode)
-				refNode.NodesReferencingIt.Add(node)
+				If node IsNot refNode Then
+					node.NodesItReferences.Add(refNode)
+					refNode.NodesReferencingIt.Add(node)
+				End If
 			Next
 
 			' Sorted

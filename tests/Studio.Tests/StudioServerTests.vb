@@ -118,4 +118,24 @@ Public Class StudioServerTests
         Assert.Equal("", sti.Initialize(conn, "VeltaLiaSignatures"))
         Assert.Equal("SignatureID", sti.SysColumnsDataTable.Rows(0)("ColumnName"))
     End Sub
+
+    <Fact>
+    Public Sub Developer_SqlDocumenterWritesAColumnWhoseNameHoldsAnApostrophe()
+        Dim strError As String = String.Empty
+        Dim strTable As String = "Try53Owners" & Now.Ticks
+        Dim conn As New SwDbConnection(SwDbNetProvider.Sql, "") With {.ConnectionString = "Data Source=127.0.0.1;Initial Catalog=aldenortest;Integrated Security=True"}
+        conn.ExecuteNonQuery("CREATE TABLE " & strTable & " ([Owner's Name] varchar(20))", strError)
+        Assert.Equal("", strError)
+        Try
+            Dim sti As New SwDataSql.SqlTableStructureInfo
+            Assert.Equal("", sti.Initialize(conn, strTable))
+            Assert.Contains("""Owner's Name"", varchar", S.OnUi(Function()
+                                                                    Using form As New frmSqlServerUtilities()
+                                                                        Return form.DumpStructureCsv(sti)
+                                                                    End Using
+                                                                End Function))
+        Finally
+            conn.ExecuteNonQuery("DROP TABLE " & strTable, strError)
+        End Try
+    End Sub
 End Class
