@@ -72,13 +72,15 @@ Public Class frmSwApplicationCheckForProgramUpdates
             Return String.Empty
         End If
 
+        Dim strLatestVersion As String = appGlobals.VersionNumber
         For Each strFileSpec As String In astrInstallFiles
-            strVersion = SwFile.FileSpecVersionNumber(strFileSpec, "_v")
-            If SwString.StrVersionNumberBIsLaterThanA(appGlobals.VersionNumber, strVersion) Then
+            Dim strFileVersion As String = SwFile.FileSpecVersionNumber(strFileSpec, "_v")
+            If SwString.StrVersionNumberBIsLaterThanA(strLatestVersion, strFileVersion) Then
+                strLatestVersion = strFileVersion
+                strVersion = strFileVersion
                 Me.MsiFileInfo = New SwFileInfo With {
                     .FileName = strFileSpec
                 }
-                Exit For
             End If
         Next
 
@@ -110,6 +112,7 @@ Public Class frmSwApplicationCheckForProgramUpdates
             If Not strReturn = "" Then GoTo DownloadFailed
         ElseIf Me.DownloadMode = DownloadModeValues.NetworkFolder Then
             strReturn = SwFile.FileCopy(Me.MsiFileInfo.FileName, strDestFileSpec, True)
+            If Not strReturn = "" Then GoTo DownloadFailed
         Else
             Exit Sub
         End If
