@@ -248,6 +248,9 @@ Public Class frmSwDbConnectionSelect
         objProviderInfo = CType(Me.lbxNetProvider.SelectedItem, SwDbNetProviderInfo)
         If objProviderInfo Is Nothing Then
             Me.lblProviderDescription.Text = "Select a Database Provider"
+            SetProviderPanel("")
+            Call UpdateConnectionString()
+            Exit Sub
         Else
             Me.lblProviderDescription.Text = objProviderInfo.Description
         End If
