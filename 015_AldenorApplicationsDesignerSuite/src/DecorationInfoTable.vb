@@ -107,10 +107,10 @@ Public Class DecorationInfoTable
         tableWidth = mvarX2 - mvarX1
         tableHeight = mvarY2 - mvarY1
 
-        ' The divisor counts every split entry, including the empty one before the first "{".
-        ' With X1=0, X2=3, Y1=0, Y2=1 and "{10}A;B;C", there are 2 entries, so rows are 0.5
+        ' The divisor counts only the non-empty split entries, which are the rows drawn.
+        ' With X1=0, X2=3, Y1=0, Y2=1 and "{10}A;B;C", there is 1 row, so it is 1
         ' high and the cells are 1 wide.
-        dblCellHeight = tableHeight / v.GetLength(0)
+        dblCellHeight = tableHeight / s.Split(New Char() {CChar("{")}, StringSplitOptions.RemoveEmptyEntries).GetLength(0)
 
         LbY2 = mvarY2
         LbY1 = LbY2 - dblCellHeight
