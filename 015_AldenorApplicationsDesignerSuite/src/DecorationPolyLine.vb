@@ -12,9 +12,9 @@ Public Class DecorationPolyLine
         ' Points is kept as the raw attribute string and is not parsed here.
         strPoints = Xml.SwXml.GetAttributeString(xmlDecoration, "Points", "")
         If strPoints = String.Empty Then
-            ' An absent or empty Points attribute hits Stop. Stop breaks into an attached
+            ' An absent or empty Points attribute breaks into an attached
             ' debugger.
-            Stop
+            If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
         End If
         isRounded = Xml.SwXml.GetAttributeBoolean(xmlDecoration, "isRounded", False)
     End Sub
