@@ -47,8 +47,8 @@ Public Class DecorationRS232
 #End Region
 
     Public Overrides Sub LoadFromXml(ByVal xmlDecoration As System.Xml.XmlElement)
-        mvarX = SwXml.GetAttributeDouble(xmlDecoration, "Y", 0)
-        mvarY = SwXml.GetAttributeDouble(xmlDecoration, "X", 0)
+        mvarX = SwXml.GetAttributeDouble(xmlDecoration, "X", 0)
+        mvarY = SwXml.GetAttributeDouble(xmlDecoration, "Y", 0)
     End Sub
 
     Public Overrides Sub DrawOnShape(ByVal shpParent As Microsoft.Office.Interop.Visio.Shape, ByVal CTLR As DsUcController)
