@@ -113,7 +113,7 @@ Partial Public Class DecorationWishbone
                     x = X1
 
                 Case Else
-                    System.Diagnostics.Debugger.Break()
+                    Exit Sub
 
             End Select
 
@@ -180,8 +180,8 @@ Partial Public Class DecorationWishbone
                 H = y - Math.Min(Y_TA, Y_TB)
                 If SharedA Then H -= Terminal.TerminalHeight / 6
                 If SharedB Then H -= BaseTerminal.TerminalHeight / 6
-                If SharedA AndAlso y = Y_TA Then y += Terminal.TerminalHeight / 6
-                If SharedB AndAlso y = Y_TB Then y += BaseTerminal.TerminalHeight / 6
+                If SharedA AndAlso y = Y_TA Then y -= Terminal.TerminalHeight / 6
+                If SharedB AndAlso y = Y_TB Then y -= BaseTerminal.TerminalHeight / 6
             End If
         End If
 
