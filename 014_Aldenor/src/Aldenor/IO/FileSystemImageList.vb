@@ -226,7 +226,7 @@ Public Class FileSystemImageList
 
         '----------------------------------------------
         'REQUIRED for Windows.Forms class composition designer support
-        container.Add(Me, CLASS_FILESYSTEMIMAGELIST)
+        container.Add(Me)
         '----------------------------------------------
 
         InitializeComponent()
