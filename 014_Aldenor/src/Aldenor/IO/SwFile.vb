@@ -1657,11 +1657,11 @@ Public Class SwFile
         ' Code found online at http://www.visual-basic-tutorial.com/visual-basic-binary-file-buffer.htm
         '
         Dim buf() As Char
+        Dim fromStream As System.IO.FileStream = Nothing
 
         Try
-            ' FileMode.Open without a FileAccess argument asks for read-write access. strError is
-            ' written only on failure.
-            Dim fromStream As System.IO.FileStream = New System.IO.FileStream(strFileName, System.IO.FileMode.Open)
+            ' The file is opened for read access only. strError is written only on failure.
+            fromStream = New System.IO.FileStream(strFileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
             Dim reader As System.IO.BinaryReader = New System.IO.BinaryReader(fromStream)
 
             Dim intLen As Integer = FileSize(strFileName)
@@ -1675,6 +1675,8 @@ Public Class SwFile
         Catch ex As Exception
             strError = ex.Message
             Return Nothing
+        Finally
+            If fromStream IsNot Nothing Then fromStream.Close()
         End Try
     End Function
 
@@ -1694,9 +1696,10 @@ Public Class SwFile
         ' Save a file as binary
         ' Code found online at http://www.visual-basic-tutorial.com/visual-basic-binary-file-buffer.htm
         '
+        Dim writer As BinaryWriter = Nothing
         Try
             Dim toStream As FileStream = New System.IO.FileStream(strFileName, System.IO.FileMode.Create)
-            Dim writer As BinaryWriter = New System.IO.BinaryWriter(toStream)
+            writer = New System.IO.BinaryWriter(toStream)
             ' Characters are encoded as UTF-8 by default, so any non-ASCII character takes more
             ' than one byte.
             writer.Write(bufContents)
@@ -1706,6 +1709,8 @@ Public Class SwFile
             Return String.Empty
         Catch ex As Exception
             Return ex.Message
+        Finally
+            If writer IsNot Nothing Then writer.Close()
         End Try
     End Function
 
@@ -1714,9 +1719,10 @@ Public Class SwFile
         ' Save a file as binary
         ' Code found online at http://www.visual-basic-tutorial.com/visual-basic-binary-file-buffer.htm
         '
+        Dim writer As BinaryWriter = Nothing
         Try
             Dim toStream As FileStream = New System.IO.FileStream(strFileName, System.IO.FileMode.Create)
-            Dim writer As BinaryWriter = New System.IO.BinaryWriter(toStream)
+            writer = New System.IO.BinaryWriter(toStream)
             ' The bytes are written exactly as given, with no length prefix.
             writer.Write(bufContents)
 
@@ -1725,6 +1731,8 @@ Public Class SwFile
             Return String.Empty
         Catch ex As Exception
             Return ex.Message
+        Finally
+            If writer IsNot Nothing Then writer.Close()
         End Try
     End Function
 
@@ -2151,7 +2159,7 @@ Public Class SwFile
 
         ' Once all 10000 numbered names are taken, a timestamped name is returned without checking
         ' whether it exists.
-        Return strDesiredFileName & " " & Now.ToString("yyyy-MM-dd-HH-mm-ss") & "." & strFileNameExt
+        Return strDesiredFileName & " " & Now.ToString("yyyy-MM-dd-HH-mm-ss") & If(strFileNameExt = "", "", "." & strFileNameExt)
     End Function
 
     Public Shared Function GetUniqueFileNameForSaveFromFullPath(strFullFilePath As String, Optional strNumericSuffixFormat As String = " (0)") As String
