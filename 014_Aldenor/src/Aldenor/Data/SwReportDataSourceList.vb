@@ -140,8 +140,7 @@ Namespace Aldenor.Data
 				If rcDataSource.DataSourceName.ToLower = strName.ToLower Then
 					If (rcDataSource.Flags And SwReportDataSourceFlags.OnlyShowInViewer) = 0 Then
 						If boolEnsureLoaded Then
-							' Set before loading so the load can see the report and section. The
-							' underscored pass below does not set them.
+							' Set before loading so the load can see the report and section.
 							rcDataSource.TempDseReport = dseReport
 							rcDataSource.TempDseSection = dseSection
 							strError = rcDataSource.LoadDataTableOnDemandIfNeeeded
@@ -161,6 +160,8 @@ Namespace Aldenor.Data
 					' not check the OnlyShowInViewer flag.
 					If rcDataSource.DataSourceName.ToLower = "_" & strName.ToLower Then
 						If boolEnsureLoaded Then
+							rcDataSource.TempDseReport = dseReport
+							rcDataSource.TempDseSection = dseSection
 							strError = rcDataSource.LoadDataTableOnDemandIfNeeeded
 							If strError <> String.Empty Then
 								strError = "Unable to load DataSource '" & rcDataSource.DataSourceName & "': " & strError
