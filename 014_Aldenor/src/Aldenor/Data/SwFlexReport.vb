@@ -420,6 +420,7 @@ Public Class SwFlexReport
         Dim strColumn As String = SwExcel.Cell.GetColumnName(address.Col)
         Dim strRange As String
         If intRowsPerRecord = 1 Then
+            If secDetail.OutputRecordCount = 0 Then Return ""
             strRange = strColumn & secDetail.OutputRowStart & ":" & strColumn & (secDetail.OutputRowStart + secDetail.OutputRecordCount - 1)
         ElseIf secDetail.OutputRecordCount <= 30 Then
             strRange = String.Join(",", Enumerable.Range(0, secDetail.OutputRecordCount).Select(Function(r) strColumn & (secDetail.OutputRowStart + r * intRowsPerRecord + intOffset - 1)))
