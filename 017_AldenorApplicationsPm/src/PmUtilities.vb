@@ -375,6 +375,7 @@ Public Class PmUtilities
                         msg.Attachments.Add(New Attachment(strAttachment))
                     Catch ex As Exception
                         strError = "Unable to add E-Mail Attachment '" & strAttachment & "': " & ex.Message
+                        msg.Dispose()
                         GoTo LogError
                     End Try
                 Next strAttachment
@@ -387,13 +388,14 @@ Public Class PmUtilities
             Else
                 ' The default SmtpClient takes its host and credentials from the application's
                 ' mail settings configuration.
-                Dim smtp As New SmtpClient()
-                Try
-                    smtp.Send(msg)
-                Catch ex As Exception
-                    strError = "Unable to send E-Mail: " & ex.Message
-                    Exit Try
-                End Try
+                Using smtp As New SmtpClient()
+                    Try
+                        smtp.Send(msg)
+                    Catch ex As Exception
+                        strError = "Unable to send E-Mail: " & ex.Message
+                        Exit Try
+                    End Try
+                End Using
             End If
         End If
 
@@ -433,6 +435,7 @@ LogError:
                     msg.Attachments.Add(New Attachment(strAttachment))
                 Catch ex As Exception
                     strError = "Unable to add E-Mail Attachment '" & strAttachment & "': " & ex.Message
+                    msg.Dispose()
                     GoTo LogError
                 End Try
             Next strAttachment
@@ -441,13 +444,14 @@ LogError:
         If IsAtHome() Then
             ShowEmailInNotepad(msg)
         Else
-            Dim smtp As New SmtpClient()
-            Try
-                smtp.Send(msg)
-            Catch ex As Exception
-                strError = "Unable to send E-Mail: " & ex.Message
-                Exit Try
-            End Try
+            Using smtp As New SmtpClient()
+                Try
+                    smtp.Send(msg)
+                Catch ex As Exception
+                    strError = "Unable to send E-Mail: " & ex.Message
+                    Exit Try
+                End Try
+            End Using
         End If
 
 
@@ -477,6 +481,7 @@ LogError:
                     msg.Attachments.Add(New Attachment(strAttachment))
                 Catch ex As Exception
                     strError = "Unable to add E-Mail Attachment '" & strAttachment & "': " & ex.Message
+                    msg.Dispose()
                     GoTo LogError
                 End Try
             Next strAttachment
@@ -486,13 +491,14 @@ LogError:
         If IsAtHome() Then
             ShowEmailInNotepad(msg)
         Else
-            Dim smtp As New SmtpClient()
-            Try
-                smtp.Send(msg)
-            Catch ex As Exception
-                strError = "Unable to send E-Mail: " & ex.Message
-                Exit Try
-            End Try
+            Using smtp As New SmtpClient()
+                Try
+                    smtp.Send(msg)
+                Catch ex As Exception
+                    strError = "Unable to send E-Mail: " & ex.Message
+                    Exit Try
+                End Try
+            End Using
         End If
 
 
