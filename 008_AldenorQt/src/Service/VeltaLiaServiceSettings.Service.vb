@@ -93,7 +93,9 @@ Public Class VeltaLiaServiceSmtpServer
         Using msg As Global.System.Net.Mail.MailMessage = SwMail.CreateMailMessage(strFrom, strTo, strCc, strSubject, strBody, boolIsBodyHtml, strAttachmentFiles, strError)
             If msg Is Nothing Then Exit Sub
             Try
-                Call New Global.System.Net.Mail.SmtpClient(Host, Port).Send(msg)
+                Using smtp As New Global.System.Net.Mail.SmtpClient(Host, Port)
+                    smtp.Send(msg)
+                End Using
             Catch ex As Exception
                 strError = ex.Message
             End Try
