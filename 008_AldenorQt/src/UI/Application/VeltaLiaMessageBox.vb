@@ -7,8 +7,7 @@ Namespace UI.Application
 ''' </summary>
 Public Class VeltaLiaMessageBox
     ''' <summary>
-    ''' Errors use the same exclamation icon as warnings. A type outside these three cases shows
-    ''' nothing.
+    ''' A type outside these three cases shows nothing.
     ''' </summary>
     Public Shared Sub Show(ByVal strMessage As String, ByVal intMessageType As SwMessageType)
         Select Case intMessageType
@@ -17,7 +16,7 @@ Public Class VeltaLiaMessageBox
             Case SwMessageType.Warning
                 MessageBox.Show(strMessage, "Aldenor Studio", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Case SwMessageType.Error
-                MessageBox.Show(strMessage, "Aldenor Studio", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                MessageBox.Show(strMessage, "Aldenor Studio", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Select
     End Sub
 
@@ -55,7 +54,7 @@ Public Class VeltaLiaMessageBox
     Public Shared Sub ShowError(ByVal strError As String, ByVal strCaption As String, Optional ByVal boolReserved As Boolean = False, Optional ByVal strReserved As String = "")
         If strError = String.Empty Then Exit Sub
         If strCaption = String.Empty Then strCaption = "Aldenor Studio"
-        MessageBox.Show(strError, strCaption, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+        MessageBox.Show(strError, strCaption, MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
 
     ''' <summary>
