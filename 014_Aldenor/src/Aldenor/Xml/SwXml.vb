@@ -118,7 +118,7 @@ Public Class SwXml
         Dim strValue As String = xmlNode.GetAttribute(strAttrName).ToLower
 
         If boolParseUsingEnUs Then
-            Return SwInteger.Parse(strValue, intDefault, "")
+            Return SwInteger.ParseEnUs(strValue, intDefault, "")
         End If
 
         ' A missing attribute reads as "", which IsNumeric rejects, so the default is returned.
@@ -765,11 +765,12 @@ Public Class SwXml
     End Function
 
     Public Shared Function GetChildNodeTextAsInteger(xml As System.Xml.XmlElement, strTag As String, Optional intDefault As Integer = 0, Optional ByVal boolParseUsingEnUs As Boolean = False) As Integer
+        If boolParseUsingEnUs Then Return SwInteger.ParseEnUs(GetChildNodeText(xml, strTag, ""), intDefault, "")
         Return SwInteger.Parse(GetChildNodeText(xml, strTag, ""), intDefault, "")
     End Function
 
     Public Shared Function GetChildNodeTextAsLong(xml As System.Xml.XmlElement, strTag As String, Optional lngDefault As Long = 0, Optional ByVal boolParseUsingEnUs As Boolean = False) As Double
-        Return SwLong.Parse(GetChildNodeText(xml, strTag, ""), lngDefault, boolParseUsingEnUs, False)
+        Return SwLong.Parse(GetChildNodeText(xml, strTag, ""), lngDefault, "", boolParseUsingEnUs)
     End Function
 
     Public Shared Function GetChildNodeTextAsDouble(xml As System.Xml.XmlElement, strTag As String, Optional dblDefault As Double = 0, Optional ByVal boolParseUsingEnUs As Boolean = False) As Double
