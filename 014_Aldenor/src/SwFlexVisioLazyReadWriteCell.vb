@@ -123,9 +123,9 @@ Public Class SwFlexVisioLazyReadWriteCell
     Public Sub SetFormulaWithCachedValue(strFormula As String, objCachedValue As Object)
         EnsureInitWriteCell()
         WriteCell.Formula = strFormula
-        ' objCachedValue must not be Nothing. Numbers are written through ToString, which follows
-        ' the current culture.
-        WriteCell.Value = objCachedValue.ToString()
+        ' objCachedValue must not be Nothing. Numbers are written in the invariant culture, as the
+        ' document stores them.
+        WriteCell.Value = Convert.ToString(objCachedValue, System.Globalization.CultureInfo.InvariantCulture)
     End Sub
 #End Region
 #Region "Пересчет"
