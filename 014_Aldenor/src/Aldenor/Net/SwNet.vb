@@ -208,18 +208,21 @@ Public Class SwHttpDownloadServer
         End If
         strFileNamePrefix = strFileNamePrefix.ToLower
 
+        Dim objLatestFileInfo As SwFileInfo = Nothing
+        strNewVersionNumber = strOldVersionNumber
         For Each objFileInfo As SwFileInfo In Me.ServerFileList
             If objFileInfo.FileName.ToLower.StartsWith(strFileNamePrefix) AndAlso
                 FileSpecFileExt(objFileInfo.FileName).ToLower = strFileNameExt.ToLower Then
-                strNewVersionNumber = FileSpecVersionNumber(objFileInfo.FileName, "_v")
-                If StrVersionNumberBIsLaterThanA(strOldVersionNumber, strNewVersionNumber) Then
-                    Return objFileInfo
+                Dim strFileVersion As String = FileSpecVersionNumber(objFileInfo.FileName, "_v")
+                If StrVersionNumberBIsLaterThanA(strNewVersionNumber, strFileVersion) Then
+                    objLatestFileInfo = objFileInfo
+                    strNewVersionNumber = strFileVersion
                 End If
             End If
         Next
 
-        strNewVersionNumber = String.Empty
-        Return Nothing
+        If objLatestFileInfo Is Nothing Then strNewVersionNumber = String.Empty
+        Return objLatestFileInfo
     End Function
 
     ''' <summary>
