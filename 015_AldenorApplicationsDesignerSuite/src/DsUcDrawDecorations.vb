@@ -1370,10 +1370,9 @@ Public Class DsUcDrawDecorations
         Dim rows() As String = .Split("{")
         Dim RowWidth As Double = mvarX2 - mvarX1
         Dim RowHeight As Double = mvarY2 - mvarY1
-        ' Row height is divided by the number of split parts, empty ones included.
-        ' "{8,bold}A;B{6}C" splits into three parts (the first one empty), so each of its two
-        ' drawn rows is a third of the box height.
-        Dim RowWidthHeight As Double = RowHeight / rows.GetLength(0)
+        ' Row height is divided by the number of non-empty parts, the rows drawn.
+        ' "{8,bold}A;B{6}C" has two rows, so each is half of the box height.
+        Dim RowWidthHeight As Double = RowHeight / .Split(New Char() {"{"c}, StringSplitOptions.RemoveEmptyEntries).GetLength(0)
         Dim Y As Double = mvarY2
         Dim Y2 As Double = Y - RowWidthHeight
         For i As Int32 = 0 To rows.GetUpperBound(0)
@@ -1381,7 +1380,7 @@ Public Class DsUcDrawDecorations
           Dim ColumnStyles() As String
           Dim Columns() As String
           Dim columnWidth As Double
-          ' Skipped parts do not move Y, so their share stays blank at the bottom of the box.
+          ' Skipped parts do not move Y.
           If String.IsNullOrEmpty(rows(i)) Then Continue For
           GroupSections = rows(i).Split("}")
           ColumnStyles = GroupSections(0).Split(",")
