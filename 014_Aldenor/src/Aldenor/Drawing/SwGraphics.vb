@@ -229,8 +229,8 @@ Namespace Aldenor.Drawing
       g.DrawLine(pen2, intX1 + 1, intY1 + 1, intX2 - 1, intY1 + 1)
       ' Draw the left light gray edge.
       g.DrawLine(pen2, intX1 + 1, intY1 + 1, intX1 + 1, intY2 - 1)
-      ' Draw the top white gray edge.
       pen2.Dispose()
+      ' Draw the top white gray edge.
       pen2 = System.Drawing.Pens.White
       g.DrawLine(pen2, intX1 + 2, intY1 + 2, intX2 - 1, intY1 + 2)
       g.DrawLine(pen2, intX1 + 3, intY1 + 3, intX2 - 2, intY1 + 3)

@@ -1,7 +1,6 @@
 Imports System
 Imports System.IO
 Imports System.Net
-Imports System.Globalization
 
 Imports Aldenor.IO
 Imports Aldenor.Types
@@ -363,7 +362,7 @@ Public Class SwFtp
         ' A DOS-style line starts with an 8-character date. Anything else is treated as UNIX ls
         ' output. The date is checked with the invariant culture.
         Dim dtSample As DateTime
-        If Not DateTime.TryParse(Mid(strSampleLine, 1, 8), CultureInfo.InvariantCulture, DateTimeStyles.None, dtSample) Then Return "UNIX"
+        If Not DateTime.TryParse(Mid(strSampleLine, 1, 8), System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, dtSample) Then Return "UNIX"
 
         Return "DOS"
     End Function
