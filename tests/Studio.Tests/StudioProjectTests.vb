@@ -43,7 +43,20 @@ Public Class StudioProjectTests
     ''' boxes) of the windows seen.
     ''' </summary>
     Private Function Try_(act As Action, Optional answer As Func(Of Form, Boolean) = Nothing) As List(Of String)
+        ' A tree selection loads the property tabs on a timer tick with the project busy. A step that a
+        ' DoEvents of that load runs would find a close refused, so the step waits for the load (10 s at most).
+        Dim listSeen As List(Of String) = Nothing
+        For intWait As Integer = 1 To 100
+            listSeen = TryNow(act, answer, intWait < 100)
+            If listSeen IsNot Nothing Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Return listSeen
+    End Function
+
+    Private Function TryNow(act As Action, answer As Func(Of Form, Boolean), boolWaitWhileBusy As Boolean) As List(Of String)
         Return S.OnUi(Function()
+                          If boolWaitWhileBusy AndAlso VeltaLiaGlobals.Current.CurrentProject IsNot Nothing AndAlso VeltaLiaGlobals.Current.CurrentProject.ProjectIsBusy Then Return Nothing
                           Dim listBefore As List(Of Form) = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).ToList()
                           Dim listSeen As New List(Of String)
                           Dim listAnswered As New List(Of Form)
