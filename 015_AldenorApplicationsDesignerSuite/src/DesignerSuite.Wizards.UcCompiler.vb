@@ -231,13 +231,13 @@ Exit_Sub:
             Dim visPage As Microsoft.Office.Interop.Visio.Page = visDoc.Pages.Add
 
             Dim CTLR As DsUcController = DsUcControllerDictionary.GetController(strShapeClass, strError)
-            If CTLR Is Nothing Then GoTo Exit_Sub
+            If CTLR Is Nothing Then GoTo Close_Visio
             Dim strStencilName As String = CTLR.StencilFileName
             ' A class without a stencil name stops the run. Masters already saved for earlier
             ' classes stay in their stencils.
             If strStencilName = String.Empty Then
                 strError = "StencilFileName is not specified (or implied) for ShapeClass '" & strShapeClass & "'"
-                GoTo Exit_Sub
+                GoTo Close_Visio
             End If
 
             Dim strStencilNameNoExt As String = SwFile.FileSpecWithoutExt(strStencilName)
@@ -248,12 +248,14 @@ Exit_Sub:
             Else
                 strError = CreateStencilMaster(visPage, strShapeClass, strStencilPath, strStencilNameNoExt, listStencilsCleared)
             End If
-            If strError <> String.Empty Then GoTo Exit_Sub
+            If strError <> String.Empty Then GoTo Close_Visio
 
+Close_Visio:
             ' Marking the scratch drawing as saved lets Close discard it without a save prompt.
             visDoc.Saved = True
             visDoc.Close()
             VisApp.Quit()
+            If strError <> String.Empty Then GoTo Exit_Sub
 
         Next
 
