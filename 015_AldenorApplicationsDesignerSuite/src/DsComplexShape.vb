@@ -1,5 +1,6 @@
 Imports System
 Imports System.Drawing
+Imports System.Globalization
 Imports Visio = Microsoft.Office.Interop.Visio
 Imports Aldenor.Office
 
@@ -88,8 +89,8 @@ Public Class DsComplexShape
         ''' </summary>
         Public Sub New(ByVal dblWidth As Double, ByVal dblHeight As Double, ByVal dblPinX As Double, ByVal dblPinY As Double)
             Me.New(dblWidth, dblHeight)
-            PinXFormula = dblPinX.ToString()
-            PinYFormula = dblPinY.ToString()
+            PinXFormula = dblPinX.ToString(CultureInfo.InvariantCulture)
+            PinYFormula = dblPinY.ToString(CultureInfo.InvariantCulture)
         End Sub
         Public Name As String
         Public Width As Double = 1.725
