@@ -328,9 +328,9 @@ Public Class PartsDbPartGeneratedBase
         If strError <> "" Then Return strError
 
         'Get new pk
-        strCmd = "SELECT Max(PartUID) AS MaxID FROM " & strTableName
-        ' The new key is read back as the largest PartUID in the table. For example, with keys
-        ' 1 to 41 present, the inserted row gives 42.
+        strCmd = "SELECT @@IDENTITY"
+        ' The new key is read back as the identity value last assigned on this connection,
+        ' so rows inserted by other connections do not affect it.
         Dim intPk As Integer = CType(swCmd.ExecuteScalar(strCmd, strError), Integer)
         ' Only a positive result is stored, and zero leaves PartUID as it was. Any error text
         ' from the key query becomes the return value.
