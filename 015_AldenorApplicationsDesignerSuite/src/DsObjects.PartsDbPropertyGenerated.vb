@@ -469,8 +469,8 @@ Public Class PartsDbPropertyTableGeneratedBase
 
     Overridable Function GetCollection(ByVal boolForceReload As Boolean) As PartsDbPropertyCollection
 
-        'If already loaded then use mcollItems loaded by LoadFromDatabase(...)
-        If Not mcollItems Is Nothing Then Return mcollItems
+        'If already loaded and no reload is forced then use mcollItems loaded by LoadFromDatabase(...)
+        If Not boolForceReload AndAlso Not mcollItems Is Nothing Then Return mcollItems
 
         'Load from the datatable specified by LoadFromDatabase
         GetCollection = New PartsDbPropertyCollection()
@@ -483,8 +483,8 @@ Public Class PartsDbPropertyTableGeneratedBase
             GetCollection.Add(obj, obj.PrimaryKeyValue.ToString)
         Next dr
 
-        ' Later calls return this same instance until LookupTable changes or
-        ' InvalidateCollection runs.
+        ' Later calls return this same instance until LookupTable changes,
+        ' InvalidateCollection runs or a reload is forced.
         mcollItems = GetCollection
 
     End Function
