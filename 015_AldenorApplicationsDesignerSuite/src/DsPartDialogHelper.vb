@@ -123,7 +123,7 @@ Public Class DsPartDialogHelper
 		Dim txtNew As New TextBox
 		txtNew.Location = New Point(80, LayoutY)
 		txtNew.Name = strControlName
-		txtNew.Size = New Size(42, intTextboxWidth)
+		txtNew.Size = New Size(intTextboxWidth, 42)
 		' The label and the textbox take two consecutive tab indexes, so tabbing goes from the
 		' label to its box.
 		txtNew.TabIndex = LayoutTabIndex + 1
