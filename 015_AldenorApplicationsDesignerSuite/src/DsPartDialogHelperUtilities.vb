@@ -88,6 +88,9 @@ Public Class DsPartDialogHelperUtilities
 		strSqlCmd = strSqlCmd & " ORDER BY strSoftware"
 		Dim strSaveText As String = cbxSoftwareTag.Text
 		Dim strError As String = PopulateComboBox(cbxSoftwareTag, dsGlobals.Application.UserDatabasePath, strSqlCmd, "strSoftware")
+		If strError <> String.Empty Then
+			MessageBox.Show(strError)
+		End If
         '   Restore original text
         If strSaveText <> String.Empty Then
 			Windows.Forms.SwComboBox.SetText(cbxSoftwareTag, strSaveText)
