@@ -17,6 +17,7 @@ Public Class DsUcAutoOvShapeForm
   Private Shape As DsShape
   Private DsGlobals As DsGlobals
   Private Devices As New DsVsdDeviceCollection
+  Private LoadError As String = String.Empty
 
 #End Region
 
@@ -32,6 +33,7 @@ Public Function Initialize(ByVal shp As Microsoft.Office.Interop.Visio.Shape, By
   ' Setting SelectedIndex to 0 inside PopulateLists fills the device list before the saved values
   ' are restored.
   PopulateLists()
+  strError = LoadError
 
   cbxPartNumber.Text = Shape.GetCellStringValue("User.PartNumberDisplay")
   ' The tag is restored after the part number because a part-number selection rebuilds the device
@@ -53,6 +55,7 @@ End Function
 
     Dim dt As DataTable = DsGlobals.GetPartsDbConnection.ExecuteDataTable(strSQL, strError)
     If dt Is Nothing Then
+      LoadError = strError
       Exit Sub
     End If
 
@@ -183,6 +186,7 @@ NXT: 'Next device
     If strPartNumber = ALL_PARTS OrElse strPartNumber = "" Then
 
       Dim strBomTag As String = cbxBomTag.Text.Trim.ToLower
+      strPartNumber = String.Empty
 
       For Each dev As DsVsdDevice In Devices
         If dev.Device.ToLower = strBomTag Then
