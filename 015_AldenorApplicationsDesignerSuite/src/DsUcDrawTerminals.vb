@@ -1038,7 +1038,7 @@ Public Class DsUcDrawTerminals
             If TerminalSet.TMNL.TerminalType = DsUcTerminalType.PressureHigh Then
                 ' PinY moves half a terminal width past the closest terminal's outside edge,
                 ' and the vertical length shrinks by the same half width to match.
-                Dim PressureHighPinY As Double = (CIy + Controller.TerminalWidth / 2) * TerminalSet.TMNL.GetSideMultiplier()
+                Dim PressureHighPinY As Double = CIy + (Controller.TerminalWidth / 2) * TerminalSet.TMNL.GetSideMultiplier()
                 SwVisioShape.SetCellFormula(WireShape, "PinY", PressureHighPinY.ToString)
                 Dim WireLen As Double = SwVisioShape.GetCellDoubleValue(WireShape, "User.WireVertLength")
                 SwVisioShape.SetCellFormula(WireShape, "User.WireVertLength", (WireLen - Controller.TerminalWidth / 2).ToString)
