@@ -16,6 +16,7 @@ Public Class DsUcDrawingGroupShape
                    ByVal Width As Double)
         mvarPage = Page
         mvarParentShape = Parent
+        mvarObsShape = Parent
         mvarHeight = Height
         mvarWidth = Width
     End Sub
