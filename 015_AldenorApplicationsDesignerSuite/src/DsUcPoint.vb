@@ -267,11 +267,10 @@ Public Class DsUcPoint
         Dim strNameSpace As String = SwString.StrLeftBeforeLastString(GetType(DsUcPoint).FullName, ".", String.Empty)
         ptrPoint = CType(System.Reflection.Assembly.GetCallingAssembly.
                 CreateInstance(strNameSpace & ".DsUcPoint" & intPointClass.ToString, True), DsUcPoint)
-        ' When no class matches, the fallback DsUcPoint has no Controller set, so anything that
-        ' reads Controller on it fails.
+        ' When no class matches, a plain DsUcPoint with the same Controller is returned.
         If ptrPoint Is Nothing Then
             Stop
-            Return New DsUcPoint()
+            Return New DsUcPoint() With {.Controller = cont}
         Else
             ptrPoint.Controller = cont
             Return ptrPoint
