@@ -20,7 +20,7 @@ Public Class DsUcPointCommFromToLeftRight
     End Property
     Public Overrides Function FlipY() As Boolean
         'We can determine whether the point should be flipped based on the relative positions of the first terminal and the shield terminal.
-        If ShieldTerminalID = String.Empty Then Return True
+        If ShieldTerminalID = String.Empty OrElse Me.ShieldTerminal Is Nothing Then Return True
         ' Flipped when the shield terminal's TerminalTop exceeds terminal A's.
         Return Me.ShieldTerminal.TerminalTop > Me.TerminalA.TerminalTop
     End Function
