@@ -48,6 +48,7 @@ Partial Public Class DsUcPointManyTerminalLeftRight : Inherits DsUcPointTwoTermi
         Array.Sort(adblTerminalTops, astrTerminals)
         ' Sort descending instead of ascending
         Array.Reverse(astrTerminals)
+        TerminalIDs.Clear()
         TerminalIDs.AddRange(astrTerminals)
 
         Dim strShowFormulas() As String = GetAttributeString(xmlPoint, "ShowFormulas", "").Split(";")
@@ -55,6 +56,7 @@ Partial Public Class DsUcPointManyTerminalLeftRight : Inherits DsUcPointTwoTermi
         ReDim Preserve strShowFormulas(astrTerminals.Length - 1)
         Array.Sort(adblTerminalTopsOriginal, strShowFormulas)
         Array.Reverse(strShowFormulas)
+        ShowFormulas.Clear()
         ShowFormulas.AddRange(strShowFormulas)
 
         For i As Integer = 0 To ShowFormulas.Count - 1
