@@ -60,7 +60,7 @@ Public Class DsUcPointManyTerminalUpDown
         ' Terminal IDs come as one semicolon-separated attribute.
         Dim strTerminals As String = Aldenor.Xml.SwXml.GetAttributeString(xmlPoint, "Terminals", "")
 
-        If strTerminals = String.Empty Then Stop
+        If strTerminals = String.Empty Then Throw New System.Xml.XmlException("The point element has no Terminals attribute.")
 
         ' Every entry must name an existing terminal. An empty entry, such as one left by a
         ' trailing semicolon, gives Nothing from Terminal.
