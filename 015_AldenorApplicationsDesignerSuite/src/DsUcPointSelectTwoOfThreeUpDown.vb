@@ -93,11 +93,11 @@ Public Class DsUcPointSelectTwoOfThreeUpDown
     Dim AddOnB As DsUcPointTerminalAddOn = SwXml.GetAttributeEnum(Of DsUcPointTerminalAddOn)(xml, "AddOnB", DsUcPointTerminalAddOn.None)
 
     If AddOnA <> DsUcPointTerminalAddOn.None AndAlso AddOnA <> DsUcPointTerminalAddOn.Text Then
-      If TerminalA Is LeftTerminal(TerminalA, TerminalC, LineBend) Then TextPositionA = DsUcPointTextPosition.Bottom Else TextPositionB = DsUcPointTextPosition.Top
+      If TerminalA Is LeftTerminal(TerminalA, TerminalC, LineBend) Then TextPositionA = DsUcPointTextPosition.Bottom Else TextPositionA = DsUcPointTextPosition.Top
     End If
 
     If AddOnB <> DsUcPointTerminalAddOn.None AndAlso AddOnB <> DsUcPointTerminalAddOn.Text Then
-      If TerminalB Is LeftTerminal(TerminalB, TerminalC, LineBend) Then TextPositionA = DsUcPointTextPosition.Bottom Else TextPositionB = DsUcPointTextPosition.Top
+      If TerminalB Is LeftTerminal(TerminalB, TerminalC, LineBend) Then TextPositionB = DsUcPointTextPosition.Bottom Else TextPositionB = DsUcPointTextPosition.Top
     End If
 
     ' Both add-ons sit at the bent-wire edge. An add-on is shifted by one terminal height when
