@@ -305,6 +305,7 @@ Public Class DsUcTabPageComboBox : Inherits DsUcTabPageControl
                 Dim w As Integer = CInt(g.MeasureString(s, cbx.Font).Width) + 20
                 If cbx.Width < w Then cbx.Width = w
             Next
+            g.Dispose()
         End If
         ' An explicit Width overrides the measured width.
         If Me.Width > 0 Then
