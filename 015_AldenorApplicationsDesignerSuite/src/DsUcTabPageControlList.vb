@@ -162,6 +162,7 @@ Public Class DsUcTabPageControlList
 			' the selection is unchanged. Index 2 goes to -1 and back to 2; index -1 goes to 0
 			' and back to -1.
 			Dim tempIndex As Integer = SwInteger.IIf(index >= 0, -1, 0)
+			If tempIndex >= ei.Combobox.Items.Count Then Continue For
 			ei.Combobox.SelectedIndex = tempIndex
 			ei.Combobox.SelectedIndex = index
 		Next
