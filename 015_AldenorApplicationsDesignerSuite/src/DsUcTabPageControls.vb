@@ -104,10 +104,10 @@ Public Class DsUcTabPageNumericUpDown
 
     Public Overrides Sub LoadFromXml(ByVal xmlControl As XmlElement)
         MyBase.LoadFromXml(xmlControl)
-        ' A missing attribute gives 0 here, not the property initializers above, so an element
-        ' without Maximum gets a maximum of 0.
+        ' A missing attribute gives the same value as the property initializers above, so an
+        ' element without Maximum gets a maximum of 100.
         Me.Minimum = SwXml.GetAttributeDouble(xmlControl, "Minimum", 0)
-        Me.Maximum = SwXml.GetAttributeDouble(xmlControl, "Maximum", 0)
+        Me.Maximum = SwXml.GetAttributeDouble(xmlControl, "Maximum", 100)
         Me.DefaultValue = SwXml.GetAttributeDouble(xmlControl, "DefaultValue", 0)
     End Sub
 
@@ -262,9 +262,11 @@ Public Class DsUcTabPageRadioButtons
         'If this is for the EK, we want the radio buttons to be random. Otherwise, they will all be checked for easier troubleshooting.
         If boolSetToDiagnosticValue Then
             Dim rnd As New Random(CInt(Microsoft.VisualBasic.Now.Ticks Mod 2147483647))
-            ' Next excludes Count - 1, so the index runs from 0 to Count - 2 and the last item
-            ' is never picked. Items.Count must be at least 1.
-            radiobutton.SelectedIndex = rnd.Next(0, radiobutton.Items.Count - 1)
+            ' Next excludes its upper bound, so the index runs from 0 to Count - 1. An empty
+            ' list is left unselected.
+            If radiobutton.Items.Count > 0 Then
+                radiobutton.SelectedIndex = rnd.Next(0, radiobutton.Items.Count)
+            End If
         End If
         ' The displayed text of the chosen item is stored, not its index.
         Aldenor.Office.SwVisioShape.SetCellStringValue(shp, "User." & ctrl.Name, ctrl.Text)
