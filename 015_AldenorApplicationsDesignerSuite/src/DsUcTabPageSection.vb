@@ -332,12 +332,15 @@ Public Class DsUcTabPageXpModuleManager
   End Sub
 
   Private Sub OnComboBoxSelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
-    ' All three slots are reread, because a refresh may have cleared the boxes after the one that
-    ' changed.
+    ' All three slots are reread before and after the refresh, because the refresh may clear the
+    ' boxes after the one that changed.
     For i As Integer = 1 To 3
       CurrentValues(i) = GetSelectedItemAsString(ComboBox(i))
     Next
     RefreshComboBoxes()
+    For i As Integer = 1 To 3
+      CurrentValues(i) = GetSelectedItemAsString(ComboBox(i))
+    Next
   End Sub
 
   Private Function IsXpModuleShape(ByVal shp As DsShape) As Boolean
