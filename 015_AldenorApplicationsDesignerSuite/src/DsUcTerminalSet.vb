@@ -224,11 +224,13 @@ Public Class DsUcTerminalSet : Implements IComparable(Of DsUcTerminalSet)
     For terminalListIdx As Integer = 1 To mvarTerminalList.Count - 1
       Dim terminalCoordinate As Double = mvarTerminalList(terminalListIdx).GetTerminalCoordinate(coordinateSection)
       If terminalCoordinate > terminalCoordinate1 Then
-        lowCoordinate = terminalCoordinate1
-        lowTerminal = highTerminal
+        If lowTerminal Is Nothing Then
+          lowCoordinate = terminalCoordinate1
+          lowTerminal = highTerminal
+        End If
         terminalCoordinate1 = terminalCoordinate
         highTerminal = mvarTerminalList(terminalListIdx)
-      ElseIf terminalCoordinate < terminalCoordinate1 Then
+      ElseIf terminalCoordinate < terminalCoordinate1 AndAlso (lowTerminal Is Nothing OrElse terminalCoordinate < lowCoordinate) Then
         lowCoordinate = terminalCoordinate
         lowTerminal = mvarTerminalList(terminalListIdx)
       End If
