@@ -19,14 +19,15 @@ Public Class DsUcTerminalSetList
             Dim NewSide As DsUcTerminalSide = Common.TerminalSide
             If Side = DsUcTerminalSide.Unknown Then Side = NewSide
             Dim intIndexTerminalSet As Integer = IndexOf([set])
-            Dim intLastIndexTerminalSet As Integer = Count - 1
+            Dim intLastIndexTerminalSet As Integer = FindLastIndex(Function(s As DsUcTerminalSet) s.Common.TerminalSide <> DsUcTerminalSide.Left AndAlso s.Common.TerminalSide <> DsUcTerminalSide.Right)
             If Side <> NewSide Or intIndexTerminalSet = intLastIndexTerminalSet Then
                 If intHalfwayStart > 1 Then
-                    ' Marks from the midpoint of the run through the current index, inclusive. For
+                    ' Marks from the midpoint of the run through the run's last index, inclusive. For
                     ' example, last index 0 and current index 5 give round(2.5) = 3, so indices 3
-                    ' to 5 are flagged.
+                    ' to 5 are flagged (3 to 4 when index 5 begins a new side).
                     Dim intStartHalfwayIndex As Integer = CInt(Math.Round((intIndexTerminalSet - intLastIndex) / 2, MidpointRounding.AwayFromZero) + intLastIndex)
-                    For intCurrentHalfwayIndex As Integer = intStartHalfwayIndex To intIndexTerminalSet
+                    Dim intEndHalfwayIndex As Integer = If(Side <> NewSide, intIndexTerminalSet - 1, intIndexTerminalSet)
+                    For intCurrentHalfwayIndex As Integer = intStartHalfwayIndex To intEndHalfwayIndex
                         ' Flags are only ever set here and never cleared, so repeated calls keep
                         ' earlier marks.
                         Me(intCurrentHalfwayIndex).Common.IsHalfWay = True
