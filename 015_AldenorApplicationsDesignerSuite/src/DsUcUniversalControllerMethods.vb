@@ -47,8 +47,8 @@ Public Class DsUcUniversalControllerMethods
         Dim strShapeID As String
 
         For i As Integer = 0 To PartsList.Count - 1
-            If Not WatchIt Is Nothing Then WatchIt.StartTimer(strShapeName)
             strShapeName = PartsList(i).ToString
+            If Not WatchIt Is Nothing Then WatchIt.StartTimer(strShapeName)
             Dim strError As String = ""
             ' Must run before UpdatePageLayoutCoordinates, which sizes the shape from CTLR.
             GetController(strShapeName, strError)
