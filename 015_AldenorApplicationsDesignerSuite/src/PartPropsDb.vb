@@ -131,8 +131,10 @@ Cleanup:
         If intRecord <= 0 Then GoTo Cleanup
 
         ' SELECT ... INTO creates its target table, so the old copy has to be removed first.
+        ' A drop error, such as a table already missing, is cleared. A table that is still
+        ' present makes the copy below fail and report it.
         cmd.ExecuteNonQuery("DROP TABLE tblParts", strError)
-        If strError <> "" Then GoTo Cleanup
+        strError = String.Empty
         strSql = "SELECT MfgPartNumber AS strPart, ItemCode AS strItemCode, PartType AS strPartType INTO tblParts IN '" & _
                     Me.mvarPartPropsDbConnection.FileName & "' FROM PartProps_PartItemCodes"
         ' This runs on the parts database connection. The IN clause writes the new table into
@@ -141,7 +143,7 @@ Cleanup:
         If strError <> "" Then GoTo Cleanup
 
         cmd.ExecuteNonQuery("DROP TABLE tblPartPointList", strError)
-        If strError <> "" Then GoTo Cleanup
+        strError = String.Empty
         strSql = "SELECT ItemCode AS strItemCode, PointName AS strPointName, PointNameCell AS strPointNameCell, " & _
                  "SoftwareNameCell AS strSoftwareNameCell, DefaultWirePartNumber AS strDefaultWireType " & _
                  "INTO tblPartPointList IN '" & Me.mvarPartPropsDbConnection.FileName & "' FROM PartProps_ItemCodePoints"
@@ -149,21 +151,21 @@ Cleanup:
         If strError <> "" Then GoTo Cleanup
 
         cmd.ExecuteNonQuery("DROP TABLE tblPartPointTypes", strError)
-        If strError <> "" Then GoTo Cleanup
+        strError = String.Empty
         strSql = "SELECT ItemCode AS strItemCode, PointName AS strPointName, PointType AS intType " & _
                  "INTO tblPartPointTypes IN '" & Me.mvarPartPropsDbConnection.FileName & "' FROM PartProps_ItemCodePointTypes"
         intRecord = pdb.ExecuteNonQuery(strSql, strError)
         If strError <> "" Then GoTo Cleanup
 
         cmd.ExecuteNonQuery("DROP TABLE tblPartsWires", strError)
-        If strError <> "" Then GoTo Cleanup
+        strError = String.Empty
         strSql = "SELECT MfgPartNumber AS strPartNumber, WireColor AS strWireColor, WireType AS strWireType " & _
                  "INTO tblPartsWires IN '" & Me.mvarPartPropsDbConnection.FileName & "' FROM PartProps_WireParts"
         intRecord = pdb.ExecuteNonQuery(strSql, strError)
         If strError <> "" Then GoTo Cleanup
 
         cmd.ExecuteNonQuery("DROP TABLE tblWireTagTypes", strError)
-        If strError <> "" Then GoTo Cleanup
+        strError = String.Empty
         strSql = "SELECT WireType AS strWireType, WireTypeDescription AS strWireTypeDesc " & _
                  "INTO tblWireTagTypes IN '" & Me.mvarPartPropsDbConnection.FileName & "' FROM PartProps_WireTypes"
         intRecord = pdb.ExecuteNonQuery(strSql, strError)
