@@ -587,7 +587,7 @@ Cleanup:
                 "WHERE MfgPartNumber = " & Types.SwString.StrSql(strMfgPartNumber) & _
                 " AND Companies_Mfg.IsMfg = True AND Companies_Vendor.IsVendor = True" & _
                 " ORDER BY " & _
-                Types.SwString.IIf(strDatabaseName <> "", "DatabaseName = " & Types.SwString.StrSql(strDatabaseName) & ", ", "") & _
+                Types.SwString.IIf(strDatabaseName <> "", "qryParts.DatabaseName = " & Types.SwString.StrSql(strDatabaseName) & ", ", "") & _
                 Types.SwString.IIf(strMfgId <> "", "qryParts.MfgId = " & Types.SwString.StrSql(strMfgId) & ", ", "") & _
                 "DatabaseSearchPriority DESC"
     End Function

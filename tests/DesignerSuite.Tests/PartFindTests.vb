@@ -16,4 +16,13 @@ Public Class PartFindTests
       Assert.Contains("GROUP BY [Parts].MfgID", frm.GetManufacturerListboxQuery())
     End Using
   End Sub
+
+  <Fact>
+  Public Sub PartPropertiesLoadThePartOfTheShapesPartsDatabase()
+    ' The part properties dialogs load a shape's part by its number, maker and parts database.
+    Dim ds As DsStart = DsStart.Open("loadpart")
+    Dim part As PartsDbPart = ds.Globals.Application.PartsDb.LoadPart("TS-100", "ACME", "Standard")
+    Assert.NotNull(part)
+    Assert.Equal("Duct temp sensor", part.DescriptionShort)
+  End Sub
 End Class
