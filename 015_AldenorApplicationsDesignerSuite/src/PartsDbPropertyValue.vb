@@ -364,9 +364,9 @@ Public Class PartsDbPropertyValueTableGeneratedBase
     End Function
 
     Public Overridable Overloads Function GetCollection(ByVal boolForceReload As Boolean) As PartsDbPropertyValueCollection
-        ' The built collection is returned as is until InvalidateCollection runs or LookupTable is
-        ' set.
-        If Not mcollItems Is Nothing Then
+        ' The built collection is returned as is until InvalidateCollection runs, LookupTable is
+        ' set, or boolForceReload is True.
+        If Not boolForceReload AndAlso Not mcollItems Is Nothing Then
             Return mcollItems
         End If
 
