@@ -145,6 +145,7 @@ Public Class ProjectDb
 		' This does nothing if the parts database was never opened through PartsDbCommand.
 		If IsNothing(mvarPartsDbCommand) Then Exit Sub
 		mvarPartsDbCommand.CloseConnection()
+		mvarPartsDbCommand = Nothing
 	End Sub
 
 	'------------------------------------------------------------------------
@@ -416,6 +417,12 @@ Cleanup:
 		Dim strSQL As String
 		Dim strError As String = String.Empty
 
+        ' Existing schedule rows get a fixed past scan timestamp, so any schedule written after it
+        ' fails the 5-second test and is rescanned.
+        strSQL = "UPDATE VsdFiles SET TSPagesLastScanned = #01/01/2005# WHERE FileName LIKE '%.xls'"
+        swCmdProjectDb.ExecuteNonQuery(strSQL, strError)
+        If strError <> String.Empty Then GoTo Cleanup
+
 		strSQL = "ALTER TABLE VsdParts ADD ValvePipingDetail VARCHAR(20)"
 		swCmdProjectDb.ExecuteNonQuery(strSQL, strError)
 		If strError <> String.Empty Then GoTo Cleanup
@@ -423,12 +430,6 @@ Cleanup:
 		strSQL = "UPDATE Constants SET DatabaseVersion = 3.02"
 		swCmdProjectDb.ExecuteNonQuery(strSQL, strError)
 		If strError <> String.Empty Then GoTo Cleanup
-
-        ' Existing schedule rows get a fixed past scan timestamp, so any schedule written after it
-        ' fails the 5-second test and is rescanned.
-        strSQL = "UPDATE VsdFiles SET TSPagesLastScanned = #01/01/2005# WHERE FileName LIKE '%.xls'"
-        swCmdProjectDb.ExecuteNonQuery(strSQL, strError)
-        If strError <> String.Empty Then GoTo Cleanup
 
 Cleanup:
 		If strError <> String.Empty Then strError = "Unable to Upgrade Project Database from Version 3.01 to 3.02: " & strError
@@ -1052,13 +1053,13 @@ Cleanup:
             If xlBook Is Nothing Then GoTo Cleanup
             vsdFile = Nothing
             strError = ScanXlsFile(xlBook, tblFiles, vsdFile)
-            If strError <> String.Empty Then GoTo Cleanup
             ' The workbook's own Excel instance is quit after the scan, and leftover instances are
             ' then cleared.
             xlApp = xlBook.Application
             xlBook.Close()
             xlApp.Quit()
             SwExcel.Application.KillAllDeadInstances()
+            If strError <> String.Empty Then GoTo Cleanup
         End If
 
 Cleanup:
@@ -1712,6 +1713,7 @@ Cleanup:
         msgsScan = New SwMessageCollection()
 
         dtSystems = DsVisioDrawing.GetSystemList(visDoc, strError)
+        If strError <> String.Empty Then GoTo Cleanup
         msgsScan.Add(New SwMessage("dtVsdMdbSystems.Rows.Count =" & _
             dtSystems.Rows.Count, SwMessageType.Debug, 0))
 
@@ -1959,7 +1961,8 @@ Cleanup:
 
 		tblVsdDbSystems = New ProjectDbVsdSystemTable(ProjectDbFileName)
 		strSQL = "SELECT * FROM VsdSystems WHERE VsdFileID = " & intVsdFileID.ToString
-		tblVsdDbSystems.LoadFromDatabase(strSQL, ProjectDbVsdSystemTableGeneratedBase.LoadFromDatabaseFlags.None)
+		strError = tblVsdDbSystems.LoadFromDatabase(strSQL, ProjectDbVsdSystemTableGeneratedBase.LoadFromDatabaseFlags.None)
+		If strError <> String.Empty Then GoTo Cleanup
 
 		intPageCount = 0
 		' With no stored systems nothing is written, so rows already in the drawing stay as they
@@ -2155,7 +2158,9 @@ Cleanup:
 
         ' DatabaseName is cleared first, so after the loop a blank DatabaseName means the part was
         ' not found, or the loop stopped before reaching it.
-        swDbcmdProjectDb.ExecuteNonQuery(qryVsdParts_ClearDatabaseName(intVsdFileID), strError)
+        strSQL = qryVsdParts_ClearDatabaseName(intVsdFileID)
+        If intVisioPageID <> -1 Then strSQL = strSQL & IIf(intVsdFileID > 0, " AND", " WHERE") & " VisioPageID = " & intVisioPageID.ToString()
+        swDbcmdProjectDb.ExecuteNonQuery(strSQL, strError)
         If strError <> String.Empty Then GoTo Cleanup
 
         If Not pbStatus Is Nothing Then
