@@ -69,11 +69,10 @@ Public Class ProjectDbParameterTable
 		Dim dr As DataRow
 
 		dbSwCmd = New SwDbConnection(ProjectDbFileName)
-		' If the connection does not open, an empty string is returned. That is the same value
-		' a successful save returns.
+		' If the connection does not open, the open error is returned.
 		swDbCmd = dbSwCmd.Open(strError)
 		If swDbCmd Is Nothing Then
-			Return ("")
+			Return (strError)
 		End If
 
 		strQuery = "SELECT * FROM ProjectParameters " _
