@@ -113,12 +113,12 @@ Public Class ProjectDbVsdDevicePointTableGeneratedBase
     End Function
 
     ''' <summary>
-    ''' Returns the same collection instance until LookupTable is replaced or
-    ''' InvalidateCollection runs. LookupTable must be loaded first. Items are keyed by primary
+    ''' Returns the same collection instance until LookupTable is replaced,
+    ''' InvalidateCollection runs or boolForceReload is True. LookupTable must be loaded first. Items are keyed by primary
     ''' key text, e.g. 42 becomes "42".
     ''' </summary>
     Public Overridable Function GetCollection(ByVal boolForceReload As Boolean) As ProjectDbVsdDevicePointCollection
-        If Not mcollItems Is Nothing Then
+        If Not boolForceReload AndAlso Not mcollItems Is Nothing Then
             ' Return the cached item
             Return mcollItems
         End If
