@@ -24,6 +24,7 @@ Public Class ProjectDbVsdFileCollectionGeneratedBase
         Dim strError As String = String.Empty
         If objItem Is Nothing Then
             strError = "Item cannot be null"
+            Return strError
         End If
 
         Try
@@ -39,6 +40,7 @@ Public Class ProjectDbVsdFileCollectionGeneratedBase
         Dim strError As String = String.Empty
         If objItem Is Nothing Then
             strError = "Item cannot be null"
+            Return strError
         End If
 
         Try
