@@ -112,10 +112,10 @@ Public Class ProjectDbVsdFileTableGeneratedBase
 
     ''' <summary>
     ''' Builds once from LookupTable, which must be loaded. It then returns the same instance
-    ''' until the rows are replaced or InvalidateCollection runs.
+    ''' until the rows are replaced, InvalidateCollection runs or boolForceReload is True.
     ''' </summary>
     Public Overridable Function GetCollection(ByVal boolForceReload As Boolean) As ProjectDbVsdFileCollection
-        If Not mcollItems Is Nothing Then
+        If Not boolForceReload AndAlso Not mcollItems Is Nothing Then
             ' Return the cached item
             Return mcollItems
         End If
