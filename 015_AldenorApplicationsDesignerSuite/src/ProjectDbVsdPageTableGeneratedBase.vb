@@ -112,13 +112,13 @@ Public Class ProjectDbVsdPageTableGeneratedBase
 #Region " GetCollection "
 
     ''' <summary>
-    ''' Returns the cached collection while one exists. Items are keyed by the primary key as text.
+    ''' Returns the cached collection while one exists, unless boolForceReload is set. Items are keyed by the primary key as text.
     ''' A row whose key is already present is left out, because the error text from Add is not
     ''' checked.
     ''' </summary>
     Public Overridable Function GetCollection(ByVal boolForceReload As Boolean) As ProjectDbVsdPageCollection
 
-        If Not mcollItems Is Nothing Then Return mcollItems
+        If Not boolForceReload AndAlso Not mcollItems Is Nothing Then Return mcollItems
 
         Dim coll As New ProjectDbVsdPageCollection
 
