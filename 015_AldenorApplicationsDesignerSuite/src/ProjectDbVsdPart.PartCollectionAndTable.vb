@@ -471,7 +471,7 @@ Public Class ProjectDbVsdPart
         Select Case strSystem
 
             'Cases where we want the option quantity to match the base quantity.
-            Case "Laptop", "Lon Configuration"
+            Case "Laptop", "Lon Configuration", "Laptop Software", "Lon Configuration Software"
                 Return dblBaseQuantity
 
             'Cases where we want to use the option quantity
