@@ -29,7 +29,7 @@ Public Class ProjectDbVsdWireTagCollectionGeneratedBase
         Dim strError As String = String.Empty
 
         ' Validate object data
-        If objItem Is Nothing Then strError = "Item cannot be null"
+        If objItem Is Nothing Then Return "Item cannot be null"
 
         Try
             mcoll.Add(objItem)
@@ -51,7 +51,7 @@ Public Class ProjectDbVsdWireTagCollectionGeneratedBase
         ' Return error string (Null for success)
         Dim strError As String = String.Empty
 
-        If objItem Is Nothing Then strError = "Item cannot be null"
+        If objItem Is Nothing Then Return "Item cannot be null"
 
         Try
             mcoll.Add(objItem, strKey)
