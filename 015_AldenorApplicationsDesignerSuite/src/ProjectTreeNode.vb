@@ -90,7 +90,9 @@ Public Class ProjectTreeNode
 				Else
 					' make sure folder has name and type extracted
 					strOldActualFullPath = Me.FolderActualFullPath()
-					strNewActualFullPath =  Me.ParentProjectTreeNode.FolderActualFullPath() & "\00" & value
+					If Me.ParentProjectTreeNode IsNot Nothing Then
+						strNewActualFullPath =  Me.ParentProjectTreeNode.FolderActualFullPath() & "\00" & value
+					End If
 					' A name without a numeric prefix is shown whole and typed "00", and clearing
 					' the flag stops prefix parsing on later renames.
 					Me.Text = mvarFolderActualName
