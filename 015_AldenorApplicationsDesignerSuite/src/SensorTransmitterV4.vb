@@ -1045,14 +1045,14 @@ Public Class SensorTransmitterV4
       Catch
       End Try
 
-      ' The point is dropped at 0,0 on the application's active page, and the PinX/PinY formulas
-      ' set later position it. FindLinkedIoPoints searches the parent's containing page, so the
-      ' point is found again only when that is the active page.
+      ' The point is dropped at 0,0 on the parent's containing page, and the PinX/PinY formulas
+      ' set later position it. FindLinkedIoPoints searches that same page, so the point is found
+      ' again on later redraws.
       If vsoMaster Is Nothing Then
         strError = "Unable to find I/O Point shape in stencil"
       Else
         ' Drop the I/O Point
-        shpIoPoint = shpParent.Application.ActivePage.Drop(vsoMaster, 0, 0)
+        shpIoPoint = shpParent.ContainingPage.Drop(vsoMaster, 0, 0)
       End If
     End If
 
