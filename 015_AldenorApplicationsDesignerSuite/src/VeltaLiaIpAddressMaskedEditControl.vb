@@ -119,7 +119,7 @@ Partial Public Class VeltaLiaIpAddressMaskedEditControl
         Txt = DirectCast(sender, TextBox)
         sResultingString = OnKeyPressResultingText(Txt, e)
 
-        If Not e.Handled Then
+        If Not e.Handled AndAlso Not Char.IsControl(e.KeyChar) Then
             iValue = SwInteger.Parse(sResultingString, Integer.MinValue, "")
             ' Refuses any key whose result lies outside 0 to 255. For example, "25" followed by
             ' "6" gives "256", which is refused. The Integer.MinValue default marks text that
