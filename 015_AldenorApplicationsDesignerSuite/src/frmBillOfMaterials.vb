@@ -352,7 +352,7 @@ Public Class frmBillOfMaterials
             strVsdPartsView = "FROM qryVsdParts "
             strWhereClause &= " AND VsdFileID = " & intVsdFileID.ToString
 
-            If optPagesThisPageOnly.Checked Then strWhereClause &= " AND VisioPageID = " & CType(BomShape.Shape.Application.ActivePage, Visio.IVPage).ID.ToString
+            If optPagesThisPageOnly.Checked Then strWhereClause &= " AND VisioPageID = " & CType(BomShape.Shape, Visio.IVShape).ContainingPage.ID.ToString
             ' Index 0 is the "All Systems" entry added first in Initialize, so selecting it adds
             ' no filter.
             If cbxSystem.SelectedIndex > 0 Then strWhereClause &= " AND SystemFullName = " & StrSql(cbxSystem.Text)
@@ -599,6 +599,7 @@ End_Sub:
         mstrLevel2Key = "``"
         mdseReport = Nothing
         mintOutputRowDest = 0
+        mintItemNumber = 0
 
     End Sub
 
