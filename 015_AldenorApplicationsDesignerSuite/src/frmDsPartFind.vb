@@ -793,6 +793,11 @@ Partial Public Class frmDsPartFind
         ' failed first query. Otherwise it refilters the rows already in memory.
         If dgParts.DataSource Is Nothing Then
             strError = QueryParts()
+            If strError = "" Then
+                RefilterParts()
+                Initializing = False
+                RaiseEvent InitializationComplete(Me, New EventArgs)
+            End If
         Else
             strError = RefilterParts()
         End If
