@@ -44,7 +44,6 @@ Public Class frmDsPartFindAny
         alFields.Add(New QueryPartsField("Description", QueryPartsFromTable.PartsTable, QueryPartsDisplay.Display, QueryPartsJoinType.None, ""))
         alFields.Add(New QueryPartsField("MfgListPrice", QueryPartsFromTable.PartsTable, QueryPartsDisplay.Display, QueryPartsJoinType.None, ""))
         alFields.Add(New QueryPartsField("VendorPrice", QueryPartsFromTable.PartsTable, QueryPartsDisplay.Display, QueryPartsJoinType.None, ""))
-        alFields.Add(New QueryPartsField("IsTopPart", QueryPartsFromTable.PartsTable, QueryPartsDisplay.Display, QueryPartsJoinType.None, ""))
         alFields.Add(New QueryPartsField("LocaleInTacXls", QueryPartsFromTable.PartsTable, QueryPartsDisplay.Display, QueryPartsJoinType.None, ""))
         alFields.Add(New QueryPartsField("LocaleInTacIportal", QueryPartsFromTable.PartsTable, QueryPartsDisplay.Display, QueryPartsJoinType.None, ""))
         alFields.Add(New QueryPartsField("VendorID", QueryPartsFromTable.PartsTable, QueryPartsDisplay.Display, QueryPartsJoinType.None, ""))
