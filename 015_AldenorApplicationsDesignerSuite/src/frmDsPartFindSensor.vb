@@ -366,8 +366,10 @@ Public Class frmDsPartFindSensor
         If chkHasRelays.Checked = True Then
             If cbxNumberOfRelays.SelectedIndex > 0 Then
                 ' The item values "1" and "2" make this "NumberOfRelays >= 1" or ">= 2". Index
-                ' 0 is "Any" and adds nothing.
+                ' 0 is "Any" and still requires at least one relay.
                 alRowFilters.Add("NumberOfRelays >= " & Aldenor.Windows.Forms.SwComboBox.GetSelectedSwListBoxItemValue(cbxNumberOfRelays))
+            Else
+                alRowFilters.Add("NumberOfRelays >= 1")
             End If
         End If
 
@@ -375,7 +377,7 @@ Public Class frmDsPartFindSensor
             ' nudAccuracy is limited to 1.0 to 10.0 in steps of 0.5, so the limit is always a
             ' positive number with one decimal place.
             Dim dblAccuracy As Double = CDbl(nudAccuracy.Value)
-            alRowFilters.Add("Accuracy <= " & dblAccuracy.ToString())
+            alRowFilters.Add("Accuracy <= " & dblAccuracy.ToString(System.Globalization.CultureInfo.InvariantCulture))
             ' Without this, a part stored with Accuracy 0 would pass every "<=" limit. It
             ' would then look like the most accurate part.
             alRowFilters.Add("Accuracy > 0")
