@@ -165,10 +165,14 @@ Partial Public Class frmDsPartFindValve
             End Select
 
             If chkCvRange.Checked Then
-                ' Both bounds are inclusive and are placed into the expression as typed in the
-                ' text boxes.
-                strCondition = String.Format("(ValveCvRating >= {0} AND ValveCvRating <= {1})", txtCvMin.Text, txtCvMax.Text)
-                alRowFilters.Add(strCondition)
+                ' Both bounds are inclusive. They are read as numbers in the user's culture and
+                ' written into the expression in invariant form; no filter is added unless both parse.
+                Dim decCvMin As Decimal
+                Dim decCvMax As Decimal
+                If Decimal.TryParse(txtCvMin.Text, decCvMin) AndAlso Decimal.TryParse(txtCvMax.Text, decCvMax) Then
+                    strCondition = String.Format(System.Globalization.CultureInfo.InvariantCulture, "(ValveCvRating >= {0} AND ValveCvRating <= {1})", decCvMin, decCvMax)
+                    alRowFilters.Add(strCondition)
+                End If
             End If
         End If
 
