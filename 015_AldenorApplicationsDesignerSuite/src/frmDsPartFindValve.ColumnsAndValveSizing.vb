@@ -288,7 +288,7 @@ Partial Public Class frmDsPartFindValve
             dblLbsHr = SwDouble.Parse(frmCvCalc.txtFlowHR.Text, Double.NaN)
             If Not Double.IsNaN(dblLbsHr) Then SwNumericUpDown.SetValue(nudLbsHr, CDec(dblLbsHr))
             dblInletPressure = SwDouble.Parse(frmCvCalc.txtInletPressure.Text, Double.NaN)
-            If Not Double.IsNaN(dblInletPressure) Then nudSteamInletPressure.Value = CDec(dblInletPressure)
+            If Not Double.IsNaN(dblInletPressure) Then SwNumericUpDown.SetValue(nudSteamInletPressure, CDec(dblInletPressure))
 
             strSource = frmCvCalc.cboSource.Text
             Select Case strSource
