@@ -594,6 +594,7 @@ Public Class frmDsPartProperties
                             SwDataRow.GetStringValue(dr, "MfgId", "", ""), "")
                     End If
                 End If
+                frmPartFind.Dispose()
             End If
         End If
 
@@ -860,7 +861,7 @@ Public Class frmDsPartProperties
         End If
 
         ' Make sure we should be populating these fields from the database
-        If Shape.GetCellBooleanValue("Prop.DsTerminalLoadTextFromDb") = True Then
+        If Shape.GetCellBooleanValue("Prop.DsTerminalLoadTextFromDb") = True AndAlso Not mtxtTerminalValue(1) Is Nothing Then
             For intIx = 1 To NumberOfTermFields
                 mtxtTerminalValue(intIx).Text = SwDataRow.GetStringValue(part.DataRow, "T" & intIx, "", "")
             Next
