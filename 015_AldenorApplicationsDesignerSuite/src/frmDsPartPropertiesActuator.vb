@@ -430,6 +430,11 @@ Public Class frmDsPartPropertiesActuator
                                 Shape.SetCellStringValue("Prop.DsAction", "Delete")
                             Catch ex As Exception
                                 msg = "Unable to drop shape on drawing: " & ex.Message
+                                Shape = parentSaved
+                                If parentID <> 0 Then
+                                    If actuatorSub IsNot Nothing AndAlso actuatorSub.Shape.ID <> parentID Then actuatorSub.Shape.Delete()
+                                    page.Shapes.ItemFromID(parentID).Delete()
+                                End If
                             End Try
                         Else
                             msg = "Unable to find actuator shape for '" & masterName & "'"
@@ -449,6 +454,8 @@ Public Class frmDsPartPropertiesActuator
 
         ' The form always closes after this, whether the swap worked or not.
         CloseFormImmediately = True
+
+        frm.Dispose()
 
     End Sub
 
