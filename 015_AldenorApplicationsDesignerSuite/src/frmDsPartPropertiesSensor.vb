@@ -209,6 +209,7 @@ Public Class frmDsPartPropertiesSensor
         Me.HasTempSensor = shp.GetCellBooleanValue("User.HasTempSensor")
         Me.HasTempTransmitter = shp.GetCellBooleanValue("User.HasTempTransmitter")
         Me.HasRhTransmitter = shp.GetCellBooleanValue("User.HasRhTransmitter")
+        Me.HasOtherSensor = shp.GetCellBooleanValue("User.HasOtherSensor")
         Me.TempSensorIoType = shp.GetCellIntegerValue("User.TempSensorIoType")
         Me.TempTransmitterSignalTypeFlags = shp.GetCellIntegerValue("User.TempTransmitterSignalTypeFlags")
         Me.RhTransmitterSignalTypeFlags = shp.GetCellIntegerValue("User.RhTransmitterSignalTypeFlags")
@@ -252,6 +253,7 @@ Public Class frmDsPartPropertiesSensor
         shp.SetCellIntegerValue("User.NumberOfTerminals", Me.NumberOfTerminals)
         shp.SetCellIntegerValue("User.NumberOfIoPoints", Me.NumberOfIoPoints)
         shp.SetCellIntegerValue("User.MountingLocation", CType(Me.MountingLocation, Integer))
+        shp.SetCellIntegerValue("User.NumberOfRelays", Me.NumberOfRelays)
         shp.SetCellBooleanValue("User.ShowCommunicationTerminals", Me.ShowCommunicationTerminals)
         shp.SetCellBooleanValue("User.ShowDifferentialTerminals", Me.ShowDifferentialTerminals)
 
@@ -470,7 +472,7 @@ Public Class frmDsPartPropertiesSensor
 
         intNumTerminalsSectionOne = SensorTransmitterV4.SectionTerminalCount(1, _
             Me.Configuration, Me.IoContacts, Me.IoType, False)
-        intNumTerminalsSectionTwo = SensorTransmitterV4.SectionTerminalCount(1, _
+        intNumTerminalsSectionTwo = SensorTransmitterV4.SectionTerminalCount(2, _
             Me.Configuration, Me.IoContacts, Me.IoType, False)
 
         ' For example, if SectionTerminalCount returns 4, relay 1 lists ShapeTermText(7) as
@@ -498,7 +500,7 @@ Public Class frmDsPartPropertiesSensor
                     strRelayTerminals(2, 2) = Me.TermTextToRelayConfigurationDisplayText( _
                         Me.ShapeTermText(2 + intNumTerminalsSectionOne + intNumTerminalsSectionTwo))
                 End If
-            Else
+            ElseIf Me.IoType(3) = "DI" AndAlso Me.IoContacts(3) <> 2 Then
                 ' With three points and no relay on point 2, relay 1 shows the third point's
                 ' contacts and uses the offsets past both sections.
                 blnShowRelay1 = True
