@@ -462,6 +462,10 @@
 
             projectDb = New ProjectDb(Me.DsGlobals)
             strError = projectDb.ScanXlsFile(Workbook, Nothing, vsdFile)
+            If strError <> "" Then
+                MessageBox.Show(strError, DsGlobals.Application.ApplicationTitle, _
+                                MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End If
             Cancel = True
 
         End Sub
@@ -698,10 +702,10 @@
                 If intRowIndex < ScheduleProperties.DataFirstRowNumber Then
                     intRowIndex = ScheduleProperties.DataFirstRowNumber
                 End If
-                ' The search stops at the first blank part number or at row 1999. A start row
+                ' The search stops at the first blank part number or at row 2000. A start row
                 ' of 2000 or more adds nothing.
                 Do Until GetCellStringValue(DataWorksheet, intRowIndex, field.ColumnNumber).Trim = String.Empty _
-                       OrElse intRowIndex >= 1999
+                       OrElse intRowIndex >= 2000
                     intRowIndex = intRowIndex + 1
                 Loop
                 If intRowIndex < 2000 Then
@@ -806,7 +810,7 @@
                         ' real value equal to the sentinel text also falls back.
                         Select Case field.Format
                             Case "BooleanYN"
-                                strValue = IIf(GetBooleanValue(dr, field.FieldName), "Y", "N")
+                                strValue = CStr(IIf(GetBooleanValue(dr, field.FieldName), "Y", "N"))
                             Case Else
                                 ' Look for a property with the DisplayText (LookupTable Value)
                                 strValue = GetStringValue(dr, field.FieldName & "DisplayText", "", "COLUMN_NOT_FOUND")
