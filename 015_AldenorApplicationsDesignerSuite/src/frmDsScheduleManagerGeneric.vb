@@ -42,6 +42,7 @@ Public Class frmDsScheduleManagerGeneric
             Case "InsertProjectProperties"
                 InsertProjectProperties()
             Case "ShowOptions"
+                Me.Show()
                 Me.Activate()
             Case "ShowHelp"
                 ShowHelp()
