@@ -162,6 +162,7 @@ Public Class frmDsScheduleManagerValves
             GoTo CloseExcel
         End If
 
+        Try
         strMacroText = SwVbe.GetProcedureCode(objWorkbookTarget, "Sheet3", "DSReference")
         ' InStr returns 0 when the marker is missing from the DSReference procedure, so any
         ' workbook without it is rejected before changes.
@@ -209,12 +210,15 @@ Public Class frmDsScheduleManagerValves
         ' Alerts are turned off so Save does not stop to ask the user a question.
         objWorkbookTarget.Application.DisplayAlerts = False
         objWorkbookTarget.Save()
+        Catch ex As Exception
+            strError = ex.Message
+        End Try
 
 ' Every path that got Excel started comes through here, so both workbooks are closed and Excel is
 ' quit whether or not the conversion worked.
 CloseExcel:
-        If Not objWorkbookTarget Is Nothing Then objWorkbookTarget.Close()
-        If Not objWorkbookSource Is Nothing Then objWorkbookSource.Close()
+        If Not objWorkbookTarget Is Nothing Then objWorkbookTarget.Close(False)
+        If Not objWorkbookSource Is Nothing Then objWorkbookSource.Close(False)
         appExcel.Quit()
         SwExcel.Application.KillAllDeadInstances()
 
