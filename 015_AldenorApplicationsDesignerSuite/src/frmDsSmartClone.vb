@@ -95,7 +95,9 @@ Partial Public Class frmDsSmartClone
         'If the shape isn't already marked as a Smart Clone, convert it to one
         If Not Shape.GetSmartCloneState() = DsShape.SmartCloneState.UnCloned Then
         Else
-            ConvertShapeToSmartClone(strSmartCloneType)
+            If Not ConvertShapeToSmartClone(strSmartCloneType) Then
+                Return "This shape cannot be converted to a Smart Clone."
+            End If
         End If
 
         ' Only the Generic type gets settings loading and component editing handlers. The other
@@ -128,7 +130,7 @@ Partial Public Class frmDsSmartClone
 
     Private Sub frmDsSmartClone_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
 
-        Me.DsGlobals.SaveDialogParametersToIni(Me)
+        If Not Me.DsGlobals Is Nothing Then Me.DsGlobals.SaveDialogParametersToIni(Me)
 
         ' Closing this window raises BeforeWindowClosed. Any failure is ignored so Dispose below
         ' still runs.
@@ -139,6 +141,9 @@ Partial Public Class frmDsSmartClone
                 'Ignore
             End Try
         End If
+
+        VisioGroupEditWindow = Nothing
+        VisioApplication = Nothing
 
         Me.Dispose()
 
@@ -398,6 +403,7 @@ Partial Public Class frmDsSmartClone
         Dim strError As String = dlgProperties.Initialize(Shape.Shape, Me.DsGlobals, False)
         If Not strError = "" Then
             'An error occurred and we can't display
+            dlgProperties.Dispose()
 
         Else
             dlgProperties.ShowDialog()
