@@ -37,12 +37,12 @@ Public Class frmDsSystemProperties
 
         Try
 
-            ' Backslashes are doubled so typed text is not read as an RTF control word.
-            objSb.Append("\b Title:\b0  " + txtSummaryTitle.Text.Replace("\", "\\") + " \par ")
-            objSb.Append("\b Author:\b0  " + txtSummaryAuthor.Text.Replace("\", "\\") + " \par ")
-            objSb.Append("\b Subject:\b0  " + txtSummarySubject.Text.Replace("\", "\\") + " \par ")
-            objSb.Append("\b Keywords:\b0  " + txtSummaryKeywords.Text.Replace("\", "\\") + " \par ")
-            objSb.Append("\b Comments:\b0  " + txtSummaryComments.Text.Replace("\", "\\") + " \par ")
+            ' Backslashes and braces are escaped so typed text is not read as RTF markup.
+            objSb.Append("\b Title:\b0  " + txtSummaryTitle.Text.Replace("\", "\\").Replace("{", "\{").Replace("}", "\}") + " \par ")
+            objSb.Append("\b Author:\b0  " + txtSummaryAuthor.Text.Replace("\", "\\").Replace("{", "\{").Replace("}", "\}") + " \par ")
+            objSb.Append("\b Subject:\b0  " + txtSummarySubject.Text.Replace("\", "\\").Replace("{", "\{").Replace("}", "\}") + " \par ")
+            objSb.Append("\b Keywords:\b0  " + txtSummaryKeywords.Text.Replace("\", "\\").Replace("{", "\{").Replace("}", "\}") + " \par ")
+            objSb.Append("\b Comments:\b0  " + txtSummaryComments.Text.Replace("\", "\\").Replace("{", "\{").Replace("}", "\}") + " \par ")
 
             ' The extension is lower-cased, so "VSD" and "vsd" both add the system property lines.
             If SwFile.FileSpecFileExt(FileName).ToLower = "vsd" Then _
@@ -142,7 +142,7 @@ Public Class frmDsSystemProperties
                 objOFP.SummaryProperties.Subject = StrIfEmptyThenOneSpace(txtSummarySubject.Text)
                 objOFP.SummaryProperties.Title = StrIfEmptyThenOneSpace(txtSummaryTitle.Text)
 
-                If tbpSystemProperties.Visible = True Then
+                If Me.TabControl1.TabPages.Contains(tbpSystemProperties) = True Then
                     Dim strPropertyCodeString As String = SystemProperties.PropertyCodeString
                     objOFP.CustomPropertyValueString("Ds.System.PropertyCodeString") = _
                         strPropertyCodeString
