@@ -145,6 +145,12 @@ Public Class frmProjectTreeFileOpenSave
         Dim tnRoot As TreeNode = CopyTreeNode(node)
         tvFolders.Nodes.Add(tnRoot)
 
+        ' select the root in the destination folder tree
+        If SwFile.FileSpecEqual(node.FolderActualFullPath(), InitAbsolutePath) OrElse node Is InitSourceTreeNode Then
+            tvFolders.SelectedNode = tnRoot
+            tnRoot.EnsureVisible()
+        End If
+
         ' copy the child nodes of the root node
         Dim childNode As ProjectTreeNode
         For Each childNode In node.Nodes
