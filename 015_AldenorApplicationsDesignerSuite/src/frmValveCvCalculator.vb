@@ -559,12 +559,13 @@ Private Sub CalculateCv()
             txtCalcCv.Text = "0"
         End If
     ElseIf cboSource.Text = "Steam" Or cboSource.Text = "Heat Exchanger (Steam to Water)" Then
-        If Val(txtInletPressure.Text) > 0 And Val(txtOutletPressure.Text) > 0 And Val(txtFlowHR.Text) > 0 Then
+        If Val(txtInletPressure.Text) > 0 And Val(txtOutletPressure.Text) > 0 And Val(txtFlowHR.Text) > 0 And Val(txtInletPressure.Text) > Val(txtOutletPressure.Text) Then
             Dim dblTemp As Double, dblPressure As Double
             ' This is the steam Cv denominator: 3 * Sqrt((P1 - P2) * (14.7 + P2)), with 14.7
             ' turning outlet gauge pressure into absolute. With the default inlet of 5 and outlet
             ' of 1, that is 3 * Sqrt(4 * 15.7), about 23.77, so 100 lb/hr gives a Cv of 4.21. The
-            ' guard above only requires each value to be greater than zero.
+            ' guard above requires each value to be greater than zero and the inlet to exceed the
+            ' outlet.
             dblTemp = 3 * Math.Sqrt((Val(txtInletPressure.Text) - Val(txtOutletPressure.Text)) * (14.7 + Val(txtOutletPressure.Text)))
             dblPressure = Val(txtFlowHR.Text) / dblTemp
             dblPressure = CLng((dblPressure + 0.005) * 100) / 100
@@ -937,7 +938,7 @@ Private Sub txtAdv1_Validated(ByVal sender As Object, ByVal e As System.EventArg
         Case "CFM"
             txtAdv1M.Text = FormatValue(Val(txtAdv1.Text) * 0.4719)
         Case "MBH"
-            txtAdv1M.Text = FormatValue(Val(txtAdv1.Text) * 3.4121)
+            txtAdv1M.Text = FormatValue(Val(txtAdv1.Text) / 3.4121)
     End Select
 End Sub
 
@@ -950,7 +951,7 @@ Private Sub txtAdv1M_Validated(ByVal sender As Object, ByVal e As System.EventAr
         Case "CFM"
             txtAdv1.Text = FormatValue(Val(txtAdv1M.Text) / 0.4719)
         Case "MBH"
-            txtAdv1.Text = FormatValue(Val(txtAdv1M.Text) / 3.4121)
+            txtAdv1.Text = FormatValue(Val(txtAdv1M.Text) * 3.4121)
     End Select
 End Sub
 

@@ -77,6 +77,29 @@ Public Class ScheduleManagerTests
   End Sub
 
   <Fact>
+  Public Sub CvCalculatorTakesAnOutletAtOrAboveTheInletAndConvertsMbhToKilowatts()
+    ' The valve selector's Cv calculator, as its Cv button sets it up.
+    Using frm As New frmValveCvCalculator
+      frm.Initialize()
+      Dim ctl As Func(Of String, Control) = Function(strName) frm.Controls.Find(strName, True)(0)
+      ctl("cboSource").Text = "Steam"
+      ctl("txtFlowHR").Text = "100"
+      ctl("txtInletPressure").Text = "5"
+      Assert.Equal("4.21", ctl("txtCalcCv").Text)
+      ' An outlet typed at or above the inlet leaves no pressure drop, so no Cv.
+      ctl("txtOutletPressure").Text = "5"
+      Assert.Equal("0", ctl("txtCalcCv").Text)
+      ctl("txtOutletPressure").Text = "6"
+      Assert.Equal("0", ctl("txtCalcCv").Text)
+      ' 100 MBH (thousand BTU an hour) is 29.307 kW, as the box's Validated handler converts it.
+      ctl("cboTarget").Text = "MBH"
+      ctl("txtAdv1").Text = "100"
+      GetType(frmValveCvCalculator).GetMethod("txtAdv1_Validated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {ctl("txtAdv1"), EventArgs.Empty})
+      Assert.Equal("29.307", ctl("txtAdv1M").Text)
+    End Using
+  End Sub
+
+  <Fact>
   Public Sub ValveSelectorWritesTheValvePickedAfterACvRangeThatMatchedNone()
     Dim ds As DsStart = DsStart.Open("valvepick")
     ' A copy of the start's parts database with a second valve assembly, read by the selector that the schedule opens with.
