@@ -25,6 +25,7 @@ Public Class frmValveOptionsPreferredParts
     ''' and stays Nothing.
     ''' </summary>
     Private mvarPartsDataTables(3) As DataTable
+    Private mvarSaveError As String = String.Empty
 #End Region ' Member Variables
 
 #Region " Public Properties "
@@ -93,9 +94,9 @@ Public Class frmValveOptionsPreferredParts
         ' Nothing.
         OptionsForm = frmOptions
 
-        Me.LoadPartsTable(PartsTableType.ValveBodies)
-        Me.LoadPartsTable(PartsTableType.Actuators)
-        Me.LoadPartsTable(PartsTableType.ValveAssemblies)
+        strError = Me.LoadPartsTable(PartsTableType.ValveBodies)
+        If strError = String.Empty Then strError = Me.LoadPartsTable(PartsTableType.Actuators)
+        If strError = String.Empty Then strError = Me.LoadPartsTable(PartsTableType.ValveAssemblies)
         ' Checking this raises CheckedChanged, which binds the grid. The tables are loaded first
         ' so the binding finds them. If this button is already checked, no event fires and the
         ' grid keeps its current binding.
@@ -122,9 +123,15 @@ Public Class frmValveOptionsPreferredParts
         Application.DoEvents()
 
         UpdatePreferredPartsFlagEverywhere()
+        strError = mvarSaveError
 
         Cursor = Cursors.Default
         Application.DoEvents()
+
+        If Not strError = String.Empty Then
+            MessageBox.Show("Unable to save preferred parts: " & strError, OptionsForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
 
         DialogResult = System.Windows.Forms.DialogResult.OK
         Hide()
@@ -233,8 +240,9 @@ Public Class frmValveOptionsPreferredParts
         ' The lists are built once, so the database, the text file and the cache tables all
         ' receive the same set of parts.
         Dim Lists As List(Of String)() = GetPreferredPartLists()
-        UpdatePreferredPartsFlagInDatabase(Lists, OptionsForm.DsGlobals.Application.PartsDatabasePath)
-        WritePreferredPartsToTxtFile(Lists, OptionsForm.PreferredPartsTextFile)
+        mvarSaveError = UpdatePreferredPartsFlagInDatabase(Lists, OptionsForm.DsGlobals.Application.PartsDatabasePath)
+        Dim strFileError As String = WritePreferredPartsToTxtFile(Lists, OptionsForm.PreferredPartsTextFile)
+        If mvarSaveError = String.Empty Then mvarSaveError = strFileError
 
         Dim lookup As Hashtable = GetPreferredPartsHashTable(Lists)
         UpdatePreferredPartsFlagInCacheTables(Lists, lookup)
@@ -378,7 +386,7 @@ Quit:
             Dim intIsTopPartOrdinal As Integer = Table.Columns.IndexOf("IsTopPart")
 
             For Each Row As DataRow In Table.Rows
-                Dim strMfgPartNumber As String = CStr(Row(intMfgPartNumberOrdinal))
+                Dim strMfgPartNumber As String = SwDataRow.GetStringValue(Row, Row.Table.Columns(intMfgPartNumberOrdinal).ColumnName, "", "")
                 Dim boolPreferred As Boolean = ht.ContainsKey(strMfgPartNumber)
                 Row(intIsTopPartOrdinal) = boolPreferred
             Next
