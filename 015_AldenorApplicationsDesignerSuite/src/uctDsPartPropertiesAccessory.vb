@@ -155,6 +155,7 @@ Partial Public Class uctDsPartPropertiesAccessory
             End If
         End If
 
+        frmFindAccessory.Dispose()
         Me.Cursor = Cursors.Default
 
         'Display any error message from ''Find Accessory''
