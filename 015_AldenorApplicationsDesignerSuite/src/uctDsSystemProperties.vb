@@ -142,7 +142,7 @@ Public Class uctDsSystemProperties
         If Not Initialized Then
 
             ' Load the interface property list boxes
-            CreatePropertyListBoxes()
+            If mvarLabels(1) Is Nothing Then CreatePropertyListBoxes()
 
             ' Load system property categories and property names from MS Access database into private DataView
             ' - and create the combobox drop down for the system property categories.
@@ -280,6 +280,7 @@ ExitFunction:
             GoTo ExitFunction
         End If
 
+        cbxCategory.Items.Clear()
         Dim drow As DataRow
         For Each drow In dtableCategories.Rows
             ' Add system property category to combobox for categories
