@@ -283,7 +283,7 @@ Public Class SwZipFileCcw
       mvarZipFile.Close()
       Return intCount
     Catch ex As Exception
-      Return 0
+      Throw
     End Try
   End Function
 
