@@ -320,6 +320,7 @@ LABEL_EXIT:
                         " SET CustomerOrderFiles.ProcessDroneTaskID = DroneTasks.TaskID" & _
                         " FROM CustomerOrderFiles" & _
                         " LEFT OUTER JOIN DroneTasks ON CustomerOrderFiles.CustomerOrderFileNumber = DroneTasks.TaskParamInteger1" & _
+                        " AND DroneTasks.TaskID = " & intNewTaskID.ToString & _
                         " WHERE CustomerOrderFileNumber = " & intCustomerOrderFileNumber.ToString
                     swCmd.ExecuteNonQuery(strSql, strError)
                     If strError <> String.Empty Then
@@ -705,7 +706,6 @@ LABEL_EXIT:
             ' IsApproved is applied after creation because CreateUser(name, password, email) does
             ' not take it.
             mUser.IsApproved = boolIsApproved
-            Membership.UpdateUser(mUser)
             Try
                 Membership.UpdateUser(mUser)
             Catch ex As Exception
@@ -780,6 +780,10 @@ LABEL_EXIT:
                 strError = SwString.StrSqlErrorMsg("Unable to get Membership record", strError, strField)
                 GoTo LABEL_EXIT
             End Try
+            If mUser Is Nothing Then
+                strError = SwString.StrSqlErrorMsg("Unable to find Membership record", strError, strField)
+                GoTo LABEL_EXIT
+            End If
             ' Lock state only changes when it differs from boolIsLockedOut. Unlocking uses
             ' MembershipUser.UnlockUser; locking goes through SwMembership.LockOutUser.
             If mUser.IsLockedOut And Not boolIsLockedOut Then
