@@ -31,6 +31,7 @@ Public Class frmCommProBlockUtilities
             If dt Is Nothing Then
                 strErrorMsg = SwString.StrSqlErrorMsg("Unable to query EclypseDB", strErrorMsg, strSql)
             Else
+                tvProBlock.Nodes.Clear()
                 'use a hashtable to speed up the parent node find process
                 Dim htNodes As New Hashtable
 
@@ -86,8 +87,12 @@ CleanUp:
         Dim strErrorMsg As String = String.Empty
         Dim strOutputFileName As String = String.Empty
         Dim strProjectFileName, strFileName, strFileNameNoExt As String
-        ' With no node selected this is Nothing, and the Select below throws.
+        ' With no node selected this is Nothing.
         Dim problockNode As ProBlockTreeNode = tvProBlock.SelectedNode
+        If problockNode Is Nothing Then
+            strErrorMsg = "No node is selected"
+            GoTo CleanUp
+        End If
         ' Only MZ2 and PEM have their own data file; ASD, LNC and every other type read GCM.DAT.
         Select Case problockNode.Type
             Case "MZ2"
