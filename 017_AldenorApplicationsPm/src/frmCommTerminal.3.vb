@@ -90,7 +90,7 @@ Partial Public Class frmCommTerminal
             ' Cut back to 20000 once past 30000 so the trim runs only now and then, not on every
             ' read.
             If txtTerminal.TextLength > 30000 Then
-                txtTerminal.Text = StrLeft(txtTerminal.Text, 20000)
+                txtTerminal.Text = StrRight(txtTerminal.Text, 20000)
             End If
             AppendText(txtTerminal, strBytesRead)
         End If
@@ -339,7 +339,7 @@ WaitOneSecond:
         ' Cleared and enabled just before the send so only this report's lines are parsed.
         CapturedLines.Clear()
         CaptureLines = True
-        If Not SendLine("TO LOCAL TERMINAL") Then Return Nothing
+        If Not SendLine("TO LOCAL TERMINAL") Then CaptureLines = False : Return Nothing
         If Not WaitForTerminalState(TerminalStateValue.PressEscPrompt, 10) Then
             If Abort Then GoTo DisplayError
             strError = "Did not get complete Block List.  See Terminal Output for more detail."
@@ -416,6 +416,7 @@ WaitOneSecond:
 DisplayError:
         ' Reached on success and on every error jump; closes the connection only if it was
         ' created.
+        CaptureLines = False
         If Not smCnProject Is Nothing Then smCnProject.Close()
 
         If strError <> String.Empty Then
