@@ -775,6 +775,11 @@ Public Class uctDsPartFind
         ' refilter the rows in memory.
         If dgParts.DataSource Is Nothing Then
             strErrorMessage = Me.QueryParts()
+            If strErrorMessage = "" Then
+                Me.RefilterParts()
+                Me.Initializing = False
+                RaiseEvent InitializationComplete(Me, New System.EventArgs)
+            End If
         Else
             strErrorMessage = RefilterParts()
         End If
