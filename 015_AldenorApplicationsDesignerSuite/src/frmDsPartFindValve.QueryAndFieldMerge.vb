@@ -229,8 +229,8 @@ Partial Public Class frmDsPartFindValve
             If chkSystemPressure.Checked Then
                 ' The one system pressure must be met by both the stem-up and the stem-down
                 ' close-off ratings.
-                alRowFilters.Add("ValveCloseOffStemUp15Psi >= " & nudSystemPressure.Value.ToString)
-                alRowFilters.Add("ValveCloseOffStemDown15Psi >= " & nudSystemPressure.Value.ToString)
+                alRowFilters.Add("ValveCloseOffStemUp15Psi >= " & nudSystemPressure.Value.ToString(System.Globalization.CultureInfo.InvariantCulture))
+                alRowFilters.Add("ValveCloseOffStemDown15Psi >= " & nudSystemPressure.Value.ToString(System.Globalization.CultureInfo.InvariantCulture))
             End If
 
             intAssemblySignalRange = GetFilterComboboxIntegerValue(cbxAssemblySignalRange)
