@@ -276,11 +276,13 @@ Public Class frmValveOptions
         Dim form As New frmValveOptionsPreferredParts
         ' The editor receives this dialog, which gives it access to the PreferredPartsTextFile and
         ' DsGlobals properties.
-        form.Initialize(Me)
+        Dim strError As String = form.Initialize(Me)
+        ' A load error is shown in place of the dialog, whose tables did not all load.
+        If strError <> String.Empty Then MessageBox.Show(strError, Me.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
         '
         '= Display the form
         Aldenor.Windows.Forms.SwForm.HourglassOn(Me)
-        form.ShowDialog()
+        If strError = String.Empty Then form.ShowDialog()
         form.Dispose()
         '
         '= exit gracefully
