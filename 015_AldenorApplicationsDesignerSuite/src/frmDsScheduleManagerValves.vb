@@ -73,8 +73,9 @@ Public Class frmDsScheduleManagerValves
                 InsertProjectProperties()
             Case "ShowValveWizard"
                 ShowPartFindDialog()
-            ' The options are on this window, so the command only brings it to the front.
+            ' The options are on this window, so the command shows it and brings it to the front.
             Case "ShowOptions"
+                Me.Show()
                 Me.Activate()
             Case "ShowHelp"
                 ShowHelp()
