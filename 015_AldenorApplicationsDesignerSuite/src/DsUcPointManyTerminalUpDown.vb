@@ -81,6 +81,7 @@ Public Class DsUcPointManyTerminalUpDown
         ' Orders the IDs left to right by TerminalLeft. For example, "T3;T1" with lefts 2.0 and
         ' 0.5 becomes T1, T3.
         Array.Sort(iPositions, strIDs)
+        Call TerminalIDs.Clear()
         Call TerminalIDs.AddRange(strIDs)
 
         Dim ShowFormulas() As String = Aldenor.Xml.SwXml.GetAttributeString(xmlPoint, "ShowFormulas", "").Split(";"c)
@@ -90,6 +91,7 @@ Public Class DsUcPointManyTerminalUpDown
         ' Sorting on the untouched copy applies the same reordering to the formulas, so formula i
         ' stays with terminal i.
         Array.Sort(iPositions2, ShowFormulas)
+        Call Me.ShowFormulas.Clear()
         Call Me.ShowFormulas.AddRange(ShowFormulas)
 
         For iCount = 0 To Me.ShowFormulas.Count - 1
