@@ -31,7 +31,7 @@ Partial Public Class DsUcPointManyTerminalLeftRight : Inherits DsUcPointTwoTermi
         ' XML attribute Terminals MUST be sorted by top of terminals, descending. We will sort again
 
         Dim strTerminals As String = GetAttributeString(xmlPoint, "Terminals", "")
-        If strTerminals = String.Empty Then Stop
+        If strTerminals = String.Empty Then Throw New System.Xml.XmlException("The point element has no Terminals attribute.")
         Dim astrTerminals() As String = strTerminals.Split(";")
         ' Two copies of the tops are needed because Array.Sort reorders its key array in place.
         ' The second copy sorts the show formulas by the same keys, so formula i stays with
