@@ -380,10 +380,10 @@ Public Class PartsDbPartCollectionGeneratedBase
     '# Add an item, letting mcoll assign a key
     '##############################################################################
     Overridable Public Function Add(ByVal objItem As PartsDbPart) As String
-        ' The result is an empty string on success and a message otherwise. A null item sets
-        ' the null message, which a thrown exception's message then replaces.
+        ' The result is an empty string on success and a message otherwise. A null item is
+        ' not added.
         Dim strError As String = String.Empty
-        If objItem Is Nothing Then strError = "Item cannot be null"
+        If objItem Is Nothing Then Return "Item cannot be null"
         Try
             ' No key is given, so this item can be reached only by position or by enumeration,
             ' not through the string Item overload.
@@ -399,7 +399,7 @@ Public Class PartsDbPartCollectionGeneratedBase
     '##############################################################################
     Overridable Public Function Add(ByVal objItem As PartsDbPart, ByVal strKey As String) As String
         Dim strError As String = String.Empty
-        If objItem Is Nothing Then strError = "Item cannot be null"
+        If objItem Is Nothing Then Return "Item cannot be null"
         Try
             ' A key that is already present makes Collection.Add throw, and its message is
             ' returned instead of raised. Keys are strings, so id 42 must be stored as "42" to
