@@ -187,10 +187,10 @@ Public Class PartsDbPropertyCollectionGeneratedBase
     '# Add an item, letting mcoll assign a key
     '##############################################################################
     Public Function Add(ByVal objItem As PartsDbProperty) As String
-        ' Returns an empty string on success and a message otherwise. If Add throws, the
-        ' exception's message replaces the null message.
+        ' Returns an empty string on success and a message otherwise. A null item is not
+        ' added.
         Dim strError As String = String.Empty
-        If objItem Is Nothing Then strError = "Item cannot be null"
+        If objItem Is Nothing Then Return "Item cannot be null"
         Try
             Call Me.mcoll.Add(objItem)
         Catch e As Exception
@@ -204,7 +204,7 @@ Public Class PartsDbPropertyCollectionGeneratedBase
     '##############################################################################
     Public Function Add(ByVal objItem As PartsDbProperty, ByVal strKey As String) As String
         Dim strError As String = String.Empty
-        If objItem Is Nothing Then strError = "Item cannot be null"
+        If objItem Is Nothing Then Return "Item cannot be null"
         Try
             ' A duplicate key makes Collection.Add throw, and its message is returned. Id 7
             ' must be stored as "7" to be found by key.
