@@ -28,7 +28,7 @@ Public Class ProjectDbVsdSystemCollectionGeneratedBase
         Dim strError As String = String.Empty
 
         ' Validate object data
-        If objItem Is Nothing Then strError = "Item cannot be null"
+        If objItem Is Nothing Then Return "Item cannot be null"
 
         Try
             mcoll.Add(objItem)
@@ -50,7 +50,7 @@ Public Class ProjectDbVsdSystemCollectionGeneratedBase
         ' Return error string (Null for success)
         Dim strError As String = String.Empty
 
-        If objItem Is Nothing Then strError = "Item cannot be null"
+        If objItem Is Nothing Then Return "Item cannot be null"
 
         Try
             mcoll.Add(objItem, strKey)
