@@ -671,14 +671,14 @@ Public Class PartsDbPartTableGeneratedBase
 
     Overridable Function GetCollection(ByVal boolForceReload As Boolean) As PartsDbPartCollection
 
-        'If already loaded then use mcollItems loaded by LoadFromDatabase(...)
-        If Not mcollItems Is Nothing Then Return mcollItems
+        'If already loaded and no reload is forced then use mcollItems loaded by LoadFromDatabase(...)
+        If Not boolForceReload AndAlso Not mcollItems Is Nothing Then Return mcollItems
 
         'Load from the datatable specified by LoadFromDatabase
         GetCollection = New PartsDbPartCollection()
         ' Needs a successful LoadFromDatabase first, because with LookupTable still Nothing
-        ' this line throws. To rebuild the objects, call InvalidateCollection or
-        ' LoadFromDatabase before this.
+        ' this line throws. To rebuild the objects, pass boolForceReload True or call
+        ' InvalidateCollection or LoadFromDatabase before this.
         For Each dr As DataRow In Me.LookupTable.DataTable.Rows
             Dim obj As PartsDbPart = PartsDbPart.LoadFromDatabase(dr)
             ' Each object is keyed by its id as text, for example PartUID 42 under "42". A row
@@ -687,8 +687,8 @@ Public Class PartsDbPartTableGeneratedBase
             GetCollection.Add(obj, obj.PrimaryKeyValue.ToString)
         Next dr
 
-        ' The collection stays cached until LookupTable changes or InvalidateCollection is
-        ' called. Until then every call returns this same instance.
+        ' The collection stays cached until LookupTable changes, InvalidateCollection is
+        ' called or a reload is forced. Until then every call returns this same instance.
         mcollItems = GetCollection
 
     End Function
