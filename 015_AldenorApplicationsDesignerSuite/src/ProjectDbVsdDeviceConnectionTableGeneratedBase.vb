@@ -124,9 +124,9 @@ Public Class ProjectDbVsdDeviceConnectionTableGeneratedBase
 		Dim objItem As ProjectDbVsdDeviceConnection
 		Dim dr As DataRow
 
-		' The cached collection is returned until LookupTable is reassigned or
-		' InvalidateCollection is called, whatever boolForceReload is.
-		If Not mcollItems Is Nothing Then Return mcollItems
+		' The cached collection is returned until LookupTable is reassigned,
+		' InvalidateCollection is called or boolForceReload is True.
+		If Not boolForceReload AndAlso Not mcollItems Is Nothing Then Return mcollItems
 
 		GetCollection = New ProjectDbVsdDeviceConnectionCollection
 
