@@ -174,7 +174,7 @@ Public Class ProjectDbVsdFileGeneratedBase
         End If
 
         ' Get the ID that was just assigned
-        strSql = "SELECT Max(FileID) AS MaxID FROM " & strTableName
+        strSql = "SELECT @@IDENTITY AS MaxID"
         ' FileID changes only for a result above zero. A failed query leaves it as it was, and
         ' the error text is returned.
         intID = swCmd.ExecuteScalar(strSql, strError)
