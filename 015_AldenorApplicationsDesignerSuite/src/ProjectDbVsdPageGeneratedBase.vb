@@ -350,7 +350,7 @@ Public Class ProjectDbVsdPageGeneratedBase
         End If
 
         ' Get the ID that was just assigned
-        strSql = "SELECT Max(PageID) AS MaxID FROM " & strTableName
+        strSql = "SELECT @@IDENTITY AS MaxID"
         ' PageID changes only for a result above zero. A failed query leaves it unchanged and
         ' returns the error.
         intID = swCmd.ExecuteScalar(strSql, strError)
