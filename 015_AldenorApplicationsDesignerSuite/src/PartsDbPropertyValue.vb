@@ -141,9 +141,9 @@ Public Class PartsDbPropertyValueGeneratedBase
             Return strError
         End If
 
-        ' The table's largest PVID is taken as the new row's key; PVID changes only when that
-        ' value is positive.
-        strCmd = "SELECT Max(PVID) AS MaxID FROM " & strTableName
+        ' The autonumber of this connection's last insert is taken as the new row's key; PVID
+        ' changes only when that value is positive.
+        strCmd = "SELECT @@IDENTITY AS MaxID"
         i = swCmd.ExecuteScalar(strCmd, strError)
         If i > 0 Then
             Me.PVID = i
