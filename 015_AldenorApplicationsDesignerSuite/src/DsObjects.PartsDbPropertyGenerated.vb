@@ -136,9 +136,9 @@ Public Class PartsDbPropertyGeneratedBase
         If strError <> "" Then Return strError
 
         'Get new pk
-        strCmd = "SELECT Max(PropertyID) AS MaxID FROM " & strTableName
-        ' Reads back the largest PropertyID in the table. For example, with ids 1 to 6
-        ' present, the inserted row gives 7.
+        strCmd = "SELECT @@IDENTITY"
+        ' Reads back the identity value last assigned on this connection, so rows inserted
+        ' by other connections do not affect it.
         Dim intPk As Integer = CType(swCmd.ExecuteScalar(strCmd, strError), Integer)
         ' Zero leaves PropertyID unchanged. Any error text from the key query becomes the
         ' return value.
