@@ -297,11 +297,10 @@ Public Class ProjectDbVsdDeviceConnectionGeneratedBase
 
 		'' If I get here, then the insert worked
 		'' But is it really there???
-		'' I'm going to retrieve it using the max(id)
-		'' kinda ugly, but will work in most cases
-		strSQL = "SELECT Max(VsdDeviceConnectionID) AS MaxID FROM " & strTableName
+		'' I'm going to retrieve it using @@IDENTITY
+		strSQL = "SELECT @@IDENTITY AS MaxID"
 
-		' Reads the highest ID now in the table and takes it as the new row's ID. A result of
+		' Takes the autonumber of this connection's last insert as the new row's ID. A result of
 		' 0 or less leaves VsdDeviceConnectionID unchanged.
 		intInsertedId = CInt(swCmd.ExecuteScalar(strSQL, strError))
 		If intInsertedId > 0 Then
