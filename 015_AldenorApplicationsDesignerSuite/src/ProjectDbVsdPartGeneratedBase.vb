@@ -591,9 +591,8 @@ Public Class ProjectDbVsdPartGeneratedBase
         swCmd.ExecuteNonQuery(strCmd, strError)
         If strError <> "" Then Return strError
 
-        ' Reads the largest id in the table. This is the new row's id only when ids increase and
-        ' no other insert into the table runs between the two commands.
-        strCmd = "SELECT Max(VsdPartID) AS MaxID FROM " & strTableName
+        ' Reads the autonumber of this connection's last insert, which is the new row's id.
+        strCmd = "SELECT @@IDENTITY AS MaxID"
         ' If the scalar comes back as Nothing, CInt gives 0 and the guard below leaves VsdPartID
         ' unchanged.
         intMaxID = CInt(swCmd.ExecuteScalar(strCmd, strError))
