@@ -411,9 +411,9 @@ Public Class DsUcDrawDecorations
       ' 1 (Top - 0.05), TextB by row 3 (Top - 0.25), and Text at the middle row one cell to the
       ' right.
       Dim dl As New DecorationLabel
-      dl.DrawLabel(shpParent, dec.TextA, 4, dec.Left, dec.Top - 0.05, 1, 2)
-      dl.DrawLabel(shpParent, dec.TextB, 4, dec.Left, dec.Top - 0.25, 1, 2)
-      dl.DrawLabel(shpParent, dec.Text, 6, dec.Left + 0.1, dec.Top - 0.15, 0, 2)
+      dl.DrawLabel(shpParent, dec.TextA, 4, dec.Left, dec.Top - 0.05, DecorationLabel.LabelHorizontalAlignment.Center)
+      dl.DrawLabel(shpParent, dec.TextB, 4, dec.Left, dec.Top - 0.25, DecorationLabel.LabelHorizontalAlignment.Center)
+      dl.DrawLabel(shpParent, dec.Text, 6, dec.Left + 0.1, dec.Top - 0.15, DecorationLabel.LabelHorizontalAlignment.Left)
     End Sub
   End Class
 
@@ -516,10 +516,10 @@ Public Class DsUcDrawDecorations
         shpParent.DrawRectangle(Left, Top - 0.1, Left + 0.1, Top)
         shpParent.DrawRectangle(Left + 0.1, Top - 0.1, Left + 0.2, Top)
         ' The string is read from its right end: switch pos takes the character at
-        ' NumberOfSwitches - pos. With 8 switches and a value of 5 ("00000101"), switch 1 reads
-        ' index 7, which is '1'. NumberOfSwitches must stay between 0 and 8, because the string
-        ' always has 8 characters and a larger count gives a negative index.
-        If DipSwitchOnChar.Substring(dec.NumberOfSwitches - pos, 1) = ONchar Then
+        ' 8 - pos. With a value of 5 ("00000101"), switch 1 reads index 7, which is '1'.
+        ' NumberOfSwitches must stay between 0 and 8, because the string always has 8
+        ' characters and a larger count gives a negative index.
+        If DipSwitchOnChar.Substring(DipSwitchOnChar.Length - pos, 1) = ONchar Then
           shpON = shpParent.DrawRectangle(Left, Top - 0.1, Left + 0.1, Top)
         Else
           shpON = shpParent.DrawRectangle(Left + 0.1, Top - 0.1, Left + 0.2, Top)
@@ -527,7 +527,7 @@ Public Class DsUcDrawDecorations
         shpON.Cells("FillForegnd").Formula = "2"
         Select Case dec.Orientation
           Case DsUcDecorationOrientation.Landscape
-            Left = Left + 0.1
+            Left = Left + 0.2
           Case DsUcDecorationOrientation.Portrait
 
             ' In portrait each switch gets its number on the left, with LSB beside switch 1 and
@@ -633,10 +633,9 @@ Public Class DsUcDrawDecorations
 
       Dim strs As New List(Of String)(mvarPoints)
       For Each pnt As DsUcPoint In IOIPTP.ControllerTabPagePoints
-        ' The filter applies only when Points holds two or more entries. An empty attribute
-        ' splits into one empty string, and a single entry has no ';', so in either case every
-        ' point on the tab page is drawn.
-        If strs.Count > 1 AndAlso Not strs.Contains(pnt.PointID) Then Continue For
+        ' The filter applies whenever Points names at least one entry. An empty attribute
+        ' splits into one empty string, and then every point on the tab page is drawn.
+        If (strs.Count > 1 OrElse strs(0) <> String.Empty) AndAlso Not strs.Contains(pnt.PointID) Then Continue For
         Dim term As DsUcTerminal = DirectCast(Terms.Item(pnt.PointTerminalID, CTLR.Terminals), DsUcTerminal)
         Select Case mvarOrientation
           Case DsUcDecorationOrientation.Landscape
