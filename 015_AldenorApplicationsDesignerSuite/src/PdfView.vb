@@ -100,10 +100,10 @@ Public Class PdfView
             Dim strPdfFileNameNoVersion As String
             Dim intLastDashPos As Integer
             Dim intLastUnderbarPos As Integer
-            ' The last dash wins over any underbar. "F2AB-CDE-3.pdf" gives base "F2AB-CDE", but
-            ' "F2AB-CDE.pdf" gives base "F2AB", since its only dash is the last one.
+            ' The last dash wins over any underbar when a number follows it. "F2AB-CDE-3.pdf" gives
+            ' base "F2AB-CDE", and "F2AB-CDE.pdf" keeps base "F2AB-CDE".
             intLastDashPos = InStrRev(strPdfFileName, "-")
-            If intLastDashPos > 0 Then
+            If intLastDashPos > 0 AndAlso IsNumeric(Mid(strPdfFileName, intLastDashPos + 1)) Then
                 intVersion = SwInteger.Parse( Mid(strPdfFileName, intLastDashPos + 1), 0, "")
                 strPdfFileNameNoVersion = Left( strPdfFileName, intLastDashPos - 1 )
             Else
