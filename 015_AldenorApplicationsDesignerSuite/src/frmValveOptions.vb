@@ -115,7 +115,7 @@ Public Class frmValveOptions
                 " WHERE VendorID = 'INVS' AND DiscountCode = 'A'"
             ' The message from the database call goes into strMessage, which Initialize returns.
             ' An empty string means no message was reported.
-            Me.Multiplier = db.ExecuteScalarDouble(strQuery, strMessage, 100)
+            Me.Multiplier = db.ExecuteScalarDouble(strQuery, strMessage, 1)
             ' Converts the fraction to a percentage, e.g. 0.45 shows as 45.00. NumericUpDown
             ' throws if Value falls outside 1..999, so the stored fraction must lie between 0.01
             ' and 9.99.
@@ -185,9 +185,14 @@ Public Class frmValveOptions
             If Math.Abs(newMultiplier - Me.Multiplier) > 0.0000001 Then
                 '= connect to database
                 db = New Aldenor.Data.SwDbConnection(Me.DsGlobals.Application.PartsDatabasePath)
-                strQuery = "UPDATE DiscountMultipliers SET DiscountMultiplier = " & newMultiplier.ToString & _
+                strQuery = "UPDATE DiscountMultipliers SET DiscountMultiplier = " & newMultiplier.ToString(System.Globalization.CultureInfo.InvariantCulture) & _
                     " WHERE VendorID = 'INVS' AND DiscountCode = 'A'"
                 db.ExecuteNonQuery(strQuery, strMessage)
+                If strMessage <> String.Empty Then
+                    Me.Cursor = System.Windows.Forms.Cursors.Default
+                    System.Windows.Forms.MessageBox.Show(strMessage, Me.ApplicationTitle)
+                    Return
+                End If
                 '= Update multipliers in data tables
                 UpdateDataTableMultiplier(Me.DsGlobals.Application.PartsDb.GetDataTableFromCache("ValveAssemblies"), newMultiplier)
                 UpdateDataTableMultiplier(Me.DsGlobals.Application.PartsDb.GetDataTableFromCache("ValveBodies"), newMultiplier)
