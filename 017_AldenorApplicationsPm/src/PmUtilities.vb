@@ -312,7 +312,7 @@ Public Class PmUtilities
                                 ByVal strFieldValue As String)
         ' Replaces every "<% Name %>" placeholder, with any inner whitespace and in any case,
         ' by the value.
-        strBody = Regex.Replace(strBody, "<%\s*" & strFieldName & "\s*%>", strFieldValue, RegexOptions.IgnoreCase)
+        strBody = Regex.Replace(strBody, "<%\s*" & strFieldName & "\s*%>", strFieldValue.Replace("$", "$$"), RegexOptions.IgnoreCase)
     End Sub
 
     ''' <summary>
@@ -356,11 +356,11 @@ Public Class PmUtilities
             Dim msg As New MailMessage
             msg.From = New MailAddress("services@company.example")
 
-            ' Recipients are separated by semicolons, and each entry is trimmed. An invalid
-            ' address throws here, outside any Try, so it reaches the caller instead of being
-            ' logged.
+            ' Recipients are separated by semicolons, and each entry is trimmed; empty entries are
+            ' skipped. An invalid address throws here, outside any Try, so it reaches the caller
+            ' instead of being logged.
             For Each strTo As String In strEmailTo.Split(";"c)
-                msg.To.Add(strTo.Trim)
+                If strTo.Trim <> String.Empty Then msg.To.Add(strTo.Trim)
             Next strTo
 
             msg.Subject = strEmailSubject
@@ -397,6 +397,7 @@ Public Class PmUtilities
                     End Try
                 End Using
             End If
+            msg.Dispose()
         End If
 
 LogError:
@@ -422,7 +423,7 @@ LogError:
         msg.From = New MailAddress("services@company.example")
 
         For Each strTo As String In strEmailTo.Split(";"c)
-            msg.To.Add(strTo.Trim)
+            If strTo.Trim <> String.Empty Then msg.To.Add(strTo.Trim)
         Next strTo
 
         msg.Subject = strEmailSubject
@@ -453,6 +454,7 @@ LogError:
                 End Try
             End Using
         End If
+        msg.Dispose()
 
 
 LogError:
@@ -500,6 +502,7 @@ LogError:
                 End Try
             End Using
         End If
+        msg.Dispose()
 
 
 LogError:
