@@ -248,7 +248,6 @@ Exit_Sub:
             Else
                 strError = CreateStencilMaster(visPage, strShapeClass, strStencilPath, strStencilNameNoExt, listStencilsCleared)
             End If
-            If strError <> String.Empty Then GoTo Close_Visio
 
 Close_Visio:
             ' Marking the scratch drawing as saved lets Close discard it without a save prompt.
