@@ -25,7 +25,6 @@ Public Class frmValveOptionsPreferredParts
     ''' and stays Nothing.
     ''' </summary>
     Private mvarPartsDataTables(3) As DataTable
-    Private mvarSaveError As String = String.Empty
 #End Region ' Member Variables
 
 #Region " Public Properties "
@@ -122,8 +121,7 @@ Public Class frmValveOptionsPreferredParts
         ' Lets the wait cursor paint before the long update runs.
         Application.DoEvents()
 
-        UpdatePreferredPartsFlagEverywhere()
-        strError = mvarSaveError
+        strError = UpdatePreferredPartsFlagEverywhere()
 
         Cursor = Cursors.Default
         Application.DoEvents()
@@ -236,18 +234,19 @@ Public Class frmValveOptionsPreferredParts
 
     End Sub
 
-    Private Sub UpdatePreferredPartsFlagEverywhere()
+    Private Function UpdatePreferredPartsFlagEverywhere() As String
         ' The lists are built once, so the database, the text file and the cache tables all
         ' receive the same set of parts.
         Dim Lists As List(Of String)() = GetPreferredPartLists()
-        mvarSaveError = UpdatePreferredPartsFlagInDatabase(Lists, OptionsForm.DsGlobals.Application.PartsDatabasePath)
+        Dim strError As String = UpdatePreferredPartsFlagInDatabase(Lists, OptionsForm.DsGlobals.Application.PartsDatabasePath)
         Dim strFileError As String = WritePreferredPartsToTxtFile(Lists, OptionsForm.PreferredPartsTextFile)
-        If mvarSaveError = String.Empty Then mvarSaveError = strFileError
+        If strError = String.Empty Then strError = strFileError
 
         Dim lookup As Hashtable = GetPreferredPartsHashTable(Lists)
         UpdatePreferredPartsFlagInCacheTables(Lists, lookup)
+        Return strError
 
-    End Sub
+    End Function
 
     Private Function GetPreferredPartLists() As List(Of String)()
         Dim Lists(3) As List(Of String)
@@ -362,7 +361,7 @@ Quit:
             Dim intIsTopPartOrdinal As Integer = Table.Columns.IndexOf("IsTopPart")
 
             For Each Row As DataRow In Table.Rows
-                Dim strMfgPartNumber As String = SwDataRow.GetStringValue(Row, Row.Table.Columns(intMfgPartNumberOrdinal).ColumnName, "", "")
+                Dim strMfgPartNumber As String = Row(intMfgPartNumberOrdinal).ToString()
                 ' Rows without a part number keep their current flag.
                 If strMfgPartNumber = String.Empty Then
                 Else
@@ -386,7 +385,7 @@ Quit:
             Dim intIsTopPartOrdinal As Integer = Table.Columns.IndexOf("IsTopPart")
 
             For Each Row As DataRow In Table.Rows
-                Dim strMfgPartNumber As String = SwDataRow.GetStringValue(Row, Row.Table.Columns(intMfgPartNumberOrdinal).ColumnName, "", "")
+                Dim strMfgPartNumber As String = Row(intMfgPartNumberOrdinal).ToString()
                 Dim boolPreferred As Boolean = ht.ContainsKey(strMfgPartNumber)
                 Row(intIsTopPartOrdinal) = boolPreferred
             Next
