@@ -975,9 +975,9 @@ Cleanup2:
                 ' Close Tmp ReportSet
                 ' Repeat for next report...
 
-                Dim taby(rep.Tables.Count - 1) As String, fields(rep.Tables.Count - 1) As String
+                Dim tableNames(rep.Tables.Count - 1) As String, fields(rep.Tables.Count - 1) As String
                 For i = 1 To rep.Tables.Count
-                    taby(i - 1) = CType(rep.Tables(i), ReportSetTable).TableName
+                    tableNames(i - 1) = CType(rep.Tables(i), ReportSetTable).TableName
                     fields(i - 1) = "TStamp"
                 Next
 
@@ -986,7 +986,7 @@ Cleanup2:
                 ' Table names double as column qualifiers in the SELECT and WHERE, so a repeat
                 ' would make those references ambiguous. The whole run stops at the first such
                 ' report.
-                If SwArray.AnyDuplicateStrings(taby, True, strDuplicate) Then
+                If SwArray.AnyDuplicateStrings(tableNames, True, strDuplicate) Then
                     strRc = "Unable to generate report '" & rep.ReportTitle & _
                         "': Table '" & strDuplicate & "' appears more than once in the same report."
                     GoTo CleanUp3
@@ -996,9 +996,9 @@ Cleanup2:
                 ' AS Value1, B.Value AS Value2", then the FROM join, then a WHERE on A.TStamp
                 ' only. So the first table alone decides the date range, and with LEFT joins its
                 ' rows decide which timestamps appear.
-                sql = "SELECT " & SwString.StrSql(rep.ReportTitle) & " AS ReportTitle, " & taby(0) & ".TStamp"
+                sql = "SELECT " & SwString.StrSql(rep.ReportTitle) & " AS ReportTitle, " & tableNames(0) & ".TStamp"
                 For i = 0 To rep.Tables.Count - 1
-                    sql &= ", " & taby(i) & ".Value AS Value" & (i + 1).ToString
+                    sql &= ", " & tableNames(i) & ".Value AS Value" & (i + 1).ToString
                 Next
 
                 Dim strJoinType As String
@@ -1008,15 +1008,15 @@ Cleanup2:
                 ' A window of 1 second or less uses the exact TStamp join. Larger windows use the
                 ' date-range join with that many seconds.
                 If intNSeconds <= 1 Then
-                    sql &= " FROM " & SwDataSql.CreateJoinClause(taby, fields, strJoinType)
+                    sql &= " FROM " & SwDataSql.CreateJoinClause(tableNames, fields, strJoinType)
                 Else
-                    sql &= " FROM " & SwDataSql.CreateDateJoinClause(taby, fields, strJoinType, intNSeconds)
+                    sql &= " FROM " & SwDataSql.CreateDateJoinClause(tableNames, fields, strJoinType, intNSeconds)
                 End If
 
                 ' Include WHERE clause for specific tables
-                sql &= " WHERE " & taby(0) & ".TStamp " & _
+                sql &= " WHERE " & tableNames(0) & ".TStamp " & _
                     " >= " & SwString.StrSqlDate(dateFrom, DbConnection.NetProvider = SwDbNetProvider.AccessOleDb) & _
-                    " AND " & taby(0) & ".TStamp <= " & SwString.StrSqlDate(dateTo, DbConnection.NetProvider = SwDbNetProvider.AccessOleDb)
+                    " AND " & tableNames(0) & ".TStamp <= " & SwString.StrSqlDate(dateTo, DbConnection.NetProvider = SwDbNetProvider.AccessOleDb)
 
                 Dim datStart As Date
                 datStart = Now
@@ -1054,17 +1054,17 @@ Cleanup2:
         ' Close everything
         SwExcel.Worksheet.GetWorksheetParent(vwsTemplate).Close()
 
-        Dim intxys As Integer
+        Dim intSheetIndex As Integer
         ' Walks backwards because deleting a sheet shifts the indexes of the sheets after it.
         ' Sheets whose name begins with "Sheet" are the blank ones Workbooks.Add created. A report
         ' titled that way is removed as well.
-        For intxys = wbReportSet.Sheets.Count To 1 Step -1
-            Dim shet As Excel.Worksheet
-            shet = CType(wbReportSet.Sheets.Item(intxys), Excel.Worksheet)
+        For intSheetIndex = wbReportSet.Sheets.Count To 1 Step -1
+            Dim sheet As Excel.Worksheet
+            sheet = CType(wbReportSet.Sheets.Item(intSheetIndex), Excel.Worksheet)
 
-            If shet.Name.StartsWith("Sheet") Then
+            If sheet.Name.StartsWith("Sheet") Then
                 Try
-                    shet.Delete()
+                    sheet.Delete()
                 Catch
                 End Try
             End If
