@@ -52,13 +52,13 @@ Public Class MzPemDocumenter
         BlocksWithPageRootsTemp = BlockManager.BlockList
 
         ' Validate
-        Dim mgs As SwMessageCollection = BlocksWithPageRootsTemp.ValidatePointerValues
+        Dim pointerMessages As SwMessageCollection = BlocksWithPageRootsTemp.ValidatePointerValues
         ' Invalid pointer values only add a warning; the run continues and the graph is still
         ' built.
-        If (mgs.Count > 0) Then
+        If (pointerMessages.Count > 0) Then
             ErrorMessage = "There are invalid pointer values"
             m.AddMessage(ErrorMessage, SwMessageType.Warning)
-            m.AddList(mgs, 1)
+            m.AddList(pointerMessages, 1)
 
         End If
 

@@ -696,15 +696,15 @@ DisplayError:
 
                 intCountCompleted += 1
 
-                Dim intCountRemainng As Integer
+                Dim intCountRemaining As Integer
                 ' BlockCountScanned is updated only at Skip, so the remaining count still includes
                 ' the current block.
-                intCountRemainng = logInfo.BlockCountFound - logInfo.BlockCountScanned
+                intCountRemaining = logInfo.BlockCountFound - logInfo.BlockCountScanned
 
                 Dim intSecondsRemaining As Integer
                 ' Average seconds per fetched block times blocks remaining. Example: 30 s over 3
                 ' blocks with 20 left gives 200 s, shown as 00:03:20.
-                intSecondsRemaining = CInt(intSecondsCompleted / intCountCompleted * intCountRemainng)
+                intSecondsRemaining = CInt(intSecondsCompleted / intCountCompleted * intCountRemaining)
                 lblTimeRemaining.Text = New TimeSpan(0, 0, intSecondsRemaining).ToString
 
                 If Abort Then
