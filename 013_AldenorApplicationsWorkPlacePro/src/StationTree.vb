@@ -370,7 +370,7 @@ Public Class StationTree
         snodeAlertHistory.UpdateNodeText()
         snodeNotifications.Nodes.Add(snodeAlertHistory)
 
-        ' DevicesDown is not listed in UpdateNotifiationTables, so its archive name stays
+        ' DevicesDown is not listed in UpdateNotificationTables, so its archive name stays
         ' "APP.DEVICESDOWN".
         snodeDevicesDown = New StationNode()
         snodeDevicesDown.NodeName = "DevicesDown"
@@ -381,7 +381,7 @@ Public Class StationTree
         snodeNotifications.Nodes.Add(snodeDevicesDown)
     End Function
 
-    Public Function UpdateNotifiationTables(ByVal boolUseSql As Boolean, ByVal strArchiveDatabaseName As String) As String
+    Public Function UpdateNotificationTables(ByVal boolUseSql As Boolean, ByVal strArchiveDatabaseName As String) As String
 
         Dim snodeParent As StationNode, snodeServices As StationNode, snodeNotifications As StationNode
         Dim strNotificationNames() As String, strTableNames() As String

@@ -977,7 +977,7 @@ NotSaved:
             LowercaseXmlTags = dialogOptions.LowercaseXmlTags
             ' The first argument is True when the archive name contains dbo in any case. For
             ' example, "ARCHIVE.dbo" gives True and "ARCHIVE" gives False.
-            StationTree.UpdateNotifiationTables((ArchiveDatabaseName.ToLower.Contains("dbo")), ArchiveDatabaseName)
+            StationTree.UpdateNotificationTables((ArchiveDatabaseName.ToLower.Contains("dbo")), ArchiveDatabaseName)
             IsDirty = True
         End If
 
