@@ -585,31 +585,31 @@ Public Class StationNode
         ' The station test comes first, so a station always gets image 2 even though it is
         ' also a container.
         If Me.IsStation Then
-            Me.ImageIndex = 2
+            Me.ImageIndex = Aldenor.Applications.WorkPlacePro.StationTree.Images.Station
         Else
             If Me.IsContainer Then
-                Me.ImageIndex = 1
+                Me.ImageIndex = Aldenor.Applications.WorkPlacePro.StationTree.Images.Container
             Else
                 If Me.IsLog Then
                     Select Case Me.LogType
                         Case Aldenor.Applications.WorkPlacePro.LogType.Analog
-                            Me.ImageIndex = 4
+                            Me.ImageIndex = Aldenor.Applications.WorkPlacePro.StationTree.Images.AnalogLog
                         Case Aldenor.Applications.WorkPlacePro.LogType.Audit
-                            Me.ImageIndex = 5
+                            Me.ImageIndex = Aldenor.Applications.WorkPlacePro.StationTree.Images.LogGreen
                         Case Aldenor.Applications.WorkPlacePro.LogType.Boolean
-                            Me.ImageIndex = 6
+                            Me.ImageIndex = Aldenor.Applications.WorkPlacePro.StationTree.Images.LogBlue
                         ' App logs share image 6 with Boolean logs. Integer, String,
                         ' Multistate, Event and Alert logs fall through to image 3.
                         Case Aldenor.Applications.WorkPlacePro.LogType.App
-                            Me.ImageIndex = 6
+                            Me.ImageIndex = Aldenor.Applications.WorkPlacePro.StationTree.Images.LogBlue
                         Case Aldenor.Applications.WorkPlacePro.LogType.Error
-                            Me.ImageIndex = 8
+                            Me.ImageIndex = Aldenor.Applications.WorkPlacePro.StationTree.Images.LogGray
                         Case Else
-                            Me.ImageIndex = 3
+                            Me.ImageIndex = Aldenor.Applications.WorkPlacePro.StationTree.Images.Log
                     End Select
                 Else
                     ' Non-log, non-container nodes use the same image as containers.
-                    Me.ImageIndex = 1
+                    Me.ImageIndex = Aldenor.Applications.WorkPlacePro.StationTree.Images.Container
                 End If
             End If
         End If
