@@ -86,7 +86,7 @@ Public Class MzPemDocumenter
         ' The following code works around a Visio bug that occurs when there are over 20 Pages in a Visio File
         ' The bug is not reproducable.
         ' The work around is simply to collect all the MISC blocks to the end of the Block array
-        Dim MiscPageXCount As Integer = CInt(Math.Ceiling(BlocksWithPageRootsMisc.Count / 4))
+        Dim MiscPageXCount As Integer = CInt(Math.Ceiling(BlocksWithPageRootsMisc.Count / EstimatedMiscBlocksPerColumn))
         Dim IndexPagesXCount As Integer = 0
         If (params.AddIndexPage) Then IndexPagesXCount = PmVisioDocument.LayoutVisioMergedIndexColumnCount(params, HasVeoGroupsPage)
 
