@@ -23,11 +23,11 @@ Public Class PmAsdBlockParser
                 Dim strError As String = String.Empty
                 Dim dbConnection As New SwDbConnection(SwFile.ApplicationPathWithTrailingSlash & "Resources\GCM Standard Blocks.mdb")
                 Dim strSql = "SELECT * FROM qryGCM_StandardBlocks"
-                Dim dr As DataTable = dbConnection.GetDataTable("StandardBlocks", strSql, strError)
-                If dr Is Nothing Then
+                Dim dt As DataTable = dbConnection.GetDataTable("StandardBlocks", strSql, strError)
+                If dt Is Nothing Then
                     MessageBox.Show("Unable to load Standard Block Table: " & strError)
                 Else
-                    mvarGcmStandardBlockTable = New SwLookupTable(dr)
+                    mvarGcmStandardBlockTable = New SwLookupTable(dt)
                 End If
             End If
             Return mvarGcmStandardBlockTable
@@ -43,11 +43,11 @@ Public Class PmAsdBlockParser
                 Dim strError As String = String.Empty
                 Dim dbConnection As New SwDbConnection(SwFile.ApplicationPathWithTrailingSlash & "Resources\GCM Standard Blocks.mdb")
                 Dim strSql = "SELECT * FROM qryGCM_StandardAttributes"
-                Dim dr As DataTable = dbConnection.GetDataTable("StandardAttributes", strSql, strError)
-                If dr Is Nothing Then
+                Dim dt As DataTable = dbConnection.GetDataTable("StandardAttributes", strSql, strError)
+                If dt Is Nothing Then
                     MessageBox.Show("Unable to load Standard Attribute Table: " & strError)
                 Else
-                    mvarGcmStandardAttributeTable = New SwLookupTable(dr)
+                    mvarGcmStandardAttributeTable = New SwLookupTable(dt)
                 End If
             End If
             Return mvarGcmStandardAttributeTable
