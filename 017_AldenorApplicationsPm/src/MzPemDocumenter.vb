@@ -246,29 +246,24 @@ Public Class MzPemDocumenter
 
             Select Case tempPage.PageType
                 Case MzPemPage.MzPemPageType.BlockPage
-                    Dim m1 As SwMessageCollection = VisioDoc.LayoutVisioPage(pageLayoutParameters)
-                    m.AddList(m1)
+                    m.AddList(VisioDoc.LayoutVisioPage(pageLayoutParameters))
 
                 Case MzPemPage.MzPemPageType.BlockMiscPage
-                    Dim m2 As SwMessageCollection = VisioDoc.LayoutVisioPage(pageLayoutParameters)
-                    m.AddList(m2)
+                    m.AddList(VisioDoc.LayoutVisioPage(pageLayoutParameters))
 
                 Case MzPemPage.MzPemPageType.BlockIndexPage
                     pageLayoutParameters.AddVeoGroupsToIndexPage = HasVeoGroupsPage
-                    Dim m3 As SwMessageCollection = VisioDoc.LayoutVisioMergedIndexPage(pageLayoutParameters, tempPage.PageIndexStart)
-                    m.AddList(m3)
+                    m.AddList(VisioDoc.LayoutVisioMergedIndexPage(pageLayoutParameters, tempPage.PageIndexStart))
 
                 Case MzPemPage.MzPemPageType.BlockMiscAndIndexPage
                     ' Keeps the right-hand columns free so the index can be drawn beside the misc
                     ' blocks.
                     pageLayoutParameters.ReserveRightColumnCount = IndexPagesXCount
-                    Dim m4 As SwMessageCollection = VisioDoc.LayoutVisioPage(pageLayoutParameters)
-                    m.AddList(m4)
+                    m.AddList(VisioDoc.LayoutVisioPage(pageLayoutParameters))
                     pageLayoutParameters.AddVeoGroupsToIndexPage = HasVeoGroupsPage
                     ' Draws the index, starting at index page 1, onto the same Visio page the misc
                     ' blocks were just placed on.
-                    Dim m5 As SwMessageCollection = VisioDoc.LayoutVisioMergedIndexPage(pageLayoutParameters, 1, pageLayoutParameters.VisioPage)
-                    m.AddList(m5)
+                    m.AddList(VisioDoc.LayoutVisioMergedIndexPage(pageLayoutParameters, 1, pageLayoutParameters.VisioPage))
 
             End Select
 

@@ -87,9 +87,7 @@ Public Class PmDatabase
                          " WHERE CustomerAccountNumber = " & intCustomerAccountNumber.ToString
             Dim dbConn = PmUtilities.GetDatabaseConnection()
             ' A missing account or a failed query both give 0, the default passed here.
-            Dim dblCreditLimit = dbConn.ExecuteScalarDouble(strSql, strError, 0)
-
-            Return dblCreditLimit
+            Return dbConn.ExecuteScalarDouble(strSql, strError, 0)
         End Function
         Public Shared Function GetOutstandingBalance(ByVal intCustomerAccountNumber As Integer) As Double
             Dim strError As String = String.Empty
