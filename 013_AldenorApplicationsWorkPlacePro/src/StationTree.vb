@@ -832,7 +832,7 @@ EndSynchToNiagaraXml:
 
     Public Function GetNotificationsContainer() As StationNode
 
-        Dim snodeParent As StationNode, snodeServices As StationNode, snodeNotifications As StationNode
+        Dim snodeParent As StationNode, snodeServices As StationNode
 
         snodeParent = TreeView.Nodes(0)
         If snodeParent Is Nothing Then
@@ -846,8 +846,7 @@ EndSynchToNiagaraXml:
 
         ' This is the same path AddNotificationTables creates: station, then "services", then
         ' "notifications".
-        snodeNotifications = snodeServices.FindChildByNodeName("notifications")
-        Return snodeNotifications
+        Return snodeServices.FindChildByNodeName("notifications")
 
     End Function
 End Class

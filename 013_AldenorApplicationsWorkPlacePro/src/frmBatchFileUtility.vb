@@ -124,13 +124,11 @@ Public Class frmBatchFileUtility
 
     Public Function SaveWpxFile(ByVal strWpxFileName As String) As String
         Dim objFile As System.IO.TextWriter
-        Dim strErrMsg As String
 
         Try
             objFile = System.IO.File.CreateText(strWpxFileName)
         Catch ex As Exception
-            strErrMsg = "Unable to save to '" & strWpxFileName & ": " & ex.Message
-            Return strErrMsg
+            Return "Unable to save to '" & strWpxFileName & ": " & ex.Message
         End Try
 
         objFile.WriteLine("<?xml version=""1.0""?>")

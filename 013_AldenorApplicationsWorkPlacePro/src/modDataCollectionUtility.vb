@@ -161,13 +161,9 @@ Module modDataCollectionUtility
         strTableNameOld As String, _
         strTableNameNew As String) As String
 
-        Dim strSql As String
-
         ' MSACCESS does not support the usual command
         ' So instead, we will clone the table's data to a new table
-        strSql = "SELECT * INTO [" + strTableNameNew + "] FROM [" + strTableNameOld + "]"
-
-        Return strSql
+        Return "SELECT * INTO [" + strTableNameNew + "] FROM [" + strTableNameOld + "]"
     End Function
 
     ''' <summary>
