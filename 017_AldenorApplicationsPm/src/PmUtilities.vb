@@ -58,7 +58,7 @@ Public Class PmUtilities
     ''' instead of being sent.
     ''' </summary>
     Public Shared Function IsAtHome() As Boolean
-        Return CBool(My.Computer.Name = "PHOENIX")
+        Return My.Computer.Name = "PHOENIX"
     End Function
 
     Public Shared Function GetWorkLocale() As String
