@@ -146,19 +146,19 @@ CleanUp:
         ' The project file uses a different password from Eclypse.mdb, while the template copy is
         ' opened without one.
         dbSourceConnection.ConnectionStringExtra = "Jet OLEDB:Database Password=" & EclypseFilePwd & ";"
-        dbDestCommand = dbSourceConnection.Open(strErrorMsg)
+        dbSourceCommand = dbSourceConnection.Open(strErrorMsg)
         If strErrorMsg <> String.Empty Then
             GoTo CleanUp
         Else
             dbDestConnection = New SwDbConnection(strOutputFileName)
             dbDestConnection.NetProvider = SwDbNetProvider.OleDb
-            dbSourceCommand = dbDestConnection.Open(strErrorMsg)
+            dbDestCommand = dbDestConnection.Open(strErrorMsg)
             If strErrorMsg <> String.Empty Then GoTo CleanUp
             ' The RIGHT JOIN keeps blocks whose BlockType has no matching BlockTypes row.
             strSql = "SELECT Blocks.BlockID, Blocks.BlockType, BlockTypes.TypeName, Blocks.BlockName " & _
                 "FROM BlockTypes RIGHT JOIN Blocks ON BlockTypes.TypeID = Blocks.BlockType"
 
-            Dim dtBlocks As DataTable = dbDestCommand.ExecuteDataTable(strSql, "Blocks", strErrorMsg)
+            Dim dtBlocks As DataTable = dbSourceCommand.ExecuteDataTable(strSql, "Blocks", strErrorMsg)
 
             If dtBlocks Is Nothing Then
                 strErrorMsg = SwString.StrSqlErrorMsg("Unable to get Block List", strErrorMsg, strSql)
@@ -172,10 +172,9 @@ CleanUp:
                         ", Attributes.Attribtype FROM Attributes RIGHT JOIN AttribValues ON Attributes.AttribID = AttribValues.AttribID" & _
                         " WHERE AttribValues.BlockID = " & intBlockID
 
-                    ' The command named dbDestCommand was opened on the source connection, so
-                    ' these SELECTs read the project file; all INSERTs go through
+                    ' These SELECTs read the project file; all INSERTs go through
                     ' dbDestConnection.
-                    Dim dtAttributes As DataTable = dbDestCommand.ExecuteDataTable(strSql, "Attributes", strErrorMsg)
+                    Dim dtAttributes As DataTable = dbSourceCommand.ExecuteDataTable(strSql, "Attributes", strErrorMsg)
 
                     If dtAttributes Is Nothing Then
                         strErrorMsg = SwString.StrSqlErrorMsg("Unable to get Attribute List", strErrorMsg, strSql)
