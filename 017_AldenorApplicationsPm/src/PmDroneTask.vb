@@ -165,9 +165,8 @@ Public Class PmDroneTask
     With Me
      sb.Append("103:Complete Order(OrderNumber=" & .TaskParamInteger1.ToString() & "); ")
     End With
-   ' This case matches the raw number. Any task name with no case here adds nothing after the
-   ' bracketed user part.
-   Case 201
+   ' Any task name with no case here adds nothing after the bracketed user part.
+   Case DroneTaskNames.ProcessSourceFile
     With Me
      sb.Append("201:Process Source File(FileNumber=" & .TaskParamInteger1.ToString() & ", OrderNumber=" & .TaskParamInteger2.ToString() & ", P3=" & .TaskParamInteger3.ToString() & "); ")
     End With

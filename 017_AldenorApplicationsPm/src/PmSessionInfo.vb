@@ -37,7 +37,7 @@ Public Class PmSessionInfo
   ''' after a reset.
   ''' </summary>
   Public Sub Reset()
-   OrderStatus = 0
+   OrderStatus = CustomerOrderStatus.Unknown
    PageIndex = 0
    SortColumn = "FileOriginalName"
    SortDirection = System.Web.UI.WebControls.SortDirection.Ascending
