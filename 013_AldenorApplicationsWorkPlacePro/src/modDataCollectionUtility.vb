@@ -17,8 +17,8 @@ Module modDataCollectionUtility
     ''' which is assigned just before the station query.
     ''' </summary>
     Private mvarStatusForm As frmDataCollectionStatus
-    Private lngCount1 As Integer
-    Private lngCount2 As Integer
+    Private intExtraDotCount As Integer
+    Private intCallbackCount As Integer
 
     ''' <summary>
     ''' Every log table starts with a TStamp DATETIME column, followed by the columns for its log
@@ -270,10 +270,10 @@ EarlyExit:
         ' The label is refreshed only when the call count is a multiple of 65536 (&HFFFF mask).
         ' The trailing dots cycle through 0 to 3 extra, so the label grows from "Requesting
         ' Records.." to five dots and then starts over.
-        lngCount2 += 1
-        If (lngCount2 And &HFFFF&) = 0 Then
-            lngCount1 = (lngCount1 + 1) Mod 4
-            If mvarStatusForm IsNot Nothing Then mvarStatusForm.lblStatus.Text = "Requesting Records.." & SwString.StrRepeat(".", lngCount1)
+        intCallbackCount += 1
+        If (intCallbackCount And &HFFFF&) = 0 Then
+            intExtraDotCount = (intExtraDotCount + 1) Mod 4
+            If mvarStatusForm IsNot Nothing Then mvarStatusForm.lblStatus.Text = "Requesting Records.." & SwString.StrRepeat(".", intExtraDotCount)
         End If
 
         ' Pumping messages here keeps the window responsive and lets the Abort flag change while
