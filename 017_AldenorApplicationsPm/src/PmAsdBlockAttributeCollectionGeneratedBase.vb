@@ -115,11 +115,7 @@ Public Class PmAsdBlockAttributeCollectionGeneratedBase
     Default Public Overridable ReadOnly Property Item(ByVal strKey As String) As Aldenor.Qt.Node.Devices.Asd.AsdBlocks.VeltaLiaAsdBlockAttributeNode
         Get
             Try
-                Dim objReturnData As Aldenor.Qt.Node.Devices.Asd.AsdBlocks.VeltaLiaAsdBlockAttributeNode
-                objReturnData = CType(mcoll.Item(strKey), Aldenor.Qt.Node.Devices.Asd.AsdBlocks.VeltaLiaAsdBlockAttributeNode)
-
-                'return the item 
-                Return objReturnData
+                Return CType(mcoll.Item(strKey), Aldenor.Qt.Node.Devices.Asd.AsdBlocks.VeltaLiaAsdBlockAttributeNode)
             Catch e As Exception
                 'No key or index Return nothing
                 Return Nothing

@@ -95,12 +95,9 @@ Public Class XPmAsdBlockCollectionGeneratedBase
 
     Public Overridable Default ReadOnly Property Item(ByVal strKey As String) As Node.Devices.Asd.AsdBlocks.VeltaLiaAsdBlockNode
         Get
-            Dim objItem As Node.Devices.Asd.AsdBlocks.VeltaLiaAsdBlockNode
-
             Try
                 ' An unknown key yields Nothing.
-                objItem = CType(mcoll.Item(strKey), Node.Devices.Asd.AsdBlocks.VeltaLiaAsdBlockNode)
-                Item = objItem
+                Item = CType(mcoll.Item(strKey), Node.Devices.Asd.AsdBlocks.VeltaLiaAsdBlockNode)
             Catch ex As Exception
                 Item = Nothing
             End Try
