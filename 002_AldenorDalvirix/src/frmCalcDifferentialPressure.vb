@@ -11,7 +11,7 @@ Public Class frmCalcDifferentialPressure
             Double.TryParse(Me.txtFtHead.Text, dblFeet)
 
             ' Feet of head to psi, e.g. 23.1 ft / 2.31 = 10.00 psi.
-            Return Math.Round(CDbl(dblFeet / 2.31R), 2)
+            Return Math.Round(dblFeet / 2.31R, 2)
         End Get
     End Property
 
@@ -19,7 +19,7 @@ Public Class frmCalcDifferentialPressure
         Dim tbDA As New SwTextboxWrapper(Me.txtFtHead, SwTextboxWrapper.SwTextboxValidationType.ValidateReal, -1)
 
         ' Inverse of ConvertedPsi: 10 psi shows as 23.1 ft.
-        Me.txtFtHead.Text = Math.Round(CDbl(2.31R * dblDifferentialPressure), 2).ToString
+        Me.txtFtHead.Text = Math.Round(2.31R * dblDifferentialPressure, 2).ToString
     End Sub
 
     Private Sub btnTransferToForm_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTransferToForm.Click

@@ -390,7 +390,7 @@ Public Class uctDalvirixSchedule
                 ' Actual pressure drop is (Flow / Cv)^2, then converted for display and rounded to
                 ' one decimal. Flow 10 and Cv 5 give 4 before conversion. With Cv 0 or missing, no
                 ' actual drop is stored.
-                dpactual = DalvirixCalculations.ConvertPressureForDisplay(CDbl((params.Flow / cv) ^ 2))
+                dpactual = DalvirixCalculations.ConvertPressureForDisplay((params.Flow / cv) ^ 2)
                 dpactual = Math.Round(dpactual, 1)
                 params.ActualDifferentialPressure = dpactual
             End If
@@ -992,7 +992,7 @@ Public Class uctDalvirixSchedule
         Dim list As List(Of DataRow) = New List(Of DataRow)
 
         ' Rows come in grid order, which is the PosNumeric-sorted view, not table order.
-        For Each dgvRow As DataGridViewRow In DirectCast(dgv.Rows, IEnumerable)
+        For Each dgvRow As DataGridViewRow In dgv.Rows
             list.Add(DirectCast(dgvRow.DataBoundItem, DataRowView).Row)
         Next
 

@@ -346,7 +346,7 @@ Partial Public Class uctWaterAssemblyPartSelection
 
         ' Each column takes a third of the width, so three columns fit. For example, 600 px less a
         ' 17 px scroll bar leaves 583, and each column gets CInt(194.33) = 194 px.
-        Dim dblColWidth As Double = CDbl(intAvailableWidth / 3)
+        Dim dblColWidth As Double = intAvailableWidth / 3
         For Each dgc As DataGridViewColumn In dgvValves.Columns
             dgc.Width = CInt(dblColWidth)
         Next
