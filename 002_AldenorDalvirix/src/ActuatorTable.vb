@@ -64,8 +64,7 @@ Public Class ActuatorTable
             "WHERE ValveMfgPartNumber = " & SwString.StrSql(strValveMfgPartNumber) & " AND ActuatorMfgPartNumber = " & SwString.StrSql(strActuatorMfgPartNumber)
 
         Dim strError As String = String.Empty
-        Dim drActuator As DataRow = DalvirixGlobals.Current.DalvirixConnection.ExecuteDataRow(strSql, "Actuators", strError)
-        Return drActuator
+        Return DalvirixGlobals.Current.DalvirixConnection.ExecuteDataRow(strSql, "Actuators", strError)
 
     End Function
 

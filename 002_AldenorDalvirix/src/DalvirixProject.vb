@@ -270,7 +270,6 @@ Public Class DalvirixProject
    Public Shared Function GetWebProjects(ByVal strSearchText As String, ByRef strError As String) As DataTable
 
       Dim sql As String
-      Dim dt As DataTable
 
       sql = "SELECT * FROM Projects WHERE UserAccountNumber = " & DalvirixGlobals.Current.UserAcctNumber
       If strSearchText <> String.Empty Then
@@ -279,9 +278,7 @@ Public Class DalvirixProject
          strSearchText = String.Format("(ProjectId LIKE {0} OR ProjectName LIKE {0} OR ProjectReference LIKE {0} OR CreatedBy LIKE {0})", strSearchText)
          sql &= " AND " & strSearchText
       End If
-      dt = DalvirixGlobals.Current.DalvirixUsersConnection.ExecuteDataTable(sql, "Projects", strError)
-
-      Return dt
+      Return DalvirixGlobals.Current.DalvirixUsersConnection.ExecuteDataTable(sql, "Projects", strError)
 
    End Function
 

@@ -43,11 +43,7 @@ Public Class PdfFileListEntry
         GetLocalFileDate()
     End Sub
     Public Function DownloadBinaryFile() As String
-        Dim strMessage As String = String.Empty
-
-        strMessage = Me.GetServerFile()
-
-        Return strMessage
+        Return Me.GetServerFile()
     End Function
     Private Function GetServerFile() As String
 

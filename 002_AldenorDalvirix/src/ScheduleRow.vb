@@ -826,7 +826,6 @@ Public Class ScheduleRow
 
     Public Shared Function GetAccessories(ByVal strValveMfgPartNumber As String, ByVal strActuatorMfgPartNumber As String, ByVal strActuatorProductLine As String, sRow As ScheduleRow, Optional applicationMode As ScheduleTableName = ScheduleTableName.Unknown) As DataTable
 
-        Dim dt As DataTable
         Dim strRegion As DalvirixRegion = DalvirixGlobals.Current.Region
         Dim strSqlStatement As String = String.Empty
         Dim strErrorMessage As String = String.Empty
@@ -878,9 +877,7 @@ Public Class ScheduleRow
             strSqlStatement &= "SELECT Accessories.* FROM Accessories INNER JOIN ActuatorToAccessories ON ActuatorToAccessories.AccessoryGroupNumber = Accessories.AccessoryGroupNumber WHERE ActuatorMfgPartNumber = '" & SqlText(strActuatorMfgPartNumber) & "'"
         End If
 
-        dt = DalvirixGlobals.Current.DalvirixConnection.ExecuteDataTable(strSqlStatement, "Accessories", strErrorMessage)
-
-        Return dt
+        Return DalvirixGlobals.Current.DalvirixConnection.ExecuteDataTable(strSqlStatement, "Accessories", strErrorMessage)
 
     End Function
 

@@ -128,24 +128,17 @@ Public Class ValveTable
 	End Function
 
 	Public Function GetDistinctValues(ByVal strColumnNames() As String) As DataTable
-		Dim datTable As DataTable
-
 		'get rows (Distinct)
-		datTable = ValveDataView.ToTable(True, strColumnNames)
-		Return datTable
+		Return ValveDataView.ToTable(True, strColumnNames)
 	End Function
 
 	Public Function GetGroupKeys() As DataTable
-		Dim datTable As DataTable
 		Dim strColumnNames() As String
 
 		strColumnNames = New String() {"ValveGroupKey", "ValveBodyStyleText", "ValveBodyRatingText", _
 								"ValveMaxTempText", "ValveBodyTrimText", "ValvePatternText"}
 
-		datTable = GetDistinctValues(strColumnNames)
-
-
-		Return datTable
+		Return GetDistinctValues(strColumnNames)
 	End Function
 
     ''' <summary>
@@ -283,7 +276,6 @@ Public Class ValveTable
 
     Public Function GetValvesFromHeaderText(ByVal strHeaderText As String, ByVal strValveGroupKey As String) As DataRow()
         Dim dblCv As Double
-        Dim dataRows() As DataRow
         Dim strBuild As String
         Dim strFilter As String
 
@@ -301,8 +293,7 @@ Public Class ValveTable
         strBuild = strHeaderText.Split(New String() {vbCrLf}, StringSplitOptions.None)(1)
         strFilter &= " AND ValveBodySizeText = '" & strBuild.Trim & "' AND ValveGroupKey = '" & strValveGroupKey & "'"
 
-        dataRows = ValveDataView.ToTable.Select(strFilter)
-        Return dataRows
+        Return ValveDataView.ToTable.Select(strFilter)
 
     End Function
     Public Function GetValueFromHeaderText(ByVal strHeaderText As String) As Double

@@ -230,8 +230,7 @@ Public Class frmCustomScheduleAttributes
     Private Function GetListBoxFromTabPage(ByVal tp As TabPage) As CheckedListBox
         For Each ctrl As Control In tp.Controls
             If TypeOf ctrl Is CheckedListBox Then
-                Dim chk As CheckedListBox = CType(ctrl, CheckedListBox)
-                Return chk
+                Return CType(ctrl, CheckedListBox)
             End If
         Next
         Return Nothing

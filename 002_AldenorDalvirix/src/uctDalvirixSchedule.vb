@@ -1018,22 +1018,16 @@ Public Class uctDalvirixSchedule
 
     Public Function CreateBelXmlDocument() As System.Xml.XmlDocument
         Dim beProj As DalvirixProject
-        Dim xmlDoc As System.Xml.XmlDocument
 
         beProj = New DalvirixProject(ValveSizer, DataManager)
-        xmlDoc = beProj.CreateBelXmlDocument
-
-        Return xmlDoc
+        Return beProj.CreateBelXmlDocument
     End Function
 
     Public Function GenerateHtmlReport(ByRef strError As String, Optional intColumnSet As ScheduleColumnSets = ScheduleColumnSets.Technical) As String
-        Dim strHTML As String
         Dim beProj As DalvirixProject
 
         beProj = New DalvirixProject(ValveSizer, DataManager)
-        strHTML = beProj.GenerateHtmlReport(strError, intColumnSet)
-
-        Return strHTML
+        Return beProj.GenerateHtmlReport(strError, intColumnSet)
     End Function
 
     Public Function SaveToExcel(strSaveAsFileName As String, boolUseExcel As Boolean) As String
