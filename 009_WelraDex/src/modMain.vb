@@ -11,8 +11,7 @@ Module modMain
         If args.Length > 0 Then strFileToDownload = args(0)
         Dim intFileSize As Integer = 0
         If args.Length > 1 Then
-            Dim strFileSize As String = args(1)
-            intFileSize = SwInteger.Parse(strFileSize, 0, "")
+            intFileSize = SwInteger.Parse(args(1), 0, "")
         End If
         Dim strDestinationFolder As String = String.Empty
         If args.Length > 2 Then strDestinationFolder = args(2)
