@@ -422,7 +422,7 @@ Partial Public Class uctWaterAssemblyPartSelection
         ConfigureApplicationMode(False)
     End Sub
 
-    Private Sub cbxPressureIndependent_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbxApplication.SelectedIndexChanged
+    Private Sub cbxApplication_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbxApplication.SelectedIndexChanged
         ConfigureApplicationMode(True)
     End Sub
 
