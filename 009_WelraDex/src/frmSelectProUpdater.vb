@@ -13,7 +13,7 @@ Public Class frmSelectProUpdater
         Me.FileSize = intFileSize
         Dim strError As String = String.Empty
         'Download
-        Dim strOldApplicationsFolder As String
+        Dim strCopyFromFolder As String
         Dim strTempDownloadFile As String = SwFile.ApplicationPathWithTrailingSlash() & "temp.zip"
         Me.lblStatus.Text = "Downloading file ..."
         Me.pbStatus.Maximum = Me.FileSize
@@ -34,11 +34,11 @@ Public Class frmSelectProUpdater
         Me.lblStatus.Text = "Copying files"
         SwForm.DoEvents()
         Dim astrSubFolders As String() = SwDirectory.DirectoryGetDirectories(strUnZipFolder)
-        strOldApplicationsFolder = strUnZipFolder
+        strCopyFromFolder = strUnZipFolder
         If astrSubFolders IsNot Nothing AndAlso astrSubFolders.Length = 1 Then
-            strOldApplicationsFolder = astrSubFolders(0)
+            strCopyFromFolder = astrSubFolders(0)
         End If
-        strError = CopyDirectories(strOldApplicationsFolder, strDestinationFolder)
+        strError = CopyDirectories(strCopyFromFolder, strDestinationFolder)
         If strError <> String.Empty Then GoTo ExitFunction
         If Me.Abort = True Then GoTo ExitFunction
         Dim astrFiles As String() = SwDirectory.DirectoryGetFiles(strDestinationFolder, "*.exe")
