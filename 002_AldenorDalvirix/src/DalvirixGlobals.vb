@@ -45,7 +45,7 @@ Public Class DalvirixGlobals
         ' Locale must be set before any of the settings below, because their setters choose
         ' between the INI file and the Users table based on Locale.
         Me.Locale = intLocale
-        Me.VersionNumber = VERSION_NUMBER.ToString()
+        Me.VersionNumber = VERSION_NUMBER
         Me.ApplicationTitle = "Dalvirix SelectPro"
         Me.DalvirixConnection = connDalvirix
 
