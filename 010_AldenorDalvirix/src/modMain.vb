@@ -144,7 +144,7 @@ EULA_ACCEPTED:
             Dim strFile As String = args(0)
             If SwFile.FileExists(strFile) Then valveSizer.LoadBelFile(strFile)
         End If
-        DalvirixGlobals.Current.IniFile.WriteEntry("Application", "LastVersionRun", "1.0.149")
+        DalvirixGlobals.Current.IniFile.WriteEntry("Application", "LastVersionRun", DalvirixGlobals.VERSION_NUMBER)
 
         '----------------------------------------------------------------
         ' If we are not trapping errors, run without the handler
