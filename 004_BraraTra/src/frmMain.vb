@@ -63,7 +63,7 @@ Public Class frmMain
 
     Private Sub fnbDs2005_FolderNameChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles fnbDs2005.FolderNameChanged
         ' For example, a chosen folder of C:\DS2005 gives C:\DS2005\DbManager\Jalnobex.
-        gstrDbManagerSubDirPath = SwFile.FileSpecWithoutTrailingSlash(fnbDs2005.FolderName) & "\DbManager\Jalnobex"
+        gstrDbManagerSubDirPath = SwFile.FileSpecWithoutTrailingSlash(fnbDs2005.FolderName) & "\DbManager\" & DBMANAGER_NAME
         txtDbManagerPath.Text = gstrDbManagerSubDirPath
     End Sub
 
