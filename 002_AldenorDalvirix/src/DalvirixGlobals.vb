@@ -593,11 +593,11 @@ Public Class DalvirixGlobals
         Dim strHost As String = Me.ProxyHost
         If strHost = String.Empty Then Return Nothing
         Dim intPort As Integer = Me.ProxyPort
-        Dim intProxy As New System.Net.WebProxy(strHost, intPort)
+        Dim objProxy As New System.Net.WebProxy(strHost, intPort)
         ' DefaultCredentials are the Windows credentials of the account the process runs
         ' under.
-        intProxy.Credentials = System.Net.CredentialCache.DefaultCredentials
-        Return intProxy
+        objProxy.Credentials = System.Net.CredentialCache.DefaultCredentials
+        Return objProxy
     End Function
 
 End Class

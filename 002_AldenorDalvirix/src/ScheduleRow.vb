@@ -826,13 +826,13 @@ Public Class ScheduleRow
 
     Public Shared Function GetAccessories(ByVal strValveMfgPartNumber As String, ByVal strActuatorMfgPartNumber As String, ByVal strActuatorProductLine As String, sRow As ScheduleRow, Optional applicationMode As ScheduleTableName = ScheduleTableName.Unknown) As DataTable
 
-        Dim strRegion As DalvirixRegion = DalvirixGlobals.Current.Region
+        Dim intRegion As DalvirixRegion = DalvirixGlobals.Current.Region
         Dim strSqlStatement As String = String.Empty
         Dim strErrorMessage As String = String.Empty
         Dim valveRow As DataRow
         Dim strValveFamily As String
 
-        If strRegion = DalvirixRegion.AM Then
+        If intRegion = DalvirixRegion.AM Then
 
             valveRow = Nothing
 
