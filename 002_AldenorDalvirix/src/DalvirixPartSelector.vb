@@ -225,7 +225,6 @@ Public Class DalvirixPartSelector : Inherits UserControl
         Try
             LoadDropDownFromLookUpTable(cbx, lutFilteredLookupTable)
         Catch ex As Exception
-            Dim t As String = ""
         End Try
 
         Dim bolSelectedItemInList As Boolean = ltvPreviouslySelectedItem IsNot Nothing AndAlso lstFilteredColumnValues.Contains(ltvPreviouslySelectedItem.Value)

@@ -61,7 +61,6 @@ Public Class DalvirixTable
             Return strDatasheetName
         End If
         Dim spc As SwParameterCollection = SwParameterCollection.FromString(strDatasheetName, "|", "=")
-        Dim bEn As Boolean = False
         For Each sp As SwParameter In spc
             If sp.ParameterName = DalvirixGlobals.Current.Language.ToString Then
                 Return sp.ParameterValue

@@ -125,7 +125,6 @@ Public Class frmDiagnostic
         ' last call.
         dgvGroupDisplayTest.DataSource = Nothing
         dgvGroupDisplayTest.Columns.Clear()
-        Dim first As Boolean = True
         ' Starting at 1 leaves the table's first column out of the grid.
         For index As Integer = 1 To dt.Columns.Count - 1
 
@@ -189,10 +188,7 @@ Public Class frmDiagnostic
 
             Return
         End If
-        Dim valveIndex As Integer = 0
         Dim groupKey As String = String.Empty
-        Dim valvesCv As Double = 0
-        Dim flow As Double = 0
         ' ToTable copies the rows, so setting RowFilter below leaves the view bound to dgvValves
         ' unfiltered.
         Dim dv As New DataView(Valves.ValveDataView.ToTable)

@@ -545,7 +545,6 @@ Public Class uctDalvirixSchedule
         Dim dv As DataView
         Dim dblValue As Double
         Dim strFormat As String
-        Dim dblSpOut As Double
 
         ' Pressure columns are converted to display units with two decimals; accessory rows show
         ' their raw value.
@@ -1066,7 +1065,6 @@ Public Class uctDalvirixSchedule
     End Function
     Public Function PdfsToPrint(listScheduleRows As List(Of ScheduleRow)) As List(Of String)
         Dim strListPrinted As List(Of String) = New List(Of String)
-        Dim totalPdfsToPrint As Integer = 0
 
         For Each sRow As ScheduleRow In listScheduleRows
             ' Each datasheet appears once, in order of first use; rows without one are skipped.

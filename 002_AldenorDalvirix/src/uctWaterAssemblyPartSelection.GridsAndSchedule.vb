@@ -263,7 +263,6 @@ Partial Public Class uctWaterAssemblyPartSelection
         Try
             LoadDropDownFromLookUpTable(cbx, luvMulti)
         Catch ex As Exception
-            Dim x As String = String.Empty
         End Try
         ' Restore the user's earlier choice only if that value is still offered after
         ' filtering.

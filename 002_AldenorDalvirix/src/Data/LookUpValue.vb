@@ -238,7 +238,6 @@ Public Class LookUpValue
     Public Function GetDisplayText() As String
         ' This function exists just so that we can access the Display text from VBScript
         'and possibly override in the future
-        Dim strOut As String = String.Empty
         ' An empty regional short text falls through to DisplayText. Region picks the short text,
         ' while language alone picks the German texts.
         If DalvirixGlobals.Current.Region = DalvirixRegion.AM Then
