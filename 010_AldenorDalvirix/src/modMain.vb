@@ -178,7 +178,6 @@ EULA_ACCEPTED:
     Public Sub ResynchPartsDatabase()
         Dim strSourceFile As String = SwFile.ApplicationPathWithTrailingSlash() & "Resources\Dalvirix_Original.mdb"
         Dim strTargetFile As String = SwFile.ApplicationPathWithTrailingSlash() & "Resources\Dalvirix.mdb"
-        Dim strErrOnload As String = String.Empty
 
         '----------------------------------------------------------------
         ' This function checks to see if an updated (original) parts database
@@ -249,7 +248,6 @@ EULA_ACCEPTED:
             Message.From = New MailAddress("support@vendor.example")
             Message.Subject = "Dalvirix SelectPro Unhandled exception"
             Dim strMessage As String = String.Empty
-            Dim iVersion As Integer = 0
 
             ' Current is Nothing if the exception came before the globals object was created.
             If Not DalvirixGlobals.Current Is Nothing Then
