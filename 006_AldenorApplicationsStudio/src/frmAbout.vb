@@ -8,9 +8,9 @@ Partial Public Class frmAbout
 	Private Sub frmAbout_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 		' The end year is read from the clock each time the box loads.
 		Me.lblCopyright.Text = "Copyright © 2007-" & Now.Year & " Aldenor Technologies, Inc." & vbCrLf & "All Rights Reserved."
-		Me.Text = "About " & CType(VeltaLiaGlobals.Current, SwApplicationGlobals).ApplicationTitle
-		Me.lblApplicationName.Text = CType(VeltaLiaGlobals.Current, SwApplicationGlobals).ApplicationTitle
-		Me.lblVersion.Text = "Version " & CType(VeltaLiaGlobals.Current, SwApplicationGlobals).VersionNumber
+		Me.Text = "About " & VeltaLiaGlobals.Current.ApplicationTitle
+		Me.lblApplicationName.Text = VeltaLiaGlobals.Current.ApplicationTitle
+		Me.lblVersion.Text = "Version " & VeltaLiaGlobals.Current.VersionNumber
 		' StudioForm must already exist and have an icon when this box opens.
 		Me.pbStudioIcon.Image = VeltaLiaGlobals.Current.StudioForm.Icon.ToBitmap
 		VeltaLiaGlobals.SetFormIconToStudioIcon(Me)
@@ -30,7 +30,7 @@ Partial Public Class frmAbout
 		' otherwise the focused child control takes the keys.
 		If e.KeyCode = Keys.I AndAlso (e.Alt AndAlso e.Shift AndAlso e.Control) Then
 			Try
-				Process.Start(CType(VeltaLiaGlobals.Current, SwApplicationGlobals).IniFileName)
+				Process.Start(VeltaLiaGlobals.Current.IniFileName)
 			Catch
 				'Catch any exception so the user don't get surprised by the error.
 			End Try
@@ -42,7 +42,7 @@ Partial Public Class frmAbout
 		ElseIf (e.KeyCode = Keys.D Or e.KeyCode = Keys.T) AndAlso (e.Alt AndAlso e.Shift AndAlso e.Control) Then
 			' The file is written outside the Try, so a save failure propagates; only a failure to
 			' open it is ignored.
-			Dim mFileName As String = CType(VeltaLiaGlobals.Current, SwApplicationGlobals).TempFileGetName("DiagnosticMessages", ".txt")
+			Dim mFileName As String = VeltaLiaGlobals.Current.TempFileGetName("DiagnosticMessages", ".txt")
 			VeltaLiaGlobals.Current.DiagnosticMessagesSaveToFile(mFileName)
 			Try
 				Process.Start(mFileName)
@@ -56,7 +56,7 @@ Partial Public Class frmAbout
 	Private Sub frmAbout_MouseDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDoubleClick
 		If e.Clicks = 2 AndAlso e.Button = System.Windows.Forms.MouseButtons.Right Then
 			Try
-				Process.Start(CType(VeltaLiaGlobals.Current, SwApplicationGlobals).IniFileName)
+				Process.Start(VeltaLiaGlobals.Current.IniFileName)
 			Catch ex As Exception
 				'do nothing if exception is raised.
 			End Try

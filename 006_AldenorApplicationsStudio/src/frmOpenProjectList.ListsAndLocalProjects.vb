@@ -304,7 +304,7 @@ Partial Public Class frmOpenProjectList
             Exit Sub
         End If
 
-        Dim ini As SwIniFile = CType(VeltaLiaGlobals.Current, SwApplicationGlobals).IniFile
+        Dim ini As SwIniFile = VeltaLiaGlobals.Current.IniFile
         ' The global setting turns off both reminders. A per-project setting turns off only that
         ' project.
         If ini.ReadBoolean("Settings", "DoNotCheckIfProjectUploadRequired", False) Then Exit Sub

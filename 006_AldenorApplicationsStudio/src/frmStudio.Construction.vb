@@ -33,7 +33,7 @@ Partial Public Class frmStudio
 	''' VeltaLiaGlobals.Current is not an SwApplicationGlobals, the cast throws and the form is never
 	''' built.
 	''' </summary>
-	Private CheckConnectivityAt As DateTime = Now.AddSeconds(CType(VeltaLiaGlobals.Current, SwApplicationGlobals).IniFile.ReadInteger("Application", "CheckConnectivityInterval", 300))
+	Private CheckConnectivityAt As DateTime = Now.AddSeconds(VeltaLiaGlobals.Current.IniFile.ReadInteger("Application", "CheckConnectivityInterval", 300))
 	''' <summary>
 	''' Fixed at one minute after construction and not read from the settings file.
 	''' </summary>

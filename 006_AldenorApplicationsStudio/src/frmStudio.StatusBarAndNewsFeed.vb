@@ -42,7 +42,7 @@ Partial Public Class frmStudio
             ' CheckConnectivityAt starts as Date.MinValue, so the first tick always runs a
             ' check. The interval comes from the ini file and defaults to 300 seconds.
             If Now > CheckConnectivityAt Then
-                intInterval = CType(VeltaLiaGlobals.Current, SwApplicationGlobals).IniFile.ReadInteger("Application", "CheckConnectivityInterval", 300)
+                intInterval = VeltaLiaGlobals.Current.IniFile.ReadInteger("Application", "CheckConnectivityInterval", 300)
 
                 ' The next check is scheduled before the check starts, so a slow check is not
                 ' started twice by later ticks.
@@ -71,7 +71,7 @@ Partial Public Class frmStudio
 
             Me.lblMemory.Text = String.Empty
 
-            If CType(VeltaLiaGlobals.Current, SwApplicationGlobals).IniFile.ReadBoolean("Application", "ShowMemoryInStatusBar", False) Then
+            If VeltaLiaGlobals.Current.IniFile.ReadBoolean("Application", "ShowMemoryInStatusBar", False) Then
                 ' The Process object is kept across ticks. Refresh is needed because Process
                 ' caches WorkingSet64 and HandleCount from its first read.
                 Static p As Process = Nothing

@@ -15,7 +15,7 @@ Partial Public Class frmStudioOptions
     Private Sub DesignerTab_OnSave()
 
         'Save the templates.
-        VeltaLiaTemplateFileManager.SetTemplateIniFileEntry(DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).IniFile, _
+        VeltaLiaTemplateFileManager.SetTemplateIniFileEntry(VeltaLiaGlobals.Current.IniFile, _
                                                         "OverrideCompany", _
                                                         chkDsTemplateOverrideCompany.Checked.ToString)
         For z = 0 To DsTemplatesComboboxes.Length - 1
@@ -23,39 +23,39 @@ Partial Public Class frmStudioOptions
         Next z
 
         'Save the update on open setting.
-        DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).IniFile.WriteEntry("Designer Suite", "UpdateVbaOnOpen", chkDsUpdateVbaCodeOnOpen.Checked.ToString)
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Designer Suite", "UpdateVbaOnOpen", chkDsUpdateVbaCodeOnOpen.Checked.ToString)
 
         'Save DontRemoveStencilPathOnExit.
-        DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).IniFile.WriteEntry("Designer Suite", "DontRemoveStencilPathOnExit", (Not chkDsRemoveStencilPathOnExit.Checked).ToString)
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Designer Suite", "DontRemoveStencilPathOnExit", (Not chkDsRemoveStencilPathOnExit.Checked).ToString)
 
         'Save the always browse setting.
-        DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).IniFile.WriteEntry("Designer Suite", "AlwaysBrowsePartsForSmartClones", chkDsAlwaysBrowsePartsForSmartClones.Checked.ToString)
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Designer Suite", "AlwaysBrowsePartsForSmartClones", chkDsAlwaysBrowsePartsForSmartClones.Checked.ToString)
 
         'Save ShowSensorPointTabFirst.
-        DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).IniFile.WriteEntry("Designer Suite", "ShowSensorPointTabFirst", chkDsShowSensorPointTabFirst.Checked.ToString)
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Designer Suite", "ShowSensorPointTabFirst", chkDsShowSensorPointTabFirst.Checked.ToString)
 
         'Save CleanDocumentStencilOnSave.
-        DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).IniFile.WriteEntry("Designer Suite", "CleanDocumentStencilOnSave", chkDsCleanDocumentStencilOnSave.Checked.ToString)
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Designer Suite", "CleanDocumentStencilOnSave", chkDsCleanDocumentStencilOnSave.Checked.ToString)
 
         'Save DontLoadDefaultShapeMenu.
-        DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).IniFile.WriteEntry("Designer Suite", "DontLoadDefaultShapeMenu", chkDsDontLoadDefaultShapeMenu.Checked.ToString)
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Designer Suite", "DontLoadDefaultShapeMenu", chkDsDontLoadDefaultShapeMenu.Checked.ToString)
 
         'Save DontLoadEnterpriseShapeMenu.
-        DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).IniFile.WriteEntry("Designer Suite", "DontLoadEnterpriseShapeMenu", chkDsDontLoadEnterpriseShapeMenu.Checked.ToString)
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Designer Suite", "DontLoadEnterpriseShapeMenu", chkDsDontLoadEnterpriseShapeMenu.Checked.ToString)
 
         'Save DontOverrideShapeDescriptions.
-        DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).IniFile.WriteEntry("Designer Suite", "DontOverrideShapeDescriptions", chkDsDontOverrideShapeDescriptions.Checked.ToString)
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Designer Suite", "DontOverrideShapeDescriptions", chkDsDontOverrideShapeDescriptions.Checked.ToString)
 
         'Save AutoUpdatesAutoInsert.
-        DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).IniFile.WriteEntry("Designer Suite", "DsAutoUpdatesAutoInsert", chkDsAutoUpdatesAutoInsert.Checked.ToString)
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Designer Suite", "DsAutoUpdatesAutoInsert", chkDsAutoUpdatesAutoInsert.Checked.ToString)
         'Save AutoUpdatesBomShapes.
-        DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).IniFile.WriteEntry("Designer Suite", "DsAutoUpdatesBomShapes", chkDsAutoUpdatesBomShapes.Checked.ToString)
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Designer Suite", "DsAutoUpdatesBomShapes", chkDsAutoUpdatesBomShapes.Checked.ToString)
         'Save AutoUpdatesPanels.
-        DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).IniFile.WriteEntry("Designer Suite", "DsAutoUpdatesPanels", chkDsAutoUpdatesPanels.Checked.ToString)
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Designer Suite", "DsAutoUpdatesPanels", chkDsAutoUpdatesPanels.Checked.ToString)
         'Save AutoUpdatesUpgradeShapes.
-        DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).IniFile.WriteEntry("Designer Suite", "DsAutoUpdatesUpgradeShapes", chkDsAutoUpdatesUpgradeShapes.Checked.ToString)
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Designer Suite", "DsAutoUpdatesUpgradeShapes", chkDsAutoUpdatesUpgradeShapes.Checked.ToString)
         'Save AutoUpdatesScheduleShapes.
-        DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).IniFile.WriteEntry("Designer Suite", "DsAutoUpdatesScheduleShapes", chkDsAutoUpdatesScheduleShapes.Checked.ToString)
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Designer Suite", "DsAutoUpdatesScheduleShapes", chkDsAutoUpdatesScheduleShapes.Checked.ToString)
     End Sub
 
     Private Sub lblAppDataCustomTemplates_Click(sender As Object, e As EventArgs) Handles lblAppDataCustomTemplates.Click
@@ -206,7 +206,7 @@ _Exit_Sub:
         'Get the saved seleciton and then select the stored template in the combobox; otherwise, add the
         'saved template to the top of the list
 
-        strSavedTemplate = DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).IniFile.ReadEntry("Estimating", strEntryName, "", False)
+        strSavedTemplate = VeltaLiaGlobals.Current.IniFile.ReadEntry("Estimating", strEntryName, "", False)
         SwComboBox.SetSelectedStringValue(cbxTemplate, strSavedTemplate, True)
 
     End Sub
