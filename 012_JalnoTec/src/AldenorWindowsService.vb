@@ -86,8 +86,8 @@ Public Class AldenorWindowsService
     Public Function ProcessError(strError As String) As Boolean Implements IVeltaLiaCustomerWebServiceHost.HandleError, IVeltaLiaTaskSchedulerHost.HandleError
         WriteToLog("ERROR: " & strError)
         If Not Debugging Then
-            SendEmail($"{DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).ApplicationTitle} Service Error",
-                      $"An error has ocurred in the {DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).ApplicationTitle} service: {vbNewLine}{vbNewLine}{strError}")
+            SendEmail($"{VeltaLiaGlobals.Current.ApplicationTitle} Service Error",
+                      $"An error has ocurred in the {VeltaLiaGlobals.Current.ApplicationTitle} service: {vbNewLine}{vbNewLine}{strError}")
         End If
         Return True
     End Function
@@ -250,7 +250,7 @@ Public Class AldenorWindowsService
         Dim i As Integer = 0
 
         'register any command line arguments
-        Dim enableDebugging = DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).IniFile.ReadBoolean("WindowsServiceDeveloperSettings", "EnableDebugging", False)
+        Dim enableDebugging = VeltaLiaGlobals.Current.IniFile.ReadBoolean("WindowsServiceDeveloperSettings", "EnableDebugging", False)
 
         ' A "-d" or "-debug" switch only takes effect when no debugger is attached yet. When one
         ' is attached it falls through, matches no other switch and is skipped by the increment at

@@ -209,7 +209,7 @@ Public Class SwEmailMonitor
                 End If
 
                 Dim strSendStudioServiceRejectedFileEmail As String =
-                    "An email has been rejected by the " & DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).ApplicationTitle & " service" &
+                    "An email has been rejected by the " & VeltaLiaGlobals.Current.ApplicationTitle & " service" &
                     " for the following reason" & vbCrLf & vbCrLf &
                     "File: '" & SwFile.FileSpecFileName(strFileFullPath) & "'" & vbCrLf &
                     "Reason for rejection: '" & strRejectedReason & "'" & vbCrLf &
@@ -217,7 +217,7 @@ Public Class SwEmailMonitor
                     strEmailSubjectStuff &
                     strFileSendersStuff
 
-                Dim strSendStudioServiceRejectedFileEmailSubject As String = "An email forwarded to " & DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).ApplicationTitle & " has been rejected"
+                Dim strSendStudioServiceRejectedFileEmailSubject As String = "An email forwarded to " & VeltaLiaGlobals.Current.ApplicationTitle & " has been rejected"
                 Dim strFromAddress As String = String.Empty
                 If emailObject IsNot Nothing Then strFromAddress = emailObject.FromAddress
                 StudioService.SendEmail(strSendStudioServiceRejectedFileEmailSubject, strSendStudioServiceRejectedFileEmail, strFromAddress, False)
@@ -373,7 +373,7 @@ Public Class SwEmailMonitor
             Dim intErrNum As Integer = 0
             RunStudio(strLaunchFileFP, strOutput, strProgramError, intErrNum)
             ' A non-zero exit code that came with no error text still counts as a failure.
-            If strProgramError = String.Empty AndAlso intErrNum <> 0 Then strProgramError = DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).ApplicationTitle & " returned with an error code: " & intErrNum.ToString()
+            If strProgramError = String.Empty AndAlso intErrNum <> 0 Then strProgramError = VeltaLiaGlobals.Current.ApplicationTitle & " returned with an error code: " & intErrNum.ToString()
             If strProgramError <> String.Empty Then
                 ' An error string that parses as a service error is treated as an alias error
                 ' and returned, so ProcessEmail rejects the original once after its loop. Any

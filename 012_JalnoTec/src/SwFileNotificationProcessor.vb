@@ -40,7 +40,7 @@ Public Class SwFileNotificationProcessor
 
         For Each userRows In dt.Rows.Cast(Of DataRow).GroupBy(Function(dr) SwDataRow.GetStringValue(dr, "EmailAddress", "", ""))
             Dim strBody As String = "These files have changed:" & vbCrLf & String.Join(vbCrLf, userRows.Select(Function(dr) vbTab & SwDataRow.GetStringValue(dr, "FileName", "", "")).Distinct)
-            StudioService.ServiceSettings.SmtpServer.SendMail(StudioService.ServiceSettings.FromEmail, userRows.Key, String.Empty, DirectCast(VeltaLiaGlobals.Current, SwApplicationGlobals).ApplicationTitle & " file notification", strBody, False, Nothing, strError)
+            StudioService.ServiceSettings.SmtpServer.SendMail(StudioService.ServiceSettings.FromEmail, userRows.Key, String.Empty, VeltaLiaGlobals.Current.ApplicationTitle & " file notification", strBody, False, Nothing, strError)
             If strError <> String.Empty Then ProcessError(strError) : Continue For
             For Each intId As Integer In userRows.Select(Function(dr) SwDataRow.GetIntegerValue(dr, "SubscriptionId", 0, 0)).Distinct
                 ProcessError(VeltaLiaStudioSql.ExecuteNonQuery(conn, "UPDATE VeltaLiaFileSubscriptions SET LastNotified = GetDate() WHERE SubscriptionId = ?", intId))

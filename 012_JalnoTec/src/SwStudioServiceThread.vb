@@ -197,12 +197,12 @@ Public MustInherit Class SwStudioServiceThread
    Protected Sub RunStudio(ByVal strLaunchCommandsFilePath As String, ByRef strStdOutput As String, ByRef strStdError As String, Optional ByVal intTimeoutSec As Integer = 0)
       strStdOutput = String.Empty
       strStdError = String.Empty
-      Dim strExePath As String = SwFile.FileSpecWithTrailingSlash(SwFile.ApplicationPath) & CType(VeltaLiaGlobals.Current, SwApplicationGlobals).ApplicationTitle & ".exe"
+      Dim strExePath As String = SwFile.FileSpecWithTrailingSlash(SwFile.ApplicationPath) & VeltaLiaGlobals.Current.ApplicationTitle & ".exe"
       If Not (SwFile.FileExists(strExePath)) Then
          ' If the executable is not beside this program, look for it one folder up.
-         strExePath = (SwFile.FileSpecGetParent(SwFile.ApplicationPath, 1, True) & CType(VeltaLiaGlobals.Current, SwApplicationGlobals).ApplicationTitle & ".exe")
+         strExePath = (SwFile.FileSpecGetParent(SwFile.ApplicationPath, 1, True) & VeltaLiaGlobals.Current.ApplicationTitle & ".exe")
          If Not SwFile.FileExists(strExePath) Then
-            strStdError = "Cannot find " & CType(VeltaLiaGlobals.Current, SwApplicationGlobals).ApplicationTitle
+            strStdError = "Cannot find " & VeltaLiaGlobals.Current.ApplicationTitle
             Return
          End If
       End If
@@ -218,7 +218,7 @@ Public MustInherit Class SwStudioServiceThread
       ' that stream is empty.
       If String.IsNullOrEmpty(strStdError) Then
          If intResultCode <> 0 Then
-            strStdError = CType(VeltaLiaGlobals.Current, SwApplicationGlobals).ApplicationTitle & " returned with an error code: " & intResultCode.ToString
+            strStdError = VeltaLiaGlobals.Current.ApplicationTitle & " returned with an error code: " & intResultCode.ToString
          End If
       End If
    End Sub
