@@ -112,12 +112,12 @@ Public Class SwCloudShareProcessor
 				launchCommands.ProjectId = CInt(item.ProjectId)
 				launchCommands.FileId = item.StudioFileId
 				launchCommands.UserId = CInt(item.SharedByStudioUserId)
-				Dim strStartupCommands As String = String.Empty
-				' SaveToFile reports failure through strStartupCommands, and a non-empty value
+				Dim strSaveError As String = String.Empty
+				' SaveToFile reports failure through strSaveError, and a non-empty value
 				' skips this item.
-				launchCommands.SaveToFile(strLaunchFilePath, strStartupCommands)
-				If Not String.IsNullOrEmpty(strStartupCommands) Then
-					ProcessException(New Exception(strStartupCommands))
+				launchCommands.SaveToFile(strLaunchFilePath, strSaveError)
+				If Not String.IsNullOrEmpty(strSaveError) Then
+					ProcessException(New Exception(strSaveError))
 					Continue For
 				End If
 
@@ -174,10 +174,10 @@ Public Class SwCloudShareProcessor
 				launchCommands.ProjectId = CInt(item.ProjectId)
 				launchCommands.FileId = item.StudioFileId
 				launchCommands.UserId = CInt(item.SharedByStudioUserId)
-				Dim strStartupCommands As String = String.Empty
-				launchCommands.SaveToFile(strLaunchFilePath, strStartupCommands)
-				If strStartupCommands <> String.Empty Then
-					ProcessException(New Exception(strStartupCommands))
+				Dim strSaveError As String = String.Empty
+				launchCommands.SaveToFile(strLaunchFilePath, strSaveError)
+				If strSaveError <> String.Empty Then
+					ProcessException(New Exception(strSaveError))
 					Continue For
 				End If
 
@@ -297,10 +297,10 @@ Public Class SwCloudShareProcessor
 				launchCommands.ProjectId = CInt(item.ProjectId)
 				launchCommands.FileId = item.StudioFileId
 				launchCommands.UserId = CInt(item.UpdatedByStudioUserId)
-				Dim strStartupCommands As String = String.Empty
-				launchCommands.SaveToFile(strLaunchFilePath, strStartupCommands)
-				If Not String.IsNullOrEmpty(strStartupCommands) Then
-					ProcessException(New Exception(strStartupCommands))
+				Dim strSaveError As String = String.Empty
+				launchCommands.SaveToFile(strLaunchFilePath, strSaveError)
+				If Not String.IsNullOrEmpty(strSaveError) Then
+					ProcessException(New Exception(strSaveError))
 					Continue For
 				End If
 

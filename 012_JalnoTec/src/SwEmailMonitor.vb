@@ -232,10 +232,10 @@ Public Class SwEmailMonitor
     Private Sub ProcessEmail(emailObject As SwEmailMessage, strEmailFullPath As String)
         Dim moveToRejected As Action(Of SwEmailMessage, Exception) =
                 Sub(eml, ex)
-                    Dim error1 As String = ex.Message
-                    Dim error2 As String = String.Empty
-                    MoveFileToRejected(strEmailFullPath, error1, eml, error2)
-                    ProcessError(error2)
+                    Dim strRejectedReason As String = ex.Message
+                    Dim strMoveError As String = String.Empty
+                    MoveFileToRejected(strEmailFullPath, strRejectedReason, eml, strMoveError)
+                    ProcessError(strMoveError)
                 End Sub
 
         Dim emailMessage As SwEmailMessage = Nothing
@@ -248,7 +248,7 @@ Public Class SwEmailMonitor
             Dim strError2 As String = String.Empty
             Dim recipientError As Exception = Nothing
             For Each rec As String In recipients
-                Dim strShouldntBeEmpty As String = String.Empty
+                Dim strCopyError As String = String.Empty
                 Try
                     Dim strRecipient = rec.Trim()
 
@@ -263,7 +263,7 @@ Public Class SwEmailMonitor
                     Dim alias1 As String = SwString.StrLeft(strRecipient, index)
                     alias1 = alias1.ToLower()
 
-                    Dim mapping = GetCompanyAcctNoFromDomain(domain, alias1)
+                    Dim mapping = GetDomainMapping(domain, alias1)
                     If mapping Is Nothing Then Continue For
 
                     foundValidDomain = True
@@ -273,13 +273,13 @@ Public Class SwEmailMonitor
                     ' For the catch-all mapping the suffix is empty and the alias is
                     ' unchanged.
                     alias1 = SwString.StrLeft(alias1, alias1.Length - mapping.AliasSuffix.Length)
-                    CopyEmailToStudio(strEmailFullPath, accountNum, alias1, emailObject, strShouldntBeEmpty)
-                    If strShouldntBeEmpty <> String.Empty Then
+                    CopyEmailToStudio(strEmailFullPath, accountNum, alias1, emailObject, strCopyError)
+                    If strCopyError <> String.Empty Then
                         ' Turning the error string into an exception routes it through the
                         ' per-recipient catch. One failing recipient is recorded while the
                         ' remaining recipients are still tried, and the email is rejected once
                         ' after the loop.
-                        Throw New Exception(strShouldntBeEmpty)
+                        Throw New Exception(strCopyError)
                     End If
                 Catch ex As Exception
                     Dim convertedException As New Exception("An error occurred while processing email address " & rec & ": " & ex.Message)
@@ -312,7 +312,7 @@ Public Class SwEmailMonitor
         End Try
     End Sub
 
-    Private Function GetCompanyAcctNoFromDomain(strDomain As String, strAlias As String) As VeltaLiaServiceDomainMapping
+    Private Function GetDomainMapping(strDomain As String, strAlias As String) As VeltaLiaServiceDomainMapping
         Dim result As IEnumerable(Of VeltaLiaServiceDomainMapping) = From mapping As VeltaLiaServiceDomainMapping In
                 StudioService.ServiceSettings.DomainMappingList
                                                                  Where mapping.Domain.ToLower() = strDomain
@@ -358,15 +358,15 @@ Public Class SwEmailMonitor
         Dim inProcessCopyHandled As Boolean = False
 
         Try
-            Dim ntc As New VeltaLiaLaunchCommands()
-            ntc.AccountNumber = intAcctNum
-            ntc.EmailFilePath = strInProcessEmailFilePath
-            ntc.NodeAlias = strAlias
+            Dim launchCommands As New VeltaLiaLaunchCommands()
+            launchCommands.AccountNumber = intAcctNum
+            launchCommands.EmailFilePath = strInProcessEmailFilePath
+            launchCommands.NodeAlias = strAlias
 
-            ntc.LaunchDebugger = StudioService.DebugStudio
-            ntc.LaunchedByService = True
+            launchCommands.LaunchDebugger = StudioService.DebugStudio
+            launchCommands.LaunchedByService = True
 
-            ntc.SaveToFile(strLaunchFileFP, strError) : If strError <> String.Empty Then Exit Sub
+            launchCommands.SaveToFile(strLaunchFileFP, strError) : If strError <> String.Empty Then Exit Sub
 
             Dim strOutput As String = String.Empty
             Dim strProgramError As String = String.Empty
@@ -525,9 +525,9 @@ Public Class SwEmailMonitor
             'Even if the alias name matches, we still need to make sure that we explicitly match the alias.
             'Aliases have a list of comma and semicolon delimited aliases. So we will need to break the alias into its parts
             'and then make sure that part is exactly equal
-            Dim tmp As String = SwDataRow.GetStringValue(dr, "Alias", "", "").ToLower()
+            Dim strAliases As String = SwDataRow.GetStringValue(dr, "Alias", "", "").ToLower()
             ' A row is added at most once, even if the alias appears in it more than once.
-            For Each s As String In tmp.Split(";"c, ","c)
+            For Each s As String In strAliases.Split(";"c, ","c)
                 If s.Trim() = strAlias Then
                     list.Add(dr)
                     Exit For
@@ -539,8 +539,8 @@ Public Class SwEmailMonitor
     End Function
 
     Private Sub AddFileToProject(intNodeId As Integer, intProjectId As Integer, strFileFP As String)
-        Dim dt As New VeltaLiaNetworkDataTransfer()
-        Dim strError As String = dt.UploadFile(strFileFP, intNodeId, intProjectId)
+        Dim dataTransfer As New VeltaLiaNetworkDataTransfer()
+        Dim strError As String = dataTransfer.UploadFile(strFileFP, intNodeId, intProjectId)
         If strError <> String.Empty Then ProcessError("Unable to upload file '" & strFileFP & "' : " & strError) : Exit Sub
     End Sub
 
