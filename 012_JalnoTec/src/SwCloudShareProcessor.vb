@@ -57,13 +57,12 @@ Public Class SwCloudShareProcessor
 	End Function
 
 	Private Function GetLaunchCommands(connectionInfo As VeltaLiaCompanyConnectionInfo) As VeltaLiaLaunchCommands
-		Dim launchCommands As New VeltaLiaLaunchCommands() With {
+		Return New VeltaLiaLaunchCommands() With {
 			.AccountNumber = connectionInfo.CustomerAccountNumber,
 			.LaunchDebugger = StudioService.DebugStudio,
 			.LaunchedByService = True,
 			.CompanyConnectionInfo = connectionInfo
 		}
-		Return launchCommands
 	End Function
 
 	''' <summary>
