@@ -61,8 +61,7 @@ namespace EvdaVia.DynamicObjects
 
         private VeltaLiaDynamicPropertyInstance GetPropertyInstance(string propertyName)
         {
-            VeltaLiaDynamicPropertyInstance prop = mPropertyInstanceList.FirstOrDefault(p => string.Equals(p.Name, propertyName, StringComparison.OrdinalIgnoreCase));
-            return prop;
+            return mPropertyInstanceList.FirstOrDefault(p => string.Equals(p.Name, propertyName, StringComparison.OrdinalIgnoreCase));
         }
 
         private static void ThrowMissingPropertyException(string propertyName)
