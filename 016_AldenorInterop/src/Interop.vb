@@ -417,7 +417,7 @@ Public Class SwFtpCcw
     Dim oSwDateCcw As New SwDateCcw
     osa = osa.SortAndFilterArray(strPattern, oSwDateCcw.Vb6ToNet(dtExcludeIfBefore), oSwDateCcw.Vb6ToNet(dtExcludeIfAfter), boolIncludeDirectories)
     ' Entries are separated by ";", and each entry is in its CSV form.
-    Return String.Join(";", osa.ToStringCsvArray).ToString()
+    Return String.Join(";", osa.ToStringCsvArray)
   End Function
 
   Public Function DownloadFile(ByVal strRemoteFileName As String, ByVal strLocalFileName As String) As String Implements ISwFtpCcw.DownloadFile
