@@ -137,7 +137,7 @@ Partial Public Class frmStudio
 		Dim strMsg As String = String.Empty
 		Dim dbConnection As SwDbConnection = VeltaLiaDatabase.GetConnection
 		Dim errorDbConnection As SwDbConnection = VeltaLiaDatabase.GetConnection
-		Dim tzContext As VeltaLiaTzContext = DirectCast(Nothing, VeltaLiaTzContext)
+		Dim tzContext As VeltaLiaTzContext = Nothing
 
 		If intTzAppSpecifier <> VeltaLiaTzAppSpecifier.None Then
 			tzContext = New VeltaLiaTzContext
@@ -154,7 +154,7 @@ Partial Public Class frmStudio
 		If tzContext Is Nothing AndAlso readOnlyFlag Then tzContext = New VeltaLiaTzContext
 		If tzContext IsNot Nothing Then tzContext.SetRunAsReadOnly(readOnlyFlag)
 
-		VeltaLiaTzForm.OpenForm(New VeltaLiaTzConnections(errorDbConnection, dbConnection), strFormName, tzContext, DirectCast(Nothing, DataRow), False, DirectCast(Nothing, VeltaLiaTzForm), strMsg, 0)
+		VeltaLiaTzForm.OpenForm(New VeltaLiaTzConnections(errorDbConnection, dbConnection), strFormName, tzContext, Nothing, False, Nothing, strMsg, 0)
 		VeltaLiaMessageBox.ShowError(strMsg)
 	End Sub
 
