@@ -765,7 +765,7 @@ ErrorDisplay:
         OpenServerProject()
     End Sub
 
-    Private Sub lvlvServerProjects_DoubleClick(sender As Object, e As EventArgs) Handles lvServerProjects.DoubleClick
+    Private Sub lvServerProjects_DoubleClick(sender As Object, e As EventArgs) Handles lvServerProjects.DoubleClick
         OpenServerProject()
     End Sub
 

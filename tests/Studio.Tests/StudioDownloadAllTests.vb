@@ -17,7 +17,7 @@ Partial Public Class StudioProjectTests
         Menu("mnuFileCheckIn_Click")
         Try_(Sub() S.Studio.CloseProject(True))
         OnServerList(strName, Sub(f) f.BeginInvoke(New Action(Sub() f.GetType().GetMethod("CleanupLocalFiles", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, {GetType(Boolean)}, Nothing).Invoke(f, {False}))))
-        Dim listSeen As List(Of String) = OnServerList(strName, Sub(f) Raise(f, "lvlvServerProjects_DoubleClick"))
+        Dim listSeen As List(Of String) = OnServerList(strName, Sub(f) Raise(f, "lvServerProjects_DoubleClick"))
         listSeen.AddRange(Menu("mnuFileDownloadAllFiles_Click"))
         Assert.True(File.Exists(RootFolder() & "drawing26.txt"), String.Join(" | ", listSeen))
         Assert.Equal("from the server", File.ReadAllText(RootFolder() & "drawing26.txt"))
@@ -39,7 +39,7 @@ Partial Public Class StudioProjectTests
         Assert.True(S.OnUi(Function() CBool(GetType(Aldenor.Applications.Studio.frmStudio).Assembly.GetType("Aldenor.Applications.Studio.modMain").GetMethod("ValidateUser").Invoke(Nothing, Nothing))))
         VeltaLiaGlobals.Current.CurrentUser.IsITAdmin.Value = False
         Try
-            Dim listSeen As List(Of String) = OnServerList(strName, Sub(f) Raise(f, "lvlvServerProjects_DoubleClick"))
+            Dim listSeen As List(Of String) = OnServerList(strName, Sub(f) Raise(f, "lvServerProjects_DoubleClick"))
             Assert.Contains("MessageBoxForm:You do not have permission to open this project.", listSeen)
             Assert.Null(VeltaLiaGlobals.Current.CurrentProject)
             Assert.Contains("MessageBoxForm:You do not have permission to perform this action.", OnServerList(strName, Sub(f) Raise(f, "DownloadAllFiles")))

@@ -237,7 +237,7 @@ Public Class StudioProjectTests
                             If TypeOf f Is frmOpenProjectList Then
                                 Dim lvS As ListView = Field(Of ListView)(f, "lvServerProjects")
                                 lvS.Items.Cast(Of ListViewItem).First(Function(li) li.Text = strName).Selected = True
-                                Raise(f, "lvlvServerProjects_DoubleClick")
+                                Raise(f, "lvServerProjects_DoubleClick")
                                 Return True
                             ElseIf TypeOf f Is frmOpenProjectOptions Then
                                 Click(f, "btnOpenProject")

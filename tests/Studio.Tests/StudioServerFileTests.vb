@@ -32,7 +32,7 @@ Partial Public Class StudioProjectTests
                                                Function(f)
                                                    If TypeOf f Is frmOpenProjectList Then
                                                        Field(Of ListView)(f, "lvServerProjects").Items.Cast(Of ListViewItem).First(Function(li) li.Text = strName).Selected = True
-                                                       Raise(f, "lvlvServerProjects_DoubleClick")
+                                                       Raise(f, "lvServerProjects_DoubleClick")
                                                        Return True
                                                    ElseIf TypeOf f Is frmOpenProjectOptions Then
                                                        Click(f, "btnOpenProject")

@@ -35,7 +35,7 @@ Partial Public Class StudioProjectTests
             ' The conflict project's file is uploaded meanwhile from elsewhere (a newer server stamp).
             If strKind = " conflict" Then ServerValue("UPDATE VeltaLiaFiles SET LastUpdated = TIMESTAMPADD(MINUTE, 1, LastUpdated) WHERE ProjectId = ?", intId)
             Threading.Thread.Sleep(2100)
-            OnServerList(strTag & strKind, Sub(f) Raise(f, "lvlvServerProjects_DoubleClick"))
+            OnServerList(strTag & strKind, Sub(f) Raise(f, "lvServerProjects_DoubleClick"))
             Menu("mnuFileRefreshIndexes_Click")
             File.WriteAllText(RootFolder() & "all26.txt", "second")
             File.SetLastWriteTime(RootFolder() & "all26.txt", Now.AddMinutes(1))
