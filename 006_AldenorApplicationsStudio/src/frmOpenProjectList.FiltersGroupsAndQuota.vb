@@ -541,8 +541,8 @@ CleanupExit:
   Private Sub UpdateLocalFileSizeControls()
 
     '** Total Gb
-    Dim sglTotalGb As Double = TotalLocalFileSize / 1073741824.0
-    txtTotalLocalFileSize.Text = SwDouble.Format(sglTotalGb, "0.0") & " GB"
+    Dim dblTotalGb As Double = TotalLocalFileSize / 1073741824.0
+    txtTotalLocalFileSize.Text = SwDouble.Format(dblTotalGb, "0.0") & " GB"
     ' The value box is moved to sit 6 px right of its label, whose width follows its text.
     txtTotalLocalFileSize.Location = New Point(lblTotalLocalFileSize.Location.X + lblTotalLocalFileSize.Width + 6, txtTotalLocalFileSize.Location.Y)
 
@@ -589,10 +589,10 @@ CleanupExit:
     Else
 
       '** The user wants to see the local file quota usage
-      Dim sglQuota As Double = Global.Aldenor.Qt.VeltaLiaGlobals.Current.IniFile.ReadDouble("Settings", "LocalFileAlertGb")
+      Dim dblQuota As Double = Global.Aldenor.Qt.VeltaLiaGlobals.Current.IniFile.ReadDouble("Settings", "LocalFileAlertGb")
       ' A quota of zero counts as unset. This branch also keeps Maximum from being zero in the
       ' division below.
-      If sglQuota = 0 Then
+      If dblQuota = 0 Then
         lblLocalFileAlertMin.Text = "Local File Quota has not been set"
         lblLocalFileAlertMax.Text = String.Empty
         ' Value is zeroed before Maximum, because Maximum must never drop below the current
@@ -603,22 +603,22 @@ CleanupExit:
         pbLocalFileUsage.Visible = False
       Else
         lblLocalFileAlertMin.Text = "Local Files"
-        lblLocalFileAlertMax.Text = SwDouble.Format(sglQuota, "0.0") & " GB"
+        lblLocalFileAlertMax.Text = SwDouble.Format(dblQuota, "0.0") & " GB"
         ' The quota is in GB and is converted to MB to match the bar. 20 GB gives 20480.
-        pbLocalFileUsage.Maximum = CInt(sglQuota * 1024)
+        pbLocalFileUsage.Maximum = CInt(dblQuota * 1024)
         ' Usage is clamped to the quota, because a Value above Maximum would throw. With 25 GB
         ' used against a 20 GB quota, the bar shows full.
-        pbLocalFileUsage.Value = CInt(Math.Min(sglQuota * 1024, sglTotalGb * 1024))
-        pbLocalFileUsage.Text = SwDouble.Format(sglTotalGb, "0.0") & " GB"
+        pbLocalFileUsage.Value = CInt(Math.Min(dblQuota * 1024, dblTotalGb * 1024))
+        pbLocalFileUsage.Text = SwDouble.Format(dblTotalGb, "0.0") & " GB"
         pbLocalFileUsage.Visible = True
 
-        Dim sglPercentComplete As Double = (pbLocalFileUsage.Value / pbLocalFileUsage.Maximum)
+        Dim dblPercentComplete As Double = (pbLocalFileUsage.Value / pbLocalFileUsage.Maximum)
 
         ' Example: 18 GB of a 20 GB quota is 18432 / 20480 = 0.9, which shows red. 80% and above
         ' shows yellow.
-        If sglPercentComplete >= 0.9 Then
+        If dblPercentComplete >= 0.9 Then
           pbLocalFileUsage.ForeColor = System.Drawing.Color.Red
-        ElseIf sglPercentComplete >= 0.8 Then
+        ElseIf dblPercentComplete >= 0.8 Then
           pbLocalFileUsage.ForeColor = System.Drawing.Color.Yellow
         Else
           pbLocalFileUsage.ForeColor = System.Drawing.Color.LightGreen

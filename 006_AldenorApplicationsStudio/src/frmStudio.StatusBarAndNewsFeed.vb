@@ -280,21 +280,21 @@ Partial Public Class frmStudio
     End Sub
 
     Private Sub mnuDeveloperLorvezaCalendar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuDeveloperSteveCalendar.Click
-        Dim str As String
+        Dim strError As String
         Dim cn As SwDbConnection
         Dim connections As VeltaLiaTzConnections
         Dim formCalendar As VeltaLiaTzFormCalendar
 
-        str = String.Empty
+        strError = String.Empty
         cn = VeltaLiaDatabase.GetConnection()
         ' The same connection is passed as both constructor arguments.
         connections = New VeltaLiaTzConnections(cn, cn)
         formCalendar = New VeltaLiaTzFormCalendar
 
-        formCalendar.Initialize(connections, str)
+        formCalendar.Initialize(connections, strError)
         formCalendar.Show()
 
-        VeltaLiaMessageBox.ShowError(str, "", False, "")
+        VeltaLiaMessageBox.ShowError(strError, "", False, "")
     End Sub
 
 End Class

@@ -446,18 +446,18 @@ Partial Public Class frmStudio
 		Dim dtProperties As DataTable
 		Dim dtPropertyValues As DataTable
 		Dim wb As Excel.Workbook
-		Dim s As String
+		Dim strSql As String
 		Dim strPath As String
 
 		If dbCommand IsNot Nothing Then
-			s = "SELECT * FROM Categories ORDER BY CategoryGroup, CategoryName"
-			dtCategories = dbCommand.ExecuteDataTable(s, "Categories", strMsg)
+			strSql = "SELECT * FROM Categories ORDER BY CategoryGroup, CategoryName"
+			dtCategories = dbCommand.ExecuteDataTable(strSql, "Categories", strMsg)
 			If dtCategories IsNot Nothing Then
-				s = "SELECT * FROM Properties ORDER BY CategoryID, PropertyID"
-				dtProperties = dbCommand.ExecuteDataTable(s, "Properties", strMsg)
+				strSql = "SELECT * FROM Properties ORDER BY CategoryID, PropertyID"
+				dtProperties = dbCommand.ExecuteDataTable(strSql, "Properties", strMsg)
 				If dtProperties IsNot Nothing Then
-					s = "SELECT * FROM PropertyValues ORDER BY CategoryID, PropertyID, PropertyValueCode"
-					dtPropertyValues = dbCommand.ExecuteDataTable(s, "PropertyValues", strMsg)
+					strSql = "SELECT * FROM PropertyValues ORDER BY CategoryID, PropertyID, PropertyValueCode"
+					dtPropertyValues = dbCommand.ExecuteDataTable(strSql, "PropertyValues", strMsg)
 					If dtPropertyValues IsNot Nothing Then
 						strPath = VeltaLiaGlobals.Current.TempFilePath(True) & "MfPropertiesExport"
 						' Sheets follow the table order: Categories, Properties, PropertyValues.

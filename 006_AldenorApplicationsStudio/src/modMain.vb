@@ -76,14 +76,14 @@ Friend Module modMain
                 SwFile.TempFileCleanDirectory(VeltaLiaGlobals.Current.TempFilePath(False), 5)
                 VeltaLiaGlobals.WriteLine("Cleaned Up Temp Folder", 0)
 
-                Dim lngStartupDelaySeconds As Integer = VeltaLiaGlobals.Current.IniFile.ReadInteger("Developer", "SimulateStartupDelaySeconds", 0)
+                Dim intStartupDelaySeconds As Integer = VeltaLiaGlobals.Current.IniFile.ReadInteger("Developer", "SimulateStartupDelaySeconds", 0)
 
-                If lngStartupDelaySeconds > 0 Then
-                    VeltaLiaFormSplashScreen.SetStatusMessage("Simulating Startup Delay for " & lngStartupDelaySeconds & " seconds...")
+                If intStartupDelaySeconds > 0 Then
+                    VeltaLiaFormSplashScreen.SetStatusMessage("Simulating Startup Delay for " & intStartupDelaySeconds & " seconds...")
                     ' Seconds are multiplied by 1000. For example, 3 gives 3000 ms. Integer
                     ' arithmetic is checked, so a value above 2147483 raises OverflowException,
                     ' which the outer Catch handles. Zero or negative skips the delay.
-                    Thread.Sleep(lngStartupDelaySeconds * 1000)
+                    Thread.Sleep(intStartupDelaySeconds * 1000)
                 End If
 
                 VeltaLiaGlobals.WriteLine("Main() - Validate License", 0)
