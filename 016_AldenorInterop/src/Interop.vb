@@ -410,14 +410,14 @@ Public Class SwFtpCcw
     ' Each call builds a new SwFtp from the current properties, so changes to Url, UserID or
     ' Password apply on the next call.
     Dim oSwFtp As New SwFtp(Url, UserID, Password)
-    Dim osa As SwFileInfoCollection = oSwFtp.GetFileList(strRemotePath, strError)
+    Dim oFileInfos As SwFileInfoCollection = oSwFtp.GetFileList(strRemotePath, strError)
     ' An error returns Nothing, and a missing list returns an empty string.
     If strError <> "" Then Return Nothing
-    If osa Is Nothing Then Return String.Empty
+    If oFileInfos Is Nothing Then Return String.Empty
     Dim oSwDateCcw As New SwDateCcw
-    osa = osa.SortAndFilterArray(strPattern, oSwDateCcw.Vb6ToNet(dtExcludeIfBefore), oSwDateCcw.Vb6ToNet(dtExcludeIfAfter), boolIncludeDirectories)
+    oFileInfos = oFileInfos.SortAndFilterArray(strPattern, oSwDateCcw.Vb6ToNet(dtExcludeIfBefore), oSwDateCcw.Vb6ToNet(dtExcludeIfAfter), boolIncludeDirectories)
     ' Entries are separated by ";", and each entry is in its CSV form.
-    Return String.Join(";", osa.ToStringCsvArray)
+    Return String.Join(";", oFileInfos.ToStringCsvArray)
   End Function
 
   Public Function DownloadFile(ByVal strRemoteFileName As String, ByVal strLocalFileName As String) As String Implements ISwFtpCcw.DownloadFile
