@@ -10,7 +10,7 @@ Partial Public Class StudioProjectTests
 
     <Fact>
     Public Sub DownloadAll_AfterCleanUp_WritesTheServerFilesIntoTheLocalProject()
-        Dim strName As String = "Try26 Download All " & Now.Ticks
+        Dim strName As String = "Test Download All " & Now.Ticks
         NewServerProject(strName)
         File.WriteAllText(RootFolder() & "drawing26.txt", "from the server")
         Menu("mnuFileUploadAllFiles_Click")
@@ -27,7 +27,7 @@ Partial Public Class StudioProjectTests
     ''' <summary>A denial kept by Admin > Edit Project's Permissions holds after a new login of that user (no IT administrator).</summary>
     <Fact>
     Public Sub Permissions_AKeptDenialRefusesOpenAndDownloadAfterANewLogin()
-        Dim strName As String = "Try36 Denied " & Now.Ticks
+        Dim strName As String = "Test Denied " & Now.Ticks
         Dim intId As Integer = NewServerProject(strName)
         Try_(Sub() S.Studio.CloseProject(True))
         Dim listKept As VeltaLiaProjectPermissions = VeltaLiaProjectPermissions.GetIdentityProjectPermissionsListFromDatabase("")

@@ -39,7 +39,7 @@ Partial Public Class StudioProjectTests
 
     <Fact>
     Public Sub OpenListMenu_ChecksOutUndoesTheCheckoutAndChecksInAServerProject()
-        Dim strName As String = "Try26 List Checkout " & Now.Ticks
+        Dim strName As String = "Test List Checkout " & Now.Ticks
         Dim intId As Integer = NewServerProject(strName)
         Menu("mnuFileCheckIn_Click")
         Try_(Sub() S.Studio.CloseProject(True))
@@ -53,7 +53,7 @@ Partial Public Class StudioProjectTests
 
     <Fact>
     Public Sub OpenListMenu_AddsAServerProjectToFavorites_AndSavesALocalProjectShortcut()
-        Dim strName As String = "Try26 List Shortcut " & Now.Ticks
+        Dim strName As String = "Test List Shortcut " & Now.Ticks
         NewServerProject(strName)
         Try_(Sub() S.Studio.CloseProject(True))
         Dim listSeen As List(Of String) = OnServerList(strName, Sub(f) ClickContext(f, "lvServerProjects", "Add to Favorites"))
@@ -63,10 +63,10 @@ Partial Public Class StudioProjectTests
         File.Delete(strFavorite)
 
         ' A custom shortcut is saved where the save dialog says, and its folder handed to the desktop (xdg-open).
-        Dim strLocal As String = "Try26 List Local " & Now.Ticks
+        Dim strLocal As String = "Test List Local " & Now.Ticks
         NewProject(strLocal, VeltaLiaProjectType.Job)
         Try_(Sub() S.Studio.CloseProject(True))
-        Dim strFolder As String = Path.Combine(Path.GetTempPath(), "Try26 Shortcuts " & Now.Ticks)
+        Dim strFolder As String = Path.Combine(Path.GetTempPath(), "Test Shortcuts " & Now.Ticks)
         Directory.CreateDirectory(Path.Combine(strFolder, "bin"))
         File.WriteAllText(Path.Combine(strFolder, "bin", "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$@"" > '" & strFolder & "/opened'" & vbLf)
         Process.Start("chmod", "+x """ & Path.Combine(strFolder, "bin", "xdg-open") & """").WaitForExit()
@@ -95,7 +95,7 @@ Partial Public Class StudioProjectTests
 
     <Fact>
     Public Sub OpenListMenu_TemplateFlagFollowsTheTemplatesFilter_AndTheUploadCheckFlagIsSavedInTheProjectIni()
-        Dim strName As String = "Try26 List Flags " & Now.Ticks
+        Dim strName As String = "Test List Flags " & Now.Ticks
         Dim intId As Integer = NewServerProject(strName)
         Try_(Sub() S.Studio.CloseProject(True))
         Dim listSeen As List(Of String) = OnServerList(strName, Sub(f) ClickContext(f, "lvServerProjects", "Admin", "Make Project a New Project Template"))
@@ -119,7 +119,7 @@ Partial Public Class StudioProjectTests
         Assert.Equal("0", ServerValue("SELECT IsNewProjectTemplate + 0 FROM VeltaLiaProjects WHERE ProjectId = ?", intId))
 
         ' The upload check is an account manager's item in a branch that checks uploads when the list opens.
-        Dim strLocal As String = "Try26 List Local Flag " & Now.Ticks
+        Dim strLocal As String = "Test List Local Flag " & Now.Ticks
         NewProject(strLocal, VeltaLiaProjectType.Job)
         Try_(Sub() S.Studio.CloseProject(True))
         VeltaLiaGlobals.Current.IsSeBranch = True
@@ -145,7 +145,7 @@ Partial Public Class StudioProjectTests
 
     <Fact>
     Public Sub OpenListMenu_TypeButtonsFilterTheServerList()
-        Dim strName As String = "Try26 List Types " & Now.Ticks
+        Dim strName As String = "Test List Types " & Now.Ticks
         NewServerProject(strName)
         Try_(Sub() S.Studio.CloseProject(True))
         Dim listShown As New List(Of String)

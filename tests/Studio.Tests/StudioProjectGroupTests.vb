@@ -54,8 +54,8 @@ Partial Public Class StudioProjectTests
 
     <Fact>
     Public Sub ProjectGroups_AGroupMadeAndAssociated_FiltersTheServerList()
-        Dim strName As String = "Try26 Grouped " & Now.Ticks
-        Dim strGroup As String = "Try26 Group " & Now.Ticks
+        Dim strName As String = "Test Grouped " & Now.Ticks
+        Dim strGroup As String = "Test Group " & Now.Ticks
         Dim listSeen As List(Of String) = NewProject(strName, VeltaLiaProjectType.Job)
         listSeen.AddRange(Menu("mnuFileAddProjectServer_Click"))
 

@@ -137,7 +137,7 @@ Public Class StudioProjectTests
         Dim listSeen As List(Of String) = NewProject("", VeltaLiaProjectType.Job)
         Assert.Contains(listSeen, Function(strWin) strWin.Contains("Please Enter a Project Name"))
 
-        Dim strName As String = "Try26 New " & Now.Ticks
+        Dim strName As String = "Test New " & Now.Ticks
         listSeen = NewProject(strName, VeltaLiaProjectType.Job)
         Dim project As VeltaLiaProject = VeltaLiaGlobals.Current.CurrentProject
         Assert.True(project IsNot Nothing, String.Join(" | ", listSeen))
@@ -166,7 +166,7 @@ Public Class StudioProjectTests
         End Try
 
         ' The question the Open Project list asks each other Studio, answered by this one's IPC service.
-        If VeltaLiaGlobals.Current.CurrentProject Is Nothing Then NewProject("Try26 Ipc " & Now.Ticks, VeltaLiaProjectType.Job)
+        If VeltaLiaGlobals.Current.CurrentProject Is Nothing Then NewProject("Test Ipc " & Now.Ticks, VeltaLiaProjectType.Job)
         Dim strError As String = String.Empty
         Dim params = Aldenor.Qt.Ipc.VeltaLiaIpc.CheckOpenProject(Process.GetCurrentProcess().Id, strError)
         Assert.Equal("", strError)
@@ -174,7 +174,7 @@ Public Class StudioProjectTests
     End Sub
     <Fact>
     Public Sub ThreeStudios_OneThatDoesNotAnswer_DoesNotHideTheOneThatHoldsTheProject()
-        Dim strName As String = "Try41 Held " & Now.Ticks
+        Dim strName As String = "Test Held " & Now.Ticks
         NewProject(strName, VeltaLiaProjectType.Job)
         ' Two more Studios left at their licence dialog: the first started never answers; the second's IPC channel is
         ' served by this Studio's IPC service, so it answers as the Studio that holds this project.
@@ -216,7 +216,7 @@ Public Class StudioProjectTests
 
     <Fact>
     Public Sub Server_AddProject_OpenIt_CheckOutUploadRefreshDownloadCheckIn()
-        Dim strName As String = "Try26 Server " & Now.Ticks
+        Dim strName As String = "Test Server " & Now.Ticks
         NewProject(strName, VeltaLiaProjectType.Job)
         Dim listSeen As List(Of String) = Menu("mnuFileAddProjectServer_Click")
         Dim fnRow = Function(strSql As String)
@@ -264,7 +264,7 @@ Public Class StudioProjectTests
 
     <Fact>
     Public Sub OpenProjectList_DuplicatesALocalProjectWithItsFiles()
-        Dim strName As String = "Try26 Source " & Now.Ticks
+        Dim strName As String = "Test Source " & Now.Ticks
         NewProject(strName, VeltaLiaProjectType.Job)
         Dim strSourceFolder As String = Path.GetDirectoryName(VeltaLiaGlobals.Current.CurrentProject.GetSspFileFullPath())
         File.WriteAllText(Path.Combine(strSourceFolder, "File System", "note26.txt"), "kept")
@@ -289,7 +289,7 @@ Public Class StudioProjectTests
 
     <Fact>
     Public Sub ServerProjectPermissions_DeniedActionsAreSavedPerUser()
-        Dim strName As String = "Try26 Permissions " & Now.Ticks
+        Dim strName As String = "Test Permissions " & Now.Ticks
         NewProject(strName, VeltaLiaProjectType.Job)
         Menu("mnuFileAddProjectServer_Click")
         Dim intId As Integer = 0
@@ -317,7 +317,7 @@ Public Class StudioProjectTests
 
     <Fact>
     Public Sub OpenProjectList_ImportsADesignerSuite2005Folder()
-        Dim strFolder As String = Path.Combine(Path.GetTempPath(), "Try26 Ds2005 " & Now.Ticks)
+        Dim strFolder As String = Path.Combine(Path.GetTempPath(), "Test Ds2005 " & Now.Ticks)
         Directory.CreateDirectory(Path.Combine(strFolder, "01Drawings"))
         File.WriteAllText(Path.Combine(strFolder, "Sample.ds2"), "ds2")
         File.WriteAllText(Path.Combine(strFolder, "01Drawings", "Page1.vsd"), "vsd")
@@ -343,7 +343,7 @@ Public Class StudioProjectTests
 
     <Fact>
     Public Sub NewProject_FromATemplateDuplicatesTheServerTemplate()
-        Dim strTemplate As String = "Try26 Template " & Now.Ticks
+        Dim strTemplate As String = "Test Template " & Now.Ticks
         NewProject(strTemplate, VeltaLiaProjectType.Estimate)
         Try_(Sub() SelectNode(ProjectTree().Nodes(0)))
         Menu("tsbEstimateAddArea_Click")
@@ -356,7 +356,7 @@ Public Class StudioProjectTests
                  Return False
              End Function)
 
-        Dim strName As String = "Try26 From Template " & Now.Ticks
+        Dim strName As String = "Test From Template " & Now.Ticks
         Dim listSeen As List(Of String) = Try_(Sub() Main().ShowNewProjectList(),
                                                Function(f)
                                                    If Not TypeOf f Is Aldenor.Qt.Projects.VeltaLiaFormNewProject Then Return False
@@ -376,7 +376,7 @@ Public Class StudioProjectTests
 
     <Fact>
     Public Sub RecentAndFavouriteProjects_OpenFromTheFileMenu()
-        Dim strName As String = "Try26 Favourite " & Now.Ticks
+        Dim strName As String = "Test Favourite " & Now.Ticks
         NewProject(strName, VeltaLiaProjectType.CustomerSite)
         Dim listSeen As List(Of String) = Try_(Sub() Main().ShowOpenProjectList(True),
                                                Function(f)
@@ -412,7 +412,7 @@ Public Class StudioProjectTests
 
     <Fact>
     Public Sub RecycleBin_ListsADeletedFolder_AndPurgesIt()
-        NewProject("Try26 Recycle " & Now.Ticks, VeltaLiaProjectType.Job)
+        NewProject("Test Recycle " & Now.Ticks, VeltaLiaProjectType.Job)
         Dim listSeen As List(Of String) = AddFolderToRoot()
         Dim graph As Aldenor.Qt.Node.Projects.VeltaLiaProjectGraph = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph
         listSeen.AddRange(Try_(Sub()
@@ -459,7 +459,7 @@ Public Class StudioProjectTests
 
     <Fact>
     Public Sub OpenProjectList_AfterAClose_OpensAndFiltersTheLocalListByText()
-        Dim strName As String = "Try26 Filter " & Now.Ticks
+        Dim strName As String = "Test Filter " & Now.Ticks
         NewProject(strName, VeltaLiaProjectType.Job)
         Try_(Sub() SelectNode(ProjectTree().Nodes(0)))
         Try_(Sub() S.Studio.CloseProject(True))
@@ -476,7 +476,7 @@ Public Class StudioProjectTests
 
     <Fact>
     Public Sub EstimateBar_AddsAreaAndSystem_BackForwardRefresh_AndViewItems()
-        NewProject("Try26 Estimate " & Now.Ticks, VeltaLiaProjectType.Estimate)
+        NewProject("Test Estimate " & Now.Ticks, VeltaLiaProjectType.Estimate)
         Dim estimate As Aldenor.Qt.Node.Graph.VeltaLiaGraphNode = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject
         Dim listSeen As New List(Of String)
         Dim fnSelect = Sub(n As Aldenor.Qt.Node.Graph.VeltaLiaGraphNode) listSeen.AddRange(Try_(Sub() SelectNode(n.TreeNode)))
@@ -510,7 +510,7 @@ Public Class StudioProjectTests
 
     <Fact>
     Public Sub DeviceDisplayFormats_AnUntickedDefaultRowStaysUntickedOnReload_AndCancelDropsTheEdits()
-        NewProject("Try51 Formats " & Now.Ticks, VeltaLiaProjectType.Job)
+        NewProject("Test Formats " & Now.Ticks, VeltaLiaProjectType.Job)
         Dim project As VeltaLiaProject = VeltaLiaGlobals.Current.CurrentProject
         Dim fnDevices = Function(frm As Form) frm.Controls.OfType(Of CheckBox).First(Function(c) c.Text = "Devices:")
         Dim fnHandler = Sub(frm As Form, strHandler As String) GetType(VeltaLiaFormDeviceFormatStrings).GetMethod(strHandler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, {Nothing, EventArgs.Empty})
@@ -537,9 +537,9 @@ Public Class StudioProjectTests
 
     <Fact>
     Public Sub SignalDatabase_ImportsABackupsMonitorListIntoTheShippedTemplate()
-        NewProject("Try33 Signal " & Now.Ticks, VeltaLiaProjectType.Job)
+        NewProject("Test Signal " & Now.Ticks, VeltaLiaProjectType.Job)
         ' A Signal backup zip among the node's files: its monitor screen list as the Btrieve stand-in's CSV.
-        Dim strBackup As String = Path.Combine(Path.GetTempPath(), "Try33 Signal " & Now.Ticks)
+        Dim strBackup As String = Path.Combine(Path.GetTempPath(), "Test Signal " & Now.Ticks)
         Directory.CreateDirectory(strBackup)
         File.WriteAllText(Path.Combine(strBackup, "DS_LIST.DAT"), "FileName,Description" & vbLf & "LOBBY.SSF,Main lobby" & vbLf)
         IO.Compression.ZipFile.CreateFromDirectory(strBackup, strBackup & ".zip")
@@ -568,7 +568,7 @@ Public Class StudioProjectTests
 
     <Fact>
     Public Sub FileClose_WhileTheTreeLoadsTheTabs_IsRefused_AndClosesWhenAskedAgain()
-        NewProject("Try41 Close " & Now.Ticks, VeltaLiaProjectType.Job)
+        NewProject("Test Close " & Now.Ticks, VeltaLiaProjectType.Job)
         Dim listSeen As List(Of String) = AddFolderToRoot()
         ' The Close click waits in the queue while the selection timer's load runs: the load's DoEvents (LoadFiles) runs it.
         listSeen.AddRange(Try_(Sub()
@@ -597,7 +597,7 @@ Public Class StudioProjectTests
 
     <Fact>
     Public Sub ProjectTree_RootMenuAddsAFolder_SaveAndReopenKeepIt()
-        Dim strName As String = "Try26 Tree " & Now.Ticks
+        Dim strName As String = "Test Tree " & Now.Ticks
         NewProject(strName, VeltaLiaProjectType.Job)
         Dim listSeen As List(Of String) = AddFolderToRoot()
         Dim project As VeltaLiaProject = VeltaLiaGlobals.Current.CurrentProject
@@ -631,7 +631,7 @@ Public Class StudioProjectTests
 
     <Fact>
     Public Sub Tasks_AnUnreadableTaskFileIsNotOverwrittenByTheNextSave()
-        NewProject("Try49 Tasks " & Now.Ticks, VeltaLiaProjectType.Job)
+        NewProject("Test Tasks " & Now.Ticks, VeltaLiaProjectType.Job)
         Dim root As Aldenor.Qt.Node.Graph.VeltaLiaGraphNode = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject
         Dim strTaskFile As String = root.FileManager.GetNodeManagedFile("_~Tasks.xml", True)
         File.WriteAllText(strTaskFile, "<Tasks TaskId=""-2""><Task TaskId=""-1"">")
@@ -644,7 +644,7 @@ Public Class StudioProjectTests
 
     <Fact>
     Public Sub PropertySheetGrid_FillDownPasteAndDelete_LeaveTheReadOnlyCellsAndTheirNodesAlone()
-        NewProject("Try51 Sheet " & Now.Ticks, VeltaLiaProjectType.Job)
+        NewProject("Test Sheet " & Now.Ticks, VeltaLiaProjectType.Job)
         AddFolderToRoot()
         AddFolderToRoot()
         Dim root As Aldenor.Qt.Node.Graph.VeltaLiaGraphNode = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootProject
@@ -700,7 +700,7 @@ Public Class StudioProjectTests
 
     <Fact>
     Public Sub LoadSspFile_AVersionThatCannotBeConvertedIsReportedAsAnError()
-        NewProject("Try49 Version " & Now.Ticks, VeltaLiaProjectType.Job)
+        NewProject("Test Version " & Now.Ticks, VeltaLiaProjectType.Job)
         Dim strSsp As String = Path.GetTempFileName()
         File.WriteAllText(strSsp, File.ReadAllText(VeltaLiaGlobals.Current.CurrentProject.GetSspFileFullPath()).Replace("Version=""2""", "Version=""0"""))
         Dim strError As String = S.OnUi(Function() New VeltaLiaProject().LoadSspFile(strSsp))
@@ -709,7 +709,7 @@ Public Class StudioProjectTests
 
     <Fact>
     Public Sub NewProject_ASecondLocalProjectOfTheSameNameKeepsItsConflictFolderWhenClosed()
-        Dim strName As String = "Try49 Twin " & Now.Ticks
+        Dim strName As String = "Test Twin " & Now.Ticks
         NewProject(strName, VeltaLiaProjectType.Job)
         Try_(Sub() S.Studio.CloseProject(True))
         NewProject(strName, VeltaLiaProjectType.Job)

@@ -51,7 +51,7 @@ Partial Public Class StudioProjectTests
 
     <Fact>
     Public Sub ServerFiles_UploadChangedFiles_KeepsVersionsAndTheServerCopy()
-        Dim strName As String = "Try26 Files " & Now.Ticks
+        Dim strName As String = "Test Files " & Now.Ticks
         Dim intId As Integer = NewServerProject(strName)
         File.WriteAllText(RootFolder() & "spec26.txt", "first")
         Dim listSeen As List(Of String) = Menu("mnuFileUploadAllFiles_Click")
@@ -81,7 +81,7 @@ Partial Public Class StudioProjectTests
 
     <Fact>
     Public Sub OpenProjectList_CleanUpDeletesTheLocalCopyOnly()
-        Dim strName As String = "Try26 Cleanup " & Now.Ticks
+        Dim strName As String = "Test Cleanup " & Now.Ticks
         Dim intId As Integer = NewServerProject(strName)
         File.WriteAllText(RootFolder() & "plan26.txt", "kept on the server")
         Menu("mnuFileUploadAllFiles_Click")
@@ -97,7 +97,7 @@ Partial Public Class StudioProjectTests
 
     <Fact>
     Public Sub OpenProjectList_DeletesAServerProject_RowsAndServerFolder()
-        Dim strName As String = "Try26 Delete Server " & Now.Ticks
+        Dim strName As String = "Test Delete Server " & Now.Ticks
         Dim intId As Integer = NewServerProject(strName)
         File.WriteAllText(RootFolder() & "gone26.txt", "x")
         Menu("mnuFileUploadAllFiles_Click")
@@ -114,7 +114,7 @@ Partial Public Class StudioProjectTests
 
     <Fact>
     Public Sub OpenProjectList_DeletesALocalProjectFolder()
-        Dim strName As String = "Try26 Delete Local " & Now.Ticks
+        Dim strName As String = "Test Delete Local " & Now.Ticks
         NewProject(strName, VeltaLiaProjectType.Job)
         Dim strLocal As String = Path.GetDirectoryName(VeltaLiaGlobals.Current.CurrentProject.GetSspFileFullPath())
         Try_(Sub() S.Studio.CloseProject(True))
@@ -160,7 +160,7 @@ Partial Public Class StudioProjectTests
 
     <Fact>
     Public Sub RecycleBin_ADeletedFileIsListedOpenedAndUndeleted()
-        Dim strFileId As String = DeletedServerFile("Try26 Recycle File " & Now.Ticks, "old26.txt")
+        Dim strFileId As String = DeletedServerFile("Test Recycle File " & Now.Ticks, "old26.txt")
         Dim listDeleted As New List(Of String)
         Dim listSeen As List(Of String) = InRecycleBin(Sub(f, lv)
                                                            listDeleted.AddRange(lv.Items.Cast(Of ListViewItem).Select(Function(li) li.Text & "|" & li.SubItems(5).Text))
@@ -183,7 +183,7 @@ Partial Public Class StudioProjectTests
 
     <Fact>
     Public Sub RecycleBin_APermanentlyDeletedFileLeavesNoServerCopy()
-        Dim strFileId As String = DeletedServerFile("Try35 Purge File " & Now.Ticks, "gone35.txt")
+        Dim strFileId As String = DeletedServerFile("Test Purge File " & Now.Ticks, "gone35.txt")
         Dim strFolder As String = Aldenor.Qt.Server.VeltaLiaServerSynch.GetNodeFolder(1, CInt(ServerValue("SELECT ProjectId FROM VeltaLiaFiles WHERE FileId = ?", strFileId)))
         Assert.NotEmpty(Directory.GetFileSystemEntries(strFolder, "gone35.txt*"))
         Dim listSeen As List(Of String) = InRecycleBin(Sub(f, lv) Raise(f, "PurgeFile_Click"))
@@ -200,7 +200,7 @@ Partial Public Class StudioProjectTests
 
     <Fact>
     Public Sub RecycleBin_ADeletedFileOfADeletedFolderIsRestoredToTheRoot()
-        Dim strFileId As String = DeletedServerFile("Try35 Restore Root " & Now.Ticks, "moved35.txt", True)
+        Dim strFileId As String = DeletedServerFile("Test Restore Root " & Now.Ticks, "moved35.txt", True)
         Dim listSeen As List(Of String) = DeleteFirstFolder()
         listSeen.AddRange(InRecycleBin(Sub(f, lv) Raise(f, "UndeleteFile_Click")))
         Assert.True("1 Normal" = ServerValue("SELECT CONCAT(NodeId, ' ', Status) FROM VeltaLiaFiles WHERE FileId = ?", strFileId), String.Join(" | ", listSeen))
@@ -208,7 +208,7 @@ Partial Public Class StudioProjectTests
     End Sub
     <Fact>
     Public Sub ServerProject_APurgedFolderIsMarkedDeletedOnTheServer()
-        Dim strName As String = "Try26 Purge " & Now.Ticks
+        Dim strName As String = "Test Purge " & Now.Ticks
         Dim intId As Integer = NewServerProject(strName)
         Dim listSeen As List(Of String) = AddFolderToRoot()
         Dim graph As VeltaLiaProjectGraph = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph

@@ -76,7 +76,7 @@ Public Class StudioServerTests
     <Fact>
     Public Sub DatabaseUpgrade_RunsAScriptWhoseWordsHoldGO()
         Dim strConn As String = "Data Source=127.0.0.1;Initial Catalog=aldenortest;Integrated Security=True"
-        Dim strTable As String = "Try51Category" & Now.Ticks
+        Dim strTable As String = "TestCategory" & Now.Ticks
         Dim strDir As String = Path.Combine(Aldenor.IO.SwFile.ApplicationPathWithTrailingSlash, "Database Scripts", "99.0.51")
         Directory.CreateDirectory(strDir)
         Try
@@ -122,7 +122,7 @@ Public Class StudioServerTests
     <Fact>
     Public Sub Developer_SqlDocumenterWritesAColumnWhoseNameHoldsAnApostrophe()
         Dim strError As String = String.Empty
-        Dim strTable As String = "Try53Owners" & Now.Ticks
+        Dim strTable As String = "TestOwners" & Now.Ticks
         Dim conn As New SwDbConnection(SwDbNetProvider.Sql, "") With {.ConnectionString = "Data Source=127.0.0.1;Initial Catalog=aldenortest;Integrated Security=True"}
         conn.ExecuteNonQuery("CREATE TABLE " & strTable & " ([Owner's Name] varchar(20))", strError)
         Assert.Equal("", strError)

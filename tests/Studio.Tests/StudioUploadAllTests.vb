@@ -24,7 +24,7 @@ Partial Public Class StudioProjectTests
 
     <Fact>
     Public Sub OpenProjectList_UploadAllUploadsOnlyTheProjectOpenedSinceItsLastUpload_AndSkipsOneWithConflicts()
-        Dim strTag As String = "Try26 UpAll " & Now.Ticks
+        Dim strTag As String = "Test UpAll " & Now.Ticks
         NewServerProject(strTag & " same")
         Try_(Sub() S.Studio.CloseProject(True))
         For Each strKind As String In {" changed", " conflict"}
