@@ -2,9 +2,6 @@ Imports Aldenor.Applications
 Imports Aldenor.Qt
 
 Partial Public Class frmAbout
-	''' <summary>
-	''' CType throws if VeltaLiaGlobals.Current is not a SwApplicationGlobals.
-	''' </summary>
 	Private Sub frmAbout_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 		' The end year is read from the clock each time the box loads.
 		Me.lblCopyright.Text = "Copyright © 2007-" & Now.Year & " Aldenor Technologies, Inc." & vbCrLf & "All Rights Reserved."

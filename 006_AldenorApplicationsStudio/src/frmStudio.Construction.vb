@@ -29,9 +29,7 @@ Partial Public Class frmStudio
 	''' <summary>
 	''' Runs as a field initializer, so it executes before InitializeComponent in New. The interval
 	''' is in seconds, from the "CheckConnectivityInterval" key of the "Application" section, with a
-	''' default of 300. With that default, a form built at 10:00:00 first checks at 10:05:00. If
-	''' VeltaLiaGlobals.Current is not an SwApplicationGlobals, the cast throws and the form is never
-	''' built.
+	''' default of 300. With that default, a form built at 10:00:00 first checks at 10:05:00.
 	''' </summary>
 	Private CheckConnectivityAt As DateTime = Now.AddSeconds(VeltaLiaGlobals.Current.IniFile.ReadInteger("Application", "CheckConnectivityInterval", 300))
 	''' <summary>
