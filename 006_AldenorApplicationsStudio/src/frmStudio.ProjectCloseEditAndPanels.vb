@@ -134,9 +134,9 @@ Partial Public Class frmStudio
         End If
 
         ' ProjectClosing listeners can veto the close by setting Cancel.
-        Dim e2 As New FormClosingEventArgs(CloseReason.FormOwnerClosing, False)
-        RaiseEvent ProjectClosing(Me, e2)
-        If e2.Cancel Then
+        Dim feaClosing As New FormClosingEventArgs(CloseReason.FormOwnerClosing, False)
+        RaiseEvent ProjectClosing(Me, feaClosing)
+        If feaClosing.Cancel Then
             Return False
         End If
 

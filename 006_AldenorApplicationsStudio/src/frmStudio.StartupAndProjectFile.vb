@@ -532,9 +532,9 @@ Partial Public Class frmStudio
     ''' Cancel, nothing is cleared and False is returned.
     ''' </summary>
     Private Function CloseProjectForReload() As Boolean
-        Dim fbeCancel As New FormClosingEventArgs(CloseReason.FormOwnerClosing, False)
-        RaiseEvent ProjectClosing(Me, fbeCancel)
-        If fbeCancel.Cancel() Then
+        Dim feaClosing As New FormClosingEventArgs(CloseReason.FormOwnerClosing, False)
+        RaiseEvent ProjectClosing(Me, feaClosing)
+        If feaClosing.Cancel() Then
             Return False
         End If
 
