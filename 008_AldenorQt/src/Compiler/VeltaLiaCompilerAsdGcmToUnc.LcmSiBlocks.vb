@@ -198,12 +198,12 @@ Public Shared Function GenerateLcmSiOutputAttributeBlock(ByVal genParams As Buil
 
     ' NAME must split on ":" into exactly three parts: type, name and attribute. For example,
     ' "AI:FAN1:STATUS" gives "AI", "FAN1" and "STATUS".
-    Dim strectest As String = block.GetAttributeValue("NAME")
-    Dim splitstring() As String = strectest.Split(CChar(":"))
+    Dim strNameAttribute As String = block.GetAttributeValue("NAME")
+    Dim splitstring() As String = strNameAttribute.Split(CChar(":"))
     ' On a bad NAME, no node is created, the cursor does not move, and Nothing is returned
     ' together with the error text.
     If splitstring.Length <> 3 Then
-      strError = "Invalid NAME parameter '" & strectest & "'"
+      strError = "Invalid NAME parameter '" & strNameAttribute & "'"
     Else
 
 

@@ -27,7 +27,7 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 		Dim strError As String = String.Empty
 		Dim strBriefMessage As String = String.Empty
 		Dim objMessages As New SwMessageCollection()
-		Dim objMarkts As New SwMessageCollection()
+		Dim objMarkers As New SwMessageCollection()
 
 		' Every failure below jumps to ConvertProjectErrorExit, which is the only place the
 		' hourglass is turned off and the logs are filled. An early Return added anywhere in this
@@ -67,7 +67,7 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 
 		Dim objScheduleList As VeltaLiaScheduleList
 
-		Call StatusMessageStart("Loading Schedules and Calendars", objMarkts)
+		Call StatusMessageStart("Loading Schedules and Calendars", objMarkers)
 
 		For Each objDef As ConvertProjectTableDefinition In paramsConvert.ExtraScheduleTables
 			objScheduleList = LoadScheduleList(objQtNode, objDef.WorkbookFileName, objDef.WorksheetName, strError)
@@ -98,10 +98,10 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 			GoTo ConvertProjectErrorExit
 		End If
 
-		Call StatusMessageEnd(objMarkts)
+		Call StatusMessageEnd(objMarkers)
 
 		'Load Setpoint List - this belongs to the main project and all UNCs
-		Call StatusMessageStart("Loading Extra Setpoint Lists", objMarkts)
+		Call StatusMessageStart("Loading Extra Setpoint Lists", objMarkers)
 
 		For Each objDef As ConvertProjectTableDefinition In paramsConvert.ExtraSetpointTables
 
@@ -124,7 +124,7 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 		Next
 
 		If objMessages.ErrorCount > 0 Then GoTo ConvertProjectErrorExit
-		Call StatusMessageEnd(objMarkts)
+		Call StatusMessageEnd(objMarkers)
 
 		'Load UNCs and link them to the tree of objects.  For now, we are only supporting ONE UNC
 		Select Case (PmcContainer.PmcProjectType.Value)
@@ -133,7 +133,7 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 			Case Aldenor.Qt.Node.Containers.VeltaLiaPmcProjectType.Full
 
 				For Each objDef As ConvertProjectNiagaraDevice In paramsConvert.Uncs
-					Call StatusMessageStart("Loading Loaded-UNC Project UNC '" & objDef.NiagaraDevice.DeviceName & "'", objMarkts)
+					Call StatusMessageStart("Loading Loaded-UNC Project UNC '" & objDef.NiagaraDevice.DeviceName & "'", objMarkers)
 					Dim objQtNiagara As VeltaLiaNiagaraDeviceNode = objDef.NiagaraDevice
 					strError = PrepareNiagaraDevice(paramsConvert, objQtNiagara, paramsConvert.Template.UncTemplateXmlFileName)
 					If strError <> String.Empty Then GoTo ConvertProjectErrorExit
@@ -145,23 +145,23 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 					PmcParams.Es = objQtNiagara
 					objQtNiagara.PmGenRelativePathForImages = paramsConvert.Template.EsStationRelativePathForImages
 
-					Call StatusMessageEnd(objMarkts)
+					Call StatusMessageEnd(objMarkers)
 				Next
 
 			' An Unknown project type is loaded the same way as LoadedUncs.
 			Case Aldenor.Qt.Node.Containers.VeltaLiaPmcProjectType.Unknown, Aldenor.Qt.Node.Containers.VeltaLiaPmcProjectType.LoadedUncs
 
 				For Each objDef As ConvertProjectNiagaraDevice In paramsConvert.Uncs
-					Call StatusMessageStart("Loading UNC '" & objDef.NiagaraDevice.DeviceName & "'", objMarkts)
+					Call StatusMessageStart("Loading UNC '" & objDef.NiagaraDevice.DeviceName & "'", objMarkers)
 					Dim objQtNiagara As VeltaLiaNiagaraDeviceNode = objDef.NiagaraDevice
 					strError = PrepareNiagaraDevice(paramsConvert, objQtNiagara, paramsConvert.Template.UncTemplateXmlFileName)
 					If strError <> String.Empty Then GoTo ConvertProjectErrorExit
 					PmcParams.Uncs.Add(objQtNiagara)
-					Call StatusMessageEnd(objMarkts)
+					Call StatusMessageEnd(objMarkers)
 				Next
 
 				If PmcContainer.PmcProjectType.Value = Aldenor.Qt.Node.Containers.VeltaLiaPmcProjectType.Full AndAlso paramsConvert.Es IsNot Nothing Then
-					Call StatusMessageStart("Loading ES '" & paramsConvert.Es.NiagaraDevice.DeviceName & "'", objMarkts)
+					Call StatusMessageStart("Loading ES '" & paramsConvert.Es.NiagaraDevice.DeviceName & "'", objMarkers)
 					Dim objQtNiagara As VeltaLiaNiagaraDeviceNode = paramsConvert.Es.NiagaraDevice
 
 					If PmcContainer.PmcProjectType.Value = Aldenor.Qt.Node.Containers.VeltaLiaPmcProjectType.Full Then
@@ -171,21 +171,21 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 
 					objQtNiagara.PmGenRelativePathForImages = paramsConvert.Template.EsStationRelativePathForImages
 					PmcParams.Es = objQtNiagara
-					Call StatusMessageEnd(objMarkts)
+					Call StatusMessageEnd(objMarkers)
 				End If
 
 		End Select
 
 		'Load GCMs and link them to the devices
 		For Each objDef As ConvertProjectGcm In paramsConvert.Gcms
-			Call StatusMessageStart("Loading GCM '" & objDef.GcmDevice.DeviceName & "'", objMarkts)
+			Call StatusMessageStart("Loading GCM '" & objDef.GcmDevice.DeviceName & "'", objMarkers)
 
 			Dim objGcm As VeltaLiaGcmDeviceNode = objDef.GcmDevice
 			' A GCM without destination UNCs is never added to PmcParams.Gcms, so none of the
 			' later per-GCM steps (ASD logic, setpoints, block database save) see it.
 			If objGcm.PmGenDestinationUncs.Count = 0 Then
 				objMessages.AddMessage("There are no destination UNCs specified for GCM '" & objGcm.DeviceName & "'.  It will be ignored", SwMessageType.SwmWarning)
-				Call StatusMessageEnd(objMarkts)
+				Call StatusMessageEnd(objMarkers)
 			Else
 
 				PmcParams.Gcms.Add(objGcm)
@@ -197,10 +197,10 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 				If objError.ErrorCount > 0 Then GoTo ConvertProjectErrorExit
 				Call objGcm.FindDevicesForRootBlocks(PmcParams, objMessages)
 
-				Call StatusMessageEnd(objMarkts)
+				Call StatusMessageEnd(objMarkers)
 
 				'Open the GCM input workbooks now
-				strError = PrepareGcmDeviceInputSheets(objGcm, objMessages, objMarkts)
+				strError = PrepareGcmDeviceInputSheets(objGcm, objMessages, objMarkers)
 				If strError <> String.Empty Then
 					GoTo ConvertProjectErrorExit
 				End If
@@ -208,7 +208,7 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 				If objGcm.GcmDeviceType.Value = VeltaLiaGcmDeviceType.LNC Then
 					' A failed Lon device lookup for an LNC is logged as a warning and does not
 					' jump to the exit.
-					strError = PrepareGcmDeviceLonDevices(objGcm, objMessages, objMarkts)
+					strError = PrepareGcmDeviceLonDevices(objGcm, objMessages, objMarkers)
 					If strError <> String.Empty Then
 						objMessages.AddMessage("Unable to find Lon Device information for LNC '" & objGcm.DeviceName & "': " & strError, SwMessageType.SwmWarning, 1)
 					End If
@@ -235,7 +235,7 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 		If paramsConvert.Signal IsNot Nothing Then
 			Dim objSignalSystem As VeltaLiaSignalSystemNode = paramsConvert.Signal.SignalDevice
 			PmcParams.Signal = objSignalSystem
-			strError = PrepareSignalSystem(objSignalSystem, objMessages, objMarkts)
+			strError = PrepareSignalSystem(objSignalSystem, objMessages, objMarkers)
 			If strError <> String.Empty Then GoTo ConvertProjectErrorExit
 		End If
 
@@ -244,7 +244,7 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 		If PmcParams.Signal IsNot Nothing AndAlso PmcParams.Es IsNot Nothing Then
 
 			'Generate all signal background images for analog and digital objects
-			Call StatusMessageStart("Generating Signal Background Images for '" & PmcParams.Signal.DeviceName & "'", objMarkts)
+			Call StatusMessageStart("Generating Signal Background Images for '" & PmcParams.Signal.DeviceName & "'", objMarkers)
 			objMessages.AddMessage("Generating Signal Background Images", SwMessageType.SwmInformation)
 
 			Dim strSourceImagesFolder As String = PmcParams.Es.PmGenStationFolderAbsolutePath
@@ -252,7 +252,7 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 			objMessages.AddList(objErrors, 1)
 			If objMessages.ErrorCount > 0 Then GoTo ConvertProjectErrorExit
 
-			Call StatusMessageEnd(objMarkts)
+			Call StatusMessageEnd(objMarkers)
 
 		End If
 
@@ -264,18 +264,18 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 
 			If PmcContainer.PmcGcmAsSerial.Value = False Then
 
-				Call StatusMessageStart("Creating Schedules in stations", objMarkts)
+				Call StatusMessageStart("Creating Schedules in stations", objMarkers)
 				strError = Schedules.CreateSchedulesAndCalendarsInEsAndUncs(PmcParams, 1)
 				If strError <> String.Empty Then GoTo ConvertProjectErrorExit
-				Call StatusMessageEnd(objMarkts)
+				Call StatusMessageEnd(objMarkers)
 
 				'Generate the ASD graphic representation inside the UNC only
 				For Each objGcm As VeltaLiaGcmDeviceNode In PmcParams.Gcms
-					Call StatusMessageStart("Bulding Asd Logic in UNCs for GCM '" & objGcm.DeviceName & "'", objMarkts)
+					Call StatusMessageStart("Bulding Asd Logic in UNCs for GCM '" & objGcm.DeviceName & "'", objMarkers)
 					objMessages.AddMessage("Generating Asd Logic in UNCs for GCM '" & objGcm.DeviceName & "'", SwMessageType.SwmInformation)
 					Dim objErrors As SwMessageCollection = BuildGcmAsdLogicInUncStation(PmcParams, objGcm, BuildGcmAsdLogicInUncStationFlags.All, pbStatus)
 					objMessages.AddList(objErrors, 0)
-					Call StatusMessageEnd(objMarkts)
+					Call StatusMessageEnd(objMarkers)
 					If objMessages.ErrorCount > 0 Then GoTo ConvertProjectErrorExit
 				Next
 			End If
@@ -289,19 +289,19 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 
 					'If the Es station is our destination just loaded it here
 					Dim objQtNiagara As VeltaLiaNiagaraDeviceNode = PmcParams.Es
-					Call StatusMessageStart("Generating Setpoints in Graphics Station for '" & objQtNiagara.DeviceName & "'", objMarkts)
+					Call StatusMessageStart("Generating Setpoints in Graphics Station for '" & objQtNiagara.DeviceName & "'", objMarkers)
 					objMessages.AddMessage("Generating Setpoints in Graphics Station for '" & objQtNiagara.DeviceName & "'", SwMessageType.SwmInformation)
 					strError = Setpoints.GenerateSetpointsInGxStation(PmcParams, objQtNiagara, Nothing)
 					If strError <> String.Empty Then GoTo ConvertProjectErrorExit
 
-					Call StatusMessageEnd(objMarkts)
+					Call StatusMessageEnd(objMarkers)
 
 				ElseIf PmcParams.ProjectType = Aldenor.Qt.Node.Containers.VeltaLiaPmcProjectType.LoadedUncs Then
 
 					'Find the UNC to write the setpoints to
 					For Each objGcm As VeltaLiaGcmDeviceNode In PmcParams.Gcms
 
-						Call StatusMessageStart("Generating Setpoints in Loaded UNC Station for GCM '" & objGcm.DeviceName & "'", objMarkts)
+						Call StatusMessageStart("Generating Setpoints in Loaded UNC Station for GCM '" & objGcm.DeviceName & "'", objMarkers)
 						objMessages.AddMessage("Generating Setpoints in Loaded UNC Station for GCM '" & objGcm.DeviceName & "'", SwMessageType.SwmInformation)
 
 						If objGcm.PmGenDestinationUncs.Count = 0 Then
@@ -313,7 +313,7 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 							Dim objDestUnc As VeltaLiaNiagaraDeviceNode = objGcm.PmGenDestinationUncs(0)
 							strError = Setpoints.GenerateSetpointsInGxStation(PmcParams, objDestUnc, objGcm)
 							If strError <> String.Empty Then GoTo ConvertProjectErrorExit
-							Call StatusMessageEnd(objMarkts)
+							Call StatusMessageEnd(objMarkers)
 						End If
 
 					Next
@@ -329,25 +329,25 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 				' is not Nothing here and refers to the same node.
 				Dim objSignalSystem As VeltaLiaSignalSystemNode = paramsConvert.Signal.SignalDevice
 
-				Call StatusMessageStart("Generating GxPages from Signal '" & PmcParams.Signal.DeviceName & "'", objMarkts)
+				Call StatusMessageStart("Generating GxPages from Signal '" & PmcParams.Signal.DeviceName & "'", objMarkers)
 				objMessages.AddMessage("Generating GxPages from Signal", SwMessageType.SwmInformation)
 				Dim objErrors As SwMessageCollection = VeltaLiaCompilerAsdGcmToUnc.Signal.GenerateSignalGxPages(PmcParams, objSignalSystem, paramsConvert.Template.EsStationGxPageRelativeSwid)
 
 				objMessages.AddList(objErrors, 1)
 				If objMessages.ErrorCount > 0 Then GoTo ConvertProjectErrorExit
-				Call StatusMessageEnd(objMarkts)
+				Call StatusMessageEnd(objMarkers)
 
 				'Update the block database with the symbol being pointed to. Mayber this whole step, and others
 				'should move to the generate GxPages function
 				If chkUpdateSignalBlockDatabase.Checked Then
 
-					Call StatusMessageStart("Updating Signal Block Database", objMarkts)
+					Call StatusMessageStart("Updating Signal Block Database", objMarkers)
 					objMessages.AddMessage("Updating Signal Block Database", SwMessageType.SwmInformation)
 
 					strError = objSignalSystem.SignalSystemManager.UpdateMonitorFileBlockDatabasePmGenFields(objSignalSystem.SignalSystemManager.MonitorScreens.GetScreensToGenerate, PmcParams.ProgressBar)
 					If strError <> String.Empty Then GoTo ConvertProjectErrorExit
 
-					Call StatusMessageEnd(objMarkts)
+					Call StatusMessageEnd(objMarkers)
 
 				End If
 
@@ -355,9 +355,9 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 
 			' Receive block links are built after the setpoints and Gx pages and before the
 			' deferred links. Nothing is done with their result.
-			objMarkts.AddMessage("Generating GCM/LCM Send/Receive Block Links - Start", SwMessageType.SwmInformation)
+			objMarkers.AddMessage("Generating GCM/LCM Send/Receive Block Links - Start", SwMessageType.SwmInformation)
 			VeltaLiaCompilerAsdGcmToUnc.GcmBlocks.GenerateReceiveBlockLinks(PmcParams)
-			objMarkts.AddMessage("Generating GCM/LCM Send/Receive Block Links - End", SwMessageType.SwmInformation)
+			objMarkers.AddMessage("Generating GCM/LCM Send/Receive Block Links - End", SwMessageType.SwmInformation)
 
 			If PmcParams.Signal IsNot Nothing Then
 
@@ -387,7 +387,7 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 
 			End If
 
-			Call StatusMessageStart("Generating Additional Links", objMarkts)
+			Call StatusMessageStart("Generating Additional Links", objMarkers)
 
 			Dim objLinkMessages As SwMessageCollection = PmcParams.DeferredLinks.GenerateLinks(PmcParams)
 			' Link problems are logged as warnings only. They do not stop the stations from being
@@ -397,10 +397,10 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 				objMessages.AddList(objLinkMessages, 1)
 			End If
 
-			Call StatusMessageEnd(objMarkts)
+			Call StatusMessageEnd(objMarkers)
 
 			'Save UNC XML document(s) to destination LoadedUnc Station directory
-			Call StatusMessageStart("Saving UNCs", objMarkts)
+			Call StatusMessageStart("Saving UNCs", objMarkers)
 
 			' Each UNC is saved to its destination path, cleaned, and then copied over its managed
 			' config.xml. The copy's result is not checked.
@@ -419,12 +419,12 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 
 			Next
 
-			Call StatusMessageEnd(objMarkts)
+			Call StatusMessageEnd(objMarkers)
 
 			'Save ES XML document to destination Graphical Station directory
 			If PmcParams.ProjectType = Aldenor.Qt.Node.Containers.VeltaLiaPmcProjectType.Full AndAlso PmcParams.Es IsNot Nothing Then
 
-				Call StatusMessageStart("Saving ES station", objMarkts)
+				Call StatusMessageStart("Saving ES station", objMarkers)
 				Dim objEs As VeltaLiaNiagaraDeviceNode = PmcParams.Es
 
 				strError = SwXml.Save(objEs.StationManager.XmlDocument, objEs.PmGenConfigXmlDestinationFullPath)
@@ -432,7 +432,7 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 				If strError <> "" Then
 					GoTo ConvertProjectErrorExit
 				End If
-				Call StatusMessageEnd(objMarkts)
+				Call StatusMessageEnd(objMarkers)
 
 				If fCreateBackupsDeleteAfterExport Then
 					strError = VeltaLiaNiagaraXmlFile.File.CleanXmlFile(objEs.PmGenConfigXmlDestinationFullPath, "")
@@ -449,9 +449,9 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 				' Block database fields are saved after the station files, and only for GCMs that
 				' passed the destination-UNC check.
 				For Each objGcm As VeltaLiaGcmDeviceNode In PmcParams.Gcms
-					Call StatusMessageStart("Saving Compiler generated data to Block database for GCM '" & objGcm.DeviceName & "'", objMarkts)
+					Call StatusMessageStart("Saving Compiler generated data to Block database for GCM '" & objGcm.DeviceName & "'", objMarkers)
 					strError = objGcm.SavePmGenFieldsToBlockDatabase(pbStatus)
-					Call StatusMessageEnd(objMarkts)
+					Call StatusMessageEnd(objMarkers)
 					If strError <> String.Empty Then GoTo ConvertProjectErrorExit
 				Next
 
@@ -459,20 +459,20 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 
 			'Generate the SetpointReport
 			If fGenerateSetpointReport Then
-				Call StatusMessageStart("Generating Setpoint Report", objMarkts)
+				Call StatusMessageStart("Generating Setpoint Report", objMarkers)
 				' The report is written among the project node's managed files. Its result is not
 				' checked, and a failure does not stop the run.
 				Dim strReportFullPath As String = objQtNode.GetManagedFileFullPath("Setpoints Generated Report.xls", True)
 				PmcParams.Setpoints.GenerateSetpointReport(True, strReportFullPath, 0, Nothing)
-				Call StatusMessageEnd(objMarkts)
+				Call StatusMessageEnd(objMarkers)
 			End If
 
 			'Generate the Signal Lcm Point Report
 			If chkGenerateSignalLcmPointReport.Checked AndAlso PmcParams.Signal IsNot Nothing Then
-				Call StatusMessageStart("Generating Signal LCM Point Report", objMarkts)
+				Call StatusMessageStart("Generating Signal LCM Point Report", objMarkers)
 				Dim strReportFullPath As String = PmcParams.Signal.GetManagedFileFullPath("Signal LCM Points Report.xls", True)
 				VeltaLiaCompilerAsdGcmToUnc.Signal.GenerateSignalLcmPointReport(PmcParams.SignalLcmPoints, True, strReportFullPath, pbStatus)
-				Call StatusMessageEnd(objMarkts)
+				Call StatusMessageEnd(objMarkers)
 			End If
 
 		End If
@@ -497,7 +497,7 @@ ConvertProjectErrorExit:
 		' Both logs are filled on every exit, including early failures, so the partial progress
 		' stays visible.
 		txtMessages.Text = objMessages.GetMessageLog(True)
-		txtMarkers.Text = objMarkts.GetMessageLog(True)
+		txtMarkers.Text = objMarkers.GetMessageLog(True)
 	End Sub
 
 	'======================================================================================================================================================

@@ -549,13 +549,13 @@ Namespace Compiler
                 qtGcm.BlockManager("").BlockList.RestoreBlockGraphFromDataRow()
             End If
             qtBlockReportPageRootList = qtGcm.BlockManager("").BlockList.GetPageRootBlocks()
-            Dim ebgeFlags As VeltaLiaGcmDeviceNode.GenerateBlockGraphReportFlags = VeltaLiaGcmDeviceNode.GenerateBlockGraphReportFlags.ShowAttributeReportCodeErrors Or VeltaLiaGcmDeviceNode.GenerateBlockGraphReportFlags.ShowBlockExceptions
+            Dim reportFlags As VeltaLiaGcmDeviceNode.GenerateBlockGraphReportFlags = VeltaLiaGcmDeviceNode.GenerateBlockGraphReportFlags.ShowAttributeReportCodeErrors Or VeltaLiaGcmDeviceNode.GenerateBlockGraphReportFlags.ShowBlockExceptions
             If optGcmExceptionReportBrief.Checked Then
                 ' Block and attribute exceptions are always included. Brief mode also limits the
                 ' report to blocks with attribute exceptions.
-                ebgeFlags = ebgeFlags Or VeltaLiaGcmDeviceNode.GenerateBlockGraphReportFlags.OnlyShowBlocksWithAttributeExceptions
+                reportFlags = reportFlags Or VeltaLiaGcmDeviceNode.GenerateBlockGraphReportFlags.OnlyShowBlocksWithAttributeExceptions
             End If
-            strReturn = qtGcm.GenerateBlockGraphReport(qtBlockReportPageRootList, True, strSaveAsFileName, ebgeFlags, 0, pbGcmExceptionReport2, intGcmBlockErrorCount, intGcmAttributeErrorCount, xlSheet, intRow, boolFinishReport)
+            strReturn = qtGcm.GenerateBlockGraphReport(qtBlockReportPageRootList, True, strSaveAsFileName, reportFlags, 0, pbGcmExceptionReport2, intGcmBlockErrorCount, intGcmAttributeErrorCount, xlSheet, intRow, boolFinishReport)
             If strReturn <> String.Empty Then Return strReturn
             ' The column widths of 20, 4 and 5 match the header row built in
             ' btnRunGcmExceptionReport_Click.

@@ -46,9 +46,9 @@ Public Class VeltaLiaLaborCodeList
     ''' Returns the first code that matches, or Nothing when none does.
     ''' </summary>
     Public Function FindByLaborCode(ByVal strLaborCode As String) As VeltaLiaLaborCode
-        For Each oifo As VeltaLiaLaborCode In Me
-            If oifo.LaborCode = strLaborCode Then
-                Return oifo
+        For Each oLaborCode As VeltaLiaLaborCode In Me
+            If oLaborCode.LaborCode = strLaborCode Then
+                Return oLaborCode
             End If
         Next
         Return Nothing

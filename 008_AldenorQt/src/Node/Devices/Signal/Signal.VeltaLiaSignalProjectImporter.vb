@@ -32,15 +32,15 @@ Namespace Node.Devices.Signal
             End If
 
             ' Copy the database into a temporary folder to import.
-            Dim adestFileNames As String()
+            Dim asrcFileNames As String()
             ' A Nothing result stops the import, but an empty array only skips the copy loop and
             ' the import goes on.
-            adestFileNames = SwDirectory.DirectoryGetFiles(strSignalProjectFolder, "*.DAT")
-            If adestFileNames Is Nothing Then
+            asrcFileNames = SwDirectory.DirectoryGetFiles(strSignalProjectFolder, "*.DAT")
+            If asrcFileNames Is Nothing Then
                 str = "Unable to find Project's .DAT files"
                 GoTo proc_exit
             End If
-            For Each srcFileName As String In adestFileNames
+            For Each srcFileName As String In asrcFileNames
                 ' Work is done on copies, so the project's own .DAT files are never opened by
                 ' Btrieve. Existing copies in the temp folder are overwritten.
                 Dim destFileName As String = SwFile.FileSpecWithTrailingSlash(strTempImportFolder) & SwFile.FileSpecFileName(srcFileName)
@@ -203,13 +203,13 @@ proc_exit:
             End If
 
             ' Copy the database into a temporary folder to import.
-            Dim adestFileNames As String()
-            adestFileNames = SwDirectory.DirectoryGetFiles(strSignalRootFolder, "DS_LIST.DAT")
-            If adestFileNames Is Nothing Then
+            Dim asrcFileNames As String()
+            asrcFileNames = SwDirectory.DirectoryGetFiles(strSignalRootFolder, "DS_LIST.DAT")
+            If asrcFileNames Is Nothing Then
                 str = "Unable to find Project's DS_LIST.DAT file"
                 GoTo proc_exit
             End If
-            For Each srcFileName As String In adestFileNames
+            For Each srcFileName As String In asrcFileNames
                 Dim destFileName As String = SwFile.FileSpecWithTrailingSlash(strTempImportFolder) & SwFile.FileSpecFileName(srcFileName)
                 SwFile.FileCopy(srcFileName, destFileName, True)
                 SwFile.FileSetReadOnly(destFileName, False)
