@@ -55,7 +55,7 @@ Public Class VeltaLiaPzQLibClassList
 
         Dim strSql As String
         Dim intNewClassID As Integer
-        If CBool(boolCreateTables) Then
+        If boolCreateTables Then
             strSql = "CREATE TABLE [" & strClassIndexTableName & "] (ClassID INTEGER, ClassName VARCHAR(100))"
             ExecuteNonQuery(cmd, strSql, strError)
             If strError <> "" Then

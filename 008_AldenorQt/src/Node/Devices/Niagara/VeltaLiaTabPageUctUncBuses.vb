@@ -368,7 +368,7 @@ Partial Public Class VeltaLiaTabPageUctUncBuses
                 If objBusSlot.PortIsAvailable AndAlso (intBusType <> VeltaLiaBusType.None) Then
                     objBusSlot.CreateBus = True
                     objBusSlot.CreateBusType = intBusType
-                    strBusName = VeltaLiaEnumDescriptionAttribute.GetEnumDescription(Of VeltaLiaBusType)(CType(intBusType, VeltaLiaBusType).ToString(), "")
+                    strBusName = VeltaLiaEnumDescriptionAttribute.GetEnumDescription(Of VeltaLiaBusType)(intBusType.ToString(), "")
                     ' For example, bus type description "X" on port 3 gives "X (COM3)". A bus type
                     ' with no description gives " (COM3)".
                     objBusSlot.CreateBusName = strBusName & " (COM" & intBusNumber.ToString & ")"

@@ -48,7 +48,7 @@ Public Class VeltaLiaTabPageUctDeviceChecklist
                 Else
                     'Create new SwTask object and set its fields as per the list item
                     taskItem = Me.QtNode.TaskManager.CreateTask()
-                    With CType(taskItem, VeltaLiaTaskNode)
+                    With taskItem
                         .Description.Value = listItem.Text
                         .IsComplete.Value = True
                         .CompletionDate.Value = Date.Now
