@@ -168,8 +168,7 @@ Public Class VeltaLiaDsPartsCategoryList
         End If
 
         ' Never returns Nothing, because every missing level is created along the way.
-        Dim oCategoryReturn As VeltaLiaDsPartsCategory = oCategoryResult.SubCategories.GetOrCreateCategory( strLowerLevels )
-        Return oCategoryReturn
+        Return oCategoryResult.SubCategories.GetOrCreateCategory( strLowerLevels )
     End Function
     Public Function FindBestCategory( ByVal strCategoryClass As String ) As VeltaLiaDsPartsCategory
         ' Recursively find the best category represented by the category path.  it will return Nothing

@@ -53,8 +53,7 @@ Partial Public Class VeltaLiaPzDataTable
         Next oDefinition
     End Sub
     Public Overridable Function PzCreateDataTable( ) As DataTable
-        Dim oDataTable As DataTable = Me.NodeProperties.CreateDataTable( True )
-        Return oDataTable
+        Return Me.NodeProperties.CreateDataTable( True )
     End Function
     ''' <summary>
     ''' Returns an empty string on success. Definitions run in order, and each flag writes the same

@@ -529,8 +529,7 @@ Namespace Compiler
                     If Aldenor.Qt.Node.Devices.Asd.AsdBlocks.VeltaLiaAsdBlockAttributeNode.ValueIsEmpty(strAttributeValue) Then Return "0"
 
                     ' Units after the first space are dropped; "72.5 degF" gives "72.5".
-                    Dim strValue As String = Aldenor.Types.SwString.StrLeftBeforeString(strAttributeValue, " ", strAttributeValue)
-                    Return strValue
+                    Return Aldenor.Types.SwString.StrLeftBeforeString(strAttributeValue, " ", strAttributeValue)
 
                 Case "boolean"
                     ' An empty boolean stays empty instead of defaulting to false.

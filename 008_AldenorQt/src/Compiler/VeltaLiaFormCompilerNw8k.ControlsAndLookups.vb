@@ -179,8 +179,7 @@ LoadFailed:
     End Function
 
     Private Function FindDeviceNode(ByVal qtRootToSearch As VeltaLiaGraphNode, ByVal strDeviceName As String) As Node.Devices.VeltaLiaDeviceNode
-        Dim dev As Node.Devices.VeltaLiaDeviceNode = qtRootToSearch.FindNodeByNameAndType(Of Node.Devices.VeltaLiaDeviceNode)(strDeviceName, False)
-        Return dev
+        Return qtRootToSearch.FindNodeByNameAndType(Of Node.Devices.VeltaLiaDeviceNode)(strDeviceName, False)
     End Function
 
     ''' <summary>

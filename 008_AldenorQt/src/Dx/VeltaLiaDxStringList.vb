@@ -183,8 +183,7 @@ Namespace Dx
         ''' </summary>
         Public Overridable Function ParseObject(ByVal obj As Object) As String
             Try
-                Dim strItem As String = CStr(obj)
-                Return strItem
+                Return CStr(obj)
             Catch ex As Exception
                 Return Nothing
             End Try

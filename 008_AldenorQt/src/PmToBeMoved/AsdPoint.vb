@@ -135,9 +135,7 @@ Public Class AsdPoint
 
         ' Example: parent swid "PmGen/Root", device "D1" and sub swid "uncPoint1" give
         ' "PmGen/Root/D1/uncPoint1". strError is left untouched on success.
-        Dim strSwid As String = ParentDevice.PmGenUncDeviceParentSwid & "/" & ParentDevice.Name.Value & "/" & SwDataRow.GetStringValue(StandardGcmBlockMappingDataRow, "PmGenSubSwid")
-
-        Return strSwid
+        Return ParentDevice.PmGenUncDeviceParentSwid & "/" & ParentDevice.Name.Value & "/" & SwDataRow.GetStringValue(StandardGcmBlockMappingDataRow, "PmGenSubSwid")
     End Function
 
     Public Function PmGenNiagaraProperty(ByRef strError As String) As String

@@ -631,9 +631,7 @@ Namespace PmToBeMoved
 
       Dim mstIndexBlock As Visio.Master = CType(Me.VisStencil, Visio.IVDocument).Masters.Item("Block Index Block")
 
-      Dim visBlock As Visio.Shape = CType(visPage, Visio.IVPage).Drop(mstIndexBlock, dblXPos, dblYPos)
-
-      Return visBlock
+      Return CType(visPage, Visio.IVPage).Drop(mstIndexBlock, dblXPos, dblYPos)
 
     End Function
 

@@ -51,8 +51,7 @@ Public Class VeltaLiaPrometheusSystemCatalog
             ' A duplicate ID is reported with both paths, and the second system is not added.
             If Me.ItemDictionary.ContainsKey( oSystem.SystemID ) Then
                 Dim oOtherSystem As VeltaLiaPrometheusSystemCatalogItem = Me.ItemDictionary.Item( oSystem.SystemID )
-                Dim strMessage As String = "The System ID '" & oSystem.SystemID & "' is used in multiple Prometheus systems (" & "'" & oOtherSystem.FullPath & "' and '" & oSystem.FullPath & "')"
-                Return strMessage
+                Return "The System ID '" & oSystem.SystemID & "' is used in multiple Prometheus systems (" & "'" & oOtherSystem.FullPath & "' and '" & oSystem.FullPath & "')"
             Else
                 listParent.Add( oSystem )
                 Me.ItemDictionary.Add( oSystem.SystemID, oSystem )
@@ -99,8 +98,7 @@ Public Class VeltaLiaPrometheusSystemCatalog
             strError = "Unable to find Prometheus System with ID '" & strSystemID & "'"
             Return Nothing
         End If
-        Dim oSystemCatalogItem As VeltaLiaPrometheusSystemCatalogItem = Me.ItemDictionary.Item( strSystemID )
-        Return oSystemCatalogItem
+        Return Me.ItemDictionary.Item( strSystemID )
     End Function
 End Class
 Public Class VeltaLiaPrometheusSystemCatalogItemDictionary

@@ -71,8 +71,7 @@ Public Class VeltaLiaDatabase
         Dim cn As SwDbConnection = GetConnection()
         Dim strSQL As String = "SELECT GetDate()"
         Dim strError As String = String.Empty
-        Dim dt As Date = cn.ExecuteScalarDate(strSQL, strError, Nothing)
-        Return dt
+        Return cn.ExecuteScalarDate(strSQL, strError, Nothing)
     End Function
 
     ''' <summary>

@@ -27,8 +27,7 @@ Public Class VeltaLiaNetworkDataTransfer
     '----------
     Public Function GetProjectList(Optional ByRef strError As String = "") As VeltaLiaProjectList
 
-        Dim qtList As New VeltaLiaProjectList
-        Return qtList
+        Return New VeltaLiaProjectList
     End Function
 
     ''' <summary>
@@ -277,8 +276,7 @@ Public Class VeltaLiaNetworkDataTransfer
     End Function
 
     Public Function CalculateServerProjectsFileSize(ByRef strError As String) As VeltaLiaServerProjectFileSizeList
-        Dim qtList As VeltaLiaServerProjectFileSizeList = VeltaLiaServerProjectFileSizeList.GetProjectsFileSize(VeltaLiaGlobals.Current.MappedNetworkProjectPath, strError)
-        Return qtList
+        Return VeltaLiaServerProjectFileSizeList.GetProjectsFileSize(VeltaLiaGlobals.Current.MappedNetworkProjectPath, strError)
     End Function
 
     ''' <summary>

@@ -24,9 +24,7 @@ Public Class VeltaLiaAddFileCommand
     ''' Undo changes nothing and always returns an empty string.
     ''' </summary>
     Public Function Undo() As String Implements IVeltaLiaGraphNodeCommand.Undo
-        Dim sRet As String = String.Empty
-
-        Return sRet
+        Return String.Empty
 
     End Function
 
@@ -68,9 +66,7 @@ Public Class VeltaLiaDeleteFileCommand
     End Function
 
     Public Function Undo() As String Implements IVeltaLiaGraphNodeCommand.Undo
-        Dim sRet As String = String.Empty
-
-        Return sRet
+        Return String.Empty
     End Function
 End Class
 
@@ -106,9 +102,7 @@ Public Class VeltaLiaRenameFileCommand
     End Function
 
     Public Function Undo() As String Implements IVeltaLiaGraphNodeCommand.Undo
-        Dim sRet As String = String.Empty
-
-        Return sRet
+        Return String.Empty
     End Function
 End Class
 

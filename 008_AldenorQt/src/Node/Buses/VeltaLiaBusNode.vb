@@ -246,9 +246,7 @@ Namespace Node.Buses
     End Sub
 
     Public Overrides Function GetPropertyTabPages(ByVal mgr As Aldenor.Qt.UI.PropertyTabs.VeltaLiaPropertyTabManager) As Aldenor.Qt.UI.PropertyTabs.VeltaLiaPropertyTabPageList
-      Dim list As Aldenor.Qt.UI.PropertyTabs.VeltaLiaPropertyTabPageList = MyBase.GetPropertyTabPages(mgr)
-
-      Return list
+      Return MyBase.GetPropertyTabPages(mgr)
     End Function
 
 #End Region

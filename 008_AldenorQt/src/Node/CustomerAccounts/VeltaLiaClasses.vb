@@ -362,8 +362,7 @@ Public Class VeltaLiaCustomerSiteNode
     End Sub
 
     Public Overrides Function GetPropertyTabPages(ByVal mgr As VeltaLiaPropertyTabManager) As VeltaLiaPropertyTabPageList
-        Dim listPages As VeltaLiaPropertyTabPageList = MyBase.GetPropertyTabPages(mgr)
-        Return listPages
+        Return MyBase.GetPropertyTabPages(mgr)
     End Function
 
 #Region " Custom Properties "

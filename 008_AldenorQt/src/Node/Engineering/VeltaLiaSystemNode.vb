@@ -58,9 +58,7 @@ Namespace Node.Engineering
         End Sub
 
         Public Overrides Function GetPropertyTabPages(ByVal mgr As UI.PropertyTabs.VeltaLiaPropertyTabManager) As UI.PropertyTabs.VeltaLiaPropertyTabPageList
-            Dim tabPages As UI.PropertyTabs.VeltaLiaPropertyTabPageList = MyBase.GetPropertyTabPages(mgr)
-
-            Return tabPages
+            Return MyBase.GetPropertyTabPages(mgr)
         End Function
 
         ''' <summary>

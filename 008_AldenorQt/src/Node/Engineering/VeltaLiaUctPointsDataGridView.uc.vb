@@ -382,8 +382,7 @@ Public Class VeltaLiaUctPointsDataGridView
     End Function
 
     Private Function GetColumnByColumnIndex(ByVal intColumnIndex As Integer) As DataGridViewColumn
-        Dim dgvColumn As DataGridViewColumn = dgvPoints.Columns(intColumnIndex)
-        Return dgvColumn
+        Return dgvPoints.Columns(intColumnIndex)
     End Function
 
     Private Sub OnPointPropertyChanged(ByVal intRowIndex As Integer, ByVal intColumnIndex As Integer)

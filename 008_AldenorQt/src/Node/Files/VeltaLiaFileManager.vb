@@ -340,9 +340,7 @@ Namespace Node.Files
 
         Public Function SaveFiles() As String
 
-            Dim strError As String = SaveFileListToXml(GetFileList)
-
-            Return strError
+            Return SaveFileListToXml(GetFileList)
 
         End Function
 

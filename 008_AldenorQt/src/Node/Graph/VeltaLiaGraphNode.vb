@@ -2297,8 +2297,7 @@ CopyExit:
                 Return Nothing
             End If
 
-            Dim previousNode As VeltaLiaGraphNode = ParentProject.ProjectGraph.FindNodeByQtnid(PreviousQtnid.Value)
-            Return previousNode
+            Return ParentProject.ProjectGraph.FindNodeByQtnid(PreviousQtnid.Value)
 
         End Function
 
@@ -2328,8 +2327,7 @@ CopyExit:
                 Return Nothing
             End If
 
-            Dim nextNode As VeltaLiaGraphNode = ParentProject.ProjectGraph.FindNodeByQtnid(NextQtnid.Value)
-            Return nextNode
+            Return ParentProject.ProjectGraph.FindNodeByQtnid(NextQtnid.Value)
         End Function
 
         Function GetNextNodeName() As String

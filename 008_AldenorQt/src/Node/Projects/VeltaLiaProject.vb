@@ -1268,8 +1268,7 @@ Public Class VeltaLiaProject
     Return strError
   End Function
   Public Function LoadFromDataRow(ByVal drProject As DataRow) As String
-    Dim strError As String = String.Empty
-    Return strError
+    Return String.Empty
   End Function
   Public Sub AutoSaveStart()
     If mvarTimerAutoSave Is Nothing Then

@@ -1154,8 +1154,7 @@ Public Class VeltaLiaFormTaskChecklist
     Public Function GetCellTasksNodeCount() As Integer
         ' GetUpperBound(0) is the last row index, one less than the number of slots allocated. For
         ' example, 5 listed items give 4, counting slots for items excluded from the grid.
-        Dim iDim As Integer = CellTasks.GetUpperBound(0)
-        Return iDim
+        Return CellTasks.GetUpperBound(0)
     End Function
 
     ''' <summary>

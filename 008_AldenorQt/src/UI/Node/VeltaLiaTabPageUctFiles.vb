@@ -512,8 +512,7 @@ LoadFilesExit:
     Public Overrides Function IsPageDirty() As Boolean
         ' Any non-empty list counts as dirty, so SavePageToNode always reaches SaveFiles while
         ' files are listed.
-        Dim isDirty As Boolean = (Me.TabManager.IsDirty OrElse Me.lvFiles.Items.Count > 0)
-        Return isDirty
+        Return (Me.TabManager.IsDirty OrElse Me.lvFiles.Items.Count > 0)
     End Function
 
     Public Overrides Sub HideControl()

@@ -639,9 +639,7 @@ Namespace UI.PropertyTabs
         End Function
 
         Public Overridable Function LoadPageFromNode() As String
-            Dim strError As String = String.Empty
-
-            Return strError
+            Return String.Empty
         End Function
 
         Public Overridable Function ConfirmSave() As Boolean
@@ -649,8 +647,7 @@ Namespace UI.PropertyTabs
         End Function
 
         Public Overridable Function SavePageToNode() As String
-            Dim strError As String = String.Empty
-            Return strError
+            Return String.Empty
         End Function
 
         Public Overridable Function ValidatePage() As Boolean

@@ -906,8 +906,7 @@ Namespace UI.Tree
         ''' Hook for derived managers. The base class removes nothing and reports no error.
         ''' </summary>
         Protected Overridable Function RemoveNodeFromTree(tnRemoved As VeltaLiaTreeNode) As String
-            Dim strError As String = String.Empty
-            Return strError
+            Return String.Empty
         End Function
 
         ''' <summary>

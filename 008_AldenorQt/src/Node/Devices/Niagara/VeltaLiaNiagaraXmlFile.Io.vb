@@ -8,8 +8,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
       ''' the module's default applies.
       ''' </summary>
       Public Shared Function CreateBinaryInputNode(ByVal strNodeName As String, ByVal xmlParent As XmlElement, ByVal intX As Integer, ByVal intY As Integer, ByRef xmlProperties As XmlElement) As XmlElement
-         Dim xmlNewNxo As XmlElement = Node.CreateNode(xmlParent, strNodeName, "tridium.control.BinaryInputNode", "coreRuntime", intX, intY, "", xmlProperties)
-         Return xmlNewNxo
+         Return Node.CreateNode(xmlParent, strNodeName, "tridium.control.BinaryInputNode", "coreRuntime", intX, intY, "", xmlProperties)
       End Function
 
       Public Shared Function CreateBinaryInputNode(ByVal strNodeName As String, ByVal xmlParent As XmlElement, ByVal intX As Integer, ByVal intY As Integer, ByVal strActiveText As String, ByVal strInactiveText As String, ByRef xmlProperties As XmlElement) As XmlElement
@@ -26,16 +25,14 @@ Partial Public Class VeltaLiaNiagaraXmlFile
       ''' Same as the binary form, but with the analog input class.
       ''' </summary>
       Public Shared Function CreateAnalogInputNode(ByVal strNodeName As String, ByVal xmlParent As XmlElement, ByVal intX As Integer, ByVal intY As Integer, ByRef xmlProperties As XmlElement) As XmlElement
-         Dim xmlNewNxo As XmlElement = Node.CreateNode(xmlParent, strNodeName, "tridium.control.AnalogInputNode", "coreRuntime", intX, intY, "", xmlProperties)
-         Return xmlNewNxo
+         Return Node.CreateNode(xmlParent, strNodeName, "tridium.control.AnalogInputNode", "coreRuntime", intX, intY, "", xmlProperties)
       End Function
 
       ''' <summary>
       ''' Same as the binary form, but with the multistate input class.
       ''' </summary>
       Public Shared Function CreateMultistateInputNode(ByVal strNodeName As String, ByVal xmlParent As XmlElement, ByVal intX As Integer, ByVal intY As Integer, ByRef xmlProperties As XmlElement) As XmlElement
-         Dim xmlNewNxo As XmlElement = Node.CreateNode(xmlParent, strNodeName, "tridium.control.MultistateInputNode", "coreRuntime", intX, intY, "", xmlProperties)
-         Return xmlNewNxo
+         Return Node.CreateNode(xmlParent, strNodeName, "tridium.control.MultistateInputNode", "coreRuntime", intX, intY, "", xmlProperties)
       End Function
    End Class
 

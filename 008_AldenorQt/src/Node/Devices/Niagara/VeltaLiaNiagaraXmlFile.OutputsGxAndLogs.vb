@@ -487,8 +487,7 @@ Partial Public Class VeltaLiaNiagaraXmlFile
         Public Shared Function CreateGxPage(ByVal xmlParent As Global.System.Xml.XmlElement, ByVal params As GxPageNodeParams, Optional ByRef xmlProperties As Global.System.Xml.XmlElement = Nothing) As Global.System.Xml.XmlElement
             ' xmlProperties is optional here. A caller that omits it cannot add properties to the
             ' page afterwards.
-            Dim xmlNode As Global.System.Xml.XmlElement = CreateNode(xmlParent, params, xmlProperties)
-            Return xmlNode
+            Return CreateNode(xmlParent, params, xmlProperties)
         End Function
 
         '-----------------------------------------------------------------------
