@@ -242,7 +242,7 @@ Namespace Compiler
                             If lupEng Is Nothing Then
                                 ' When the units are unmatched, a fixed table entry fills
                                 ' UnitsIndex so the lookup formula still has a value.
-                                lupEng = VeltaLiaEngineeringUnitsTable.GlobalTable.FindByIndex(95)
+                                lupEng = VeltaLiaEngineeringUnitsTable.GlobalTable.FindByIndex(VeltaLiaEngineeringUnitsTableEntry.UNITS_NO_UNITS)
                             End If
 
                             If Not lupEng Is Nothing Then

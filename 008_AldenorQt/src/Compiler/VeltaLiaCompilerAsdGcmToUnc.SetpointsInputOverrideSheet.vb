@@ -277,7 +277,7 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
                             ' Falls back to units index 95 when the signal units are not in the
                             ' table. strUnitsIndex stays blank only if that lookup also returns
                             ' Nothing.
-                            ut = Aldenor.Qt.Types.VeltaLiaEngineeringUnitsTable.GlobalTable.FindByIndex(95)
+                            ut = Aldenor.Qt.Types.VeltaLiaEngineeringUnitsTable.GlobalTable.FindByIndex(Aldenor.Qt.Types.VeltaLiaEngineeringUnitsTableEntry.UNITS_NO_UNITS)
                         End If
 
                         If Not ut Is Nothing Then

@@ -201,7 +201,7 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
                         ut = VeltaLiaEngineeringUnitsTable.GlobalTable.FindBySignalUnits(pii.PointEnglishUnits, boolUnknownSignalUnits)
                         ' When the units text has no match, a fixed entry of the global table is
                         ' used. If that is also missing, UnitsIndex stays blank.
-                        If ut Is Nothing Then ut = VeltaLiaEngineeringUnitsTable.GlobalTable.FindByIndex(95)
+                        If ut Is Nothing Then ut = VeltaLiaEngineeringUnitsTable.GlobalTable.FindByIndex(VeltaLiaEngineeringUnitsTableEntry.UNITS_NO_UNITS)
                         If Not ut Is Nothing Then strSetpointUnitsIndex = ut.UnitsIndex.ToString
                         intPrecision = pii.PointPrecision
                         strSetpointUnitsComment = SwString.IIf(boolUnknownSignalUnits, "Unknown English Units '" & pii.PointEnglishUnits & "'", String.Empty)
