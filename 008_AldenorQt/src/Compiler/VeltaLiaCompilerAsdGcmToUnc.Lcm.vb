@@ -547,9 +547,9 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
 
             Dim nodeName As String = VeltaLiaNiagaraXmlFile.Node.CleanNodeName(genParams.Gcm.GcmName.ToString + "_" + rlcmNode.BlockTypeAndName, "X_")
 
-            Dim strSpecificNodeParamsSi As New VeltaLiaNiagaraXmlFile.Node.NodeParams(nodeName, typeName, cursorSI.XInt, cursorSI.YInt, "ibsLcm", "")
+            Dim paramsSpecificNodeSi As New VeltaLiaNiagaraXmlFile.Node.NodeParams(nodeName, typeName, cursorSI.XInt, cursorSI.YInt, "ibsLcm", "")
             Dim xmlRlcmProperties As XmlElement = Nothing
-            Dim xmlRlcmNode As XmlElement = VeltaLiaNiagaraXmlFile.Node.CreateNode(xmlPollAlways, strSpecificNodeParamsSi, xmlRlcmProperties)
+            Dim xmlRlcmNode As XmlElement = VeltaLiaNiagaraXmlFile.Node.CreateNode(xmlPollAlways, paramsSpecificNodeSi, xmlRlcmProperties)
 
             cursorSI.MoveNext()
 

@@ -355,14 +355,14 @@ Public Class ControllerAllocation
     ''' Counts only points with no logical point assigned, keyed by physical point type.
     ''' </summary>
     Public Function UnassignedPointCounts() As PointCounts
-        Dim intShiftCounts As New PointCounts
+        Dim shiftCounts As New PointCounts
         For Each pt As ControllerPhysicalPoint In Me.PhysicalPoints
             If pt.LogicalPointAssigned Is Nothing Then
                 ' The counts come from the value Add returns, which is assigned back each time.
-                intShiftCounts = intShiftCounts.Add(pt.PhysicalPointName.PointType, 1)
+                shiftCounts = shiftCounts.Add(pt.PhysicalPointName.PointType, 1)
             End If
         Next
-        Return intShiftCounts
+        Return shiftCounts
     End Function
 
 End Class

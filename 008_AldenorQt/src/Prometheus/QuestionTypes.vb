@@ -419,11 +419,11 @@ Namespace Prometheus
 		''' Every group's Questions list must be assigned, or the count fails.
 		''' </summary>
 		Public Function TotalQuestionCount() As Integer
-			Dim dblCount As Integer = 0
+			Dim intCount As Integer = 0
 			For Each grGroup As QuestionGroup In Me
-				dblCount += grGroup.Questions.Count
+				intCount += grGroup.Questions.Count
 			Next
-			Return dblCount
+			Return intCount
 		End Function
 	End Class
 

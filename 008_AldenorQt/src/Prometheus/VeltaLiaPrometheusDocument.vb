@@ -112,8 +112,8 @@ LEAVE_GenerateSchematicDrawing:
         frm.StatusText = "Generating Sequence of Operations Document..."
 
         'Compile Symbol Table as Variant Types
-        Dim boolEval As New Aldenor.Data.Expressions.SwExpressionEvaluateParameters
-        boolEval.SymbolTableVariantCollection = frm.GetSymbolValues
+        Dim evalParams As New Aldenor.Data.Expressions.SwExpressionEvaluateParameters
+        evalParams.SymbolTableVariantCollection = frm.GetSymbolValues
 
         Dim wordApp As Word.Application = docDestination.Application
 

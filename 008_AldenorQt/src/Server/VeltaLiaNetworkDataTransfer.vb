@@ -75,11 +75,11 @@ Public Class VeltaLiaNetworkDataTransfer
     Private Function GetTempFilePath() As String
         Dim strTempFilePath As String = SwFile.FileSpecWithTrailingSlash(VeltaLiaGlobals.Current.MappedNetworkProjectPath) & "Temp"
         SwDirectory.DirectoryEnsureExists(strTempFilePath)
-        Dim strGuid As Guid = Guid.NewGuid
-        Dim strTempFile As String = SwFile.FileSpecWithTrailingSlash(strTempFilePath) & strGuid.ToString
+        Dim guidTemp As Guid = Guid.NewGuid
+        Dim strTempFile As String = SwFile.FileSpecWithTrailingSlash(strTempFilePath) & guidTemp.ToString
         Do Until Not SwFile.FileExists(strTempFile)
-            strGuid = Guid.NewGuid
-            strTempFile = SwFile.FileSpecWithTrailingSlash(strTempFilePath) & strGuid.ToString
+            guidTemp = Guid.NewGuid
+            strTempFile = SwFile.FileSpecWithTrailingSlash(strTempFilePath) & guidTemp.ToString
         Loop
         Return strTempFile
     End Function

@@ -161,7 +161,7 @@ Public Class VeltaLiaFormServerConfiguration
         Dim oDbInstaller As New VeltaLiaDatabaseInstaller
         Dim strError As String, messages As SwMessageCollection
         Dim strInstallLog As String, strLogFile As String, strLogPath As String
-        Dim strMessage As VeltaLiaMessageCollectionViewer
+        Dim frmMessages As VeltaLiaMessageCollectionViewer
 
         AddHandler oDbInstaller.IncrementProgress, AddressOf DbInstaller_IncrementProgress
         messages = New SwMessageCollection
@@ -171,10 +171,10 @@ Public Class VeltaLiaFormServerConfiguration
         If strError <> String.Empty Then
             VeltaLiaMessageBox.ShowMessage("Unable to complete the upgrade: " & strError)
         End If
-        strMessage = New VeltaLiaMessageCollectionViewer()
-        strMessage.Initialize(messages, "Database Installation", Nothing, False, False)
+        frmMessages = New VeltaLiaMessageCollectionViewer()
+        frmMessages.Initialize(messages, "Database Installation", Nothing, False, False)
         ' The viewer is modeless, so the log file is written while it is still open.
-        strMessage.Show()
+        frmMessages.Show()
         strInstallLog = messages.GetMessageLog(False, vbNewLine)
         strLogPath = SwFile.FileSpecWithTrailingSlash(VeltaLiaGlobals.Current.NetworkLogPath)
         SwDirectory.DirectoryEnsureExists(strLogPath)

@@ -25,8 +25,8 @@ Public Class VeltaLiaStudioService
         Get
             Return mvarFolderList
         End Get
-        Set(ByVal strValue As VeltaLiaStudioServiceFolderList)
-            mvarFolderList = strValue
+        Set(ByVal listValue As VeltaLiaStudioServiceFolderList)
+            mvarFolderList = listValue
         End Set
     End Property
 
@@ -70,8 +70,8 @@ Public Class VeltaLiaStudioService
         Get
             Return mvarServiceInstalled
         End Get
-        Set(ByVal strValue As Boolean)
-            mvarServiceInstalled = strValue
+        Set(ByVal boolValue As Boolean)
+            mvarServiceInstalled = boolValue
         End Set
     End Property
 
@@ -79,8 +79,8 @@ Public Class VeltaLiaStudioService
         Get
             Return mvarServiceRunning
         End Get
-        Set(ByVal strValue As Boolean)
-            mvarServiceRunning = strValue
+        Set(ByVal boolValue As Boolean)
+            mvarServiceRunning = boolValue
         End Set
     End Property
 

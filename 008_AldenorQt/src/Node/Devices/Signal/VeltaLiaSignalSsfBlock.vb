@@ -679,10 +679,10 @@ Namespace Node.Devices.Signal
         ''' unchanged.
         ''' </summary>
         Private Function GetSingle(ByVal intByteNumber As Integer) As Single
-            Dim intValue As Single = SwSingle.FromBinary(Me.Bytes, intByteNumber)
-            If intValue > 0 AndAlso intValue < 0.000001 Then intValue = 0
+            Dim sngValue As Single = SwSingle.FromBinary(Me.Bytes, intByteNumber)
+            If sngValue > 0 AndAlso sngValue < 0.000001 Then sngValue = 0
 
-            Return intValue
+            Return sngValue
         End Function
 #Region "      Function: RectangleFromXY"
         ' #####################################################################################################################################################

@@ -331,19 +331,19 @@ Public Class VeltaLiaAsdBlockList
                 If attrib.AttributeType.Value = "I" AndAlso attrib.ValueIsPointer Then
                     ' The pointed-to attribute name comes back through this ByRef argument and is
                     ' then used to look up the attribute on the target block.
-                    Dim intPointedToAttributeIsPointerTo As String = ""
-                    Dim blockPointedTo As VeltaLiaAsdBlockNode = attrib.ValueAsPointedToBlock(Me, intPointedToAttributeIsPointerTo)
+                    Dim strPointedToAttributeIsPointerTo As String = ""
+                    Dim blockPointedTo As VeltaLiaAsdBlockNode = attrib.ValueAsPointedToBlock(Me, strPointedToAttributeIsPointerTo)
                     If blockPointedTo Is Nothing Then
                         collMessages.AddMessage("Unable to find Pointed To Block from " & attrib.AttributeFullName() & " (Pointer value = " & attrib.AttributeValue.Value & ")", SwMessageType.warning)
                     Else
-                        Dim attribPointedTo As VeltaLiaAsdBlockAttributeNode = blockPointedTo.Attributes(intPointedToAttributeIsPointerTo)
+                        Dim attribPointedTo As VeltaLiaAsdBlockAttributeNode = blockPointedTo.Attributes(strPointedToAttributeIsPointerTo)
                         If attribPointedTo Is Nothing Then
                             Select Case blockPointedTo.BlockType.Value
                                 Case "APT", "DPT"   '   Not fatal, because the Pointed To System Point might exist
                                     ' Continue For skips only the warning for this attribute and
                                     ' moves on to the next attribute of the same block. A missing
                                     ' OVTIM on APT or DPT is not reported.
-                                    If intPointedToAttributeIsPointerTo = "OVTIM" Then Continue For
+                                    If strPointedToAttributeIsPointerTo = "OVTIM" Then Continue For
                                 Case Else
                             End Select
                             collMessages.AddMessage("Unable to find Pointed To Attribute from " & attrib.AttributeFullName() & " (Pointer value = " & attrib.AttributeValue.Value & ")", SwMessageType.warning)
