@@ -620,8 +620,8 @@ Namespace PmToBeMoved
     End Function
 
     ''' <summary>
-    ''' The column-count functions divide by 90 directly. Keep them equal to
-    ''' IndexPageBlocksPerColumn, which sets the rows each index column shows.
+    ''' IndexPageBlocksPerColumn sets the rows each index column shows, and the column-count
+    ''' functions divide by it.
     ''' </summary>
     Public Const IndexPageColumnsPerPage As Integer = 4
     Public Const IndexPageBlocksPerColumn As Integer = 90
@@ -1506,12 +1506,12 @@ UpdateBlockPageLocationToDatabaseExit:
     End Function
 
     ''' <summary>
-    ''' This uses 4 directly. Keep it equal to IndexPageColumnsPerPage or the page count will not
-    ''' match the columns LayoutVisioMergedIndexPage places.
+    ''' Divides by IndexPageColumnsPerPage, so the page count matches the columns
+    ''' LayoutVisioMergedIndexPage places.
     ''' </summary>
     Public Shared Function LayoutVisioMergedIndexPageCount(params As PmAsdBlockDocumenterParameters, boolAddLcmVeoColumn As Boolean) As Integer
       Dim intColumns As Integer = LayoutVisioMergedIndexColumnCount(params, boolAddLcmVeoColumn)
-      Return CInt(Math.Ceiling(intColumns / 4))
+      Return CInt(Math.Ceiling(intColumns / IndexPageColumnsPerPage))
     End Function
 
     Public Shared Function LayoutVisioMergedIndexColumnCount(params As PmAsdBlockDocumenterParameters, boolAddLcmVeoColumn As Boolean) As Integer
@@ -1665,7 +1665,7 @@ LayoutVisioMergedIndexPage_Exit:
 
       Dim intNumberOfColumns As Integer
       ' 181 blocks give ceil(181/90) = 3 columns, and zero blocks give zero columns.
-      intNumberOfColumns = CInt(Math.Ceiling(intTotalBlocks / 90))
+      intNumberOfColumns = CInt(Math.Ceiling(intTotalBlocks / IndexPageBlocksPerColumn))
 
       Return intNumberOfColumns
 
@@ -1770,7 +1770,7 @@ LayoutVisioMergedIndexPage_Exit:
       intTotalBlocks = connection.ExecuteScalarInteger(strSql, strError, 0)
 
       Dim intNumberOfColumns As Integer
-      intNumberOfColumns = CInt(Math.Ceiling(intTotalBlocks / 90))
+      intNumberOfColumns = CInt(Math.Ceiling(intTotalBlocks / IndexPageBlocksPerColumn))
 
       Return intNumberOfColumns
 
