@@ -1769,10 +1769,7 @@ LayoutVisioMergedIndexPage_Exit:
       Dim intTotalBlocks As Integer
       intTotalBlocks = connection.ExecuteScalarInteger(strSql, strError, 0)
 
-      Dim intNumberOfColumns As Integer
-      intNumberOfColumns = CInt(Math.Ceiling(intTotalBlocks / IndexPageBlocksPerColumn))
-
-      Return intNumberOfColumns
+      Return CInt(Math.Ceiling(intTotalBlocks / IndexPageBlocksPerColumn))
 
     End Function
 

@@ -123,10 +123,7 @@ Public Class VeltaLiaCxGcmDeviceContainerNode
     End Property
 
     Public Function FindGcmDevice() As VeltaLiaGcmDeviceNode
-        Dim ret As VeltaLiaGcmDeviceNode
-
-        ret = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootNetwork.FindNodeByNameAndType(Of VeltaLiaGcmDeviceNode)(Me.GcmName.Value, False)
-        Return ret
+        Return VeltaLiaGlobals.Current.CurrentProject.ProjectGraph.RootNetwork.FindNodeByNameAndType(Of VeltaLiaGcmDeviceNode)(Me.GcmName.Value, False)
 
     End Function
 

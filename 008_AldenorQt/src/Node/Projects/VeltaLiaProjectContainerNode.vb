@@ -53,9 +53,7 @@ Public Class VeltaLiaProjectContainerNode
     End Sub
 
     Overrides Function GetPropertyTabPages(ByVal mgr As UI.PropertyTabs.VeltaLiaPropertyTabManager) As UI.PropertyTabs.VeltaLiaPropertyTabPageList
-        Dim list As UI.PropertyTabs.VeltaLiaPropertyTabPageList
-        list = MyBase.GetPropertyTabPages(mgr)
-        Return list
+        Return MyBase.GetPropertyTabPages(mgr)
     End Function
 
     Public ReadOnly Property CustomerName As VeltaLiaDxString

@@ -54,9 +54,7 @@ Namespace Node.Devices.Signal
 
         Public Function LoadProjectTable(ByRef strError As String) As System.Data.DataTable
             Dim strSql As String = "SELECT * FROM Project ORDER BY ProjectName"
-            Dim dt As System.Data.DataTable
-            dt = DatabaseConnection.ExecuteDataTable(strSql, "Project", strError)
-            Return dt
+            Return DatabaseConnection.ExecuteDataTable(strSql, "Project", strError)
         End Function
 
         ''' <summary>
@@ -69,9 +67,7 @@ Namespace Node.Devices.Signal
             Else
                 strSql = "SELECT * FROM Site ORDER BY SiteName"
             End If
-            Dim dt As System.Data.DataTable
-            dt = DatabaseConnection.ExecuteDataTable(strSql, "Site", strError)
-            Return dt
+            Return DatabaseConnection.ExecuteDataTable(strSql, "Site", strError)
         End Function
 
         ''' <summary>
@@ -84,9 +80,7 @@ Namespace Node.Devices.Signal
             Else
                 strSql = "SELECT * FROM Gateway ORDER BY GatewayName"
             End If
-            Dim dt As System.Data.DataTable
-            dt = DatabaseConnection.ExecuteDataTable(strSql, "Site", strError)
-            Return dt
+            Return DatabaseConnection.ExecuteDataTable(strSql, "Site", strError)
         End Function
 
 
@@ -111,9 +105,7 @@ Namespace Node.Devices.Signal
                 strSql &= " WHERE " & strWhere
             End If
             strSql &= " ORDER BY PanelVerboseName"
-            Dim dt As System.Data.DataTable
-            dt = DatabaseConnection.ExecuteDataTable(strSql, "Panel", strError)
-            Return dt
+            Return DatabaseConnection.ExecuteDataTable(strSql, "Panel", strError)
         End Function
 
         Public Function FindPanel(ByVal ptInfo As PointInfo, ByRef strError As String) As System.Data.DataRow
@@ -166,9 +158,7 @@ Namespace Node.Devices.Signal
                 strSql &= " WHERE " & strWhere
             End If
             strSql &= " ORDER BY PointVerboseName"
-            Dim dt As System.Data.DataTable
-            dt = DatabaseConnection.ExecuteDataTable(strSql, "Panel", strError)
-            Return dt
+            Return DatabaseConnection.ExecuteDataTable(strSql, "Panel", strError)
         End Function
 
 
