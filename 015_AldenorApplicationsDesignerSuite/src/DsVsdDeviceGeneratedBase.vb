@@ -34,18 +34,18 @@ Public Class DsVsdDeviceGeneratedBase
     '---------------------------------------------------------------------------
     Public Overridable Property Device() As String
         Get
-            Device = CType(mvarDevice, String)
+            Device = mvarDevice
         End Get
         Set(ByVal Value As String)
-            mvarDevice = CStr(Value)
+            mvarDevice = Value
         End Set
     End Property
     Public Overridable Property PartNum() As String
         Get
-            PartNum = CType(mvarPartNum, String)
+            PartNum = mvarPartNum
         End Get
         Set(ByVal Value As String)
-            mvarPartNum = CStr(Value)
+            mvarPartNum = Value
         End Set
     End Property
     ''' <summary>
@@ -53,10 +53,10 @@ Public Class DsVsdDeviceGeneratedBase
     ''' </summary>
     Public Overridable Property DeviceType() As Integer
         Get
-            DeviceType = CType(mvarDeviceType, Integer)
+            DeviceType = mvarDeviceType
         End Get
         Set(ByVal Value As Integer)
-            mvarDeviceType = CInt(Value)
+            mvarDeviceType = Value
         End Set
     End Property
     ''' <summary>
@@ -64,42 +64,42 @@ Public Class DsVsdDeviceGeneratedBase
     ''' </summary>
     Public Overridable Property AIData() As String
         Get
-            AIData = CType(mvarAIData, String)
+            AIData = mvarAIData
         End Get
         Set(ByVal Value As String)
-            mvarAIData = CStr(Value)
+            mvarAIData = Value
         End Set
     End Property
     Public Overridable Property AOData() As String
         Get
-            AOData = CType(mvarAOData, String)
+            AOData = mvarAOData
         End Get
         Set(ByVal Value As String)
-            mvarAOData = CStr(Value)
+            mvarAOData = Value
         End Set
     End Property
     Public Overridable Property DIData() As String
         Get
-            DIData = CType(mvarDIData, String)
+            DIData = mvarDIData
         End Get
         Set(ByVal Value As String)
-            mvarDIData = CStr(Value)
+            mvarDIData = Value
         End Set
     End Property
     Public Overridable Property DOData() As String
         Get
-            DOData = CType(mvarDOData, String)
+            DOData = mvarDOData
         End Get
         Set(ByVal Value As String)
-            mvarDOData = CStr(Value)
+            mvarDOData = Value
         End Set
     End Property
     Public Overridable Property LCM() As String
         Get
-            LCM = CType(mvarLCM, String)
+            LCM = mvarLCM
         End Get
         Set(ByVal Value As String)
-            mvarLCM = CStr(Value)
+            mvarLCM = Value
         End Set
     End Property
 

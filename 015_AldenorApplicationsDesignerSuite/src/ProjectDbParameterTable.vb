@@ -83,7 +83,7 @@ Public Class ProjectDbParameterTable
 
 		' Looks for an existing row first. A match is updated by its PVID, otherwise a new row
 		' is inserted, so saving the same name and index again rewrites one row.
-		dr = swDbCmd.ExecuteDataRow(CStr(strQuery), _
+		dr = swDbCmd.ExecuteDataRow(strQuery, _
 																"Parameters", strError)
 		' If the lookup fails, nothing is written and its error is returned.
 		If strError = "" Then
@@ -102,7 +102,7 @@ Public Class ProjectDbParameterTable
 										 & ")"
 			End If
 
-			swDbCmd.ExecuteNonQuery(CStr(strQuery), strError)
+			swDbCmd.ExecuteNonQuery(strQuery, strError)
 		End If
 
 		dbSwCmd.Close()
