@@ -147,8 +147,7 @@ Public Class DsFolderTypeTable
     Public Function GetDataRow(ByVal strFolderCode As String) As DataRow
 
         Dim strError As String = String.Empty
-        Dim drFolderType As DataRow = mltFolderTypes.FindRow("strCode", strFolderCode, strError)
-        Return drFolderType
+        Return mltFolderTypes.FindRow("strCode", strFolderCode, strError)
 
     End Function
 

@@ -123,16 +123,14 @@ Public Class DsGlobals
     Public Function SaveDialogParametersToIni(ByVal frm As System.Windows.Forms.Form) As String
 
         'exec standard procedure to work with user defined dialog scale
-        Dim strError As String = Aldenor.Windows.Forms.SwForm.SaveFormSizeToIniFile(frm, Application.IniFile)
-        Return strError
+        Return Aldenor.Windows.Forms.SwForm.SaveFormSizeToIniFile(frm, Application.IniFile)
 
     End Function
 
     Public Function LoadDialogParametersFromIni(ByVal frm As System.Windows.Forms.Form) As String
 
         'exec standard procedure to work with user defined dialog scale
-        Dim strError As String = Aldenor.Windows.Forms.SwForm.LoadFormSizeFromIniFile(frm, Application.IniFile)
-        Return strError
+        Return Aldenor.Windows.Forms.SwForm.LoadFormSizeFromIniFile(frm, Application.IniFile)
 
     End Function
 

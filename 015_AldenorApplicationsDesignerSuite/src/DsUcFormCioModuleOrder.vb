@@ -6,9 +6,7 @@ Public Class DsUcFormCioModuleOrder
     ''' Returns whatever message the order control's Initialize gives back.
     ''' </summary>
     Public Function Initialize(shpNC2 As Microsoft.Office.Interop.Visio.Shape) As String
-        Dim strMsgRtn As String = String.Empty
-        strMsgRtn = Me.uctCioModuleOrder.Initialize(shpNC2)
-        Return strMsgRtn
+        Return Me.uctCioModuleOrder.Initialize(shpNC2)
     End Function
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Me.Close()

@@ -97,8 +97,7 @@ Public Class DsUcPoint
 	End Property
 	Public ReadOnly Property TerminalB As DsUcTerminalBase
 	Get
-		Dim ptrB As DsUcTerminalBase = Controller.Terminals.FindTerminalByID(TerminalBID)
-		Return ptrB
+		Return Controller.Terminals.FindTerminalByID(TerminalBID)
 	End Get
 	End Property
 	Public Function CastToPointTwoTerminalUpDown() As DsUcPointTwoTerminalUpDown

@@ -28,8 +28,7 @@ Public Class DsUcTabPageColumnList
     Default Public ReadOnly Property FindColumnByID(ByVal ColumnID As String, ByVal ColumnList As DsUcTabPageColumnList) As IDsUcControlProperties
         Get
             strFindColumnID = ColumnID
-            Dim clmn As IDsUcControlProperties = ColumnList.Find(AddressOf FindColumn)
-            Return clmn
+            Return ColumnList.Find(AddressOf FindColumn)
         End Get
     End Property
 

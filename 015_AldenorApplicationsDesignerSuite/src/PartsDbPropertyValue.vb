@@ -245,8 +245,7 @@ Public Class PartsDbPropertyValueCollectionGeneratedBase
         Get
             ' A missing key gives Nothing instead of an exception.
             Try
-                Dim objValue As PartsDbPropertyValue = CType(mcoll.Item(strKey), PartsDbPropertyValue)
-                Return objValue
+                Return CType(mcoll.Item(strKey), PartsDbPropertyValue)
             Catch ex As Exception
                 Return Nothing
             End Try

@@ -103,8 +103,7 @@ Public Class ProjectDbVsdPageCollectionGeneratedBase
     Default Public ReadOnly Property Item(ByVal strKey As String) As ProjectDbVsdPage
         Get
             Try
-                Dim objItem As ProjectDbVsdPage = CType(mcoll.Item(strKey), ProjectDbVsdPage)
-                Return objItem
+                Return CType(mcoll.Item(strKey), ProjectDbVsdPage)
             Catch ex As Exception
                 Return Nothing
             End Try

@@ -104,8 +104,7 @@ Public Class ProjectDbVsdSystemCollectionGeneratedBase
     Default Public ReadOnly Property Item(ByVal strKey As String) As ProjectDbVsdSystem
         Get
             Try
-                Dim objItem As ProjectDbVsdSystem = CType(mcoll(strKey), ProjectDbVsdSystem)
-                Return objItem
+                Return CType(mcoll(strKey), ProjectDbVsdSystem)
             Catch exc As System.Exception
                 ' A missing key returns Nothing instead of an exception.
                 Return Nothing

@@ -105,8 +105,7 @@ Public Class ProjectDbVsdWireTagCollectionGeneratedBase
     Default Public Overridable ReadOnly Property Item(ByVal strKey As String) As ProjectDbVsdWireTag
         Get
             Try
-                Dim objItem As ProjectDbVsdWireTag = CType(mcoll(strKey), ProjectDbVsdWireTag)
-                Return objItem
+                Return CType(mcoll(strKey), ProjectDbVsdWireTag)
             Catch exc As System.Exception
                 ' A missing key returns Nothing instead of an exception.
                 Return Nothing
