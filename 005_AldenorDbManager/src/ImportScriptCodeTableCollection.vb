@@ -127,8 +127,7 @@ Public Class ImportScriptCodeTableCollection
             '/ If there is a match with the key, return the object
             '/ Else return Nothing:
             Try
-                Dim obj As ImportScriptCodeTable = CType(mcoll.Item(strKey), ImportScriptCodeTable)
-                Return obj
+                Return CType(mcoll.Item(strKey), ImportScriptCodeTable)
             Catch
                 Return Nothing
             End Try

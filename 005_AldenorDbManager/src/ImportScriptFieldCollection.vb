@@ -126,8 +126,7 @@ Public Class ImportScriptFieldCollection
             '/ If there is a match with the key, return the object
             '/ Else return Nothing:
             Try
-                Dim obj As ImportScriptField = CType(mcoll.Item(strKey), ImportScriptField)
-                Return obj
+                Return CType(mcoll.Item(strKey), ImportScriptField)
             Catch
                 Return Nothing
             End Try

@@ -112,8 +112,7 @@ Public Class QLibClassCollection
         Get
             Try
                 ' A key not in the collection gives Nothing.
-                Dim retItem As QLibClass = CType(mcoll.Item(strKey), QLibClass)
-                Return retItem
+                Return CType(mcoll.Item(strKey), QLibClass)
             Catch ex As Exception
                 Return Nothing
             End Try

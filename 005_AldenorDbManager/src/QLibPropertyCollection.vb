@@ -131,8 +131,7 @@ Public Class QLibPropertyCollection
             ' A missing key is caught here, so the usual path does not depend on an exception.
             If Not mcoll.Contains(strKey) Then Return Nothing
             Try
-                Dim retItem As QLibProperty = CType(mcoll.Item(strKey), QLibProperty)
-                Return retItem
+                Return CType(mcoll.Item(strKey), QLibProperty)
             Catch ex As Exception
                 Return Nothing
             End Try

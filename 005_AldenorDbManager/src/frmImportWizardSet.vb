@@ -119,9 +119,7 @@ Public Class frmImportWizardSet
         ' WizardXmlFile.
         txtFolderPath.Text = SwFile.FileSpecFitControlWidth(FolderPath, txtFolderPath.TextBox, "", -1)
 
-        Dim strError As String = LoadWizardXmlFile(strWizardXmlFile)
-
-        Return strError
+        Return LoadWizardXmlFile(strWizardXmlFile)
     End Function
 
     Private Sub frmImportWizardSet_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles Me.Closing
