@@ -1994,7 +1994,7 @@ Cleanup:
 	'  Method:			UpdateIxvotoVendorAndMfgName
 	'
 	'  Purpose:			Updates the records in the VsdParts table to
-	'					change Ixvoto to TAC. (SR20030909.C)
+	'					change Ixvoto to TAC.
 	'
 	'  Inputs:			(None)
 	'
@@ -2773,7 +2773,7 @@ Cleanup:
     '  Method:			qryVsdDevices_UpdateIxvotoVendorNames
     '
     '  Purpose:			Updates the VsdParts table VendorName fields to
-    '					change Ixvoto to TAC. (SR20030909.C)
+    '					change Ixvoto to TAC.
     '
     '  Inputs:			intVsdFileID - ID of the Visio Drawing, -1 for all
     '
@@ -2799,7 +2799,7 @@ Cleanup:
     '  Method:			qryVsdDevices_UpdateIxvotoMfgNames1
     '
     '  Purpose:			Updates the records in the VsdParts table to
-    '					change Ixvoto to TAC. (SR20030909.C)
+    '					change Ixvoto to TAC.
     '
     '  Inputs:			intVsdFileID - ID of the Visio Drawing, -1 for all
     '
@@ -2826,7 +2826,7 @@ Cleanup:
     '  Method:			qryVsdDevices_UpdateIxvotoMfgNames2
     '
     '  Purpose:			Updates the records in the VsdParts table to
-    '					change Ixvoto to TAC. (SR20030909.C)
+    '					change Ixvoto to TAC.
     '
     '  Inputs:			intVsdFileID - ID of the Visio Drawing, -1 for all
     '
