@@ -155,7 +155,7 @@ Public Class ProjectDbVsdPartTableGeneratedBase
     Private mltLookupTable As Aldenor.Data.SwLookupTable
     Private mcollItems As ProjectDbVsdPartCollection
     Private mintLoadFromDatabaseFlags As LoadFromDatabaseFlags
-    Private mstratCmd As String
+    Private mstrLastCmd As String
 
 
 #Region "  Enums  "
@@ -255,7 +255,7 @@ Public Class ProjectDbVsdPartTableGeneratedBase
         
         ' if no command specified, use default
         If strCmd = "" Then
-            strCmd = mstratCmd
+            strCmd = mstrLastCmd
         End If
         
         ' get the items in a data table
@@ -270,7 +270,7 @@ Public Class ProjectDbVsdPartTableGeneratedBase
             LookupTable = New Aldenor.Data.SwLookupTable(dtItems)
             ' The command and flags are stored only on success, so a failed load keeps the
             ' previous ones for later parameterless calls.
-            mstratCmd = strCmd
+            mstrLastCmd = strCmd
             mintLoadFromDatabaseFlags = intFlags
 
             LoadFromDatabase = ""
