@@ -21,14 +21,14 @@ Public Class PdfView
     ''' <summary>Constructor.</summary>
     Public Sub New( ByVal objDsGlobals As DsGlobals )
         Me.DsGlobals = objDsGlobals
-        Dim siiniFile = objDsGlobals.Application.IniFile
+        Dim iniFile = objDsGlobals.Application.IniFile
 
         Me.LocalPaths = New ArrayList
         Dim strPdfPath As String
         ' Reads LocalPath1 to LocalPath20 from the "pdf" section, and blank entries are skipped,
         ' so gaps are allowed.
         For i As Integer = 1 To 20
-            strPdfPath = siiniFile.ReadEntry("pdf", "LocalPath" & i.ToString, "", False)
+            strPdfPath = iniFile.ReadEntry("pdf", "LocalPath" & i.ToString, "", False)
             If strPdfPath <> "" Then
                 Me.LocalPaths.Add(SwFile.FileSpecWithTrailingSlash(strPdfPath))
             End If
