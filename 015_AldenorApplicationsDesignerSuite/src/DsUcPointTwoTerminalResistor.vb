@@ -36,10 +36,10 @@ Partial Public Class DsUcPointTwoTerminalResistor
             System.Diagnostics.Debugger.Break()
         End If
 
-        ' Sideways drawing goes entirely through DrawLines2. The separate If below skips the
+        ' Sideways drawing goes entirely through DrawLinesSideways. The separate If below skips the
         ' vertical layout, so only one symbol is dropped.
         If Sideways Then
-            DrawLines2(shpParent, visStencil)
+            DrawLinesSideways(shpParent, visStencil)
         End If
         If Not Sideways Then 'Going Vertical
             Select Case TerminalA.TerminalSide
@@ -102,7 +102,7 @@ Partial Public Class DsUcPointTwoTerminalResistor
     ''' midway between the two terminal centers and as long as their distance; TextOnTop puts the
     ''' text above it, else below.
     ''' </summary>
-    Private Sub DrawLines2(ByVal shpParent As Microsoft.Office.Interop.Visio.Shape, ByVal visStencil As Microsoft.Office.Interop.Visio.Document)
+    Private Sub DrawLinesSideways(ByVal shpParent As Microsoft.Office.Interop.Visio.Shape, ByVal visStencil As Microsoft.Office.Interop.Visio.Document)
         Dim dblAngle As Double
         Select Case TerminalA.TerminalSide
             Case DsUcTerminalSide.Top : dblAngle = 90
