@@ -84,8 +84,8 @@ Public Class DsGlobals
     End Function
 
     Public Function GetProjectDbCommand(ByRef strError As String) As SwDbCommand
-        Dim connPprojectDb As SwDbConnection = GetProjectDbConnection()
-        Return connPprojectDb.Open(strError)
+        Dim connProjectDb As SwDbConnection = GetProjectDbConnection()
+        Return connProjectDb.Open(strError)
     End Function
 
     Public Function GetPartsDbConnection() As SwDbConnection
