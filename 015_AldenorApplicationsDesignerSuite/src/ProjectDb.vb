@@ -2726,10 +2726,10 @@ Cleanup:
     '  Returns:			String containing the Command Text
     '------------------------------------------------------------------------
     Public Shared Function qryVsdDevices_PostScanUpdateC(ByVal intVsdFileID As Integer) As String
-        Dim strPlc As String
+        Dim strSQL As String
         ' Detail fields are matched to points by system, subsystem, BomTag, point name and file,
         ' and both sides are limited to one file.
-        strPlc = "UPDATE qryNDFields INNER JOIN qryVsdPoints ON " & _
+        strSQL = "UPDATE qryNDFields INNER JOIN qryVsdPoints ON " & _
             "(qryNDFields.SubSystem = qryVsdPoints.VsdPointSubSystem) AND " & _
             "(qryNDFields.System = qryVsdPoints.VsdPointSystem) AND " & _
             "(qryNDFields.PointBomTag = qryVsdPoints.BomTag) AND " & _
@@ -2739,7 +2739,7 @@ Cleanup:
             "qryNDFields.PointType = [qryVsdPoints].[PointTypeCode], " & _
             "qryNDFields.PointTypeDescription = [qryVsdPoints].[PointTypeDescription] " & _
             "WHERE qryNDFields.VsdFileID = " & intVsdFileID.ToString & " AND qryVsdPoints.VsdFileID = " & intVsdFileID.ToString
-        Return strPlc
+        Return strSQL
 
     End Function
 
@@ -2756,16 +2756,16 @@ Cleanup:
     '  Returns:			String containing the Command Text
     '------------------------------------------------------------------------
     Public Shared Function qryVsdDevices_PostScanUpdateD(ByVal intVsdFileID As Integer) As String
-        Dim strPlc As String
+        Dim strSQL As String
         ' This matches without system or subsystem, so any point in the file with the same BomTag
         ' and point name supplies the part number.
-        strPlc = "UPDATE qryNDFields INNER JOIN qryVsdPoints ON " & _
+        strSQL = "UPDATE qryNDFields INNER JOIN qryVsdPoints ON " & _
             "(qryNDFields.PointBomTag = qryVsdPoints.BomTag) AND " & _
             "(qryNDFields.PointName = qryVsdPoints.PointConnection1) AND " & _
             "(qryNDFields.VsdFileID = qryVsdPoints.VsdFileID) " & _
             "SET qryNDFields.PointPartNumber = [qryVsdPoints].[PartNumber] " & _
             "WHERE qryNDFields.VsdFileID = " & intVsdFileID.ToString & " AND qryVsdPoints.VsdFileID = " & intVsdFileID.ToString
-        Return strPlc
+        Return strSQL
 
     End Function
 
