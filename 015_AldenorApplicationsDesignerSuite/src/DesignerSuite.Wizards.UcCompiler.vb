@@ -342,7 +342,7 @@ Exit_Sub:
 
         visAppWindow.Activate()
         visAppWindow.DeselectAll()
-        visAppWindow.Select(shpSource, 2)
+        visAppWindow.Select(shpSource, Microsoft.Office.Interop.Visio.VisSelectArgs.visSelect)
 
         Return strError
 

@@ -312,9 +312,9 @@ Public Class DsComplexShape
         Dim intRow As Short = SwVisioShape.CreateGeometrySectionWithLine(dsTerminalComponent.Shape, "Width*1", "Height*0.5", _
                                                                         "Controls.X1", "Controls.Y1")
         ' Cell 0 of the new geometry row is NoFill.
-        dsTerminalComponent.Shape.CellsSRC(intRow, 0, 0).Formula = "=TRUE"
+        dsTerminalComponent.Shape.CellsSRC(intRow, Visio.VisRowIndices.visRowComponent, Visio.VisCellIndices.visCompNoFill).Formula = "=TRUE"
         ' Cell 2 is NoShow, so the terminal line hides with the text.
-        dsTerminalComponent.Shape.CellsSRC(intRow, 0, 2).Formula = "=HideText"
+        dsTerminalComponent.Shape.CellsSRC(intRow, Visio.VisRowIndices.visRowComponent, Visio.VisCellIndices.visCompNoShow).Formula = "=HideText"
 
         dsTerminalComponent.LockDown(False)
         Return dsTerminalComponent

@@ -140,7 +140,7 @@ Public Class DsUcShapeBuilder
         If Not ctlShapeGrp Is Nothing Then
             Try
                 ' A failed selection is ignored. ControllerShape is still set afterwards.
-                AppVisio.ActiveWindow.Select(ctlShapeGrp, 2)
+                AppVisio.ActiveWindow.Select(ctlShapeGrp, Visio.VisSelectArgs.visSelect)
             Catch ex As Exception
                 ' do nothing
             End Try

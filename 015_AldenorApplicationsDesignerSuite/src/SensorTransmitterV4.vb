@@ -1099,9 +1099,9 @@ Public Class SensorTransmitterV4
 
     ' Section 6 is the Scratch section, and the formulas below need rows X1..X6/Y1..Y6. Rows are
     ' added only when the section is missing entirely.
-    If shpIoPoint.SectionExists(6, 0) = 0 Then
-      intSectionIndex = shpIoPoint.AddSection(6)
-      shpIoPoint.AddRows(intSectionIndex, 0, 0, 6)
+    If shpIoPoint.SectionExists(Visio.VisSectionIndices.visSectionScratch, 0) = 0 Then
+      intSectionIndex = shpIoPoint.AddSection(Visio.VisSectionIndices.visSectionScratch)
+      shpIoPoint.AddRows(intSectionIndex, 0, Visio.VisRowTags.visTagDefault, 6)
     End If
 
     ' Set I/O point to terminal distance (X component of terminal rectangle read done as constant below)
