@@ -130,7 +130,7 @@ Public Class QLibClassCollection
     '*****************************************************************************************
     'populate class collection from XML
     Public Shared Function ParseXml(ByVal xmlParent As System.Xml.XmlElement, ByRef strError As String) As QLibClassCollection
-        Dim mcoll As New QLibClassCollection
+        Dim collClasses As New QLibClassCollection
         Dim objClass As QLibClass
         Dim xmlElement As System.Xml.XmlElement
         Dim strName As String
@@ -142,16 +142,16 @@ Public Class QLibClassCollection
                 ' are keyed by ClassName, so two classes with the same name fail here.
                 objClass = QLibClass.ParseXml(xmlElement, strError)
                 If strError <> "" Then GoTo ExitSub
-                strError = mcoll.Add(objClass, objClass.ClassName)
+                strError = collClasses.Add(objClass, objClass.ClassName)
                 If strError <> "" Then GoTo ExitSub
             Else
             End If
         Next xmlElement
 
-        Return mcoll
+        Return collClasses
 
 ExitSub:
-        mcoll = Nothing
+        collClasses = Nothing
         Return Nothing
     End Function
     '**********************************************************************************

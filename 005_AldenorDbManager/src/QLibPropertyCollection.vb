@@ -150,7 +150,7 @@ Public Class QLibPropertyCollection
     'populate class collection from XML
     Public Shared Function ParseXml(ByVal xmlParent As System.Xml.XmlElement, ByRef strError As String) As QLibPropertyCollection
 
-        Dim mcoll As New QLibPropertyCollection
+        Dim collProperties As New QLibPropertyCollection
 
         Dim objProperty As QLibProperty
 
@@ -168,19 +168,19 @@ Public Class QLibPropertyCollection
                 End If
                 ' Properties are keyed by name, so two properties with the same name in one
                 ' element fail the parse.
-                strError = mcoll.Add(objProperty, objProperty.PropertyName)
+                strError = collProperties.Add(objProperty, objProperty.PropertyName)
                 If strError <> "" Then GoTo ExitSub
                 ' Set after a successful Add, so Position is the 1-based order among the
                 ' properties read, e.g. the third one gets 3.
-                objProperty.Position = mcoll.Count
+                objProperty.Position = collProperties.Count
             Else
             End If
         Next xmlElement
 
-        Return mcoll
+        Return collProperties
 
 ExitSub:
-        mcoll = Nothing
+        collProperties = Nothing
         Return Nothing
 
     End Function
