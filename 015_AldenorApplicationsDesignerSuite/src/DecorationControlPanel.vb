@@ -52,7 +52,7 @@ Public Class DecorationControlPanel
     End Sub
 
     Private Sub DrawControlPanelVar1(ByVal shpParent As Microsoft.Office.Interop.Visio.Shape, ByVal CTLR As DsUcController)
-        Dim mvarY As Double
+        Dim dblFooterY As Double
         Dim shpRect As Microsoft.Office.Interop.Visio.Shape
         Dim shpLabel As Microsoft.Office.Interop.Visio.Shape
         Dim _text As DecorationLabel = New DecorationLabel
@@ -126,13 +126,13 @@ Public Class DecorationControlPanel
 
         ' The footer strip is 0.15 high and starts 0.075 above Y1. It spans from 0 to the
         ' controller's width, not from X1 to X2.
-        mvarY = mvarY1 + 0.075
-        shpRect = shpParent.DrawRectangle(0, mvarY, CTLR.Width, mvarY + 0.15)
-        shpLabel = _text.DrawLabel(shpParent, "RenvodexControls", 8, mvarX1 + 0.02, mvarY + 0.05, DecorationLabel.LabelHorizontalAlignment.Left, False, False)
+        dblFooterY = mvarY1 + 0.075
+        shpRect = shpParent.DrawRectangle(0, dblFooterY, CTLR.Width, dblFooterY + 0.15)
+        shpLabel = _text.DrawLabel(shpParent, "RenvodexControls", 8, mvarX1 + 0.02, dblFooterY + 0.05, DecorationLabel.LabelHorizontalAlignment.Left, False, False)
         ' Column 0 of the character row is the font cell.
         shpLabel.CellsSRC(Microsoft.Office.Interop.Visio.VisSectionIndices.visSectionCharacter, Microsoft.Office.Interop.Visio.VisRowIndices.visRowCharacter, 0).FormulaU = String.Format("102")
         ' The panel text starts at three quarters of X2, measured from 0 rather than from X1.
-        _text.DrawLabel(shpParent, Me.mvarText, 8, mvarX2 * 0.75, mvarY + 0.05, DecorationLabel.LabelHorizontalAlignment.Left, False, False)
+        _text.DrawLabel(shpParent, Me.mvarText, 8, mvarX2 * 0.75, dblFooterY + 0.05, DecorationLabel.LabelHorizontalAlignment.Left, False, False)
 
     End Sub
 
