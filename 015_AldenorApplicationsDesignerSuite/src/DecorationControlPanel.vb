@@ -108,7 +108,7 @@ Public Class DecorationControlPanel
             shpRect = shpParent.DrawRectangle(SwDouble.Parse(sLocation(0), 0), SwDouble.Parse(sLocation(1), 0), SwDouble.Parse(sLocation(0), 0) + 0.5, SwDouble.Parse(sLocation(1), 0) + 0.2)
             SwVisioShape.SetCellFormula(shpRect, "Rounding", "0.0625 in")
             shpRect.Characters.Text = sLabel
-            shpRect.CellsSRC(Microsoft.Office.Interop.Visio.VisSectionIndices.visSectionCharacter, Microsoft.Office.Interop.Visio.VisRowIndices.visRowCharacter, 7).FormulaU = String.Format("{0} pt", 4)
+            shpRect.CellsSRC(Microsoft.Office.Interop.Visio.VisSectionIndices.visSectionCharacter, Microsoft.Office.Interop.Visio.VisRowIndices.visRowCharacter, Microsoft.Office.Interop.Visio.VisCellIndices.visCharacterSize).FormulaU = String.Format("{0} pt", 4)
 
         Next
 
@@ -130,7 +130,7 @@ Public Class DecorationControlPanel
         shpRect = shpParent.DrawRectangle(0, dblFooterY, CTLR.Width, dblFooterY + 0.15)
         shpLabel = _text.DrawLabel(shpParent, "RenvodexControls", 8, mvarX1 + 0.02, dblFooterY + 0.05, DecorationLabel.LabelHorizontalAlignment.Left, False, False)
         ' Column 0 of the character row is the font cell.
-        shpLabel.CellsSRC(Microsoft.Office.Interop.Visio.VisSectionIndices.visSectionCharacter, Microsoft.Office.Interop.Visio.VisRowIndices.visRowCharacter, 0).FormulaU = String.Format("102")
+        shpLabel.CellsSRC(Microsoft.Office.Interop.Visio.VisSectionIndices.visSectionCharacter, Microsoft.Office.Interop.Visio.VisRowIndices.visRowCharacter, Microsoft.Office.Interop.Visio.VisCellIndices.visCharacterFont).FormulaU = String.Format("102")
         ' The panel text starts at three quarters of X2, measured from 0 rather than from X1.
         _text.DrawLabel(shpParent, Me.mvarText, 8, mvarX2 * 0.75, dblFooterY + 0.05, DecorationLabel.LabelHorizontalAlignment.Left, False, False)
 

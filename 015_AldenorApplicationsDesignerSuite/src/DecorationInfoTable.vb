@@ -152,8 +152,8 @@ Public Class DecorationInfoTable
                 shpRectangle.Characters.Text = cellText
                 ' Column 7 of the character row is the size cell and column 2 the style cell.
                 ' One size and one style apply to the whole cell text.
-                shpRectangle.CellsSRC(Microsoft.Office.Interop.Visio.VisSectionIndices.visSectionCharacter, Microsoft.Office.Interop.Visio.VisRowIndices.visRowCharacter, 7).FormulaU = String.Format("{0} pt", sFont.ToString)
-                shpRectangle.CellsSRC(Microsoft.Office.Interop.Visio.VisSectionIndices.visSectionCharacter, Microsoft.Office.Interop.Visio.VisRowIndices.visRowCharacter, 2).FormulaU = String.Format(sAttributes.ToString)
+                shpRectangle.CellsSRC(Microsoft.Office.Interop.Visio.VisSectionIndices.visSectionCharacter, Microsoft.Office.Interop.Visio.VisRowIndices.visRowCharacter, Microsoft.Office.Interop.Visio.VisCellIndices.visCharacterSize).FormulaU = String.Format("{0} pt", sFont.ToString)
+                shpRectangle.CellsSRC(Microsoft.Office.Interop.Visio.VisSectionIndices.visSectionCharacter, Microsoft.Office.Interop.Visio.VisRowIndices.visRowCharacter, Microsoft.Office.Interop.Visio.VisCellIndices.visCharacterStyle).FormulaU = String.Format(sAttributes.ToString)
                 SwVisioShape.SetCellFormula(shpRectangle, "LineWeight", "0.20 pt")
                 LbX1 = LbX1 + cellWidth
                 LbX2 = LbX2 + cellWidth
