@@ -349,7 +349,7 @@ Public Class DsUcShapeBuilder
                     shp.SetCellStringValue(Accessory.Mfg(i), "")
                 Next
                 ' Term Fields
-                For i As Integer = 1 To 24
+                For i As Integer = 1 To frmDsPartProperties.NumberOfTermFields
                     shp.SetCellStringValue(Part.TermField(i), "")
                 Next
                 shp.SetCellStringValue(U_TermAmt, "0")

@@ -241,7 +241,7 @@ Partial Public Class frmDsSmartClone
 
 
                 ' 24 terminal fields, matching the spin box maximum of 24.
-                For intTermNum = 1 To 24
+                For intTermNum = 1 To frmDsPartPropertiesSmartClone.NumberOfTermFields
                     Shape.SetCellStringValue(DsCellNames.Part.TermField(intTermNum), "")
                 Next
 
