@@ -79,16 +79,16 @@ Public Class DsUcCheckbox
     End Sub
 
     Public Sub EnableMe(ByVal sender As Object, ByVal e As EventArgs) Handles mvarEnablerCheckBox.CheckStateChanged
-        Dim var As CheckBox = DirectCast(sender, CheckBox)
+        Dim chkEnabler As CheckBox = DirectCast(sender, CheckBox)
 
         Dim EnablerControlName As String = String.Empty
         ' Example: an enabler named "K12_Use" gives "K12", which must equal EnablerID exactly,
         ' including case.
-        Dim arr() As String = var.Name.Split("_"c)
+        Dim arr() As String = chkEnabler.Name.Split("_"c)
         EnablerControlName = arr(0)
 
         If (mvarEnablerID.Equals(EnablerControlName)) Then
-            Me.Enabled = var.Checked
+            Me.Enabled = chkEnabler.Checked
         End If
     End Sub
 End Class

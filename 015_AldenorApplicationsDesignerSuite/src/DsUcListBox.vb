@@ -93,16 +93,16 @@ Public Class DsUcListBox
     End Sub
 
     Public Sub EnableMe(ByVal sender As Object, ByVal e As EventArgs) Handles mvarEnablerCheckBox.CheckStateChanged
-        Dim var As CheckBox = DirectCast(sender, CheckBox)
+        Dim chkEnabler As CheckBox = DirectCast(sender, CheckBox)
 
         Dim EnablerControlName As String = String.Empty
-        Dim arr() As String = var.Name.Split("_"c)
+        Dim arr() As String = chkEnabler.Name.Split("_"c)
         ' Only the name part before the first underscore identifies the enabler, compared
         ' case-sensitively with EnablerID.
         EnablerControlName = arr(0)
 
         If (mvarEnablerID.Equals(EnablerControlName)) Then
-            Me.Enabled = var.Checked
+            Me.Enabled = chkEnabler.Checked
         End If
     End Sub
 End Class

@@ -73,16 +73,16 @@ Public Class DsUcNumericUpDown
 
 
     Public Sub EnableMe(ByVal sender As Object, ByVal e As EventArgs) Handles mvarEnablerCheckBox.CheckStateChanged
-        Dim var As CheckBox = DirectCast(sender, CheckBox)
+        Dim chkEnabler As CheckBox = DirectCast(sender, CheckBox)
 
         Dim EnablerControlName As String = String.Empty
         ' The enabler name "ID_Suffix" is cut at the first underscore and compared
         ' case-sensitively with EnablerID.
-        Dim arr() As String = var.Name.Split("_"c)
+        Dim arr() As String = chkEnabler.Name.Split("_"c)
         EnablerControlName = arr(0)
 
         If (mvarEnablerID.Equals(EnablerControlName)) Then
-            Me.Enabled = var.Checked
+            Me.Enabled = chkEnabler.Checked
         End If
     End Sub
 

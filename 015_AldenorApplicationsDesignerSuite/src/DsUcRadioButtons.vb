@@ -144,13 +144,13 @@ Public Class DsUcRadioButtons
     ''' when that property is reassigned.
     ''' </summary>
     Public Sub EnableMe(sender As Object, e As EventArgs) Handles mvarEnablerCheckBox.CheckStateChanged
-        Dim dummy As CheckBox = sender
+        Dim chkEnabler As CheckBox = sender
         ' Compares the part of the sender's name before the first "_" with EnablerID. For example,
         ' "Abc_Chk" gives "Abc". The sender must be a CheckBox.
-        Dim chkboxID As String = dummy.Name.Split("_")(0)
+        Dim chkboxID As String = chkEnabler.Name.Split("_")(0)
 
         If mvarEnablerID.Equals(chkboxID) Then
-            Me.Enabled = dummy.Checked
+            Me.Enabled = chkEnabler.Checked
         End If
     End Sub
 

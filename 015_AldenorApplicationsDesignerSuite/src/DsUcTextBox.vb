@@ -74,17 +74,17 @@ Public Class DsUcTextBox
     End Sub
 
     Public Sub EnableMe(ByVal sender As Object, ByVal e As EventArgs) Handles mvarEnablerCheckBox.CheckStateChanged
-        Dim var As CheckBox = DirectCast(sender, CheckBox)
+        Dim chkEnabler As CheckBox = DirectCast(sender, CheckBox)
 
         Dim EnablerControlName As String = String.Empty
         ' Only the text before the first underscore counts, so an enabler ID containing "_" never
         ' matches.
-        Dim arr() As String = var.Name.Split("_"c)
+        Dim arr() As String = chkEnabler.Name.Split("_"c)
         EnablerControlName = arr(0)
 
         ' The comparison is ordinal and case-sensitive. On a mismatch, Enabled is left unchanged.
         If (mvarEnablerID.Equals(EnablerControlName)) Then
-            Me.Enabled = var.Checked
+            Me.Enabled = chkEnabler.Checked
         End If
     End Sub
 End Class
