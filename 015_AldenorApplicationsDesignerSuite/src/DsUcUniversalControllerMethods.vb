@@ -88,10 +88,10 @@ Public Class DsUcUniversalControllerMethods
     Private Sub HiJackParentShape(ByVal X As Double, ByVal Y As Double)
         Dim stencilDoc As Microsoft.Office.Interop.Visio.Document = ParentShape.ContainingPage.Application.Documents("UCStencil.vss")
         Dim cableMaster As Microsoft.Office.Interop.Visio.Master = stencilDoc.Masters("Cable")
-        Dim Test As Microsoft.Office.Interop.Visio.Shape = ParentShape.Drop(cableMaster, X, Y)
-        Test.Name = "Test"
-        Test.Text = "OUT1"
-        Test.Rotate90()
+        Dim shpCable As Microsoft.Office.Interop.Visio.Shape = ParentShape.Drop(cableMaster, X, Y)
+        shpCable.Name = "Test"
+        shpCable.Text = "OUT1"
+        shpCable.Rotate90()
     End Sub
 
     Public Sub ActivatePartPropertyForm(ByVal strShapeName As String, ByVal WatchIt As DsUcWatchIt, ByVal DoDrawShape As Boolean)
