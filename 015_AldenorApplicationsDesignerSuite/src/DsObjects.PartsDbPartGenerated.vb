@@ -460,12 +460,10 @@ Public Class PartsDbPartCollectionGeneratedBase
     '##############################################################################
     Overridable Default ReadOnly Property Item(ByVal strKey As String) As PartsDbPart
         Get
-            Dim objItem As PartsDbPart
             Try
                 ' A missing key throws inside Collection. It is caught here, so callers get
                 ' Nothing and must check for it.
-                objItem = CType(mcoll.Item(strKey), PartsDbPart)
-                Return objItem
+                Return CType(mcoll.Item(strKey), PartsDbPart)
             Catch e As Exception
                 Return Nothing
             End Try

@@ -264,12 +264,10 @@ Public Class PartsDbPropertyCollectionGeneratedBase
     '##############################################################################
     Default Public ReadOnly Property Item(ByVal strKey As String) As PartsDbProperty
         Get
-            Dim objItem As PartsDbProperty
             Try
                 ' A missing key throws inside Collection and is caught here, so the caller
                 ' gets Nothing.
-                objItem = CType(mcoll.Item(strKey), PartsDbProperty)
-                Return objItem
+                Return CType(mcoll.Item(strKey), PartsDbProperty)
             Catch e As Exception
                 Return Nothing
             End Try

@@ -62,20 +62,16 @@ Public Class DsUcPoint_Old
 
     Default Public ReadOnly Property Terminal(ByVal controller As DsUcController) As DsUcTerminal
         Get
-            Dim ucTerminal As DsUcTerminalBase
             ' The lookup uses PointTerminalID as loaded, with no check that the terminal
             ' exists.
-            ucTerminal = controller.Terminals.FindTerminalByID(PointTerminalID)
-            Return ucTerminal
+            Return controller.Terminals.FindTerminalByID(PointTerminalID)
         End Get
     End Property
 
     Public ReadOnly Property Common(ByVal controller As DsUcController) As DsUcCommon
         Get
-            Dim ucTerminal As DsUcTerminalBase
             ' PointCommonID may be the derived "<terminal>C" ID when no common was given.
-            ucTerminal = controller.Terminals.FindTerminalByID(PointCommonID)
-            Return ucTerminal
+            Return controller.Terminals.FindTerminalByID(PointCommonID)
         End Get
     End Property
 

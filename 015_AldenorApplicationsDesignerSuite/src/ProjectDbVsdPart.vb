@@ -122,10 +122,8 @@ Public Class ProjectDbVsdPartCollectionGeneratedBase
         As ProjectDbVsdPart
         Get
             Try
-                Dim objItem As ProjectDbVsdPart
                 ' A missing key throws inside Collection.Item, which is turned into Nothing below.
-                objItem = CType(mcoll.Item(strKey), ProjectDbVsdPart)
-                Return objItem
+                Return CType(mcoll.Item(strKey), ProjectDbVsdPart)
             Catch ex As Exception
                 Return Nothing
             End Try
