@@ -76,9 +76,7 @@ Public Class ImportScriptActionCollection
   Default Public ReadOnly Property Item(ByVal strKey As String) As ImportScriptAction
     Get
       Try
-        Dim objItem As ImportScriptAction
-        objItem = CType(mcoll.Item(strKey), ImportScriptAction)
-        Return objItem
+        Return CType(mcoll.Item(strKey), ImportScriptAction)
       Catch
         Return Nothing
       End Try
