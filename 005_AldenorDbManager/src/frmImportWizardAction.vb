@@ -104,16 +104,16 @@ Public Class frmImportWizardAction
             ' Looked up as "DatabaseClass.FieldName". With no match, description and data type
             ' stay blank and qlProp is Nothing, so the enum options never show for that row.
             Dim qlProp As QLibProperty = qlib.GetPropertyByFullName(Action.DatabaseClass + "." + field.FieldName)
-            Dim sprDescription As String
+            Dim sDescription As String
             Dim sDataType As String
             If Not qlProp Is Nothing Then
-                sprDescription = qlProp.Caption
+                sDescription = qlProp.Caption
                 sDataType = qlProp.DataTypeForDisplay(field.ImportEnumAs)
             Else
-                sprDescription = ""
+                sDescription = ""
                 sDataType = ""
             End If
-            Dim Item As New ImportFieldListViewItem(field.FieldName, sprDescription, sDataType, field.Value, field.IsIncluded, qlProp, field.ImportEnumAs)
+            Dim Item As New ImportFieldListViewItem(field.FieldName, sDescription, sDataType, field.Value, field.IsIncluded, qlProp, field.ImportEnumAs)
             ' Must be False, or the bold font on key rows and the per-subitem back colours set on
             ' focus changes are ignored.
             Item.UseItemStyleForSubItems = False
