@@ -93,8 +93,7 @@ Public Class QLibPropertyValueCollection
         Get
             ' An unknown key returns Nothing instead of throwing.
             Try
-                Dim swi As QLibPropertyValue = CType(mcoll(strKey.ToLower), QLibPropertyValue)
-                Item = swi
+                Item = CType(mcoll(strKey.ToLower), QLibPropertyValue)
             Catch ex As Exception
                 Item = Nothing
             End Try
