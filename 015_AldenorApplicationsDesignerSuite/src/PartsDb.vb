@@ -629,8 +629,7 @@ Cleanup:
         Dim table As Aldenor.Data.SwLookupTable
 
         Try
-            Dim lookupTable As Aldenor.Data.SwLookupTable = mvarDataTableCache.Item(strKey)
-            table = lookupTable
+            table = mvarDataTableCache.Item(strKey)
 
         Catch ex As Exception
             table = Nothing
