@@ -202,11 +202,11 @@ Public Class ProjectTreeNode
         Dim tnChildNode As ProjectTreeNode
         ' Count is the upper bound, so each array has one spare slot that stays Nothing and is
         ' skipped when re-adding.
-        Dim prtndsChildNodes( Me.Nodes.Count) As ProjectTreeNode
+        Dim ptnChildNodes( Me.Nodes.Count) As ProjectTreeNode
         Dim strFolderActualNames( Me.Nodes.Count) As String
 
         For Each tnChildNode In Me.Nodes
-            prtndsChildNodes(tnChildNode.Index) = tnChildNode
+            ptnChildNodes(tnChildNode.Index) = tnChildNode
             strFolderActualNames( tnChildNode.Index) = tnChildNode.FolderActualName
         Next
         ' Children are removed first because a node cannot be added while it still belongs to a
@@ -214,8 +214,8 @@ Public Class ProjectTreeNode
         Me.Nodes.Clear()
 
         ' Sorting the names reorders the node array in step.
-        Array.Sort(strFolderActualNames, prtndsChildNodes)
-        For Each tnChildNode In prtndsChildNodes
+        Array.Sort(strFolderActualNames, ptnChildNodes)
+        For Each tnChildNode In ptnChildNodes
             If Not tnChildNode Is Nothing Then
                 Me.Nodes.Add(tnChildNode)
             End If
