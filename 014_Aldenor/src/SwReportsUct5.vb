@@ -220,7 +220,7 @@ Public Class SwReportsUct5
         btnRunReports.Enabled = True
 
         'kill any dead word instances that may hang around
-        ZaltaRen.Application.KillAllDeadWordInstances()
+        Word.Application.KillAllDeadWordInstances()
 
         'turn off hourglass, show errors
         SwForm.HourglassOff(Me.ParentForm, False)

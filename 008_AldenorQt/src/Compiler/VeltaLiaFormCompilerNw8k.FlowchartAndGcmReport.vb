@@ -3,8 +3,8 @@ Imports Aldenor.IO.SwFile
 Imports Aldenor.Types.SwString
 Imports Aldenor.Types.SwInteger
 Imports Aldenor.Types.SwColor
-Imports Aldenor.Office.ZaltaRen.Document
-Imports Aldenor.Office.ZaltaRen.Find
+Imports Aldenor.Office.Word.Document
+Imports Aldenor.Office.Word.Find
 Imports Aldenor.Office.SwExcel.Workbook
 Imports Aldenor.Office.SwExcel.Worksheet
 Imports Aldenor.Office.SwExcel.Range
@@ -23,7 +23,7 @@ Imports Aldenor.Windows.Forms.SwTextBox
 Imports Aldenor.Windows.Forms.SwProgressBar
 Imports Aldenor.SecureCipher.Rijndael
 Imports Aldenor.Office.SwExcel.Application
-Imports Aldenor.Office.ZaltaRen.Application
+Imports Aldenor.Office.Word.Application
 Imports Aldenor.Office.SwOutlook
 Imports Aldenor.CrossProject.SwReferenceLinks
 Imports Aldenor.CrossProject.SwReferenceLinks.SwReferenceLink

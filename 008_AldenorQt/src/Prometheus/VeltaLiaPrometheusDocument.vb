@@ -168,9 +168,9 @@ LEAVE_GenerateEmbeddedSequenceDocument:
 
             ' Repaginate before selecting by page, so page boundaries and the page count reflect
             ' the current layout.
-            Aldenor.Office.ZaltaRen.Document.Repaginate(wordDoc)
+            Aldenor.Office.Word.Document.Repaginate(wordDoc)
 
-            Aldenor.Office.ZaltaRen.Document.SelectPageText(wordDoc, 1)
+            Aldenor.Office.Word.Document.SelectPageText(wordDoc, 1)
             Dim visShape As Microsoft.Office.Interop.Visio.Shape
             Try
                 visPage.PasteSpecial(49162, False, False)
@@ -194,9 +194,9 @@ LEAVE_GenerateEmbeddedSequenceDocument:
 
             ' Only the first two Word pages are pasted. Any later pages are not placed on the
             ' drawing.
-            If Aldenor.Office.ZaltaRen.Document.PageCount(wordDoc) > 1 Then
+            If Aldenor.Office.Word.Document.PageCount(wordDoc) > 1 Then
 
-                Aldenor.Office.ZaltaRen.Document.SelectPageText(wordDoc, 2)
+                Aldenor.Office.Word.Document.SelectPageText(wordDoc, 2)
                 Try
                     visPage.PasteSpecial(49162, False, False)
                     visShape = visPage.Shapes.Item(visPage.Shapes.Count)
@@ -212,7 +212,7 @@ LEAVE_GenerateEmbeddedSequenceDocument:
                 Aldenor.Office.SwVisioShape.SetCellDoubleValue(visShape, "Width", 6.5)
                 Aldenor.Office.SwVisioShape.SetCellDoubleValue(visShape, "Height", 9)
 
-            End If 'If Aldenor.Office.ZaltaRen.Document.PageCount(wordDoc) > 1 Then
+            End If 'If Aldenor.Office.Word.Document.PageCount(wordDoc) > 1 Then
 
             'Close or Quit Word
             Try

@@ -410,7 +410,7 @@ exitpoint:
 		''' </summary>
 		Public Shared Function GenerateEmbeddedPointListSpreadsheet( _
 				ByVal frm As VeltaLiaFormPrometheus, _
-				ByVal wordDoc As Word.Document, _
+				ByVal wordDoc As Microsoft.Office.Interop.Word.Document, _
 				ByVal strPlaceHolderTag As String, _
 				ByRef strError As String) As Boolean
 

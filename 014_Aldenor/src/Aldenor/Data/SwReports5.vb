@@ -614,10 +614,10 @@ Partial Public Class SwReports5
             Else
 
                 If WordApp Is Nothing Then
-                    WordApp = New Word.Application
+                    WordApp = New Microsoft.Office.Interop.Word.Application
                 End If
 
-                Dim appendedDoc As Microsoft.Office.Interop.Word.Document = ZaltaRen.Application.OpenDocument(strDefaultWordSaveAsPath,
+                Dim appendedDoc As Microsoft.Office.Interop.Word.Document = Word.Application.OpenDocument(strDefaultWordSaveAsPath,
                                                          False, False, False, strError, WordApp, False)
                 If strError <> String.Empty Then Return String.Empty
 
@@ -632,9 +632,9 @@ Partial Public Class SwReports5
                     appendedDoc.Characters.Last.InsertFile(strTempDoc)
                 Next
 
-                ZaltaRen.Document.Save(appendedDoc, strDefaultWordSaveAsPath)
+                Word.Document.Save(appendedDoc, strDefaultWordSaveAsPath)
                 CType(appendedDoc, Word._Document).Close()
-                ZaltaRen.Document.CloseNoSave(appendedDoc)
+                Word.Document.CloseNoSave(appendedDoc)
 
             End If
 
@@ -860,7 +860,7 @@ ExitSub:
         ' Word stays open while documents are shown, since ShowDocuments displays them in WordApp.
         If params.ShowDocument = False AndAlso params.ShutdownWord AndAlso Not WordApp Is Nothing Then
 
-            ZaltaRen.Application.Shutdown(WordApp)
+            Word.Application.Shutdown(WordApp)
 
         End If
 
@@ -910,10 +910,10 @@ ExitSub:
             For Each strTempDoc In params.OutputWordFilePaths
                 If params.UseFlexword = False Then
                     If WordApp Is Nothing Then
-                        WordApp = New Word.Application
+                        WordApp = New Microsoft.Office.Interop.Word.Application
                     End If
 
-                    ZaltaRen.Application.OpenDocument(strTempDoc, False, True, False, strError, WordApp, False)
+                    Word.Application.OpenDocument(strTempDoc, False, True, False, strError, WordApp, False)
 
                     If strError <> String.Empty Then Exit Sub
                 Else
@@ -1081,7 +1081,7 @@ ExitSub:
             End If
 
             If WordApp Is Nothing Then
-                WordApp = New Word.Application
+                WordApp = New Microsoft.Office.Interop.Word.Application
             End If
 
             'Copy the file since we are going to be modifying it.
@@ -1090,8 +1090,8 @@ ExitSub:
             SwFile.FileSetReadOnly(strOutputPathAndFileName, False)
 
             'Add the Document Variables to the copied document.
-            Dim mmDoc As Microsoft.Office.Interop.Word.Document = ZaltaRen.Application.OpenDocument(strOutputPathAndFileName,
-                                    False, False, False, strError, New Word.Application, False)
+            Dim mmDoc As Microsoft.Office.Interop.Word.Document = Word.Application.OpenDocument(strOutputPathAndFileName,
+                                    False, False, False, strError, New Microsoft.Office.Interop.Word.Application, False)
             If strError <> String.Empty Then Exit Sub
 
             ' Values from the derived class come first; the caller's mail merge parameters are
@@ -1109,7 +1109,7 @@ ExitSub:
             If strError <> String.Empty Then Exit Sub
 
             Call CreateDocumentVariables(mmDoc, params.DocVariableMappings)
-            Call ZaltaRen.Document.SetDocumentVariableValues(mmDoc,
+            Call Word.Document.SetDocumentVariableValues(mmDoc,
                                            params.DocVariableMappings, strError)
 
             If Not params.WordCallbackBeforeProcessTags Is Nothing Then
@@ -1123,10 +1123,10 @@ ExitSub:
             Dim listWordReportFieldCodeValues As SwParameterCollection = GetWordReportFieldCodeValues(mmDoc, reportDataSources)
 
             ' The working copy is saved before the tags are replaced.
-            strError = ZaltaRen.Document.Save(mmDoc, strOutputPathAndFileName)
+            strError = Word.Document.Save(mmDoc, strOutputPathAndFileName)
             If strError <> String.Empty Then Exit Sub
 
-            ZaltaRen.Document.ReplaceDocumentVariablesAndTags(mmDoc, listMailmergeFields, strError, False,
+            Word.Document.ReplaceDocumentVariablesAndTags(mmDoc, listMailmergeFields, strError, False,
                                                                    strOutputPathAndFileName,
                                                                    False, False,
                                                                    params.ReplaceTagsWithDocVariables, False)
@@ -1153,16 +1153,16 @@ ExitSub:
 
             'TFS-3903: Must be saved before getting document variables
             If booleanAtLeastOneTagReplaced Then
-                strError = ZaltaRen.Document.Save(mmDoc, "")
+                strError = Word.Document.Save(mmDoc, "")
                 If strError <> String.Empty Then Exit Sub
             End If
 
             ' The document was opened in a Word instance of its own rather than in WordApp. That
             ' instance is shut down once the document is closed.
-            Dim wrdApplication As Word.Application = mmDoc.Application
+            Dim wrdApplication As Microsoft.Office.Interop.Word.Application = mmDoc.Application
 
-            ZaltaRen.Document.CloseNoSave(mmDoc)
-            ZaltaRen.Application.Shutdown(wrdApplication)
+            Word.Document.CloseNoSave(mmDoc)
+            Word.Application.Shutdown(wrdApplication)
 
 
             ' Added only after the document is closed, so the merge and copy steps see a finished
@@ -1188,8 +1188,8 @@ ExitSub:
             End If
 
             ' WordApp is replaced by a fresh instance after every report.
-            ZaltaRen.Application.Shutdown(WordApp)
-            WordApp = New Word.Application
+            Word.Application.Shutdown(WordApp)
+            WordApp = New Microsoft.Office.Interop.Word.Application
 
         Catch ex As Exception
 
@@ -1301,8 +1301,8 @@ ExitSub:
                 If strError <> String.Empty Then Exit Sub
 
                 ' Word is only involved here for the PDF conversion.
-                ZaltaRen.Application.Shutdown(WordApp)
-                WordApp = New Word.Application
+                Word.Application.Shutdown(WordApp)
+                WordApp = New Microsoft.Office.Interop.Word.Application
             End If
 
         Catch ex As Exception
@@ -1337,7 +1337,7 @@ ExitSub:
 
     Private Function GetWordReportFieldCodeValues(doc As Microsoft.Office.Interop.Word.Document,
                                                   listDataSources As SwReportDataSourceList) As SwParameterCollection
-        Dim listDocVariables As List(Of String) = ZaltaRen.ZaltaRenReport.GetAllFieldCodes(doc)
+        Dim listDocVariables As List(Of String) = Word.WordReport.GetAllFieldCodes(doc)
 
         Return listDataSources.NR_GetFieldCodeValueCollection(listDocVariables)
 
@@ -3208,7 +3208,7 @@ ExitSub:
                     wb.Close()
 
                 Case "doc", "docx"
-                    Dim wrdDoc As Microsoft.Office.Interop.Word.Document = ZaltaRen.Application.OpenDocument(strPath, False, False, False, strError, WordApp, False)
+                    Dim wrdDoc As Microsoft.Office.Interop.Word.Document = Word.Application.OpenDocument(strPath, False, False, False, strError, WordApp, False)
                     If strError <> String.Empty Then Exit Sub
 
                     wrdDoc.Activate()
@@ -3248,7 +3248,7 @@ ExitSub:
 
         Try
 
-            ZaltaRen.Application.KillAllDeadWordInstances()
+            Word.Application.KillAllDeadWordInstances()
 
             Dim strTempFilePathDefaultSave As String = strSaveFileToPath
 
@@ -3266,7 +3266,7 @@ ExitSub:
 
             End If
 
-            Dim appendedDoc As Microsoft.Office.Interop.Word.Document = ZaltaRen.Application.OpenDocument(strTempFilePathDefaultSave,
+            Dim appendedDoc As Microsoft.Office.Interop.Word.Document = Word.Application.OpenDocument(strTempFilePathDefaultSave,
                                                                                            False, False, False, strError, Nothing, False)
 
             If strError <> String.Empty Then Return String.Empty
@@ -3311,12 +3311,12 @@ ExitSub:
             End If
 
             'Set Save File As Path
-            strError = ZaltaRen.Document.Save(appendedDoc, strTempFilePathDefaultSave)
+            strError = Word.Document.Save(appendedDoc, strTempFilePathDefaultSave)
             If strError <> String.Empty Then
                 Return String.Empty
             End If
 
-            ZaltaRen.Document.CloseNoSave(appendedDoc)
+            Word.Document.CloseNoSave(appendedDoc)
 
             'Set function return value to success
             UpdateParametersInReport = strFilePath

@@ -28,7 +28,7 @@ Namespace Aldenor.Office
 		End Sub
 
 		Public Shared Sub WordPrintToPdf(ByVal wdDoc As Microsoft.Office.Interop.Word.Document, ByVal pdfOutputDocument As PdfSharp.Pdf.PdfDocument, ByRef strError As String)
-			WordPrintToPdf(wdDoc, 1, ZaltaRen.Document.PageCount(wdDoc), pdfOutputDocument, strError)
+			WordPrintToPdf(wdDoc, 1, Word.Document.PageCount(wdDoc), pdfOutputDocument, strError)
 		End Sub
 
 		Public Shared Sub PdfPrintToPdf(ByVal pdfInputDocument As PdfSharp.Pdf.PdfDocument, ByVal pdfOutputDocument As PdfSharp.Pdf.PdfDocument, ByRef strError As String)
@@ -133,10 +133,10 @@ Finished:
 		Public Shared Sub WordSaveToPdf(ByVal wordApp As Microsoft.Office.Interop.Word.Application, ByVal strDocFullPath As String, ByVal strPdfFullPath As String, ByRef strError As String)
 			Dim boolCloseWordWhenDone As Boolean = wordApp Is Nothing
 			' A document that fails to open skips straight to the shutdown step.
-			Dim wdDoc As Microsoft.Office.Interop.Word.Document = ZaltaRen.Application.OpenDocument(strDocFullPath, False, True, False, strError, wordApp, False) : If wdDoc Is Nothing Then GoTo Finished
+			Dim wdDoc As Microsoft.Office.Interop.Word.Document = Word.Application.OpenDocument(strDocFullPath, False, True, False, strError, wordApp, False) : If wdDoc Is Nothing Then GoTo Finished
 			Dim pdfOutputDocument As New PdfSharp.Pdf.PdfDocument
 			WordPrintToPdf(wdDoc, pdfOutputDocument, strError)
-			ZaltaRen.Document.CloseNoSave(wdDoc)
+			Word.Document.CloseNoSave(wdDoc)
 			If strError <> String.Empty Then GoTo Finished
 			If pdfOutputDocument.PageCount = 0 Then
 				strError = "There were no pages to save as PDF."
@@ -150,7 +150,7 @@ Finished:
 			End If
 Finished:
 			If boolCloseWordWhenDone Then
-				ZaltaRen.Application.Shutdown(wordApp)
+				Word.Application.Shutdown(wordApp)
 			End If
 		End Sub
 
@@ -328,7 +328,7 @@ Finished:
 				'Do nothing
 				GoTo Finished
 			End If
-			Dim wdApp As Microsoft.Office.Interop.Word.Application = ZaltaRen.Document.GetApplication(wdDoc) : If wdApp Is Nothing Then GoTo Finished
+			Dim wdApp As Microsoft.Office.Interop.Word.Application = Word.Document.GetApplication(wdDoc) : If wdApp Is Nothing Then GoTo Finished
 			wdApp.DisplayAlerts = Microsoft.Office.Interop.Word.WdAlertLevel.wdAlertsNone
 			wdDoc.Activate()
 			' Word 14 or later exports the page range directly; older versions print it to

@@ -38,7 +38,7 @@ Namespace Aldenor.Office
             End Try
         End Sub
 
-        Public Shared Function RemoveReference(ByVal wordDoc As Word.Document, ByVal strDllName As String) As String
+        Public Shared Function RemoveReference(ByVal wordDoc As Microsoft.Office.Interop.Word.Document, ByVal strDllName As String) As String
             Try
                 Dim vbProj As Vbe.Interop.VBProject = wordDoc.VBProject
                 Return RemoveReference(vbProj, strDllName)
@@ -147,7 +147,7 @@ Namespace Aldenor.Office
             Return String.Empty
         End Function
 
-        Public Shared Function UpdateReference(ByVal wordDoc As Word.Document, ByVal strDllName As String) As String
+        Public Shared Function UpdateReference(ByVal wordDoc As Microsoft.Office.Interop.Word.Document, ByVal strDllName As String) As String
             Try
                 RemoveReference(wordDoc, strDllName)
                 Dim vbProj As Vbe.Interop.VBProject = wordDoc.VBProject
@@ -184,7 +184,7 @@ Namespace Aldenor.Office
             End Try
         End Sub
 
-        Public Shared Function RemoveModule(ByVal wordDoc As Word.Document, ByVal strModuleName As String) As String
+        Public Shared Function RemoveModule(ByVal wordDoc As Microsoft.Office.Interop.Word.Document, ByVal strModuleName As String) As String
             Try
                 Dim vbProj As Vbe.Interop.VBProject = wordDoc.VBProject
                 Dim strError As String = String.Empty
@@ -240,7 +240,7 @@ Namespace Aldenor.Office
             End Try
         End Function
 
-        Public Shared Function LoadModule(ByVal wordDoc As Word.Document, ByVal strModuleName As String, ByVal strTemplatePath As String) As Boolean
+        Public Shared Function LoadModule(ByVal wordDoc As Microsoft.Office.Interop.Word.Document, ByVal strModuleName As String, ByVal strTemplatePath As String) As Boolean
             Try
                 Dim vbProj As Vbe.Interop.VBProject = wordDoc.VBProject
                 Return LoadModule(vbProj, strModuleName, strTemplatePath)
@@ -279,7 +279,7 @@ Namespace Aldenor.Office
             End Try
         End Function
 
-        Public Shared Function LoadClassModule(ByVal wordDoc As Word.Document, ByVal strClassModuleName As String, ByVal strTemplatePath As String) As Boolean
+        Public Shared Function LoadClassModule(ByVal wordDoc As Microsoft.Office.Interop.Word.Document, ByVal strClassModuleName As String, ByVal strTemplatePath As String) As Boolean
             Try
                 Dim vbProj As Vbe.Interop.VBProject = wordDoc.VBProject
                 Return LoadClassModule(vbProj, strClassModuleName, strTemplatePath)
@@ -343,7 +343,7 @@ Namespace Aldenor.Office
             End Try
         End Function
 
-        Public Shared Function GetModule(ByVal wordDoc As Word.Document, ByVal strModuleName As String) As Vbe.Interop.VBComponent
+        Public Shared Function GetModule(ByVal wordDoc As Microsoft.Office.Interop.Word.Document, ByVal strModuleName As String) As Vbe.Interop.VBComponent
             Try
                 Dim vbProj As Vbe.Interop.VBProject = wordDoc.VBProject
                 Return GetModule(vbProj, strModuleName)
@@ -450,7 +450,7 @@ Namespace Aldenor.Office
         ''' <summary>
         ''' There is no Try here, so a failure to reach VBProject raises to the caller.
         ''' </summary>
-        Public Shared Function ReplaceModuleCode(ByVal wordDoc As Word.Document, ByVal strModuleName As String, ByVal strNewCode As String) As Boolean
+        Public Shared Function ReplaceModuleCode(ByVal wordDoc As Microsoft.Office.Interop.Word.Document, ByVal strModuleName As String, ByVal strNewCode As String) As Boolean
             Dim vbProj As Vbe.Interop.VBProject = wordDoc.VBProject
             Return ReplaceModuleCode(vbProj, strModuleName, strNewCode)
         End Function

@@ -2,7 +2,7 @@ Imports Microsoft.Office.Interop
 
 
 
-Namespace Aldenor.Office.ZaltaRen
+Namespace Aldenor.Office.Word
 
 Public Class Application
 
@@ -38,16 +38,16 @@ Public Class Application
 	End Sub
 
 	Public Shared Function OpenDocument(strFileName As String, boolReadOnly As Boolean, boolDocVisible As Boolean, 
-									 boolAddToRecentFiles As Boolean, ByRef strError As String, Optional ByRef wordApp As Word.Application = Nothing, 
-									  Optional boolAppInvisible As Boolean = False) As Word.Document
+									 boolAddToRecentFiles As Boolean, ByRef strError As String, Optional ByRef wordApp As Microsoft.Office.Interop.Word.Application = Nothing, 
+									  Optional boolAppInvisible As Boolean = False) As Microsoft.Office.Interop.Word.Document
 
-		Dim wordDoc As Word.Document = Nothing
+		Dim wordDoc As Microsoft.Office.Interop.Word.Document = Nothing
 
 		' A passed-in instance is reused. A new one is handed back through wordApp, so the caller
 		' owns it and must shut it down.
 		If wordApp Is Nothing Then
 			Try
-				wordApp = New Word.Application
+				wordApp = New Microsoft.Office.Interop.Word.Application
 			Catch ex As Exception
 				strError = "Unable to start Word: " & ex.Message
 				GoTo EndFunc
@@ -76,12 +76,12 @@ EndFunc:
 		Return wordDoc
 	End Function
 
-	Public Shared Function StartApplication(ByRef strError As String) As Word.Application
+	Public Shared Function StartApplication(ByRef strError As String) As Microsoft.Office.Interop.Word.Application
 
-		Dim appWord As Word.Application
+		Dim appWord As Microsoft.Office.Interop.Word.Application
 
 		Try
-			appWord = New Word.Application
+			appWord = New Microsoft.Office.Interop.Word.Application
 		Catch ex As Exception
 			strError = ex.Message
 			appWord = Nothing
@@ -91,16 +91,16 @@ EndFunc:
 
 	End Function
 
-	Public Shared Sub Shutdown(ByRef wordApp As Word.Application)
+	Public Shared Sub Shutdown(ByRef wordApp As Microsoft.Office.Interop.Word.Application)
 		If wordApp Is Nothing Then Exit Sub
 
 		Try
 			' Alerts are suppressed first so no prompt blocks closing.
-			wordApp.DisplayAlerts = Word.WdAlertLevel.wdAlertsNone
-			For Each tmpDoc As Word.Document In wordApp.Documents
-				tmpDoc.Close(SaveChanges:=Word.WdSaveOptions.wdDoNotSaveChanges)
+			wordApp.DisplayAlerts = Microsoft.Office.Interop.Word.WdAlertLevel.wdAlertsNone
+			For Each tmpDoc As Microsoft.Office.Interop.Word.Document In wordApp.Documents
+				tmpDoc.Close(SaveChanges:=Microsoft.Office.Interop.Word.WdSaveOptions.wdDoNotSaveChanges)
 			Next
-			wordApp.Quit(SaveChanges:=Word.WdSaveOptions.wdDoNotSaveChanges)
+			wordApp.Quit(SaveChanges:=Microsoft.Office.Interop.Word.WdSaveOptions.wdDoNotSaveChanges)
 			System.Runtime.InteropServices.Marshal.FinalReleaseComObject(wordApp)
 		Catch ex As Exception
 
@@ -113,9 +113,9 @@ EndFunc:
 	''' <summary>
 	''' Quits the whole application owning this document, discarding changes in every open document.
 	''' </summary>
-	Public Shared Sub Shutdown(ByRef wordDoc As Word.Document)
+	Public Shared Sub Shutdown(ByRef wordDoc As Microsoft.Office.Interop.Word.Document)
 		If wordDoc Is Nothing Then Exit Sub
-		Dim wordApp As Word.Application
+		Dim wordApp As Microsoft.Office.Interop.Word.Application
 		Try
 			wordApp = wordDoc.Application
 			Shutdown(wordApp)
@@ -127,7 +127,7 @@ EndFunc:
 		wordDoc = Nothing
 	End Sub
 
-	Public Shared Sub SetVisible(ByRef wordApp As Word.Application, boolVisible As Boolean, ByRef strError As String)
+	Public Shared Sub SetVisible(ByRef wordApp As Microsoft.Office.Interop.Word.Application, boolVisible As Boolean, ByRef strError As String)
 
 		If wordApp Is Nothing Then
 			Exit Sub
@@ -148,7 +148,7 @@ EndFunc:
 	''' <summary>
 	''' Returns 0 when there is no application or reading the version fails.
 	''' </summary>
-	Public Shared Function DetermineInstalledVersion(appWord As Word.Application) As Double
+	Public Shared Function DetermineInstalledVersion(appWord As Microsoft.Office.Interop.Word.Application) As Double
 
 		Try
 			If appWord Is Nothing Then Return 0

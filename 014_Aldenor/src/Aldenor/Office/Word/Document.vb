@@ -2,9 +2,9 @@ Imports Microsoft.Office.Interop.Word
 Imports Word = Microsoft.Office.Interop.Word
 Imports Aldenor.Types
 
-Namespace Aldenor.Office.ZaltaRen
+Namespace Aldenor.Office.Word
 Partial Public Class Document
-    Public Shared Function GetApplication(ByVal doc As Word.Document) As Word.Application
+    Public Shared Function GetApplication(ByVal doc As Microsoft.Office.Interop.Word.Document) As Microsoft.Office.Interop.Word.Application
         Try
             ' A null document gives Nothing through ?., and a COM failure is also turned into
             ' Nothing.
@@ -14,7 +14,7 @@ Partial Public Class Document
         End Try
     End Function
 
-    Public Shared Function PageCount(ByVal wordDoc As Word.Document) As Integer
+    Public Shared Function PageCount(ByVal wordDoc As Microsoft.Office.Interop.Word.Document) As Integer
         Dim intPageCount As Integer
 
         Try
@@ -26,7 +26,7 @@ Partial Public Class Document
         End Try
     End Function
 
-    Public Shared Sub Repaginate(ByVal wordDoc As Word.Document)
+    Public Shared Sub Repaginate(ByVal wordDoc As Microsoft.Office.Interop.Word.Document)
         ' The pane always ends in normal view, whatever view it started in.
         wordDoc.ActiveWindow.ActivePane.View.Type = WdViewType.wdPrintView
         wordDoc.ActiveWindow.ActivePane.View.Type = WdViewType.wdNormalView
@@ -35,7 +35,7 @@ Partial Public Class Document
     ''' <summary>
     ''' Returns an empty string on success and the exception message on failure, without throwing.
     ''' </summary>
-    Public Shared Function Save(ByVal wordDoc As Word.Document, Optional ByVal strSaveAs As String = "") As String
+    Public Shared Function Save(ByVal wordDoc As Microsoft.Office.Interop.Word.Document, Optional ByVal strSaveAs As String = "") As String
         Try
             ' A Nothing path also takes this branch, since VB equates it with "".
             If strSaveAs = String.Empty Then
@@ -53,7 +53,7 @@ Partial Public Class Document
     ''' <summary>
     ''' Selects the text of the given page and copies it to the clipboard as a picture.
     ''' </summary>
-    Public Shared Sub SelectPageText(ByVal wordDoc As Word.Document, ByVal intPageNumber As Integer)
+    Public Shared Sub SelectPageText(ByVal wordDoc As Microsoft.Office.Interop.Word.Document, ByVal intPageNumber As Integer)
         Dim intPageCount As Integer
         Dim objSelection As Selection
 
@@ -96,8 +96,8 @@ Partial Public Class Document
     '*************************************************************************************************************************************************************************************************************'
     'NOTE: Loads a Word template, iterates through the SwParameterCollection, replaces all Tags with their appropriate values, and saves the new document at the specified location'
     '*************************************************************************************************************************************************************************************************************'
-    Public Shared Function GenerateWordDocumentAndReplaceDocumentVariablesAndTags(ByVal strTemplateFullPath As String, ByVal params As SwParameterCollection, ByVal strTempPath As String, ByRef strError As String, Optional ByVal boolShowWord As Boolean = False, Optional ByVal strSaveAsFullPath As String = "", Optional ByVal boolSaveChangesIntoOriginalFile As Boolean = False, Optional ByVal boolParmsFormatedWithBraces As Boolean = False, Optional ByVal boolUpdateStyles As Boolean = True) As Word.Document
-        Dim newDoc As Word.Document = Nothing
+    Public Shared Function GenerateWordDocumentAndReplaceDocumentVariablesAndTags(ByVal strTemplateFullPath As String, ByVal params As SwParameterCollection, ByVal strTempPath As String, ByRef strError As String, Optional ByVal boolShowWord As Boolean = False, Optional ByVal strSaveAsFullPath As String = "", Optional ByVal boolSaveChangesIntoOriginalFile As Boolean = False, Optional ByVal boolParmsFormatedWithBraces As Boolean = False, Optional ByVal boolUpdateStyles As Boolean = True) As Microsoft.Office.Interop.Word.Document
+        Dim newDoc As Microsoft.Office.Interop.Word.Document = Nothing
 
         ' VB compares a Nothing string as equal to "", so a null path also returns Nothing, and
         ' strError is left unchanged.
@@ -152,8 +152,8 @@ Partial Public Class Document
     '*************************************************************************************************************
     'NOTE: Opens a Word document and replaces all Tags with their appropriate values, then saves it at a location
     '*************************************************************************************************************
-    Public Shared Function OpenDocumentAndReplaceTags(ByVal strTemplateFullPath As String, ByVal params As SwParameterCollection, ByRef strError As String, Optional ByVal boolShowWord As Boolean = False, Optional ByVal strSaveAsFullPath As String = "", Optional ByVal boolParmsFormatedWithBraces As Boolean = False, Optional ByVal boolUpdateStyles As Boolean = True) As Word.Document
-        Dim newDoc As Word.Document = Nothing
+    Public Shared Function OpenDocumentAndReplaceTags(ByVal strTemplateFullPath As String, ByVal params As SwParameterCollection, ByRef strError As String, Optional ByVal boolShowWord As Boolean = False, Optional ByVal strSaveAsFullPath As String = "", Optional ByVal boolParmsFormatedWithBraces As Boolean = False, Optional ByVal boolUpdateStyles As Boolean = True) As Microsoft.Office.Interop.Word.Document
+        Dim newDoc As Microsoft.Office.Interop.Word.Document = Nothing
 
         If strTemplateFullPath = String.Empty Then Return newDoc
 
@@ -189,7 +189,7 @@ Partial Public Class Document
     ' Loads a Word template, iterates through the SwParameterCollection, replaces all document variables or Tags with their appropriate values, and saves the new document at the specified location
     '***************************************************************************************************************************************************************************************************************************************************************
     Public Shared Function ReplaceDocumentVariablesAndTags(
-        ByVal docWord As Word.Document,
+        ByVal docWord As Microsoft.Office.Interop.Word.Document,
         ByVal params As SwParameterCollection,
         ByRef strError As String,
         Optional ByVal boolShowWord As Boolean = False,
@@ -269,13 +269,13 @@ Partial Public Class Document
     '**********************************************************************************************************
     'NOTE: Iterates through each section of the document and deletes text in each text frame matching passed-in
     '**********************************************************************************************************
-    Public Shared Sub DeleteTextInAllSections(ByVal wdDoc As Word.Document, ByVal strFindText As String)
+    Public Shared Sub DeleteTextInAllSections(ByVal wdDoc As Microsoft.Office.Interop.Word.Document, ByVal strFindText As String)
         For Each shp As Shape In wdDoc.Shapes.Cast(Of Shape)().ToList()
             Try
                 Dim XVal As Single = shp.Top
                 Dim strText As String
                 Dim txtFrame As TextFrame
-                Dim txtRange As Word.Range
+                Dim txtRange As Microsoft.Office.Interop.Word.Range
 
                 shp.Select()
                 txtFrame = shp.TextFrame
@@ -293,7 +293,7 @@ Partial Public Class Document
             End Try
         Next
 
-        Dim myRng As Word.Range = wdDoc.Range()
+        Dim myRng As Microsoft.Office.Interop.Word.Range = wdDoc.Range()
         ' The arguments are FindText, MatchCase False and MatchWholeWord False. On success Find
         ' narrows myRng to the match, so only the first match in the main text is deleted.
         myRng.Find.Execute(strFindText, False, False)
@@ -307,13 +307,13 @@ Partial Public Class Document
     '**************************************************************************************************************************************
     'NOTE: Iterates through each section of the document and attempts to find text in each text frame matching passed-in, and returns or deletes it.
     '**************************************************************************************************************************************
-    Public Shared Function FindTextInAllSections(ByVal wdDoc As Word.Document, ByVal strFindText As String, Optional ByVal deleteItem As Boolean = False) As Word.Range
+    Public Shared Function FindTextInAllSections(ByVal wdDoc As Microsoft.Office.Interop.Word.Document, ByVal strFindText As String, Optional ByVal deleteItem As Boolean = False) As Microsoft.Office.Interop.Word.Range
         For Each shp As Shape In wdDoc.Shapes
             Try
                 Dim XVal As Single = shp.Top
                 Dim strText As String = String.Empty
                 Dim txtFrame As TextFrame
-                Dim txtRange As Word.Range
+                Dim txtRange As Microsoft.Office.Interop.Word.Range
 
                 shp.Select()
                 txtFrame = shp.TextFrame
@@ -336,7 +336,7 @@ Partial Public Class Document
             End Try
         Next
 
-        Dim myRng As Word.Range = wdDoc.Range()
+        Dim myRng As Microsoft.Office.Interop.Word.Range = wdDoc.Range()
         myRng.Find.Execute(strFindText, False, False)
 
         If myRng.Find.Found Then
@@ -357,7 +357,7 @@ Partial Public Class Document
     '************************************************************************
     ' Selects all elements in the document.
     '************************************************************************
-    Public Shared Sub SelectAll(ByVal doc As Word.Document)
+    Public Shared Sub SelectAll(ByVal doc As Microsoft.Office.Interop.Word.Document)
         Try
             doc.Range().Select()
         Catch ex As Exception
@@ -367,7 +367,7 @@ Partial Public Class Document
     '************************************************************************
     ' Unselects all elements in the document.
     '************************************************************************
-    Public Shared Sub UnselectAll(ByVal doc As Word.Document)
+    Public Shared Sub UnselectAll(ByVal doc As Microsoft.Office.Interop.Word.Document)
         Try
             doc.Range(0, 0).Select()
         Catch ex As Exception
@@ -377,7 +377,7 @@ Partial Public Class Document
     '************************************************************************
     ' Finds the passed in text and replaces it with alternate text.
     '************************************************************************
-    Public Shared Sub FindAndReplaceAll(ByVal doc As Word.Document, ByVal strFindText As String, ByVal strReplaceText As String)
+    Public Shared Sub FindAndReplaceAll(ByVal doc As Microsoft.Office.Interop.Word.Document, ByVal strFindText As String, ByVal strReplaceText As String)
         Try
             ' This works through the application Selection, so the user's selection is replaced
             ' and is left collapsed at the start of the document. Errors are swallowed.
@@ -406,13 +406,13 @@ Partial Public Class Document
     '************************************************************************
     ' Closes the document without saving changes.
     '************************************************************************
-    Public Shared Sub CloseNoSave(ByRef wdDoc As Word.Document)
+    Public Shared Sub CloseNoSave(ByRef wdDoc As Microsoft.Office.Interop.Word.Document)
         If wdDoc Is Nothing Then Exit Sub
 
         Try
             ' The current DisplayAlerts level is kept so it can be restored after the close, which
             ' runs with alerts off.
-            Dim app As Word.Application = wdDoc.Application
+            Dim app As Microsoft.Office.Interop.Word.Application = wdDoc.Application
             Dim am As WdAlertLevel = app.DisplayAlerts
 
             app.DisplayAlerts = WdAlertLevel.wdAlertsNone
@@ -431,11 +431,11 @@ Partial Public Class Document
     ''' Same steps as CloseNoSave, but wdDoc is ByVal, so the caller's variable still refers to the
     ''' document afterwards.
     ''' </summary>
-    Public Shared Sub BadCloseNoSave(ByVal wdDoc As Word.Document)
+    Public Shared Sub BadCloseNoSave(ByVal wdDoc As Microsoft.Office.Interop.Word.Document)
         If wdDoc Is Nothing Then Exit Sub
 
         Try
-            Dim app As Word.Application = wdDoc.Application
+            Dim app As Microsoft.Office.Interop.Word.Application = wdDoc.Application
             Dim am As WdAlertLevel = app.DisplayAlerts
 
             app.DisplayAlerts = WdAlertLevel.wdAlertsNone
@@ -447,9 +447,9 @@ Partial Public Class Document
         End Try
     End Sub
 
-    Public Shared Sub ReplaceTagsWithRealValues(ByVal doc As Word.Document, ByVal params As SwParameterCollection, ByRef strError As String, Optional ByVal boolParmsFormatedWithBraces As Boolean = False)
+    Public Shared Sub ReplaceTagsWithRealValues(ByVal doc As Microsoft.Office.Interop.Word.Document, ByVal params As SwParameterCollection, ByRef strError As String, Optional ByVal boolParmsFormatedWithBraces As Boolean = False)
         ' Ranges are collected once, before any replacement, and reused for every parameter.
-        Dim listRanges As List(Of Word.Range) = GetAllRangesWithText(doc)
+        Dim listRanges As List(Of Microsoft.Office.Interop.Word.Range) = GetAllRangesWithText(doc)
         For Each mapping As SwParameter In params
             'Loop through each Range in the Document
             Debug.WriteLine("Mapping field " & mapping.ToString)
@@ -463,13 +463,13 @@ Partial Public Class Document
                     strFind = "<" & strFind & ">"
                 End If
 
-                For Each document_range As Word.Range In listRanges
+                For Each document_range As Microsoft.Office.Interop.Word.Range In listRanges
                     Dim intLoops As Integer = 1
                     ' Each pass duplicates the range, finds one occurrence and overwrites it. The
                     ' loop ends when the tag is gone from the range, Find misses it, or the pass
                     ' cap is hit.
                     Do While document_range.Text.Contains(strFind)
-                        Dim work_range As Word.Range = document_range.Duplicate
+                        Dim work_range As Microsoft.Office.Interop.Word.Range = document_range.Duplicate
 
                         With work_range.Find
                             .Text = strFind
@@ -499,9 +499,9 @@ Partial Public Class Document
         Next
     End Sub
 
-    Public Shared Function ReplaceTagWithFieldCode(ByVal listRanges As List(Of Word.Range), ByVal mapping As SwParameter, ByVal strFind As String, ByVal strDocVariablePrefix As String, ByRef strError As String) As Boolean
+    Public Shared Function ReplaceTagWithFieldCode(ByVal listRanges As List(Of Microsoft.Office.Interop.Word.Range), ByVal mapping As SwParameter, ByVal strFind As String, ByVal strDocVariablePrefix As String, ByRef strError As String) As Boolean
         Dim boolChanges As Boolean = False
-        For Each document_range As Word.Range In listRanges
+        For Each document_range As Microsoft.Office.Interop.Word.Range In listRanges
             document_range.Select()
 
             'Loop through each Range in the Document
@@ -510,7 +510,7 @@ Partial Public Class Document
                 ' example, prefix "P_" and name "Client" give "P_Client ".
                 Dim strInsertText As String = strDocVariablePrefix & mapping.ParameterName
 
-                Dim work_range As Word.Range = document_range.Duplicate
+                Dim work_range As Microsoft.Office.Interop.Word.Range = document_range.Duplicate
                 work_range.Find.Execute(strFind, False, False)
 
                 ' The search restarts from a fresh duplicate of the whole range on every pass,
@@ -519,7 +519,7 @@ Partial Public Class Document
                     ' The tag is first replaced by a single space, and the DOCVARIABLE field is
                     ' then added over that range.
                     work_range.Text = " "
-                    work_range.Fields.Add(work_range, Word.WdFieldType.wdFieldDocVariable, strInsertText & " ", False)
+                    work_range.Fields.Add(work_range, Microsoft.Office.Interop.Word.WdFieldType.wdFieldDocVariable, strInsertText & " ", False)
                     work_range = document_range.Duplicate
                     work_range.Find.Execute(strFind, False, False)
                 Loop
@@ -531,8 +531,8 @@ Partial Public Class Document
         Return boolChanges
     End Function
 
-    Public Shared Function GetAllRangesWithText(ByVal doc As Word.Document) As List(Of Word.Range)
-        Dim listRangesNonSort As New List(Of Word.Range)
+    Public Shared Function GetAllRangesWithText(ByVal doc As Microsoft.Office.Interop.Word.Document) As List(Of Microsoft.Office.Interop.Word.Range)
+        Dim listRangesNonSort As New List(Of Microsoft.Office.Interop.Word.Range)
         For Each section As Section In doc.Sections
             listRangesNonSort.Add(section.Range)
             section.Range.Select()
@@ -556,11 +556,11 @@ Partial Public Class Document
         Next
         AddShapeRangesToList(listRangesNonSort, doc.Shapes)
 
-        Dim listRanges As New List(Of Word.Range)
+        Dim listRanges As New List(Of Microsoft.Office.Interop.Word.Range)
         ' Ranges that are Nothing, have Nothing text, or hold only whitespace are dropped, so
         ' callers can call Text.Contains on every entry. Order is kept and duplicates are not
         ' removed.
-        For Each range_item As Word.Range In listRangesNonSort
+        For Each range_item As Microsoft.Office.Interop.Word.Range In listRangesNonSort
             If range_item Is Nothing Then
                 'already added
             ElseIf range_item.Text Is Nothing Then
@@ -577,14 +577,14 @@ Partial Public Class Document
         Return listRanges
     End Function
 
-    Private Shared Sub AddShapeRangesToList(ByVal listRanges As List(Of Word.Range), ByVal shapes As Shapes)
+    Private Shared Sub AddShapeRangesToList(ByVal listRanges As List(Of Microsoft.Office.Interop.Word.Range), ByVal shapes As Shapes)
         Try
-            For Each shape_item As Word.Shape In shapes
+            For Each shape_item As Microsoft.Office.Interop.Word.Shape In shapes
                 Try
                     shape_item.Select()
                     shape_item.Activate()
 
-                    Dim textFrame As Word.TextFrame = shape_item.TextFrame
+                    Dim textFrame As Microsoft.Office.Interop.Word.TextFrame = shape_item.TextFrame
 
                     ' HasText is 0 for an empty frame. Shapes without a usable text frame throw
                     ' and are skipped by the inner Catch. The outer Catch covers failures while
@@ -607,8 +607,8 @@ Partial Public Class Document
     '************************************************************************'
     ' Updates all Document Variables       '
     '************************************************************************'
-    Public Shared Sub UpdateFields(ByVal doc As Word.Document, ByRef strError As String)
-        Dim rngDoc As Word.Range
+    Public Shared Sub UpdateFields(ByVal doc As Microsoft.Office.Interop.Word.Document, ByRef strError As String)
+        Dim rngDoc As Microsoft.Office.Interop.Word.Range
         Try
             rngDoc = doc.Range(doc.Content.Start, doc.Content.End)
             rngDoc.Fields.Update()

@@ -3,10 +3,10 @@ Imports Microsoft.Office.Interop
 Imports Microsoft.Office.Interop.Word
 Imports Aldenor.Types
 
-Namespace Aldenor.Office.ZaltaRen
-Public Class ZaltaRenReport
+Namespace Aldenor.Office.Word
+Public Class WordReport
 
-    Public Shared Function GetAllFieldCodes(doc As Word.Document) As List(Of String)
+    Public Shared Function GetAllFieldCodes(doc As Microsoft.Office.Interop.Word.Document) As List(Of String)
         Dim s = New List(Of String)
         ' Brackets cannot appear inside a match, so "<>" never matches and "<<Name>" yields
         ' "<Name>".

@@ -2,19 +2,19 @@ Imports Microsoft.Office.Interop.Word
 Imports Word = Microsoft.Office.Interop.Word
 Imports Aldenor.Types
 
-Namespace Aldenor.Office.ZaltaRen
+Namespace Aldenor.Office.Word
 Partial Public Class Document
 
     ''' <summary>
     ''' Stores each parameter as the document variable of its name, adding missing ones. An empty value
     ''' is stored as one space, because Word deletes a variable set to "".
     ''' </summary>
-    Public Shared Sub SetDocumentVariableValues(ByVal doc As Word.Document, ByVal params As SwParameterCollection, ByRef strError As String)
+    Public Shared Sub SetDocumentVariableValues(ByVal doc As Microsoft.Office.Interop.Word.Document, ByVal params As SwParameterCollection, ByRef strError As String)
         For Each param As SwParameter In params
             Try
                 Dim strValue As String = If(String.IsNullOrEmpty(param.ParameterValue), " ", param.ParameterValue)
-                Dim varFound As Word.Variable = Nothing
-                For Each varWord As Word.Variable In doc.Variables
+                Dim varFound As Microsoft.Office.Interop.Word.Variable = Nothing
+                For Each varWord As Microsoft.Office.Interop.Word.Variable In doc.Variables
                     If varWord.Name = param.ParameterName Then varFound = varWord : Exit For
                 Next
                 If varFound Is Nothing Then
@@ -33,8 +33,8 @@ Partial Public Class Document
     ''' Replaces every tag ("&lt;Name&gt;", or "{Name}" when boolParmsFormatedWithBraces) with a
     ''' DOCVARIABLE field of that name, then updates the fields.
     ''' </summary>
-    Public Shared Sub ReplaceTagsWithFieldCodes(ByVal doc As Word.Document, ByVal params As SwParameterCollection, ByRef strError As String, Optional ByVal boolParmsFormatedWithBraces As Boolean = False)
-        Dim listRanges As List(Of Word.Range) = GetAllRangesWithText(doc)
+    Public Shared Sub ReplaceTagsWithFieldCodes(ByVal doc As Microsoft.Office.Interop.Word.Document, ByVal params As SwParameterCollection, ByRef strError As String, Optional ByVal boolParmsFormatedWithBraces As Boolean = False)
+        Dim listRanges As List(Of Microsoft.Office.Interop.Word.Range) = GetAllRangesWithText(doc)
         For Each param As SwParameter In params
             Try
                 Dim strFind As String = If(boolParmsFormatedWithBraces, "{" & param.ParameterName & "}", "<" & param.ParameterName & ">")
