@@ -117,8 +117,7 @@ Public Class SwFlexVisio
       Dim strVisioExeFullPath As String = GetVisioExeFullPath()
       If strVisioExeFullPath = String.Empty Then Return String.Empty
       Dim verVisio As FileVersionInfo = FileVersionInfo.GetVersionInfo(strVisioExeFullPath)
-      Dim strVisioExeVersion As String = verVisio.ProductVersion
-      Return strVisioExeVersion
+      Return verVisio.ProductVersion
    End Function
 
    Public Shared Function IsVisio2010SP2OrLater() As Boolean

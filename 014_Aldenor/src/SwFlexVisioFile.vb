@@ -200,8 +200,7 @@ Public Class SwFlexVisioFile
         Dim customPropsPart As PackagePart = SwFlexVisio.GetPackagePart(FilePackage, Schema.VisioRelationshipCustomProperties)
         Dim customPropsXDoc As XDocument = SwFlexVisio.GetXMLFromPart(customPropsPart)
         ' -1 is returned only when RecalcDocument is already present.
-        Dim isMarked As Boolean = (CheckForRecalculateOnOpen(customPropsXDoc) = -1)
-        Return isMarked
+        Return (CheckForRecalculateOnOpen(customPropsXDoc) = -1)
     End Function
 
     ''' <summary>

@@ -617,8 +617,7 @@ Done:
 
         Try
             Dim settingsPart As Wordprocessing.Settings = Document.MainDocumentPart.DocumentSettingsPart.Settings
-            Dim listDocVars As List(Of DocumentVariable) = settingsPart.Descendants(Of DocumentVariable).ToList
-            Return listDocVars
+            Return settingsPart.Descendants(Of DocumentVariable).ToList
         Catch ex As Exception
             Return Nothing
         End Try
@@ -755,16 +754,13 @@ Done:
     End Function
 
     Private Function ConvertTwipsToPixels(intTwips As Integer) As Int64
-        Dim answer As Int64 = SwLong.SafeCast(intTwips / 14, 0)
-        Return answer
+        Return SwLong.SafeCast(intTwips / 14, 0)
     End Function
     Private Function ConvertPixelsToTwips(intPixels As Integer) As Int64
-        Dim answer As Int64 = SwLong.SafeCast(intPixels * 14, 0)
-        Return answer
+        Return SwLong.SafeCast(intPixels * 14, 0)
     End Function
     Private Function ConvertPixelToEmu(intPixels As Integer) As Integer
-        Dim answer As Integer = intPixels * 9525
-        Return answer
+        Return intPixels * 9525
     End Function
     Private Function GetImageElement(documentObject As WordprocessingDocument, relationshipId As String, strFileName As String, strName As String, imgObject As System.Drawing.Image) As Wordprocessing.Drawing
 

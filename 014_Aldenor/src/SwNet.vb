@@ -180,8 +180,7 @@ Public Class SwDbNetProviderInfo
 		Dim xmlDoc As Xml.XmlDocument = Aldenor.Types.SwReflection.GetAssemblyResourceAsXmlDocument(Reflection.Assembly.GetExecutingAssembly, "SwDbNetProviders.xml", strError)
 		If strError <> "" Then Return Nothing
 
-		Dim prs As SwDbNetProviderInfo() = LoadXmlArray(xmlDoc.DocumentElement, strError)
-		Return prs
+		Return LoadXmlArray(xmlDoc.DocumentElement, strError)
 
 	End Function
 	Private Shared mNetProviderInfoArray() As SwDbNetProviderInfo

@@ -121,8 +121,7 @@ Public Class SwParameterCollection
             End If
 
             Try
-                Dim objItem As SwParameter = DirectCast(Me.mcoll.Item(strKey), SwParameter)
-                Return objItem
+                Return DirectCast(Me.mcoll.Item(strKey), SwParameter)
             Catch e As Exception
                 Return Nothing
             End Try

@@ -47,8 +47,7 @@ Public Class SwStream
                 ' Matching is on the suffix "." + name and ignores case, so the namespace prefix
                 ' of the resource does not matter. The caller owns the returned stream.
                 If strName.ToLower.EndsWith("." + strResourceName.ToLower) Then
-                    Dim varStream As Stream = assem.GetManifestResourceStream(strName)
-                    Return varStream
+                    Return assem.GetManifestResourceStream(strName)
                 End If
             Next
 

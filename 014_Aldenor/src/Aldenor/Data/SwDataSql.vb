@@ -518,8 +518,7 @@ Namespace Aldenor.Data
                 Try
                     ' Any failure to resolve the name returns Nothing instead of throwing. A
                     ' reflection-only type is for inspection only.
-                    Dim dt As Type = Type.ReflectionOnlyGetType("System." & strDataTypeName & ", mscorlib", True, True)
-                    Return dt
+                    Return Type.ReflectionOnlyGetType("System." & strDataTypeName & ", mscorlib", True, True)
                 Catch ex As Exception
                     Return Nothing
                 End Try

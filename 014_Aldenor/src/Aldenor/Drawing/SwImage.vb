@@ -20,8 +20,7 @@ Namespace Aldenor.Drawing
         strError = String.Empty
         ' The image reads from its stream for as long as it lives, so the stream is kept open.
         Dim stream As Stream = New MemoryStream(File.ReadAllBytes(strFileName))
-        Dim img As Image = Image.FromStream(stream)
-        Return img
+        Return Image.FromStream(stream)
       Catch ex As Exception
         strError = ex.Message
         Return Nothing

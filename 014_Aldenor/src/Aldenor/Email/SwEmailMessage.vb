@@ -88,13 +88,11 @@ Public Class SwEmailMessage
         ' stays as it is.
         If strText Is Nothing OrElse strText = String.Empty Then Return String.Empty
         Dim strReplace As String = vbCrLf
-        Dim strHtml As String = strText.Replace(strReplace, "<br>")
-        Return strHtml
+        Return strText.Replace(strReplace, "<br>")
     End Function
 
     Public Function ToHtml() As String
-        Dim strHmtl As String = String.Empty
-        Return strHmtl
+        Return String.Empty
     End Function
 
     Public Function GetAllRecipents(ByVal boolUseXReceiver As Boolean) As IEnumerable(Of String)

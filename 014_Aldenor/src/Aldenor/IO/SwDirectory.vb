@@ -253,8 +253,7 @@ Public Class SwDirectory
       System.Array.Sort(astrFiles)
       Return astrFiles
     Catch ex As Exception
-      Dim astrFiles As String() = Nothing
-      Return astrFiles
+      Return Nothing
     End Try
   End Function
 
@@ -318,15 +317,13 @@ Public Class SwDirectory
     ' returns files sorted by full path.
     Try
       If Not DirectoryExists(strPath) Then
-        Dim aNothing As String() = Nothing
-        Return aNothing
+        Return Nothing
       End If
       Dim astrFiles As String() = System.IO.Directory.GetFiles(strPath, strPattern)
       System.Array.Sort(astrFiles)
       Return astrFiles
     Catch ex As Exception
-      Dim astrFiles As String() = Nothing
-      Return astrFiles
+      Return Nothing
     End Try
   End Function
   ''' <summary>
@@ -523,8 +520,7 @@ Public Class SwDirectory
       System.Array.Sort(astrSubdirectoryPaths)
       Return astrSubdirectoryPaths
     Catch ex As Exception
-      Dim astrSubdirectoryPaths As String() = Nothing
-      Return astrSubdirectoryPaths
+      Return Nothing
     End Try
   End Function
 

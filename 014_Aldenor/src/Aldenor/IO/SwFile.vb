@@ -276,8 +276,7 @@ Public Class SwFile
 
         Try
             strError = String.Empty
-            Dim strContents As String = System.IO.File.ReadAllText(strFileName)
-            Return strContents
+            Return System.IO.File.ReadAllText(strFileName)
         Catch ex As Exception
             strError = ex.Message
             Return String.Empty
@@ -291,8 +290,7 @@ Public Class SwFile
         ' 
 
         Try
-            Dim strContents() As String = System.IO.File.ReadAllLines(strFileName)
-            Return strContents
+            Return System.IO.File.ReadAllLines(strFileName)
         Catch ex As Exception
             strError = ex.Message
             Return New String() {}
@@ -1605,8 +1603,7 @@ Public Class SwFile
         Try
             ' CBool accepts "True" or "False" in any case and numeric text, where "0" is False and
             ' other numbers are True. Empty or other text throws and gives False.
-            Dim boolValue As Boolean = CBool(strValue)
-            Return boolValue
+            Return CBool(strValue)
         Catch ex As Exception
             Return False
         End Try

@@ -87,8 +87,7 @@ Public Class SwFileInfoCollection : Implements IEnumerable
     Get
       Try
         ' A missing key returns Nothing instead of throwing.
-        Dim objFileInfo As SwFileInfo = CType(mcoll.Item(strKey), SwFileInfo)
-        Return objFileInfo
+        Return CType(mcoll.Item(strKey), SwFileInfo)
       Catch ex As Exception
         Return Nothing
       End Try

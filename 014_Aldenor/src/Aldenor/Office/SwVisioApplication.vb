@@ -578,8 +578,7 @@ Namespace Aldenor.Office
           End Try
         End If
 
-        Dim visDoc As Document = Application.Documents.Open(strStencilName)
-        Return visDoc
+        Return Application.Documents.Open(strStencilName)
       Catch ex As Exception
         ErrorMessage = "Unable to load stencil '" & strStencilName & "': " & ex.Message
         Return Nothing
@@ -595,8 +594,7 @@ Namespace Aldenor.Office
             Return visDoc
           End If
         Next
-        Dim visDoc2 As Document = visApp.Documents.Open(strStencilName)
-        Return visDoc2
+        Return visApp.Documents.Open(strStencilName)
       Catch ex As Exception
         strError = "Unable to load stencil '" & strStencilName & "': " & ex.Message
         Return Nothing
@@ -610,8 +608,7 @@ Namespace Aldenor.Office
             Return visDoc
           End If
         Next
-        Dim visDoc2 As Document = visApp.Documents.OpenEx(strStencilName, intFlags)
-        Return visDoc2
+        Return visApp.Documents.OpenEx(strStencilName, intFlags)
       Catch ex As Exception
         strError = "Unable to load stencil '" & strStencilName & "': " & ex.Message
         Return Nothing

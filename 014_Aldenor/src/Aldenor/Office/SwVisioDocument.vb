@@ -12,8 +12,7 @@ Public Class SwVisioDocument
         End If
         
         Try
-            Dim visApp As Visio.Application = visDoc.Application
-            Return visApp
+            Return visDoc.Application
         Catch ex As Exception
             Return Nothing
         End Try
@@ -251,8 +250,7 @@ Public Class SwVisioDocument
                 Return Nothing
             End If
 
-            Dim visShape As Visio.Shape = SwVisioPage.FindShapeById(visPage, intShapeId)
-            Return visShape
+            Return SwVisioPage.FindShapeById(visPage, intShapeId)
             
         Catch ex As Exception
             Return Nothing

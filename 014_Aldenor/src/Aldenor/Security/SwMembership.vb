@@ -14,24 +14,21 @@ Namespace Aldenor.Security
     ''' </summary>
     Public Shared Function GetUser() As MembershipUser
       Try
-        Dim usr As MembershipUser = System.Web.Security.Membership.GetUser()
-        Return usr
+        Return System.Web.Security.Membership.GetUser()
       Catch
       End Try
       Return Nothing
     End Function
     Public Shared Function GetUser(ByVal providerUserKey As Object) As MembershipUser
       Try
-        Dim usr As MembershipUser = System.Web.Security.Membership.GetUser(providerUserKey)
-        Return usr
+        Return System.Web.Security.Membership.GetUser(providerUserKey)
       Catch
       End Try
       Return Nothing
     End Function
     Public Shared Function GetUser(ByVal strUserName As String) As MembershipUser
       Try
-        Dim usr As MembershipUser = System.Web.Security.Membership.GetUser(strUserName)
-        Return usr
+        Return System.Web.Security.Membership.GetUser(strUserName)
       Catch
       End Try
       Return Nothing

@@ -99,8 +99,7 @@ Public Class SwConsoleScheduleEventCollection
    Default Public ReadOnly Property Item(ByVal strKey As String) As SwConsoleScheduleEvent
       Get
          Try
-            Dim objGet As SwConsoleScheduleEvent = CType(mcoll.Item(strKey), SwConsoleScheduleEvent)
-            Return objGet
+            Return CType(mcoll.Item(strKey), SwConsoleScheduleEvent)
          Catch ex As Exception
             Return Nothing
          End Try

@@ -100,8 +100,7 @@ Namespace Aldenor.Applications.Console
 		Default Public ReadOnly Property Item(ByVal strKey As String) As SwConsoleScriptAction
 			Get
 				Try
-					Dim value As SwConsoleScriptAction = CType(mcoll.Item(strKey), SwConsoleScriptAction)
-					Return value
+					Return CType(mcoll.Item(strKey), SwConsoleScriptAction)
 				Catch
 					Return Nothing
 				End Try

@@ -81,8 +81,7 @@ Public Class Cell
 			' The implicit conversion rounds .5 to the nearest even integer, so 2.5 gives 2 and
 			' 3.5 gives 4. An empty cell gives 0, and text that fails to convert is caught and
 			' also returns 0.
-			Dim intReturnValue As Integer = rngCell.Value
-			Return intReturnValue
+			Return rngCell.Value
 		Catch ex As Exception
 			Return 0
 		End Try
@@ -101,8 +100,7 @@ Public Class Cell
 			' 12.
 			If objCell.GetType Is GetType(String) Then Return 0
 
-			Dim dblReturnValue As Double = objCell
-			Return dblReturnValue
+			Return objCell
 
 		Catch ex As Exception
 			Return 0
@@ -116,8 +114,7 @@ Public Class Cell
 			Dim rngCell As Excel.Range = GetCellAsRange(xlsSheet, intRow, intColumn)
 			' Any nonzero number converts to True and an empty cell gives False. Text that cannot
 			' convert is caught and returns False.
-			Dim boolReturnValue As Boolean = rngCell.Value
-			Return boolReturnValue
+			Return rngCell.Value
 		Catch ex As Exception
 			Return False
 		End Try
@@ -131,8 +128,7 @@ Public Class Cell
 			Dim value = rngCell.Value
 			' An empty cell converts to the default Date without throwing; only a failed
 			' conversion returns SwDate.EmptyDate.
-			Dim dtReturnValue As Date = value
-			Return dtReturnValue
+			Return value
 		Catch ex As Exception
 			Return Types.SwDate.EmptyDate
 		End Try

@@ -32,8 +32,7 @@ Public Class Range
 
 	Shared Function GetRangeOfColumns(xlsSource As Excel.Worksheet, intColumnStart As Integer, intColumnEnd As Integer) As Excel.Range
 		' Columns 1 to 3 give the reference "A:C".
-		Dim rng As Excel.Range = CType(xlsSource.Columns(Cell.GetColumnName(intColumnStart) & ":" & Cell.GetColumnName(intColumnEnd)), Excel.Range)
-		Return rng
+		Return CType(xlsSource.Columns(Cell.GetColumnName(intColumnStart) & ":" & Cell.GetColumnName(intColumnEnd)), Excel.Range)
 	End Function
 
 	Shared Sub FillDown(xlsSource As Excel.Worksheet, intRowTop As Integer, intRowBottom As Integer, strColumn As String)

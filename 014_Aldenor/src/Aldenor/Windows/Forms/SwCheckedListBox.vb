@@ -234,8 +234,7 @@ Public Class SwCheckedListBox
             End If
         Next
 
-        Dim strValues As String = Types.SwList.Join(listValues, strSeparator, "", "")
-        Return strValues
+        Return Types.SwList.Join(listValues, strSeparator, "", "")
 
     End Function
     Public Shared Sub AddRange(lbx As CheckedListBox, listValues As List(Of String))
