@@ -92,7 +92,7 @@ Public Class SwEnum
         Catch ex As Exception
             ' Any failure lands here: Nothing, empty or unmatched text, enumType not being an
             ' enum, or a value that does not fit in Integer.
-            Return CType(intDefault, Integer)
+            Return intDefault
         End Try
     End Function
 

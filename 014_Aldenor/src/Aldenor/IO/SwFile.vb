@@ -2019,7 +2019,7 @@ Public Class SwFile
         ' Note - This does not work for PDF files, use PrintPdfFile2
         Try
             ' nShowCmd 0 asks for the application window to be hidden.
-            ShellExecute(CInt(0), "print", strPdfFileNameFullPath, "", "", 0)
+            ShellExecute(0, "print", strPdfFileNameFullPath, "", "", 0)
         Catch ex As Exception
             Return ex.Message
         End Try
