@@ -198,11 +198,11 @@ Public Class SwPropertyGrid
             ' turn into a Double is passed on unclamped.
             If objAttribute1 IsNot Nothing Then
                 Try
-                    Dim intAsDouble As Double = CType(value, Double)
+                    Dim dblValue As Double = CType(value, Double)
 
-                    If intAsDouble < objAttribute1.Min Then
+                    If dblValue < objAttribute1.Min Then
                         value = objAttribute1.Min
-                    ElseIf intAsDouble > objAttribute1.Max Then
+                    ElseIf dblValue > objAttribute1.Max Then
                         value = objAttribute1.Max
                     End If
                 Catch

@@ -726,7 +726,7 @@ Public Class SwDirectory
     If strPath.Length >= 248 Then
       Return 0
     End If
-    Dim dblSize As Long = 0
+    Dim lngSize As Long = 0
     Dim objDir As System.IO.DirectoryInfo
     Dim aobjFiles As System.IO.FileInfo()
     Try
@@ -745,11 +745,11 @@ Public Class SwDirectory
 
     For Each objFile As System.IO.FileInfo In aobjFiles
       Try
-        dblSize += objFile.Length
+        lngSize += objFile.Length
       Catch ex As Exception
         ' A file whose length cannot be read stops the count. Only the size summed so far is
         ' returned, and subfolders are skipped.
-        Return dblSize
+        Return lngSize
       End Try
     Next objFile
 
@@ -757,14 +757,14 @@ Public Class SwDirectory
       Try
         For Each objSubdir As System.IO.DirectoryInfo In objDir.GetDirectories()
           ' A failure while listing subfolders keeps the size summed up to that point.
-          dblSize += DirectoryGetTotalFileSize(objSubdir.FullName)
+          lngSize += DirectoryGetTotalFileSize(objSubdir.FullName)
         Next objSubdir
       Catch ex As Exception
 
       End Try
     End If
 
-    Return dblSize
+    Return lngSize
   End Function
 
   ''' <summary>

@@ -185,8 +185,8 @@ Public Class SwVisioDrawingGroupShape
         ' This method starts its own section but never stores it in LastGeometrySection or
         ' NextVertex. A DrawLineTo after it still extends the section from the last DrawMoveTo or
         ' DrawLine.
-        Dim lngLastGeometrySection As Int16 = GeometryAddSection(GraphicsShape, dblX1, dblY1)
-        Dim intVertex = GeometryAddLineTo(GraphicsShape, lngLastGeometrySection, 1, strToAddX1, strToAddY1)
+        Dim intLastGeometrySection As Int16 = GeometryAddSection(GraphicsShape, dblX1, dblY1)
+        Dim intVertex = GeometryAddLineTo(GraphicsShape, intLastGeometrySection, 1, strToAddX1, strToAddY1)
     End Sub
 
     Public Sub DrawLineWithControlHandleHorizontal(dblX1 As Double, dblY1 As Double, dblX2 As Double, dblY2 As Double, shpToAddControlTo As Visio.Shape)

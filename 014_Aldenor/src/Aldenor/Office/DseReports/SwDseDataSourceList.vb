@@ -129,9 +129,9 @@ Public Class SwDseDataSourceList
     End If
 
     'look in header table
-    Dim intError As String = ""
+    Dim strError As String = ""
     ' Also accepts "_Header" and loads it on demand. Load errors are ignored here.
-    Dim dse As SwDseDataSource = FindByDataSourceName("Header", True, True, intError)
+    Dim dse As SwDseDataSource = FindByDataSourceName("Header", True, True, strError)
     If dse IsNot Nothing Then
       If dse.DataTable IsNot Nothing Then
         If dse.DataTable.Rows.Count > 0 Then

@@ -37,10 +37,10 @@ Public Class Column
                     intWidth = Types.SwInteger.SafeCast(intWidth * ExcelMetrics.ColMult(fxlSheet), 0)
                 Else
                     'Here, width is in Excel Columns: 1 Column = Width of number zero
-                    Dim intTextMult As Double = ExcelMetrics.ColMult(fxlSheet)
+                    Dim dblTextMult As Double = ExcelMetrics.ColMult(fxlSheet)
                     ' The per-character factor is made an integer before multiplying, so rounding
                     ' happens once, not once per character.
-                    intWidth = intWidth * Types.SwInteger.SafeCast(intTextMult * 7.1, 0)
+                    intWidth = intWidth * Types.SwInteger.SafeCast(dblTextMult * 7.1, 0)
                 End If
                 fxlSheet.SetColWidth(intCol, intWidth)
             End If

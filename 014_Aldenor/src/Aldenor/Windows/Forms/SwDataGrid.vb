@@ -15,7 +15,7 @@ Public Class SwDataGrid
    ''' </summary>
    Public Shared Sub AutoFitDataGrid(ByVal dg As DataGrid, ByVal dt As DataTable, Optional ByVal intColumnPadding As Integer = 0, Optional ByVal intOnlyFirstNRows As Integer = 0, Optional ByVal intMaxCharacters As Integer = 0)
       Dim g As Graphics = Nothing
-      Dim sngWidth, sngMaxWidth As Integer
+      Dim intWidth, intMaxWidth As Integer
       Dim strTemp As String = ""
       Dim dr As DataRow
       Dim strValue As String
@@ -53,11 +53,11 @@ Public Class SwDataGrid
                End If
             Next
             'Adjust the column width to the width of the longest string.
-            sngMaxWidth = g.MeasureString(strTemp, dg.Font).ToSize.Width + intColumnPadding
+            intMaxWidth = g.MeasureString(strTemp, dg.Font).ToSize.Width + intColumnPadding
             ' For example, a header of 30 px, a longest value of 80 px and padding of 10 give a
             ' width of 90.
-            sngWidth = g.MeasureString(cs.HeaderText, dg.HeaderFont).ToSize.Width + intColumnPadding
-            If sngWidth > sngMaxWidth Then cs.Width = sngWidth Else cs.Width = sngMaxWidth
+            intWidth = g.MeasureString(cs.HeaderText, dg.HeaderFont).ToSize.Width + intColumnPadding
+            If intWidth > intMaxWidth Then cs.Width = intWidth Else cs.Width = intMaxWidth
             strTemp = ""
             ' Lets the window repaint between columns; other UI events can also run here.
             Application.DoEvents()
