@@ -831,11 +831,11 @@ Public Class SwPropertyGrid
         ' When this class is marked as a TypeDescriptionProvider, These methods 
         ' simply forward to the default TypeDescriptor for the requested
         ' information.
-        Private Function GetAttributes1() As System.ComponentModel.AttributeCollection Implements System.ComponentModel.ICustomTypeDescriptor.GetAttributes
+        Private Function GetAttributes() As System.ComponentModel.AttributeCollection Implements System.ComponentModel.ICustomTypeDescriptor.GetAttributes
             Return TypeDescriptor.GetAttributes(Me, True)
         End Function
 
-        Private Function GetClassName1() As String Implements System.ComponentModel.ICustomTypeDescriptor.GetClassName
+        Private Function GetClassName() As String Implements System.ComponentModel.ICustomTypeDescriptor.GetClassName
             Return TypeDescriptor.GetClassName(Me, True)
         End Function
 
@@ -863,7 +863,7 @@ Public Class SwPropertyGrid
             Return TypeDescriptor.GetEvents(Me, True)
         End Function
 
-        Private Function GetEvents1(attributes() As System.Attribute) As System.ComponentModel.EventDescriptorCollection Implements System.ComponentModel.ICustomTypeDescriptor.GetEvents
+        Private Function GetEvents(attributes() As System.Attribute) As System.ComponentModel.EventDescriptorCollection Implements System.ComponentModel.ICustomTypeDescriptor.GetEvents
             Return TypeDescriptor.GetEvents(Me, attributes, True)
         End Function
 
@@ -874,7 +874,7 @@ Public Class SwPropertyGrid
             Return GetPropertiesFiltered(TypeDescriptor.GetProperties(Me, True), True)
         End Function
 
-        Private Function GetProperties1(attributes() As System.Attribute) As System.ComponentModel.PropertyDescriptorCollection Implements System.ComponentModel.ICustomTypeDescriptor.GetProperties
+        Private Function GetProperties(attributes() As System.Attribute) As System.ComponentModel.PropertyDescriptorCollection Implements System.ComponentModel.ICustomTypeDescriptor.GetProperties
             ' Return VeltaLiaDynamicPropertyAttributesDescriptors for the properties. 
             If attributes.Contains(SwGetAllPropertiesEvenIfNotInPropGridAttribute.Yes) Then Return GetPropertiesFiltered(TypeDescriptor.GetProperties(Me, attributes, True), False)
             Return GetPropertiesFiltered(TypeDescriptor.GetProperties(Me, attributes, True), True)
