@@ -14,10 +14,10 @@ Public Class frmSwSerialPort
         End Set
     End Property
 
-    Private Sub frmCommTerminalCommOptions_Load( _
+    Private Sub frmSwSerialPort_Load( _
       ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Initialize()
-    End Sub ' frmCommTerminalCommOptions_Load
+    End Sub ' frmSwSerialPort_Load
 
     Public Function Initialize() As String
         ' Add any initialization here
