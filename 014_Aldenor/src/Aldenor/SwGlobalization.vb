@@ -118,8 +118,7 @@ Public Class SwGlobalization
     ''' </summary>
     Public Shared Function GetCurrentRegionInfo() As RegionInfo
         Try
-            Dim x As New RegionInfo(CurrentCulture.Name)
-            Return x
+            Return New RegionInfo(CurrentCulture.Name)
         Catch ex As Exception
 
         End Try

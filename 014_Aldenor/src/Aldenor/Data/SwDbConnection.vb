@@ -1375,8 +1375,7 @@ Public Class SwDbConnection
     Dim dt As DataTable = ExecuteDataTable(strSql, "Data", strError)
     If dt Is Nothing Then Return Nothing
 
-    Dim lookupTable As New SwLookupTable(dt)
-    Return lookupTable
+    Return New SwLookupTable(dt)
 
   End Function
 
