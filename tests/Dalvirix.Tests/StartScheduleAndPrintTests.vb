@@ -153,18 +153,18 @@ Public Class StartScheduleAndPrintTests
     <Fact>
     Public Sub SavedProjectFieldsComeBackWhenTheBelIsOpened()
         CreateGlobals("")
-        Dim strBel As String = Path.Combine(mstrFolder, "Try 32.bel")
+        Dim strBel As String = Path.Combine(mstrFolder, "Test.bel")
         Using frm As New frmValveSizer
             frm.Initialize()
-            frm.ProjectName = "Try 32 Plant"
+            frm.ProjectName = "Test Plant"
             DalvirixGlobals.Current.SaveAsFullPath = strBel
             ClickMenu(frm, "mnuFileSave")
         End Using
-        Assert.Contains("<ProjectName>Try 32 Plant</ProjectName>", File.ReadAllText(strBel))
+        Assert.Contains("<ProjectName>Test Plant</ProjectName>", File.ReadAllText(strBel))
         Using frm As New frmValveSizer
             frm.Initialize()
             frm.LoadBelFile(strBel)
-            Assert.Equal("Try 32 Plant", frm.ProjectName)
+            Assert.Equal("Test Plant", frm.ProjectName)
         End Using
     End Sub
 
@@ -183,7 +183,7 @@ Public Class StartScheduleAndPrintTests
 
     <Fact>
     Public Sub PrintShowsTheReportAndHandsItToTheBrowser()
-        CreateGlobals("[CustomerData]" & vbCrLf & "CustomerCompany=Try 23 Inc" & vbCrLf)
+        CreateGlobals("[CustomerData]" & vbCrLf & "CustomerCompany=Test Inc" & vbCrLf)
         Dim strLog As String = FakeXdgOpen()
         Using frm As New frmValveSizer
             frm.Initialize()
@@ -196,7 +196,7 @@ Public Class StartScheduleAndPrintTests
             Dim view As ReportView = preview.Controls.OfType(Of ReportView)().First()
             ' The labels come from their translations, not their keys.
             Assert.Contains("Company:", view.Text)
-            Assert.Contains("Try 23 Inc", view.Text)
+            Assert.Contains("Test Inc", view.Text)
             Assert.DoesNotContain("lblCustomerCompany", view.Text)
             Assert.Contains("B220+LF24-SR", view.Text)
             FindControl(Of Button)(preview, "btnPrint").PerformClick()
