@@ -439,16 +439,6 @@ Partial Public Class frmDsPartFindValve
       End Select
    End Sub
 
-   Private Function IsFixedProperty(ByVal strName As String) As Boolean
-      Dim parm As SwParameter
-
-      If FixedPropertyValues Is Nothing Then Return False
-      For Each parm In FixedPropertyValues
-         If parm.ParameterName = strName Then Return True
-      Next
-      Return False
-   End Function
-
    Private Sub cbxType_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbxType.SelectedIndexChanged
       Dim item As SwListBoxItem
       Dim strActuatorType As String
@@ -487,7 +477,7 @@ Partial Public Class frmDsPartFindValve
 
       ' A disabled signal list not fixed by the caller marks the locks set for type 2. Any other
       ' type releases them and resets the three lists to 0.
-      If CInt(strActuatorType) <> 2 AndAlso Not cbxSignal.Enabled AndAlso Not IsFixedProperty("ActuatorSignal") Then
+      If CInt(strActuatorType) <> 2 AndAlso Not cbxSignal.Enabled AndAlso (FixedPropertyValues Is Nothing OrElse FixedPropertyValues("ActuatorSignal") Is Nothing) Then
 
          cbxSignal.Enabled = True
          cbxSignalSubType.Enabled = True
