@@ -27,6 +27,11 @@ Public Class frmDsSystemProperties
         End Set
     End Property
 
+    ' Backslashes and braces are escaped so typed text is not read as RTF markup.
+    Private Shared Function EscapeRtfText(ByVal strText As String) As String
+        Return strText.Replace("\", "\\").Replace("{", "\{").Replace("}", "\}")
+    End Function
+
     Public Function GetPropertiesForRtfDisplay() As String
 
         Dim objSb As New StringBuilder
@@ -37,12 +42,11 @@ Public Class frmDsSystemProperties
 
         Try
 
-            ' Backslashes and braces are escaped so typed text is not read as RTF markup.
-            objSb.Append("\b Title:\b0  " + txtSummaryTitle.Text.Replace("\", "\\").Replace("{", "\{").Replace("}", "\}") + " \par ")
-            objSb.Append("\b Author:\b0  " + txtSummaryAuthor.Text.Replace("\", "\\").Replace("{", "\{").Replace("}", "\}") + " \par ")
-            objSb.Append("\b Subject:\b0  " + txtSummarySubject.Text.Replace("\", "\\").Replace("{", "\{").Replace("}", "\}") + " \par ")
-            objSb.Append("\b Keywords:\b0  " + txtSummaryKeywords.Text.Replace("\", "\\").Replace("{", "\{").Replace("}", "\}") + " \par ")
-            objSb.Append("\b Comments:\b0  " + txtSummaryComments.Text.Replace("\", "\\").Replace("{", "\{").Replace("}", "\}") + " \par ")
+            objSb.Append("\b Title:\b0  " + EscapeRtfText(txtSummaryTitle.Text) + " \par ")
+            objSb.Append("\b Author:\b0  " + EscapeRtfText(txtSummaryAuthor.Text) + " \par ")
+            objSb.Append("\b Subject:\b0  " + EscapeRtfText(txtSummarySubject.Text) + " \par ")
+            objSb.Append("\b Keywords:\b0  " + EscapeRtfText(txtSummaryKeywords.Text) + " \par ")
+            objSb.Append("\b Comments:\b0  " + EscapeRtfText(txtSummaryComments.Text) + " \par ")
 
             ' The extension is lower-cased, so "VSD" and "vsd" both add the system property lines.
             If SwFile.FileSpecFileExt(FileName).ToLower = "vsd" Then _
