@@ -120,7 +120,7 @@ Public Class frmDiagnostic
     End Sub
 
     Private Sub LoadGroupDisplayTest()
-        Dim dt As DataTable = Nothing
+        Dim dt As DataTable = Valves.GetValvesByGroup(DalvirixGlobals.Current.Region, chkIncludeBodySize.Checked, False, False)
         ' The grid is unbound and cleared first so each rebuild starts with no columns from the
         ' last call.
         dgvGroupDisplayTest.DataSource = Nothing

@@ -99,4 +99,17 @@ Public Class ValveSizingTests
         Assert.NotNull(Aldenor.Dalvirix.Data.LookUpTableDictionary.FindLookUpTable("ValveBodySize"))
     End Sub
 
+    ' The diagnostic form fills its group grid from the valve table when it is initialized.
+    <Fact>
+    Public Sub TheDiagnosticFormListsTheValveGroups()
+        CreateGlobals()
+        Aldenor.Dalvirix.Data.LookUpTableDictionary.LoadLookUpTables(DalvirixGlobals.Current.DalvirixConnection)
+        Dim strError As String = String.Empty
+        Using frm As New frmDiagnostic
+            frm.Initialize(Nothing, New ValveTable(strError))
+            Dim dgv As DataGridView = CType(frm.Controls.Find("dgvGroupDisplayTest", True)(0), DataGridView)
+            Assert.True(dgv.Columns.Count > 5)
+        End Using
+    End Sub
+
 End Class
