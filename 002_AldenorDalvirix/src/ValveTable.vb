@@ -274,7 +274,7 @@ Public Class ValveTable
 
 	End Function
 
-    Public Function GetValvesFromHeaderText(ByVal strHeaderText As String, ByVal strValveGroupKey As String) As DataRow()
+    Public Function GetValvesFromHeaderText(ByVal strHeaderText As String, ByVal strValveGroupKey As String, Optional ByVal boolUseCv60 As Boolean = False) As DataRow()
         Dim dblCv As Double
         Dim strBuild As String
         Dim strFilter As String
@@ -282,9 +282,10 @@ Public Class ValveTable
         dblCv = GetValueFromHeaderText(strHeaderText)
 
         strFilter = String.Empty
-        ' Headers without "Flow" are matched against ValveCvRating.
+        ' Headers without "Flow" are matched against ValveCvRating, or ValveCvRating60 for a grid built
+        ' with the Cv60 option.
         If strHeaderText.Contains("Flow") = False Then
-            strFilter = "ValveCvRating = " & dblCv.ToString(System.Globalization.CultureInfo.InvariantCulture)
+            strFilter = If(boolUseCv60, "ValveCvRating60 = ", "ValveCvRating = ") & dblCv.ToString(System.Globalization.CultureInfo.InvariantCulture)
         Else
             strFilter = "ValveFlow = " & dblCv.ToString(System.Globalization.CultureInfo.InvariantCulture)
         End If

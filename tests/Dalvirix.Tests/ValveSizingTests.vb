@@ -112,4 +112,17 @@ Public Class ValveSizingTests
         End Using
     End Sub
 
+    ' A header of the Cv60 grid carries the valve's 60 degree rating, so that is the rating it finds the valve by.
+    <Fact>
+    Public Sub AHeaderOfTheCv60GridFindsItsValve()
+        CreateGlobals()
+        Aldenor.Dalvirix.Data.LookUpTableDictionary.LoadLookUpTables(DalvirixGlobals.Current.DalvirixConnection)
+        Dim strError As String = String.Empty
+        DalvirixGlobals.Current.DalvirixConnection.ExecuteNonQuery("UPDATE ValveBodies SET ValveCvRating60 = 5.2 WHERE MfgPartNumber = 'B220'", strError)
+        Dim valves As New ValveTable(strError)
+        Dim dt As DataTable = valves.GetValvesByGroup(DalvirixRegion.AM, True, False, True)
+        Dim strHeader As String = dt.Columns.Cast(Of DataColumn).Single(Function(c) c.ColumnName.StartsWith("Cv = 5.2")).ColumnName
+        Assert.Equal("B220", valves.GetValvesFromHeaderText(strHeader, "B2-NPT-SS", True).Single()("MfgPartNumber").ToString())
+    End Sub
+
 End Class
