@@ -536,6 +536,8 @@ Public Class ScheduleDataManager
         SaveScheduleToXml(xmlSchedules, Me.WaterSchedule, "Water")
         SaveScheduleToXml(xmlSchedules, Me.SteamSchedule, "Steam")
         SaveScheduleToXml(xmlSchedules, Me.PressureIndependentSchedule, "PressureIndependent")
+        SaveScheduleToXml(xmlSchedules, Me.DamperActuatorSchedule, "DamperActuator")
+        SaveScheduleToXml(xmlSchedules, Me.RetrofitSchedule, "Retrofit")
     End Sub
 
     Private Sub SaveScheduleToXml(ByVal xmlSchedules As XmlElement, ByVal dtSchedule As DataTable, ByVal strScheduleName As String)
@@ -583,9 +585,10 @@ Public Class ScheduleDataManager
 
             'now we will also update the valve row and the accessorymfgpartnumber of the assembly row
             Dim sRow As New ScheduleRow(customRow)
-            If Not sRow.IsAccessory Then
+            If Not sRow.IsAccessory AndAlso intTableName <> ScheduleTableName.DamperActuator Then
                 ' Assembly rows with accessories get DalvirixTable.SelectAccessoryText written
-                ' back into AccessoryMfgPartNumber; accessory rows skip all part lookups.
+                ' back into AccessoryMfgPartNumber; accessory rows, and damper actuator rows, which
+                ' have no valve, skip all part lookups.
                 If sRow.HasAccessories Then customRow("AccessoryMfgPartNumber") = DalvirixTable.SelectAccessoryText
 
                 ' Single quotes are doubled for the Select filter, so A'1 is matched as 'A''1'.

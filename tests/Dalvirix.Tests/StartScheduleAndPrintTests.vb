@@ -273,6 +273,37 @@ Public Class StartScheduleAndPrintTests
         End Using
     End Sub
 
+    ' A damper actuator row on the schedule is saved in the .bel and comes back when it is opened.
+    <Fact>
+    Public Sub ASavedDamperActuatorRowComesBackWhenTheBelIsOpened()
+        CreateGlobals("[Application]" & vbCrLf & "DeveloperMode=True" & vbCrLf)
+        Dim strBel As String = Path.Combine(mstrFolder, "Damper.bel")
+        Using frm As New frmValveSizer
+            frm.Initialize()
+            frm.Show()
+            FindMenuItem(FindControl(Of MenuStrip)(frm, "mnuStripParent").Items, "mnuPartsDamperActuator").Checked = True
+            Application.DoEvents()
+            Dim selector As uctDamperActuatorPartSelection = frm.DamperActuatorPartSelector
+            FindControl(Of TextBox)(selector, "txtWidth").Text = "24"
+            FindControl(Of TextBox)(selector, "txtHeight").Text = "24"
+            FindControl(Of TextBox)(selector, "txtAirFlowCFM").Text = "2000"
+            FindControl(Of TextBox)(selector, "txtMfrTorqueRating").Text = "20"
+            Dim dgv As DataGridView = FindControl(Of DataGridView)(selector, "dgvDamperActuators")
+            dgv.CurrentCell = dgv.Rows(1).Cells(0)
+            Application.DoEvents()
+            FindControl(Of Button)(selector, "btnAddToSchedule").PerformClick()
+            DalvirixGlobals.Current.SaveAsFullPath = strBel
+            ClickMenu(frm, "mnuFileSave")
+        End Using
+        Using frm As New frmValveSizer
+            frm.Initialize()
+            frm.LoadBelFile(strBel)
+            Dim row As DataRow = frm.DamperActuatorPartSelector.ScheduleManager.GetDataRows(ScheduleTableName.DamperActuator).Single()
+            Assert.StartsWith("AF24-SR", row("RowMfgPartNumber").ToString())
+            Assert.Equal("80", row("Torque").ToString())
+        End Using
+    End Sub
+
     <Fact>
     Public Sub TheShippedSettingsLeaveRegionAndLanguageToTheFirstRun()
         CreateGlobals("")
