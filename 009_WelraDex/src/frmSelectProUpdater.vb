@@ -18,6 +18,7 @@ Public Class frmSelectProUpdater
         Me.lblStatus.Text = "Downloading file ..."
         Me.pbStatus.Maximum = Me.FileSize
         strError = SwNet.DownloadBinaryFile(strFileToDownload, strTempDownloadFile, AddressOf DownloadFile_Progress)
+        If strError = String.Empty AndAlso SwFile.FileSize(strTempDownloadFile) <> Me.FileSize Then strError = "The downloaded file is not the expected size of " & Me.FileSize & " bytes."
         If strError <> String.Empty Then GoTo ExitFunction
         If Me.Abort = True Then GoTo ExitFunction
         'Unzip

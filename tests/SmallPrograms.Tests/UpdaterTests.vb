@@ -95,4 +95,23 @@ Public Class UpdaterTests
       Assert.Equal(1, closer.Count)
     End Using
   End Sub
+
+  ' A download of another size than the one given is not unzipped or copied.
+  <Fact>
+  Public Sub ADownloadOfAnotherSizeCopiesNothing()
+    Using t As New TryFolder, closer As New MessageBoxCloser
+      Dim app As String = t.Folder("app")
+      Dim zip As String = Path.Combine(t.Path, "update.zip")
+      TryFolder.MakeZip(zip, "selectpro/readme.txt")
+      Dim dest As String = Path.Combine(t.Path, "dest")
+      SwFile.ApplicationPathSet(app)
+      Using server As New LoopbackServer(File.ReadAllBytes(zip)), frm As New WelraDex.frmSelectProUpdater
+        frm.Show()
+        frm.DownloadFile(server.Url & "update.zip", CInt(New FileInfo(zip).Length) + 1, dest)
+      End Using
+      Assert.False(Directory.Exists(Path.Combine(app, "Unzipped")))
+      Assert.False(Directory.Exists(dest))
+      Assert.Equal(1, closer.Count)
+    End Using
+  End Sub
 End Class
