@@ -174,7 +174,9 @@ ExitSub:
 
 
             intID = 0
-            strSql = "CREATE TABLE [" & strClassIndexTableName & "] (ClassID INTEGER, ClassName VARCHAR(100))"
+            strSql = "CREATE TABLE [" & strPropertyIndexTableName & "] (PropertyID INTEGER, ClassID INTEGER, PropertyName VARCHAR(32), [Position] INTEGER)"
+            cmd.ExecuteNonQuery(strSql, strError)
+            If strError <> "" Then Return strError
         Else
             'find last ID used
             strSql = "SELECT Max(ClassID) FROM [" & strClassIndexTableName & "]"

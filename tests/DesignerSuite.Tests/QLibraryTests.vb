@@ -46,4 +46,17 @@ Public Class QLibraryTests
     Assert.Equal("", strError)
     Assert.Equal("Description", qlib.GetPropertyByFullName("Database.Part.Description").Caption)
   End Sub
+
+  <Fact>
+  Public Sub SavingClassesWithNewTablesCreatesTheClassAndPropertyIndexTables()
+    Dim strError As String = ""
+    Dim qlib As QLibrary = LoadLibrary("<class name=""Database.Part"" />", strError)
+    Dim conn As New Aldenor.Data.SwDbConnection(Path.Combine(Path.GetTempPath(), "QLibIndex-" & Guid.NewGuid.ToString("N") & ".mdb"))
+    Assert.Equal("", conn.CreateNew())
+    Dim cmd As Aldenor.Data.SwDbCommand = conn.Open(strError)
+    Assert.Equal("", qlib.Classes.SaveToDatabase(cmd, "_ClassIndex", "_PropertyIndex", True))
+    Assert.Equal(1, cmd.ExecuteScalarInteger("SELECT Max(ClassID) FROM [_ClassIndex]", strError))
+    Assert.Equal(0, cmd.ExecuteScalarInteger("SELECT Count(*) FROM [_PropertyIndex]", strError))
+    Assert.Equal("", strError)
+  End Sub
 End Class
