@@ -62,7 +62,11 @@ Public Class VeltaLiaPzQLibClassList
                 Return strError
             End If
             intNewClassID = 0
-            strSql = "CREATE TABLE [" & strClassIndexTableName & "] (ClassID INTEGER, ClassName VARCHAR(100))"
+            strSql = "CREATE TABLE [" & strPropertyIndexTableName & "] (PropertyID INTEGER, ClassID INTEGER, PropertyName VARCHAR(32), [Position] INTEGER)"
+            ExecuteNonQuery(cmd, strSql, strError)
+            If strError <> "" Then
+                Return strError
+            End If
         Else
             strSql = "SELECT Max(ClassID) FROM [" & strClassIndexTableName & "]"
             intNewClassID = CInt(ExecuteScalar(cmd, strSql, strError))
