@@ -41,8 +41,8 @@ Partial Public Class frmStudio
 
         ' With no project open there is nothing to close, so this counts as success.
         If Project Is Nothing Then Return True
-        ' The busy flag blocks a second close while this one runs. The dialog cancel paths and the
-        ' upload failure below clear it again before returning False.
+        ' The busy flag blocks a second close while this one runs. The dialog cancel paths, the
+        ' upload failure and a listener's cancel below clear it again before returning False.
         If Project.ProjectIsBusy Then Return False
         Project.ProjectIsBusy = True
 
@@ -137,6 +137,7 @@ Partial Public Class frmStudio
         Dim feaClosing As New FormClosingEventArgs(CloseReason.FormOwnerClosing, False)
         RaiseEvent ProjectClosing(Me, feaClosing)
         If feaClosing.Cancel Then
+            Project.ProjectIsBusy = False
             Return False
         End If
 

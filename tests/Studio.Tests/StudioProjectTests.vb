@@ -718,4 +718,18 @@ Public Class StudioProjectTests
         Try_(Sub() S.Studio.CloseProject(True))
         Assert.True(Directory.Exists(strRoot), strRoot)
     End Sub
+
+    <Fact>
+    Public Sub CloseProject_AClosingListenerThatCancelsOnceLeavesTheNextCloseFree()
+        NewProject("Test Veto " & Now.Ticks, VeltaLiaProjectType.Job)
+        Dim veto As Aldenor.Qt.UI.Application.IVeltaLiaStudioForm.ProjectClosingEventHandler = Sub(sender As Object, e As FormClosingEventArgs) e.Cancel = True
+        Dim boolClosed As Boolean = True
+        AddHandler S.Studio.ProjectClosing, veto
+        Try_(Sub() boolClosed = S.Studio.CloseProject(True))
+        RemoveHandler S.Studio.ProjectClosing, veto
+        Assert.False(boolClosed)
+        Try_(Sub() boolClosed = S.Studio.CloseProject(True))
+        Assert.True(boolClosed)
+        Assert.Null(VeltaLiaGlobals.Current.CurrentProject)
+    End Sub
 End Class
