@@ -69,7 +69,7 @@ Public Class frmImportWizardAction
         End Get
     End Property
 
-    Public Overridable Sub Initialize(ByVal frmImportWizard As frmImportWizardSet, Optional ByVal action As ImportWizardAction = Nothing)
+    Public Overridable Sub Initialize(ByVal frmImportWizard As frmImportWizardSet, ByVal action As ImportWizardAction)
         ImportWizardSetForm = frmImportWizard
         Me.Icon = frmImportWizard.Icon
         Me.Action = action

@@ -18,12 +18,12 @@ Partial Public Class frmImportWizardActionLLT
 
   Public mvartxtLookupTableNameWrapper As SwTextboxWrapper
 
-  Public Overrides Sub Initialize(ByVal frmImportWizard As frmImportWizardSet, Optional ByVal action As ImportWizardAction = Nothing)
+  Public Overrides Sub Initialize(ByVal frmImportWizard As frmImportWizardSet, ByVal action As ImportWizardAction)
     MyBase.Initialize(frmImportWizard, action)
 
     Me.mvartxtLookupTableNameWrapper = New SwTextboxWrapper(Me.txtLookupTableName.TextBox, SwTextboxWrapper.SwTextboxValidationType.FreeForm, -1)
 
-    ' Action is optional in the signature; the base-initialized Me.Action is read here.
+    ' The base-initialized Me.Action is read here.
     Me.txtLookupTableName.Text = Me.Action.LookupTableName
   End Sub
 
