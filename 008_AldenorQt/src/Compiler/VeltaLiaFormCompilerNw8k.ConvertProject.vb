@@ -129,7 +129,8 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 		'Load UNCs and link them to the tree of objects.  For now, we are only supporting ONE UNC
 		Select Case (PmcContainer.PmcProjectType.Value)
 			' In a Full project each UNC is also assigned as Es, so with several UNCs the last one
-			' in the list becomes the ES. The UNC template is used for all of them.
+			' in the list becomes the ES, unless a separate ES device is given: that one is loaded
+			' after this Select and replaces it. The UNC template is used for all of them.
 			Case Aldenor.Qt.Node.Containers.VeltaLiaPmcProjectType.Full
 
 				For Each objDef As ConvertProjectNiagaraDevice In paramsConvert.Uncs
@@ -160,21 +161,21 @@ Partial Public Class VeltaLiaFormCompilerNw8k
 					Call StatusMessageEnd(objMarkers)
 				Next
 
-				If PmcContainer.PmcProjectType.Value = Aldenor.Qt.Node.Containers.VeltaLiaPmcProjectType.Full AndAlso paramsConvert.Es IsNot Nothing Then
-					Call StatusMessageStart("Loading ES '" & paramsConvert.Es.NiagaraDevice.DeviceName & "'", objMarkers)
-					Dim objQtNiagara As VeltaLiaNiagaraDeviceNode = paramsConvert.Es.NiagaraDevice
-
-					If PmcContainer.PmcProjectType.Value = Aldenor.Qt.Node.Containers.VeltaLiaPmcProjectType.Full Then
-						strError = PrepareNiagaraDevice(paramsConvert, objQtNiagara, paramsConvert.Template.EsTemplateXmlFileName)
-						If strError <> String.Empty Then GoTo ConvertProjectErrorExit
-					End If
-
-					objQtNiagara.PmGenRelativePathForImages = paramsConvert.Template.EsStationRelativePathForImages
-					PmcParams.Es = objQtNiagara
-					Call StatusMessageEnd(objMarkers)
-				End If
-
 		End Select
+
+		If PmcContainer.PmcProjectType.Value = Aldenor.Qt.Node.Containers.VeltaLiaPmcProjectType.Full AndAlso paramsConvert.Es IsNot Nothing Then
+			Call StatusMessageStart("Loading ES '" & paramsConvert.Es.NiagaraDevice.DeviceName & "'", objMarkers)
+			Dim objQtNiagara As VeltaLiaNiagaraDeviceNode = paramsConvert.Es.NiagaraDevice
+
+			If PmcContainer.PmcProjectType.Value = Aldenor.Qt.Node.Containers.VeltaLiaPmcProjectType.Full Then
+				strError = PrepareNiagaraDevice(paramsConvert, objQtNiagara, paramsConvert.Template.EsTemplateXmlFileName)
+				If strError <> String.Empty Then GoTo ConvertProjectErrorExit
+			End If
+
+			objQtNiagara.PmGenRelativePathForImages = paramsConvert.Template.EsStationRelativePathForImages
+			PmcParams.Es = objQtNiagara
+			Call StatusMessageEnd(objMarkers)
+		End If
 
 		'Load GCMs and link them to the devices
 		For Each objDef As ConvertProjectGcm In paramsConvert.Gcms
