@@ -83,4 +83,11 @@ Public Class NodeXmlTests
     Dim dt As DataTable = loaded.ToDataTable(codes)
     Assert.Equal(1.5, CDbl(dt.Rows(0)("ENG")))
   End Sub
+
+  <Fact>
+  Public Sub LonRouterTypeTakesTheRouterTypes()
+    Dim router As New Aldenor.Qt.Node.Devices.Lon.VeltaLiaLonRouterNode
+    Assert.Equal("", router.LonRouterType.LoadFromObject("Repeater"))
+    Assert.Equal("Repeater", router.LonRouterType.ToString)
+  End Sub
 End Class

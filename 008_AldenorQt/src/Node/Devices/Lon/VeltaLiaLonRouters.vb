@@ -67,10 +67,10 @@ Namespace Node.Devices.Lon
 #Region " VeltaLiaDxLonRouterType "
 
     ''' <summary>
-    ''' The router type reuses the Asd device type enumeration for its values.
+    ''' The router type takes its values from VeltaLiaLonRouterType.
     ''' </summary>
     Public Class VeltaLiaDxLonRouterType
-        Inherits VeltaLiaDxEnum(Of Aldenor.Qt.Node.Devices.Asd.VeltaLiaAsdDeviceType)
+        Inherits VeltaLiaDxEnum(Of VeltaLiaLonRouterType)
     End Class
 
 #End Region
