@@ -90,13 +90,9 @@ Partial Public Class VeltaLiaFormGcmWizard
         childBusLon = Nothing
 
         childBusAsd = gcmDevNode.GetChildBuses().FindByBusType(VeltaLiaBusType.Asd)
-        ' Without an ASD bus the method stops here: LON rows are not marked, AcceptChanges is not
-        ' called, and the Create button keeps its current state.
-        If childBusAsd Is Nothing Then
-            Exit Sub
+        If Not childBusAsd Is Nothing Then
+            Me.SynchAsdBusWithDeviceDataGridView(childBusAsd)
         End If
-
-        Me.SynchAsdBusWithDeviceDataGridView(childBusAsd)
 
 
         childBusLon = gcmDevNode.GetChildBuses().FindByBusType(VeltaLiaBusType.LonWorks)
