@@ -90,4 +90,25 @@ Public Class NodeXmlTests
     Assert.Equal("", router.LonRouterType.LoadFromObject("Repeater"))
     Assert.Equal("Repeater", router.LonRouterType.ToString)
   End Sub
+
+  <Fact>
+  Public Sub SetpointWithABlankDataTypeReadsItsValuesFromTheRow()
+    Dim dt As New DataTable
+    For Each strColumn As String In {"SetpointName", "SetpointLabel", "SetpointType", "DataType", "GenerateSetpoint", "DisplayOrder", "DeviceName",
+                                     "GcmBlockType", "GcmBlockName", "GcmAttributeName", "DefaultValue", "CurrentValue", "CurrentValueIsEmpty",
+                                     "UnitsIndex", "Precision", "ActiveText", "InactiveText", "GenerateLog", "AllowUserSet", "AllowUserOverride",
+                                     "CurrentValueAnalog", "DefaultValueAnalog", "MinOverrideValue", "MaxOverrideValue"}
+      dt.Columns.Add(strColumn)
+    Next
+    Dim dr As DataRow = dt.NewRow()
+    dr("SetpointName") = "ZoneTemp" : dr("SetpointType") = "GCM" : dr("DataType") = "" : dr("GcmBlockType") = "APT" : dr("GcmBlockName") = "12"
+    dr("CurrentValueAnalog") = "72.5" : dr("DefaultValueAnalog") = "70" : dr("MinOverrideValue") = "60" : dr("MaxOverrideValue") = "80"
+    dt.Rows.Add(dr)
+    Dim sp As New Aldenor.Qt.Node.Setpoints.VeltaLiaSetpointNode(dr, Nothing)
+    Assert.Equal(Aldenor.Qt.Types.VeltaLiaEngineeringPointDataType.Analog, sp.DataType.Value)
+    Assert.Equal("72.5", sp.CurrentValue.Value)
+    Assert.Equal("70", sp.DefaultValue.Value)
+    Assert.Equal(60.0, sp.MinOverrideValue.Value)
+    Assert.Equal(80.0, sp.MaxOverrideValue.Value)
+  End Sub
 End Class

@@ -102,9 +102,17 @@ Public Class VeltaLiaSetpointNode
         PmGenAllowUserSet.Value = VeltaLiaDxTristateEnum.Parse(SwDataRow.GetStringValue(dr, "AllowUserSet", "", ""))
         PmGenAllowUserOverride.Value = VeltaLiaDxTristateEnum.Parse(SwDataRow.GetStringValue(dr, "AllowUserOverride", "", ""))
 
-        ' This block and the default-value block run before DetermineDataType at the end of this
-        ' method. A row whose type is worked out only there gets no current or default value from
-        ' these blocks.
+        ' Values already set by the base load win here; the row columns only fill gaps.
+        If DeviceName.Value = String.Empty Then DeviceName.Value = SwDataRow.GetStringValue(dr, "GcmName", "", "")
+        ' SetpointType has to be settled before the name line below, because DefaultSetpointName
+        ' picks its pattern from the type.
+        If SetpointType.Value = VeltaLiaSetpointType.Unknown Then SetpointType.Value = ParseSetpointType(SwDataRow.GetStringValue(dr, "SetpointType", "", ""))
+        If SetpointName = String.Empty Then SetpointName = DefaultSetpointName()
+
+        ' Setpoints that don't have a DataType assigned need it determined here, before the
+        ' value blocks below read the row by type
+        If DataType.Value = VeltaLiaEngineeringPointDataType.Unknown Then DetermineDataType(dr)
+
         Select Case DataType.Value
             Case VeltaLiaEngineeringPointDataType.Analog
                 ' A pointer in CurrentValuePointer wins over the literal analog column, and no
@@ -184,16 +192,6 @@ Public Class VeltaLiaSetpointNode
             If SwDataRow.ColumnExists(dr, "MinOverrideValue") Then MinOverrideValue.Value = SwDataRow.GetDoubleValue(dr, "MinOverrideValue", 0, 0)
             If SwDataRow.ColumnExists(dr, "MaxOverrideValue") Then MaxOverrideValue.Value = SwDataRow.GetDoubleValue(dr, "MaxOverrideValue", 0, 0)
         End If
-
-        ' Values already set by the base load win here; the row columns only fill gaps.
-        If DeviceName.Value = String.Empty Then DeviceName.Value = SwDataRow.GetStringValue(dr, "GcmName", "", "")
-        ' SetpointType has to be settled before the name line below, because DefaultSetpointName
-        ' picks its pattern from the type.
-        If SetpointType.Value = VeltaLiaSetpointType.Unknown Then SetpointType.Value = ParseSetpointType(SwDataRow.GetStringValue(dr, "SetpointType", "", ""))
-        If SetpointName = String.Empty Then SetpointName = DefaultSetpointName()
-
-        ' Setpoints that don't have a DataType assigned need it determined here
-        If DataType.Value = VeltaLiaEngineeringPointDataType.Unknown Then DetermineDataType(dr)
 
         Return String.Empty
 
