@@ -1,7 +1,7 @@
 Namespace UI.Application
 Public Class VeltaLiaFormApplicationUpdater
 
-    Private Const SWT_URL As String = "http://downloads.example"
+    Private Const SWT_URL As String = "https://downloads.example"
     Protected Property MsiFileInfo As Aldenor.IO.SwFileInfo
     Protected Property ProgressForm As VeltaLiaProgressForm
     Protected Property Server As Aldenor.Net.SwHttpDownloadServer
