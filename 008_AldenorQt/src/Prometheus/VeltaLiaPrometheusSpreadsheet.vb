@@ -120,6 +120,8 @@ Namespace Prometheus
 			Dim parms As SpreadsheetParameters = PreProcessSpreadsheet(xlsSheet, strError)
 
 			If strError <> String.Empty Then Return strError
+			parms.Columns.TryGetValue("Parts.MfgID", intColMfgID)
+			parms.Columns.TryGetValue("Parts.MfgPartNumber", intColMfgPartNumber)
 
 			'****************************************************
 			'** For each row, make a pass over data from bottom to top...
@@ -127,7 +129,10 @@ Namespace Prometheus
 			dbPrometheus = New SwDbConnection(frm.PartsDatabaseFile)
 
 			Dim cmdQuery As SwDbCommand = Nothing
-			dbTable = Nothing
+			dbTable = New DataTable("Parts")
+			For Each strColumn As String In New String() {"MfgID", "MfgPartNumber", "DescriptionShort", "Qty", "MfgListPrice", "VendorPrice", "PdfSubmittal"}
+				dbTable.Columns.Add(strColumn)
+			Next
 
 			' Rows are walked bottom to top so that deleting a row only shifts rows already
 			' processed. Walking downward would skip the row that moves up into the deleted slot.
@@ -190,7 +195,7 @@ Namespace Prometheus
 					strSqlExec = "SELECT TOP 1 * FROM qryParts " & _
 							"WHERE MfgPartNumber = " & SwString.StrSql(strMfgPartNumber)
 				End If
-				drDbParts = cmdQuery.ExecuteDataRow(strSqlExec, "Parts", strError)
+				drDbParts = dbPrometheus.ExecuteDataRow(strSqlExec, "Parts", strError)
 				If strError <> String.Empty Then
 					strError = SwString.StrSqlErrorMsg("Error looking up part '" & strMfgPartNumber & "'", strError, strSqlExec)
 					GoTo exitpoint
