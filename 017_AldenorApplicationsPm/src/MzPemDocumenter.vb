@@ -292,7 +292,7 @@ Public Class MzPemDocumenter
         Catch
         End Try
 
-        params.StatusTextbox.Text = "Saving File..."
+        If (Not params.StatusTextbox Is Nothing) Then params.StatusTextbox.Text = "Saving File..."
         Application.DoEvents()
 
         ' Save and Quit Visio
@@ -316,7 +316,7 @@ Public Class MzPemDocumenter
         End Try
 
         m.IndentLevel -= 1
-        params.StatusTextbox.Text = ""
+        If (Not params.StatusTextbox Is Nothing) Then params.StatusTextbox.Text = ""
         Application.DoEvents()
 
 CreateDocument_Complete:

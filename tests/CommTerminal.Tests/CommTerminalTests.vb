@@ -121,6 +121,32 @@ Public Class CommTerminalTests
     End Sub
 
     <Fact>
+    Public Sub MzPemDocumenter_WithoutAStatusTextBoxSavesTheDocument()
+        SwFile.ApplicationPathSet(mvarAppPath)
+        Dim strBlk As String = System.IO.Path.Combine(mvarAppPath, "Documenter.blk")
+        System.IO.File.Copy(System.IO.Path.Combine(mvarAppPath, "Resources", "PM Comm Utility Collection Template.mdb"), strBlk, True)
+        ' A .blk the block manager has brought to its current version once already (SQLite takes no ALTER of two columns).
+        Dim dbc As New SwDbConnection(SwDbNetProvider.AccessOleDb, "") With {.FileName = strBlk}
+        dbc.ExecuteNonQuery("CREATE TABLE Constants (QtDbVersionNumber int); INSERT INTO Constants (QtDbVersionNumber) VALUES (1005)")
+        System.IO.File.WriteAllText(System.IO.Path.Combine(mvarAppPath, "Resources", "Gcm_Converter.vss"), "<VisioDocument />")
+        Dim params As New Aldenor.Qt.PmToBeMoved.PmAsdBlockDocumenterParameters With {.DatabaseFileName = strBlk, .FileType = Aldenor.Qt.PmToBeMoved.PmConstants.CustomerOrderFileType.GcmBlk,
+            .OutputVisioFileName = System.IO.Path.Combine(mvarAppPath, "Documenter.vsd"), .AddIndexPage = False, .PbPages = New ProgressBar, .PbBlocks = New ProgressBar}
+        System.IO.File.Delete(params.OutputVisioFileName)
+        AddHandler mvarGuard.Tick, Sub()
+                                       For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+                                           mvarDialogs.Add(f.Text)
+                                           f.Close()
+                                       Next
+                                   End Sub
+        mvarGuard.Start()
+
+        MzPemDocumenter.CreateDocument(params)
+
+        Assert.Empty(mvarDialogs)
+        Assert.True(System.IO.File.Exists(params.OutputVisioFileName))
+    End Sub
+
+    <Fact>
     Public Sub Vt100ListView_AppliesCursorAndEraseCodes()
         Dim lv As New Vt100ListView
         lv.Initialize()
