@@ -123,8 +123,8 @@ Public Class PmDroneTaskGeneratedBase
   End If
 
   Dim intPrimaryKey As Integer
-  ' The new row's key is read back as the highest TaskID in the table after the insert.
-  strSql = "SELECT Max(TaskID) AS MaxID FROM " & strTableName
+  ' The new row's key is read back as the identity this connection's insert just created.
+  strSql = "SELECT @@IDENTITY AS MaxID"
 
   intPrimaryKey = swCmd.ExecuteScalar(strSql, strErrorMessage)
   ' A lookup result of zero or less leaves TaskID as it was. Any error text from the lookup is

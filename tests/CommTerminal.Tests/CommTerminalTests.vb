@@ -147,6 +147,24 @@ Public Class CommTerminalTests
     End Sub
 
     <Fact>
+    Public Sub PmDroneTask_InsertIntoDatabaseTakesTheKeyOfItsOwnRow()
+        Dim strFile As String = System.IO.Path.Combine(mvarAppPath, "DroneTasks.mdb")
+        Dim dbc As New SwDbConnection(strFile)
+        Assert.Equal("", dbc.CreateNew())
+        dbc.ExecuteNonQuery("CREATE TABLE DroneTasks (TaskID AUTOINCREMENT, TaskCycleType INT, TaskName INT, TaskStatus INT, DatePosted DATETIME, DateAssigned DATETIME, DateCompleted DATETIME, TaskParamInteger1 INT, TaskParamInteger2 INT, TaskParamInteger3 INT, TaskParamString1 VARCHAR(50), TaskParamString2 VARCHAR(50), TaskParamString3 VARCHAR(50), TaskParamDouble1 FLOAT, TaskParamDouble2 FLOAT, TaskParamDouble3 FLOAT, TaskParamDate1 DATETIME, TaskUserFullName VARCHAR(50), TaskCompany VARCHAR(50))")
+        ' Another drone posts a task while this one is inserted: a trigger adds its row before the key is read.
+        dbc.ExecuteNonQuery("CREATE TRIGGER OtherDrone AFTER INSERT ON DroneTasks WHEN NEW.TaskName = 102 BEGIN INSERT INTO DroneTasks (TaskName) VALUES (103); END")
+        Dim task As New PmDroneTask With {.TaskName = Aldenor.Qt.PmToBeMoved.PmConstants.DroneTaskNames.AnalyzeSourceFile}
+        Dim strError As String = String.Empty
+        Dim cmd As SwDbCommand = dbc.Open(strError)
+
+        Assert.Equal("", task.InsertIntoDatabase(cmd, "DroneTasks"))
+        cmd.CloseConnection()
+
+        Assert.Equal({"102"}, QueryRows(strFile, "SELECT TaskName FROM DroneTasks WHERE TaskID = " & task.TaskID))
+    End Sub
+
+    <Fact>
     Public Sub Vt100ListView_AppliesCursorAndEraseCodes()
         Dim lv As New Vt100ListView
         lv.Initialize()
