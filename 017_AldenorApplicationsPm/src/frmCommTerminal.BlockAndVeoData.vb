@@ -460,8 +460,9 @@ Done:
                 AppendText(txtCaptureLog, "Getting VEO Data for " & SwString.IIf(veoGroup.Title <> String.Empty, veoGroup.Title, "VEO GROUP " & veoGroup.VeoGroupNumber.ToString) & "..." + vbNewLine)
                 Dim dtmStart As DateTime = Now
                 ' Up to five attempts per group. Each attempt starts by pressing Enter on the
-                ' group selection screen.
+                ' group selection screen, and the bar back at the start of the group's 20 steps.
                 For intRetryCounter = 1 To 5
+                    pbBlocks.Value = (intVeoCounter - 1) * 20
                     errormsg = GetGcmVeoGroupData(veoGroup, logInfo)
 
                     If errormsg = String.Empty Then
