@@ -28,8 +28,6 @@ Public Class frmDataCollectionStatus
 
     Public Property EnableAbort() As Boolean
         Get
-            ' Reading this property clears any pending stop request as a side effect.
-            Abort = False
             EnableAbort = Me.btnAbort.Enabled
         End Get
         Set(ByVal Value As Boolean)

@@ -75,4 +75,14 @@ Public Class CollectDataTests
         Next
         Assert.Equal("24 33", strRecords)
     End Sub
+
+    <Fact>
+    Public Sub ClosingTheStatusFormKeepsItsAbortWhenEnableAbortIsRead()
+        Using frm As New frmDataCollectionStatus
+            frm.Show()
+            frm.Close()
+            Dim boolEnabled As Boolean = frm.EnableAbort
+            Assert.True(frm.Abort)
+        End Using
+    End Sub
 End Class
