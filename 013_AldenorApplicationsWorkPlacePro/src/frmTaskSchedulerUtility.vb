@@ -206,7 +206,7 @@ Public Class frmTaskSchedulerUtility
         strTaskName = Mid(objTask.Name, 5)
         frmRename = New frmTaskSchedulerRename
         frmRename.TaskName = strTaskName
-        If (frmRename.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK) Then
+        If (frmRename.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK) AndAlso frmRename.TaskName <> strTaskName Then
             ' Saves under the new name before deleting the old one, so a failed save leaves the
             ' original task in place. A failed delete of the old name is ignored.
             objTask.Save(FormatTaskNameForScheduler(frmRename.TaskName))

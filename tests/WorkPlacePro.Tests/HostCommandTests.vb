@@ -44,6 +44,23 @@ Public Class HostCommandTests
         Assert.Equal({"Once", "NoTriggerTime", "NoTriggerTime"}, {rows(1)("TaskName"), rows(1)("Status"), rows(1)("NextRunTime")})
     End Sub
 
+    <Fact>
+    Public Sub RenamingATaskToTheNameItHasKeepsTheTask()
+        Environment.SetEnvironmentVariable("TASKSCHEDULER_FOLDER", Path.Combine(Folder, "Tasks"))
+        Using tasks As New TaskScheduler.ScheduledTasks
+            tasks.CreateTask("WPU-Nightly").Save()
+        End Using
+        Call New WpuInterface().LaunchTaskSchedulerUtility("WorkPlaceProHost.exe")
+        Dim frm As frmTaskSchedulerUtility = Application.OpenForms.OfType(Of frmTaskSchedulerUtility).Single()
+        Using tmr As New Timer With {.Interval = 100}
+            AddHandler tmr.Tick, Sub() Application.OpenForms.OfType(Of frmTaskSchedulerRename).ToList().ForEach(Sub(dlg) dlg.DialogResult = DialogResult.OK)
+            tmr.Start()
+            CType(frm.GetType().GetField("_mnuTaskRename", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(frm), MenuItem).PerformClick()
+        End Using
+        frm.Dispose()
+        Assert.True(File.Exists(Path.Combine(Folder, "Tasks", "WPU-Nightly.job")))
+    End Sub
+
     <Theory>
     <InlineData("WpcFile.xsd", "<wputilities version=""2.0"" xmlns=""WpcFile.xsd""><moduledata module=""datacollection""><nodes><node name=""S""><node name=""L"" checked=""True"" /></node></nodes></moduledata></wputilities>", True)>
     <InlineData("WpcFile.xsd", "<wputilities xmlns=""WpcFile.xsd""><moduledata module=""datacollection""><nodes><nod name=""S"" /></nodes></moduledata></wputilities>", False)>
