@@ -73,4 +73,19 @@ Public Class SwDoubleTests
     End Using
   End Sub
 
+  <Fact>
+  Public Sub ColumnNumberFormatKeepsItsDecimalsInACommaCulture()
+    Dim saved As CultureInfo = SwGlobalization.CurrentCulture
+    Try
+      SwGlobalization.CurrentCulture = New CultureInfo("de-DE")
+      Assert.Equal("1,25", (1.25).ToString(SwGlobalization.GetNumberFormatForColumn(1, 2)))
+    Finally
+      Try
+        SwGlobalization.CurrentCulture = saved
+      Catch ex As ArgumentException
+        ' The invariant culture has no region; the thread's cultures are set back before that throws.
+      End Try
+    End Try
+  End Sub
+
 End Class

@@ -288,15 +288,15 @@ Public Class SwGlobalization
 
     ''' <summary>
     ''' Builds a number of ones, e.g. "111.11" for 3 and 2, parses it and prints it back in the
-    ''' current culture so the separators are that culture's, then turns each 1 into 0, giving
-    ''' "000.00". No group separator is produced.
+    ''' invariant culture, whose "." is the format's decimal placeholder, then turns each 1 into 0,
+    ''' giving "000.00". No group separator is produced.
     ''' </summary>
     Public Shared Function NumberFormatString(intSignificantDigits As Integer, intDecimalPlaces As Integer) As String
         ' Keep intSignificantDigits plus intDecimalPlaces at 15 or fewer. The double prints with
         ' 15 digits, so longer values round or switch to exponent form.
         Dim strFormat As String = $"{SwString.StrRepeat("1", intSignificantDigits)}"
         If intDecimalPlaces > 0 Then strFormat = $"{strFormat}{Globalization.SwCulture.NumberFormat.NumberDecimalSeparator}{SwString.StrRepeat("1", intDecimalPlaces)}"
-        strFormat = SwDouble.Parse(strFormat, 0.0, False).ToString(CurrentCulture).Replace("1", "0")
+        strFormat = SwDouble.Parse(strFormat, 0.0, False).ToString(CultureInfo.InvariantCulture).Replace("1", "0")
         Return strFormat
     End Function
 
