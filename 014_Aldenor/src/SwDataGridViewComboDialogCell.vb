@@ -78,9 +78,6 @@ Public MustInherit Class SwDataGridViewComboDialogCell
         paintParts As DataGridViewPaintParts)
         Dim strError As String = String.Empty
         Try
-            Dim img As Image = Me.GetDisplayImage(strError)
-            ' An error here skips the whole paint, including the base text.
-            HandleError(strError)
             If Me.[ReadOnly] Then
                 ' Read-only cells get a gray background before the base paint fills it.
                 cellStyle.BackColor = Color.LightGray
@@ -96,6 +93,9 @@ Public MustInherit Class SwDataGridViewComboDialogCell
                          cellStyle,
                          advancedBorderStyle,
                          paintParts)
+            Dim img As Image = Me.GetDisplayImage(strError)
+            ' An error here skips only the image; the base text is already painted.
+            HandleError(strError)
             If img IsNot Nothing Then
                 ' Paint coordinates are grid-relative, so the cell offset is added here, unlike in
                 ' OnMouseClick.

@@ -88,4 +88,28 @@ Public Class SwDoubleTests
     End Try
   End Sub
 
+  <Fact>
+  Public Sub ComboDialogCellPaintsTheCellWhenItsImageLookupFails()
+    Using grid As New System.Windows.Forms.DataGridView With {.Size = New System.Drawing.Size(200, 100), .RowHeadersVisible = False, .ColumnHeadersVisible = False, .AllowUserToAddRows = False}
+      grid.Columns.Add(New System.Windows.Forms.DataGridViewColumn(New ImageErrorCell) With {.Width = 150})
+      grid.Rows.Add("x")
+      grid.Rows(0).Cells(0).Style.BackColor = System.Drawing.Color.Red
+      grid.Rows(0).Cells(0).Style.SelectionBackColor = System.Drawing.Color.Red
+      Using bmp As New System.Drawing.Bitmap(200, 100)
+        grid.DrawToBitmap(bmp, New System.Drawing.Rectangle(0, 0, 200, 100))
+        Assert.Equal(System.Drawing.Color.Red.ToArgb(), bmp.GetPixel(100, 10).ToArgb())
+      End Using
+    End Using
+  End Sub
+
+  Private Class ImageErrorCell
+    Inherits SwDataGridViewComboDialogCell
+    Protected Overrides Sub OnEditorButtonClicked(sender As Object, e As SwDataGridViewComboDialog.ValueEditedEventArgs)
+    End Sub
+    Protected Overrides Function GetDisplayImage(ByRef strError As String) As System.Drawing.Image
+      strError = "Image not found"
+      Return Nothing
+    End Function
+  End Class
+
 End Class
