@@ -229,7 +229,7 @@ NotFound:
         If SwObjectExtensions.ToLower([Enum].GetNames(GetType(T)).ToList()).Contains(strName.ToLower) Then
 
             ' Convert the name to the enum type
-            Return CType([Enum].Parse(GetType(T), strName), T)
+            Return CType([Enum].Parse(GetType(T), strName, True), T)
         End If
 
         ' If no enumerated value is associated, then return the default value.

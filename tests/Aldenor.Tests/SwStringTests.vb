@@ -114,4 +114,9 @@ Public Class SwStringTests
     Assert.Equal("AA", SwString.StrNumberAsOneOrTwoLetterIndex(27))
     Assert.Equal(vbCrLf, SwString.StrHexBytesToBuffer(SwString.StrBufferToHexBytes(vbCrLf)))
   End Sub
+
+  <Fact>
+  Public Sub EnumByNameTakesANameInAnotherCase()
+    Assert.Equal(DayOfWeek.Monday, SwEnum.GetEnumByName(Of DayOfWeek)("monday"))
+  End Sub
 End Class
