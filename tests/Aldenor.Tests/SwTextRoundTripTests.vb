@@ -62,4 +62,12 @@ Public Class SwTextRoundTripTests
     Assert.EndsWith("Set \{A\} to \ul B\ulnone }", SwRtf.FromTaggedText("Set {A} to <u>B<\u>"))
   End Sub
 
+  <Fact>
+  Public Sub ScriptActionWithARepeatedParameterReportsTheError()
+    Dim doc As New System.Xml.XmlDocument()
+    doc.LoadXml("<actions><action action=""copy""><parameter name=""File"" value=""a"" /><parameter name=""File"" value=""b"" /></action></actions>")
+    Dim strError As String = ""
+    Assert.Null(Aldenor.Applications.Console.SwConsoleScriptActionCollection.ParseXml(doc.DocumentElement, strError))
+    Assert.Contains("'File'", strError)
+  End Sub
 End Class

@@ -96,8 +96,8 @@ Public Class SwConsoleScriptAction
       End Set
    End Property
    ''' <summary>
-   ''' Missing attributes become empty strings. strError is cleared before returning, so callers
-   ''' never get an error from here.
+   ''' Missing attributes become empty strings. An error from reading the parameters is left in
+   ''' strError.
    ''' </summary>
    Public Shared Function ParseXml(ByVal xmlParent As System.Xml.XmlElement, ByRef strError As String) As SwConsoleScriptAction
       Dim conAction As New SwConsoleScriptAction
@@ -111,7 +111,6 @@ Public Class SwConsoleScriptAction
          conAction.Action = xmlParent.Name
       End If
       conAction.Parameters = SwParameterCollection.ParseXml(xmlParent, strError, "parameter")
-      strError = ""
       Return conAction
    End Function
 
