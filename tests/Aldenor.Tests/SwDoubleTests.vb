@@ -89,6 +89,21 @@ Public Class SwDoubleTests
   End Sub
 
   <Fact>
+  Public Sub ColumnPercentFormatKeepsItsDecimalsInACommaCulture()
+    Dim saved As CultureInfo = SwGlobalization.CurrentCulture
+    Try
+      SwGlobalization.CurrentCulture = New CultureInfo("de-DE")
+      Assert.Contains("1,25", (0.0125).ToString(SwGlobalization.GetPercentFormatForColumn(1, 2)))
+    Finally
+      Try
+        SwGlobalization.CurrentCulture = saved
+      Catch ex As ArgumentException
+        ' The invariant culture has no region; the thread's cultures are set back before that throws.
+      End Try
+    End Try
+  End Sub
+
+  <Fact>
   Public Sub ComboDialogCellPaintsTheCellWhenItsImageLookupFails()
     Using grid As New System.Windows.Forms.DataGridView With {.Size = New System.Drawing.Size(200, 100), .RowHeadersVisible = False, .ColumnHeadersVisible = False, .AllowUserToAddRows = False}
       grid.Columns.Add(New System.Windows.Forms.DataGridViewColumn(New ImageErrorCell) With {.Width = 150})

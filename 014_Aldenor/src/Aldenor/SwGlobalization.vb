@@ -387,7 +387,7 @@ Public Class SwGlobalization
     Public Shared Function NumberPercentString(intSignificantDigits As Integer, intDecimalPlaces As Integer) As String
         Dim strFormat As String = $"{SwString.StrRepeat("1", intSignificantDigits)}"
         If intDecimalPlaces > 0 Then strFormat = $"{strFormat}{CurrentCulture.NumberFormat.PercentDecimalSeparator}{SwString.StrRepeat("1", intDecimalPlaces)}"
-        strFormat = SwDouble.Parse(strFormat, 0.0, False).ToString(CurrentCulture).Replace("1", "0")
+        strFormat = SwDouble.Parse(strFormat, 0.0, False).ToString(CultureInfo.InvariantCulture).Replace("1", "0")
         Return strFormat
     End Function
 
