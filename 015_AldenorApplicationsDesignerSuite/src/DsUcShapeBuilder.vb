@@ -315,6 +315,10 @@ Public Class DsUcShapeBuilder
         ' ------------------------------------------------------------------------------------
         Select Case intSmartShapeType
             Case SmartShapeType.Part
+                ' Get rid of any page tabs on the back of the shape
+                While shp.Shape.RowCount(Visio.VisSectionIndices.visSectionUser) > 0
+                    shp.Shape.DeleteRow(Visio.VisSectionIndices.visSectionUser, 0)
+                End While
                 shp.SetCellIntegerValue(C_U51, 0)
                 shp.SetCellIntegerValue(C_U52, 0)
                 shp.SetCellIntegerValue(C_U60, 1)
@@ -375,10 +379,6 @@ Public Class DsUcShapeBuilder
                 ' placeholders set above, but only when the part is found.
                 PopulatePartDatabaseCells(shp, strPartNumber)
                 shp.SetCellIntegerValue(Prop.DsPartFilterType, DsPartFilterTypeE.NotAssigned)
-                ' Get rid of any page tabs on the back of the shape
-                While shp.Shape.RowCount(Visio.VisSectionIndices.visSectionUser) > 0
-                    shp.Shape.DeleteRow(Visio.VisSectionIndices.visSectionUser, 0)
-                End While
                 ' Double-click and the action row share one formula. For a stencil named UC100 it
                 ' reads =CALLTHIS("runStencil","DS2000","Controller","UC100").
                 Dim strEventCode As String = "=CALLTHIS(""runStencil"",""DS2000"",""Controller"",""" & strStencilName & """)"

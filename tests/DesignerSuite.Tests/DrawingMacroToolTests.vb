@@ -47,6 +47,18 @@ Public Class DrawingMacroToolTests
   End Sub
 
   <Fact>
+  Public Sub ControllerShapeBuilderKeepsTheDefaultsItWritesIntoTheUserCells()
+    Dim ds As DsStart = DsStart.Open("controllercells")
+    Dim visApp As New Visio.Application
+    visApp.Documents.Open(Path.Combine(ds.ProjectDir, "01Drawings", "Sample Drawing.vsd"))
+    Assert.Equal("", RunClicking(Function() New DsForDrawings35().CallDs5(visApp, "BuildControllerShapes", ds.Globals.Project.ProjectDbFullPath(), 1, DsStart.StartBin & "/", "", 0, ""),
+                                 "frmDsPartPropertiesController:btnOK", "DsUcRenameControllerForm:btnNo"))
+    ' The builder hides a new controller's note label (User.U60 = 1); the dialog starts from it.
+    Assert.True(Aldenor.Office.SwVisioShape.GetCellBooleanValue(visApp.ActivePage.Shapes("UC-8IO"), "User.U60"))
+    visApp.Quit()
+  End Sub
+
+  <Fact>
   Public Sub PartPropertiesWriteTheEditedQuantityIntoTheSelectedShape()
     Dim ds As DsStart = DsStart.Open("partprops")
     Dim strVsd As String = Path.Combine(ds.ProjectDir, "Sensor.vsd")
