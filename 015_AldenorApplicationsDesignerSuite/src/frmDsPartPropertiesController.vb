@@ -146,7 +146,7 @@ Public Class frmDsPartPropertiesController
         If strCurrentBomTag.ToLower = strNewBomTag.ToLower Then Return True
 
         ' Make sure that the bom tag is unique.
-        strErrorMsg = CheckForUniqueName(Me.Shape.Shape, strNewBomTag, Me.cbxSystem.SelectedText)
+        strErrorMsg = CheckForUniqueName(Me.Shape.Shape, strNewBomTag, Me.cbxSystem.Text)
         If strErrorMsg <> String.Empty Then
             MessageBox.Show(strErrorMsg, "Designer Suite", MessageBoxButtons.OK)
             Return False

@@ -59,6 +59,30 @@ Public Class DrawingMacroToolTests
   End Sub
 
   <Fact>
+  Public Sub ControllerPropertiesRefuseABomTagThatAnotherControllerHoldsInTheChosenSystem()
+    Dim ds As DsStart = DsStart.Open("bomclash")
+    Dim visApp As New Visio.Application
+    visApp.Documents.Open(Path.Combine(ds.ProjectDir, "01Drawings", "Sample Drawing.vsd"))
+    Dim shpOther As Visio.Shape = visApp.ActivePage.DrawRectangle(5, 5, 7, 8)
+    Dim shp As Visio.Shape = visApp.ActivePage.DrawRectangle(1, 1, 3, 4)
+    For Each s As Visio.Shape In {shpOther, shp}
+      Aldenor.Office.SwVisioShape.SetCellStringValue(s, "Prop.DsShapeClassName", "Ds.Shape.Controller.UC-8IO")
+      Aldenor.Office.SwVisioShape.SetCellStringValue(s, "Prop.P11", If(s Is shp, "UC", "AHU-1"))
+      Aldenor.Office.SwVisioShape.SetCellStringValue(s, "Prop.P14", "HVAC")
+      Aldenor.Office.SwVisioShape.SetCellStringValue(s, "Prop.P99", "")
+    Next
+    Using frm As New frmDsPartPropertiesController
+      Assert.Equal("", frm.Initialize(shp, ds.Globals, False))
+      frm.Controls.Find("txtBomTag", True)(0).Text = "AHU-1"
+      ' The system chosen is HVAC, with none of its text highlighted.
+      CType(frm.Controls.Find("cbxSystem", True)(0), ComboBox).SelectionLength = 0
+      ' The clash is shown and the dialog stays open; it does not go on to the rename question.
+      Assert.Equal("False", RunClicking(Function() frm.OnOkButtonClick().ToString(), "MessageBoxForm:", "DsUcRenameControllerForm:btnNo"))
+    End Using
+    visApp.Quit()
+  End Sub
+
+  <Fact>
   Public Sub PartPropertiesWriteTheEditedQuantityIntoTheSelectedShape()
     Dim ds As DsStart = DsStart.Open("partprops")
     Dim strVsd As String = Path.Combine(ds.ProjectDir, "Sensor.vsd")
