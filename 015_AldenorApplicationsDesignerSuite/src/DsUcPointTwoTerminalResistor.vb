@@ -31,6 +31,7 @@ Partial Public Class DsUcPointTwoTerminalResistor
         Dim dblResistorLeft As Double
         Dim dblResistorTop As Double
         Dim dblResistorWidth As Double
+        Dim dblTextYOffset As Double = TextYOffset
         If TerminalA Is Nothing OrElse TerminalB Is Nothing _
         OrElse TerminalA.TerminalSide <> TerminalB.TerminalSide Then
             System.Diagnostics.Debugger.Break()
@@ -51,16 +52,16 @@ Partial Public Class DsUcPointTwoTerminalResistor
                     ' The span is the gap between the terminals, independent of order: lefts
                     ' of 1.5 and 1.0 give 0.5.
                     dblResistorWidth = System.Math.Abs(TerminalA.TerminalLeft - TerminalB.TerminalLeft)
-                    ' This writes back to the property itself, so each call shifts the loaded
-                    ' value again. Only Top and Bottom move the text off the line.
-                    TextYOffset = TextYOffset - PNEUMATIC_LINE_THICKNESS
+                    ' The loaded offset stays as read, so every call places the text alike. Only
+                    ' Top and Bottom move the text off the line.
+                    dblTextYOffset = TextYOffset - PNEUMATIC_LINE_THICKNESS
 
                 Case DsUcTerminalSide.Bottom
                     dblAngle = 0
                     dblResistorLeft = TerminalA.TerminalCenterX / 2 + TerminalB.TerminalCenterX / 2
                     dblResistorTop = TerminalA.TerminalTop
                     dblResistorWidth = System.Math.Abs(TerminalA.TerminalLeft - TerminalB.TerminalLeft)
-                    TextYOffset = TextYOffset + PNEUMATIC_LINE_THICKNESS
+                    dblTextYOffset = TextYOffset + PNEUMATIC_LINE_THICKNESS
 
                 Case DsUcTerminalSide.Left
                     dblAngle = -90
@@ -89,7 +90,7 @@ Partial Public Class DsUcPointTwoTerminalResistor
                 SetCellFormula(visShape, "User.Text", ResolveFormula(TextFormula, shpParent))
             End If
             SetCellDoubleValue(visShape, "User.TextXOffset", TextXOffset)
-            SetCellDoubleValue(visShape, "User.TextYOffset", TextYOffset)
+            SetCellDoubleValue(visShape, "User.TextYOffset", dblTextYOffset)
             SetCellDoubleValue(visShape, "User.ResistorHeight", ResistorHeight)
             SetCellDoubleValue(visShape, "User.ResistorWidth", dblResistorWidth)
             SetCellDoubleValue(visShape, "User.ResistorXOffset", ResistorXOffset)

@@ -1,4 +1,5 @@
 Imports Aldenor.Applications.DesignerSuite
+Imports Microsoft.Office.Interop
 Imports Xunit
 
 Public Class ControllerDictionaryTests
@@ -14,5 +15,24 @@ Public Class ControllerDictionaryTests
     Assert.Equal("UC-8IO", ctlr.DefaultPartNumber)
     ' A "{FromMethod:ShapeClasses}" list offers the selectable controllers only.
     Assert.Equal(New String() {"UC-8IO"}, DsUcControllerDictionary.GetListControlValues(DsUcControllerDictionary.DsUcListControlValueType.ShapeClasses).ToArray())
+  End Sub
+
+  <Fact>
+  Public Sub AResistorPointDrawnAgainPutsItsTextWhereItDidTheFirstTime()
+    Dim ctlr As New DsUcController
+    ctlr.Terminals.Add(New DsUcTerminal With {.TerminalID = "T1", .TerminalSide = DsUcTerminalSide.Top, .TerminalLeft = 0.5, .TerminalTop = 3})
+    ctlr.Terminals.Add(New DsUcTerminal With {.TerminalID = "T2", .TerminalSide = DsUcTerminalSide.Top, .TerminalLeft = 1, .TerminalTop = 3})
+    Dim pt As New DsUcPointTwoTerminalResistor With {.Controller = ctlr, .TerminalAID = "T1", .TerminalBID = "T2", .TextYOffset = 0.1}
+    Dim visApp As New Visio.Application
+    Dim visStencil As Visio.Document = visApp.Documents.Add("")
+    Dim shpResistor As Visio.Shape = visStencil.Pages(1).DrawRectangle(0, 0, 1, 0.1)
+    shpResistor.Name = "Resistor3"
+    visStencil.Drop(shpResistor, 0, 0)
+    Dim shpParent As Visio.Shape = visApp.Documents.Add("").Pages(1).DrawRectangle(0, 0, 2, 3)
+    pt.DrawLines(shpParent, visStencil)
+    pt.DrawLines(shpParent, visStencil)
+    Assert.Equal(Aldenor.Office.SwVisioShape.GetCellDoubleValue(shpParent.Shapes(1), "User.TextYOffset"),
+                 Aldenor.Office.SwVisioShape.GetCellDoubleValue(shpParent.Shapes(2), "User.TextYOffset"))
+    visApp.Quit()
   End Sub
 End Class
