@@ -498,7 +498,7 @@ Public Class DsUcDrawTerminals
         Dim networkTerm As DsUcTerminalBase
         ' Only one network wire is drawn per controller, whatever the number of network
         ' terminals.
-        networkTerm = terms.Item(1)
+        networkTerm = terms.Item(0)
 
         Dim commWireMaster As Visio.Master
         commWireMaster = Stencil.Masters.Item("NetworkWire")

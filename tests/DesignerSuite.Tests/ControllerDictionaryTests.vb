@@ -35,4 +35,21 @@ Public Class ControllerDictionaryTests
                  Aldenor.Office.SwVisioShape.GetCellDoubleValue(shpParent.Shapes(2), "User.TextYOffset"))
     visApp.Quit()
   End Sub
+
+  <Fact>
+  Public Sub DecorateTerminalDrawsTheWireOfTheControllersOneNetworkTerminal()
+    Dim ctlr As New DsUcController
+    ctlr.Terminals.Add(New DsUcTerminal With {.TerminalID = "N1", .TerminalType = DsUcTerminalType.Network, .TerminalSide = DsUcTerminalSide.Left, .TerminalTop = 1})
+    Dim visApp As New Visio.Application
+    Dim visStencil As Visio.Document = visApp.Documents.Add("")
+    Dim shpWire As Visio.Shape = visStencil.Pages(1).DrawLine(0, 0, 1, 0)
+    shpWire.Name = "NetworkWire"
+    visStencil.Drop(shpWire, 0, 0)
+    Dim strDir As String = System.IO.Directory.CreateDirectory(System.IO.Path.Combine(System.IO.Path.GetTempPath(), "DsStencil-" & Guid.NewGuid.ToString("N"))).FullName
+    visStencil.SaveAs(System.IO.Path.Combine(strDir, "UCStencil.vss"))
+    Dim shpParent As Visio.Shape = visApp.Documents.Add("").Pages(1).DrawRectangle(0, 0, 2, 3)
+    Call New DsUcDrawTerminals(shpParent, ctlr).DecorateTerminal()
+    Assert.Equal("Dyn_NetworkWire", shpParent.Shapes(1).Name)
+    visApp.Quit()
+  End Sub
 End Class
