@@ -57,12 +57,12 @@ Public Class VeltaLiaTabPageUctEmails
 
     Private ReadOnly Property SelectedEmailNode() As VeltaLiaEmailNode
         Get
-            Dim lvItem As ListViewItem
+            Dim lvItem As ListViewItem = Nothing
             Dim gNode As VeltaLiaEmailNode
 
-            ' Callers rely on at least one item being selected. With several selected, only the
-            ' first one's node is returned.
-            lvItem = Me.lvEmails.SelectedItems(0)
+            ' With nothing selected, as after a Ctrl+click clears the only selection, Nothing is
+            ' returned. With several selected, only the first one's node is returned.
+            If Me.lvEmails.SelectedItems.Count > 0 Then lvItem = Me.lvEmails.SelectedItems(0)
 
             If lvItem IsNot Nothing Then
                 gNode = CType(lvItem.Tag, VeltaLiaEmailNode)
@@ -203,6 +203,7 @@ Public Class VeltaLiaTabPageUctEmails
         Dim gNode As VeltaLiaEmailNode
 
         gNode = SelectedEmailNode
+        If gNode Is Nothing Then Exit Sub
 
         SwForm.HourglassOn(Me.ParentForm)
 
