@@ -343,17 +343,23 @@ Done:
 
         Dim mlMismatches As New SwMessageCollection()
 
-        ' Both views are sorted by the key, and rows are paired by position, not looked up by key.
-        ' dtB must therefore hold the same keys as dtA. If dtB has fewer rows, dvB.Item throws.
-        ' Rows beyond dtA's count are never examined. The order among rows with equal keys is not
-        ' fixed by the sort.
+        ' Both views are sorted by the key, and each row of dtA is paired with the row of dtB that
+        ' has its key; the nth of several rows with one key is paired with the nth in dtB. A key
+        ' that dtB lacks is reported; rows only in dtB are never examined. The order among rows
+        ' with equal keys is not fixed by the sort.
         Dim dvA As New DataView(dtA, String.Empty, strKeyColumnName, DataViewRowState.CurrentRows)
         Dim dvB As New DataView(dtB, String.Empty, strKeyColumnName, DataViewRowState.CurrentRows)
 
         For intIndex As Integer = 0 To dvA.Count - 1
 
             Dim drA As DataRow = dvA.Item(intIndex).Row
-            Dim drB As DataRow = dvB.Item(intIndex).Row
+            Dim drvB As DataRowView() = dvB.FindRows(drA(strKeyColumnName))
+            Dim intNth As Integer = Array.FindIndex(dvA.FindRows(drA(strKeyColumnName)), Function(drv) drv.Row Is drA)
+            If intNth >= drvB.Length Then
+                mlMismatches.AddMessage("KEY=" & drA(strKeyColumnName).ToString & "::No row with this key in the second table")
+                Continue For
+            End If
+            Dim drB As DataRow = drvB(intNth).Row
 
             Dim strError As String = CompareDataRows(drA, drB, _
               strKeyColumnName, listColumnNames, listIgnore, intFlags)

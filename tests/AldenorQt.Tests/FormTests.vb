@@ -1,3 +1,4 @@
+Imports System.Data
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports Aldenor.Qt
@@ -14,5 +15,24 @@ Public Class FormTests
       GetType(VeltaLiaTabPageUctEmails).GetMethod("lvEmails_MouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(tab, New Object() {lv, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
       Assert.Null(tab.ActiveEmail)
     End Using
+  End Sub
+
+  <Fact>
+  Public Sub TableCompareMatchesRowsByKey()
+    Dim dtOriginal As New DataTable, dtCache As New DataTable
+    For Each dt As DataTable In {dtOriginal, dtCache}
+      dt.Columns.Add("MfgPartNumber", GetType(String))
+      dt.Columns.Add("Description", GetType(String))
+    Next
+    dtOriginal.Rows.Add("VA-1", "Valve")
+    dtOriginal.Rows.Add("VA-2", "Damper")
+    dtOriginal.Rows.Add("VA-4", "Sensor")
+    dtCache.Rows.Add("VA-1", "Valve")
+    dtCache.Rows.Add("VA-3", "Relay")
+    dtCache.Rows.Add("VA-4", "Sensor")
+
+    Dim smc As Aldenor.Types.SwMessageCollection = VeltaLiaFormPartsDatabaseTest1.CompareDataTables(dtOriginal, dtCache,
+      "MfgPartNumber", New List(Of String) From {"MfgPartNumber", "Description"}, New List(Of String), Aldenor.Data.SwDataRow.CompareValuesFlags.TrimStringsBeforeComparing)
+    Assert.Equal({"KEY=VA-2::No row with this key in the second table"}, smc.Select(Function(m) m.Message).ToArray())
   End Sub
 End Class
