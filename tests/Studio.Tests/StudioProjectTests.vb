@@ -732,4 +732,21 @@ Public Class StudioProjectTests
         Assert.True(boolClosed)
         Assert.Null(VeltaLiaGlobals.Current.CurrentProject)
     End Sub
+    <Fact>
+    Public Sub WorkPlaceTechClose_KeepsAChangedFileItCannotCapture()
+        NewProject("Test Wpt " & Now.Ticks, VeltaLiaProjectType.Job)
+        Dim wpt As VeltaLiaWorkPlaceTechController = VeltaLiaGlobals.Current.CurrentProject.WorkPlaceTechController
+        Dim strFile As String = S.OnUi(Function() wpt.WorkPlaceTechFolder(True)) & "Ahu1.vsd"
+        ' A control file with no root node: a new file has no destination and is to be got manually.
+        File.WriteAllText(S.OnUi(Function() wpt.WorkPlaceTechControlFileFullPath()), "<SsControl RootQtnid=""0""><Nodes /></SsControl>")
+        File.WriteAllText(strFile, "changed in WorkPlace Tech")
+        Dim listSeen As List(Of String) = Try_(Sub() wpt.OnWtpProcessExited(),
+                                               Function(f)
+                                                   If Not TypeOf f Is Aldenor.Qt.UI.Tools.frmWorkPlaceTechClose Then Return False
+                                                   Click(f, "btnOK")
+                                                   Return True
+                                               End Function)
+        Assert.True(File.Exists(strFile), String.Join(" | ", listSeen))
+        Assert.False(wpt.RecaptureIsPending())
+    End Sub
 End Class

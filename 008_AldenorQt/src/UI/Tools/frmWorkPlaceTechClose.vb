@@ -220,7 +220,7 @@ Public Class frmWorkPlaceTechClose
                     End Select
                 Next strFileFullPath
                 ' With nothing to capture the button only closes, though the click still clears
-                ' the folder.
+                ' the folder of every file it does not list.
                 If rootNodeCount = 0 Then btnOK.Text = "Close"
                 lvApplicationFiles.AutoResizeColumns(ColumnHeaderAutoResizeStyle.HeaderSize Or ColumnHeaderAutoResizeStyle.ColumnContent)
                 lvApplicationFiles.SortByColumn(0)
@@ -269,11 +269,13 @@ Public Class frmWorkPlaceTechClose
             VeltaLiaMessageBox.ShowMessage(SwString.StrPlural("file", intCount, "s") & " captured back into the Project")
         End If
 
-        ' Every file in the working folder is deleted, including unchecked files and files with
-        ' other extensions, so unchecked changes are lost here.
+        ' The working folder is emptied, unchecked files and files with other extensions included,
+        ' so unchecked changes are lost here; a listed file with no destination stays, for the
+        ' user to get manually as its message says.
         Dim strFiles As String() = SwDirectory.DirectoryGetFiles(WptController.WorkPlaceTechFolder(True))
         If Not strFiles Is Nothing Then
             For Each strFile As String In strFiles
+                If lvApplicationFiles.Items.Cast(Of ApplicationFileListViewItem).Any(Function(li) li.CopyToNode Is Nothing AndAlso li.FileName = SwFile.FileSpecFileName(strFile)) Then Continue For
                 ' Read-only is cleared first because a read-only file cannot be deleted.
                 SwFile.FileSetReadOnly(strFile, False)
                 SwFile.FileDelete(strFile, False)
