@@ -128,7 +128,6 @@ Namespace Prometheus
 			'****************************************************
 			dbPrometheus = New SwDbConnection(frm.PartsDatabaseFile)
 
-			Dim cmdQuery As SwDbCommand = Nothing
 			dbTable = New DataTable("Parts")
 			For Each strColumn As String In New String() {"MfgID", "MfgPartNumber", "DescriptionShort", "Qty", "MfgListPrice", "VendorPrice", "PdfSubmittal"}
 				dbTable.Columns.Add(strColumn)
