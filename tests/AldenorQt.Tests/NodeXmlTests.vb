@@ -49,6 +49,14 @@ Public Class NodeXmlTests
   End Sub
 
   <Fact>
+  Public Sub AnIntegerHolderEqualsItsOwnSnapshot()
+    Dim dx As New Aldenor.Qt.Dx.VeltaLiaDxInteger(7)
+    dx.CopyCurrentToOriginal()
+    Assert.IsType(Of Aldenor.Qt.Dx.VeltaLiaDxInteger)(dx.OriginalValue)
+    Assert.True(dx.IsCurrentEqualToOriginal())
+  End Sub
+
+  <Fact>
   Public Sub DisplayTextChangedSeesTheNewName()
     Dim node As New VeltaLiaNode
     Dim seen As String = Nothing

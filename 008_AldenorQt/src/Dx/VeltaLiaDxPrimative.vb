@@ -136,7 +136,9 @@ Namespace Dx
             Return Value.ToString
         End Function
         Public Overrides Function Clone() As VeltaLiaDxBase
-            Return New VeltaLiaDxPrimative(Of T)(Value)
+            ' The copy is of this instance's own type, so that a subclass keeps its overrides and
+            ' CopyFrom and Equals, which need the exact type, accept it.
+            Return DirectCast(Activator.CreateInstance(Me.GetType, New Object() {Value}), VeltaLiaDxBase)
         End Function
 
         Public Overrides Function CompareTo(ByVal dxObject As VeltaLiaDxBase) As Integer
