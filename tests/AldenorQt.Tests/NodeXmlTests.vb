@@ -57,6 +57,14 @@ Public Class NodeXmlTests
   End Sub
 
   <Fact>
+  Public Sub ATristateHolderEqualsItsOwnSnapshot()
+    Dim dx As New Aldenor.Qt.Dx.VeltaLiaDxTristateEnum
+    dx.Value = Aldenor.Qt.Dx.VeltaLiaTristateEnum.[True]
+    dx.CopyCurrentToOriginal()
+    Assert.True(dx.IsCurrentEqualToOriginal())
+  End Sub
+
+  <Fact>
   Public Sub DisplayTextChangedSeesTheNewName()
     Dim node As New VeltaLiaNode
     Dim seen As String = Nothing

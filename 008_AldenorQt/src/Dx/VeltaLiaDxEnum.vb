@@ -135,7 +135,11 @@ Namespace Dx
         End Function
 
         Public Overrides Function Clone() As VeltaLiaDxBase
-            Return New VeltaLiaDxEnum(Of T)(mvarValue, mvarOtherText)
+            ' The copy is of this instance's own type, as CopyFrom and Equals need the exact type.
+            Dim dxClone As VeltaLiaDxEnum(Of T) = DirectCast(Activator.CreateInstance(Me.GetType), VeltaLiaDxEnum(Of T))
+            dxClone.mvarValue = mvarValue
+            dxClone.mvarOtherText = mvarOtherText
+            Return dxClone
         End Function
 
         ''' <summary>The member's name, as SaveToXml and ToSqlString write it and ParseObject reads it back.</summary>
