@@ -361,6 +361,7 @@ Partial Public Class VeltaLiaCompilerAsdGcmToUnc
                                     If attribute.LonNv IsNot Nothing AndAlso attribute.PmGenLinkLonLinkType = VeltaLiaAsdBlockAttributeNode.LonLinkType.Direct Then
                                         VeltaLiaNiagaraXmlFile.Links.AddLonLocalBindLink(dptUncElement, _
                                             "DV", attribute.PmGenLinkSwidEx)
+                                        attribute.PmGenLinkLonLinkType = VeltaLiaAsdBlockAttributeNode.LonLinkType.AptOverride
                                     Else
                                         VeltaLiaNiagaraXmlFile.Links.AddSmartLink(dptUncElement, _
                                             "DV", attribute.PmGenLinkSwidEx)
