@@ -535,16 +535,18 @@ Namespace Compiler
         End Sub
         ''' <summary>
         ''' Returns an empty string on success, otherwise the first error. A GCM with no block
-        ''' manager returns at once, writing nothing to the sheet and adding no summary line, yet
-        ''' the caller still moves intRow on by two. The block graph must exist before
-        ''' GetPageRootBlocks, so it is restored when it has not been created yet.
+        ''' manager, or whose blocks fail to load, adds no summary line and writes nothing to the
+        ''' sheet, yet the caller still moves intRow on by two. As the last checked GCM it still
+        ''' finishes the workbook the earlier ones wrote, adding only its name and headings. The
+        ''' block graph must exist before GetPageRootBlocks, so it is restored when it has not been
+        ''' created yet.
         ''' </summary>
         Private Function RunGcmExceptionReport(ByVal qtGcm As VeltaLiaGcmDeviceNode, ByVal strSaveAsFileName As String, ByRef xlSheet As Worksheet, ByRef intRow As Integer, ByVal boolFinishReport As Boolean, ByVal strSummary As System.Text.StringBuilder, ByRef intGcmBlockErrorCount As Integer, ByRef intGcmAttributeErrorCount As Integer) As String
             Dim strReturn As String = String.Empty
-            If qtGcm.BlockManager("") Is Nothing Then Return strReturn
+            If qtGcm.BlockManager("") Is Nothing Then GoTo Not_Generated
             Dim qtBlockReportPageRootList As VeltaLiaAsdBlockList
             strReturn = qtGcm.BlockManager("").EnsureAllIsLoaded()
-            If strReturn <> String.Empty Then Return strReturn
+            If strReturn <> String.Empty Then GoTo Not_Generated
             If qtGcm.BlockManager("").BlockList.BlockGraphCreated = False Then
                 qtGcm.BlockManager("").BlockList.RestoreBlockGraphFromDataRow()
             End If
@@ -560,6 +562,12 @@ Namespace Compiler
             ' The column widths of 20, 4 and 5 match the header row built in
             ' btnRunGcmExceptionReport_Click.
             strSummary.AppendLine(StrPadLeft(qtGcm.DeviceName, 20, " ") & StrPadRight(intGcmBlockErrorCount.ToString, 4, " ") & StrPadRight(intGcmAttributeErrorCount.ToString, 5, " "))
+            Return strReturn
+Not_Generated:
+            If boolFinishReport AndAlso xlSheet IsNot Nothing Then
+                Dim strFinishReturn As String = qtGcm.GenerateBlockGraphReport(New VeltaLiaAsdBlockList(VeltaLiaAsdBlockFormat.Gcm), True, strSaveAsFileName, VeltaLiaGcmDeviceNode.GenerateBlockGraphReportFlags.None, 0, Nothing, intGcmBlockErrorCount, intGcmAttributeErrorCount, xlSheet, intRow, True)
+                If strReturn = String.Empty Then strReturn = strFinishReturn
+            End If
             Return strReturn
         End Function
 #End Region
