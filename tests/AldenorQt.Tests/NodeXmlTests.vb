@@ -127,4 +127,22 @@ Public Class NodeXmlTests
     Assert.Equal(60.0, sp.MinOverrideValue.Value)
     Assert.Equal(80.0, sp.MaxOverrideValue.Value)
   End Sub
+
+  <Fact>
+  Public Sub AnEmailAddedOnAFreshManagerTakesTheNextIdOfTheSavedIndex()
+    Dim project As New Aldenor.Qt.Node.Projects.VeltaLiaProject
+    project.FileManager.ProjectRoot = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "NodeEmails " & Now.Ticks)
+    Dim node As New Aldenor.Qt.Node.Graph.VeltaLiaGraphNode(project)
+    node.QTNID.Value = 7
+    Dim strFolder As String = node.EmailManager.GetEmailFolder(True, True)
+    System.IO.File.WriteAllText(strFolder & "_~Emails.xml", "<Emails EmailId=""-3""><Email EmailId=""-1"" /><Email EmailId=""-2"" /></Emails>")
+    Dim strSource As String = System.IO.Path.Combine(project.FileManager.ProjectRoot, "Site visit.eml")
+    System.IO.File.WriteAllText(strSource, "From: a@example.com" & vbCrLf & "To: b@example.com" & vbCrLf & "Subject: Site visit" & vbCrLf & vbCrLf & "Hello")
+    Try
+      Assert.Equal("", node.AddEmail(strSource))
+      Assert.Equal({-1, -2, -3}, node.GetEmailList().Select(Function(m) m.EmailId.Value).ToArray())
+    Finally
+      System.IO.Directory.Delete(project.FileManager.ProjectRoot, True)
+    End Try
+  End Sub
 End Class

@@ -296,9 +296,9 @@ Public Class VeltaLiaEmailManager
     Private Function CreateEmail() As VeltaLiaEmailNode
         Dim qtEmail As VeltaLiaEmailNode
         qtEmail = New VeltaLiaEmailNode(Me)
+        GetEmailList.Add(qtEmail)
         qtEmail.EmailId.Value = mvarCurrentEmailId
         mvarCurrentEmailId -= 1
-        GetEmailList.Add(qtEmail)
         Return qtEmail
     End Function
 
