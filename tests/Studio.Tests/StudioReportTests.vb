@@ -122,6 +122,35 @@ Public Class StudioReportTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub UploadEmail_RecordsTheNameTheEmailIsSavedUnderOnTheServer()
+        Dim conn As SwDbConnection = Aldenor.Qt.Server.VeltaLiaDatabase.GetConnection()
+        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(conn, "INSERT INTO VeltaLiaProjects (ProjectName, ProjectPath) VALUES (?, ?)", "Emails31", "Emails31"))
+        Dim strError As String = ""
+        Dim intProjectId As Integer = conn.ExecuteScalarInteger("SELECT MAX(ProjectId) FROM VeltaLiaProjects", strError)
+        Dim project As New Aldenor.Qt.Node.Projects.VeltaLiaProject
+        project.FileManager.ProjectRoot = Path.Combine(Path.GetTempPath(), "Emails31 " & Now.Ticks)
+        Try
+            Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(conn, "INSERT INTO VeltaLiaGraphNodes (QTNID, ProjectId, Name) VALUES (?, ?, ?)", 31, intProjectId, "Job"))
+            Dim transfer As New Aldenor.Qt.Server.VeltaLiaNetworkDataTransfer()
+            Dim strServerFolder As String = transfer.GetServerEmailFolder(31, intProjectId, strError, True)
+            ' Another e-mail of the node already has the name on the server.
+            File.WriteAllText(strServerFolder & "mail31.eml", "Subject: other")
+            Dim email As New Aldenor.Qt.Node.Communications.VeltaLiaEmailNode(New Aldenor.Qt.Node.Graph.VeltaLiaGraphNode(project).EmailManager)
+            email.FileName.Value = "mail31.eml"
+            email.EmailStatus.Value = Aldenor.Qt.Node.Communications.VeltaLiaEmailStatus.NewEmail
+            File.WriteAllText(email.FullEmailPath, "Subject: 31")
+            Assert.Equal("", transfer.UploadEmail(email, 31, intProjectId))
+            Dim strStored As String = conn.ExecuteScalarString("SELECT FileName FROM VeltaLiaEmails WHERE EmailId = " & email.EmailId.Value, strError)
+            Assert.Equal("Subject: 31", File.ReadAllText(strServerFolder & strStored))
+        Finally
+            For Each strTable As String In {"VeltaLiaEmails", "VeltaLiaGraphNodes", "VeltaLiaProjects"}
+                VeltaLiaStudioSql.ExecuteNonQuery(conn, "DELETE FROM " & strTable & " WHERE ProjectId = ?", intProjectId)
+            Next
+            Directory.Delete(project.FileManager.ProjectRoot, True)
+        End Try
+    End Sub
+
     ''' <summary>Clicks the button on a new Server Configuration window; returns the type names of the windows it opened (closed).</summary>
     Private Function OnServerConfiguration(strButton As String) As List(Of String)
         Return S.OnUi(Function()

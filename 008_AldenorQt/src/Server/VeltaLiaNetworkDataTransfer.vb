@@ -1296,7 +1296,7 @@ Public Class VeltaLiaNetworkDataTransfer
                     & qtEmail.ToAddress.ToSqlParamString(False) _
                     & qtEmail.From.ToSqlParamString(False) _
                     & qtEmail.Subject.ToSqlParamString(False) _
-                    & StrSqlParam(SwFile.FileSpecFileName(qtEmail.FullEmailPath), False) _
+                    & StrSqlParam(SwFile.FileSpecFileName(strEmailServerFP), False) _
                     & StrSqlParam(qtEmail.ReceivedDate.Value, False, False) _
                     & StrSqlParam(CDbl(SwFile.FileSize(qtEmail.FullEmailPath)), True) _
                     & "); SELECT @@IDENTITY"
