@@ -35,4 +35,16 @@ Public Class FormTests
       "MfgPartNumber", New List(Of String) From {"MfgPartNumber", "Description"}, New List(Of String), Aldenor.Data.SwDataRow.CompareValuesFlags.TrimStringsBeforeComparing)
     Assert.Equal({"KEY=VA-2::No row with this key in the second table"}, smc.Select(Function(m) m.Message).ToArray())
   End Sub
+
+  <Fact>
+  Public Sub ANodeTheGraphCannotCreateReturnsItsError()
+    Dim xmlDoc As New System.Xml.XmlDocument
+    xmlDoc.LoadXml("<Master Name=""Pump""><MasterInfo ClassName=""NoSuchNode"" /></Master>")
+    Dim master As New Aldenor.Qt.Node.Stencils.VeltaLiaStencilMaster(xmlDoc.DocumentElement)
+    Using tv As New Aldenor.Qt.UI.Tree.VeltaLiaTreeView
+      Dim manager As New Aldenor.Qt.UI.Tree.VeltaLiaTreeViewManager(tv)
+      manager.CurrentGraph = New Aldenor.Qt.Node.Projects.VeltaLiaProjectGraph(Nothing)
+      Assert.Equal("Unable to create an instance of 'NoSuchNode': ", manager.CreateNewNode(Nothing, master))
+    End Using
+  End Sub
 End Class

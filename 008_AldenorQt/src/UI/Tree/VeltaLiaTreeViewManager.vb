@@ -516,7 +516,7 @@ Namespace UI.Tree
                 If master Is Nothing Then Return String.Empty
             End If
             Dim qtNewNode As VeltaLiaGraphNode = CurrentGraph.CreateNode(master, strCreateError)
-            If qtNewNode Is Nothing Then Return String.Empty
+            If qtNewNode Is Nothing Then Return strCreateError
             If strCreateError = String.Empty Then
                 tnParent.DataNode.AddChildNode(qtNewNode, intMovePosition, qtnMoveRelativeTo)
                 tnParent.DataNode.Refresh()
