@@ -418,7 +418,8 @@ Namespace UI.Tree
 
             'Is this one of our tagged stencil masters sent to us?
             If TypeOf menuItem.Tag Is VeltaLiaStencilMaster Then
-                CreateNewNode(mvarCurrentNode, menuItem.Tag)
+                Dim strCreateError As String = CreateNewNode(mvarCurrentNode, menuItem.Tag)
+                If Not strCreateError = String.Empty Then VeltaLiaMessageBox.ShowError(strCreateError)
             ElseIf TypeOf menuItem.Tag Is VeltaLiaContextMenu.ReorderMenuItem Then
                 'Reorder hack - totally should be moved!
                 Dim qtnReordering As VeltaLiaContextMenu.ReorderMenuItem = CType(menuItem.Tag, VeltaLiaContextMenu.ReorderMenuItem)
