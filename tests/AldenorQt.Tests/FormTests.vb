@@ -47,4 +47,15 @@ Public Class FormTests
       Assert.Equal("Unable to create an instance of 'NoSuchNode': ", manager.CreateNewNode(Nothing, master))
     End Using
   End Sub
+
+  <Fact>
+  Public Sub AFileDraggedOverBlankTreeSpaceIsNotOfferedForDrop()
+    Using tv As New Aldenor.Qt.UI.Tree.VeltaLiaTreeView
+      Dim manager As New Aldenor.Qt.UI.Tree.VeltaLiaTreeViewManager(tv)
+      Dim pt As System.Drawing.Point = tv.PointToScreen(New System.Drawing.Point(5, 50))
+      Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {"/tmp/Site visit.txt"}), 0, pt.X, pt.Y, DragDropEffects.All, DragDropEffects.None)
+      manager.tvManagedTree_DragOver(tv, e)
+      Assert.Equal(DragDropEffects.None, e.Effect)
+    End Using
+  End Sub
 End Class

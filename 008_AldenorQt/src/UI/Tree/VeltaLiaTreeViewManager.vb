@@ -561,14 +561,15 @@ Namespace UI.Tree
             'Allow dropping of the node onto this node
             Dim dataObjectType As VeltaLiaDataObjectType = VeltaLiaClipboard.GetDataObjectType(e.Data)
             Select Case dataObjectType
-                ' External data such as text, files and mail attachments is always offered as
-                ' Copy. The highlight is redrawn only when the node under the cursor changes.
+                ' External data such as text, files and mail attachments is offered as Copy over
+                ' a node. The highlight is redrawn only when the node under the cursor changes.
                 Case VeltaLiaDataObjectType.Text, VeltaLiaDataObjectType.FileDrop, VeltaLiaDataObjectType.FileDropWithFolders,
                     VeltaLiaDataObjectType.OutlookEmailAttachment, VeltaLiaDataObjectType.OutlookAttachments,
                     VeltaLiaDataObjectType.SwChartCreateFile
                     e.Effect = DragDropEffects.Copy
                     Dim ptMouse As Point = ManagedTree.PointToClient(New Point(e.X, e.Y))
                     Dim tnTargetTreeNode As VeltaLiaTreeNode = ManagedTree.GetNodeAt(ptMouse)
+                    If tnTargetTreeNode Is Nothing Then e.Effect = DragDropEffects.None
                     If Not mvarHighlightedNode Is Nothing AndAlso mvarHighlightedNode.Equals(tnTargetTreeNode) Then
                         'No changes.
                     Else
