@@ -580,16 +580,16 @@ ExitProc:
                     strSql += strLookupColumnName & " = "
                     If objDataType Is GetType(String) Then
                         strSql += SwString.StrSqlParam( _
-                            SwDataRow.GetStringValue(drPreview, strScrColumnName))
+                            SwDataRow.GetStringValue(drPreview, strScrColumnName), True)
                     ElseIf objDataType Is GetType(Integer) Then
                         strSql += SwString.StrSqlParam( _
-                            SwDataRow.GetIntegerValue(drPreview, strScrColumnName))
+                            SwDataRow.GetIntegerValue(drPreview, strScrColumnName), True)
                     ElseIf objDataType Is GetType(Double) Then
                         strSql += SwString.StrSqlParam( _
-                            SwDataRow.GetDoubleValue(drPreview, strScrColumnName))
+                            SwDataRow.GetDoubleValue(drPreview, strScrColumnName), True)
                     ElseIf objDataType Is GetType(Date) Then
                         strSql += SwString.StrSqlParam( _
-                            SwDataRow.GetDateValue(drPreview, strScrColumnName))
+                            SwDataRow.GetDateValue(drPreview, strScrColumnName), True)
                     Else
                         Stop
                     End If
@@ -599,10 +599,10 @@ ExitProc:
             Select Case previewParams.PrimaryKeyDataType
                 Case VeltaLiaPzMgr.PrimaryKeyDataType.Integer
                     strSql += SwString.StrSqlParam( _
-                        SwDataRow.GetIntegerValue(drPreview, previewParams.PrimaryKeyColumnName))
+                        SwDataRow.GetIntegerValue(drPreview, previewParams.PrimaryKeyColumnName), True)
                 Case VeltaLiaPzMgr.PrimaryKeyDataType.String
                     strSql += SwString.StrSqlParam( _
-                        SwDataRow.GetStringValue(drPreview, previewParams.PrimaryKeyColumnName))
+                        SwDataRow.GetStringValue(drPreview, previewParams.PrimaryKeyColumnName), True)
             End Select
             If chkOnlyShowSqlStatements.Checked Then
                 sb.AppendLine(strSql)

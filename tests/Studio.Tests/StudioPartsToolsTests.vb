@@ -68,6 +68,41 @@ Public Class StudioPartsToolsTests
         Assert.Equal("after", VeltaLiaStudioSql.ExecuteDataTable(Server(), "SELECT Description FROM Pz_Parts WHERE MfgPartNumber = ?", strError, "TOOL-PZ1").Rows(0)(0))
     End Sub
 
+    ''' <summary>Update from Excel on a TOOL part of Pz_Parts: the worksheet's PartUID and one changed column, previewed and written; the part's column after it.</summary>
+    Private Function UpdateFromExcel(strColumn As String, objValue As Object) As String
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Parts Database Manager", "SqlServer", "127.0.0.1")
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Parts Database Manager", "SqlDatabase", "aldenortest")
+        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(Server(), "DELETE FROM Pz_Parts WHERE MfgPartNumber = ?", "TOOL-PZ3"))
+        Assert.Equal("", VeltaLiaStudioSql.ExecuteNonQuery(Server(), "INSERT INTO Pz_Parts (MfgID, MfgPartNumber, Description, MfgListPrice) VALUES ('TOOL', ?, 'before', 1)", "TOOL-PZ3"))
+        Dim strError As String = String.Empty
+        Dim fnRead = Function(strSelect As String) VeltaLiaStudioSql.ExecuteDataTable(Server(), "SELECT " & strSelect & " FROM Pz_Parts WHERE MfgPartNumber = ?", strError, "TOOL-PZ3").Rows(0)(0)
+        ' The worksheet as the workbook's Jet read gives it: numbers as Double.
+        Dim dtSheet As New DataTable
+        dtSheet.Columns.Add("PartUID", GetType(Double))
+        dtSheet.Columns.Add(strColumn, objValue.GetType)
+        dtSheet.Rows.Add(CDbl(fnRead("PartUID")), objValue)
+        ' The preview workbook is saved in the program's Temp folder, which the updater makes.
+        Directory.CreateDirectory(Aldenor.IO.SwFile.ApplicationPathWithTrailingSlash & "Temp")
+        Assert.Equal("", S.OnUi(Function()
+                                    Using f As New VeltaLiaFormPzMgrUpdateFromExcel
+                                        f.Initialize()
+                                        CType(f.Controls.Find("cbxImportToTableName", True).Single(), ComboBox).SelectedItem = "Pz_Parts"
+                                        CType(f.Controls.Find("lbxColumnsToImport", True).Single(), CheckedListBox).Items.Add(strColumn, True)
+                                        CType(f.Controls.Find("chkOnlyShowSqlStatements", True).Single(), CheckBox).Checked = False
+                                        GetType(VeltaLiaFormPzMgrUpdateFromExcel).GetField("mvarImportedDataTable", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, dtSheet)
+                                        Dim fnRun = Function(strMethod As String) CStr(GetType(VeltaLiaFormPzMgrUpdateFromExcel).GetMethod(strMethod, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, Nothing))
+                                        Dim strPreview As String = fnRun("GeneratePreview")
+                                        Return If(strPreview <> "", strPreview, fnRun("UpdateDatabase"))
+                                    End Using
+                                End Function))
+        Return fnRead(strColumn).ToString
+    End Function
+
+    <Fact>
+    Public Sub UpdateFromExcel_WritesAChangedTextColumnIntoTheTable()
+        Assert.Equal("after", UpdateFromExcel("Description", "after"))
+    End Sub
+
     <Fact>
     Public Sub ValidateSchema_NamesTheSchemaTableMissingOnTheGivenDatabase()
         VeltaLiaGlobals.Current.IniFile.WriteEntry("Parts Database Manager", "SqlServer", "127.0.0.1")
