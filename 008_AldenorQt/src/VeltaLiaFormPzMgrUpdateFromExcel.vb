@@ -591,7 +591,8 @@ ExitProc:
                         strSql += SwString.StrSqlParam( _
                             SwDataRow.GetDateValue(drPreview, strScrColumnName), True)
                     Else
-                        Stop
+                        strSql += SwString.StrSqlParam( _
+                            drPreview.Item(strScrColumnName), True)
                     End If
                 End If
             Next strLookupColumnName

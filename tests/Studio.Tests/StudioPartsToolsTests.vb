@@ -104,6 +104,11 @@ Public Class StudioPartsToolsTests
     End Sub
 
     <Fact>
+    Public Sub UpdateFromExcel_WritesAChangedDecimalColumnIntoTheTable()
+        Assert.Equal(12.5D, CDec(UpdateFromExcel("MfgListPrice", 12.5)))
+    End Sub
+
+    <Fact>
     Public Sub ValidateSchema_NamesTheSchemaTableMissingOnTheGivenDatabase()
         VeltaLiaGlobals.Current.IniFile.WriteEntry("Parts Database Manager", "SqlServer", "127.0.0.1")
         VeltaLiaGlobals.Current.IniFile.WriteEntry("Parts Database Manager", "SqlDatabase", "aldenortest")
