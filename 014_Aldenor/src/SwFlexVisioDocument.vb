@@ -607,6 +607,9 @@ Public Class SwFlexVisioDocument
                 ReassignIdsWithFormulaReferences(AddressOf pageOriginal.NextShapeId, shpNewShape)
             Next
 
+            ' The page's own Rel elements, read before the copies join them, keep their ids
+            Dim lstOwnRels As List(Of XElement) = pageOriginal.Xml.XPathSelectElements(".//p:Rel", ParentFile.Schema.NamespaceManager).ToList()
+
             ' Add new shapes to original page
             For Each shp In lstShapesToCopy
                 ' IDs and formulas are rewritten before the shapes are added, so the shapes enter
@@ -617,7 +620,7 @@ Public Class SwFlexVisioDocument
             Next
 
             ' Copy image relationships
-            Me.CopyImageRelationships(pageToCopy, pageOriginal)
+            Me.CopyImageRelationships(pageToCopy, pageOriginal, lstOwnRels)
         End Using
     End Sub
 
@@ -648,10 +651,14 @@ Public Class SwFlexVisioDocument
     ''' </summary>
     ''' <param name="pageFrom"></param>
     ''' <param name="pageTo"></param>
-    Private Sub CopyImageRelationships(pageFrom As SwFlexVisioPage, pageTo As SwFlexVisioPage)
+    Private Sub CopyImageRelationships(pageFrom As SwFlexVisioPage, pageTo As SwFlexVisioPage, Optional lstOwnRels As List(Of XElement) = Nothing)
         ' Grab relevant parts
         Dim partPageFrom As Packaging.PackagePart = pageFrom.Part
         Dim partPageTo As Packaging.PackagePart = pageTo.Part
+        ' The copied Rel elements with the ids they had on pageFrom, read once, so that neither
+        ' lstOwnRels nor an element already given its new id below is matched again. Every copied
+        ' Rel element must have an r:id attribute, or reading Value fails.
+        Dim dictCopiedRels As Dictionary(Of XElement, String) = pageTo.Xml.XPathSelectElements(".//p:Rel", ParentFile.Schema.NamespaceManager).Except(If(lstOwnRels, New List(Of XElement))).ToDictionary(Function(x) x, Function(x) x.Attribute(ParentFile.Schema.VisioSchemaRelationships + "id").Value)
 
         ' Copy image relationships
         For Each relImageSource In partPageFrom.GetRelationshipsByType(ParentFile.Schema.VisioRelationshipImage)
@@ -679,8 +686,7 @@ Public Class SwFlexVisioDocument
 
             ' Update relationship Ids
             Dim relNewImage As Packaging.PackageRelationship = partPageTo.CreateRelationship(uriDestImage, relImageSource.TargetMode, relImageSource.RelationshipType)
-            ' Every Rel element in pageTo.Xml must have an r:id attribute, or reading Value fails.
-            pageTo.Xml.XPathSelectElements(".//p:Rel", ParentFile.Schema.NamespaceManager).Where(Function(x) x.Attribute(ParentFile.Schema.VisioSchemaRelationships + "id").Value.Equals(relImageSource.Id)).ForEach(Sub(x)
+            dictCopiedRels.Keys.Where(Function(x) dictCopiedRels(x).Equals(relImageSource.Id)).ForEach(Sub(x)
                                                                                                                                                                                                                    x.SetAttributeValue(ParentFile.Schema.VisioSchemaRelationships + "id", relNewImage.Id)
                                                                                                                                                                                                                End Sub)
         Next

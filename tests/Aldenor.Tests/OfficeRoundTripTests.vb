@@ -105,6 +105,30 @@ Public Class OfficeRoundTripTests
   End Sub
 
   <Fact>
+  Public Sub PageContentsCopiedFromAnotherDrawingKeepTheTargetPagesOwnImage()
+    Dim schema As New SwFlexVisioSchema2013
+    Dim newPage = Function(strPath As String)
+                    Using pkg As Packaging.Package = Packaging.Package.Open(strPath, FileMode.Create)
+                      Dim partDoc As Packaging.PackagePart = pkg.CreatePart(New Uri("/visio/document.xml", UriKind.Relative), "application/vnd.ms-visio.drawing.main+xml")
+                      SwFlexVisio.SaveXDocumentToPart(partDoc, New XDocument(New XElement(schema.VisioSchemaMain + "VisioDocument")))
+                      pkg.CreateRelationship(partDoc.Uri, Packaging.TargetMode.Internal, schema.VisioRelationshipDocument)
+                    End Using
+                    Dim page As SwFlexVisioPage = SwFlexVisioFile.OpenForWriting(strPath, "").Document.AddNewPage()
+                    page.ParentDocument.ParentFile.FilePackage.CreatePart(New Uri("/visio/media/image1.png", UriKind.Relative), "image/png")
+                    page.Part.CreateRelationship(New Uri("../media/image1.png", UriKind.Relative), Packaging.TargetMode.Internal, schema.VisioRelationshipImage, "rId1")
+                    page.LoadXmlFromPart()
+                    page.Xml.Root.Add(New XElement(schema.VisioSchemaMain + "Shapes", New XElement(schema.VisioSchemaMain + "Shape", New XAttribute("ID", 1), New XElement(schema.VisioSchemaMain + "Rel", New XAttribute(schema.VisioSchemaRelationships + "id", "rId1")))))
+                    Return page
+                  End Function
+    Dim pageTarget As SwFlexVisioPage = newPage(strBase & "-target.vsdx"), pageSource As SwFlexVisioPage = newPage(strBase & "-source.vsdx")
+    pageTarget.ParentDocument.CopyContentsOfExternalPage(pageTarget, pageSource)
+    Dim lstImages As List(Of String) = pageTarget.Xml.Descendants(schema.VisioSchemaMain + "Rel").Select(Function(x) pageTarget.Part.GetRelationship(x.Attribute(schema.VisioSchemaRelationships + "id").Value).TargetUri.OriginalString).ToList()
+    Assert.Equal({"../media/image1.png", "/visio/media/image1_1.png"}, lstImages)
+    pageTarget.ParentDocument.ParentFile.Close() : pageSource.ParentDocument.ParentFile.Close()
+    File.Delete(strBase & "-target.vsdx") : File.Delete(strBase & "-source.vsdx")
+  End Sub
+
+  <Fact>
   Public Sub MailDraftTakesTemplateValuesLiterally()
     Dim strError As String = "earlier error"
     SwEmail.CreateEmail({"a@example.com"}, "Quote", "Total: {{Price}}", New String() {}, strError, dictTemplate:=New Dictionary(Of String, Object) From {{"Price", "$0.99"}})
