@@ -66,6 +66,13 @@ Public Class SwDoubleTests
   End Sub
 
   <Fact>
+  Public Sub LongParseReportsAnOverflowAsAWarning()
+    Dim strWarning As String = ""
+    Assert.Equal(7L, SwLong.Parse("99999999999999999999", 7, strWarning))
+    Assert.NotEqual("", strWarning)
+  End Sub
+
+  <Fact>
   Public Sub NumericUpDownTakesAFractionWrittenWithAnExponent()
     Using nud As New System.Windows.Forms.NumericUpDown With {.DecimalPlaces = 5, .Minimum = 0, .Maximum = 1}
       Aldenor.Windows.Forms.SwNumericUpDown.SetValue(nud, 0.00001)

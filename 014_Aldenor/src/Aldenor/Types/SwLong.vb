@@ -10,7 +10,7 @@ Namespace Aldenor.Types
     End Function
 
     Public Shared Function Parse(strValue As String, Optional lngDefault As Long = 0,
-      Optional strWarning As String = "",
+      Optional ByRef strWarning As String = "",
       Optional boolParseUsingEnUs As Boolean = False) As Long
       ' A SQL string that is empty will come across as msEmpty.
 
