@@ -226,7 +226,7 @@ NotFound:
     ''' as an empty string, then the default value is returned.</remarks>
     Public Shared Function GetEnumByName(Of T)(strName As String) As T
         ' First, test whether the supplied name is defined for the enumeration
-        If SwObjectExtensions.ToLower([Enum].GetNames(GetType(T)).ToList()).Contains(strName.ToLower) Then
+        If SwObjectExtensions.ToLower([Enum].GetNames(GetType(T)).ToList()).Contains(strName?.ToLower) Then
 
             ' Convert the name to the enum type
             Return CType([Enum].Parse(GetType(T), strName, True), T)

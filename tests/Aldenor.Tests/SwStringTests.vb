@@ -119,4 +119,9 @@ Public Class SwStringTests
   Public Sub EnumByNameTakesANameInAnotherCase()
     Assert.Equal(DayOfWeek.Monday, SwEnum.GetEnumByName(Of DayOfWeek)("monday"))
   End Sub
+
+  <Fact>
+  Public Sub EnumByNameGivesTheDefaultForNoName()
+    Assert.Equal(DayOfWeek.Sunday, SwEnum.GetEnumByName(Of DayOfWeek)(Nothing))
+  End Sub
 End Class
