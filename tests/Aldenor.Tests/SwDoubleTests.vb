@@ -96,6 +96,21 @@ Public Class SwDoubleTests
   End Sub
 
   <Fact>
+  Public Sub SpreadsheetSeparatedFormatUsesPlaceholdersInACommaCulture()
+    Dim saved As CultureInfo = SwGlobalization.CurrentCulture
+    Try
+      SwGlobalization.CurrentCulture = New CultureInfo("de-DE")
+      Assert.Equal("1.234,50", (1234.5).ToString(SwGlobalization.SeparatedNumericFlexCelFormatString(2)))
+    Finally
+      Try
+        SwGlobalization.CurrentCulture = saved
+      Catch ex As ArgumentException
+        ' The invariant culture has no region; the thread's cultures are set back before that throws.
+      End Try
+    End Try
+  End Sub
+
+  <Fact>
   Public Sub ColumnPercentFormatKeepsItsDecimalsInACommaCulture()
     Dim saved As CultureInfo = SwGlobalization.CurrentCulture
     Try

@@ -308,9 +308,9 @@ Public Class SwGlobalization
     End Function
 
     Public Shared Function SeparatedNumericFlexCelFormatString(Optional intDecimalPlaces As Integer = 2) As String
-        ' Inserts the culture's own group and decimal characters literally instead of the
-        ' invariant placeholders.
-        Return $"#{Globalization.SwCulture.NumberFormat.NumberGroupSeparator}##0{Globalization.SwCulture.NumberFormat.NumberDecimalSeparator}" & SwString.StrRepeat("0", intDecimalPlaces)
+        ' The spreadsheet format takes the invariant ',' and '.' placeholders, which the
+        ' spreadsheet shows with the culture's own group and decimal characters.
+        Return "#,##0." & SwString.StrRepeat("0", intDecimalPlaces)
     End Function
 
     Public Shared Function SeparatedNumericFormatStringHideZeros(Optional intDecimalPlaces As Integer = 2) As String
