@@ -29,7 +29,7 @@ Public Class DsUcShapeBuilder
     Private PartInfoForm As New frmDsPartPropertiesController
 
     ''' <summary>
-    ''' Draws one grouped controller shape for each class name in listShapeClasses, in list order.
+    ''' Draws one grouped controller shape for each known class name in listShapeClasses, in list order.
     ''' WatchIt may be Nothing. Only the GetController calls in the loop write errorMessage, and
     ''' that text is returned.
     ''' </summary>
@@ -85,6 +85,8 @@ Public Class DsUcShapeBuilder
             If Not WatchIt Is Nothing Then WatchIt.StartTimer(strShapeClassName)
             ' Any failure text from GetController is written into errorMessage through ByRef.
             Dim ctlController As DsUcController = DsUcControllerDictionary.GetController(strShapeClassName, errorMessage)
+            ' A class with no controller is not drawn; its error text is returned after the loop.
+            If ctlController Is Nothing Then Continue For
 
             ' Get x and y coordinates for top left corner of shape
             UpdatePageLayoutCoordinates(ctlController, StartPtX1, StartPtX2, StartPtY1, StartPtY2)

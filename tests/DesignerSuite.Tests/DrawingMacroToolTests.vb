@@ -120,4 +120,14 @@ Public Class DrawingMacroToolTests
     Assert.Equal("?? : IO-2", Aldenor.Office.SwVisioShape.GetCellStringValue(visApp.ActivePage.Shapes(4), "User.SxwModuleName"))
     visApp.Quit()
   End Sub
+
+  <Fact>
+  Public Sub ControllerShapeBuilderReturnsTheErrorOfAClassWithNoController()
+    DsStart.Open("nocontroller")
+    Dim visApp As New Visio.Application
+    Dim strError As String = New DsUcShapeBuilder().StartShapeBuildProcess(visApp.Documents.Add("").Pages(1), New List(Of String) From {"NoSuchController"}, Nothing, False, False, False)
+    Assert.Equal("Unable to find Controller 'NoSuchController' in dictionary", strError)
+    Assert.Equal(CShort(-1), visApp.ScreenUpdating)
+    visApp.Quit()
+  End Sub
 End Class
