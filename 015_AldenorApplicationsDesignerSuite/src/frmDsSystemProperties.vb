@@ -130,6 +130,8 @@ Public Class frmDsSystemProperties
 
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
 
+        Dim strError As String = String.Empty
+
         Try
 
             Dim ldt As DateTime = System.IO.File.GetLastWriteTime(FileName)
@@ -137,7 +139,7 @@ Public Class frmDsSystemProperties
             Dim objOFP As SwOleFileProperties
 
             objOFP = New SwOleFileProperties
-            objOFP.OpenFile(FileName, False)
+            strError = objOFP.OpenFile(FileName, False)
 
             Try
                 objOFP.SummaryProperties.Author = StrIfEmptyThenOneSpace(txtSummaryAuthor.Text)
@@ -152,15 +154,22 @@ Public Class frmDsSystemProperties
                         strPropertyCodeString
                 End If
 
-                objOFP.SaveFile()
+                If strError = String.Empty Then strError = objOFP.SaveFile()
             Catch RETURN_EX As Exception
+                If strError = String.Empty Then strError = RETURN_EX.Message
             End Try
             ' Outside the inner Try so the file is closed even when a write or the save fails.
             objOFP.CloseFile()
 
         Catch RETURN_EX As Exception
+            strError = RETURN_EX.Message
         End Try
-        ' Errors are swallowed, so the dialog always hides and reports OK.
+        ' A failed open, write or save is shown, and the dialog then reports Cancel, so OK means
+        ' the properties were saved.
+        If strError <> String.Empty Then
+            MessageBox.Show("Unable to save the properties: " & strError, "Designer Suite 2005", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Me.DialogResult = DialogResult.Cancel
+        End If
         Me.Hide()
     End Sub
 

@@ -130,4 +130,22 @@ Public Class DrawingMacroToolTests
     Assert.Equal(CShort(-1), visApp.ScreenUpdating)
     visApp.Quit()
   End Sub
+
+  <Fact>
+  Public Sub SystemPropertiesOkOnAMissingFileTellsSoAndReportsCancel()
+    Using frm As New frmDsSystemProperties
+      frm.Initialize(Nothing, Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".vss"))
+      Dim strSeen As String = ""
+      Using tmr As New Timer With {.Interval = 300}
+        AddHandler tmr.Tick, Sub()
+                               Dim frmBox As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType.Name = "MessageBoxForm")
+                               If frmBox IsNot Nothing Then strSeen &= "box;" : frmBox.Close() : Return
+                               If strSeen = "" AndAlso frm.Visible Then strSeen = "OK;" : frm.BeginInvoke(New MethodInvoker(AddressOf CType(frm.Controls.Find("btnOK", True)(0), Button).PerformClick))
+                             End Sub
+        tmr.Start()
+        Assert.Equal(DialogResult.Cancel, frm.ShowDialog())
+      End Using
+      Assert.Equal("OK;box;", strSeen)
+    End Using
+  End Sub
 End Class
