@@ -251,8 +251,9 @@ Done:
                 Array.IndexOf(arrCheckForMultiLineValue, attr.AttributeName.Value) >= 0) Then
 
                 'This attribute can contain multiple lines
+                Dim strNextError As String = String.Empty
                 Dim nextAttr As VeltaLiaAsdBlockAttributeNode = _
-                    ParseBlockDataAttributeLine(CapturedLines(n + 1), block, strError)
+                    ParseBlockDataAttributeLine(CapturedLines(n + 1), block, strNextError)
                 ' If the next line does not parse as an attribute, it is taken as the rest of this
                 ' value, appended, and skipped by advancing n.
                 If nextAttr Is Nothing Then

@@ -94,6 +94,23 @@ Public Class CommTerminalTests
         Assert.Equal(1, Query(strBlk, "SELECT BlockID FROM Blocks WHERE IsComplete").Rows.Count)
     End Sub
 
+    ' The last attribute's TITLE wraps onto a line of its own, which is not an attribute line.
+    <Fact>
+    Public Sub GetBlockData_JoinsAWrappedTitleOnTheLastAttributeLine()
+        Dim controller As New Nw8000Controller.Nw8000Controller
+        controller.Blocks("LABEL:VEO01") = {"VWLVL=1", "CHLVL=2", "TITLE=VEO GROUP 1" & vbCrLf & "WEST WING"}
+        Dim frm As frmCommTerminal = OpenTerminal(controller.Listen(0), System.IO.Path.Combine(mvarAppPath, "WrappedTitle.blk"))
+        frm.BlockLogInfo = CType(Invoke(frm, "GetBlockList"), PmAsdBlockLogInfo)
+        frm.AdminCollectOnlyLabelBlocks = True
+
+        Dim strError As String = CStr(Invoke(frm, "GetBlockData", frm.BlockLogInfo))
+        controller.Stop()
+
+        Assert.Equal("", strError)
+        Dim dtAttributes As DataTable = Query(System.IO.Path.Combine(mvarAppPath, "WrappedTitle.blk"), "SELECT AttributeValue FROM BlockAttributes WHERE AttributeName = 'TITLE'")
+        Assert.Equal("VEO GROUP 1WEST WING", dtAttributes.Rows(0)(0).ToString)
+    End Sub
+
     <Fact>
     Public Sub GetBlockList_WithAWrongPasswordStopsWithAMessageAndWritesNothing()
         Dim controller As New Nw8000Controller.Nw8000Controller With {.Password = "OTHER"}
