@@ -129,7 +129,7 @@ Partial Public Class uctWaterAssemblyPartSelection
 
         Select Case objApplicationMode
           Case ValveApplicationMode.Steam ' Steam
-            lblFlowUnits.Text = "lbs/h"
+            lblFlowUnits.Text = "kg/h"
             cbxApplication.SelectedIndex = 1
             boolCanEditFlow = (cbxControl.SelectedIndex > 0)
           Case ValveApplicationMode.Water ' Water         
@@ -155,7 +155,7 @@ Partial Public Class uctWaterAssemblyPartSelection
             End If
             WasNotSteam = True
           Case ValveApplicationMode.Steam
-            lblFlowUnits.Text = "kg/h"
+            lblFlowUnits.Text = "lbs/h"
             ' Application is forced only on the switch into steam, so a choice made while already
             ' in steam survives later calls.
             If cbxApplication.Items.Count > 0 AndAlso WasNotSteam Then

@@ -79,6 +79,28 @@ Public Class ValveSizingTests
         Assert.Equal(0.0, DalvirixCalculations.CalculateKvCv(ValveApplicationMode.Water, 10, 0, 0, ActuatorControl.Unknown))
     End Sub
 
+    ' The European steam Kv takes kg/h, the American steam Cv lb/h.
+    <Fact>
+    Public Sub SteamFlowUnitsFollowTheRegion()
+        CreateGlobals()
+        Using frm As New frmValveSizer
+            frm.Initialize()
+            frm.Show()
+            Dim selector As uctWaterAssemblyPartSelection = frm.WaterAssemblyPartSelector
+            Dim lblFlowUnits As Label = CType(selector.Controls.Find("lblFlowUnits", True)(0), Label)
+            selector.ApplicationMode = ValveApplicationMode.Steam
+            Assert.Equal("lbs/h", lblFlowUnits.Text)
+            ' The parts database holds no European valves, so the message that filtering then shows is closed.
+            Dim guard As New Timer With {.Interval = 200}
+            AddHandler guard.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot frm).ToList.ForEach(Sub(f) f.Close())
+            guard.Start()
+            DalvirixGlobals.Current.Region = DalvirixRegion.EU
+            selector.ConfigureApplicationMode()
+            guard.Stop()
+            Assert.Equal("kg/h", lblFlowUnits.Text)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub AThreeQuarterInchBodyHasTheHalfInchBodyAsItsMinimumPipeSize()
         CreateGlobals()
