@@ -501,10 +501,11 @@ Partial Public Class uctWaterAssemblyPartSelection
     End Sub
 
     Private Sub btnUpdateSchedule_Click(sender As Object, e As EventArgs) Handles btnUpdateSchedule.Click
-        ' Assumes an actuator row is selected. The button is enabled only while a schedule row
-        ' is being edited.
-        Dim drActuator As DataRow = DirectCast(dgvActuators.SelectedRows(0).DataBoundItem, DataRowView).Row
+        ' With no valve or actuator selected the row is left as it was. The button is enabled
+        ' only while a schedule row is being edited.
+        Dim drActuator As DataRow = SelectedActuatorRow
         Dim drValve As DataRow = Valves.GetValveRow(SelectedValveMfgPartNumber)
+        If drValve Is Nothing OrElse drActuator Is Nothing Then Exit Sub
         ScheduleManager.UpdateCurrentScheduleRow(drValve, drActuator)
     End Sub
 

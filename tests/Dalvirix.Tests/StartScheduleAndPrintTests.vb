@@ -149,6 +149,21 @@ Public Class StartScheduleAndPrintTests
         End Using
     End Sub
 
+    ' Update after the valve selection is cleared while a row is edited leaves the row as it was.
+    <Fact>
+    Public Sub UpdateWithTheValveSelectionClearedLeavesTheEditedRow()
+        CreateGlobals("")
+        Using frm As New frmValveSizer
+            Dim selector As uctWaterAssemblyPartSelection = AddWaterRow(frm, "B220")
+            Dim dgv As DataGridView = FindControl(Of DataGridView)(selector.ScheduleManager, "dgvScheduleWater")
+            dgv.Rows(0).Selected = True
+            selector.ScheduleManager.dgv_CellClick(dgv, New DataGridViewCellEventArgs(dgv.Columns("Edit").Index, 0))
+            FindControl(Of DataGridView)(selector, "dgvValves").ClearSelection()
+            FindControl(Of Button)(selector, "btnUpdateSchedule").PerformClick()
+            Assert.Equal(380.0, New ScheduleRow(selector.ScheduleManager.GetDataRows(ScheduleTableName.Water).Single()).NetPrice)
+        End Using
+    End Sub
+
     ' File > Save writes the project fields, and opening the .bel reads them back.
     <Fact>
     Public Sub SavedProjectFieldsComeBackWhenTheBelIsOpened()
