@@ -544,7 +544,8 @@ Partial Public Class frmStudio
         Dim stencilMaster As VeltaLiaStencilMaster = VeltaLiaStencilMasterList.FindStencilMasterByName("Area")
         If stencilMaster Is Nothing Then Exit Sub
 
-        graphNode.TreeNode.TreeManager.CreateNewNode(graphNode.TreeNode, stencilMaster, VeltaLiaNodeMovePosition.Child, Nothing)
+        Dim strCreateError As String = graphNode.TreeNode.TreeManager.CreateNewNode(graphNode.TreeNode, stencilMaster, VeltaLiaNodeMovePosition.Child, Nothing)
+        If Not strCreateError = String.Empty Then VeltaLiaMessageBox.ShowError(strCreateError)
     End Sub
     Private Sub tsbEstimateAddSystem_Click(sender As Object, e As EventArgs) Handles tsbEstimateAddSystem.Click
 
@@ -557,7 +558,8 @@ Partial Public Class frmStudio
         Dim stencilMaster As VeltaLiaStencilMaster = VeltaLiaStencilMasterList.FindStencilMasterByName("System")
         If stencilMaster Is Nothing Then Exit Sub
 
-        graphNode.TreeNode.TreeManager.CreateNewNode(graphNode.TreeNode, stencilMaster, VeltaLiaNodeMovePosition.Child, Nothing)
+        Dim strCreateError As String = graphNode.TreeNode.TreeManager.CreateNewNode(graphNode.TreeNode, stencilMaster, VeltaLiaNodeMovePosition.Child, Nothing)
+        If Not strCreateError = String.Empty Then VeltaLiaMessageBox.ShowError(strCreateError)
     End Sub
 
     Private Sub tspIncludeExcludeInEstimate_Click(sender As Object, e As EventArgs) Handles tspIncludeExcludeInEstimate.Click
