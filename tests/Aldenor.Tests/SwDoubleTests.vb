@@ -80,12 +80,12 @@ Public Class SwDoubleTests
     End Using
   End Sub
 
-  <Fact>
-  Public Sub ColumnNumberFormatKeepsItsDecimalsInACommaCulture()
+  ''' <summary>fnFormat's result with SwGlobalization's culture set to de-DE (comma decimal, dot grouping), then set back.</summary>
+  Private Shared Function InCommaCulture(fnFormat As Func(Of String)) As String
     Dim saved As CultureInfo = SwGlobalization.CurrentCulture
     Try
       SwGlobalization.CurrentCulture = New CultureInfo("de-DE")
-      Assert.Equal("1,25", (1.25).ToString(SwGlobalization.GetNumberFormatForColumn(1, 2)))
+      Return fnFormat()
     Finally
       Try
         SwGlobalization.CurrentCulture = saved
@@ -93,36 +93,21 @@ Public Class SwDoubleTests
         ' The invariant culture has no region; the thread's cultures are set back before that throws.
       End Try
     End Try
+  End Function
+
+  <Fact>
+  Public Sub ColumnNumberFormatKeepsItsDecimalsInACommaCulture()
+    Assert.Equal("1,25", InCommaCulture(Function() (1.25).ToString(SwGlobalization.GetNumberFormatForColumn(1, 2))))
   End Sub
 
   <Fact>
   Public Sub SpreadsheetSeparatedFormatUsesPlaceholdersInACommaCulture()
-    Dim saved As CultureInfo = SwGlobalization.CurrentCulture
-    Try
-      SwGlobalization.CurrentCulture = New CultureInfo("de-DE")
-      Assert.Equal("1.234,50", (1234.5).ToString(SwGlobalization.SeparatedNumericFlexCelFormatString(2)))
-    Finally
-      Try
-        SwGlobalization.CurrentCulture = saved
-      Catch ex As ArgumentException
-        ' The invariant culture has no region; the thread's cultures are set back before that throws.
-      End Try
-    End Try
+    Assert.Equal("1.234,50", InCommaCulture(Function() (1234.5).ToString(SwGlobalization.SeparatedNumericFlexCelFormatString(2))))
   End Sub
 
   <Fact>
   Public Sub ColumnPercentFormatKeepsItsDecimalsInACommaCulture()
-    Dim saved As CultureInfo = SwGlobalization.CurrentCulture
-    Try
-      SwGlobalization.CurrentCulture = New CultureInfo("de-DE")
-      Assert.Contains("1,25", (0.0125).ToString(SwGlobalization.GetPercentFormatForColumn(1, 2)))
-    Finally
-      Try
-        SwGlobalization.CurrentCulture = saved
-      Catch ex As ArgumentException
-        ' The invariant culture has no region; the thread's cultures are set back before that throws.
-      End Try
-    End Try
+    Assert.Contains("1,25", InCommaCulture(Function() (0.0125).ToString(SwGlobalization.GetPercentFormatForColumn(1, 2))))
   End Sub
 
   <Fact>
