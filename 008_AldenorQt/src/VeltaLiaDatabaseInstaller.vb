@@ -82,7 +82,7 @@ Public Class VeltaLiaDatabaseInstaller
         Dim strScript As String = GetDatabaseScriptText(strScriptPath, strError)
         If strError <> String.Empty Then Return "Unable to read the file: " & strFilename
 
-        strScript = strScript.Replace("$DatabaseName", mvarDatabaseName)
+        strScript = strScript.Replace("$DatabaseName", mvarDatabaseName.Replace("]", "]]"))
 
         strError = ExecuteSql(conn, strScript)
         If strError <> String.Empty Then Return "Unable to create database: " & strError
@@ -99,9 +99,9 @@ Public Class VeltaLiaDatabaseInstaller
         Dim strScript As String = GetDatabaseScriptText(strScriptPath, strError)
         If strError <> String.Empty Then Return "Unable to read the file: " & strFilename
 
-        strScript = strScript.Replace("$DatabaseName", mvarDatabaseName)
-        strScript = strScript.Replace("$UserName", strUsername)
-        strScript = strScript.Replace("$Password", strPassword)
+        strScript = strScript.Replace("$DatabaseName", mvarDatabaseName.Replace("]", "]]"))
+        strScript = strScript.Replace("$UserName", strUsername.Replace("'", "''"))
+        strScript = strScript.Replace("$Password", strPassword.Replace("'", "''"))
 
         strError = ExecuteSql(conn, strScript)
         If strError <> String.Empty Then Return "Unable to create user: " & strError

@@ -74,6 +74,13 @@ Public Class StudioServerTests
     End Sub
 
     <Fact>
+    Public Sub ServerWizard_ItsInstallerCreatesALoginWhoseNameAndPasswordHoldAQuote()
+        Dim strError As String = New VeltaLiaDatabaseInstaller().InstallDb("Data Source=127.0.0.1;Initial Catalog=master;Integrated Security=True;Connect Timeout=6;",
+                                                                            "Aldenor18 Wizard", "o'aldenor76", "pw'76", New Aldenor.Types.SwMessageCollection)
+        Assert.Equal("", strError)
+    End Sub
+
+    <Fact>
     Public Sub DatabaseUpgrade_RunsAScriptWhoseWordsHoldGO()
         Dim strConn As String = "Data Source=127.0.0.1;Initial Catalog=aldenortest;Integrated Security=True"
         Dim strTable As String = "TestCategory" & Now.Ticks
