@@ -69,8 +69,9 @@ Partial Public Class VeltaLiaFormPartsDatabaseTest1
                                 ' Tasks with no mapping row keep the default 0, so their hours
                                 ' collect in categoryTaskSum(0). That slot is never written out,
                                 ' because output loops start at 1. A missing SoccLaborCodeIndex
-                                ' also defaults to 0 and only touches that unused slot.
-                                laborTaskMap(indexSocc) = indexLabor
+                                ' also defaults to 0 and only touches that unused slot, as does a
+                                ' LaborCode that is not one of the eight (IndexOf gives -1).
+                                laborTaskMap(indexSocc) = Math.Max(indexLabor, 0)
                             End If
                         Next
 

@@ -83,4 +83,43 @@ Public Class StudioImportTacTests
                      String.Join(";", dt.Rows.Cast(Of DataRow).Select(Function(r) r("MfgPartNumber").ToString & "|" & r("MfgID").ToString & "|" &
                                                                              If(r("MfgPartNumber").ToString = "RC-TAC-1", r("Description").ToString, CDbl(r("MfgListPrice")).ToString) & "|" & CBool(r("LocaleInTacXls")).ToString)))
     End Sub
+
+    <Fact>
+    Public Sub CategoryLaborReport_LeavesOutALaborCodeThatIsNotOneOfTheEight()
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Parts Database Manager", "SqlServer", "127.0.0.1")
+        VeltaLiaGlobals.Current.IniFile.WriteEntry("Parts Database Manager", "SqlDatabase", "aldenortest")
+        Dim cn As SwDbConnection = VeltaLiaPzMgr.PzConnection()
+        Dim strError As String = String.Empty
+        cn.ExecuteNonQuery("INSERT INTO Pz_Parts (MfgID, MfgPartNumber, CategoryClass) VALUES ('RCL', 'RC-LABOR-1', 'RC-LABOR'); CREATE VIEW vw_PzParts_WithSoccLaborRates AS SELECT CategoryClass, MfgPartNumber AS P_PART_NR FROM Pz_Parts", strError)
+        Assert.Equal("", strError)
+        ' The code map gives task 1 the labor code "eng", which is not "ENG".
+        Dim strCodes As String = Path.Combine(Path.GetTempPath(), "LaborCodes-rc-" & Guid.NewGuid.ToString("N") & ".xls")
+        Dim xls As New FlexCel.XlsAdapter.XlsFile()
+        xls.NewFile(2)
+        xls.SheetName = "LaborCodes"
+        xls.SetCellValue(1, 1, "LaborCode")
+        xls.SetCellValue(2, 1, "ENG")
+        xls.ActiveSheet = 2
+        xls.SheetName = "SoccLaborCodeMap"
+        Dim avalues()() As Object = {New Object() {"SoccLaborCode", "LaborCode", "SoccLaborCodeIndex"}, New Object() {"DS", "eng", 1}}
+        For intCol As Integer = 0 To 2
+            xls.SetCellValue(1, intCol + 1, avalues(0)(intCol))
+            xls.SetCellValue(2, intCol + 1, avalues(1)(intCol))
+        Next
+        xls.Save(strCodes)
+        Dim strReport As String = Aldenor.IO.SwFile.ApplicationPathWithTrailingSlash & "Temp/PartReport.csv"
+        File.Delete(strReport)
+        Try
+            S.OnUi(Function()
+                       Using frm As New VeltaLiaFormPartsDatabaseTest1
+                           CType(frm.Controls.Find("fnbCategoryLaborCodes", True).Single(), Aldenor.IO.FileNameBrowser).FileName = strCodes
+                           GetType(VeltaLiaFormPartsDatabaseTest1).GetMethod("RunCategoryLaborReport", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, Nothing)
+                       End Using
+                       Return True
+                   End Function)
+            Assert.Contains("RC-LABOR,1,Min,", File.ReadAllText(strReport))
+        Finally
+            cn.ExecuteNonQuery("DROP VIEW vw_PzParts_WithSoccLaborRates; DELETE FROM Pz_Parts WHERE MfgPartNumber = 'RC-LABOR-1'", strError)
+        End Try
+    End Sub
 End Class
