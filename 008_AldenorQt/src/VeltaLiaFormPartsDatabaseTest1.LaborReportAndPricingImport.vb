@@ -59,7 +59,7 @@ Partial Public Class VeltaLiaFormPartsDatabaseTest1
                             If Not MasterCategory = String.Empty Then
                                 Dim LaborCodeMapRow As DataRow = lookupTable.FindRow("SoccLaborCode", MasterCategory, errMsg)
                                 If LaborCodeMapRow Is Nothing Then
-                                    Stop
+                                    Continue For
                                 End If
 
                                 Dim LaborCode As String = Data.SwDataRow.GetStringValue(LaborCodeMapRow, "LaborCode", "", "")
