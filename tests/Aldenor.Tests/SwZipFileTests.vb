@@ -90,4 +90,15 @@ Public Class SwZipFileTests
       Assert.Equal("project", EntryText(zip, "project.ssp"))
     End Using
   End Sub
+
+  <Fact>
+  Public Sub EmptyFilesAreExtractedAsFiles()
+    Using zip As ZipArchive = ZipFile.Open(strDir & "kit.zip", ZipArchiveMode.Create)
+      zip.CreateEntry("Est/")
+      zip.CreateEntry("Est/empty.log")
+    End Using
+    Assert.Equal("", New SwZipFile().ZipExtractToFolder(strDir & "kit.zip", strDir & "out"))
+    Assert.True(Directory.Exists(strDir & "out/Est"))
+    Assert.True(File.Exists(strDir & "out/Est/empty.log"))
+  End Sub
 End Class

@@ -280,8 +280,8 @@ Public Class SwZipFile
                 strErr = "Unable to extract " & strFile & ": entry path is outside the destination folder"
                 Exit For
             End If
-            ' A zero-length entry is created as a folder rather than as a file.
-            If objEntry.SizeUncompressed > 0 Then
+            ' An entry whose name ends in "/" is a folder; any other, empty ones included, is a file.
+            If Not objEntry.FileName.EndsWith("/") Then
                 Dim strFolder As String = SwFile.FileSpecPath(strFile, True)
                 If Not Directory.Exists(strFolder) Then
                     strErr = SwDirectory.DirectoryCreate(strFolder)
