@@ -69,4 +69,11 @@ Public Class SwDateTests
                                                              Return link.UnshareAt
                                                            End Function))
   End Sub
+
+  <Fact>
+  Public Sub BoxUpdateSendsParentIdInsideParent()
+    Dim strError As String = String.Empty
+    Dim strJson As String = Aldenor.Net.SwJson.SerializeJson(New Aldenor.Data.SwBoxUpdateParameters With {.ParentId = "42"}, strError)
+    Assert.Matches("^\{""parent"":\{[^}]*""id"":""42""[^}]*\}\}$", strJson)
+  End Sub
 End Class

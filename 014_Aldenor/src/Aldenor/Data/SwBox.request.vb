@@ -434,10 +434,9 @@ Namespace Aldenor.Data
         End Property
 
         ''' <summary>
-        ''' The wire name is "id", so this value is written as a top-level "id" field of the update,
-        ''' not inside "parent".
+        ''' Not written itself: setting it sets Parent to a folder of this id, so the value is written
+        ''' as the "id" inside "parent", where Box reads the folder an item moves to.
         ''' </summary>
-        <DataMember(Name:="id", IsRequired:=False, EmitDefaultValue:=False)>
         Private Property mvarParentId As String
 
         Public Property ParentId As String
@@ -446,6 +445,7 @@ Namespace Aldenor.Data
             End Get
             Set
                 mvarParentId = Value
+                mvarParent = New SwBoxMiniFolder With {.Id = Value}
             End Set
         End Property
 
