@@ -28,7 +28,7 @@ Public Class SwZipFile2
             Dim size As Int32 = CType(zipEntry.Size, Int32)
             Dim data(size - 1) As Byte
 
-            s.Read(data, 0, size)
+            SharpZipLib.Core.StreamUtils.ReadFully(s, data)
 
             writer.Write(data)
             writer.Close()
