@@ -51,6 +51,11 @@ Public Class SwDateTests
   End Sub
 
   <Fact>
+  Public Sub UsTimestampKeepsGregorianYearAndColons()
+    Assert.Equal("2020-03-07 15:05:09.00000", InCulture("th-TH", Function() SwGlobalization.ConvertDateToStringUS(New Date(2020, 3, 7, 15, 5, 9))))
+  End Sub
+
+  <Fact>
   Public Sub FormatHmsCountsHoursPastADay()
     Assert.Equal("25:02:03", SwTimeSpan.FormatHms(New TimeSpan(1, 1, 2, 3)))
   End Sub

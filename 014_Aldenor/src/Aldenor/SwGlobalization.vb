@@ -230,9 +230,7 @@ Public Class SwGlobalization
     End Function
 
     Public Shared Function ConvertDateToStringUS(dateValue As Date) As String
-        ' No provider is passed, so ':' takes the current culture's time separator, while '.'
-        ' stays literal.
-        Return dateValue.ToString("yyyy-MM-dd HH:mm:ss.fffff")
+        Return dateValue.ToString("yyyy-MM-dd HH:mm:ss.fffff", USCulture)
     End Function
 
     ''' <summary>
