@@ -406,21 +406,21 @@ Done:
         '### Let's get started
         '=== Return to MAIN menu
         If Not ReturnToMainMenu() Then Return "Unable to return to Main Menu"
-        If Not SendLine("SYSTEM") Then Return Nothing
+        If Not SendLine("SYSTEM") Then Return "Unable to send to the controller.  See Terminal Output for more detail."
         If Not WaitForTerminalState(TerminalStateValue.SystemMenu, 10) Then
             If Abort Then GoTo Done
             errormsg = "Unable to synchronize to System Menu.  See Terminal Output for more detail."
             GoTo Done
         End If
 
-        If Not SendLine("DATA BASE") Then Return Nothing
+        If Not SendLine("DATA BASE") Then Return "Unable to send to the controller.  See Terminal Output for more detail."
         If Not WaitForTerminalState(TerminalStateValue.DataBaseMenu, 10) Then
             If Abort Then GoTo Done
             errormsg = "Unable to synchronize to Data Base Menu.  See Terminal Output for more detail."
             GoTo Done
         End If
 
-        If Not SendLine("VIEW/EDIT/OVRD DATA") Then Return Nothing
+        If Not SendLine("VIEW/EDIT/OVRD DATA") Then Return "Unable to send to the controller.  See Terminal Output for more detail."
         If Not WaitForTerminalState(TerminalStateValue.SelectVeoGroupPrompt, 10) Then
 
             If Abort Then GoTo Done
@@ -715,7 +715,7 @@ Done:
     Private Function GetOlderRevVeoData(ByVal logInfo As PmAsdBlockLogInfo) As String
         Dim errormsg As String = String.Empty
 
-        If Not SendLine("VIEW EDIT DATA") Then Return Nothing
+        If Not SendLine("VIEW EDIT DATA") Then Return "Unable to send to the controller.  See Terminal Output for more detail."
         If Not WaitForTerminalState(TerminalStateValue.LcmViewEditDataPrompt, 10) Then
             If Abort Then Return errormsg
             Return "Unable to synchronize to View Edit Data Prompt.  See Terminal Output for more detail."
@@ -843,19 +843,19 @@ LeaveScreen:
             pbBlocks.Maximum = 20
 
             If Not ReturnToMainMenu() Then Return "Unable to return to Main Menu"
-            If Not SendLine("SYSTEM") Then Return Nothing
+            If Not SendLine("SYSTEM") Then Return "Unable to send to the controller.  See Terminal Output for more detail."
             If Not WaitForTerminalState(TerminalStateValue.SystemMenu, 10) Then
                 If Abort Then Return errormsg
                 Return "Unable to synchronize to System Menu.  See Terminal Output for more detail."
             End If
 
-            If Not SendLine("DATA BASE") Then Return Nothing
+            If Not SendLine("DATA BASE") Then Return "Unable to send to the controller.  See Terminal Output for more detail."
             If Not WaitForTerminalState(TerminalStateValue.DataBaseMenu, 10) Then
                 If Abort Then Return errormsg
                 Return "Unable to synchronize to Data Base Menu.  See Terminal Output for more detail."
             End If
 
-            If Not SendLine("VIEW/EDIT/OVRD DATA") Then Return Nothing
+            If Not SendLine("VIEW/EDIT/OVRD DATA") Then Return "Unable to send to the controller.  See Terminal Output for more detail."
             If WaitForTerminalState(TerminalStateValue.SelectVeoGroupPrompt, 10) Then
                 '=== Left of the first group is the current status screen
                 If Not SendBytes(ChrW(27) & "[D", errormsg) Then Return errormsg
