@@ -247,10 +247,14 @@ Public Class DsFolderTypeTable
                     "WHERE strCode = " & SwString.StrSql(strFolderCode)
                 swcmdProject.ExecuteNonQuery(strSql, strError)
                 ' Filters live in a separate table keyed by strCode. When no filter row exists for
-                ' the code, this update changes no rows.
+                ' the code, this update changes no rows, and the row is inserted as AddFolderType does.
                 strSql = "UPDATE tblFolderTypesFilters SET strFilter = " & SwString.StrSqlParam(strFilter, True) & _
                     "WHERE strCode = " & SwString.StrSql(strFolderCode)
-                swcmdProject.ExecuteNonQuery(strSql, strError)
+                If swcmdProject.ExecuteNonQuery(strSql, strError) = 0 AndAlso strError = String.Empty Then
+                    swcmdProject.SetParameters({strFolderCode, strFilter})
+                    swcmdProject.ExecuteNonQuery("INSERT INTO tblFolderTypesFilters (strCode, strFilter) VALUES (?, ?)", strError)
+                    swcmdProject.SetParameters({})
+                End If
             End If
             mswConnProject.Close(boolWasOpen)
         End If

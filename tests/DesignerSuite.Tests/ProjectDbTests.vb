@@ -32,4 +32,26 @@ Public Class ProjectDbTests
     Assert.Equal(2, tblFiles.FindByFileName("Mechanical\AHU-2.vsd", strError).FileID)
     Assert.Equal(3, tblFiles.FindByFileName("HVAC\Sub\VAV.vsd", strError).FileID)
   End Sub
+
+  <Fact>
+  Public Sub AFilterSetOnAFolderTypeWithoutAFilterRowIsKept()
+    Dim strDb As String = Path.Combine(Path.GetTempPath(), "FolderTypes-" & Guid.NewGuid.ToString & ".ds2")
+    Using conn As New OdbcConnection("Driver=SQLite3;Database=" & strDb)
+      conn.Open()
+      For Each strSql As String In New String() {
+          "CREATE TABLE tblFolderTypes (strCode TEXT PRIMARY KEY, strDescription TEXT, fSearch INTEGER, strIconFile TEXT, strSelectedIconFile TEXT, strFadedIconFile TEXT, strSelectedFadedIconFile TEXT)",
+          "CREATE TABLE tblFolderTypesFilters (strCode TEXT, strFilter TEXT)",
+          "INSERT INTO tblFolderTypes (strCode, strDescription, fSearch) VALUES ('00', 'General', 0)"}
+        Using cmd As New OdbcCommand(strSql, conn)
+          cmd.ExecuteNonQuery()
+        End Using
+      Next
+    End Using
+
+    Dim swConn As New Aldenor.Data.SwDbConnection(SwDbNetProvider.AccessOleDb, "") With {.FileName = strDb}
+    Dim strError As String = ""
+    Dim tbl As New DsFolderTypeTable(DsProject.LoadFolderTypeTable(swConn, strError).dtFolderTypes, Nothing, swConn)
+    tbl.UpdateFolderTypeInfo("00", "General", "*.vsd", New String() {"", "", "", "", "", ""}, False)
+    Assert.Equal("*.vsd", DsProject.LoadFolderTypeTable(swConn, strError).GetFileNameFilter("00"))
+  End Sub
 End Class
