@@ -58,4 +58,14 @@ Public Class FormTests
       Assert.Equal(DragDropEffects.None, e.Effect)
     End Using
   End Sub
+
+  <Fact>
+  Public Sub DeleteWithNoNodeSelectedDeletesNothing()
+    Using tv As New Aldenor.Qt.UI.Tree.VeltaLiaTreeView, tmr As New Timer With {.Interval = 300}
+      ' A confirmation, if one is asked, is answered OK.
+      AddHandler tmr.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(f) f.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "OK").PerformClick())
+      tmr.Start()
+      Assert.Equal("", New Aldenor.Qt.UI.Tree.VeltaLiaTreeViewManager(tv).PerformDelete())
+    End Using
+  End Sub
 End Class

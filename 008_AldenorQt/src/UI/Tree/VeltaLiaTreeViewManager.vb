@@ -852,8 +852,9 @@ Namespace UI.Tree
         End Function
 
         Public Function PerformDelete() As String Implements IVeltaLiaMenuContext.PerformDelete
-            ' Nothing happens unless the user confirms. A root node has no parent and is never
-            ' deleted here.
+            ' Nothing happens unless a node is selected and the user confirms. A root node has no
+            ' parent and is never deleted here.
+            If ManagedTree.SelectedNode Is Nothing Then Return String.Empty
             If MsgBox("Are you sure you want to delete this item?", MsgBoxStyle.OkCancel, "Confirm Delete") = MsgBoxResult.Ok Then
                 'Remove the .Parent's DataNode from this node.
                 Dim tnParentNode As VeltaLiaTreeNode = ManagedTree.SelectedNode.Parent
