@@ -145,4 +145,21 @@ Public Class NodeXmlTests
       System.IO.Directory.Delete(project.FileManager.ProjectRoot, True)
     End Try
   End Sub
+
+  <Fact>
+  Public Sub AnUnreadableEmailIndexIsNotOverwrittenByTheNextAddedEmail()
+    Dim project As New Aldenor.Qt.Node.Projects.VeltaLiaProject
+    project.FileManager.ProjectRoot = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "NodeEmails " & Now.Ticks)
+    Dim node As New Aldenor.Qt.Node.Graph.VeltaLiaGraphNode(project)
+    Dim strIndex As String = node.EmailManager.GetEmailFolder(True, True) & "_~Emails.xml"
+    System.IO.File.WriteAllText(strIndex, "<Emails EmailId=""-2""><Email EmailId=""-1"">")
+    Dim strSource As String = System.IO.Path.Combine(project.FileManager.ProjectRoot, "Site visit.eml")
+    System.IO.File.WriteAllText(strSource, "From: a@example.com" & vbCrLf & "To: b@example.com" & vbCrLf & "Subject: Site visit" & vbCrLf & vbCrLf & "Hello")
+    Try
+      node.AddEmail(strSource)
+      Assert.Equal("<Emails EmailId=""-2""><Email EmailId=""-1"">", System.IO.File.ReadAllText(strIndex))
+    Finally
+      System.IO.Directory.Delete(project.FileManager.ProjectRoot, True)
+    End Try
+  End Sub
 End Class

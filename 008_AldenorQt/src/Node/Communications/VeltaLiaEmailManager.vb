@@ -25,9 +25,11 @@ Public Class VeltaLiaEmailManager
 
     ''' <summary>
     ''' The index is read from disk once. Later calls to GetEmailList return the list in memory,
-    ''' even if the file changes afterwards.
+    ''' even if the file changes afterwards. An index that exists but cannot be read is read again on
+    ''' the next call, and until then SaveEmailList leaves it as it is.
     ''' </summary>
     Private mvarIsLoaded As Boolean = False
+    Private mvarLoadFailed As Boolean = False
 
     Private mvarCurrentEmailId As Int32 = -1
 
@@ -62,8 +64,8 @@ Public Class VeltaLiaEmailManager
         If Not mvarIsLoaded Then
             Dim strEmailXmlFile As String
             strEmailXmlFile = GetEmailXmlFile()
-            LoadFromXmlFile(strEmailXmlFile)
-            mvarIsLoaded = True
+            mvarLoadFailed = LoadFromXmlFile(strEmailXmlFile) <> String.Empty AndAlso FileExists(strEmailXmlFile)
+            mvarIsLoaded = Not mvarLoadFailed
         End If
         Return mvarEmailList
     End Function
@@ -74,6 +76,7 @@ Public Class VeltaLiaEmailManager
         Dim strError As String = String.Empty
 
         strEmailXmlFile = GetEmailXmlFile(True)
+        If mvarLoadFailed Then Exit Sub
 
         strError = SaveToXml(strEmailXmlFile)
     End Sub
