@@ -629,6 +629,7 @@ Public Class VeltaLiaNetworkDataTransfer
                 strError = qtServerFile.MoveToVersionedFolder(boolVersioned)
                 If strError <> String.Empty Then
                     strError = "Unable to version file " & qtServerFile.FileName.Value & ": " & strError
+                    Return strError
                 End If
             End If
 
