@@ -940,7 +940,8 @@ Public Class VeltaLiaNetworkDataTransfer
 
                 'We know the file is not checked out, otherwise an empty record would not have been created.
                 Dim strServerFP As String = strNodeFP & strFileName
-                SwFile.FileCopy(strFileFP, strServerFP, True)
+                strError = SwFile.FileCopy(strFileFP, strServerFP, True)
+                If strError <> String.Empty Then Return strError
                 ExecuteUpdateFile(cnDb, intFileId, strFileName, -1, "Normal", "", strError)
                 If strError <> String.Empty Then
                     strError = "Unable to update the database record for file '" & strFileName & "' :" & strError
@@ -1034,11 +1035,13 @@ Public Class VeltaLiaNetworkDataTransfer
         Else
             'Copy the version to the current replacing whatever version is there.
             strError = qtCurrentServerFile.MoveToVersionedFolder(False)
+            If strError <> String.Empty Then Exit Function
             Dim strFilePath As String = qtCurrentServerFile.GetFilePath(strError)
             If strError <> String.Empty Then
                 'Do nothing
             Else
-                SwFile.FileCopy(strVersionPath, strFilePath, True)
+                strError = SwFile.FileCopy(strVersionPath, strFilePath, True)
+                If strError <> String.Empty Then Exit Function
 
                 'Update the database
                 Dim cnDb As SwDbConnection = VeltaLiaDatabase.GetConnection
