@@ -67,6 +67,13 @@ Partial Public Class StudioProjectTests
         Assert.Equal("second", File.ReadAllText(strServerFile))
         Assert.Equal("2", ServerValue("SELECT COUNT(*) FROM VeltaLiaFileVersions WHERE FileId = ?", strFileId))
     End Sub
+
+    <Fact>
+    Public Sub ServerFileVersion_AVersionWithNoRowIsAnError()
+        Dim strError As String = String.Empty
+        Aldenor.Qt.Server.VeltaLiaServerSynch.GetServerFileVersion(-1, 1, strError)
+        Assert.NotEqual("", strError)
+    End Sub
     ''' <summary>The Open Project list with the server project of that name selected, handed to act (a project it opens is opened).</summary>
     Private Function OnServerList(strName As String, act As Action(Of Form)) As List(Of String)
         Return Try_(Sub() Main().ShowOpenProjectList(False),

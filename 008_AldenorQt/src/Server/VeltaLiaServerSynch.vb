@@ -410,7 +410,7 @@ Public Class VeltaLiaServerSynch
 
         'CREATE THE OBJECT BASED ON THE DATABASE RECORD
         fileNode = New Aldenor.Qt.Node.ServerFiles.VeltaLiaServerFileVersionNode
-        fileNode.LoadFromDataRow(drFile)
+        strError = fileNode.LoadFromDataRow(drFile)
 
         Return fileNode
     End Function
