@@ -537,22 +537,38 @@ Public Class StudioProjectTests
 
     <Fact>
     Public Sub SignalDatabase_ImportsABackupsMonitorListIntoTheShippedTemplate()
+        Dim node As Aldenor.Qt.Node.Devices.Signal.VeltaLiaSignalSystemNode = Nothing
+        Dim listSeen As List(Of String) = ImportSignalBackup(node, "DS_LIST.DAT", "FileName,Description" & vbLf & "LOBBY.SSF,Main lobby" & vbLf)
+        Assert.Contains("MessageBoxForm:Signal Backup Imported Successfully", listSeen)
+        Dim strError As String = String.Empty
+        Assert.Equal("LOBBY.SSF|Main lobby", New Aldenor.Data.SwDbConnection(node.SignalDatabaseFullPath).ExecuteScalarString("SELECT FileName || '|' || Description FROM DSLIST", strError) & strError)
+    End Sub
+
+    <Fact>
+    Public Sub SignalDatabase_ABackupWithoutAMonitorList_ShowsTheImportError()
+        File.Delete(Path.Combine(Aldenor.IO.SwFile.ApplicationPathWithTrailingSlash, "Resources", "Databases", "Signal DsList Import", "DS_LIST.DAT"))
+        Dim listSeen As List(Of String) = ImportSignalBackup(Nothing, "FILE.DDF", "")
+        Assert.DoesNotContain("MessageBoxForm:Signal Backup Imported Successfully", listSeen)
+        Assert.Contains(listSeen, Function(strWin) strWin.Contains("Unable to open table 'DS_LIST.DAT'"))
+    End Sub
+
+    ''' <summary>A new project's Signal node imports a backup zip among its files that holds one file (the Btrieve stand-in's tables are CSV).</summary>
+    Private Function ImportSignalBackup(ByRef node As Aldenor.Qt.Node.Devices.Signal.VeltaLiaSignalSystemNode, strFile As String, strText As String) As List(Of String)
         NewProject("Test Signal " & Now.Ticks, VeltaLiaProjectType.Job)
-        ' A Signal backup zip among the node's files: its monitor screen list as the Btrieve stand-in's CSV.
         Dim strBackup As String = Path.Combine(Path.GetTempPath(), "Test Signal " & Now.Ticks)
         Directory.CreateDirectory(strBackup)
-        File.WriteAllText(Path.Combine(strBackup, "DS_LIST.DAT"), "FileName,Description" & vbLf & "LOBBY.SSF,Main lobby" & vbLf)
+        File.WriteAllText(Path.Combine(strBackup, strFile), strText)
         IO.Compression.ZipFile.CreateFromDirectory(strBackup, strBackup & ".zip")
-        Dim node As Aldenor.Qt.Node.Devices.Signal.VeltaLiaSignalSystemNode = Nothing
+        Dim nodeNew As Aldenor.Qt.Node.Devices.Signal.VeltaLiaSignalSystemNode = Nothing
         Dim listSeen As List(Of String) = Try_(Sub()
                                                    ' Studio.sss has no Signal master (nothing creates one by name): the node comes from a master as a stencil file holds it.
                                                    Dim xml As New Xml.XmlDocument
                                                    xml.LoadXml("<QtStencilMaster Name=""Signal""><MasterInfo BaseNameSpace=""Aldenor.Qt.Node.Devices.Signal"" ClassName=""VeltaLiaSignalSystemNode"" NodeType=""Device"" /></QtStencilMaster>")
                                                    Dim graph As VeltaLiaProjectGraph = VeltaLiaGlobals.Current.CurrentProject.ProjectGraph
-                                                   node = CType(graph.CreateNode(New Aldenor.Qt.Node.Stencils.VeltaLiaStencilMaster(xml.DocumentElement)), Aldenor.Qt.Node.Devices.Signal.VeltaLiaSignalSystemNode)
-                                                   graph.RootProject.AddChildNode(node)
-                                                   node.AddFile(strBackup & ".zip", Nothing, True)
-                                                   Field(Of Button)(New Aldenor.Qt.Node.Devices.Signal.VeltaLiaTabPageUctSignalDatabase With {.QtNode = node}, "btnOpenSignalWizard").PerformClick()
+                                                   nodeNew = CType(graph.CreateNode(New Aldenor.Qt.Node.Stencils.VeltaLiaStencilMaster(xml.DocumentElement)), Aldenor.Qt.Node.Devices.Signal.VeltaLiaSignalSystemNode)
+                                                   graph.RootProject.AddChildNode(nodeNew)
+                                                   nodeNew.AddFile(strBackup & ".zip", Nothing, True)
+                                                   Field(Of Button)(New Aldenor.Qt.Node.Devices.Signal.VeltaLiaTabPageUctSignalDatabase With {.QtNode = nodeNew}, "btnOpenSignalWizard").PerformClick()
                                                    SelectNode(Nothing)
                                                    SelectNode(Nothing)
                                                End Sub,
@@ -561,10 +577,9 @@ Public Class StudioProjectTests
                                                    Click(f, "btnImportBackupFile")
                                                    Return True
                                                End Function)
-        Assert.Contains("MessageBoxForm:Signal Backup Imported Successfully", listSeen)
-        Dim strError As String = String.Empty
-        Assert.Equal("LOBBY.SSF|Main lobby", New Aldenor.Data.SwDbConnection(node.SignalDatabaseFullPath).ExecuteScalarString("SELECT FileName || '|' || Description FROM DSLIST", strError) & strError)
-    End Sub
+        node = nodeNew
+        Return listSeen
+    End Function
 
     <Fact>
     Public Sub FileClose_WhileTheTreeLoadsTheTabs_IsRefused_AndClosesWhenAskedAgain()

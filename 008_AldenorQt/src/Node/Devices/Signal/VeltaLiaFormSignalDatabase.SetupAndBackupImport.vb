@@ -252,7 +252,9 @@ Partial Public Class VeltaLiaFormSignalDatabase
                 If ErrorMessage = String.Empty Then
 
                     '' Then, import the Block Scan Database tables into the Signal Project database
-                    ImportDsList()
+                    ErrorMessage = ImportDsList().GetMessageLog(False, vbCrLf, 0, True)
+                End If
+                If ErrorMessage = String.Empty Then
 
                     ' The monitor file list is rebuilt from the newly imported data.
                     UpdateImportMonitorFileList()
