@@ -612,7 +612,10 @@ Partial Public Class frmStudio
         ' deletions happen after CloseProject.
         directories = SwDirectory.DirectoryGetDirectories(Me.Project.FileManager.ProjectFileSystemRoot)
 
-        CloseProject()
+        If Not CloseProject() Then
+          SwForm.HourglassOff(Me)
+          Exit Sub
+        End If
 
         ' Nothing means no folders were found, and no files are deleted.
         If Not directories Is Nothing Then

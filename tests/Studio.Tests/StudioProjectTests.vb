@@ -748,6 +748,23 @@ Public Class StudioProjectTests
         Assert.Null(VeltaLiaGlobals.Current.CurrentProject)
     End Sub
     <Fact>
+    Public Sub DisconnectProject_CancelledAtTheCloseQuestion_KeepsTheFileIndexesAndSaysNoDisconnect()
+        NewProject("Test Disconnect " & Now.Ticks, VeltaLiaProjectType.Job)
+        Dim project As VeltaLiaProject = VeltaLiaGlobals.Current.CurrentProject
+        project.ProjectLocale = VeltaLiaProjectLocale.Remote
+        Dim strIndex As String = Path.Combine(project.FileManager.ProjectFileSystemRoot, "Folder", "_~Files.xml")
+        Directory.CreateDirectory(Path.GetDirectoryName(strIndex))
+        File.WriteAllText(strIndex, "<Files />")
+        Dim listSeen As List(Of String) = Try_(Sub() CallHandler("mnuDeveloperDisconnectProject_Click"),
+                                               Function(f)
+                                                   If f.GetType().Name <> "MessageBoxForm" OrElse Not Field(Of String)(f, "msgbox_text").Contains("close the current project") Then Return False
+                                                   f.BeginInvoke(New Action(Sub() f.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Cancel").PerformClick()))
+                                                   Return True
+                                               End Function)
+        Assert.True(File.Exists(strIndex), String.Join(" | ", listSeen))
+        Assert.DoesNotContain("MessageBoxForm:The project has been disconnected", listSeen)
+    End Sub
+    <Fact>
     Public Sub WorkPlaceTechClose_KeepsAChangedFileItCannotCapture()
         NewProject("Test Wpt " & Now.Ticks, VeltaLiaProjectType.Job)
         Dim wpt As VeltaLiaWorkPlaceTechController = VeltaLiaGlobals.Current.CurrentProject.WorkPlaceTechController
