@@ -8,6 +8,9 @@ Imports Aldenor.Qt.Node.Devices.Asd.AsdBlocks
 Partial Public Class frmCommTerminal
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>The error a step returns when a line cannot be sent on the way to a screen.</summary>
+    Private Const SendFailedMessage As String = "Unable to send to the controller.  See Terminal Output for more detail."
+
 #Region " Private Methods "
     ''' <summary>
     ''' Reads one block's report over the terminal, parses it and replaces its attributes in the
@@ -406,21 +409,21 @@ Done:
         '### Let's get started
         '=== Return to MAIN menu
         If Not ReturnToMainMenu() Then Return "Unable to return to Main Menu"
-        If Not SendLine("SYSTEM") Then Return "Unable to send to the controller.  See Terminal Output for more detail."
+        If Not SendLine("SYSTEM") Then Return SendFailedMessage
         If Not WaitForTerminalState(TerminalStateValue.SystemMenu, 10) Then
             If Abort Then GoTo Done
             errormsg = "Unable to synchronize to System Menu.  See Terminal Output for more detail."
             GoTo Done
         End If
 
-        If Not SendLine("DATA BASE") Then Return "Unable to send to the controller.  See Terminal Output for more detail."
+        If Not SendLine("DATA BASE") Then Return SendFailedMessage
         If Not WaitForTerminalState(TerminalStateValue.DataBaseMenu, 10) Then
             If Abort Then GoTo Done
             errormsg = "Unable to synchronize to Data Base Menu.  See Terminal Output for more detail."
             GoTo Done
         End If
 
-        If Not SendLine("VIEW/EDIT/OVRD DATA") Then Return "Unable to send to the controller.  See Terminal Output for more detail."
+        If Not SendLine("VIEW/EDIT/OVRD DATA") Then Return SendFailedMessage
         If Not WaitForTerminalState(TerminalStateValue.SelectVeoGroupPrompt, 10) Then
 
             If Abort Then GoTo Done
@@ -715,7 +718,7 @@ Done:
     Private Function GetOlderRevVeoData(ByVal logInfo As PmAsdBlockLogInfo) As String
         Dim errormsg As String = String.Empty
 
-        If Not SendLine("VIEW EDIT DATA") Then Return "Unable to send to the controller.  See Terminal Output for more detail."
+        If Not SendLine("VIEW EDIT DATA") Then Return SendFailedMessage
         If Not WaitForTerminalState(TerminalStateValue.LcmViewEditDataPrompt, 10) Then
             If Abort Then Return errormsg
             Return "Unable to synchronize to View Edit Data Prompt.  See Terminal Output for more detail."
@@ -843,19 +846,19 @@ LeaveScreen:
             pbBlocks.Maximum = 20
 
             If Not ReturnToMainMenu() Then Return "Unable to return to Main Menu"
-            If Not SendLine("SYSTEM") Then Return "Unable to send to the controller.  See Terminal Output for more detail."
+            If Not SendLine("SYSTEM") Then Return SendFailedMessage
             If Not WaitForTerminalState(TerminalStateValue.SystemMenu, 10) Then
                 If Abort Then Return errormsg
                 Return "Unable to synchronize to System Menu.  See Terminal Output for more detail."
             End If
 
-            If Not SendLine("DATA BASE") Then Return "Unable to send to the controller.  See Terminal Output for more detail."
+            If Not SendLine("DATA BASE") Then Return SendFailedMessage
             If Not WaitForTerminalState(TerminalStateValue.DataBaseMenu, 10) Then
                 If Abort Then Return errormsg
                 Return "Unable to synchronize to Data Base Menu.  See Terminal Output for more detail."
             End If
 
-            If Not SendLine("VIEW/EDIT/OVRD DATA") Then Return "Unable to send to the controller.  See Terminal Output for more detail."
+            If Not SendLine("VIEW/EDIT/OVRD DATA") Then Return SendFailedMessage
             If WaitForTerminalState(TerminalStateValue.SelectVeoGroupPrompt, 10) Then
                 '=== Left of the first group is the current status screen
                 If Not SendBytes(ChrW(27) & "[D", errormsg) Then Return errormsg
